@@ -1,0 +1,411 @@
+Imports MySql.Data
+Imports MySql.Data.MySqlClient
+
+Public Class FrmBAE55
+    Private Xi As Integer
+    Private DS As New DataSet
+    Private DT As New DataTable
+    Private Is_SP As Boolean = False
+    Private Width_List As New ListBox
+    Private Field_List As New ListBox
+    Private Adapt As New SqlClient.SqlDataAdapter
+    Private Caption1_List As New ListBox
+    Private Caption2_List As New ListBox
+    Private AAdapt As New OleDb.OleDbDataAdapter
+    Private MAdapt As New MySqlDataAdapter
+    Private TSFilter As String
+    Private SWhere As String
+    Private STable As String
+
+    Private Function Sql_Text(ByVal S As String) As String
+        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        Return Replace(S, "'", "''")
+    End Function
+
+    Private Sub Reading_Record(ByRef S1 As String)
+        ' On Error Resume Next
+        If (DatabaseType = 0) Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        ElseIf (DatabaseType = 1) Then
+            S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
+        ElseIf (DatabaseType = 2) Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        End If
+
+        S1 = S1 & " And [Code] Like '%" & Sql_Text(SCode.Text) & "%' And [Name] Like '%" & Sql_Text(SName.Text) & _
+                  "%' And [Note] Like '%" & Sql_Text(Note.Text) & "%' And [CCode] Like '%" & Sql_Text(CCode.Text) & _
+                  "%' And [Customer] Like '%" & Sql_Text(Customer.Text) & "%' And [SalesMan] Like '%" & Sql_Text(SalesMan.Text) & _
+                  "%' And [NumInv] Like '%" & Sql_Text(NumInv.Text) & "%' And ([CodeInv] < 3 or [CodeInv] > 7) And [MVAT] <> 0"
+        If NoInv.Text <> "" Then
+            S1 = S1 & " And [NoInvE] = '" & Sql_Text(NoInv.Text) & "'"
+        End If
+        If Not (Users_CheckL(51)) Then S1 = S1 & " And [CodeInv] <> 1"
+        If Not (Users_CheckL(61)) Then S1 = S1 & " And [CodeInv] <> 0"
+        If Not (Users_CheckL(71)) Then S1 = S1 & " And [CodeInv] <> 2"
+        If Not (Users_CheckL(101)) Then S1 = S1 & " And [CodeInv] <> 8 And [CodeInv] <> 9"
+
+        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106)) And (DatabaseType = 0) Then S1 = S1 & " And [SP] = 'False'"
+        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106)) And Not (DatabaseType = 0) Then S1 = S1 & " And [SP] = False"
+
+        If Not (Users_CheckL(57) Or Users_CheckL(67) Or Users_CheckL(77) Or Users_CheckL(107)) And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'False'"
+        If Not (Users_CheckL(57) Or Users_CheckL(67) Or Users_CheckL(77) Or Users_CheckL(107)) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
+        If Not (Users_CheckL(58) Or Users_CheckL(68) Or Users_CheckL(78) Or Users_CheckL(108)) And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'True'"
+        If Not (Users_CheckL(58) Or Users_CheckL(68) Or Users_CheckL(78) Or Users_CheckL(108)) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+
+        If CheckBox1.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked And (DatabaseType = 0) Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [SP] = True"
+        If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
+
+        If Not (Is_SP) Then S1 = S1 & " And [Number] = 0"
+
+        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+    End Sub
+
+    Private Sub Get_Fields()
+        '   On Error Resume Next
+        Field_List.Items.Clear()
+        Width_List.Items.Clear()
+        Caption1_List.Items.Clear()
+        Caption2_List.Items.Clear()
+
+        Field_List.Items.Add("Number")
+        Width_List.Items.Add("0")
+        Caption1_List.Items.Add("")
+        Caption2_List.Items.Add("")
+
+        Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 139)
+    End Sub
+
+    Private Sub Auto_Size()
+        ' On Error Resume Next
+        Call Get_Fields()
+        Me.Top = 20
+        Me.Left = 20
+        Me.Width = FrmMain.ToolStrip1.Width - 40
+        Me.Height = FrmMain.Height - 40
+        CheckBox5.Visible = (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106))
+    End Sub
+
+    Private Sub FrmBAE55_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+        ' On Error Resume Next
+        Xi = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40
+        Xi = GroupBox1.Width - Xi
+
+        DG.Width = DG.Width + Xi
+        CheckBox1.Left = CheckBox1.Left + Xi
+        CheckBox2.Left = CheckBox2.Left + Xi
+        CheckBox3.Left = CheckBox3.Left + Xi
+        CheckBox4.Left = CheckBox4.Left + Xi
+        CheckBox5.Left = CheckBox5.Left + Xi
+        CheckBox6.Left = CheckBox6.Left + Xi
+        SName.Width = SName.Width + Xi
+        Customer.Width = Customer.Width + Xi
+        SalesMan.Width = SalesMan.Width + Xi
+        Note.Width = Note.Width + Xi
+
+        SubTotal.Width = SubTotal.Width + Xi
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+        TQty.Width = SubTotal.Width / 3
+        STotal.Width = SubTotal.Width / 3
+        MVAT.Width = SubTotal.Width / 3
+    End Sub
+
+    Private Sub S_Enabled()
+        ' On Error Resume Next
+        If DG.RowCount > 0 Then
+            P06.Enabled = Users_CheckL(164)
+            P09.Enabled = Users_CheckL(164)
+            P04.Enabled = (Users_CheckL(52) Or Users_CheckL(62) Or Users_CheckL(72) Or Users_CheckL(102))
+        Else
+            P04.Enabled = False
+            P09.Enabled = False
+            P06.Enabled = False
+            P08.Enabled = False
+        End If
+        P08.Enabled = Users_Check(0)
+    End Sub
+
+    Private Sub Flex_Ref()
+        ' On Error Resume Next
+        If Is_SP = False Then Exit Sub
+        Cursor = Cursors.WaitCursor
+        Call Reading_Record(SWhere)
+        DG.DataBindings.Clear()
+        DG.DataMember = ""
+        DG.ClearSelection()
+        DG.DataSource = Nothing
+        DT.Clear()
+
+        If DatabaseType = 0 Then
+            GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
+            GDR = GSQLCmd.ExecuteReader
+            DT.Load(GDR)
+            DG.DataSource = DT
+            GDR.Close()
+            Call S_Enabled()
+        ElseIf DatabaseType = 1 Then
+            AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
+            AccessDR = AccessCmd.ExecuteReader
+            DT.Load(AccessDR)
+            DG.DataSource = DT
+            AccessDR.Close()
+            Call S_Enabled()
+        ElseIf DatabaseType = 2 Then
+            MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
+            MyDR = MySQLCmd.ExecuteReader
+            DT.Load(MyDR)
+            DG.DataSource = DT
+            MyDR.Close()
+            Call S_Enabled()
+        End If
+
+        Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+        If DG.RowCount > 0 Then
+            TQty.Text = "Invoices Total : " & DG.Rows.Count
+            If DatabaseType = 0 Then
+                If Users_Check(33) = True Then
+                    GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([MVAT] * [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
+                Else
+                    GSQLCmd.CommandText = "Select Sum([SolNet] / [SolM]) AS STotal, Sum([MVAT] / [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
+                End If
+                GDR = GSQLCmd.ExecuteReader
+                GDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
+                MVAT.Text = "VAT Amount : " & Math.Round(GDR("SMVAT"), Users_Digits)
+                GDR.Close()
+            ElseIf DatabaseType = 1 Then
+                If Users_Check(33) = True Then
+                    AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([MVAT] * [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
+                Else
+                    AccessCmd.CommandText = "Select Sum([SolNet] / [SolM]) AS STotal, Sum([MVAT] / [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
+                End If
+                AccessDR = AccessCmd.ExecuteReader
+                AccessDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
+                MVAT.Text = "VAT Amount : " & Math.Round(AccessDR("SMVAT"), Users_Digits)
+                AccessDR.Close()
+            ElseIf DatabaseType = 2 Then
+                If Users_Check(33) = True Then
+                    MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(MVAT * SolM) AS SMVAT From Stock_F" & SWhere & TSFilter
+                Else
+                    MySQLCmd.CommandText = "Select Sum(SolNet / SolM) AS STotal, Sum(MVAT / SolM) AS SMVAT From Stock_F" & SWhere & TSFilter
+                End If
+                MyDR = MySQLCmd.ExecuteReader
+                MyDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(MyDR("STotal"), Users_Digits)
+                MVAT.Text = "VAT Amount : " & Math.Round(MyDR("SMVAT"), Users_Digits)
+                MyDR.Close()
+            End If
+        Else
+            TQty.Text = "Invoices Total : 0"
+            STotal.Text = "Total Amount : 0"
+            MVAT.Text = "VAT Amount : 0"
+        End If
+        Cursor = Cursors.Default
+    End Sub
+
+    Private Sub DG_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
+        DG.DefaultCellStyle.BackColor = Color.Cyan
+        DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
+    End Sub
+
+    Private Sub FrmBAE55_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        ElseIf e.KeyCode = Keys.F5 Then
+            Call Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub FrmBAE55_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Is_SP = False
+        NoInv.Items.Clear()
+        NoInv.Items.Add("")
+        If Users_CheckL(61) = True Then NoInv.Items.Add("Sales")
+        If Users_CheckL(61) = True Then NoInv.Items.Add("Returned Sales")
+        If Users_CheckL(61) = True Then NoInv.Items.Add("Cash Sales")
+        If Users_CheckL(61) = True Then NoInv.Items.Add("Returned Cash Sales")
+        If Users_CheckL(51) = True Then NoInv.Items.Add("Purchases")
+        If Users_CheckL(51) = True Then NoInv.Items.Add("Returned Purchases")
+        If Users_CheckL(71) = True Then NoInv.Items.Add("Products Out")
+        If Users_CheckL(71) = True Then NoInv.Items.Add("Products In")
+        If Users_CheckL(71) = True Then NoInv.Items.Add("Secretariats Out")
+        If Users_CheckL(71) = True Then NoInv.Items.Add("Secretariats In")
+        If Users_CheckL(101) = True Then NoInv.Items.Add("POS Cash")
+
+        Call Read_Text(SalesMan, "Stock_F", "SalesMan")
+        Call Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Call Auto_Size()
+
+        TSFilter = ""
+        Is_SP = True
+        Call Flex_Ref()
+    End Sub
+
+    Private Sub FrmBAE55_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        DT.Clear()
+    End Sub
+
+    Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
+        Me.Close()
+    End Sub
+
+    Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
+        T_NumRec = 139
+        FrmFilterE.ShowDialog(Me)
+        If PassGo Then
+            TSFilter = SFilter
+            Call Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
+        ' On Error Resume Next
+        If DG.RowCount = 0 Then Exit Sub
+        tNoInv = NoInv.Text
+        DG.Focus()
+        T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
+        If DatabaseType = 0 Then
+            GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
+            GDR = GSQLCmd.ExecuteReader
+            GDR.Read()
+            If GDR.HasRows Then tNumInv = GDR("CodeInv")
+            GDR.Close()
+        ElseIf DatabaseType = 1 Then
+            AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
+            AccessDR = AccessCmd.ExecuteReader
+            AccessDR.Read()
+            If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv")
+            AccessDR.Close()
+        ElseIf DatabaseType = 2 Then
+            MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
+            MyDR = MySQLCmd.ExecuteReader
+            MyDR.Read()
+            If MyDR.HasRows Then tNumInv = MyDR("CodeInv")
+            MyDR.Close()
+        End If
+        If tNumInv >= 8 Then
+            Dim FrmSNE2 As New FrmSNE2
+            New_Edit(18) = Users_CheckL(102)
+            Is_Save(18) = False
+            GSearch(5) = ""
+            If Users_Check(10) = True Then
+                FrmSNE2.Show(Me)
+            Else
+                FrmSNE2.ShowDialog(Me)
+            End If
+            If Is_Save(18) Then Call Flex_Ref()
+        Else
+            Dim FrmSNE1 As New FrmSNE1
+            Is_Save(9) = False
+            GSearch(3) = ""
+            New_Edit(9) = P04.Enabled
+            If Users_Check(10) = True Then
+                FrmSNE1.Show(Me)
+            Else
+                FrmSNE1.ShowDialog(Me)
+            End If
+            If Is_Save(9) Then Call Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
+        Header = "* V.A.T. List *"
+        Footer = TQty.Text & "    " & STotal.Text & "    " & MVAT.Text
+        Print_DataGridView(DG)
+    End Sub
+
+    Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
+
+        Call Get_Dates(FDate.Value, TDate.Value, "Stock_F")
+        Call Flex_Ref()
+    End Sub
+
+    Private Sub P08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P08.Click
+        T_NumRec = 139
+        FrmFixedE.ShowDialog(Me)
+        If PassGo Then
+            Call Get_Fields()
+            Call Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub P09_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P09.Click
+        ExpExcelE.DG = DG
+        ExpExcelE.ShowDialog(Me)
+    End Sub
+
+    Private Sub SalesMan_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalesMan.SelectedIndexChanged, NoInv.SelectedIndexChanged
+        If Is_SP = False Then Exit Sub
+        Call Flex_Ref()
+    End Sub
+
+    Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SCode.KeyDown, SName.KeyDown, Note.KeyDown, Customer.KeyDown, CCode.KeyDown, SalesMan.KeyDown, FDate.KeyDown, TDate.KeyDown, NumInv.KeyDown
+        If e.KeyCode = Keys.Enter Then Call Flex_Ref()
+    End Sub
+
+
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged, CheckBox2.CheckedChanged, CheckBox3.CheckedChanged, CheckBox4.CheckedChanged, CheckBox5.CheckedChanged, CheckBox6.CheckedChanged
+        Call Flex_Ref()
+    End Sub
+
+    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
+        ' On Error Resume Next
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
+            e.SuppressKeyPress = True
+            tNoInv = NoInv.Text
+            T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
+            If DatabaseType = 0 Then
+                GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
+                GDR = GSQLCmd.ExecuteReader
+                GDR.Read()
+                If GDR.HasRows Then tNumInv = GDR("CodeInv")
+                GDR.Close()
+            ElseIf DatabaseType = 1 Then
+                AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
+                AccessDR = AccessCmd.ExecuteReader
+                AccessDR.Read()
+                If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv")
+                AccessDR.Close()
+            ElseIf DatabaseType = 2 Then
+                MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
+                MyDR = MySQLCmd.ExecuteReader
+                MyDR.Read()
+                If MyDR.HasRows Then tNumInv = MyDR("CodeInv")
+                MyDR.Close()
+            End If
+            If tNumInv >= 8 Then
+                Dim FrmSNE2 As New FrmSNE2
+                New_Edit(18) = Users_CheckL(102)
+                Is_Save(18) = False
+                GSearch(5) = ""
+                If Users_Check(10) = True Then
+                    FrmSNE2.Show(Me)
+                Else
+                    FrmSNE2.ShowDialog(Me)
+                End If
+                If Is_Save(18) Then Call Flex_Ref()
+            Else
+                Dim FrmSNE1 As New FrmSNE1
+                Is_Save(9) = False
+                GSearch(3) = ""
+                New_Edit(9) = P04.Enabled
+                If Users_Check(10) = True Then
+                    FrmSNE1.Show(Me)
+                Else
+                    FrmSNE1.ShowDialog(Me)
+                End If
+                If Is_Save(9) Then Call Flex_Ref()
+            End If
+        End If
+    End Sub
+End Class

@@ -1,0 +1,49 @@
+Partial Class FrmBNA1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SMoney As System.Windows.Forms.ComboBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Picx1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Type2 As System.Windows.Forms.ComboBox
+    Friend WithEvents DefType2 As System.Windows.Forms.RadioButton
+    Friend WithEvents DefType1 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents NameG As System.Windows.Forms.TextBox
+    Friend WithEvents Gift As System.Windows.Forms.TextBox
+    Friend WithEvents CodeG As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents NumT As System.Windows.Forms.TextBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents TypeG2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents TypeG1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Gather As System.Windows.Forms.CheckBox
+    Friend WithEvents DG2 As System.Windows.Forms.DataGridView
+    Friend WithEvents Text2 As System.Windows.Forms.TextBox
+    Friend WithEvents ACombo2 As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Sale06 As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Sale05 As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Sale04 As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents Sale03 As System.Windows.Forms.TextBox
+    Friend WithEvents Sale01 As System.Windows.Forms.TextBox
+    Friend WithEvents Sale02 As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents ASale1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents WSale1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents OSale1 As System.Windows.Forms.TextBox
+    Friend WithEvents LSale1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,57 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuQ7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem26 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuI5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem35 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuI6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolA5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AnalogClock1 As Analog.AnalogClock
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents ToolI2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents xLangMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolI1 As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents ToolI11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolI12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolI13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolI14 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI14 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuF8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FileListBox1 As Microsoft.VisualBasic.Compatibility.VB6.FileListBox
+    Friend WithEvents EmployeesMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuE1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuE2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem36 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuE3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuE4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuE5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuE6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem37 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuE7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuZ6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuZ7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolE1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolE3 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolE4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolE5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuI7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI61 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI62 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI63 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI64 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI65 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI71 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuI72 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolI6 As System.Windows.Forms.ToolStripSplitButton
+End Class

@@ -1,0 +1,12 @@
+Imports System.Windows.Forms
+Imports MySql.Data.MySqlClient
+
+
+Partial Public Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+#Region "MAIN MENÜ"
+
+#End Region
+
+End Class

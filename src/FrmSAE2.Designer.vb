@@ -1,0 +1,598 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmSAE2
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmSAE2))
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.P01 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P02 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P11 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator13 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P10 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P03 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P04 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P05 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P06 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator11 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P12 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P09 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P08 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator()
+        Me.P07 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator10 = New System.Windows.Forms.ToolStripSeparator()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.CheckBox8 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox7 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox6 = New System.Windows.Forms.CheckBox()
+        Me.CodeInv = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.PayTime = New System.Windows.Forms.TextBox()
+        Me.TPay = New System.Windows.Forms.ComboBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.CheckBox4 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox3 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox2 = New System.Windows.Forms.CheckBox()
+        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
+        Me.Customer = New System.Windows.Forms.TextBox()
+        Me.NumInv = New System.Windows.Forms.TextBox()
+        Me.Note = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.FDate = New System.Windows.Forms.DateTimePicker()
+        Me.TDate = New System.Windows.Forms.DateTimePicker()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.SName = New System.Windows.Forms.TextBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.DG = New System.Windows.Forms.DataGridView()
+        Me.SubTotal = New System.Windows.Forms.StatusStrip()
+        Me.TQty = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.TCash = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.TCredit = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.TDebit = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.STotal = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.FPay = New System.Windows.Forms.DateTimePicker()
+        Me.ToolStrip1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SubTotal.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.P01, Me.ToolStripSeparator1, Me.P02, Me.ToolStripSeparator2, Me.P11, Me.ToolStripSeparator13, Me.P10, Me.ToolStripSeparator9, Me.P03, Me.ToolStripSeparator3, Me.P04, Me.ToolStripSeparator4, Me.P05, Me.ToolStripSeparator5, Me.P06, Me.ToolStripSeparator11, Me.P12, Me.ToolStripSeparator6, Me.P09, Me.ToolStripSeparator7, Me.P08, Me.ToolStripSeparator8, Me.P07, Me.ToolStripSeparator10})
+        resources.ApplyResources(Me.ToolStrip1, "ToolStrip1")
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.Professional
+        '
+        'P01
+        '
+        resources.ApplyResources(Me.P01, "P01")
+        Me.P01.ForeColor = System.Drawing.Color.Purple
+        Me.P01.Name = "P01"
+        '
+        'ToolStripSeparator1
+        '
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        resources.ApplyResources(Me.ToolStripSeparator1, "ToolStripSeparator1")
+        '
+        'P02
+        '
+        resources.ApplyResources(Me.P02, "P02")
+        Me.P02.ForeColor = System.Drawing.Color.Purple
+        Me.P02.Name = "P02"
+        '
+        'ToolStripSeparator2
+        '
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
+        resources.ApplyResources(Me.ToolStripSeparator2, "ToolStripSeparator2")
+        '
+        'P11
+        '
+        resources.ApplyResources(Me.P11, "P11")
+        Me.P11.ForeColor = System.Drawing.Color.Purple
+        Me.P11.Name = "P11"
+        '
+        'ToolStripSeparator13
+        '
+        Me.ToolStripSeparator13.Name = "ToolStripSeparator13"
+        resources.ApplyResources(Me.ToolStripSeparator13, "ToolStripSeparator13")
+        '
+        'P10
+        '
+        resources.ApplyResources(Me.P10, "P10")
+        Me.P10.BackColor = System.Drawing.Color.Lavender
+        Me.P10.ForeColor = System.Drawing.Color.Purple
+        Me.P10.Name = "P10"
+        '
+        'ToolStripSeparator9
+        '
+        Me.ToolStripSeparator9.Name = "ToolStripSeparator9"
+        resources.ApplyResources(Me.ToolStripSeparator9, "ToolStripSeparator9")
+        '
+        'P03
+        '
+        resources.ApplyResources(Me.P03, "P03")
+        Me.P03.ForeColor = System.Drawing.Color.Purple
+        Me.P03.Name = "P03"
+        '
+        'ToolStripSeparator3
+        '
+        Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
+        resources.ApplyResources(Me.ToolStripSeparator3, "ToolStripSeparator3")
+        '
+        'P04
+        '
+        resources.ApplyResources(Me.P04, "P04")
+        Me.P04.ForeColor = System.Drawing.Color.Purple
+        Me.P04.Name = "P04"
+        '
+        'ToolStripSeparator4
+        '
+        Me.ToolStripSeparator4.Name = "ToolStripSeparator4"
+        resources.ApplyResources(Me.ToolStripSeparator4, "ToolStripSeparator4")
+        '
+        'P05
+        '
+        resources.ApplyResources(Me.P05, "P05")
+        Me.P05.ForeColor = System.Drawing.Color.Purple
+        Me.P05.Name = "P05"
+        '
+        'ToolStripSeparator5
+        '
+        Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
+        resources.ApplyResources(Me.ToolStripSeparator5, "ToolStripSeparator5")
+        '
+        'P06
+        '
+        resources.ApplyResources(Me.P06, "P06")
+        Me.P06.ForeColor = System.Drawing.Color.Purple
+        Me.P06.Name = "P06"
+        '
+        'ToolStripSeparator11
+        '
+        Me.ToolStripSeparator11.Name = "ToolStripSeparator11"
+        resources.ApplyResources(Me.ToolStripSeparator11, "ToolStripSeparator11")
+        '
+        'P12
+        '
+        resources.ApplyResources(Me.P12, "P12")
+        Me.P12.ForeColor = System.Drawing.Color.Purple
+        Me.P12.Name = "P12"
+        '
+        'ToolStripSeparator6
+        '
+        Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
+        resources.ApplyResources(Me.ToolStripSeparator6, "ToolStripSeparator6")
+        '
+        'P09
+        '
+        resources.ApplyResources(Me.P09, "P09")
+        Me.P09.ForeColor = System.Drawing.Color.Purple
+        Me.P09.Name = "P09"
+        '
+        'ToolStripSeparator7
+        '
+        Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
+        resources.ApplyResources(Me.ToolStripSeparator7, "ToolStripSeparator7")
+        '
+        'P08
+        '
+        resources.ApplyResources(Me.P08, "P08")
+        Me.P08.ForeColor = System.Drawing.Color.Purple
+        Me.P08.Name = "P08"
+        '
+        'ToolStripSeparator8
+        '
+        Me.ToolStripSeparator8.Name = "ToolStripSeparator8"
+        resources.ApplyResources(Me.ToolStripSeparator8, "ToolStripSeparator8")
+        '
+        'P07
+        '
+        resources.ApplyResources(Me.P07, "P07")
+        Me.P07.ForeColor = System.Drawing.Color.Purple
+        Me.P07.Name = "P07"
+        '
+        'ToolStripSeparator10
+        '
+        Me.ToolStripSeparator10.Name = "ToolStripSeparator10"
+        resources.ApplyResources(Me.ToolStripSeparator10, "ToolStripSeparator10")
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Label9)
+        Me.GroupBox1.Controls.Add(Me.CheckBox8)
+        Me.GroupBox1.Controls.Add(Me.CheckBox7)
+        Me.GroupBox1.Controls.Add(Me.CheckBox6)
+        Me.GroupBox1.Controls.Add(Me.CodeInv)
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.PayTime)
+        Me.GroupBox1.Controls.Add(Me.TPay)
+        Me.GroupBox1.Controls.Add(Me.Label6)
+        Me.GroupBox1.Controls.Add(Me.CheckBox4)
+        Me.GroupBox1.Controls.Add(Me.CheckBox3)
+        Me.GroupBox1.Controls.Add(Me.CheckBox2)
+        Me.GroupBox1.Controls.Add(Me.CheckBox1)
+        Me.GroupBox1.Controls.Add(Me.Customer)
+        Me.GroupBox1.Controls.Add(Me.NumInv)
+        Me.GroupBox1.Controls.Add(Me.Note)
+        Me.GroupBox1.Controls.Add(Me.Label3)
+        Me.GroupBox1.Controls.Add(Me.FDate)
+        Me.GroupBox1.Controls.Add(Me.TDate)
+        Me.GroupBox1.Controls.Add(Me.Label7)
+        Me.GroupBox1.Controls.Add(Me.Label8)
+        Me.GroupBox1.Controls.Add(Me.SName)
+        Me.GroupBox1.Controls.Add(Me.Label4)
+        Me.GroupBox1.Controls.Add(Me.Label5)
+        Me.GroupBox1.Controls.Add(Me.Label2)
+        Me.GroupBox1.ForeColor = System.Drawing.Color.Purple
+        resources.ApplyResources(Me.GroupBox1, "GroupBox1")
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.TabStop = False
+        '
+        'Label9
+        '
+        resources.ApplyResources(Me.Label9, "Label9")
+        Me.Label9.ForeColor = System.Drawing.Color.Navy
+        Me.Label9.Name = "Label9"
+        '
+        'CheckBox8
+        '
+        resources.ApplyResources(Me.CheckBox8, "CheckBox8")
+        Me.CheckBox8.Name = "CheckBox8"
+        Me.CheckBox8.UseVisualStyleBackColor = True
+        '
+        'CheckBox7
+        '
+        resources.ApplyResources(Me.CheckBox7, "CheckBox7")
+        Me.CheckBox7.Name = "CheckBox7"
+        Me.CheckBox7.UseVisualStyleBackColor = True
+        '
+        'CheckBox6
+        '
+        resources.ApplyResources(Me.CheckBox6, "CheckBox6")
+        Me.CheckBox6.Name = "CheckBox6"
+        Me.CheckBox6.UseVisualStyleBackColor = True
+        '
+        'CodeInv
+        '
+        Me.CodeInv.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.CodeInv.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.CodeInv.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.CodeInv, "CodeInv")
+        Me.CodeInv.FormattingEnabled = True
+        Me.CodeInv.Items.AddRange(New Object() {resources.GetString("CodeInv.Items"), resources.GetString("CodeInv.Items1"), resources.GetString("CodeInv.Items2"), resources.GetString("CodeInv.Items3")})
+        Me.CodeInv.Name = "CodeInv"
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.ForeColor = System.Drawing.Color.Navy
+        Me.Label1.Name = "Label1"
+        '
+        'PayTime
+        '
+        Me.PayTime.BackColor = System.Drawing.SystemColors.Window
+        resources.ApplyResources(Me.PayTime, "PayTime")
+        Me.PayTime.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.PayTime.Name = "PayTime"
+        '
+        'TPay
+        '
+        Me.TPay.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.TPay.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.TPay.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        resources.ApplyResources(Me.TPay, "TPay")
+        Me.TPay.FormattingEnabled = True
+        Me.TPay.Items.AddRange(New Object() {resources.GetString("TPay.Items"), resources.GetString("TPay.Items1"), resources.GetString("TPay.Items2"), resources.GetString("TPay.Items3")})
+        Me.TPay.Name = "TPay"
+        '
+        'Label6
+        '
+        resources.ApplyResources(Me.Label6, "Label6")
+        Me.Label6.ForeColor = System.Drawing.Color.Navy
+        Me.Label6.Name = "Label6"
+        '
+        'CheckBox4
+        '
+        resources.ApplyResources(Me.CheckBox4, "CheckBox4")
+        Me.CheckBox4.Name = "CheckBox4"
+        Me.CheckBox4.UseVisualStyleBackColor = True
+        '
+        'CheckBox3
+        '
+        resources.ApplyResources(Me.CheckBox3, "CheckBox3")
+        Me.CheckBox3.Name = "CheckBox3"
+        Me.CheckBox3.UseVisualStyleBackColor = True
+        '
+        'CheckBox2
+        '
+        resources.ApplyResources(Me.CheckBox2, "CheckBox2")
+        Me.CheckBox2.Name = "CheckBox2"
+        Me.CheckBox2.UseVisualStyleBackColor = True
+        '
+        'CheckBox1
+        '
+        resources.ApplyResources(Me.CheckBox1, "CheckBox1")
+        Me.CheckBox1.Name = "CheckBox1"
+        Me.CheckBox1.UseVisualStyleBackColor = True
+        '
+        'Customer
+        '
+        Me.Customer.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.Customer, "Customer")
+        Me.Customer.Name = "Customer"
+        '
+        'NumInv
+        '
+        Me.NumInv.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.NumInv, "NumInv")
+        Me.NumInv.Name = "NumInv"
+        '
+        'Note
+        '
+        Me.Note.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.Note, "Note")
+        Me.Note.Name = "Note"
+        '
+        'Label3
+        '
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.ForeColor = System.Drawing.Color.Navy
+        Me.Label3.Name = "Label3"
+        '
+        'FDate
+        '
+        resources.ApplyResources(Me.FDate, "FDate")
+        Me.FDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.FDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.FDate.Name = "FDate"
+        '
+        'TDate
+        '
+        resources.ApplyResources(Me.TDate, "TDate")
+        Me.TDate.CalendarForeColor = System.Drawing.Color.Navy
+        Me.TDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.TDate.Name = "TDate"
+        '
+        'Label7
+        '
+        resources.ApplyResources(Me.Label7, "Label7")
+        Me.Label7.ForeColor = System.Drawing.Color.Navy
+        Me.Label7.Name = "Label7"
+        '
+        'Label8
+        '
+        resources.ApplyResources(Me.Label8, "Label8")
+        Me.Label8.ForeColor = System.Drawing.Color.Navy
+        Me.Label8.Name = "Label8"
+        '
+        'SName
+        '
+        Me.SName.BackColor = System.Drawing.Color.White
+        resources.ApplyResources(Me.SName, "SName")
+        Me.SName.Name = "SName"
+        '
+        'Label4
+        '
+        resources.ApplyResources(Me.Label4, "Label4")
+        Me.Label4.ForeColor = System.Drawing.Color.Navy
+        Me.Label4.Name = "Label4"
+        '
+        'Label5
+        '
+        resources.ApplyResources(Me.Label5, "Label5")
+        Me.Label5.ForeColor = System.Drawing.Color.Navy
+        Me.Label5.Name = "Label5"
+        '
+        'Label2
+        '
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.ForeColor = System.Drawing.Color.Navy
+        Me.Label2.Name = "Label2"
+        '
+        'DG
+        '
+        Me.DG.AllowUserToAddRows = False
+        Me.DG.AllowUserToDeleteRows = False
+        Me.DG.AllowUserToOrderColumns = True
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
+        Me.DG.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
+        DataGridViewCellStyle2.BackColor = System.Drawing.Color.Lavender
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle2.ForeColor = System.Drawing.Color.Navy
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.DG.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle3.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        DataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.DefaultCellStyle = DataGridViewCellStyle3
+        Me.DG.EnableHeadersVisualStyles = False
+        resources.ApplyResources(Me.DG, "DG")
+        Me.DG.Name = "DG"
+        Me.DG.ReadOnly = True
+        Me.DG.RowHeadersVisible = False
+        Me.DG.RowTemplate.DefaultCellStyle.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DG.RowTemplate.ReadOnly = True
+        Me.DG.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DG.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DG.StandardTab = True
+        '
+        'SubTotal
+        '
+        Me.SubTotal.BackColor = System.Drawing.Color.Black
+        Me.SubTotal.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TQty, Me.TCash, Me.TCredit, Me.TDebit, Me.STotal})
+        resources.ApplyResources(Me.SubTotal, "SubTotal")
+        Me.SubTotal.Name = "SubTotal"
+        Me.SubTotal.ShowItemToolTips = True
+        Me.SubTotal.SizingGrip = False
+        '
+        'TQty
+        '
+        resources.ApplyResources(Me.TQty, "TQty")
+        Me.TQty.AutoToolTip = True
+        Me.TQty.ForeColor = System.Drawing.Color.Yellow
+        Me.TQty.Name = "TQty"
+        '
+        'TCash
+        '
+        resources.ApplyResources(Me.TCash, "TCash")
+        Me.TCash.AutoToolTip = True
+        Me.TCash.ForeColor = System.Drawing.Color.Yellow
+        Me.TCash.Name = "TCash"
+        '
+        'TCredit
+        '
+        resources.ApplyResources(Me.TCredit, "TCredit")
+        Me.TCredit.AutoToolTip = True
+        Me.TCredit.ForeColor = System.Drawing.Color.Yellow
+        Me.TCredit.Name = "TCredit"
+        '
+        'TDebit
+        '
+        resources.ApplyResources(Me.TDebit, "TDebit")
+        Me.TDebit.AutoToolTip = True
+        Me.TDebit.ForeColor = System.Drawing.Color.Yellow
+        Me.TDebit.Name = "TDebit"
+        '
+        'STotal
+        '
+        resources.ApplyResources(Me.STotal, "STotal")
+        Me.STotal.AutoToolTip = True
+        Me.STotal.ForeColor = System.Drawing.Color.Yellow
+        Me.STotal.Name = "STotal"
+        '
+        'FPay
+        '
+        resources.ApplyResources(Me.FPay, "FPay")
+        Me.FPay.CalendarForeColor = System.Drawing.Color.Navy
+        Me.FPay.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.FPay.Name = "FPay"
+        Me.FPay.Value = New Date(2000, 1, 1, 0, 0, 0, 0)
+        '
+        'FrmSAE2
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.Lavender
+        Me.Controls.Add(Me.FPay)
+        Me.Controls.Add(Me.SubTotal)
+        Me.Controls.Add(Me.DG)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.KeyPreview = True
+        Me.Name = "FrmSAE2"
+        Me.ShowInTaskbar = False
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        CType(Me.DG, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SubTotal.ResumeLayout(False)
+        Me.SubTotal.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P01 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P02 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents DG As System.Windows.Forms.DataGridView
+    Friend WithEvents SubTotal As System.Windows.Forms.StatusStrip
+    Friend WithEvents TQty As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents P03 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P04 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P05 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P06 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P07 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P08 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P09 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents SName As System.Windows.Forms.TextBox
+    Friend WithEvents FDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents TDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Note As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents NumInv As System.Windows.Forms.TextBox
+    Friend WithEvents Customer As System.Windows.Forms.TextBox
+    Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents P11 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents STotal As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents P10 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TPay As System.Windows.Forms.ComboBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents P12 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PayTime As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox8 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox7 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
+    Friend WithEvents CodeInv As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TCash As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TCredit As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TDebit As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents FPay As System.Windows.Forms.DateTimePicker
+End Class

@@ -1,0 +1,343 @@
+Imports Microsoft.VisualBasic.Compatibility
+Imports System.Drawing
+Imports System.Drawing.Color
+Imports MySql.Data.MySqlClient
+Imports CrystalDecisions.Shared
+Imports System.Data.SqlClient
+Imports CrystalDecisions.CrystalReports.Engine
+
+
+Public Class FrmSVE7
+    Dim Xi As Integer
+    Dim DS As New DataSet
+    Dim DT As New DataTable
+    Dim Is_SP As Boolean = False
+    Dim Width_List As New ListBox
+    Dim Field_List As New ListBox
+    Dim Caption1_List As New ListBox
+    Dim Caption2_List As New ListBox
+    Dim TSFilter As String
+    Dim SWhere, STable As String
+    Private Function Sql_Text(ByVal S As String) As String
+        Sql_Text = Replace(S, "'", "''")
+        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+    End Function
+    Private Sub Reading_Record(ByRef S1 As String)
+        On Error Resume Next
+        If DatabaseType = 0 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
+                    "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        ElseIf DatabaseType = 1 Then
+            S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & _
+                    "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
+        ElseIf DatabaseType = 2 Then
+            S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
+                    "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        End If
+        S1 = S1 & " And [Code] Like '%" & Sql_Text(SCode.Text) & _
+                "%' And [Name] Like '%" & Sql_Text(SName.Text) & _
+                "%' And [Note] Like '%" & Sql_Text(Note.Text) & _
+                "%' And [Customer] Like '%" & Sql_Text(Customer.Text) & _
+                "%' And [SalesMan] Like '%" & Sql_Text(SalesMan.Text) & _
+                "%' And [NumInv] Like '%" & Sql_Text(NumInv.Text) & _
+                 "%' And [SolH] <> 0" & SSP(12)
+
+
+        If NoInv.Text <> "" Then
+            S1 = S1 & " And [NoInvE] = '" & NoInv.Text & "'"
+        End If
+        If Not Users_CheckL(127) And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'False'"
+        End If
+        If Not Users_CheckL(127) And Not DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = False"
+        End If
+        If Not Users_CheckL(128) And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'True'"
+        End If
+        If Not Users_CheckL(128) And Not DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = True"
+        End If
+        If CheckBox1.Checked And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'True'"
+        End If
+        If CheckBox1.Checked And Not DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = True"
+        End If
+        If CheckBox2.Checked And DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = 'False'"
+        End If
+        If CheckBox2.Checked And Not DatabaseType = 0 Then
+            S1 = S1 & " And [Send] = False"
+        End If
+        If CheckBox3.Checked And DatabaseType = 0 Then
+            S1 = S1 & " And [Audit] = 'True'"
+        End If
+        If CheckBox3.Checked And Not DatabaseType = 0 Then
+            S1 = S1 & " And [Audit] = True"
+        End If
+        If CheckBox4.Checked And DatabaseType = 0 Then
+            S1 = S1 & " And [Audit] = 'False'"
+        End If
+        If CheckBox4.Checked And Not DatabaseType = 0 Then
+            S1 = S1 & " And [Audit] = False"
+        End If
+        If CheckBox5.Checked And DatabaseType = 0 Then
+            S1 = S1 & " And [SP] = 'True'"
+        End If
+        If CheckBox5.Checked And Not DatabaseType = 0 Then
+            S1 = S1 & " And [SP] = True"
+        End If
+        S1 = S1 & " And ([NoInvE] = 'Expenses Invoice' Or [NoInvE] = 'Purchase Return' Or [NoInvE] = 'Purchase Invoice')"
+        If Not Is_SP Then
+            S1 = S1 & " And " & "[Number] = " & 0
+        End If
+        If DatabaseType = 2 Then
+            S1 = Replace_MySql(S1)
+        End If
+    End Sub
+    Private Sub Get_Fields()
+        On Error Resume Next
+        Field_List.Items.Clear()
+        Width_List.Items.Clear()
+        Caption1_List.Items.Clear()
+        Caption2_List.Items.Clear()
+        Field_List.Items.Add("Number")
+        Width_List.Items.Add("0")
+        Caption1_List.Items.Add("")
+        Caption2_List.Items.Add("")
+        Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 155)
+    End Sub
+    Private Sub Auto_Size()
+        On Error Resume Next
+        Get_Fields()
+        Me.Top = 20
+        Me.Left = 20
+        Me.Width = FrmMain.ToolStrip1.Width - 40
+        Me.Height = FrmMain.Height - 40
+        CheckBox5.Visible = Users_CheckL(126)
+    End Sub
+    Private Sub FrmSVE7_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+        On Error Resume Next
+        Xi = GroupBox1.Width
+        GroupBox1.Width = Me.Width - 40
+        Xi = GroupBox1.Width - Xi
+        DG.Width = DG.Width + Xi
+        CheckBox1.Left = CheckBox1.Left + Xi
+        CheckBox2.Left = CheckBox2.Left + Xi
+        CheckBox3.Left = CheckBox3.Left + Xi
+        CheckBox4.Left = CheckBox4.Left + Xi
+        CheckBox5.Left = CheckBox5.Left + Xi
+        SName.Width = SName.Width + Xi
+        Customer.Width = Customer.Width + Xi
+        SalesMan.Width = SalesMan.Width + Xi
+        Note.Width = Note.Width + Xi
+        SubTotal.Width = SubTotal.Width + Xi
+        DG.Height = Me.Height - ToolStrip1.Height - GroupBox1.Height - SubTotal.Height - 62
+        TQty.Width = SubTotal.Width / 3
+        STotal.Width = SubTotal.Width / 3
+        MVAT.Width = SubTotal.Width / 3
+    End Sub
+    Private Sub S_Enabled()
+        On Error Resume Next
+        If DG.RowCount > 0 Then
+            P04.Enabled = Users_CheckL(122)
+            P06.Enabled = Users_CheckL(125)
+            P09.Enabled = Users_CheckL(125)
+            P10.Enabled = Users_CheckL(125)
+        Else
+            P06.Enabled = False
+            P08.Enabled = False
+            P09.Enabled = False
+            P10.Enabled = False
+        End If
+        P08.Enabled = Users_CheckL(0)
+    End Sub
+    Private Sub Flex_Ref()
+        On Error Resume Next
+        If Not Is_SP Then Exit Sub
+        Cursor = Cursors.WaitCursor
+        Reading_Record(SWhere)
+        DG.DataBindings.Clear()
+        DG.DataMember = ""
+        DG.ClearSelection()
+        DG.DataSource = Nothing
+        DT.Clear()
+        If DatabaseType = 0 Then
+            GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
+
+            GDR = GSQLCmd.ExecuteReader
+            DT.Load(GDR)
+            DG.DataSource = DT
+            GDR.Close()
+            S_Enabled()
+        ElseIf DatabaseType = 1 Then
+            AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
+            AccessDR = AccessCmd.ExecuteReader
+            DT.Load(AccessDR)
+            DG.DataSource = DT
+            AccessDR.Close()
+            S_Enabled()
+        ElseIf DatabaseType = 2 Then
+            MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
+            MyDR = MySQLCmd.ExecuteReader
+            DT.Load(MyDR)
+            DG.DataSource = DT
+            MyDR.Close()
+            S_Enabled()
+        End If
+        Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+
+        If DG.RowCount > 0 Then
+            TQty.Text = "Invoices Total : " & DG.Rows.Count
+            If DatabaseType = 0 Then
+                If Users_Check(33) Then
+                    GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolH] * [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
+                Else
+                    GSQLCmd.CommandText = "Select Sum([SolNet] / [SolM]) AS STotal, Sum([SolH] / [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
+                End If
+                GDR = GSQLCmd.ExecuteReader
+                GDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
+                MVAT.Text = "VAT Amount : " & Math.Round(GDR("SMVAT"), Users_Digits)
+                GDR.Close()
+            ElseIf DatabaseType = 1 Then
+                If Users_Check(33) Then
+                    AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolH] * [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
+                Else
+                    AccessCmd.CommandText = "Select Sum([SolNet] / [SolM]) AS STotal, Sum([SolH] / [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
+                End If
+                AccessDR = AccessCmd.ExecuteReader
+                AccessDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
+                MVAT.Text = "VAT Amount : " & Math.Round(AccessDR("SMVAT"), Users_Digits)
+                AccessDR.Close()
+            ElseIf DatabaseType = 2 Then
+                If Users_Check(33) Then
+                    MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(SolH * SolM) AS SMVAT From Stock_L" & SWhere & TSFilter
+                Else
+                    MySQLCmd.CommandText = "Select Sum(SolNet / SolM) AS STotal, Sum(SolH / SolM) AS SMVAT From Stock_L" & SWhere & TSFilter
+                End If
+                MyDR = MySQLCmd.ExecuteReader
+                MyDR.Read()
+                STotal.Text = "Total Amount : " & Math.Round(MyDR("STotal"), Users_Digits)
+                MVAT.Text = "VAT Amount : " & Math.Round(MyDR("SMVAT"), Users_Digits)
+                MyDR.Close()
+            End If
+        Else
+            TQty.Text = "Invoices Total : 0"
+            STotal.Text = "Total Amount : 0"
+            MVAT.Text = "VAT Amount : 0"
+        End If
+
+        Cursor = Cursors.Default
+    End Sub
+    Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
+        DG.DefaultCellStyle.BackColor = Color.LightBlue
+        DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
+    End Sub
+    Private Sub FrmSVE7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        ElseIf e.KeyCode = Keys.F5 Then
+            Flex_Ref()
+        End If
+    End Sub
+    Private Sub FrmSVE7_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Is_SP = False
+        Auto_Size()
+        Get_Dates(FDate.Value, TDate.Value, "Stock_L")
+        TSFilter = ""
+        Is_SP = True
+        Flex_Ref()
+    End Sub
+    Private Sub FrmSVE7_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        DT.Clear()
+    End Sub
+    Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
+        Close()
+    End Sub
+    Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
+        T_NumRec = 155
+        FrmFilterE.ShowDialog(Me)
+        If PassGo Then
+            TSFilter = SFilter
+            Flex_Ref()
+        End If
+    End Sub
+    Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
+        On Error Resume Next
+        Dim F1 As New FrmSNE7
+        If DG.RowCount = 0 Then Exit Sub
+        Is_Save(13) = False
+        tNoInv = NoInv.Text
+        DG.Focus()
+        New_Edit(13) = P04.Enabled
+        T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
+        If Users_Check(10) Then
+            F1.Show(Me)
+        Else
+            F1.ShowDialog(Me)
+        End If
+        If Is_Save(13) Then
+            Flex_Ref()
+        End If
+    End Sub
+    Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
+        Header = "* VAT List *"
+        Footer = TQty.Text & "    " & STotal.Text
+        ClassPrinterE.Print_DataGridView(DG)
+    End Sub
+    Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
+        Get_Dates(FDate.Value, TDate.Value, "Stock_L")
+        Flex_Ref()
+    End Sub
+    Private Sub P08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P08.Click
+        T_NumRec = 155
+        FrmFixedE.ShowDialog(Me)
+        If PassGo Then
+            Get_Fields()
+            Flex_Ref()
+        End If
+    End Sub
+    Private Sub P09_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P09.Click
+        ExpExcelE.DG = DG
+        ExpExcelE.ShowDialog(Me)
+    End Sub
+    Private Sub P10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P10.Click
+        Read_To_DataSet("SELECT * FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", "Stock_L", DS)
+        ClassReportE.Print_Crystal(DS, 172, True)
+        DS.Clear()
+    End Sub
+    Private Sub NoInv_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoInv.SelectedIndexChanged
+        If Not Is_SP Then Exit Sub
+        Flex_Ref()
+    End Sub
+    Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SCode.KeyDown, SName.KeyDown, FDate.KeyDown, TDate.KeyDown, Note.KeyDown, NumInv.KeyDown, Customer.KeyDown, SalesMan.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            Flex_Ref()
+        End If
+    End Sub
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged, CheckBox2.CheckedChanged, CheckBox3.CheckedChanged, CheckBox4.CheckedChanged, CheckBox5.CheckedChanged
+        Flex_Ref()
+    End Sub
+    Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
+        On Error Resume Next
+        If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
+            e.SuppressKeyPress = True
+            Dim F1 As New FrmSNE7
+            New_Edit(13) = P04.Enabled
+            Is_Save(13) = False
+            tNoInv = NoInv.Text
+            T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
+            If Users_Check(10) Then
+                F1.Show(Me)
+            Else
+                F1.ShowDialog(Me)
+            End If
+            If Is_Save(13) Then
+                Flex_Ref()
+            End If
+        End If
+    End Sub
+End Class

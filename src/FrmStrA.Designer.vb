@@ -1,0 +1,227 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FrmStrA
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmStrA))
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
+        Me.CmdCancel = New System.Windows.Forms.Button
+        Me.CmdOk = New System.Windows.Forms.Button
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Bar1 = New System.Windows.Forms.ProgressBar
+        Me.Check1 = New System.Windows.Forms.CheckBox
+        Me.Check2 = New System.Windows.Forms.CheckBox
+        Me.Check3 = New System.Windows.Forms.CheckBox
+        Me.Check4 = New System.Windows.Forms.CheckBox
+        Me.Check5 = New System.Windows.Forms.CheckBox
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 2
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.CmdCancel, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CmdOk, 0, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(222, 260)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(229, 33)
+        Me.TableLayoutPanel1.TabIndex = 1
+        '
+        'CmdCancel
+        '
+        Me.CmdCancel.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.CmdCancel.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.CmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CmdCancel.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmdCancel.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.CmdCancel.Image = CType(resources.GetObject("CmdCancel.Image"), System.Drawing.Image)
+        Me.CmdCancel.Location = New System.Drawing.Point(3, 3)
+        Me.CmdCancel.Name = "CmdCancel"
+        Me.CmdCancel.Size = New System.Drawing.Size(109, 27)
+        Me.CmdCancel.TabIndex = 2
+        Me.CmdCancel.Text = "إلغاء الأمر"
+        Me.CmdCancel.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.CmdCancel.UseVisualStyleBackColor = True
+        '
+        'CmdOk
+        '
+        Me.CmdOk.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.CmdOk.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.CmdOk.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmdOk.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.CmdOk.Image = CType(resources.GetObject("CmdOk.Image"), System.Drawing.Image)
+        Me.CmdOk.Location = New System.Drawing.Point(118, 3)
+        Me.CmdOk.Name = "CmdOk"
+        Me.CmdOk.Size = New System.Drawing.Size(108, 27)
+        Me.CmdOk.TabIndex = 0
+        Me.CmdOk.Text = "موافق"
+        Me.CmdOk.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.CmdOk.UseVisualStyleBackColor = True
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.Bar1)
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 10)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(439, 111)
+        Me.GroupBox1.TabIndex = 0
+        Me.GroupBox1.TabStop = False
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.Label1.Location = New System.Drawing.Point(15, 34)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(409, 16)
+        Me.Label1.TabIndex = 4
+        Me.Label1.Text = "إعادة ترتيب الأرصدة ..."
+        '
+        'Bar1
+        '
+        Me.Bar1.Location = New System.Drawing.Point(18, 65)
+        Me.Bar1.Maximum = 1000
+        Me.Bar1.Name = "Bar1"
+        Me.Bar1.Size = New System.Drawing.Size(406, 28)
+        Me.Bar1.TabIndex = 3
+        '
+        'Check1
+        '
+        Me.Check1.AutoSize = True
+        Me.Check1.Checked = True
+        Me.Check1.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Check1.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Check1.ForeColor = System.Drawing.Color.Purple
+        Me.Check1.Location = New System.Drawing.Point(30, 134)
+        Me.Check1.Name = "Check1"
+        Me.Check1.Size = New System.Drawing.Size(195, 18)
+        Me.Check1.TabIndex = 0
+        Me.Check1.Text = "ترتيب أرقام الحسابات والزبائن"
+        Me.Check1.UseVisualStyleBackColor = True
+        '
+        'Check2
+        '
+        Me.Check2.AutoSize = True
+        Me.Check2.Checked = True
+        Me.Check2.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Check2.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Check2.ForeColor = System.Drawing.Color.Purple
+        Me.Check2.Location = New System.Drawing.Point(30, 158)
+        Me.Check2.Name = "Check2"
+        Me.Check2.Size = New System.Drawing.Size(202, 18)
+        Me.Check2.TabIndex = 1
+        Me.Check2.Text = "ترتيب أرقام المواد والمجموعات"
+        Me.Check2.UseVisualStyleBackColor = True
+        '
+        'Check3
+        '
+        Me.Check3.AutoSize = True
+        Me.Check3.Checked = True
+        Me.Check3.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Check3.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Check3.ForeColor = System.Drawing.Color.Purple
+        Me.Check3.Location = New System.Drawing.Point(30, 182)
+        Me.Check3.Name = "Check3"
+        Me.Check3.Size = New System.Drawing.Size(201, 18)
+        Me.Check3.TabIndex = 2
+        Me.Check3.Text = "ترتيب أرصدة الحسابات والزبائن"
+        Me.Check3.UseVisualStyleBackColor = True
+        '
+        'Check4
+        '
+        Me.Check4.AutoSize = True
+        Me.Check4.Checked = True
+        Me.Check4.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Check4.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Check4.ForeColor = System.Drawing.Color.Purple
+        Me.Check4.Location = New System.Drawing.Point(30, 206)
+        Me.Check4.Name = "Check4"
+        Me.Check4.Size = New System.Drawing.Size(186, 18)
+        Me.Check4.TabIndex = 3
+        Me.Check4.Text = "ترتيب أرصدة المواد والفواتير"
+        Me.Check4.UseVisualStyleBackColor = True
+        '
+        'Check5
+        '
+        Me.Check5.AutoSize = True
+        Me.Check5.Checked = True
+        Me.Check5.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.Check5.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Check5.ForeColor = System.Drawing.Color.Purple
+        Me.Check5.Location = New System.Drawing.Point(30, 230)
+        Me.Check5.Name = "Check5"
+        Me.Check5.Size = New System.Drawing.Size(200, 18)
+        Me.Check5.TabIndex = 4
+        Me.Check5.Text = "ترتيب أرصدة الموظفين والدوام"
+        Me.Check5.UseVisualStyleBackColor = True
+        '
+        'FrmStrA
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.Lavender
+        Me.CancelButton = Me.CmdCancel
+        Me.ClientSize = New System.Drawing.Size(463, 305)
+        Me.Controls.Add(Me.Check5)
+        Me.Controls.Add(Me.Check4)
+        Me.Controls.Add(Me.Check3)
+        Me.Controls.Add(Me.Check2)
+        Me.Controls.Add(Me.Check1)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.KeyPreview = True
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "FrmStrA"
+        Me.RightToLeft = System.Windows.Forms.RightToLeft.Yes
+        Me.RightToLeftLayout = True
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "إعادة ترتيب الأرصدة ..."
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.GroupBox1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents CmdOk As System.Windows.Forms.Button
+    Friend WithEvents CmdCancel As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Bar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Check1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Check2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Check3 As System.Windows.Forms.CheckBox
+    Friend WithEvents Check4 As System.Windows.Forms.CheckBox
+    Friend WithEvents Check5 As System.Windows.Forms.CheckBox
+End Class
