@@ -19,17 +19,17 @@ Public Class ClassReportA
 
             If Ok = True Then
 
-                If DatabaseType = ServerName.SQL_SERVER Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
 
                     DataAdapter = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, GSQLConnection)
                     DataAdapter.Fill(DataSet1, "Constants")
 
-                ElseIf DatabaseType = ServerName.MsACCESS2000 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
 
                     AccessDataAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, AccessConnection)
                     AccessDataAdapter.Fill(DataSet1, "Constants")
 
-                ElseIf DatabaseType = ServerName.MySQL Then
+                ElseIf DatabaseType = DatabaseTypes.MySQL Then
 
                     MySQLDataAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & Users_Number, MySQLConnection)
                     MySQLDataAdapter.Fill(DataSet1, "Constants")

@@ -366,7 +366,7 @@ Public Class FrmAAE5
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* Customers Table *"
         Footer = TQty.Text & "    " & Maden.Text & "    " & Daen.Text
-        Print_DataGridView(DG)
+        ClassPrinterE.Print_DataGridView(DG)
     End Sub
     '****************************************
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
@@ -387,7 +387,7 @@ Public Class FrmAAE5
     Private Sub P10_Click(sender As System.Object, e As System.EventArgs) Handles P10.Click
         Dim DS As New DataSet
         Read_To_DataSet("SELECT * FROM ACC_B" & SWhere & TSFilter & " Order By [Code]", "ACC_B", DS)
-        Print_Crystal(DS, 102, True)
+        ClassReportE.Print_Crystal(DS, 102, True)
         DS.Clear()
     End Sub
     '*********************************

@@ -193,7 +193,7 @@ Public Class FrmANA3
         Header = "ميزان المراجعة - خلال الفترة من " & F_Date & " ولغاية " & T_Date
         Footer = Maden.Text & "    " & Daen.Text & "    " & RMaden.Text & "    " & RDaen.Text
 
-        Print_DataGridView(DG)
+        ClassPrinterA.Print_DataGridView(DG)
     End Sub
 
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click

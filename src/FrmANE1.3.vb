@@ -2,16 +2,13 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmANE1
     Inherits System.Windows.Forms.Form
 
-    Private NumRec As Long
-    Private Ok As Boolean
-    Private LNoName As Boolean
 
     Private Function SqlText(ByVal Value As String) As String
         ' Single quotes are doubled for every database, so O'Neil becomes O''Neil. MySQL also
         ' treats a backslash as an escape inside string literals, so only there C:\a becomes
         ' C:\\a.
         Value = Replace(Value, "'", "''")
-        If DatabaseType = DbType.MySQL Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySQL Then Value = Replace(Value, "\", "\\")
         Return Value
     End Function
     Private Sub S_Save()
@@ -20,14 +17,14 @@ Partial Public Class FrmANE1
         Dim Tad As Boolean
         ' An empty code is filled from Read_SCode. It is keyed on tCodeR when no main-account code
         ' is entered, and on CodeR otherwise.
-        If SCode.Text.Trim = "" And CodeR.Text = "" Then SCode.Text = Read_SCode(tCodeR, , , , True, "ACC_A") Else If SCode.Text.Trim = "" And CodeR.Text <> "" Then SCode.Text = Read_SCode(CodeR.Text, , , , True, "ACC_A")
+        If SCode.Text.Trim = "" And CodeR.Text = "" Then SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_A") Else If SCode.Text.Trim = "" And CodeR.Text <> "" Then SCode.Text = Read_SCode(CodeR.Text, "", "", "", True, "ACC_A")
         ' Tad ends True only when no ACC_A row has the previous code LCode as its CodeR. The
         ' checks below and the re-pointing of child rows depend on it.
-        If DatabaseType = DbType.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & Replace(LCode, "'", "''") & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Tad = Not GDR.HasRows : GDR.Close()
-        ElseIf DatabaseType = DbType.Access Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & Replace(LCode, "'", "''") & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Tad = Not AccessDR.HasRows : AccessDR.Close()
-        ElseIf DatabaseType = DbType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & SqlText(LCode) & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Tad = Not MyDR.HasRows : MyDR.Close()
         End If
         ' The checks run in order and the first failure wins. Each one sets Ok to False and jumps
@@ -118,7 +115,7 @@ Partial Public Class FrmANE1
                 MsgBox("Account code entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
                 ' The replacement code is keyed on tCodeR. The user must save again, and Ok stays
                 ' False so the caller does not go on.
-                SCode.Text = Read_SCode(tCodeR, , , , True, "ACC_A")
+                SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_A")
                 SCode.Focus()
                 Ok = False
             End If

@@ -321,7 +321,7 @@ Public Class FrmBAE55
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* V.A.T. List *"
         Footer = TQty.Text & "    " & STotal.Text & "    " & MVAT.Text
-        Print_DataGridView(DG)
+        ClassPrinterE.Print_DataGridView(DG)
     End Sub
 
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click

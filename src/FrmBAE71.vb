@@ -286,7 +286,7 @@ Public Class FrmBAE71
         ' status-label texts.
         Header = "Daily Sales Report (Detailed) - From " & Me.FDate.Value & " To " & Me.TDate.Value
         Footer = TCash.Text & "    " & TCredit.Text & "    " & TDebit.Text & "    " & TDiscount.Text & "    " & TVAT.Text & "    " & TOther.Text & "    " & TTotal.Text
-        Print_DataGridView(DG)
+        ClassPrinterE.Print_DataGridView(DG)
     End Sub
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         Flex_Ref()

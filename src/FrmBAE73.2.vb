@@ -17,16 +17,16 @@ Partial Public Class FrmBAE73
     Private Sub Reading_Record(ByRef SS As String)
         ' Any error is skipped silently, so SS may be left without the date filter.
         On Error Resume Next
-        If DatabaseType = DatabaseName.Access Then
+        If DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] = '" & Format(SDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = DatabaseName.SQLServer Then
+        ElseIf DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] = #" & Format(SDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = DatabaseName.MySQLServer Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] = '" & Format(SDate.Value, R_Date) & "'"
         End If
         SS = SS & " And [CodeInv] >= 8"
         ' This runs after the CodeInv filter is appended, so Replace_MySql sees the whole clause.
-        If DatabaseType = DatabaseName.MySQLServer Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub DG_Size()

@@ -62,7 +62,7 @@ Partial Public Class FrmBAE73
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, i + 40, 265, 20))
         strF.Alignment = StringAlignment.Center
         e.Graphics.DrawString("Z. Report : " & NumInv.Text, npb, Brushes.Black, New RectangleF(5, i + 40, 265, 20), strF)
-        If DatabaseType = enmDatabaseType.SQLServer Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Rows come ordered by CCode then Note. The loop below relies on this, because it
             ' finds group starts and ends by comparing CCode with the previous and next row.
             GSQLCmd = New SqlClient.SqlCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = @NumInv Group By Note, CCode Order By CCode, Note", GSQLConnection)
@@ -72,13 +72,13 @@ Partial Public Class FrmBAE73
             ' reprint does not repeat rows.
             DT.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = enmDatabaseType.MSAccess Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = @NumInv Group By Note, CCode Order By CCode, Note", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@NumInv", T_NumRec)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = enmDatabaseType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = @NumInv Group By Note, CCode Order By CCode, Note", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@NumInv", T_NumRec)
             MyDR = MySQLCmd.ExecuteReader

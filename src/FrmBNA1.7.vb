@@ -242,6 +242,23 @@ Partial Public Class FrmBNA1
         End If
     End Sub
 
+    ''' <summary>
+    ''' Writes the open inline editor into DG2 at Col and Row and hides it: Text2 as typed, ACombo2
+    ''' only when its text is one of its items. The totals are then summed again.
+    ''' </summary>
+    Private Sub PSetCellValue(ByVal Col As Integer, ByVal Row As Integer)
+        On Error Resume Next
+        If Text2.Visible Then
+            DG2.Item(Col, Row).Value = Text2.Text
+            Text2.Visible = False
+        ElseIf ACombo2.Visible Then
+            If ACombo2.Items.Contains(ACombo2.Text) Then DG2.Item(Col, Row).Value = ACombo2.Text
+            ACombo2.Visible = False
+        End If
+        bDoNotEdit = False
+        SumNumbers()
+    End Sub
+
     Private Sub Text2_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Text2.KeyDown
         On Error Resume Next
         Select Case e.KeyCode

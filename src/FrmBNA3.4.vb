@@ -290,7 +290,7 @@ Partial Public Class FrmBNA3
 
         ' Runs after the record fields are loaded; the grids are then refreshed and summed without
         ' totals being rewritten.
-        Garsarex()
+        Majed()
 
         Ref(1)
         Ref(2)

@@ -268,9 +268,9 @@ Public Class FrmBNA44
         Header = "حركة " & NameI.Text & " - خلال الفترة من " & F_Date & " ولغاية " & T_Date
         If Index = 0 Then
             Footer = TQtyIn.Text & "    " & SumIn.Text & "    " & TQtyOut.Text & "    " & SumOut.Text & "    " & SumRet.Text & "    " & NH.Text
-            Call Print_DataGridView(DG)
+            Call ClassPrinterA.Print_DataGridView(DG)
         ElseIf Index = 1 Then
-            Footer = "" : Call Print_DataGridView(OldDG)
+            Footer = "" : Call ClassPrinterA.Print_DataGridView(OldDG)
         End If
     End Sub
 
@@ -329,7 +329,7 @@ Public Class FrmBNA44
         DataReportAdapter.Fill(DataReportSet, "FrmIN24")
         DataReportAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM [Save]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "Save")
-        ReportCon.Close() : Call Print_Crystal(DataReportSet, 66, False) : DataReportSet.Clear()
+        ReportCon.Close() : Call ClassReportA.Print_Crystal(DataReportSet, 66, False) : DataReportSet.Clear()
     End Sub
     Private Sub Open_Form()
         On Error Resume Next

@@ -3,8 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class FrmBNE1
     Inherits System.Windows.Forms.Form
 
-    Private Oky1 As Boolean
-    Private Oky2 As Boolean
 
     ''' <summary>
     ''' Enables buttons and shows or hides fields from the user's permission flags. Sale price

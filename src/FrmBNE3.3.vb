@@ -2,11 +2,6 @@ Partial Public Class FrmBNE3
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' True while an inline editor is open over a grid cell.
-    ''' </summary>
-    Private bDoNotEdit As Boolean
-
-    ''' <summary>
     ''' Checks typed text against the database and fills the rest of the row: Index 1 works on the
     ''' stock grid DG1, Index 2 on the accounts grid DG2. With On Error Resume Next, a failing
     ''' statement is skipped and the next one runs.

@@ -13,6 +13,7 @@ Partial Public Class FrmBNE3
         Dim F1 As Double
         Dim I, I2 As Integer
         Dim I22 As Integer = 0
+        Dim NumBB As Integer, NumberRow As Integer
         ' Runs before any header is created, so it gets the existing record numbers, which are
         ' zero for a new entry.
         RemoveItemsAndAccountsBalance(NumRec, NumQ, I22, 0)

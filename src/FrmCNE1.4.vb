@@ -18,7 +18,7 @@ Partial Public Class FrmCNE1
 
         ' Any database type other than Access is picked by name from FrmLServer. The name is
         ' stored in upper case, as the Access path below is.
-        If DatabaseType <> enmDatabase.Access Then
+        If DatabaseType <> DatabaseTypes.Access Then
             If FrmLServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 SDataBase.Text = UCase(FrmLServer.List1.Text)
 

@@ -5,6 +5,7 @@ Partial Public Class FrmCNE2
 
     Private Sub Read_Card(ByVal Change As Boolean)
         On Error Resume Next
+        Dim X As Integer
         If DatabaseType = 0 Then
 
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec

@@ -196,7 +196,7 @@ Public Class FrmEAA6
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* جدول سلف الموظفين *" : Footer = TPaid.Text
-        Call Print_DataGridView(DG)
+        Call ClassPrinterA.Print_DataGridView(DG)
     End Sub
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         Call Flex_Ref()

@@ -33,7 +33,7 @@ Public Class FrmEAA7
 
         DT.Clear()
 
-        If DatabaseType = DBO.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             ' Column order must match the index-based header and width setup below, and the hidden
             ' Number key must stay first.
@@ -43,7 +43,7 @@ Public Class FrmEAA7
             DG.DataSource = DT
             GDR.Close()
 
-        ElseIf DatabaseType = DBO.MSAccess Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Shift], [Hour1], [Hour2], [Times], [Hours], [Rate1], [Rate2] FROM Emp_S Order By [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -51,7 +51,7 @@ Public Class FrmEAA7
             DG.DataSource = DT
             AccessDR.Close()
 
-        ElseIf DatabaseType = DBO.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Shift, Hour1, Hour2, Times, Hours, Rate1, Rate2 FROM Emp_S Order By Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader

@@ -344,7 +344,7 @@ Public Class FrmEAE6
         ' total.
         Header = "* Employees Advances Table *"
         Footer = TPaid.Text
-        Print_DataGridView(DG)
+        ClassPrinterE.Print_DataGridView(DG)
     End Sub
     '*************************************************************************************************************************
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click

@@ -1100,7 +1100,7 @@ Public Class FrmENA4
 
         Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & NumRec, "Emp_B", DS)
         Read_To_DataSet("SELECT * FROM [Emp_C] Where [Number] = " & NumRec, "Emp_C", DS)
-        Print_Crystal(DS, 94, True)
+        ClassReportA.Print_Crystal(DS, 94, True)
         DS.Clear()
 
     End Sub

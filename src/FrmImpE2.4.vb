@@ -121,8 +121,8 @@ Partial Public Class FrmImpE2
                 tDS.Tables("ACC_E").Rows(XY).Item("NumDoc") = t_NumInv
                 ' The change is saved back to the source only for Access or SQLite3. For any other
                 ' type, it stays in memory.
-                If tDatabaseType = General.EnumDatabaseType.Access Then AAdapt.Update(tDS, "ACC_E")
-                If tDatabaseType = General.EnumDatabaseType.SQLite3 Then LAdapt.Update(tDS, "ACC_E")
+                If tDatabaseType = DatabaseTypes.Access Then AAdapt.Update(tDS, "ACC_E")
+                If tDatabaseType = DatabaseTypes.SQLite Then LAdapt.Update(tDS, "ACC_E")
             End If
 
             Add_To_Data(NumQ2, "ACC_E", XY)

@@ -4,6 +4,14 @@ Imports System.IO
 Partial Public Class FrmImpE2
     Inherits System.Windows.Forms.Form
 
+    ' This screen's calls without a data set read into its own DS and tDS, as the Arabic twin's do.
+    Private Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, Optional ByVal D As DataSet = Nothing)
+        Module1.Read_To_DataSet(SQL, STable, If(D, DS))
+    End Sub
+    Private Sub tRead_To_DataSet(ByVal SQL As String, ByVal STable As String, Optional ByVal D As DataSet = Nothing)
+        Module1.tRead_To_DataSet(SQL, STable, If(D, tDS))
+    End Sub
+
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         On Error Resume Next
         Dim tDest_FileName As String = Dest_FileName()
@@ -49,7 +57,7 @@ Partial Public Class FrmImpE2
                 Data_Delete("Stock_W")
                 Data_Delete("Phones")
                 Data_Delete("Employee")
-                If DatabaseType = DataType.NAccess Then
+                If DatabaseType = DatabaseTypes.Access Then
                     AccessConnection.Close()
                     Dim Jet
                     Jet = CreateObject("JRO.JetEngine")
@@ -79,20 +87,20 @@ Partial Public Class FrmImpE2
             If FrmMain.OpenFileDialog1.FilterIndex < 3 Then
                 tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & tDest_FileName & ";")
                 tAccessConnection.Open()
-                tDatabaseType = DataType.NAccess
+                tDatabaseType = DatabaseTypes.Access
             Else
                 tSQLiteConnection.ConnectionString = "Data Source=" & tDest_FileName & ";Version=3;"
                 tSQLiteConnection.Open()
-                tDatabaseType = DataType.NSQLite
+                tDatabaseType = DatabaseTypes.SQLite
             End If
         Else
-            If tDatabaseType = DataType.NSQLServer Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 tGSQLConnection.ConnectionString = tSrvrConnectionString & "Initial Catalog=" & FileName.Text & ";"
                 tGSQLConnection.Open()
-            ElseIf tDatabaseType = DataType.NAccess Then
+            ElseIf tDatabaseType = DatabaseTypes.Access Then
                 tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & FileName.Text & ";")
                 tAccessConnection.Open()
-            ElseIf tDatabaseType = DataType.NMySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
                 tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";"
                 tMySQLConnection.Open()
             End If
@@ -102,15 +110,15 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Accounts Table ..."
 
         If RadioButton1.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Tools] = False Order By [Code]", "ACC_A")
-            ElseIf tDatabaseType = DataType.NMySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Tools] = False Order By [Code]", "ACC_A")
             Else
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Tools] = 'False' Order By [Code]", "ACC_A")
             End If
         ElseIf RadioButton2.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Code]", "ACC_A")
             Else
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Code]", "ACC_A")
@@ -143,15 +151,15 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Customers Table ..."
 
         If RadioButton1.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False And Allow = 0 Order By [Code]", "ACC_B")
-            ElseIf tDatabaseType = DataType.NMySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False And Allow = 0 Order By [Code]", "ACC_B")
             Else
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' And Allow = 0 Order By [Code]", "ACC_B")
             End If
         ElseIf RadioButton2.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Allow = 0 Order By [Code]", "ACC_B")
             Else
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Allow = 0 Order By [Code]", "ACC_B")
@@ -184,7 +192,7 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Tables List ..."
 
         If Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_X Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "ACC_X")
             Else
                 tRead_To_DataSet("Select * From ACC_X Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "ACC_X")
@@ -216,7 +224,7 @@ Partial Public Class FrmImpE2
             Label1.Text = "Import Currencies Table ..."
 
             If Check2.Checked Then
-                If tDatabaseType = DataType.NAccess Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_Y Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "ACC_Y")
                 Else
                     tRead_To_DataSet("Select * From ACC_Y Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "ACC_Y")
@@ -248,7 +256,7 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Sections Table ..."
 
         If Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_Z Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "ACC_Z")
             Else
                 tRead_To_DataSet("Select * From ACC_Z Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "ACC_Z")
@@ -280,7 +288,7 @@ Partial Public Class FrmImpE2
             Label1.Text = "Import Employees Table ..."
 
             If Check2.Checked Then
-                If tDatabaseType = DataType.NAccess Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Allow = 1 Order By [Code]", "ACC_B")
                 Else
                     tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Allow = 1 Order By [Code]", "ACC_B")
@@ -322,7 +330,7 @@ Partial Public Class FrmImpE2
             Label1.Text = "Import Tables Attached ..."
 
             If Check2.Checked Then
-                If tDatabaseType = DataType.NAccess Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Employee Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Mos] > 0 Order By [Code]", "Employee")
                 Else
                     tRead_To_DataSet("Select * From Employee Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Mos] > 0 Order By [Code]", "Employee")
@@ -351,7 +359,7 @@ Partial Public Class FrmImpE2
             tDS.Clear()
             '================================================================================ Phones Table
             If Check2.Checked Then
-                If tDatabaseType = DataType.NAccess Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Phones Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Phones")
                 Else
                     tRead_To_DataSet("Select * From Phones Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Phones")
@@ -383,7 +391,7 @@ Partial Public Class FrmImpE2
         If RadioButton2.Checked Then
             Label1.Text = "Import Daily Working Hours Table ..."
 
-            If Check2.Checked And tDatabaseType = DataType.NAccess Then
+            If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Emp_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Emp_A")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Emp_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Emp_A")
@@ -394,7 +402,7 @@ Partial Public Class FrmImpE2
             Bar1.Value = 0
             For i = 0 To tDS.Tables("Emp_A").Rows.Count - 1
                 If Check2.Checked Then
-                    If DatabaseType = DataType.NAccess Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         Read_To_DataSet("SELECT * FROM [Emp_A] Where [CCode] = '" & tDS.Tables("Emp_A").Rows(i).Item("CCode").ToString() & "' And [Date] = #" & Format(CDate(tDS.Tables("Emp_A").Rows(i).Item("Date").ToString()), tR_Date) & "#", "Emp_A")
                     Else
                         Read_To_DataSet("SELECT * FROM [Emp_A] Where [CCode] = '" & tDS.Tables("Emp_A").Rows(i).Item("CCode").ToString() & "' And [Date] = '" & Format(CDate(tDS.Tables("Emp_A").Rows(i).Item("Date").ToString()), tR_Date) & "'", "Emp_A")
@@ -416,7 +424,7 @@ Partial Public Class FrmImpE2
             '================================================================================ Shifts Table
             Label1.Text = "Import Shifts Table ..."
 
-            If Check2.Checked And tDatabaseType = DataType.NAccess Then
+            If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Emp_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Emp_S")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Emp_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Emp_S")
@@ -445,7 +453,7 @@ Partial Public Class FrmImpE2
             '================================================================================ Employees Wages Tables
             Label1.Text = "Import Employees Wages Tables ..."
 
-            If Check2.Checked And tDatabaseType = DataType.NAccess Then
+            If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Emp_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Emp_B")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Emp_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Emp_B")
@@ -456,7 +464,7 @@ Partial Public Class FrmImpE2
             Bar1.Value = 0
             For i = 0 To tDS.Tables("Emp_B").Rows.Count - 1
                 If Check2.Checked Then
-                    If DatabaseType = DataType.NAccess Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         Read_To_DataSet("SELECT * FROM [Emp_B] Where [SMonth] = " & tDS.Tables("Emp_B").Rows(i).Item("SMonth").ToString() & " And [SWeek] = " & tDS.Tables("Emp_B").Rows(i).Item("SWeek").ToString() & " And [NoInv] = '" & tDS.Tables("Emp_B").Rows(i).Item("NoInv").ToString() & "' And [Date] = #" & Format(CDate(tDS.Tables("Emp_B").Rows(i).Item("Date").ToString()), tR_Date) & "#", "Emp_B")
                     Else
                         Read_To_DataSet("SELECT * FROM [Emp_B] Where [SMonth] = " & tDS.Tables("Emp_B").Rows(i).Item("SMonth").ToString() & " And [SWeek] = " & tDS.Tables("Emp_B").Rows(i).Item("SWeek").ToString() & " And [NoInv] = '" & tDS.Tables("Emp_B").Rows(i).Item("NoInv").ToString() & "' And [Date] = '" & Format(CDate(tDS.Tables("Emp_B").Rows(i).Item("Date").ToString()), tR_Date) & "'", "Emp_B")
@@ -600,15 +608,15 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Products Tables ..."
 
         If RadioButton1.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False Order By [Code]", "Stock_A")
-            ElseIf tDatabaseType = DataType.NMySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False Order By [Code]", "Stock_A")
             Else
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' Order By [Code]", "Stock_A")
             End If
         ElseIf RadioButton2.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Code]", "Stock_A")
             Else
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Code]", "Stock_A")
@@ -667,7 +675,7 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Warehouses Tables ..."
 
         If Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_V Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Stock_V")
             Else
                 tRead_To_DataSet("Select * From Stock_V Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Stock_V")
@@ -699,7 +707,7 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Categories Tables ..."
 
         If Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_W Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Stock_W")
             Else
                 tRead_To_DataSet("Select * From Stock_W Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Stock_W")
@@ -730,15 +738,15 @@ Partial Public Class FrmImpE2
         Label1.Text = "Import Z. Report Tables ..."
 
         If RadioButton1.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False Order By [Date], [Number]", "ACC_S")
-            ElseIf tDatabaseType = DataType.NMySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False Order By [Date], [Number]", "ACC_S")
             Else
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' Order By [Date], [Number]", "ACC_S")
             End If
         ElseIf RadioButton2.Checked And Check2.Checked Then
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "ACC_S")
             Else
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "ACC_S")
@@ -778,9 +786,9 @@ Partial Public Class FrmImpE2
         If RadioButton1.Checked Then
             Label1.Text = "Import Point Of Sale Tables ..."
 
-            If tDatabaseType = DataType.NAccess Then
+            If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_F Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F")
-            ElseIf tDatabaseType = DataType.NMySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From Stock_F Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F")
             Else
                 tRead_To_DataSet("Select * From Stock_F Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F")
@@ -792,9 +800,9 @@ Partial Public Class FrmImpE2
         Else
             Label1.Text = "Import Product Invoices Tables ..."
 
-            If Check2.Checked And tDatabaseType = DataType.NAccess Then
+            If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Stock_F")
-            ElseIf Check2.Checked And tDatabaseType = DataType.NMySQL Then
+            ElseIf Check2.Checked And tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_F")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_F")
@@ -959,9 +967,9 @@ Partial Public Class FrmImpE2
         If RadioButton2.Checked Then
             Label1.Text = "Import Summary Invoices Tables ..."
 
-            If Check2.Checked And tDatabaseType = DataType.NAccess Then
+            If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Stock_L")
-            ElseIf Check2.Checked And tDatabaseType = DataType.NMySQL Then
+            ElseIf Check2.Checked And tDatabaseType = DatabaseTypes.MySQL Then
                 tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_L")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_L")
@@ -1025,7 +1033,7 @@ Partial Public Class FrmImpE2
             Label1.Text = "Import Vouchers Tables ..."
 
             If Check2.Checked Then
-                If tDatabaseType = DataType.NAccess Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_D Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] <= 2 Order By [Date], [Number]", "ACC_D")
                 Else
                     tRead_To_DataSet("Select * From ACC_D Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] <= 2 Order By [Date], [Number]", "ACC_D")

@@ -24,7 +24,7 @@ Public Class FrmLServer
         Try
             Call Read_SrvrConnectionString()
             Me.List1.Items.Clear()
-            If DatabaseType = DatabaseTypeEnum.SQL Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Dim oCon = New System.Data.SqlClient.SqlConnection(SrvrConnectionString)
                 ' Wrap up the SqlConnection in the ServerConnection object
                 Dim ServerCn = New Microsoft.SqlServer.Management.Common.ServerConnection(oCon)

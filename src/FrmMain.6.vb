@@ -237,7 +237,7 @@ Partial Public Class FrmMain
         ' The clock is kept 30 pixels from the right edge and 120 from the bottom.
         AnalogClock1.Left = Me.Width - AnalogClock1.Width - 30
         AnalogClock1.Top = Me.Height - AnalogClock1.Height - 120
-        Me.BackgroundImage = Image.FromFile(Application.StartupPath & "\back.jpg")
+        Me.BackgroundImage = Image.FromFile(IO.Path.Combine(Application.StartupPath, "back.jpg"))
     End Sub
     Private Sub FrmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' All three connections are closed whatever the database type. End then stops the whole

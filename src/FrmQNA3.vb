@@ -565,7 +565,7 @@ Public Class FrmQNA3
         DataReportAdapter.Fill(DataReportSet, "Temp")
         ReportCon.Close()
 
-        Print_Crystal(DataReportSet, 6, False)
+        ClassReportA.Print_Crystal(DataReportSet, 6, False)
         ' Cleared after printing so the next print does not append to these rows.
         DataReportSet.Clear()
     End Sub

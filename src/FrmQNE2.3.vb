@@ -1,9 +1,7 @@
 Partial Public Class FrmQNE2
     Inherits System.Windows.Forms.Form
 
-    Private Ok As Boolean
 
-    Private Send As Boolean
 
     Private Sub Activation_FrmAL1(ByVal ttCode As String, ByVal ttName As String, ByVal Row As Integer)
 

@@ -4,7 +4,6 @@ Imports Microsoft.VisualBasic
 Partial Public Class FrmQNE2
     Inherits System.Windows.Forms.Form
 
-    Dim SFind As String
 
     Private Sub SumNumbers(ByVal Sam As Boolean)
         Dim R As Integer

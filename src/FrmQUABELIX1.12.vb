@@ -170,10 +170,10 @@ Partial Public Class FrmQUABELIX1
         ' SQL Server compares NoName to the text 'False', while Access and MySQL use a boolean
         ' literal. Accounts with NoName set are never matched. Quotes are doubled before going
         ' into the query.
-        If DatabaseType = eDType.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
 
-        ElseIf DatabaseType = eDType.Access Or DatabaseType = eDType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
 
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
         End If
@@ -207,10 +207,10 @@ Partial Public Class FrmQUABELIX1
         ' SCode_TextChanged, which sets SName again, and that call stops here instead of looping.
         If SCode.Text <> "" Then Exit Sub
 
-        If DatabaseType = eDType.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
 
-        ElseIf DatabaseType = eDType.Access Or DatabaseType = eDType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
 
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
         End If
@@ -237,10 +237,10 @@ Partial Public Class FrmQUABELIX1
             Exit Sub
         End If
 
-        If DatabaseType = eDType.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
 
-        ElseIf DatabaseType = eDType.Access Or DatabaseType = eDType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
 
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
         End If
@@ -268,10 +268,10 @@ Partial Public Class FrmQUABELIX1
         ' call stops here.
         If CCode.Text <> "" Then Exit Sub
 
-        If DatabaseType = eDType.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
 
-        ElseIf DatabaseType = eDType.Access Or DatabaseType = eDType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
 
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
         End If
@@ -434,7 +434,7 @@ Partial Public Class FrmQUABELIX1
             SFind = InputBox("... أدخل رقم الفاتورة", STitle, SFind)
             If SFind = 0 Then Exit Sub
 
-            If DatabaseType = eDType.SQL Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "'"
 
@@ -456,7 +456,7 @@ Partial Public Class FrmQUABELIX1
                     Exit Sub
                 End If
 
-            ElseIf DatabaseType = eDType.Access Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "'"
 
@@ -480,7 +480,7 @@ Partial Public Class FrmQUABELIX1
 
                 End If
 
-            ElseIf DatabaseType = eDType.MySQL Then
+            ElseIf DatabaseType = DatabaseTypes.MySQL Then
 
                 ' MySQL reads backslash as an escape inside string literals, so backslashes are
                 ' doubled as well as quotes.

@@ -301,7 +301,7 @@ Partial Public Class FrmQUABELIX1
                     "[UserName] = '" & SqlLiteral(Users_UserName) & "', " & _
                     "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
-        Garsarex()
+        Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة المواد اليومية / " & Users_UserName & " - " & NumB
     End Sub

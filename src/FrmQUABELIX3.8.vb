@@ -397,7 +397,7 @@ Partial Public Class FrmQUABELIX3
                             ' part and one more is added when CNumb1 shows a remainder. For
                             ' example, NumNow2 -25 with NumType 12 gives 25 Mod 12 = 1 and 25 \ 12
                             ' = 2, so 3 units.
-                            CNumb2 = CCur(Math.Round(Math.Abs(Val(Stock.Rows.Item(I2).Item("SNumNow2").ToString)), 0) \ CCur(Math.Round(Val(Stock.Rows.Item(I2).Item("SNumType").ToString), 0)))
+                            CNumb2 = CDec(Math.Round(Math.Abs(Val(Stock.Rows.Item(I2).Item("SNumNow2").ToString)), 0) \ CDec(Math.Round(Val(Stock.Rows.Item(I2).Item("SNumType").ToString), 0)))
                             If CNumb1 <> 0 Then CNumb2 = CNumb2 + 1
                             .Item(0, i).Value = Stock.Rows.Item(I2).Item("SStock").ToString
                             .Item(1, i).Value = Stock.Rows.Item(I2).Item("SSGroup").ToString
@@ -443,7 +443,7 @@ Partial Public Class FrmQUABELIX3
                             If Val(Stock.Rows.Item(I2).Item("SNumNow2").ToString) >= CNumb1 Then
                                 .Item(8, i).Value = Math.Round(Math.Abs(Val(Stock.Rows.Item(I2).Item("SNumNow1").ToString)), Users_Digits)
                             Else
-                                .Item(8, i).Value = Math.Round((CCur(Math.Round(Val(Stock.Rows.Item(I2).Item("SNumNow2").ToString), 0) \ CCur(Math.Round(Val(Stock.Rows.Item(I2).Item("SNumType").ToString), 0)))), Users_Digits)
+                                .Item(8, i).Value = Math.Round((CDec(Math.Round(Val(Stock.Rows.Item(I2).Item("SNumNow2").ToString), 0) \ CDec(Math.Round(Val(Stock.Rows.Item(I2).Item("SNumType").ToString), 0)))), Users_Digits)
                             End If
                             .Item(9, i).Value = Stock.Rows.Item(I2).Item("SType1").ToString
                             .Item(10, i).Value = Get_UPrice(.Item(2, i).Value, "", .Item(9, i).Value, TSale.Text, Users_SolM, Users_Money, True)

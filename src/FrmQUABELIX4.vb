@@ -855,7 +855,7 @@ Public Class FrmQUABELIX4
         DS.Clear() : ReportCon.Open()
         DataReportAdapter = New OleDbDataAdapter("SELECT * FROM [Stock_F_G]", ReportCon)
         DataReportAdapter.Fill(DataReportSet, "Stock_F_G") : ReportCon.Close()
-        Print_Crystal(DataReportSet, 63, False) : DataReportSet.Clear()
+        ClassReportA.Print_Crystal(DataReportSet, 63, False) : DataReportSet.Clear()
     End Sub
     Private Sub CmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNew.Click
         ' Ok is reset so that only a cancelled or rejected save in S_Save stops the card from

@@ -3,7 +3,6 @@ Imports RESTAURANT.MdlConnection
 Partial Public Class FrmQUABELIX5
     Inherits System.Windows.Forms.Form
 
-    Dim MSolM As Double
 
     Private Sub Activation_FrmBL1(ByVal ttCode As String, ByVal ttName As String, ByVal ttGroup As String, ByVal Row As Integer)
         On Error Resume Next

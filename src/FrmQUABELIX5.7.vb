@@ -309,9 +309,4 @@ Partial Public Class FrmQUABELIX5
             If i = 1 Or i = 6 Then CCode.Text = FrmQUABELIX.DG.Item(1, FrmQUABELIX.DG.CurrentRow.Index).Value
         End If
     End Sub
-    Private Function SqlText(ByVal v As Object) As String
-        ' Single quotes are doubled so the value can sit inside a quoted SQL literal.
-        ' Convert.ToString turns Nothing and DBNull into "".
-        Return Replace(Convert.ToString(v), "'", "''")
-    End Function
 End Class

@@ -310,7 +310,7 @@ Partial Public Class FrmQUABELIX6
         ' Emptying the dataset keeps this header's rows from carrying over into the next read.
         DS.Clear()
 
-        Garsarex()
+        Majed()
         dano = True
 
 

@@ -273,7 +273,7 @@ Public Class FrmSAA6
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* قائمة الفواتير الموجزة *"
         Footer = TQty.Text & "    " & STotal.Text & "    " & SPaid.Text & "    " & SBalance.Text
-        Print_DataGridView(DG)
+        ClassPrinterA.Print_DataGridView(DG)
     End Sub
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         Get_Dates(FDate.Value, TDate.Value, "Stock_L") : Flex_Ref()
@@ -286,7 +286,7 @@ Public Class FrmSAA6
         ExpExcelA.DG = DG : ExpExcelA.ShowDialog(Me)
     End Sub
     Private Sub P10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P10.Click
-        Read_To_DataSet("SELECT * FROM Stock_L_M" & SWhere & TSFilter & " Order By [Date], [NumB]", "Stock_L_M", DS) : Print_Crystal(DS, 59, True) : DS.Clear()
+        Read_To_DataSet("SELECT * FROM Stock_L_M" & SWhere & TSFilter & " Order By [Date], [NumB]", "Stock_L_M", DS) : ClassReportA.Print_Crystal(DS, 59, True) : DS.Clear()
     End Sub
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
         On Error Resume Next

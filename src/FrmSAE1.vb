@@ -30,13 +30,13 @@ Public Class FrmSAE1
     ''' </summary>
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = DBxType.SQLx Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
             "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = DBxType.MDBx Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & _
             "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = DBxType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
             "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -64,57 +64,57 @@ Public Class FrmSAE1
         ' Missing any one of 56, 66 or 76 hides [SP] rows for every group. SQL Server compares the
         ' flag as a quoted string, the others as a bare boolean.
         If (Users_CheckL(55 + 1) = False Or Users_CheckL(65 + 1) = False Or _
-        Users_CheckL(75 + 1) = False) And DatabaseType = DBxType.SQLx Then _
+        Users_CheckL(75 + 1) = False) And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = 'False'"
 
         If (Users_CheckL(55 + 1) = False Or Users_CheckL(65 + 1) = False Or _
-        Users_CheckL(75 + 1) = False) And DatabaseType <> DBxType.SQLx Then _
+        Users_CheckL(75 + 1) = False) And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = False"
 
         If (Users_CheckL(56 + 1) = False Or Users_CheckL(66 + 1) = False Or _
-        Users_CheckL(76 + 1) = False) And DatabaseType = DBxType.SQLx Then _
+        Users_CheckL(76 + 1) = False) And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = 'False'"
 
         If (Users_CheckL(56 + 1) = False Or Users_CheckL(66 + 1) = False Or _
-        Users_CheckL(76 + 1) = False) And DatabaseType <> DBxType.SQLx Then _
+        Users_CheckL(76 + 1) = False) And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = False"
 
         If (Users_CheckL(57 + 1) = False Or Users_CheckL(67 + 1) = False Or _
-        Users_CheckL(77 + 1) = False) And DatabaseType = DBxType.SQLx Then _
+        Users_CheckL(77 + 1) = False) And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = 'True'"
 
         If (Users_CheckL(57 + 1) = False Or Users_CheckL(67 + 1) = False Or _
-        Users_CheckL(77 + 1) = False) And DatabaseType <> DBxType.SQLx Then _
+        Users_CheckL(77 + 1) = False) And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = True"
 
-        If CheckBox1.Checked = True And DatabaseType = DBxType.SQLx Then _
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = 'True'"
 
-        If CheckBox1.Checked = True And DatabaseType <> DBxType.SQLx Then _
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = True"
 
-        If CheckBox2.Checked = True And DatabaseType = DBxType.SQLx Then _
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = 'False'"
 
-        If CheckBox2.Checked = True And DatabaseType <> DBxType.SQLx Then _
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [Send] = False"
 
-        If CheckBox3.Checked = True And DatabaseType = DBxType.SQLx Then _
+        If CheckBox3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [Audit] = 'True'"
 
-        If CheckBox3.Checked = True And DatabaseType <> DBxType.SQLx Then _
+        If CheckBox3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [Audit] = True"
 
-        If CheckBox4.Checked = True And DatabaseType = DBxType.SQLx Then _
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [Audit] = 'False'"
 
-        If CheckBox4.Checked = True And DatabaseType <> DBxType.SQLx Then _
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [Audit] = False"
 
-        If CheckBox5.Checked = True And DatabaseType = DBxType.SQLx Then _
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = 'True'"
 
-        If CheckBox5.Checked = True And DatabaseType <> DBxType.SQLx Then _
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = True"
 
         ' Keeps only invoices whose net amount is not fully paid.
@@ -124,7 +124,7 @@ Public Class FrmSAE1
         If Is_SP = False Then S1 &= " And [Number] = 0"
 
         ' The clause is written with bracketed names and passed through Replace_MySql for MySQL.
-        If DatabaseType = DBxType.MySQL Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySQL Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -249,7 +249,7 @@ Public Class FrmSAE1
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = DBxType.SQLx Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & _
             " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", _
             GSQLConnection)
@@ -263,7 +263,7 @@ Public Class FrmSAE1
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = DBxType.MDBx Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & _
             STable & " FROM Stock_F" & SWhere & TSFilter & _
             " Order By [Date], [NumB]", AccessConnection)
@@ -275,7 +275,7 @@ Public Class FrmSAE1
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = DBxType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & _
             STable & " FROM Stock_F" & SWhere & TSFilter & _
             " Order By Date, NumB", MySQLConnection)
@@ -294,7 +294,7 @@ Public Class FrmSAE1
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
 
-            If DatabaseType = DBxType.SQLx Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, " & _
                 "Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
@@ -308,7 +308,7 @@ Public Class FrmSAE1
 
                 GDR.Close()
 
-            ElseIf DatabaseType = DBxType.MDBx Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, " & _
                 "Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
@@ -320,7 +320,7 @@ Public Class FrmSAE1
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = DBxType.MySQL Then
+            ElseIf DatabaseType = DatabaseTypes.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, " & _
                 "Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
@@ -498,7 +498,7 @@ Public Class FrmSAE1
             If DG.RowCount > 0 Then
                 TQty.Text = "Invoices Total : " & DG.Rows.Count
 
-                If DatabaseType = DBxType.SQLx Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, " & _
                     "Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader()
@@ -510,7 +510,7 @@ Public Class FrmSAE1
 
                     GDR.Close()
 
-                ElseIf DatabaseType = DBxType.MDBx Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, " & _
                     "Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader()
@@ -522,7 +522,7 @@ Public Class FrmSAE1
 
                     AccessDR.Close()
 
-                ElseIf DatabaseType = DBxType.MySQL Then
+                ElseIf DatabaseType = DatabaseTypes.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, " & _
                     "Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()

@@ -287,7 +287,7 @@ Public Class FrmSAE4
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* Transfers Of Products *"
         Footer = TQty.Text & "    " & STotal.Text
-        Print_DataGridView(DG)
+        ClassPrinterE.Print_DataGridView(DG)
     End Sub
 
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click

@@ -398,7 +398,7 @@ Public Class FrmSAE5
     Private Sub P06_Click(sender As System.Object, e As System.EventArgs) Handles P06.Click
         Header = "* Purchase Orders & Quotes ... *"
         Footer = TQty.Text + "    " + STotal.Text
-        Print_DataGridView(DG)
+        ClassPrinterE.Print_DataGridView(DG)
     End Sub
 
     Private Sub P07_Click(sender As System.Object, e As System.EventArgs) Handles P07.Click
@@ -424,7 +424,7 @@ Public Class FrmSAE5
         ' Uses Stock_F_G with the same filters as the list.
         Read_To_DataSet("SELECT * FROM Stock_F_G" + SWhere + TSFilter + " Order By [Date], [NumB]",
                         "Stock_F_G", DS)
-        Print_Crystal(DS, 164, True)
+        ClassReportE.Print_Crystal(DS, 164, True)
         DS.Clear()
     End Sub
 

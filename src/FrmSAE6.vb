@@ -20,11 +20,11 @@ Public Class FrmSAE6
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = DatabaseName.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = DatabaseName.Access Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = DatabaseName.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -39,43 +39,43 @@ Public Class FrmSAE6
             S1 = S1 & " And [NoInvE] = '" & NoInv.Text.Replace("'", "''") & "'"
         End If
 
-        If Users_CheckL(127) = False And DatabaseType = DatabaseName.SQL Then
+        If Users_CheckL(127) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If Users_CheckL(127) = False And DatabaseType <> DatabaseName.SQL Then
+        If Users_CheckL(127) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If Users_CheckL(128) = False And DatabaseType = DatabaseName.SQL Then
+        If Users_CheckL(128) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If Users_CheckL(128) = False And DatabaseType <> DatabaseName.SQL Then
+        If Users_CheckL(128) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If Users_CheckL(130) = False And DatabaseType = DatabaseName.SQL Then
+        If Users_CheckL(130) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
 
-        If Users_CheckL(130) = False And DatabaseType <> DatabaseName.SQL Then
+        If Users_CheckL(130) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = False"
         End If
 
-        If CheckBox1.Checked = True And DatabaseType = DatabaseName.SQL Then
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If CheckBox1.Checked = True And DatabaseType <> DatabaseName.SQL Then
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox2.Checked = True And DatabaseType = DatabaseName.SQL Then
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If CheckBox2.Checked = True And DatabaseType <> DatabaseName.SQL Then
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
@@ -87,11 +87,11 @@ Public Class FrmSAE6
             S1 = S1 & " And [SolNet] <> [SolD]"
         End If
 
-        If CheckBox5.Checked = True And DatabaseType = DatabaseName.SQL Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
 
-        If CheckBox5.Checked = True And DatabaseType <> DatabaseName.SQL Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -101,7 +101,7 @@ Public Class FrmSAE6
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = DatabaseName.MySQL Then
+        If DatabaseType = DatabaseTypes.MySQL Then
             S1 = Replace_MySql(S1)
         End If
 
@@ -200,21 +200,21 @@ Public Class FrmSAE6
 
         DT.Clear()
 
-        If DatabaseType = DatabaseName.SQL Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = DatabaseName.Access Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = DatabaseName.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -228,7 +228,7 @@ Public Class FrmSAE6
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
 
-            If DatabaseType = DatabaseName.SQL Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -237,7 +237,7 @@ Public Class FrmSAE6
                 SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = DatabaseName.Access Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -246,7 +246,7 @@ Public Class FrmSAE6
                 SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = DatabaseName.MySQL Then
+            ElseIf DatabaseType = DatabaseTypes.MySQL Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -359,7 +359,7 @@ Public Class FrmSAE6
             If DG.RowCount > 0 Then
                 TQty.Text = "Invoices Total : " & DG.Rows.Count
 
-                If DatabaseType = DatabaseName.SQL Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -368,7 +368,7 @@ Public Class FrmSAE6
                     SPaid.Text = "Total Paid : " & Math.Round(GDR("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = DatabaseName.Access Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -377,7 +377,7 @@ Public Class FrmSAE6
                     SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = DatabaseName.MySQL Then
+                ElseIf DatabaseType = DatabaseTypes.MySQL Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

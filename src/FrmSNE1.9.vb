@@ -15,6 +15,7 @@ Partial Public Class FrmSNE1
         Dim NewSN As Double
         Dim NewSV As Double
         Dim NewCount As Integer = 0
+        Dim Y1 As Integer
         Dim FntA As New Font("Tahoma", 8)
         Dim FntAB As New Font("Tahoma", 8, FontStyle.Bold)
         Dim FntE As New Font("Tahoma", 14, FontStyle.Bold)

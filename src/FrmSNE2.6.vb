@@ -389,7 +389,7 @@ Partial Public Class FrmSNE2
                            "[UserName] = '" & SqlText(Users_UserName) & "', " &
                            "[LastDate] = '" & Format(Now.Date, S_Date) & "'",
                            " Where [Number] = " & NumRec)
-        Call Garsarex()
+        Call Majed()
         Cursor = Cursors.Default
         Text = "Point of Sale / " & Users_UserName & " - " & NumB
     End Sub

@@ -198,7 +198,7 @@ Partial Public Class FrmSNE2
         Read_To_DataSet("SELECT * FROM Stock_A", "Stock_A", DS)
         Read_To_DataSet("SELECT * FROM Stock_F_G Where [Number] = " & NumRec, "Stock_F_G", DS)
         Read_To_DataSet("SELECT * FROM [Save]", "Save", DS)
-        Print_Crystal(DS, 156, True)
+        ClassReportE.Print_Crystal(DS, 156, True)
         DS.Clear()
     End Sub
 

@@ -422,7 +422,7 @@ Public Class FrmSPA7
         ' current count and totals.
         Header = "* قائمة الفواتير المسددة *"
         Footer = TQty.Text & "    " & TotalOut.Text & "    " & TotalIn.Text & "    " & Total.Text
-        Print_DataGridView(DG)
+        ClassPrinterA.Print_DataGridView(DG)
     End Sub
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         ' Resets the date range to its defaults before reloading.
@@ -469,7 +469,7 @@ Public Class FrmSPA7
         '----------------------------------------------------------
         Read_To_DataSet("SELECT * FROM [ACC_D_E]" & WhereACC_D_E, "ACC_D_E", DS)
         Read_To_DataSet("SELECT * FROM [Stock_L]" & WhereStock_L, "Stock_L", DS)
-        Print_Crystal(DS, 73, True)
+        ClassReportA.Print_Crystal(DS, 73, True)
         DS.Clear()
     End Sub
 #End Region

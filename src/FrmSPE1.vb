@@ -401,7 +401,7 @@ Public Class FrmSPE1
         ' Header and Footer must be set before Print_DataGridView, and the footer repeats the
         ' status strip totals.
         Footer = TQty.Text & "    " & TotalOut.Text & "    " & TotalIn.Text & "    " & Total.Text
-        Call Print_DataGridView(DG)
+        Call ClassPrinterE.Print_DataGridView(DG)
     End Sub
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         ' The dates are reset through Get_Dates before the refresh.
@@ -453,7 +453,7 @@ Public Class FrmSPE1
         Call Read_To_DataSet("SELECT * FROM [Stock_F]" & S_Stock_F, "Stock_F", DS)
 
         ' DS is cleared after printing so the next report does not add to old rows.
-        Call Print_Crystal(DS, 175, True)
+        Call ClassReportE.Print_Crystal(DS, 175, True)
         DS.Clear()
     End Sub
 

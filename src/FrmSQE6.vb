@@ -892,7 +892,7 @@ Public Class FrmSQE6
         If gStr = "" Then Exit Sub
         Read_To_DataSet("SELECT * FROM Stock_L" & gStr, "Stock_L", DS)
         Read_To_DataSet("SELECT * FROM ACC_D_E" & gStr1, "ACC_D_E", DS)
-        Print_Crystal(DS, 174, True)
+        ClassReportE.Print_Crystal(DS, 174, True)
         DS.Clear()
     End Sub
     Private Sub CmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNew.Click

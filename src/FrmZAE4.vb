@@ -11,7 +11,7 @@ Public Class FrmZAE4
     Dim STable As String
 
     Private Function SQL_Text(ByVal S As String) As String
-        If DatabaseType = DatabaseType_.MySql Then
+        If DatabaseType = DatabaseTypes.MySql Then
             Return MySql.Data.MySqlClient.MySqlHelper.EscapeString(S)
         End If
         Return Replace(S, "'", "''")
@@ -26,7 +26,7 @@ Public Class FrmZAE4
              "[Phone3] Like '%" & SQL_Text(Phone3.Text) & "%' And " & _
              "[Job] Like '" & SQL_Text(Job.Text) & "%' And " & _
              "[Mark] Like '" & SQL_Text(Mark.Text) & "%'"
-        If DatabaseType = DatabaseType_.MySql Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -112,7 +112,7 @@ Public Class FrmZAE4
             DG.DataSource = Nothing
             DT.Clear()
 
-            If DatabaseType = DatabaseType_.SQLServer Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 'SETUP WITH VARIABLES
                 GSQLCmd = New SqlClient.SqlCommand( _
                     "SELECT [Number], " & _
@@ -126,7 +126,7 @@ Public Class FrmZAE4
 
                 GDR.Close()
                 S_Enabled()
-            ElseIf DatabaseType = DatabaseType_.Access Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 'SETUP WITH VARIABLES
                 AccessCmd = New Data.OleDb.OleDbCommand( _
                     "SELECT [Number], " & _
@@ -140,7 +140,7 @@ Public Class FrmZAE4
 
                 AccessDR.Close()
                 S_Enabled()
-            ElseIf DatabaseType = DatabaseType_.MySql Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 'SETUP WITH VARIABLES
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand( _
                     "SELECT Number, " & _

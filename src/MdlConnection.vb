@@ -15,9 +15,10 @@ Module MdlConnection
 
     Public Users_Number As Int64 = 0
     Public Users_UserName As String = ""
-    Public Users_CheckL(169) As Boolean
+    ' Lists rather than arrays, so that both Users_CheckL(n) and Users_CheckL.Item(n) read them.
+    Public Users_CheckL As New List(Of Boolean)(New Boolean(169) {})
     Public Users_EmpChk(100) As Boolean
-    Public Users_Check(39) As Boolean
+    Public Users_Check As New List(Of Boolean)(New Boolean(39) {})
     Public Users_Stock As String = ""
     Public Users_Group As String = ""
     Public Users_Kind As String = ""
@@ -212,7 +213,7 @@ Module MdlConnection
 
     Public xLang As Byte = 0
     Public SSP(13) As String
-    Public GSearch(10) As String
+    Public GSearch As New List(Of String)(New String(10) {})
 
     Public Checks(25) As Boolean
     '-----------------------------
@@ -247,10 +248,10 @@ Module MdlConnection
     Public F_Date As Date
     Public T_Date As Date
 
-    Public Is_Save(30) As Boolean
-    Public New_Edit(30) As Boolean
+    Public Is_Save As New List(Of Boolean)(New Boolean(30) {})
+    Public New_Edit As New List(Of Boolean)(New Boolean(30) {})
     'Validation
-    Public LMessage(50) As String
+    Public LMessage As New List(Of String)(New String(50) {})
     Public LPass_Users_F As String
     Public LPass As Boolean
 
@@ -263,6 +264,15 @@ Module MdlConnection
 
     Public DatabaseType As Byte = 1
     Public tDatabaseType As Byte = 1
+    ''' <summary>
+    ''' The values of DatabaseType and tDatabaseType: 0 SQL Server, 1 Access, 2 MySQL, 3 SQLite.
+    ''' </summary>
+    Public Enum DatabaseTypes As Byte
+        SQLServer = 0
+        Access = 1
+        MySql = 2
+        SQLite = 3
+    End Enum
     Public LocalComputer As Boolean = False
     Public ServerByIPAddress As Boolean = False
     Public ServerByName As Boolean = False
@@ -513,7 +523,7 @@ Module MdlConnection
     ''' matches DatabaseType. GStr is a database name for SQL Server and MySQL, and a file path for
     ''' Access. PassGo reports the outcome.
     ''' </summary>
-    Public Sub GeneralConnection(ByVal GStr As String, ByVal Oky As Boolean)
+    Public Sub GeneralConnection(ByVal GStr As String, Optional ByVal Oky As Boolean = False)
         ' Called on every connect, so changes to DataBase.Mdb take effect without a restart.
         GetConnection()
         Try

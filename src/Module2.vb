@@ -124,7 +124,7 @@ Module Module2
         End If
         DS.Clear()
     End Function
-    Public Sub Read_NumB_ACC_D(ByVal NoInv As String, ByRef NumB As Integer, ByRef NumRec As String)
+    Public Sub Read_NumB_ACC_D(ByVal NoInv As String, ByRef NumB As Integer, Optional ByRef NumRec As String = "")
         On Error Resume Next
         Read_To_DataSet("SELECT [NumB] FROM ACC_D Where ([NoInv] = '" & SqlText(NoInv) & "' Or [NoInvE] = '" & SqlText(NoInv) & "') Order By [NumB], [Number]", "ACC_D", DS)
         If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then

@@ -55,7 +55,7 @@ Partial Module Module5
                 Call Open_Rec(dbTemp, TDataRc, "Select * From ACC_A")
                 ' SQL Server compares the bit column with the string 'False'. Access and MySQL
                 ' take the literal False.
-                If DatabaseType = ConType.SQLServer Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where Tools = 'False'", "ACC_A", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where Tools = False", "ACC_A", DS)
@@ -83,7 +83,7 @@ Partial Module Module5
                     FrmMain.SP7.Text = "Copying Customers Table ..."
                 End If
                 Call Open_Rec(dbTemp, TDataRc, "Select * From ACC_B")
-                If DatabaseType = ConType.SQLServer Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [ACC_B] Where SP = 'False' And Allow = 0", "ACC_B", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [ACC_B] Where SP = False And Allow = 0", "ACC_B", DS)
@@ -146,7 +146,7 @@ Partial Module Module5
                     FrmMain.SP7.Text = "Copying Products Tables ..."
                 End If
                 Call Open_Rec(dbTemp, TDataRc, "Select * From Stock_A")
-                If DatabaseType = ConType.SQLServer Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where SP = 'False'", "Stock_A", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where SP = False", "Stock_A", DS)
@@ -217,7 +217,7 @@ Partial Module Module5
                 ' TDataRc1 takes the Stock_G lines through Add_To_Temp1.
                 Call Open_Rec(dbTemp, TDataRc, "Select * From Stock_F")
                 Call Open_Rec(dbTemp, TDataRc1, "Select * From Stock_G")
-                If DatabaseType = ConType.SQLServer Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' Only unflagged rows with CodeInv of 8 or more are exported.
                     Read_To_DataSet("SELECT * FROM [Stock_F] Where SP = 'False' And CodeInv >= 8", "Stock_F", DS)
                 Else
@@ -292,7 +292,7 @@ Partial Module Module5
         ' value as a successful backup.
         If File.Exists(SS) Then Exit Function
 
-        If DatabaseType = ConType.SQLServer Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim SrvrConn As New SqlConnection(SrvrConnectionString)
             Dim ConnSrvr As New ServerConnection(SrvrConn)
             Dim SrvrSrvr As New Server(ConnSrvr)
@@ -316,7 +316,7 @@ Partial Module Module5
                 MessageBox.Show(LMessage(13) & vbCrLf & "Exception message :" & vbCrLf & vbTab & ex.Message, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Database_BackUp = True
             End Try
-        ElseIf DatabaseType = ConType.MSAccess Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Try
                 Dim BackObj As Object
                 BackObj = CreateObject("JRO.JetEngine")
@@ -330,7 +330,7 @@ Partial Module Module5
                 GeneralConnection(DataName, False)
                 Database_BackUp = True
             End Try
-        ElseIf DatabaseType = ConType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             Try
                 Using cmd As New MySql.Data.MySqlClient.MySqlCommand
                     Using mb As New MySql.Data.MySqlClient.MySqlBackup(cmd)
@@ -351,7 +351,7 @@ Partial Module Module5
     ''' </summary>
     Public Function Database_Restore(ByVal SS As String) As Boolean
         Database_Restore = False
-        If DatabaseType = ConType.SQLServer Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim SrvrConn As New SqlConnection(SrvrConnectionString)
             Dim ConnSrvr As New ServerConnection(SrvrConn)
             Dim SrvrSrvr As New Server(ConnSrvr)
@@ -382,7 +382,7 @@ Partial Module Module5
                 Database_Restore = True
             End Try
 
-        ElseIf DatabaseType = ConType.MSAccess Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Try
                 Dim BackObj As Object
                 BackObj = CreateObject("JRO.JetEngine")
@@ -401,7 +401,7 @@ Partial Module Module5
                 GeneralConnection(DataName, False)
                 Database_Restore = True
             End Try
-        ElseIf DatabaseType = ConType.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySQL Then
             Try
                 Using cmd As New MySql.Data.MySqlClient.MySqlCommand
                     Using mb As New MySql.Data.MySqlClient.MySqlBackup(cmd)

@@ -1,0 +1,1212 @@
+-- DataBase.Mdb: the settings file that sits beside RESTAURANT.exe.
+-- The build turns this script into the file with: sqlite3 <exe dir>/DataBase.Mdb < src/Data/DataBase.Mdb.sql
+-- The program opens it as an Access file (Open_DatabaseAccess in MdlConnection.vb) through the
+-- Jet/OLE DB stand-in in stubs/OleDb, which hands on to SQLite.
+-- Every table and column below is one that the code reads or writes. Columns declared BOOLEAN
+-- come back from System.Data.SQLite as Boolean, so DR("OnLocalComputer") = True and
+-- [Type] = True work as written; they hold 1 or 0.
+
+BEGIN TRANSACTION;
+
+-- Server settings: GetConnection, Read_SrvrConnectionString (MdlConnection.vb), FrmServer,
+-- FrmOpenE (SType), FrmMain.4 View_By_Lang and FrmMain.10 xLangMenu_Click (Lang: 0 Arabic, 1 English).
+-- MySQL mode (SType 2) on this machine with the MariaDB account restaurant / restaurant.
+DROP TABLE IF EXISTS ConnectionToServer;
+CREATE TABLE ConnectionToServer (
+    SType INTEGER NOT NULL DEFAULT 2,
+    OnLocalComputer BOOLEAN NOT NULL DEFAULT 1,
+    OnComputerServer BOOLEAN NOT NULL DEFAULT 0,
+    ServerIPAddress TEXT NOT NULL DEFAULT '',
+    ServerName TEXT NOT NULL DEFAULT '',
+    UserName TEXT NOT NULL DEFAULT '',
+    UserPassword TEXT NOT NULL DEFAULT '',
+    Lang INTEGER NOT NULL DEFAULT 1
+);
+INSERT INTO ConnectionToServer (SType, OnLocalComputer, OnComputerServer, ServerIPAddress, ServerName, UserName, UserPassword, Lang)
+VALUES (2, 1, 0, '', '', 'restaurant', 'restaurant', 1);
+
+-- Source of an import or export: FrmCServer (load and save), FrmImpA2.2/FrmImpE2.2 and
+-- FrmExpA1/FrmExpE1 Check_Connection. ServerName holds the database name, which the user picks.
+DROP TABLE IF EXISTS ConnectionImport;
+CREATE TABLE ConnectionImport (
+    SType INTEGER NOT NULL DEFAULT 2,
+    OnLocalComputer BOOLEAN NOT NULL DEFAULT 1,
+    OnComputerServer BOOLEAN NOT NULL DEFAULT 0,
+    ServerIPAddress TEXT NOT NULL DEFAULT '',
+    ServerName TEXT NOT NULL DEFAULT '',
+    UserName TEXT NOT NULL DEFAULT '',
+    UserPassword TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ConnectionImport (SType, OnLocalComputer, OnComputerServer, ServerIPAddress, ServerName, UserName, UserPassword)
+VALUES (2, 1, 0, '', '', 'restaurant', 'restaurant');
+
+-- Company databases: FrmOpenE (grid over Select *, so the column order stays Id, DataName,
+-- FileName, Type, SType), FrmNewA/FrmNewE and FrmNDocA/FrmNDocE (INSERT), FrmMain.6 Timer1_Tick
+-- (the default one: [Type] = True). Empty until a database is made.
+DROP TABLE IF EXISTS Files;
+CREATE TABLE Files (
+    Id INTEGER PRIMARY KEY AUTOINCREMENT,
+    DataName TEXT NOT NULL DEFAULT '',
+    FileName TEXT NOT NULL DEFAULT '',
+    Type BOOLEAN NOT NULL DEFAULT 0,
+    SType INTEGER NOT NULL DEFAULT 0
+);
+
+-- Main toolbar buttons: FrmMain.5 Read_Tools (Tool_Width and Tool_Caption2 in Arabic,
+-- Def_Tool_Width and Def_Tool_Caption2 in English; width 0 hides a button), FrmFixed1 and
+-- FrmFixed2 (Serial_Number runs 1..N). One row for each button that Read_Tools names, with the
+-- width and Arabic caption of FrmMain's designer.
+DROP TABLE IF EXISTS Tools;
+CREATE TABLE Tools (
+    Serial_Number INTEGER PRIMARY KEY,
+    Tool_Name TEXT NOT NULL DEFAULT '',
+    Tool_Width INTEGER NOT NULL DEFAULT 0,
+    Tool_Caption2 TEXT NOT NULL DEFAULT '',
+    Def_Tool_Width INTEGER NOT NULL DEFAULT 0,
+    Def_Tool_Caption2 TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO Tools (Serial_Number, Tool_Name, Tool_Width, Tool_Caption2, Def_Tool_Width, Def_Tool_Caption2) VALUES
+    (1, 'ToolF2', 80, 'قاعدة البيانات', 80, 'Database'),
+    (2, 'ToolA1', 80, 'الحسابات', 80, 'Accounts'),
+    (3, 'ToolA2', 80, 'حركة حساب', 80, 'Statement'),
+    (4, 'ToolA5', 80, 'الزبائن', 80, 'Customers'),
+    (5, 'ToolB1', 80, 'المواد', 80, 'Products'),
+    (6, 'ToolB2', 80, 'الجرد', 80, 'Inventory'),
+    (7, 'ToolB44', 80, 'حركة مادة', 80, 'Product Mov.'),
+    (8, 'ToolB71', 80, 'تفصيلي', 80, 'Detailed'),
+    (9, 'ToolB72', 80, 'إجمالي', 80, 'Summary'),
+    (10, 'ToolB73', 80, 'Z. Report', 80, 'Z. Report'),
+    (11, 'ToolQ1', 80, 'سندات القيد', 80, 'Journal'),
+    (12, 'ToolQ2', 80, 'سندات نقدية', 80, 'Cash Vouchers'),
+    (13, 'ToolQ3', 80, 'الإيصالات', 80, 'Receipts'),
+    (14, 'ToolI1', 80, 'فواتير المواد', 80, 'Invoices'),
+    (15, 'ToolI11', 163, 'فواتير المبيعات', 163, 'Sales Invoices'),
+    (16, 'ToolI12', 163, 'فواتير المشتريات', 163, 'Purchase Invoices'),
+    (17, 'ToolI13', 163, 'الإدخال والإخراج', 163, 'Products In && Out'),
+    (18, 'ToolI14', 163, 'كافة الفواتير', 163, 'All Invoices'),
+    (19, 'ToolI2', 80, 'نقاط البيع', 80, 'Point of Sale'),
+    (20, 'ToolI6', 80, 'ف. الموجزة', 80, 'Summary Inv.'),
+    (21, 'ToolI7', 80, 'المشتريات', 80, 'Purchases'),
+    (22, 'ToolE1', 80, 'الموظفين', 80, 'Employees'),
+    (23, 'ToolE3', 80, 'الدوام اليومي', 80, 'Working Hours'),
+    (24, 'ToolE4', 80, 'ترحيل الأجور', 80, 'Credit Wages'),
+    (25, 'ToolE5', 80, 'تسديد الأجور', 80, 'Pay Wages'),
+    (26, 'ToolExit', 80, 'الخروج', 80, 'Exit');
+
+-- Currencies offered when a company database is made: FrmNewE reads ACC_YE, FrmNewA reads ACC_YA
+-- (Money, RMoney the symbol, PMoney the name of the part, SolO parts in one unit); the chosen one
+-- goes into the company's ACC_Y. FrmNewE preselects "SYP", FrmNewA "ليرة سورية".
+DROP TABLE IF EXISTS ACC_YE;
+CREATE TABLE ACC_YE (
+    Money TEXT NOT NULL DEFAULT '',
+    RMoney TEXT NOT NULL DEFAULT '',
+    PMoney TEXT NOT NULL DEFAULT '',
+    SolO INTEGER NOT NULL DEFAULT 100
+);
+INSERT INTO ACC_YE (Money, RMoney, PMoney, SolO) VALUES
+    ('SYP', 'SYP', 'Piastre', 100),
+    ('USD', '$', 'Cent', 100),
+    ('EUR', '€', 'Cent', 100);
+
+DROP TABLE IF EXISTS ACC_YA;
+CREATE TABLE ACC_YA (
+    Money TEXT NOT NULL DEFAULT '',
+    RMoney TEXT NOT NULL DEFAULT '',
+    PMoney TEXT NOT NULL DEFAULT '',
+    SolO INTEGER NOT NULL DEFAULT 100
+);
+INSERT INTO ACC_YA (Money, RMoney, PMoney, SolO) VALUES
+    ('ليرة سورية', 'ل.س', 'قرش', 100),
+    ('دولار أمريكي', '$', 'سنت', 100),
+    ('يورو', '€', 'سنت', 100);
+
+-- Charts of accounts copied into the company's ACC_A by FrmNewE (ACC_AE "General", ACC_SE
+-- "Summary") and FrmNewA (ACC_AA, ACC_SA), in Number order; "Empty" asks for Number 0 and gets
+-- no row. Code/CodeR make the tree, Mos is the level, NoName marks a main account. SNoName,
+-- NameKh and Kind hold the Arabic words that To_English translates, the ...E columns the English
+-- ones. The Summary chart is the first 25 rows of the General one, so an account has the same
+-- Number in both, and NumCode1..NumCode14 of the Constants rows below fit either.
+DROP TABLE IF EXISTS ACC_AE;
+CREATE TABLE ACC_AE (
+    Number INTEGER PRIMARY KEY,
+    Code TEXT NOT NULL DEFAULT '',
+    Name TEXT NOT NULL DEFAULT '',
+    CodeR TEXT NOT NULL DEFAULT '',
+    NameR TEXT NOT NULL DEFAULT '',
+    Mos INTEGER NOT NULL DEFAULT 1,
+    NoName BOOLEAN NOT NULL DEFAULT 0,
+    SNoName TEXT NOT NULL DEFAULT '',
+    SNoNameE TEXT NOT NULL DEFAULT '',
+    NameKh TEXT NOT NULL DEFAULT '',
+    NameKhE TEXT NOT NULL DEFAULT '',
+    Kind TEXT NOT NULL DEFAULT '',
+    KindE TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ACC_AE (Number, Code, Name, CodeR, NameR, Mos, NoName, SNoName, SNoNameE, NameKh, NameKhE, Kind, KindE) VALUES
+    (1, '1', 'Assets', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (2, '101', 'Cash Box', '1', 'Assets', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (3, '102', 'Bank', '1', 'Assets', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (4, '103', 'Cheques', '1', 'Assets', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (5, '104', 'Customers', '1', 'Assets', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الزبائن', 'Customers'),
+    (6, '2', 'Liabilities', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (7, '201', 'Suppliers', '2', 'Liabilities', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الموردون', 'Suppliers'),
+    (8, '202', 'VAT', '2', 'Liabilities', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (9, '203', 'Accrued Wages', '2', 'Liabilities', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (10, '3', 'Equity', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (11, '301', 'Capital', '3', 'Equity', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (12, '302', 'Gains And Losses', '3', 'Equity', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (13, '4', 'Trading', '', '', 1, 1, 'رئيسي', 'Main', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (14, '401', 'First Period Inventory', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (15, '402', 'Purchases', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (16, '403', 'Purchases Returns', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (17, '404', 'Sales', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (18, '405', 'Sales Returns', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (19, '406', 'Products In', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (20, '407', 'Products Out', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (21, '5', 'Revenues And Discounts', '', '', 1, 1, 'رئيسي', 'Main', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (22, '501', 'Discount Granted', '5', 'Revenues And Discounts', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (23, '502', 'Discount Received', '5', 'Revenues And Discounts', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (24, '6', 'Expenses', '', '', 1, 1, 'رئيسي', 'Main', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (25, '601', 'Salaries And Wages', '6', 'Expenses', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (26, '503', 'Other Revenues', '5', 'Revenues And Discounts', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (27, '602', 'Rent', '6', 'Expenses', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (28, '603', 'Electricity And Water', '6', 'Expenses', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (29, '604', 'Maintenance', '6', 'Expenses', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None');
+
+DROP TABLE IF EXISTS ACC_SE;
+CREATE TABLE ACC_SE (
+    Number INTEGER PRIMARY KEY,
+    Code TEXT NOT NULL DEFAULT '',
+    Name TEXT NOT NULL DEFAULT '',
+    CodeR TEXT NOT NULL DEFAULT '',
+    NameR TEXT NOT NULL DEFAULT '',
+    Mos INTEGER NOT NULL DEFAULT 1,
+    NoName BOOLEAN NOT NULL DEFAULT 0,
+    SNoName TEXT NOT NULL DEFAULT '',
+    SNoNameE TEXT NOT NULL DEFAULT '',
+    NameKh TEXT NOT NULL DEFAULT '',
+    NameKhE TEXT NOT NULL DEFAULT '',
+    Kind TEXT NOT NULL DEFAULT '',
+    KindE TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ACC_SE (Number, Code, Name, CodeR, NameR, Mos, NoName, SNoName, SNoNameE, NameKh, NameKhE, Kind, KindE) VALUES
+    (1, '1', 'Assets', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (2, '101', 'Cash Box', '1', 'Assets', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (3, '102', 'Bank', '1', 'Assets', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (4, '103', 'Cheques', '1', 'Assets', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (5, '104', 'Customers', '1', 'Assets', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الزبائن', 'Customers'),
+    (6, '2', 'Liabilities', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (7, '201', 'Suppliers', '2', 'Liabilities', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الموردون', 'Suppliers'),
+    (8, '202', 'VAT', '2', 'Liabilities', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (9, '203', 'Accrued Wages', '2', 'Liabilities', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (10, '3', 'Equity', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (11, '301', 'Capital', '3', 'Equity', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (12, '302', 'Gains And Losses', '3', 'Equity', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (13, '4', 'Trading', '', '', 1, 1, 'رئيسي', 'Main', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (14, '401', 'First Period Inventory', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (15, '402', 'Purchases', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (16, '403', 'Purchases Returns', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (17, '404', 'Sales', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (18, '405', 'Sales Returns', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (19, '406', 'Products In', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (20, '407', 'Products Out', '4', 'Trading', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (21, '5', 'Revenues And Discounts', '', '', 1, 1, 'رئيسي', 'Main', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (22, '501', 'Discount Granted', '5', 'Revenues And Discounts', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (23, '502', 'Discount Received', '5', 'Revenues And Discounts', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (24, '6', 'Expenses', '', '', 1, 1, 'رئيسي', 'Main', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (25, '601', 'Salaries And Wages', '6', 'Expenses', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None');
+
+DROP TABLE IF EXISTS ACC_AA;
+CREATE TABLE ACC_AA (
+    Number INTEGER PRIMARY KEY,
+    Code TEXT NOT NULL DEFAULT '',
+    Name TEXT NOT NULL DEFAULT '',
+    CodeR TEXT NOT NULL DEFAULT '',
+    NameR TEXT NOT NULL DEFAULT '',
+    Mos INTEGER NOT NULL DEFAULT 1,
+    NoName BOOLEAN NOT NULL DEFAULT 0,
+    SNoName TEXT NOT NULL DEFAULT '',
+    SNoNameE TEXT NOT NULL DEFAULT '',
+    NameKh TEXT NOT NULL DEFAULT '',
+    NameKhE TEXT NOT NULL DEFAULT '',
+    Kind TEXT NOT NULL DEFAULT '',
+    KindE TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ACC_AA (Number, Code, Name, CodeR, NameR, Mos, NoName, SNoName, SNoNameE, NameKh, NameKhE, Kind, KindE) VALUES
+    (1, '1', 'الموجودات', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (2, '101', 'الصندوق', '1', 'الموجودات', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (3, '102', 'المصرف', '1', 'الموجودات', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (4, '103', 'الشيكات', '1', 'الموجودات', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (5, '104', 'الزبائن', '1', 'الموجودات', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الزبائن', 'Customers'),
+    (6, '2', 'المطاليب', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (7, '201', 'الموردون', '2', 'المطاليب', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الموردون', 'Suppliers'),
+    (8, '202', 'ضريبة القيمة المضافة', '2', 'المطاليب', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (9, '203', 'أجور مستحقة', '2', 'المطاليب', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (10, '3', 'حقوق الملكية', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (11, '301', 'رأس المال', '3', 'حقوق الملكية', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (12, '302', 'الأرباح والخسائر', '3', 'حقوق الملكية', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (13, '4', 'المتاجرة', '', '', 1, 1, 'رئيسي', 'Main', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (14, '401', 'بضاعة أول المدة', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (15, '402', 'المشتريات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (16, '403', 'مردودات المشتريات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (17, '404', 'المبيعات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (18, '405', 'مردودات المبيعات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (19, '406', 'إدخال المواد', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (20, '407', 'إخراج المواد', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (21, '5', 'الإيرادات والحسومات', '', '', 1, 1, 'رئيسي', 'Main', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (22, '501', 'الحسم الممنوح', '5', 'الإيرادات والحسومات', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (23, '502', 'الحسم المكتسب', '5', 'الإيرادات والحسومات', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (24, '6', 'المصاريف', '', '', 1, 1, 'رئيسي', 'Main', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (25, '601', 'الرواتب والأجور', '6', 'المصاريف', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (26, '503', 'إيرادات أخرى', '5', 'الإيرادات والحسومات', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (27, '602', 'الإيجارات', '6', 'المصاريف', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (28, '603', 'الكهرباء والماء', '6', 'المصاريف', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (29, '604', 'الصيانة', '6', 'المصاريف', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None');
+
+DROP TABLE IF EXISTS ACC_SA;
+CREATE TABLE ACC_SA (
+    Number INTEGER PRIMARY KEY,
+    Code TEXT NOT NULL DEFAULT '',
+    Name TEXT NOT NULL DEFAULT '',
+    CodeR TEXT NOT NULL DEFAULT '',
+    NameR TEXT NOT NULL DEFAULT '',
+    Mos INTEGER NOT NULL DEFAULT 1,
+    NoName BOOLEAN NOT NULL DEFAULT 0,
+    SNoName TEXT NOT NULL DEFAULT '',
+    SNoNameE TEXT NOT NULL DEFAULT '',
+    NameKh TEXT NOT NULL DEFAULT '',
+    NameKhE TEXT NOT NULL DEFAULT '',
+    Kind TEXT NOT NULL DEFAULT '',
+    KindE TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ACC_SA (Number, Code, Name, CodeR, NameR, Mos, NoName, SNoName, SNoNameE, NameKh, NameKhE, Kind, KindE) VALUES
+    (1, '1', 'الموجودات', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (2, '101', 'الصندوق', '1', 'الموجودات', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (3, '102', 'المصرف', '1', 'الموجودات', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (4, '103', 'الشيكات', '1', 'الموجودات', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (5, '104', 'الزبائن', '1', 'الموجودات', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الزبائن', 'Customers'),
+    (6, '2', 'المطاليب', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (7, '201', 'الموردون', '2', 'المطاليب', 2, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'الموردون', 'Suppliers'),
+    (8, '202', 'ضريبة القيمة المضافة', '2', 'المطاليب', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (9, '203', 'أجور مستحقة', '2', 'المطاليب', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (10, '3', 'حقوق الملكية', '', '', 1, 1, 'رئيسي', 'Main', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (11, '301', 'رأس المال', '3', 'حقوق الملكية', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (12, '302', 'الأرباح والخسائر', '3', 'حقوق الملكية', 2, 0, 'فرعي', 'Part', 'الميزانية', 'Balance Sheet', 'بلا', 'None'),
+    (13, '4', 'المتاجرة', '', '', 1, 1, 'رئيسي', 'Main', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (14, '401', 'بضاعة أول المدة', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (15, '402', 'المشتريات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (16, '403', 'مردودات المشتريات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (17, '404', 'المبيعات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (18, '405', 'مردودات المبيعات', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (19, '406', 'إدخال المواد', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (20, '407', 'إخراج المواد', '4', 'المتاجرة', 2, 0, 'فرعي', 'Part', 'المتاجرة', 'Trading Account', 'بلا', 'None'),
+    (21, '5', 'الإيرادات والحسومات', '', '', 1, 1, 'رئيسي', 'Main', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (22, '501', 'الحسم الممنوح', '5', 'الإيرادات والحسومات', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (23, '502', 'الحسم المكتسب', '5', 'الإيرادات والحسومات', 2, 0, 'فرعي', 'Part', 'الأرباح والخسائر', 'Gains & Losses', 'بلا', 'None'),
+    (24, '6', 'المصاريف', '', '', 1, 1, 'رئيسي', 'Main', 'التشغيل', 'Operating Account', 'بلا', 'None'),
+    (25, '601', 'الرواتب والأجور', '6', 'المصاريف', 2, 0, 'فرعي', 'Part', 'التشغيل', 'Operating Account', 'بلا', 'None');
+
+-- Company settings copied into the company's Constants by FrmNewE (ConstantsE) and FrmNewA
+-- (ConstantsA): the first row for the General chart, the second for Summary and Empty. Money,
+-- SalePriceE and UserName come from the form, so they are not here. Code1..Code14 are the fixed
+-- accounts of FrmCNE1 (1 cash box, 2 first period inventory, 3 gains and losses, 4 discount
+-- granted, 5 purchases, 6 purchases returns, 7 sales, 8 sales returns, 9 products in,
+-- 10 products out, 11 cheques, 12 VAT, 13 capital, 14 discount received), NumCode1..NumCode14
+-- their Number in ACC_A. Stock is the warehouse 1001 that FrmNewE/FrmNewA write into Stock_V;
+-- Kind (default shift), SalePrice, PurPrice and PurPriceE (week end day) hold the Arabic words
+-- that To_English translates, as FrmCNE1 stores them. Check0..Check39 all off.
+DROP TABLE IF EXISTS ConstantsE;
+CREATE TABLE ConstantsE (
+    Check0 BOOLEAN NOT NULL DEFAULT 0,
+    Check1 BOOLEAN NOT NULL DEFAULT 0,
+    Check2 BOOLEAN NOT NULL DEFAULT 0,
+    Check3 BOOLEAN NOT NULL DEFAULT 0,
+    Check4 BOOLEAN NOT NULL DEFAULT 0,
+    Check5 BOOLEAN NOT NULL DEFAULT 0,
+    Check6 BOOLEAN NOT NULL DEFAULT 0,
+    Check7 BOOLEAN NOT NULL DEFAULT 0,
+    Check8 BOOLEAN NOT NULL DEFAULT 0,
+    Check9 BOOLEAN NOT NULL DEFAULT 0,
+    Check10 BOOLEAN NOT NULL DEFAULT 0,
+    Check11 BOOLEAN NOT NULL DEFAULT 0,
+    Check12 BOOLEAN NOT NULL DEFAULT 0,
+    Check13 BOOLEAN NOT NULL DEFAULT 0,
+    Check14 BOOLEAN NOT NULL DEFAULT 0,
+    Check15 BOOLEAN NOT NULL DEFAULT 0,
+    Check16 BOOLEAN NOT NULL DEFAULT 0,
+    Check17 BOOLEAN NOT NULL DEFAULT 0,
+    Check18 BOOLEAN NOT NULL DEFAULT 0,
+    Check19 BOOLEAN NOT NULL DEFAULT 0,
+    Check20 BOOLEAN NOT NULL DEFAULT 0,
+    Check21 BOOLEAN NOT NULL DEFAULT 0,
+    Check22 BOOLEAN NOT NULL DEFAULT 0,
+    Check23 BOOLEAN NOT NULL DEFAULT 0,
+    Check24 BOOLEAN NOT NULL DEFAULT 0,
+    Check25 BOOLEAN NOT NULL DEFAULT 0,
+    Check26 BOOLEAN NOT NULL DEFAULT 0,
+    Check27 BOOLEAN NOT NULL DEFAULT 0,
+    Check28 BOOLEAN NOT NULL DEFAULT 0,
+    Check29 BOOLEAN NOT NULL DEFAULT 0,
+    Check30 BOOLEAN NOT NULL DEFAULT 0,
+    Check31 BOOLEAN NOT NULL DEFAULT 0,
+    Check32 BOOLEAN NOT NULL DEFAULT 0,
+    Check33 BOOLEAN NOT NULL DEFAULT 0,
+    Check34 BOOLEAN NOT NULL DEFAULT 0,
+    Check35 BOOLEAN NOT NULL DEFAULT 0,
+    Check36 BOOLEAN NOT NULL DEFAULT 0,
+    Check37 BOOLEAN NOT NULL DEFAULT 0,
+    Check38 BOOLEAN NOT NULL DEFAULT 0,
+    Check39 BOOLEAN NOT NULL DEFAULT 0,
+    Stock TEXT NOT NULL DEFAULT '',
+    SGroup TEXT NOT NULL DEFAULT '',
+    Kind TEXT NOT NULL DEFAULT '',
+    SalePrice TEXT NOT NULL DEFAULT '',
+    PurPrice TEXT NOT NULL DEFAULT '',
+    PurPriceE TEXT NOT NULL DEFAULT '',
+    Code1 TEXT NOT NULL DEFAULT '',
+    Name1 TEXT NOT NULL DEFAULT '',
+    Code2 TEXT NOT NULL DEFAULT '',
+    Name2 TEXT NOT NULL DEFAULT '',
+    Code3 TEXT NOT NULL DEFAULT '',
+    Name3 TEXT NOT NULL DEFAULT '',
+    Code4 TEXT NOT NULL DEFAULT '',
+    Name4 TEXT NOT NULL DEFAULT '',
+    Code5 TEXT NOT NULL DEFAULT '',
+    Name5 TEXT NOT NULL DEFAULT '',
+    Code6 TEXT NOT NULL DEFAULT '',
+    Name6 TEXT NOT NULL DEFAULT '',
+    Code7 TEXT NOT NULL DEFAULT '',
+    Name7 TEXT NOT NULL DEFAULT '',
+    Code8 TEXT NOT NULL DEFAULT '',
+    Name8 TEXT NOT NULL DEFAULT '',
+    Code9 TEXT NOT NULL DEFAULT '',
+    Name9 TEXT NOT NULL DEFAULT '',
+    Code10 TEXT NOT NULL DEFAULT '',
+    Name10 TEXT NOT NULL DEFAULT '',
+    Code11 TEXT NOT NULL DEFAULT '',
+    Name11 TEXT NOT NULL DEFAULT '',
+    Code12 TEXT NOT NULL DEFAULT '',
+    Name12 TEXT NOT NULL DEFAULT '',
+    Code13 TEXT NOT NULL DEFAULT '',
+    Name13 TEXT NOT NULL DEFAULT '',
+    Code14 TEXT NOT NULL DEFAULT '',
+    Name14 TEXT NOT NULL DEFAULT '',
+    NumCode1 INTEGER NOT NULL DEFAULT 0,
+    NumCode2 INTEGER NOT NULL DEFAULT 0,
+    NumCode3 INTEGER NOT NULL DEFAULT 0,
+    NumCode4 INTEGER NOT NULL DEFAULT 0,
+    NumCode5 INTEGER NOT NULL DEFAULT 0,
+    NumCode6 INTEGER NOT NULL DEFAULT 0,
+    NumCode7 INTEGER NOT NULL DEFAULT 0,
+    NumCode8 INTEGER NOT NULL DEFAULT 0,
+    NumCode9 INTEGER NOT NULL DEFAULT 0,
+    NumCode10 INTEGER NOT NULL DEFAULT 0,
+    NumCode11 INTEGER NOT NULL DEFAULT 0,
+    NumCode12 INTEGER NOT NULL DEFAULT 0,
+    NumCode13 INTEGER NOT NULL DEFAULT 0,
+    NumCode14 INTEGER NOT NULL DEFAULT 0,
+    Title1 TEXT NOT NULL DEFAULT '',
+    Title2 TEXT NOT NULL DEFAULT '',
+    Title3 TEXT NOT NULL DEFAULT '',
+    Digits INTEGER NOT NULL DEFAULT 0,
+    SDataBase TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ConstantsE (Check0, Check1, Check2, Check3, Check4, Check5, Check6, Check7, Check8, Check9, Check10, Check11, Check12, Check13, Check14, Check15, Check16, Check17, Check18, Check19, Check20, Check21, Check22, Check23, Check24, Check25, Check26, Check27, Check28, Check29, Check30, Check31, Check32, Check33, Check34, Check35, Check36, Check37, Check38, Check39, Stock, SGroup, Kind, SalePrice, PurPrice, PurPriceE, Code1, Name1, Code2, Name2, Code3, Name3, Code4, Name4, Code5, Name5, Code6, Name6, Code7, Name7, Code8, Name8, Code9, Name9, Code10, Name10, Code11, Name11, Code12, Name12, Code13, Name13, Code14, Name14, NumCode1, NumCode2, NumCode3, NumCode4, NumCode5, NumCode6, NumCode7, NumCode8, NumCode9, NumCode10, NumCode11, NumCode12, NumCode13, NumCode14, Title1, Title2, Title3, Digits, SDataBase)
+VALUES
+    (0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, '1001', '', 'وردية 1', 'مبيع طاولة', 'وسطي التكلفة', 'الجمعة', '101', 'Cash Box', '401', 'First Period Inventory', '302', 'Gains And Losses', '501', 'Discount Granted', '402', 'Purchases', '403', 'Purchases Returns', '404', 'Sales', '405', 'Sales Returns', '406', 'Products In', '407', 'Products Out', '103', 'Cheques', '202', 'VAT', '301', 'Capital', '502', 'Discount Received', 2, 14, 12, 22, 15, 16, 17, 18, 19, 20, 4, 8, 11, 23, '', '', '', 2, ''),
+    (0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, '1001', '', 'وردية 1', 'مبيع طاولة', 'وسطي التكلفة', 'الجمعة', '101', 'Cash Box', '401', 'First Period Inventory', '302', 'Gains And Losses', '501', 'Discount Granted', '402', 'Purchases', '403', 'Purchases Returns', '404', 'Sales', '405', 'Sales Returns', '406', 'Products In', '407', 'Products Out', '103', 'Cheques', '202', 'VAT', '301', 'Capital', '502', 'Discount Received', 2, 14, 12, 22, 15, 16, 17, 18, 19, 20, 4, 8, 11, 23, '', '', '', 2, '');
+
+DROP TABLE IF EXISTS ConstantsA;
+CREATE TABLE ConstantsA (
+    Check0 BOOLEAN NOT NULL DEFAULT 0,
+    Check1 BOOLEAN NOT NULL DEFAULT 0,
+    Check2 BOOLEAN NOT NULL DEFAULT 0,
+    Check3 BOOLEAN NOT NULL DEFAULT 0,
+    Check4 BOOLEAN NOT NULL DEFAULT 0,
+    Check5 BOOLEAN NOT NULL DEFAULT 0,
+    Check6 BOOLEAN NOT NULL DEFAULT 0,
+    Check7 BOOLEAN NOT NULL DEFAULT 0,
+    Check8 BOOLEAN NOT NULL DEFAULT 0,
+    Check9 BOOLEAN NOT NULL DEFAULT 0,
+    Check10 BOOLEAN NOT NULL DEFAULT 0,
+    Check11 BOOLEAN NOT NULL DEFAULT 0,
+    Check12 BOOLEAN NOT NULL DEFAULT 0,
+    Check13 BOOLEAN NOT NULL DEFAULT 0,
+    Check14 BOOLEAN NOT NULL DEFAULT 0,
+    Check15 BOOLEAN NOT NULL DEFAULT 0,
+    Check16 BOOLEAN NOT NULL DEFAULT 0,
+    Check17 BOOLEAN NOT NULL DEFAULT 0,
+    Check18 BOOLEAN NOT NULL DEFAULT 0,
+    Check19 BOOLEAN NOT NULL DEFAULT 0,
+    Check20 BOOLEAN NOT NULL DEFAULT 0,
+    Check21 BOOLEAN NOT NULL DEFAULT 0,
+    Check22 BOOLEAN NOT NULL DEFAULT 0,
+    Check23 BOOLEAN NOT NULL DEFAULT 0,
+    Check24 BOOLEAN NOT NULL DEFAULT 0,
+    Check25 BOOLEAN NOT NULL DEFAULT 0,
+    Check26 BOOLEAN NOT NULL DEFAULT 0,
+    Check27 BOOLEAN NOT NULL DEFAULT 0,
+    Check28 BOOLEAN NOT NULL DEFAULT 0,
+    Check29 BOOLEAN NOT NULL DEFAULT 0,
+    Check30 BOOLEAN NOT NULL DEFAULT 0,
+    Check31 BOOLEAN NOT NULL DEFAULT 0,
+    Check32 BOOLEAN NOT NULL DEFAULT 0,
+    Check33 BOOLEAN NOT NULL DEFAULT 0,
+    Check34 BOOLEAN NOT NULL DEFAULT 0,
+    Check35 BOOLEAN NOT NULL DEFAULT 0,
+    Check36 BOOLEAN NOT NULL DEFAULT 0,
+    Check37 BOOLEAN NOT NULL DEFAULT 0,
+    Check38 BOOLEAN NOT NULL DEFAULT 0,
+    Check39 BOOLEAN NOT NULL DEFAULT 0,
+    Stock TEXT NOT NULL DEFAULT '',
+    SGroup TEXT NOT NULL DEFAULT '',
+    Kind TEXT NOT NULL DEFAULT '',
+    SalePrice TEXT NOT NULL DEFAULT '',
+    PurPrice TEXT NOT NULL DEFAULT '',
+    PurPriceE TEXT NOT NULL DEFAULT '',
+    Code1 TEXT NOT NULL DEFAULT '',
+    Name1 TEXT NOT NULL DEFAULT '',
+    Code2 TEXT NOT NULL DEFAULT '',
+    Name2 TEXT NOT NULL DEFAULT '',
+    Code3 TEXT NOT NULL DEFAULT '',
+    Name3 TEXT NOT NULL DEFAULT '',
+    Code4 TEXT NOT NULL DEFAULT '',
+    Name4 TEXT NOT NULL DEFAULT '',
+    Code5 TEXT NOT NULL DEFAULT '',
+    Name5 TEXT NOT NULL DEFAULT '',
+    Code6 TEXT NOT NULL DEFAULT '',
+    Name6 TEXT NOT NULL DEFAULT '',
+    Code7 TEXT NOT NULL DEFAULT '',
+    Name7 TEXT NOT NULL DEFAULT '',
+    Code8 TEXT NOT NULL DEFAULT '',
+    Name8 TEXT NOT NULL DEFAULT '',
+    Code9 TEXT NOT NULL DEFAULT '',
+    Name9 TEXT NOT NULL DEFAULT '',
+    Code10 TEXT NOT NULL DEFAULT '',
+    Name10 TEXT NOT NULL DEFAULT '',
+    Code11 TEXT NOT NULL DEFAULT '',
+    Name11 TEXT NOT NULL DEFAULT '',
+    Code12 TEXT NOT NULL DEFAULT '',
+    Name12 TEXT NOT NULL DEFAULT '',
+    Code13 TEXT NOT NULL DEFAULT '',
+    Name13 TEXT NOT NULL DEFAULT '',
+    Code14 TEXT NOT NULL DEFAULT '',
+    Name14 TEXT NOT NULL DEFAULT '',
+    NumCode1 INTEGER NOT NULL DEFAULT 0,
+    NumCode2 INTEGER NOT NULL DEFAULT 0,
+    NumCode3 INTEGER NOT NULL DEFAULT 0,
+    NumCode4 INTEGER NOT NULL DEFAULT 0,
+    NumCode5 INTEGER NOT NULL DEFAULT 0,
+    NumCode6 INTEGER NOT NULL DEFAULT 0,
+    NumCode7 INTEGER NOT NULL DEFAULT 0,
+    NumCode8 INTEGER NOT NULL DEFAULT 0,
+    NumCode9 INTEGER NOT NULL DEFAULT 0,
+    NumCode10 INTEGER NOT NULL DEFAULT 0,
+    NumCode11 INTEGER NOT NULL DEFAULT 0,
+    NumCode12 INTEGER NOT NULL DEFAULT 0,
+    NumCode13 INTEGER NOT NULL DEFAULT 0,
+    NumCode14 INTEGER NOT NULL DEFAULT 0,
+    Title1 TEXT NOT NULL DEFAULT '',
+    Title2 TEXT NOT NULL DEFAULT '',
+    Title3 TEXT NOT NULL DEFAULT '',
+    Digits INTEGER NOT NULL DEFAULT 0,
+    SDataBase TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO ConstantsA (Check0, Check1, Check2, Check3, Check4, Check5, Check6, Check7, Check8, Check9, Check10, Check11, Check12, Check13, Check14, Check15, Check16, Check17, Check18, Check19, Check20, Check21, Check22, Check23, Check24, Check25, Check26, Check27, Check28, Check29, Check30, Check31, Check32, Check33, Check34, Check35, Check36, Check37, Check38, Check39, Stock, SGroup, Kind, SalePrice, PurPrice, PurPriceE, Code1, Name1, Code2, Name2, Code3, Name3, Code4, Name4, Code5, Name5, Code6, Name6, Code7, Name7, Code8, Name8, Code9, Name9, Code10, Name10, Code11, Name11, Code12, Name12, Code13, Name13, Code14, Name14, NumCode1, NumCode2, NumCode3, NumCode4, NumCode5, NumCode6, NumCode7, NumCode8, NumCode9, NumCode10, NumCode11, NumCode12, NumCode13, NumCode14, Title1, Title2, Title3, Digits, SDataBase)
+VALUES
+    (0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, '1001', '', 'وردية 1', 'مبيع طاولة', 'وسطي التكلفة', 'الجمعة', '101', 'الصندوق', '401', 'بضاعة أول المدة', '302', 'الأرباح والخسائر', '501', 'الحسم الممنوح', '402', 'المشتريات', '403', 'مردودات المشتريات', '404', 'المبيعات', '405', 'مردودات المبيعات', '406', 'إدخال المواد', '407', 'إخراج المواد', '103', 'الشيكات', '202', 'ضريبة القيمة المضافة', '301', 'رأس المال', '502', 'الحسم المكتسب', 2, 14, 12, 22, 15, 16, 17, 18, 19, 20, 4, 8, 11, 23, '', '', '', 2, ''),
+    (0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, '1001', '', 'وردية 1', 'مبيع طاولة', 'وسطي التكلفة', 'الجمعة', '101', 'الصندوق', '401', 'بضاعة أول المدة', '302', 'الأرباح والخسائر', '501', 'الحسم الممنوح', '402', 'المشتريات', '403', 'مردودات المشتريات', '404', 'المبيعات', '405', 'مردودات المبيعات', '406', 'إدخال المواد', '407', 'إخراج المواد', '103', 'الشيكات', '202', 'ضريبة القيمة المضافة', '301', 'رأس المال', '502', 'الحسم المكتسب', 2, 14, 12, 22, 15, 16, 17, 18, 19, 20, 4, 8, 11, 23, '', '', '', 2, '');
+
+-- More company settings copied into the company's Others by FrmNewE (OthersE) and FrmNewA
+-- (OthersA), first row General, second Summary and Empty: Text05/Text06 bank account,
+-- Text07 attendance file type, Text16 work days in a week, Text17/Text18 salaries and wages
+-- account, Text19/Text20 accrued wages account; the rest (printer, photo folder, attendance
+-- file fields) empty.
+DROP TABLE IF EXISTS OthersE;
+CREATE TABLE OthersE (
+    Text01 TEXT NOT NULL DEFAULT '',
+    Text02 TEXT NOT NULL DEFAULT '',
+    Text03 TEXT NOT NULL DEFAULT '',
+    Text04 TEXT NOT NULL DEFAULT '',
+    Text05 TEXT NOT NULL DEFAULT '',
+    Text06 TEXT NOT NULL DEFAULT '',
+    Text07 TEXT NOT NULL DEFAULT '',
+    Text08 TEXT NOT NULL DEFAULT '',
+    Text09 TEXT NOT NULL DEFAULT '',
+    Text10 TEXT NOT NULL DEFAULT '',
+    Text11 TEXT NOT NULL DEFAULT '',
+    Text12 TEXT NOT NULL DEFAULT '',
+    Text13 TEXT NOT NULL DEFAULT '',
+    Text14 TEXT NOT NULL DEFAULT '',
+    Text15 TEXT NOT NULL DEFAULT '',
+    Text16 TEXT NOT NULL DEFAULT '',
+    Text17 TEXT NOT NULL DEFAULT '',
+    Text18 TEXT NOT NULL DEFAULT '',
+    Text19 TEXT NOT NULL DEFAULT '',
+    Text20 TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO OthersE (Text01, Text02, Text03, Text04, Text05, Text06, Text07, Text08, Text09, Text10, Text11, Text12, Text13, Text14, Text15, Text16, Text17, Text18, Text19, Text20)
+VALUES
+    ('', '', '', '', '102', 'Bank', 'Excel File', '', '', '', '', '', '', '', '', '6', '601', 'Salaries And Wages', '203', 'Accrued Wages'),
+    ('', '', '', '', '102', 'Bank', 'Excel File', '', '', '', '', '', '', '', '', '6', '601', 'Salaries And Wages', '203', 'Accrued Wages');
+
+DROP TABLE IF EXISTS OthersA;
+CREATE TABLE OthersA (
+    Text01 TEXT NOT NULL DEFAULT '',
+    Text02 TEXT NOT NULL DEFAULT '',
+    Text03 TEXT NOT NULL DEFAULT '',
+    Text04 TEXT NOT NULL DEFAULT '',
+    Text05 TEXT NOT NULL DEFAULT '',
+    Text06 TEXT NOT NULL DEFAULT '',
+    Text07 TEXT NOT NULL DEFAULT '',
+    Text08 TEXT NOT NULL DEFAULT '',
+    Text09 TEXT NOT NULL DEFAULT '',
+    Text10 TEXT NOT NULL DEFAULT '',
+    Text11 TEXT NOT NULL DEFAULT '',
+    Text12 TEXT NOT NULL DEFAULT '',
+    Text13 TEXT NOT NULL DEFAULT '',
+    Text14 TEXT NOT NULL DEFAULT '',
+    Text15 TEXT NOT NULL DEFAULT '',
+    Text16 TEXT NOT NULL DEFAULT '',
+    Text17 TEXT NOT NULL DEFAULT '',
+    Text18 TEXT NOT NULL DEFAULT '',
+    Text19 TEXT NOT NULL DEFAULT '',
+    Text20 TEXT NOT NULL DEFAULT ''
+);
+INSERT INTO OthersA (Text01, Text02, Text03, Text04, Text05, Text06, Text07, Text08, Text09, Text10, Text11, Text12, Text13, Text14, Text15, Text16, Text17, Text18, Text19, Text20)
+VALUES
+    ('', '', '', '', '102', 'المصرف', 'Excel File', '', '', '', '', '', '', '', '', '6', '601', 'الرواتب والأجور', '203', 'أجور مستحقة'),
+    ('', '', '', '', '102', 'المصرف', 'Excel File', '', '', '', '', '', '', '', '', '6', '601', 'الرواتب والأجور', '203', 'أجور مستحقة');
+
+DROP TABLE IF EXISTS List;
+-- Grid column definitions for DataBase.Mdb: the List table that FrmNewE/FrmNewA copy into each new
+-- company database, and that Read_Records, Flex_Size_Caption and FrmFilterA/E read there.
+-- Table_Number is the number each form passes to Read_Records (English forms add 100); Field_Type is
+-- N number, D date, B flag, T text, as FrmFilterA/E expect.
+CREATE TABLE [List] ([Number] INTEGER PRIMARY KEY AUTOINCREMENT, [Table_Number] DOUBLE DEFAULT 0, [Serial_Number] DOUBLE DEFAULT 0, [Field_Name] TEXT DEFAULT '', [Field_Caption1] TEXT DEFAULT '', [Field_Caption2] TEXT DEFAULT '', [Field_Width] DOUBLE DEFAULT 0, [Def_Field_Caption2] TEXT DEFAULT '', [Def_Field_Width] DOUBLE DEFAULT 0, [Field_Type] TEXT DEFAULT '');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 1, 'CodeR', 'الحساب الرئيسي', 'الحساب الرئيسي', 100, 'الحساب الرئيسي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 4, 'Kind', 'النوع', 'النوع', 100, 'النوع', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 5, 'NameKh', 'الحساب الختامي', 'الحساب الختامي', 100, 'الحساب الختامي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 6, 'SP', 'SP', 'SP', 100, 'SP', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 7, 'Rased', 'الرصيد', 'الرصيد', 100, 'الرصيد', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (1, 8, 'SSelect', 'تحديد', 'تحديد', 100, 'تحديد', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 2, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 3, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 4, 'Nationality', 'Nationality', 'Nationality', 100, 'Nationality', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 5, 'Addr1', 'Addr1', 'Addr1', 100, 'Addr1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 6, 'Addr2', 'Addr2', 'Addr2', 100, 'Addr2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 7, 'Addr3', 'Addr3', 'Addr3', 100, 'Addr3', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (2, 8, 'Addr4', 'Addr4', 'Addr4', 100, 'Addr4', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 2, 'NameA', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 3, 'NameE', 'الاسم الأجنبي', 'الاسم الأجنبي', 100, 'الاسم الأجنبي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 4, 'Quality', 'Quality', 'Quality', 100, 'Quality', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 5, 'Type1', 'Type1', 'Type1', 100, 'Type1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 6, 'Type2', 'Type2', 'Type2', 100, 'Type2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 7, 'Serial1', 'Serial1', 'Serial1', 100, 'Serial1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (3, 8, 'Serial2', 'Serial2', 'Serial2', 100, 'Serial2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 1, 'TypeE', 'TypeE', 'TypeE', 100, 'TypeE', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 2, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 3, 'Stock', 'المستودع', 'المستودع', 100, 'المستودع', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 4, 'SGroup', 'المجموعة', 'المجموعة', 100, 'المجموعة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 5, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 6, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 7, 'BarCode', 'BarCode', 'BarCode', 100, 'BarCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (4, 8, 'Serial', 'الرقم التسلسلي', 'الرقم التسلسلي', 100, 'الرقم التسلسلي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 1, 'TypeE', 'TypeE', 'TypeE', 100, 'TypeE', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 2, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 3, 'Stock', 'المستودع', 'المستودع', 100, 'المستودع', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 4, 'SGroup', 'المجموعة', 'المجموعة', 100, 'المجموعة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 5, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 6, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 7, 'BarCode', 'BarCode', 'BarCode', 100, 'BarCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (5, 8, 'Serial', 'الرقم التسلسلي', 'الرقم التسلسلي', 100, 'الرقم التسلسلي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 1, 'CodeD', 'رمز الحساب', 'رمز الحساب', 100, 'رمز الحساب', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 2, 'Maden', 'مدين', 'مدين', 100, 'مدين', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 3, 'Daen', 'دائن', 'دائن', 100, 'دائن', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 4, 'NameD', 'اسم الحساب', 'اسم الحساب', 100, 'اسم الحساب', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 5, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 6, 'RMoney', 'رمز العملة', 'رمز العملة', 100, 'رمز العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 7, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (6, 8, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 4, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 7, 'SalesMan', 'SalesMan', 'SalesMan', 100, 'SalesMan', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (7, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 1, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 2, 'Daen', 'دائن', 'دائن', 100, 'دائن', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 3, 'Maden', 'مدين', 'مدين', 100, 'مدين', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 4, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 5, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 6, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 7, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (8, 8, 'SolM', 'سعر الصرف', 'سعر الصرف', 100, 'سعر الصرف', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 4, 'CodeD', 'رمز الحساب', 'رمز الحساب', 100, 'رمز الحساب', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 5, 'NameD', 'اسم الحساب', 'اسم الحساب', 100, 'اسم الحساب', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 6, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 7, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (9, 8, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 4, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 7, 'SalesMan', 'SalesMan', 'SalesMan', 100, 'SalesMan', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (10, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 2, 'Rased', 'الرصيد', 'الرصيد', 100, 'الرصيد', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 3, 'SRased', 'نوع الرصيد', 'نوع الرصيد', 100, 'نوع الرصيد', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 4, 'Maden', 'مدين', 'مدين', 100, 'مدين', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 5, 'Daen', 'دائن', 'دائن', 100, 'دائن', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 6, 'Discount', 'الخصم', 'الخصم', 100, 'الخصم', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 7, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (13, 8, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 2, 'Rased', 'الرصيد', 'الرصيد', 100, 'الرصيد', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 3, 'SRased', 'نوع الرصيد', 'نوع الرصيد', 100, 'نوع الرصيد', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 4, 'Maden', 'مدين', 'مدين', 100, 'مدين', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 5, 'Daen', 'دائن', 'دائن', 100, 'دائن', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 6, 'Discount', 'الخصم', 'الخصم', 100, 'الخصم', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 7, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (14, 8, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 1, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 2, 'CodeD', 'رمز الحساب', 'رمز الحساب', 100, 'رمز الحساب', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 3, 'NameD', 'اسم الحساب', 'اسم الحساب', 100, 'اسم الحساب', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 4, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 5, 'NumRec', 'NumRec', 'NumRec', 100, 'NumRec', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 6, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 7, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (15, 8, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (17, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (17, 2, 'Maden', 'مدين', 'مدين', 100, 'مدين', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (17, 3, 'Daen', 'دائن', 'دائن', 100, 'دائن', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (17, 4, 'NoName', 'NoName', 'NoName', 100, 'NoName', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 2, 'CodeInv', 'CodeInv', 'CodeInv', 100, 'CodeInv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 3, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 4, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 5, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 6, 'Send', 'Send', 'Send', 100, 'Send', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 7, 'Audit', 'Audit', 'Audit', 100, 'Audit', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (18, 8, 'SP', 'SP', 'SP', 100, 'SP', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 1, 'VAT', 'الضريبة', 'الضريبة', 100, 'الضريبة', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 2, 'TypeE', 'TypeE', 'TypeE', 100, 'TypeE', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 3, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 4, 'Stock', 'المستودع', 'المستودع', 100, 'المستودع', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 5, 'SGroup', 'المجموعة', 'المجموعة', 100, 'المجموعة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 6, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 7, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (19, 8, 'BarCode', 'BarCode', 'BarCode', 100, 'BarCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 2, 'CodeInv', 'CodeInv', 'CodeInv', 100, 'CodeInv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 3, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 4, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 5, 'Send', 'Send', 'Send', 100, 'Send', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 6, 'Audit', 'Audit', 'Audit', 100, 'Audit', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 7, 'SP', 'SP', 'SP', 100, 'SP', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (20, 8, 'NumB', 'الرقم', 'الرقم', 100, 'الرقم', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 1, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 2, 'Stock', 'المستودع', 'المستودع', 100, 'المستودع', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 3, 'SGroup', 'المجموعة', 'المجموعة', 100, 'المجموعة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 4, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 5, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 6, 'BarCode', 'BarCode', 'BarCode', 100, 'BarCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 7, 'Serial', 'الرقم التسلسلي', 'الرقم التسلسلي', 100, 'الرقم التسلسلي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (21, 8, 'Mensure', 'القياس', 'القياس', 100, 'القياس', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 4, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 7, 'SalesMan', 'SalesMan', 'SalesMan', 100, 'SalesMan', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (22, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 2, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 3, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 4, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 5, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 6, 'TPay', 'TPay', 'TPay', 100, 'TPay', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 7, 'CodeInv', 'CodeInv', 'CodeInv', 100, 'CodeInv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (24, 8, 'PayTime', 'PayTime', 'PayTime', 100, 'PayTime', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 3, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 4, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 7, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (26, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 3, 'CodeInv', 'CodeInv', 'CodeInv', 100, 'CodeInv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 4, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 5, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 6, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 7, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (27, 8, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 3, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 4, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 7, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (28, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 1, 'FDate', 'FDate', 'FDate', 100, 'FDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 2, 'TDate', 'TDate', 'TDate', 100, 'TDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 3, 'SMoney', 'SMoney', 'SMoney', 100, 'SMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 4, 'AMoney', 'AMoney', 'AMoney', 100, 'AMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 5, 'SName', 'SName', 'SName', 100, 'SName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 6, 'Text01', 'Text01', 'Text01', 100, 'Text01', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 7, 'Text02', 'Text02', 'Text02', 100, 'Text02', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (29, 8, 'Text03', 'Text03', 'Text03', 100, 'Text03', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 1, 'FDate', 'FDate', 'FDate', 100, 'FDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 2, 'TDate', 'TDate', 'TDate', 100, 'TDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 3, 'SMoney', 'SMoney', 'SMoney', 100, 'SMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 4, 'SName', 'SName', 'SName', 100, 'SName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 5, 'Text01', 'Text01', 'Text01', 100, 'Text01', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 6, 'Text02', 'Text02', 'Text02', 100, 'Text02', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 7, 'Text03', 'Text03', 'Text03', 100, 'Text03', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (30, 8, 'Text04', 'Text04', 'Text04', 100, 'Text04', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 1, 'FDate', 'FDate', 'FDate', 100, 'FDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 2, 'TDate', 'TDate', 'TDate', 100, 'TDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 3, 'SMoney', 'SMoney', 'SMoney', 100, 'SMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 4, 'SName', 'SName', 'SName', 100, 'SName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 5, 'Text01', 'Text01', 'Text01', 100, 'Text01', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 6, 'Text02', 'Text02', 'Text02', 100, 'Text02', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 7, 'Text03', 'Text03', 'Text03', 100, 'Text03', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (31, 8, 'Text04', 'Text04', 'Text04', 100, 'Text04', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 3, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 4, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 7, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (32, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 3, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 4, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 7, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (34, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 2, 'NameA', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 3, 'NameE', 'الاسم الأجنبي', 'الاسم الأجنبي', 100, 'الاسم الأجنبي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 4, 'Quality', 'Quality', 'Quality', 100, 'Quality', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 5, 'Style', 'Style', 'Style', 100, 'Style', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 6, 'NumNow1', 'NumNow1', 'NumNow1', 100, 'NumNow1', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 7, 'NumNow2', 'NumNow2', 'NumNow2', 100, 'NumNow2', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (35, 8, 'Gather', 'Gather', 'Gather', 100, 'Gather', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 3, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 4, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 5, 'CodeInv', 'CodeInv', 'CodeInv', 100, 'CodeInv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 6, 'G_Name', 'G_Name', 'G_Name', 100, 'G_Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 7, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (36, 8, 'SGroup', 'المجموعة', 'المجموعة', 100, 'المجموعة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 3, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 4, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 5, 'CodeInv', 'CodeInv', 'CodeInv', 100, 'CodeInv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 6, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 7, 'G_Name', 'G_Name', 'G_Name', 100, 'G_Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (37, 8, 'SGroup', 'المجموعة', 'المجموعة', 100, 'المجموعة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 4, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 7, 'SalesMan', 'SalesMan', 'SalesMan', 100, 'SalesMan', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (38, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 4, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 7, 'SalesMan', 'SalesMan', 'SalesMan', 100, 'SalesMan', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (39, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 2, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 3, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 4, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 5, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 6, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 7, 'Money', 'العملة', 'العملة', 100, 'العملة', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (40, 8, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (47, 1, 'FirstName', 'FirstName', 'FirstName', 100, 'FirstName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (47, 2, 'LastName', 'LastName', 'LastName', 100, 'LastName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (47, 3, 'Phone1', 'الهاتف', 'الهاتف', 100, 'الهاتف', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (47, 4, 'Phone3', 'الجوال', 'الجوال', 100, 'الجوال', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (47, 5, 'Job', 'Job', 'Job', 100, 'Job', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (47, 6, 'Mark', 'Mark', 'Mark', 100, 'Mark', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (50, 1, 'SSelect', 'تحديد', 'تحديد', 100, 'تحديد', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (50, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 2, 'CCode', 'رمز الزبون', 'رمز الزبون', 100, 'رمز الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 3, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 4, 'Shift', 'Shift', 'Shift', 100, 'Shift', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 5, 'Audit', 'Audit', 'Audit', 100, 'Audit', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 6, 'Times', 'Times', 'Times', 100, 'Times', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 7, 'Hour1', 'Hour1', 'Hour1', 100, 'Hour1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (51, 8, 'Hour2', 'Hour2', 'Hour2', 100, 'Hour2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 2, 'Rased', 'الرصيد', 'الرصيد', 100, 'الرصيد', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 3, 'SRased', 'نوع الرصيد', 'نوع الرصيد', 100, 'نوع الرصيد', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 4, 'Maden', 'مدين', 'مدين', 100, 'مدين', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 5, 'Daen', 'دائن', 'دائن', 100, 'دائن', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 6, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 7, 'CodeR', 'الحساب الرئيسي', 'الحساب الرئيسي', 100, 'الحساب الرئيسي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (52, 8, 'NameR', 'اسم الحساب الرئيسي', 'اسم الحساب الرئيسي', 100, 'اسم الحساب الرئيسي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (53, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (53, 2, 'NameA', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (53, 3, 'NameE', 'الاسم الأجنبي', 'الاسم الأجنبي', 100, 'الاسم الأجنبي', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (53, 4, 'JobType', 'JobType', 'JobType', 100, 'JobType', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (53, 5, 'Mos', 'Mos', 'Mos', 100, 'Mos', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (54, 1, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (54, 2, 'NameA', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (54, 3, 'Mos', 'Mos', 'Mos', 100, 'Mos', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 1, 'Date', 'التاريخ', 'التاريخ', 100, 'التاريخ', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 2, 'Code', 'الرمز', 'الرمز', 100, 'الرمز', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 3, 'Name', 'الاسم', 'الاسم', 100, 'الاسم', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 4, 'Note', 'ملاحظات', 'ملاحظات', 100, 'ملاحظات', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 5, 'Customer', 'الزبون', 'الزبون', 100, 'الزبون', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 6, 'SalesMan', 'SalesMan', 'SalesMan', 100, 'SalesMan', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 7, 'NumInv', 'رقم المستند', 'رقم المستند', 100, 'رقم المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (55, 8, 'NoInv', 'نوع المستند', 'نوع المستند', 100, 'نوع المستند', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 1, 'CodeR', 'Code R', 'Code R', 100, 'Code R', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 4, 'KindE', 'Kind E', 'Kind E', 100, 'Kind E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 5, 'NameKhE', 'Name Kh E', 'Name Kh E', 100, 'Name Kh E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 6, 'SP', 'SP', 'SP', 100, 'SP', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 7, 'Rased', 'Rased', 'Rased', 100, 'Rased', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (101, 8, 'SSelect', 'SSelect', 'SSelect', 100, 'SSelect', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 2, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 3, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 4, 'Nationality', 'Nationality', 'Nationality', 100, 'Nationality', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 5, 'Addr1', 'Addr1', 'Addr1', 100, 'Addr1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 6, 'Addr2', 'Addr2', 'Addr2', 100, 'Addr2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 7, 'Addr3', 'Addr3', 'Addr3', 100, 'Addr3', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (102, 8, 'Addr4', 'Addr4', 'Addr4', 100, 'Addr4', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 2, 'NameA', 'Name A', 'Name A', 100, 'Name A', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 3, 'NameE', 'Name E', 'Name E', 100, 'Name E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 4, 'Quality', 'Quality', 'Quality', 100, 'Quality', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 5, 'Type1', 'Type1', 'Type1', 100, 'Type1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 6, 'Type2', 'Type2', 'Type2', 100, 'Type2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 7, 'Serial1', 'Serial1', 'Serial1', 100, 'Serial1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (103, 8, 'Serial2', 'Serial2', 'Serial2', 100, 'Serial2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 1, 'TypeE', 'Type E', 'Type E', 100, 'Type E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 2, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 3, 'Stock', 'Stock', 'Stock', 100, 'Stock', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 4, 'SGroup', 'SGroup', 'SGroup', 100, 'SGroup', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 5, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 6, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 7, 'BarCode', 'Bar Code', 'Bar Code', 100, 'Bar Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (104, 8, 'Serial', 'Serial', 'Serial', 100, 'Serial', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 1, 'TypeE', 'Type E', 'Type E', 100, 'Type E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 2, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 3, 'Stock', 'Stock', 'Stock', 100, 'Stock', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 4, 'SGroup', 'SGroup', 'SGroup', 100, 'SGroup', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 5, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 6, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 7, 'BarCode', 'Bar Code', 'Bar Code', 100, 'Bar Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (105, 8, 'Serial', 'Serial', 'Serial', 100, 'Serial', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 1, 'CodeD', 'Code D', 'Code D', 100, 'Code D', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 2, 'Maden', 'Maden', 'Maden', 100, 'Maden', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 3, 'Daen', 'Daen', 'Daen', 100, 'Daen', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 4, 'NameD', 'Name D', 'Name D', 100, 'Name D', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 5, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 6, 'RMoney', 'RMoney', 'RMoney', 100, 'RMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 7, 'Code', 'Code', 'Code', 100, 'Code', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (106, 8, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 1, 'CodeInv', 'Code Inv', 'Code Inv', 100, 'Code Inv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 2, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 5, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 6, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 7, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (107, 8, 'SalesMan', 'Sales Man', 'Sales Man', 100, 'Sales Man', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 1, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 2, 'Daen', 'Daen', 'Daen', 100, 'Daen', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 3, 'Maden', 'Maden', 'Maden', 100, 'Maden', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 4, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 5, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 6, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (108, 8, 'SolM', 'Sol M', 'Sol M', 100, 'Sol M', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 4, 'CodeD', 'Code D', 'Code D', 100, 'Code D', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 5, 'NameD', 'Name D', 'Name D', 100, 'Name D', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 6, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 7, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (109, 8, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 4, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 7, 'SalesMan', 'Sales Man', 'Sales Man', 100, 'Sales Man', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (110, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 2, 'Rased', 'Rased', 'Rased', 100, 'Rased', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 3, 'SRased', 'SRased', 'SRased', 100, 'SRased', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 4, 'Maden', 'Maden', 'Maden', 100, 'Maden', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 5, 'Daen', 'Daen', 'Daen', 100, 'Daen', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 6, 'Discount', 'Discount', 'Discount', 100, 'Discount', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 7, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (113, 8, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 2, 'Rased', 'Rased', 'Rased', 100, 'Rased', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 3, 'SRased', 'SRased', 'SRased', 100, 'SRased', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 4, 'Maden', 'Maden', 'Maden', 100, 'Maden', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 5, 'Daen', 'Daen', 'Daen', 100, 'Daen', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 6, 'Discount', 'Discount', 'Discount', 100, 'Discount', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 7, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (114, 8, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 1, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 2, 'CodeD', 'Code D', 'Code D', 100, 'Code D', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 3, 'NameD', 'Name D', 'Name D', 100, 'Name D', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 5, 'NumRec', 'Num Rec', 'Num Rec', 100, 'Num Rec', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 6, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 7, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (115, 8, 'Code', 'Code', 'Code', 100, 'Code', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (117, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (117, 2, 'Maden', 'Maden', 'Maden', 100, 'Maden', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (117, 3, 'Daen', 'Daen', 'Daen', 100, 'Daen', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (117, 4, 'NoName', 'No Name', 'No Name', 100, 'No Name', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 2, 'CodeInv', 'Code Inv', 'Code Inv', 100, 'Code Inv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 3, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 4, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 5, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 6, 'Send', 'Send', 'Send', 100, 'Send', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 7, 'Audit', 'Audit', 'Audit', 100, 'Audit', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (118, 8, 'SP', 'SP', 'SP', 100, 'SP', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 1, 'VAT', 'VAT', 'VAT', 100, 'VAT', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 2, 'TypeE', 'Type E', 'Type E', 100, 'Type E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 3, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 4, 'Stock', 'Stock', 'Stock', 100, 'Stock', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 5, 'SGroup', 'SGroup', 'SGroup', 100, 'SGroup', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 6, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 7, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (119, 8, 'BarCode', 'Bar Code', 'Bar Code', 100, 'Bar Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 2, 'CodeInv', 'Code Inv', 'Code Inv', 100, 'Code Inv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 3, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 4, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 5, 'Send', 'Send', 'Send', 100, 'Send', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 6, 'Audit', 'Audit', 'Audit', 100, 'Audit', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 7, 'SP', 'SP', 'SP', 100, 'SP', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (120, 8, 'NumB', 'Num B', 'Num B', 100, 'Num B', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 1, 'Num', 'Num', 'Num', 100, 'Num', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 2, 'Stock', 'Stock', 'Stock', 100, 'Stock', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 3, 'SGroup', 'SGroup', 'SGroup', 100, 'SGroup', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 4, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 5, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 6, 'BarCode', 'Bar Code', 'Bar Code', 100, 'Bar Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 7, 'Serial', 'Serial', 'Serial', 100, 'Serial', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (121, 8, 'Mensure', 'Mensure', 'Mensure', 100, 'Mensure', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 4, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 7, 'SalesMan', 'Sales Man', 'Sales Man', 100, 'Sales Man', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (122, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 2, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 3, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 4, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 5, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 6, 'TPayE', 'TPay E', 'TPay E', 100, 'TPay E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 7, 'CodeInv', 'Code Inv', 'Code Inv', 100, 'Code Inv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (124, 8, 'PayTime', 'Pay Time', 'Pay Time', 100, 'Pay Time', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (126, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (127, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (128, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 1, 'FDate', 'FDate', 'FDate', 100, 'FDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 2, 'TDate', 'TDate', 'TDate', 100, 'TDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 3, 'SMoney', 'SMoney', 'SMoney', 100, 'SMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 4, 'AMoney', 'AMoney', 'AMoney', 100, 'AMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 5, 'SName', 'SName', 'SName', 100, 'SName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 6, 'Text01', 'Text01', 'Text01', 100, 'Text01', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 7, 'Text02', 'Text02', 'Text02', 100, 'Text02', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (129, 8, 'Text03', 'Text03', 'Text03', 100, 'Text03', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 1, 'FDate', 'FDate', 'FDate', 100, 'FDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 2, 'TDate', 'TDate', 'TDate', 100, 'TDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 3, 'SMoney', 'SMoney', 'SMoney', 100, 'SMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 4, 'SName', 'SName', 'SName', 100, 'SName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 5, 'Text01', 'Text01', 'Text01', 100, 'Text01', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 6, 'Text02', 'Text02', 'Text02', 100, 'Text02', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 7, 'Text03', 'Text03', 'Text03', 100, 'Text03', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (130, 8, 'Text04', 'Text04', 'Text04', 100, 'Text04', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 1, 'FDate', 'FDate', 'FDate', 100, 'FDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 2, 'TDate', 'TDate', 'TDate', 100, 'TDate', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 3, 'SMoney', 'SMoney', 'SMoney', 100, 'SMoney', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 4, 'SName', 'SName', 'SName', 100, 'SName', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 5, 'Text01', 'Text01', 'Text01', 100, 'Text01', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 6, 'Text02', 'Text02', 'Text02', 100, 'Text02', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 7, 'Text03', 'Text03', 'Text03', 100, 'Text03', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (131, 8, 'Text04', 'Text04', 'Text04', 100, 'Text04', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (132, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (133, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (134, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 2, 'NameA', 'Name A', 'Name A', 100, 'Name A', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 3, 'NameE', 'Name E', 'Name E', 100, 'Name E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 4, 'Quality', 'Quality', 'Quality', 100, 'Quality', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 5, 'Style', 'Style', 'Style', 100, 'Style', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 6, 'NumNow1', 'Num Now1', 'Num Now1', 100, 'Num Now1', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 7, 'NumNow2', 'Num Now2', 'Num Now2', 100, 'Num Now2', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (135, 8, 'Gather', 'Gather', 'Gather', 100, 'Gather', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 3, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 4, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 5, 'CodeInv', 'Code Inv', 'Code Inv', 100, 'Code Inv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 6, 'NoInv', 'No Inv', 'No Inv', 100, 'No Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 7, 'G_Name', 'G_Name', 'G_Name', 100, 'G_Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (136, 8, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 3, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 4, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 5, 'CodeInv', 'Code Inv', 'Code Inv', 100, 'Code Inv', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 6, 'NoInv', 'No Inv', 'No Inv', 100, 'No Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 7, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (137, 8, 'G_Name', 'G_Name', 'G_Name', 100, 'G_Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 4, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 7, 'SalesMan', 'Sales Man', 'Sales Man', 100, 'Sales Man', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (138, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 4, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 7, 'SalesMan', 'Sales Man', 'Sales Man', 100, 'Sales Man', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (139, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 2, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 3, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 4, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 5, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 6, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 7, 'Money', 'Money', 'Money', 100, 'Money', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (140, 8, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (147, 1, 'FirstName', 'First Name', 'First Name', 100, 'First Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (147, 2, 'LastName', 'Last Name', 'Last Name', 100, 'Last Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (147, 3, 'Phone1', 'Phone1', 'Phone1', 100, 'Phone1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (147, 4, 'Phone3', 'Phone3', 'Phone3', 100, 'Phone3', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (147, 5, 'Job', 'Job', 'Job', 100, 'Job', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (147, 6, 'Mark', 'Mark', 'Mark', 100, 'Mark', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (150, 1, 'SSelect', 'SSelect', 'SSelect', 100, 'SSelect', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (150, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 2, 'CCode', 'CCode', 'CCode', 100, 'CCode', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 3, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 4, 'Shift', 'Shift', 'Shift', 100, 'Shift', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 5, 'Audit', 'Audit', 'Audit', 100, 'Audit', 100, 'B');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 6, 'Times', 'Times', 'Times', 100, 'Times', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 7, 'Hour1', 'Hour1', 'Hour1', 100, 'Hour1', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (151, 8, 'Hour2', 'Hour2', 'Hour2', 100, 'Hour2', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 2, 'Rased', 'Rased', 'Rased', 100, 'Rased', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 3, 'SRased', 'SRased', 'SRased', 100, 'SRased', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 4, 'Maden', 'Maden', 'Maden', 100, 'Maden', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 5, 'Daen', 'Daen', 'Daen', 100, 'Daen', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 6, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 7, 'CodeR', 'Code R', 'Code R', 100, 'Code R', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (152, 8, 'NameR', 'Name R', 'Name R', 100, 'Name R', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (153, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (153, 2, 'NameA', 'Name A', 'Name A', 100, 'Name A', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (153, 3, 'NameE', 'Name E', 'Name E', 100, 'Name E', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (153, 4, 'JobType', 'Job Type', 'Job Type', 100, 'Job Type', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (153, 5, 'Mos', 'Mos', 'Mos', 100, 'Mos', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (154, 1, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (154, 2, 'NameA', 'Name A', 'Name A', 100, 'Name A', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (154, 3, 'Mos', 'Mos', 'Mos', 100, 'Mos', 100, 'N');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 1, 'Date', 'Date', 'Date', 100, 'Date', 100, 'D');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 2, 'Code', 'Code', 'Code', 100, 'Code', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 3, 'Name', 'Name', 'Name', 100, 'Name', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 4, 'Note', 'Note', 'Note', 100, 'Note', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 5, 'Customer', 'Customer', 'Customer', 100, 'Customer', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 6, 'SalesMan', 'Sales Man', 'Sales Man', 100, 'Sales Man', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 7, 'NumInv', 'Num Inv', 'Num Inv', 100, 'Num Inv', 100, 'T');
+INSERT INTO [List] ([Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]) VALUES (155, 8, 'NoInvE', 'No Inv E', 'No Inv E', 100, 'No Inv E', 100, 'T');
+
+COMMIT;

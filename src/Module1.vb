@@ -1,0 +1,258 @@
+''' <summary>
+''' The data helpers that every screen calls. Each one builds its SQL from the table name and the
+''' clauses it is given and runs it on the shared connection of MdlConnection that DatabaseType
+''' picks: 0 SQL Server, 1 Access, 2 MySQL. Callers write names in [brackets], as SQL Server and
+''' Access read them; for MySQL the whole text goes through Replace_MySql first. A where clause,
+''' when given, starts with " Where", and "" means every row.
+''' </summary>
+Partial Module Module1
+
+#Region "Read"
+    ''' <summary>
+    ''' Runs SQL on the current database and adds its rows to table STable of DS. Rows already in
+    ''' that table stay, so callers clear it after use.
+    ''' </summary>
+    Public Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
+        If DatabaseType = 0 Then
+            Dim DA As New SqlClient.SqlDataAdapter(SQL, GSQLConnection)
+            DA.Fill(DS, STable)
+        ElseIf DatabaseType = 1 Then
+            Dim DA As New OleDb.OleDbDataAdapter(SQL, AccessConnection)
+            DA.Fill(DS, STable)
+        ElseIf DatabaseType = 2 Then
+            Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), MySQLConnection)
+            DA.Fill(DS, STable)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Read_To_DataSet on the second database that OldGeneralConnection opened.
+    ''' </summary>
+    Public Sub Read_To_Old_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
+        If DatabaseType = 0 Then
+            Dim DA As New SqlClient.SqlDataAdapter(SQL, OldGSQLConnection)
+            DA.Fill(DS, STable)
+        ElseIf DatabaseType = 1 Then
+            Dim DA As New OleDb.OleDbDataAdapter(SQL, OldAccessConnection)
+            DA.Fill(DS, STable)
+        ElseIf DatabaseType = 2 Then
+            Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), OldMySQLConnection)
+            DA.Fill(DS, STable)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Read_To_DataSet on the import / export database: tDatabaseType 0 SQL Server, 1 Access,
+    ''' 2 MySQL, 3 SQLite, on the t... connections.
+    ''' </summary>
+    Public Sub tRead_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
+        If tDatabaseType = 0 Then
+            Dim DA As New SqlClient.SqlDataAdapter(SQL, tGSQLConnection)
+            DA.Fill(DS, STable)
+        ElseIf tDatabaseType = 1 Then
+            Dim DA As New OleDb.OleDbDataAdapter(SQL, tAccessConnection)
+            DA.Fill(DS, STable)
+        ElseIf tDatabaseType = 2 Then
+            Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), tMySQLConnection)
+            DA.Fill(DS, STable)
+        ElseIf tDatabaseType = 3 Then
+            Dim DA As New SQLite.SQLiteDataAdapter(SQL, tSQLiteConnection)
+            DA.Fill(DS, STable)
+        End If
+    End Sub
+#End Region
+
+#Region "Write"
+    ''' <summary>
+    ''' Runs a statement that returns no rows on the current database.
+    ''' </summary>
+    Private Sub Run_Data_Sql(ByVal SQL As String)
+        If DatabaseType = 0 Then
+            Dim SCmd As New SqlClient.SqlCommand(SQL, GSQLConnection)
+            SCmd.ExecuteNonQuery()
+        ElseIf DatabaseType = 1 Then
+            Dim ACmd As New OleDb.OleDbCommand(SQL, AccessConnection)
+            ACmd.ExecuteNonQuery()
+        ElseIf DatabaseType = 2 Then
+            Dim MCmd As New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SQL), MySQLConnection)
+            MCmd.ExecuteNonQuery()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs a statement that returns no rows on the import / export database.
+    ''' </summary>
+    Private Sub Run_tData_Sql(ByVal SQL As String)
+        If tDatabaseType = 0 Then
+            Dim SCmd As New SqlClient.SqlCommand(SQL, tGSQLConnection)
+            SCmd.ExecuteNonQuery()
+        ElseIf tDatabaseType = 1 Then
+            Dim ACmd As New OleDb.OleDbCommand(SQL, tAccessConnection)
+            ACmd.ExecuteNonQuery()
+        ElseIf tDatabaseType = 2 Then
+            Dim MCmd As New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SQL), tMySQLConnection)
+            MCmd.ExecuteNonQuery()
+        ElseIf tDatabaseType = 3 Then
+            Dim LCmd As New SQLite.SQLiteCommand(SQL, tSQLiteConnection)
+            LCmd.ExecuteNonQuery()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' UPDATE STable SET SSet, then SWhere (" Where ..." or "" for every row).
+    ''' </summary>
+    Public Sub Data_UpDate(ByVal STable As String, ByVal SSet As String, Optional ByVal SWhere As String = "")
+        Run_Data_Sql("UPDATE [" & STable & "] SET " & SSet & SWhere)
+    End Sub
+
+    ''' <summary>
+    ''' INSERT INTO STable (SFields) VALUES (SValues), both lists written out by the caller.
+    ''' </summary>
+    Public Sub Data_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
+        Run_Data_Sql("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")")
+    End Sub
+
+    ''' <summary>
+    ''' DELETE FROM STable, then SWhere; without one every row goes.
+    ''' </summary>
+    Public Sub Data_Delete(ByVal STable As String, Optional ByVal SWhere As String = "")
+        Run_Data_Sql("DELETE FROM [" & STable & "]" & SWhere)
+    End Sub
+
+    Public Sub tData_UpDate(ByVal STable As String, ByVal SSet As String, Optional ByVal SWhere As String = "")
+        Run_tData_Sql("UPDATE [" & STable & "] SET " & SSet & SWhere)
+    End Sub
+
+    Public Sub tData_Delete(ByVal STable As String, ByVal SWhere As String)
+        Run_tData_Sql("DELETE FROM [" & STable & "]" & SWhere)
+    End Sub
+
+    ''' <summary>
+    ''' Adds an empty row to STable and returns its Number, which the table numbers by itself; the
+    ''' caller then fills the row through Data_UpDate ... Where [Number] = the result. Kind is the
+    ''' number each screen gives the table. Every other column gets its empty value: "" for text,
+    ''' 0 for numbers, False for Yes/No, today for dates.
+    ''' </summary>
+    Public Function Add_Rec_Empty(ByVal Kind As Integer, ByVal STable As String) As Integer
+        Dim DS As New DataSet
+        Read_To_DataSet("SELECT * FROM [" & STable & "] Where 1 = 0", STable, DS)
+
+        Dim SFields As String = ""
+        Dim SValues As String = ""
+        Dim Values As New List(Of Object)
+        For Each Col As DataColumn In DS.Tables(STable).Columns
+            If String.Compare(Col.ColumnName, "Number", True) <> 0 Then
+                Dim V As Object = Empty_Value(Col.DataType)
+                If V IsNot Nothing Then
+                    If Values.Count > 0 Then SFields &= ", " : SValues &= ", "
+                    SFields &= "[" & Col.ColumnName & "]"
+                    SValues &= "@p" & Values.Count
+                    Values.Add(V)
+                End If
+            End If
+        Next
+
+        Dim SInsert As String = "INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")"
+        Dim SMax As String = "SELECT Max([Number]) FROM [" & STable & "]"
+        Dim I As Integer
+        If DatabaseType = 0 Then
+            Dim SCmd As New SqlClient.SqlCommand(SInsert, GSQLConnection)
+            For I = 0 To Values.Count - 1
+                SCmd.Parameters.AddWithValue("@p" & I, Values(I))
+            Next
+            SCmd.ExecuteNonQuery()
+            SCmd = New SqlClient.SqlCommand(SMax, GSQLConnection)
+            Return Val(SCmd.ExecuteScalar().ToString)
+        ElseIf DatabaseType = 1 Then
+            Dim ACmd As New OleDb.OleDbCommand(SInsert, AccessConnection)
+            For I = 0 To Values.Count - 1
+                ACmd.Parameters.AddWithValue("@p" & I, Values(I))
+            Next
+            ACmd.ExecuteNonQuery()
+            ACmd = New OleDb.OleDbCommand(SMax, AccessConnection)
+            Return Val(ACmd.ExecuteScalar().ToString)
+        ElseIf DatabaseType = 2 Then
+            Dim MCmd As New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SInsert), MySQLConnection)
+            For I = 0 To Values.Count - 1
+                MCmd.Parameters.AddWithValue("@p" & I, Values(I))
+            Next
+            MCmd.ExecuteNonQuery()
+            MCmd = New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SMax), MySQLConnection)
+            Return Val(MCmd.ExecuteScalar().ToString)
+        End If
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' The value an empty row holds in a column of type T; Nothing leaves the column out.
+    ''' </summary>
+    Private Function Empty_Value(ByVal T As Type) As Object
+        If T Is GetType(String) Then Return ""
+        If T Is GetType(Boolean) Then Return False
+        If T Is GetType(DateTime) Then Return Now.Date
+        Select Case Type.GetTypeCode(T)
+            Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32, _
+                 TypeCode.Int64, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                Return Convert.ChangeType(0, T)
+        End Select
+        Return Nothing
+    End Function
+#End Region
+
+#Region "Values"
+    ''' <summary>
+    ''' A Yes/No value as SQL text for the current database: SQL Server compares its bit columns
+    ''' with 'True' and 'False', Access and MySQL take True and False bare.
+    ''' </summary>
+    Public Function Change_To_String(ByVal B As Boolean) As String
+        If DatabaseType = 0 Then
+            Return "'" & B.ToString & "'"
+        Else
+            Return B.ToString
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Change_To_String for the import / export database. SQL Server and SQLite take the quoted
+    ''' form, as the import screens write it for them.
+    ''' </summary>
+    Public Function tChange_To_String(ByVal B As Boolean) As String
+        If tDatabaseType = 1 Or tDatabaseType = 2 Then
+            Return B.ToString
+        Else
+            Return "'" & B.ToString & "'"
+        End If
+    End Function
+
+    ''' <summary>
+    ''' A tick kept in a text column: "X" when set, "" when not. Readers count any non-empty text
+    ''' as set.
+    ''' </summary>
+    Public Function Change_To_Char(ByVal B As Boolean) As String
+        If B Then Return "X"
+        Return ""
+    End Function
+#End Region
+
+#Region "Report"
+    ''' <summary>
+    ''' The same statements on Report\Report.mdb, through OleCmd on ReportCon, which the caller
+    ''' opens and closes.
+    ''' </summary>
+    Public Sub Data_Report_Delete(ByVal STable As String, ByVal SWhere As String)
+        OleCmd.CommandText = "DELETE FROM [" & STable & "]" & SWhere
+        OleCmd.ExecuteNonQuery()
+    End Sub
+
+    Public Sub Data_Report_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
+        OleCmd.CommandText = "INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")"
+        OleCmd.ExecuteNonQuery()
+    End Sub
+
+    Public Sub Data_Report_UpDate(ByVal STable As String, ByVal SSet As String, ByVal SWhere As String)
+        OleCmd.CommandText = "UPDATE [" & STable & "] SET " & SSet & SWhere
+        OleCmd.ExecuteNonQuery()
+    End Sub
+#End Region
+
+End Module
