@@ -184,11 +184,11 @@ Partial Module Module1
     End Function
 
     ''' <summary>
-    ''' The value an empty row holds in a column of type T; Nothing leaves the column out.
+    ''' The value an empty row holds in a column of type T; Nothing leaves the column out, so that it
+    ''' takes the column's default (a flag: the first user of a new database holds every right).
     ''' </summary>
     Private Function Empty_Value(ByVal T As Type) As Object
         If T Is GetType(String) Then Return ""
-        If T Is GetType(Boolean) Then Return False
         If T Is GetType(DateTime) Then Return Now.Date
         Select Case Type.GetTypeCode(T)
             Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32, _
