@@ -6,7 +6,8 @@ Imports MySql.Data.MySqlClient
 ''' </summary>
 Public Class FilesTests
 
-    Public Const Company As String = "RESTAURANT_TEST"
+    ''' <summary>The company database; RESTAURANT_TEST_DB names another, so that runs side by side don't meet.</summary>
+    Public Shared ReadOnly Company As String = If(Environment.GetEnvironmentVariable("RESTAURANT_TEST_DB"), "RESTAURANT_TEST")
 
     Friend Shared Function Scalar(ByVal SQL As String) As Object
         Using C As New MySqlConnection("Server=localhost;User Id=restaurant;Password=restaurant;Database=" & Company)
@@ -21,7 +22,7 @@ Public Class FilesTests
     ''' </summary>
     Friend Shared Sub Open_Company(ByVal User As String, ByVal Password As String)
         Dim Main = Ui.Start()
-        If Main.MenuF2.Tag IsNot Company Then
+        If Not Company.Equals(Main.MenuF2.Tag) Then
             Using C As New MySqlConnection("Server=localhost;User Id=restaurant;Password=restaurant")
                 C.Open()
                 Call New MySqlCommand("DROP DATABASE IF EXISTS " & Company, C).ExecuteNonQuery()
