@@ -352,7 +352,7 @@ NxtCC5:         Next CC
         ' selected.
         Call Read_Money(SMoney, LRMoney, LSolM)
         SFind = ""
-        Lorvator = New_Edit(10)
+        Ayman = New_Edit(10)
         Call Auto_Size()
         Call Fill_Card(True)
     End Sub
