@@ -295,6 +295,8 @@ Public Class FrmNewA
                     T_NumRec = Add_Rec_Empty(10, "ACC_A")
                     Data_UpDate("ACC_A", "[Code] = '" & DR.Item("Code") & "', " & "[Name] = '" & DR.Item("Name") & "', " & "[CodeR] = '" & DR.Item("CodeR") & "', " & "[NameR] = '" & DR.Item("NameR") & "', " & "[Mos] = " & DR.Item("Mos") & ", " & "[NoName] = " & Change_To_String(DR.Item("NoName")) & ", " & "[SNoName] = '" & DR.Item("SNoName") & "', " & "[SNoNameE] = '" & DR.Item("SNoNameE") & "', " & "[NameKh] = '" & DR.Item("NameKh") & "', " & "[NameKhE] = '" & DR.Item("NameKhE") & "', " & "[Kind] = '" & DR.Item("Kind") & "', " & "[KindE] = '" & DR.Item("KindE") & "'", " Where [Number] = " & T_NumRec)
                 Loop
+                ' The chart takes the company currency, which the trial balance and final accounts join on (ACC_Y).
+                Data_UpDate("ACC_A", "[Money] = (SELECT Max([Money]) FROM [ACC_Y]), [RMoney] = (SELECT Max([RMoney]) FROM [ACC_Y])")
                 DR.Close()
 
                 Cn.Close()

@@ -290,6 +290,8 @@ Public Class FrmNewE
                             "[Kind] = '" & DR("Kind") & "', " & _
                             "[KindE] = '" & DR("KindE") & "'", " Where [Number] = " & T_NumRec)
             Loop
+            ' The chart takes the company currency, which the trial balance and final accounts join on (ACC_Y).
+            Data_UpDate("ACC_A", "[Money] = (SELECT Max([Money]) FROM [ACC_Y]), [RMoney] = (SELECT Max([RMoney]) FROM [ACC_Y])")
             DR.Close()
             Cn.Close()
         End If

@@ -1,0 +1,138 @@
+Imports System.Reflection
+
+''' <summary>
+''' Accounts and daily movements: the chart of accounts, journal vouchers and their posting, the
+''' trial balance and the arrangement that rebuilds balances, run from FrmMain's menus.
+''' </summary>
+Public Class AccountsTests
+
+    ''' <summary>Runs a private handler of form F, as the key that raises it does.</summary>
+    Private Shared Sub Raise(ByVal F As Form, ByVal Name As String, ParamArray Args() As Object)
+        F.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, Args)
+    End Sub
+
+    ''' <summary>Types Text into a voucher grid cell as a user does: F2 on the cell, the text, Enter.</summary>
+    Private Shared Sub Type_Cell(ByVal F As Form, ByVal DG As DataGridView, ByVal Editor As TextBox, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
+        DG.CurrentCell = DG.Item(Col, Row)
+        Raise(F, "DG_KeyDown", DG, New KeyEventArgs(Keys.F2))
+        Editor.Text = Text
+        Raise(F, "Text1_KeyDown", Editor, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    Private Shared Function Balance(ByVal Code As String) As String
+        Return CStr(FilesTests.Scalar("SELECT CONCAT(ROUND(Maden), '/', ROUND(Daen)) FROM ACC_A WHERE Code = '" & Code & "'"))
+    End Function
+
+    <Fact>
+    Public Sub A1_Accounts_Table_Adds_Under_Parent_And_Deletes()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmAAE1)(Sub(F)
+                                Try
+                                    For i = 0 To F.DG.RowCount - 1
+                                        If CStr(F.DG.Item(1, i).Value) = "601" Then F.DG.CurrentCell = F.DG.Item(1, i)
+                                    Next
+                                    F.P05.PerformClick()
+                                    F.SCode.Text = "602"
+                                    Raise(F, "SCode_KeyDown", F.SCode, New KeyEventArgs(Keys.Enter))
+                                    F.P03.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmANE1)(Sub(F)
+                                Try
+                                    F.CmdSave.PerformClick()
+                                    F.SName.Text = "Rent"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdNew.PerformClick()
+                                    F.SName.Text = "Electricity"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA1)
+        Assert.Contains("Type account name !", Ui.Messages)
+        Assert.Equal("Electricity:6:2", FilesTests.Scalar("SELECT CONCAT(Name, ':', CodeR, ':', Mos) FROM ACC_A WHERE Code = '603'") & "")
+        Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A WHERE Name = 'Rent' OR Code = '602'")))
+    End Sub
+
+    <Fact>
+    Public Sub Q1_Voucher_Refused_Unbalanced_Posts_Balances_Trial_Balance_And_Arrangement()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE1)(Sub(F)
+                                Try
+                                    Type_Cell(F, F.DG, F.Text1, 2, 0, "101")
+                                    Type_Cell(F, F.DG, F.Text1, 0, 0, "150")
+                                    Type_Cell(F, F.DG, F.Text1, 2, 1, "301")
+                                    Type_Cell(F, F.DG, F.Text1, 1, 1, "100")
+                                    F.CmdSave.PerformClick()
+                                    Type_Cell(F, F.DG, F.Text1, 1, 1, "150")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ1)
+        Users_Check(37) = False
+        Assert.Contains("You cannot save, without equality total", Ui.Messages)
+        Dim Voucher = CLng(FilesTests.Scalar("SELECT MAX(Number) FROM ACC_D WHERE NoInvE = 'Journal Voucher' AND Send = 1 AND Maden = 150 AND Daen = 150"))
+        Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Number = " & Voucher)))
+        Assert.Equal("150/0", Balance("101"))
+        Assert.Equal("0/150", Balance("301"))
+        Assert.Equal("0/150", Balance("3"))
+
+        Dim Totals As String = ""
+        Ui.When(Of FrmAAE3)(Sub(F)
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE3)(Sub(F)
+                                Totals = F.Maden.Text & " " & F.Daen.Text
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA3)
+        Assert.Equal("Debits Total : 150 Credits Total : 150", Totals)
+
+        FilesTests.Scalar("UPDATE ACC_A SET Maden = 0, Daen = 0, Rased = 0")
+        Ui.When(Of FrmStrE)(Sub(F) F.CmdOk.PerformClick())
+        Ui.Click(Ui.Start().MenuZ2)
+        Assert.Equal("150/0", Balance("101"))
+        Assert.Equal("0/150", Balance("301"))
+    End Sub
+
+    <Fact>
+    Public Sub Q1_Arabic_Voucher_Saves()
+        FilesTests.Open_Company("admin", "secret")
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA1)(Sub(F)
+                                    Try
+                                        Type_Cell(F, F.DG, F.Text1, 2, 0, "102")
+                                        Type_Cell(F, F.DG, F.Text1, 0, 0, "40")
+                                        Type_Cell(F, F.DG, F.Text1, 2, 1, "202")
+                                        Type_Cell(F, F.DG, F.Text1, 1, 1, "40")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ1)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Code IN ('102', '202') AND (Maden = 40 OR Daen = 40)")))
+    End Sub
+
+End Class
