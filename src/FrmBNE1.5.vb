@@ -13,7 +13,6 @@ Partial Public Class FrmBNE1
         Dim DA_S As Boolean
         Dim NumS As Integer = 0
         Dim Stype As String = ""
-        Call Open_Net()
 
         Dim SStr As String
 
@@ -57,6 +56,8 @@ Partial Public Class FrmBNE1
                 Exit Sub
             End If
         End If
+        ' The checks above leave without Close_Net, so the network flag is taken only here.
+        Call Open_Net()
         ' Ok, Oky1 and Oky2 are tested right after this call. The Else branch reports only the
         ' first false one, in that order.
         Call Is_Older()
