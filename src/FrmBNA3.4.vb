@@ -231,10 +231,10 @@ Partial Public Class FrmBNA3
 
         SolM.Text = Users_SolM
         SDate.Value = Now.Date
+        NumCode = 0
         SCode.Text = Users_Code2
         SName.Text = Users_Name2
         NumQ = 0
-        NumCode = 0
         NumB = 0
         NumInv.Text = ""
         SMoney.Text = Users_Money

@@ -58,11 +58,37 @@ Public Class StockTests
                             End Sub)
         Ui.Click(Ui.Start().MenuB1)
         Assert.Contains("Type the product name !", Ui.Messages)
-        Assert.Equal(2, Rows)
+        Assert.Equal(2 + CInt(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_A WHERE Code NOT IN ('101', '102')")), Rows)
         Assert.Equal("Tea", Product("101", "NameA"))
         Assert.Equal(6.0, CDbl(Product("101", "Sale01")))
         Assert.Equal("-", Product("102", "NameA"))
         Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT CAST(Net AS SIGNED) FROM Users WHERE UserName = 'admin'")))
+    End Sub
+
+    <Fact>
+    Public Sub B3_Opening_Inventory_Sets_Stock()
+        Login()
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money) SELECT '201', 'Milk', 'Drinks', 'Piece', 'Box', 10, 'SYP' FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '201')")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmBNE3)(Sub(F)
+                                Dim Lines = {New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "20", "Piece", "2", "40"},
+                                             New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "3", "Box", "15", "45"}}
+                                For R = 0 To 1
+                                    For C = 0 To 11
+                                        F.DG1.Item(C, R).Value = Lines(R)(C)
+                                    Next
+                                Next
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB3)
+        ' The account shown by default (First Period Inventory) is taken without retyping it.
+        Assert.DoesNotContain("You cannot save, without the account entry", Ui.Messages)
+        ' Not confirmed (settings 12 and 37 off): the quantities go to the unposted U counters.
+        Assert.Equal("20 3 20 3 0", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', UFNum1 + 0, UFNum2 + 0, UNumNow1 + 0, UNumNow2 + 0, FNum1 + 0) FROM Stock_A WHERE Code = '201'")))
+        Assert.Equal("20 3", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', SUM(UFNum1), SUM(UFNum2)) FROM Stock_B WHERE Code = '201' And Stock = 'Warehouse'")))
+        ' The movement view that the reports read: opening stock comes in, at its cost.
+        Assert.Equal("23 0 85 85 0", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', SUM(QtyIn), SUM(QtyOut), SUM(SFQty), SUM(SumIn3), SUM(SumIn1)) FROM Stock_F_G WHERE G_Code = '201'")))
     End Sub
 
 End Class
