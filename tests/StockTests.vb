@@ -5,7 +5,6 @@
 Public Class StockTests
 
     Private Shared Sub Login()
-        If Environment.GetEnvironmentVariable("STOCK_KEEP") = "1" Then Ui.Start().MenuF2.Tag = FilesTests.Company
         FilesTests.Open_Company("admin", "secret")
         FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '1', 'Drinks', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Drinks')")
     End Sub
