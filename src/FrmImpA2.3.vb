@@ -201,7 +201,8 @@ Partial Public Class FrmImpA2
                              "[PurPriceE] = '" & tDS.Tables(S).Rows(Y)("PurPriceE").ToString & "', " & _
                              "[Title1] = '" & tDS.Tables(S).Rows(Y)("Title1").ToString & "', " & _
                              "[Title2] = '" & tDS.Tables(S).Rows(Y)("Title2").ToString & "', " & _
-                             "[Title3] = '" & tDS.Tables(S).Rows(Y)("Title3").ToString & "'", " Where [Number] = " & NumRec)
+                             "[Title3] = '" & tDS.Tables(S).Rows(Y)("Title3").ToString & "', " & _
+                             "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString & "'", " Where [Number] = " & NumRec)
             Case "Emp_A"
                 'Emp_A
                 Data_UpDate("Emp_A", "[Date] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("Date").ToString), S_Date) & "', " & _

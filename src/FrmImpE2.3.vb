@@ -230,7 +230,8 @@ Partial Public Class FrmImpE2
                              & "[PurPriceE] = '" & tDS.Tables("Constants").Rows(Y).Item("PurPriceE").ToString & "', " _
                              & "[Title1] = '" & tDS.Tables("Constants").Rows(Y).Item("Title1").ToString & "', " _
                              & "[Title2] = '" & tDS.Tables("Constants").Rows(Y).Item("Title2").ToString & "', " _
-                             & "[Title3] = '" & tDS.Tables("Constants").Rows(Y).Item("Title3").ToString & "'" _
+                             & "[Title3] = '" & tDS.Tables("Constants").Rows(Y).Item("Title3").ToString & "', " _
+                             & "[UserName] = '" & tDS.Tables("Constants").Rows(Y).Item("UserName").ToString & "'" _
                              , " Where [Number] = " & NumRec)
 
             Case "Emp_A"

@@ -1,0 +1,282 @@
+Imports System.Reflection
+Imports MySql.Data.MySqlClient
+
+''' <summary>
+''' Files menu and start-up jobs on the company database of FilesTests: login and the rights it
+''' applies to the menus, Open/Close Database and the default database, Repair, Backup and Restore,
+''' the copies to Access and SQLite files, Import, Export, the language, the reminder strip and the
+''' toolbar choice.
+''' </summary>
+Public Class FilesMenuTests
+
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "rt_" & FilesTests.Company)
+    Private Shared WithEvents Files As Timer
+    Private Shared ReadOnly Paths As New Queue(Of KeyValuePair(Of FileDialog, String))
+
+    Private Shared Sub Exec(ByVal SQL As String)
+        Using C As New MySqlConnection("Server=localhost;User Id=restaurant;Password=restaurant;Database=" & FilesTests.Company)
+            C.Open()
+            Call New MySqlCommand(SQL, C).ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>The next file dialog that shows is answered with Path, as a user types it.</summary>
+    Private Shared Sub FileAnswer(ByVal Dialog As FileDialog, ByVal Path As String, Optional ByVal FilterIndex As Integer = 0)
+        IO.Directory.CreateDirectory(Dir)
+        Paths.Enqueue(New KeyValuePair(Of FileDialog, String)(Dialog, Path))
+        If FilterIndex > 0 Then Dialog.Tag = FilterIndex
+        If Files Is Nothing Then
+            Files = New Timer With {.Interval = 50}
+            Files.Start()
+        End If
+    End Sub
+
+    Private Shared Sub Files_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Files.Tick
+        If Paths.Count = 0 Then Return
+        If Not Application.OpenForms.Cast(Of Form)().Any(Function(F) F.Visible AndAlso F.GetType().Name = "DialogForm") Then Return
+        Dim A = Paths.Dequeue()
+        Dim Field = Function(N As String) GetType(FileDialog).GetField(N, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(A.Key)
+        If A.Key.Tag IsNot Nothing Then DirectCast(Field("fileTypeComboBox"), ComboBox).SelectedIndex = CInt(A.Key.Tag) - 1 : A.Key.Tag = Nothing
+        DirectCast(Field("fileNameComboBox"), ComboBox).Text = A.Value
+        DirectCast(Field("openSaveButton"), Button).PerformClick()
+    End Sub
+
+    Private Shared Function Wait(ByVal Done As Func(Of Boolean)) As Boolean
+        Dim T = Now.AddSeconds(30)
+        Do Until Done() OrElse Now > T
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return Done()
+    End Function
+
+    Private Shared Function Login(ByVal User As String, ByVal Password As String) As Action(Of FrmPassE)
+        Return Sub(F)
+                   F.CmbUserName.Text = User
+                   F.TxtPassword.Text = Password
+                   F.CmdConnect.PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub Login_Refuses_Wrong_Password_And_Menus_Follow_User_Rights()
+        FilesTests.Open_Company("admin", "secret")
+        Exec("DELETE FROM Users WHERE UserName = 'clerk'")
+        Exec("CREATE TEMPORARY TABLE T SELECT * FROM Users WHERE UserName = 'admin'; UPDATE T SET Number = Number + 1000, UserName = 'clerk', Password = 'pw', Code = 0, U169 = 0; INSERT INTO Users SELECT * FROM T")
+        Dim Main = Ui.Start()
+        Ui.Messages.Clear()
+        Ui.When(Of FrmOpenE)(Sub(F)
+                                 For Each R As DataGridViewRow In F.DG.Rows
+                                     If CStr(R.Cells(2).Value) = FilesTests.Company Then F.DG.CurrentCell = R.Cells(1)
+                                 Next
+                                 F.CmdOk.PerformClick()
+                             End Sub)
+        Ui.When(Login("clerk", "wrong"))
+        Ui.When(Login("clerk", "pw"))
+        Ui.Click(Main.MenuF2)
+        Exec("DELETE FROM Users WHERE UserName = 'clerk'")
+        Assert.Contains(LMessage(7), Ui.Messages)
+        Assert.Equal("clerk", Users_UserName)
+        Assert.False(Main.MenuF1.Enabled)
+        Assert.False(Main.MenuF5.Enabled)
+        Assert.False(Main.MenuF7.Enabled)
+        Assert.True(Main.MenuF3.Enabled)
+        FilesTests.Open_Company("admin", "secret")
+        Assert.True(Main.MenuF7.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Default_Database_Opens_At_Start_After_Close()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        ' Open Database: a double click on the Default cell of the row marks it.
+        Ui.When(Of FrmOpenE)(Sub(F)
+                                 For Each R As DataGridViewRow In F.DG.Rows
+                                     If CStr(R.Cells(2).Value) = FilesTests.Company Then
+                                         F.DG.CurrentCell = R.Cells(3)
+                                         If CBool(R.Cells(3).Value) Then GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F.DG, {EventArgs.Empty})
+                                         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F.DG, {EventArgs.Empty})
+                                     End If
+                                 Next
+                                 F.CmdCancel.PerformClick()
+                             End Sub)
+        Ui.Click(Main.MenuF2)
+        Ui.Click(Main.MenuF3)
+        Assert.Equal("", DataName)
+        Assert.False(Main.MenuF5.Enabled)
+        ' The next start: Timer1 opens the default database and asks for the login.
+        GetType(FrmMain).GetField("Def_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, True)
+        Ui.When(Login("admin", "secret"))
+        GetType(FrmMain).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, EventArgs.Empty})
+        Assert.Equal(FilesTests.Company, DataName)
+        Assert.True(Main.MenuF5.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Repair_Empties_The_Report_Files()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Ui.Click(Ui.Start().MenuF4)
+        Assert.DoesNotContain(Ui.Messages, Function(M) M <> LMessage(2))
+        Assert.True(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Report", "Report.mdb")))
+        Assert.True(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Temp", "Temp.mdb")))
+    End Sub
+
+    <Fact>
+    Public Sub Restore_Brings_Back_Rows_Deleted_After_The_Backup()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Exec("INSERT INTO ACC_Z (Ras, UserName) VALUES ('Backup test', 'admin')")
+        Dim Bak = IO.Path.Combine(Dir, "company.BAK")
+        IO.Directory.CreateDirectory(Dir)
+        IO.File.Delete(Bak)
+        Ui.When(Of FrmImp1)(Sub(F)
+                                FileAnswer(Main.SaveFileDialog1, Bak)
+                                F.CmdBackup.PerformClick()
+                            End Sub)
+        Ui.Click(Main.MenuF5)
+        Assert.True(IO.File.Exists(Bak))
+        Exec("DELETE FROM ACC_Z WHERE Ras = 'Backup test'")
+        Ui.When(Of FrmImp1)(Sub(F)
+                                FileAnswer(Main.OpenFileDialog1, Bak)
+                                F.CmdRestore.PerformClick()
+                            End Sub)
+        Ui.Click(Main.MenuF5)
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_Z WHERE Ras = 'Backup test'")))
+        Exec("DELETE FROM ACC_Z WHERE Ras = 'Backup test'")
+    End Sub
+
+    <Fact>
+    Public Sub Login_Makes_The_Daily_Backup_When_The_Constant_Asks()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Daily = IO.Path.Combine(Application.StartupPath, "BackUp", FilesTests.Company & "_" & Format(Now, "ddMMyyyy") & ".BAK")
+        If IO.File.Exists(Daily) Then IO.File.Delete(Daily)
+        Exec("UPDATE Constants SET Check2 = 1")
+        FilesTests.Open_Company("admin", "secret")
+        Exec("UPDATE Constants SET Check2 = 0")
+        FilesTests.Open_Company("admin", "secret")
+        Assert.True(IO.File.Exists(Daily))
+    End Sub
+
+    <Fact>
+    Public Sub Copy_To_Access_File_Holds_The_Rows()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Dim Mdb = IO.Path.Combine(Dir, "copy.MDB")
+        FileAnswer(Main.SaveFileDialog1, Mdb)
+        Ui.Click(Main.MenuF6)
+        Assert.Equal(CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")), SQLiteCount(Mdb, "ACC_A"))
+        Assert.Equal(CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Users")), SQLiteCount(Mdb, "Users"))
+    End Sub
+
+    <Fact>
+    Public Sub Copy_To_SQLite_File_Holds_The_Rows_And_Imports_Back()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Dim Db = IO.Path.Combine(Dir, "copy.db")
+        FileAnswer(Main.SaveFileDialog1, Db)
+        Ui.Click(Main.MenuF8)
+        Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
+        Assert.Equal(Accounts, SQLiteCount(Db, "ACC_A"))
+        ' Import, from the file and with every table replaced: an account deleted since comes back.
+        Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
+        Ui.When(Of FrmImpE2)(Sub(F)
+                                 F.RadioButton2.Checked = True
+                                 F.Check2.Checked = False
+                                 FileAnswer(Main.OpenFileDialog1, Db, 3)
+                                 F.CmdEdit.PerformClick()
+                                 F.CmdOk.PerformClick()
+                                 F.CmdCancel.PerformClick()
+                             End Sub)
+        Ui.Click(Main.MenuF7)
+        Assert.Equal(Accounts, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")))
+        ' The company database still opens after the import.
+        FilesTests.Open_Company("admin", "secret")
+        Assert.Equal(FilesTests.Company, DataName)
+    End Sub
+
+    <Fact>
+    Public Sub Export_Writes_The_Accounts_To_An_Access_File()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Dim Mdb = IO.Path.Combine(Dir, "export.MDB")
+        Exec("UPDATE ACC_A SET Tools = 0")
+        Ui.When(Of FrmExpE1)(Sub(F)
+                                 F.CheckBox1.Checked = True
+                                 FileAnswer(Main.SaveFileDialog1, Mdb)
+                                 F.CmdSave.PerformClick()
+                             End Sub)
+        Ui.Click(Main.MenuF9)
+        Assert.Equal(CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")), SQLiteCount(Mdb, "ACC_A"))
+        Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A WHERE Tools = 0")))
+    End Sub
+
+    <Fact>
+    Public Sub Language_Menu_Switches_The_Screens_To_Arabic_And_Back()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Dim English = Main.MenuF2.Text
+        Ui.Click(Main.xLangMenu)
+        Try
+            Assert.Equal(0, CInt(xLang))
+            Assert.NotEqual(English, Main.MenuF2.Text)
+            Assert.Equal(RightToLeft.Yes, Main.RightToLeft)
+            ' The Arabic screens open from now on: Open Database, and the reminder strip.
+            Dim Opened As Boolean
+            Ui.When(Of FrmOpenA)(Sub(F)
+                                     Opened = True
+                                     F.CmdCancel.PerformClick()
+                                 End Sub)
+            Ui.Click(Main.MenuF2)
+            Assert.True(Opened)
+        Finally
+            Ui.Click(Main.xLangMenu)
+        End Try
+        Assert.Equal(1, CInt(xLang))
+        Assert.Equal(English, Main.MenuF2.Text)
+        FilesTests.Open_Company("admin", "secret")
+    End Sub
+
+    <Fact>
+    Public Sub Reminder_Strip_Shows_Due_Reminders_And_Opens_Them()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Exec("DELETE FROM Panel")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', CURDATE() + INTERVAL 2 DAY)")
+        GetType(FrmMain).GetField("Def_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, False)
+        GetType(FrmMain).GetField("Panel_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, True)
+        GetType(FrmMain).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, EventArgs.Empty})
+        Assert.Contains("Rent", Main.Label1.Text)
+        Dim Rows As Integer = -1
+        Ui.When(Of FrmPanelE)(Sub(F)
+                                  Rows = F.DG.RowCount
+                                  F.CmdExit.PerformClick()
+                              End Sub)
+        GetType(FrmMain).GetMethod("Panel1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.Label1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+        Assert.True(Rows >= 1)
+        Exec("DELETE FROM Panel")
+    End Sub
+
+    <Fact>
+    Public Sub Toolbar_Choice_Opens_From_A_Double_Click()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Dim Opened As Boolean
+        Ui.When(Of FrmFixed2)(Sub(F)
+                                  Opened = True
+                                  F.CmdOk.PerformClick()
+                              End Sub)
+        GetType(FrmMain).GetMethod("ToolStrip1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.ToolStrip1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+        Assert.True(Opened)
+    End Sub
+
+    ''' <summary>Rows of a table in a copy file (an SQLite file, as the Jet stand-in writes it).</summary>
+    Private Shared Function SQLiteCount(ByVal File As String, ByVal Table As String) As Long
+        Dim P As New Process With {.StartInfo = New ProcessStartInfo("sqlite3", """" & File & """ ""SELECT COUNT(*) FROM [" & Table & "]""") With {.RedirectStandardOutput = True, .UseShellExecute = False}}
+        P.Start()
+        Dim S = P.StandardOutput.ReadToEnd()
+        P.WaitForExit()
+        Return CLng(Val(S))
+    End Function
+
+End Class
