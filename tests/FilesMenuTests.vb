@@ -178,11 +178,12 @@ Public Class FilesMenuTests
         Ui.Click(Main.MenuF8)
         Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
         Assert.Equal(Accounts, SQLiteCount(Db, "ACC_A"))
-        ' Import, from the file and with every table replaced: an account deleted since comes back.
+        ' Import from the file, the rows of a date range: an account deleted since comes back.
         Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
         Ui.When(Of FrmImpE2)(Sub(F)
                                  F.RadioButton2.Checked = True
-                                 F.Check2.Checked = False
+                                 F.FDate.Value = Today.AddYears(-1)
+                                 F.TDate.Value = Today.AddDays(1)
                                  FileAnswer(Main.OpenFileDialog1, Db, 3)
                                  F.CmdEdit.PerformClick()
                                  F.CmdOk.PerformClick()
@@ -221,14 +222,28 @@ Public Class FilesMenuTests
             Assert.Equal(0, CInt(xLang))
             Assert.NotEqual(English, Main.MenuF2.Text)
             Assert.Equal(RightToLeft.Yes, Main.RightToLeft)
-            ' The Arabic screens open from now on: Open Database, and the reminder strip.
-            Dim Opened As Boolean
+            ' The Arabic screens open from now on: Open Database with its login, and the toolbar choice.
             Ui.When(Of FrmOpenA)(Sub(F)
-                                     Opened = True
-                                     F.CmdCancel.PerformClick()
+                                     For Each R As DataGridViewRow In F.DG.Rows
+                                         If CStr(R.Cells(2).Value) = FilesTests.Company Then F.DG.CurrentCell = R.Cells(1)
+                                     Next
+                                     F.CmdOk.PerformClick()
                                  End Sub)
+            Ui.When(Of FrmPassA)(Sub(F)
+                                     F.CmbUserName.Text = "admin"
+                                     F.TxtPassword.Text = "secret"
+                                     F.CmdConnect.PerformClick()
+                                 End Sub)
+            DataName = ""
             Ui.Click(Main.MenuF2)
-            Assert.True(Opened)
+            Assert.Equal(FilesTests.Company, DataName)
+            Dim Fixed As Boolean
+            Ui.When(Of FrmFixed1)(Sub(F)
+                                      Fixed = True
+                                      F.CmdOk.PerformClick()
+                                  End Sub)
+            GetType(FrmMain).GetMethod("ToolStrip1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.ToolStrip1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+            Assert.True(Fixed)
         Finally
             Ui.Click(Main.xLangMenu)
         End Try
@@ -258,16 +273,23 @@ Public Class FilesMenuTests
     End Sub
 
     <Fact>
-    Public Sub Toolbar_Choice_Opens_From_A_Double_Click()
+    Public Sub Toolbar_Choice_Hides_And_Shows_A_Button()
         FilesTests.Open_Company("admin", "secret")
         Dim Main = Ui.Start()
-        Dim Opened As Boolean
-        Ui.When(Of FrmFixed2)(Sub(F)
-                                  Opened = True
-                                  F.CmdOk.PerformClick()
-                              End Sub)
-        GetType(FrmMain).GetMethod("ToolStrip1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.ToolStrip1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
-        Assert.True(Opened)
+        Dim Choose = Sub(Show As Boolean)
+                         Ui.When(Of FrmFixed2)(Sub(F)
+                                                   F.List1.SelectedIndex = 1
+                                                   F.List1.SetItemChecked(1, Show)
+                                                   If Show Then F.Field_Width.Text = "80"
+                                                   F.CmdOk.PerformClick()
+                                               End Sub)
+                         GetType(FrmMain).GetMethod("ToolStrip1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.ToolStrip1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+                     End Sub
+        Choose(False)
+        Assert.False(Main.ToolA1.Visible)
+        Choose(True)
+        Assert.True(Main.ToolA1.Visible)
+        Assert.Equal(80, Main.ToolA1.Width)
     End Sub
 
     ''' <summary>Rows of a table in a copy file (an SQLite file, as the Jet stand-in writes it).</summary>
