@@ -277,7 +277,7 @@ Public Class FrmENA3
             Dim DS As New DataSet
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & CCode.Text.Replace("'", "''") & "' And [Allow] = 1", "ACC_B", DS)
             If DS.Tables("ACC_B").Rows.Count > 0 Then
-                Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & CCode.Text.Replace("'", "''") & "'", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & CCode.Text.Replace("'", "''") & "'", "Employee", DS)
                 NCustomer = Val(DS.Tables("ACC_B").Rows(0)("Number").ToString)
                 Customer.Text = DS.Tables("ACC_B").Rows(0)("Name").ToString
 

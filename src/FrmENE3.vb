@@ -216,7 +216,7 @@ Public Class FrmENE3
             Dim DS As New DataSet
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [Allow] = 1", "ACC_B", DS)
             If DS.Tables("ACC_B").Rows.Count > 0 Then
-                Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & Replace(CCode.Text, "'", "''") & "'", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & Replace(CCode.Text, "'", "''") & "'", "Employee", DS)
                 NCustomer = Val(DS.Tables("ACC_B").Rows(0).Item("Number").ToString)
                 Customer.Text = DS.Tables("ACC_B").Rows(0).Item("Name").ToString
                 ' Phone3 is the multiplier used when no shift is set. Phone2 is only displayed.

@@ -172,7 +172,7 @@ Partial Module Module1
             If DatabaseType = 2 Then
                 STable = STable & Row("Field_Name").ToString
             Else
-                STable = STable & "[" & Row("Field_Name").ToString & "]"
+                STable = STable & "[" & Replace(Row("Field_Name").ToString, ".", "].[") & "]"
             End If
         Next
     End Sub
