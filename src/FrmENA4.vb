@@ -1010,7 +1010,7 @@ Public Class FrmENA4
                     DG.Rows.RemoveAt(0)
                 Next i
 
-                If DatabaseType = 0 Then
+                If DatabaseType <> 1 Then
                     Read_To_DataSet("SELECT [CCode], [Customer], Sum([Times]) AS STimes, Sum([Times1]) AS STimes1, Sum([Times2]) AS STimes2 FROM [Emp_A] Where [Date] Between '" & Format(OptionsA.FDate.Value, R_Date) & "' And '" & Format(OptionsA.TDate.Value, R_Date) & "' Group By [CCode], [Customer] Order By [Customer]", "Emp_A", DS)
                 Else
                     Read_To_DataSet("SELECT [CCode], [Customer], Sum([Times]) AS STimes, Sum([Times1]) AS STimes1, Sum([Times2]) AS STimes2 FROM [Emp_A] Where [Date] Between #" & Format(OptionsA.FDate.Value, R_Date) & "# And #" & Format(OptionsA.TDate.Value, R_Date) & "# Group By [CCode], [Customer] Order By [Customer]", "Emp_A", DS)
@@ -1033,7 +1033,7 @@ Public Class FrmENA4
                             Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & SqlText(.Item(0, r).Value) & "'", "Employee", DS)
 
                             If DS.Tables("ACC_B").Rows(0).Item("Mos").ToString = 0 Then
-                                .Item(3, r).Value = Val(DS.Tables("Employee").Rows(0).Item("Salary").ToString)
+                                .Item(3, r).Value = Val(DS.Tables("Employee").Rows(0).Item("Salary").ToString) : KK = 0
                             ElseIf DS.Tables("ACC_B").Rows(0).Item("Mos").ToString = 1 Then
 
                                 KK = Hours_In_WeekEnd(Val(DS.Tables("ACC_B").Rows(0).Item("Phone2").ToString), DS.Tables("Employee").Rows(0).Item("Text01").ToString, DS.Tables("Employee").Rows(0).Item("Text02").ToString, DS.Tables("Employee").Rows(0).Item("Text03").ToString, DS.Tables("Employee").Rows(0).Item("Text04").ToString, DS.Tables("Employee").Rows(0).Item("Text05").ToString, DS.Tables("Employee").Rows(0).Item("Text06").ToString, DS.Tables("Employee").Rows(0).Item("Text07").ToString, 0, CardG_Date1)

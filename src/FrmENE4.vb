@@ -852,9 +852,9 @@ Public Class FrmENE4
                     For Row = 0 To .RowCount - 1
                         .Rows.RemoveAt(0)
                     Next
-                    ' DatabaseType 0 compares dates as quoted text; the other types use #
-                    ' delimiters.
-                    If DatabaseType = 0 Then
+                    ' SQL Server and MySQL compare dates as quoted text; Access uses #
+                    ' delimiters (# starts a comment in MySQL).
+                    If DatabaseType <> 1 Then
                         Read_To_DataSet("SELECT [CCode], [Customer], Sum([Times]) AS STimes, Sum([Times1]) AS STimes1, Sum([Times2]) AS STimes2 " & _
                             "FROM [Emp_A] Where [Date] Between '" & Format(OptionsE.FDate.Value, R_Date) & "' And " & _
                             "'" & Format(OptionsE.TDate.Value, R_Date) & "' Group By [CCode], [Customer] Order By [Customer]", "Emp_A", DS)
@@ -877,7 +877,7 @@ Public Class FrmENE4
                             Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & SqlText(.Item(0, i).Value) & "'", "Employee", DS)
 
                             If DS.Tables("ACC_B").Rows(0)("Mos").ToString = 0 Then
-                                .Item(3, i).Value = Val(DS.Tables("Employee").Rows(0)("Salary").ToString)
+                                .Item(3, i).Value = Val(DS.Tables("Employee").Rows(0)("Salary").ToString) : Phone1 = 0
                             ElseIf DS.Tables("ACC_B").Rows(0)("Mos").ToString = 1 Then
                                 Phone1 = Hours_In_WeekEnd(Val(DS.Tables("ACC_B").Rows(0)("Phone2").ToString), _
                                     DS.Tables("Employee").Rows(0)("Text01").ToString, DS.Tables("Employee").Rows(0)("Text02").ToString, _

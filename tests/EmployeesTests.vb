@@ -1,46 +1,37 @@
 ''' <summary>
-''' Employees and Services menus: employees, their accounts, working hours, wages, advances and
-''' shifts, and the telephone book, machines and assets tables, run from FrmMain as a user runs them.
+''' Employees and Services menus: shifts, employees, working hours, wages, advances, and the
+''' telephone book, machines and assets tables, run from FrmMain as a user runs them. The shift,
+''' the two employees and their hours are entered once a run, through E7, E1 and E3.
 ''' </summary>
 Public Class EmployeesTests
 
-    Private Shared Sub Log(ByVal S As String)
-        Console.WriteLine(S)
-    End Sub
+    Private Shared Staffed As Boolean
 
     Private Shared Function N(ByVal SQL As String) As Double
         Return Val(FilesTests.Scalar(SQL) & "")
     End Function
 
-    ''' <summary>E7: a shift saved from the card lists in the shifts table; a nameless one is refused.</summary>
-    <Fact>
-    Public Sub E7_Shifts_List_Saves_A_Shift()
+    ''' <summary>
+    ''' E7 shift Morning 8:00-16:00 (extra at 1.5); E1 employees 1 Ali, monthly 3000, Morning from
+    ''' Saturday to Thursday and Friday off, and 2 Omar, 20 an hour; E3 today's hours for both,
+    ''' 8:00-17:00. Each card is first saved empty, which it refuses.
+    ''' </summary>
+    Private Shared Sub Staff()
         FilesTests.Open_Company("admin", "secret")
+        If Staffed Then Return
+        Staffed = True
         Ui.When(Of FrmEAE7)(Sub(L)
-                                L.P04.PerformClick()
-                                Log("EAE7 rows " & L.DG.RowCount)
-                                L.Close()
+                                L.P04.PerformClick() : L.Close()
                             End Sub)
         Ui.When(Of FrmENE7)(Sub(C)
                                 C.CmdSave.PerformClick()
-                                C.Shift.Text = "Morning" : C.Hour1.Value = Date.Today.AddHours(8) : C.Hour2.Value = Date.Today.AddHours(16) : C.Rate1.Text = "1.5"
-                                Log("ENE7 times " & C.Times.Text & " " & C.Hours.Text)
-                                C.CmdSave.PerformClick()
-                                C.Close()
+                                C.Shift.Text = "Morning" : C.Rate1.Text = "1.5"
+                                C.Hour1.Value = Date.Today.AddHours(8) : C.Hour2.Value = Date.Today.AddHours(16)
+                                C.CmdSave.PerformClick() : C.Close()
                             End Sub)
         Ui.Click(Ui.Start().MenuE7)
-        Log("shift " & N("SELECT Times FROM Emp_S WHERE Shift = 'Morning'") & " rate " & N("SELECT Rate1 FROM Emp_S WHERE Shift = 'Morning'"))
-        Log("Msgs: " & String.Join(" | ", Ui.Messages))
-    End Sub
-
-    ''' <summary>E1: two employees saved from the card list in the employees table; a nameless one is refused.</summary>
-    <Fact>
-    Public Sub E1_Employees_Table_Saves_Employees()
-        FilesTests.Open_Company("admin", "secret")
         Ui.When(Of FrmEAE1)(Sub(L)
-                                L.P05.PerformClick()
-                                Log("EAE1 rows " & L.DG.RowCount & " " & L.TQty.Text & " " & L.Maden.Text)
-                                L.Close()
+                                L.P05.PerformClick() : L.Close()
                             End Sub)
         Ui.When(Of FrmENE1)(Sub(C)
                                 C.CmdSave.PerformClick()
@@ -50,37 +41,83 @@ Public Class EmployeesTests
                                 Next
                                 C.CmdSave.PerformClick()
                                 C.CmdNew.PerformClick()
-                                Log("ENE1 code2 " & C.SCode.Text)
-                                C.SName.Text = "Omar" : C.E_Salary.Text = "20" : C.Option1.Checked = True : C.CmdSave.PerformClick()
-                                C.Close()
+                                C.SName.Text = "Omar" : C.E_Salary.Text = "20" : C.Option1.Checked = True
+                                C.CmdSave.PerformClick() : C.Close()
                             End Sub)
         Ui.Click(Ui.Start().MenuE1)
-        Log("saved: " & N("SELECT COUNT(*) FROM Employee") & " " & FilesTests.Scalar("SELECT Text01 FROM Employee WHERE Code='1'") & FilesTests.Scalar("SELECT Text07 FROM Employee WHERE Code='1'") & " code2 " & FilesTests.Scalar("SELECT Code FROM ACC_B WHERE Name='Omar'"))
-        Log("Msgs: " & String.Join(" | ", Ui.Messages))
+        For Each Code In {"1", "2"}
+            Ui.When(Of FrmEAE3)(Sub(L)
+                                    L.P05.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmENE3)(Sub(C)
+                                    If Code = "1" Then C.CmdSave.PerformClick()
+                                    C.CCode.Text = Code
+                                    C.Shift.Text = "Morning"
+                                    C.Hour1.Value = Date.Today.AddHours(8) : C.Hour2.Value = Date.Today.AddHours(17)
+                                    C.CmdSave.PerformClick() : C.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE3)
+        Next
     End Sub
 
-    ''' <summary>E3: a day's hours for an employee, with the shift's extra time, are saved.</summary>
     <Fact>
-    Public Sub E3_Daily_Working_Hours_Saves_A_Day()
-        FilesTests.Open_Company("admin", "secret")
-        Ui.When(Of FrmEAE3)(Sub(L)
-                                L.P05.PerformClick()
-                                Log("EAE3 rows " & L.DG.RowCount)
+    Public Sub E7_Shifts_List_Saves_A_Shift()
+        Staff()
+        Assert.Equal(480.0, N("SELECT Times FROM Emp_S WHERE Shift = 'Morning'"))
+        Assert.Equal(1.5, N("SELECT Rate1 FROM Emp_S WHERE Shift = 'Morning'"))
+        Assert.Contains("Type the shift name !", Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub E1_Employees_Table_Saves_Employees()
+        Staff()
+        Assert.Equal("Morning", FilesTests.Scalar("SELECT Text01 FROM Employee WHERE Code = '1'"))
+        Assert.Equal(2.0, N("SELECT Mos FROM ACC_B WHERE Code = '1'"))
+        Assert.Equal(0.0, N("SELECT Mos FROM ACC_B WHERE Code = '2' AND Name = 'Omar'"))
+        Assert.Contains("Type employee name !", Ui.Messages)
+        Ui.When(Of FrmEAE1)(Sub(L)
+                                Assert.Equal(2, L.DG.RowCount)
+                                Assert.Equal("Employees Total : 2", L.TQty.Text)
                                 L.Close()
                             End Sub)
-        Ui.When(Of FrmENE3)(Sub(C)
-                                C.CmdSave.PerformClick()
-                                C.SDate.Value = New Date(2024, 3, 4)
-                                C.CCode.Text = "1"
-                                Log("ENE3 " & C.Customer.Text & " shift " & C.Shift.Text)
-                                C.Hour1.Value = New Date(2024, 3, 4, 8, 0, 0) : C.Hour2.Value = New Date(2024, 3, 4, 17, 0, 0)
-                                Log("ENE3 times " & C.Times.Text & " extra " & C.Times1.Text)
-                                C.CmdSave.PerformClick()
-                                C.Close()
+        Ui.Click(Ui.Start().MenuE1)
+    End Sub
+
+    <Fact>
+    Public Sub E3_Daily_Working_Hours_Saves_A_Day()
+        Staff()
+        ' 540 minutes in a 480-minute shift: 60 over, at 1.5, is 30 minutes extra.
+        Assert.Equal(540.0, N("SELECT Times FROM Emp_A WHERE CCode = '1'"))
+        Assert.Equal(30.0, N("SELECT Times1 FROM Emp_A WHERE CCode = '1'"))
+        Assert.Contains("You may not save, without the employee name", Ui.Messages)
+    End Sub
+
+    ''' <summary>
+    ''' E4: the wages sheet of this month, filled from the hours. Ali (3000 a month, 8 hours a day):
+    ''' rate 3000 / (working days x 8), hours 9 plus 8 for each Friday, extra 30 minutes at the rate.
+    ''' Omar (20 an hour): 9 hours and 30 minutes extra, no week-end hours of his own.
+    ''' </summary>
+    <Fact>
+    Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
+        Staff()
+        Dim M As New Date(Date.Today.Year, Date.Today.Month, 1)
+        Dim Fridays = Enumerable.Range(0, Date.DaysInMonth(M.Year, M.Month)).Count(Function(D) M.AddDays(D).DayOfWeek = DayOfWeek.Friday)
+        Dim Rate = Math.Round(3000 / ((Date.DaysInMonth(M.Year, M.Month) - Fridays) * 8), 2)
+        Dim Ali = Math.Round(Rate * (9 + 8 * Fridays) + Math.Round(0.5 * Rate, 2), 2)
+        Ui.When(Of FrmEAE4)(Sub(L)
+                                L.SMonth.Text = CStr(M.Month)
+                                L.P05.PerformClick() : L.Close()
                             End Sub)
-        Ui.Click(Ui.Start().MenuE3)
-        Log("Emp_A " & N("SELECT COUNT(*) FROM Emp_A") & " times " & N("SELECT Times FROM Emp_A WHERE CCode='1'") & " " & N("SELECT Times1 FROM Emp_A WHERE CCode='1'"))
-        Log("Msgs: " & String.Join(" | ", Ui.Messages))
+        Ui.When(Of FrmENE4)(Sub(C)
+                                C.CmdFields.PerformClick()
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.When(Of OptionsE)(Sub(O) O.BtnOK.PerformClick())
+        Ui.Click(Ui.Start().MenuE4)
+        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1'"))
+        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2'"))
+        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages'"))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203'"))
     End Sub
 
 End Class
