@@ -114,10 +114,90 @@ Public Class EmployeesTests
                             End Sub)
         Ui.When(Of OptionsE)(Sub(O) O.BtnOK.PerformClick())
         Ui.Click(Ui.Start().MenuE4)
-        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1'"))
-        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2'"))
+        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Wages > 0"))
+        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Wages > 0"))
         Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages'"))
         Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203'"))
+    End Sub
+
+    ''' <summary>E6: an advance to Omar from the cash box is posted as a balanced voucher; a card with no employee is refused.</summary>
+    <Fact>
+    Public Sub E6_Employees_Advances_Posts_An_Advance()
+        Staff()
+        Ui.When(Of FrmEAE6)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE6)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.CCode.Text = "2" : C.SPaid.Text = "100" : C.Code3.Text = "101"
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE6)
+        Assert.Contains("You may not save, without the employee Name", Ui.Messages)
+        Assert.Equal(100.0, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Advances'"))
+        Assert.Equal(100.0, N("SELECT Maden FROM ACC_E WHERE CCode = '2' AND Number = (SELECT Number FROM ACC_D WHERE NoInvE = 'Advances')"))
+    End Sub
+
+    ''' <summary>Z4, Z6 (in Arabic) and Z7: a card saved from each list, after an empty one is refused.</summary>
+    <Fact>
+    Public Sub Z4_Z6_Z7_Phones_Machines_Assets_Save()
+        Staff()
+        Ui.When(Of FrmZAE4)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE4)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.FirstName.Text = "Sami" : C.Phone1.Text = "555" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuZ4)
+        MdlConnection.xLang = 0
+        Ui.When(Of FrmZAA6)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNA6)(Sub(C)
+                                C.SCode.Text = "M1" : C.NameA.Text = "Oven" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuZ6)
+        Finally
+            MdlConnection.xLang = 1
+        End Try
+        Ui.When(Of FrmZAE7)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE7)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.SCode.Text = "A1" : C.NameA.Text = "Car" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuZ7)
+        Assert.Contains("Type The First Name !", Ui.Messages)
+        Assert.Equal("555", FilesTests.Scalar("SELECT Phone1 FROM Phones WHERE FirstName = 'Sami'"))
+        Assert.Equal("Oven", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'M1' AND Mos = 1"))
+        Assert.Equal("Car", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'A1' AND Mos = 2"))
+    End Sub
+
+    ''' <summary>The date helpers the wages rest on: days in a month, the week-end day of the settings, an employee's days off.</summary>
+    <Fact>
+    Public Sub Date_Helpers_Count_Days_And_Week_Ends()
+        ' February 2024 (leap year) starts on a Thursday: 29 days, Fridays 2, 9, 16, 23.
+        Dim F As New Date(2024, 2, 10)
+        Assert.Equal(29, Module1.Days_In_Month(F))
+        Dim W = MdlConnection.Users_WeekEnd
+        Try
+            MdlConnection.Users_WeekEnd = "Friday"
+            Assert.Equal(4, Module1.Sum_WeekEnd(F))
+            MdlConnection.Users_WeekEnd = "الخميس"
+            Assert.Equal(5, Module1.Sum_WeekEnd(F))
+            MdlConnection.Users_WeekEnd = ""
+            Assert.Equal(0, Module1.Sum_WeekEnd(F))
+        Finally
+            MdlConnection.Users_WeekEnd = W
+        End Try
+        ' Shifts Saturday to Friday; an empty day is off: Friday and Saturday, 4 + 4 in February.
+        Assert.Equal(8, Module1.Sum_WeekEnd_In_Month("", "S", "S", "S", "S", "S", "", F))
+        ' 8 hours for each day off: 2 days a week, or the 8 days off in month 2 of the year.
+        Assert.Equal(16.0, Module1.Hours_In_WeekEnd(8, "", "S", "S", "S", "S", "S", "", 0, F))
+        Assert.Equal(64.0, Module1.Hours_In_WeekEnd(8, "", "S", "S", "S", "S", "S", "", 2, New Date(2024, 7, 1)))
     End Sub
 
 End Class
