@@ -29,7 +29,7 @@ Partial Module Module1
         "List: Number I, Table_Number N, Serial_Number N, Field_Name T, Field_Caption1 T, Field_Caption2 T, Field_Width N, Def_Field_Caption2 T, Def_Field_Width N, Field_Type T",
         "Others: Number I, Text05 M, Text06 M, Text17 M, Text18 M, Text19 M, Text20 M, Text01 M, Text02 M, Text03 M, Text04 M, Text07 M, Text08 M, Text09 M, Text10 M, Text11 M, Text12 M, Text13 M, Text14 M, Text15 M, Text16 M",
         "Panel: Number I, SDesc T, Type T, Alert N, SAlert T, Date D",
-        "Phones: Number I, Code T, FirstName T, LastName T, Father T, Mother T, Palce T, Birthday T, DateBegin D, DateEnd D, Nationality T, Phone1 T, Phone2 T, Phone3 T, Fax T, EMail T, Web T, Addr1 M, Addr2 M, Addr3 M, Addr4 M, Addr5 M, Addr6 M, Job T, Mark T, ByName T, Note M, UserName T, LastDate D",
+        "Phones: Number I, Code T, FirstName T, LastName T, Father T, Mother T, Palce T, Birthday T, DateBegin T, DateEnd T, Nationality T, Phone1 T, Phone2 T, Phone3 T, Fax T, EMail T, Web T, Addr1 M, Addr2 M, Addr3 M, Addr4 M, Addr5 M, Addr6 M, Job T, Mark T, ByName T, Note M, UserName T, LastDate D",
         "Save: Number I, CodeA T, FDate D, TDate D, SMoney T, AMoney T, SName T, Stock T, SGroup T, Text01 M, Text02 M, Text03 M, Text04 M, Text05 M, Text06 M, Text07 M, Text08 M, Text09 M, Text10 M",
         "Stock_A: Number I, GCode T, GNum N, Code T, NameA T, NameE T, NoPec T, NoPecE T, Gather B, FileName T, SGroup T, Quality T, Mensure T, Source T, Place T, Maker T, Color T, Origin T, Style T, Type1 T, Type2 T, Serial1 T, Serial2 T, NumType N, DefType B, NumLow N, NumHigh N, NH N, VAT N, Gift N, NumG N, CodeG T, TypeG1 T, NumT N, TypeG2 T, Money T, RMoney T, NoTK T, NoTKE T, Pur01 N, Pur02 N, Pur03 N, Pur04 N, Pur05 N, Pur06 N, Pur11 N, Pur12 N, Pur13 N, Pur14 N, Pur15 N, Pur16 N, PurF11 N, PurF12 N, PurF21 N, PurF22 N, Sale01 N, Sale02 N, Sale03 N, Sale04 N, Sale05 N, Sale06 N, Sale11 N, Sale12 N, Sale13 N, Sale14 N, Sale15 N, Sale16 N, LSale1 N, OSale1 N, WSale1 N, ASale1 N, LSale2 N, OSale2 N, WSale2 N, ASale2 N, Note M, SP B, SSelect T, UserName T, LastDate D, SolRet N, NumNow1 N, NumNow2 N, Rased1 N, Rased2 N, FNum1 N, FNum2 N, NumIn1 N, NumIn2 N, NumOut1 N, NumOut2 N, UFNum1 N, UFNum2 N, UNumIn1 N, UNumIn2 N, UNumOut1 N, UNumOut2 N, UNumNow1 N, UNumNow2 N",
         "Stock_B: Number K, Code T, Stock T, Mensure T, Color T, FNum1 N, FNum2 N, NumIn1 N, NumIn2 N, NumOut1 N, NumOut2 N, NumNow1 N, NumNow2 N, UFNum1 N, UFNum2 N, UNumIn1 N, UNumIn2 N, UNumOut1 N, UNumOut2 N, UNumNow1 N, UNumNow2 N, Pur01 N, Pur02 N, Pur03 N, Pur04 N, Pur05 N, Pur06 N, Pur11 N, Pur12 N, Pur13 N, Pur14 N, Pur15 N, Pur16 N, PurF11 N, PurF12 N, PurF21 N, PurF22 N, Sale01 N, Sale02 N, Sale03 N, Sale04 N, Sale05 N, Sale06 N, Sale11 N, Sale12 N, Sale13 N, Sale14 N, Sale15 N, Sale16 N, LSale1 N, OSale1 N, WSale1 N, ASale1 N, LSale2 N, OSale2 N, WSale2 N, ASale2 N, Rased1 N, Rased2 N, SolRet N",
@@ -172,7 +172,7 @@ Partial Module Module1
             If DatabaseType = 2 Then
                 STable = STable & Row("Field_Name").ToString
             Else
-                STable = STable & "[" & Row("Field_Name").ToString & "]"
+                STable = STable & "[" & Replace(Row("Field_Name").ToString, ".", "].[") & "]"
             End If
         Next
     End Sub

@@ -1,0 +1,203 @@
+''' <summary>
+''' Employees and Services menus: shifts, employees, working hours, wages, advances, and the
+''' telephone book, machines and assets tables, run from FrmMain as a user runs them. The shift,
+''' the two employees and their hours are entered once a run, through E7, E1 and E3.
+''' </summary>
+Public Class EmployeesTests
+
+    Private Shared Staffed As Boolean
+
+    Private Shared Function N(ByVal SQL As String) As Double
+        Return Val(FilesTests.Scalar(SQL) & "")
+    End Function
+
+    ''' <summary>
+    ''' E7 shift Morning 8:00-16:00 (extra at 1.5); E1 employees 1 Ali, monthly 3000, Morning from
+    ''' Saturday to Thursday and Friday off, and 2 Omar, 20 an hour; E3 today's hours for both,
+    ''' 8:00-17:00. Each card is first saved empty, which it refuses.
+    ''' </summary>
+    Private Shared Sub Staff()
+        FilesTests.Open_Company("admin", "secret")
+        If Staffed Then Return
+        Staffed = True
+        Ui.When(Of FrmEAE7)(Sub(L)
+                                L.P04.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE7)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.Shift.Text = "Morning" : C.Rate1.Text = "1.5"
+                                C.Hour1.Value = Date.Today.AddHours(8) : C.Hour2.Value = Date.Today.AddHours(16)
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE7)
+        Ui.When(Of FrmEAE1)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE1)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.SCode.Text = "1" : C.SName.Text = "Ali" : C.E_Salary.Text = "3000"
+                                For Each T In {C.E_Text01, C.E_Text02, C.E_Text03, C.E_Text04, C.E_Text05, C.E_Text06}
+                                    T.Text = "Morning"
+                                Next
+                                C.CmdSave.PerformClick()
+                                C.CmdNew.PerformClick()
+                                C.SName.Text = "Omar" : C.E_Salary.Text = "20" : C.Option1.Checked = True
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE1)
+        For Each Code In {"1", "2"}
+            Ui.When(Of FrmEAE3)(Sub(L)
+                                    L.P05.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmENE3)(Sub(C)
+                                    If Code = "1" Then C.CmdSave.PerformClick()
+                                    C.CCode.Text = Code
+                                    C.Shift.Text = "Morning"
+                                    C.Hour1.Value = Date.Today.AddHours(8) : C.Hour2.Value = Date.Today.AddHours(17)
+                                    C.CmdSave.PerformClick() : C.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE3)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub E7_Shifts_List_Saves_A_Shift()
+        Staff()
+        Assert.Equal(480.0, N("SELECT Times FROM Emp_S WHERE Shift = 'Morning'"))
+        Assert.Equal(1.5, N("SELECT Rate1 FROM Emp_S WHERE Shift = 'Morning'"))
+        Assert.Contains("Type the shift name !", Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub E1_Employees_Table_Saves_Employees()
+        Staff()
+        Assert.Equal("Morning", FilesTests.Scalar("SELECT Text01 FROM Employee WHERE Code = '1'"))
+        Assert.Equal(2.0, N("SELECT Mos FROM ACC_B WHERE Code = '1'"))
+        Assert.Equal(0.0, N("SELECT Mos FROM ACC_B WHERE Code = '2' AND Name = 'Omar'"))
+        Assert.Contains("Type employee name !", Ui.Messages)
+        Ui.When(Of FrmEAE1)(Sub(L)
+                                Assert.Equal(2, L.DG.RowCount)
+                                Assert.Equal("Employees Total : 2", L.TQty.Text)
+                                L.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE1)
+    End Sub
+
+    <Fact>
+    Public Sub E3_Daily_Working_Hours_Saves_A_Day()
+        Staff()
+        ' 540 minutes in a 480-minute shift: 60 over, at 1.5, is 30 minutes extra.
+        Assert.Equal(540.0, N("SELECT Times FROM Emp_A WHERE CCode = '1'"))
+        Assert.Equal(30.0, N("SELECT Times1 FROM Emp_A WHERE CCode = '1'"))
+        Assert.Contains("You may not save, without the employee name", Ui.Messages)
+    End Sub
+
+    ''' <summary>
+    ''' E4: the wages sheet of this month, filled from the hours. Ali (3000 a month, 8 hours a day):
+    ''' rate 3000 / (working days x 8), hours 9 plus 8 for each Friday, extra 30 minutes at the rate.
+    ''' Omar (20 an hour): 9 hours and 30 minutes extra, no week-end hours of his own.
+    ''' </summary>
+    <Fact>
+    Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
+        Staff()
+        Dim M As New Date(Date.Today.Year, Date.Today.Month, 1)
+        Dim Fridays = Enumerable.Range(0, Date.DaysInMonth(M.Year, M.Month)).Count(Function(D) M.AddDays(D).DayOfWeek = DayOfWeek.Friday)
+        Dim Rate = Math.Round(3000 / ((Date.DaysInMonth(M.Year, M.Month) - Fridays) * 8), 2)
+        Dim Ali = Math.Round(Rate * (9 + 8 * Fridays) + Math.Round(0.5 * Rate, 2), 2)
+        Ui.When(Of FrmEAE4)(Sub(L)
+                                L.SMonth.Text = CStr(M.Month)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE4)(Sub(C)
+                                C.CmdFields.PerformClick()
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.When(Of OptionsE)(Sub(O) O.BtnOK.PerformClick())
+        Ui.Click(Ui.Start().MenuE4)
+        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Wages > 0"))
+        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Wages > 0"))
+        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages'"))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203'"))
+    End Sub
+
+    ''' <summary>E6: an advance to Omar from the cash box is posted as a balanced voucher; a card with no employee is refused.</summary>
+    <Fact>
+    Public Sub E6_Employees_Advances_Posts_An_Advance()
+        Staff()
+        Ui.When(Of FrmEAE6)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE6)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.CCode.Text = "2" : C.SPaid.Text = "100" : C.Code3.Text = "101"
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE6)
+        Assert.Contains("You may not save, without the employee Name", Ui.Messages)
+        Assert.Equal(100.0, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Advances'"))
+        Assert.Equal(100.0, N("SELECT Maden FROM ACC_E WHERE CCode = '2' AND Number = (SELECT Number FROM ACC_D WHERE NoInvE = 'Advances')"))
+    End Sub
+
+    ''' <summary>Z4, Z6 (in Arabic) and Z7: a card saved from each list, after an empty one is refused.</summary>
+    <Fact>
+    Public Sub Z4_Z6_Z7_Phones_Machines_Assets_Save()
+        Staff()
+        Ui.When(Of FrmZAE4)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE4)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.FirstName.Text = "Sami" : C.Phone1.Text = "555" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuZ4)
+        MdlConnection.xLang = 0
+        Ui.When(Of FrmZAA6)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNA6)(Sub(C)
+                                C.SCode.Text = "M1" : C.NameA.Text = "Oven" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuZ6)
+        Finally
+            MdlConnection.xLang = 1
+        End Try
+        Ui.When(Of FrmZAE7)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE7)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.SCode.Text = "A1" : C.NameA.Text = "Car" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuZ7)
+        Assert.Contains("Type The First Name !", Ui.Messages)
+        Assert.Equal("555", FilesTests.Scalar("SELECT Phone1 FROM Phones WHERE FirstName = 'Sami'"))
+        Assert.Equal("Oven", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'M1' AND Mos = 1"))
+        Assert.Equal("Car", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'A1' AND Mos = 2"))
+    End Sub
+
+    ''' <summary>The date helpers the wages rest on: days in a month, the week-end day of the settings, an employee's days off.</summary>
+    <Fact>
+    Public Sub Date_Helpers_Count_Days_And_Week_Ends()
+        ' February 2024 (leap year) starts on a Thursday: 29 days, Fridays 2, 9, 16, 23.
+        Dim F As New Date(2024, 2, 10)
+        Assert.Equal(29, Module1.Days_In_Month(F))
+        Dim W = MdlConnection.Users_WeekEnd
+        Try
+            MdlConnection.Users_WeekEnd = "Friday"
+            Assert.Equal(4, Module1.Sum_WeekEnd(F))
+            MdlConnection.Users_WeekEnd = "الخميس"
+            Assert.Equal(5, Module1.Sum_WeekEnd(F))
+            MdlConnection.Users_WeekEnd = ""
+            Assert.Equal(0, Module1.Sum_WeekEnd(F))
+        Finally
+            MdlConnection.Users_WeekEnd = W
+        End Try
+        ' Shifts Saturday to Friday; an empty day is off: Friday and Saturday, 4 + 4 in February.
+        Assert.Equal(8, Module1.Sum_WeekEnd_In_Month("", "S", "S", "S", "S", "S", "", F))
+        ' 8 hours for each day off: 2 days a week, or the 8 days off in month 2 of the year.
+        Assert.Equal(16.0, Module1.Hours_In_WeekEnd(8, "", "S", "S", "S", "S", "S", "", 0, F))
+        Assert.Equal(64.0, Module1.Hours_In_WeekEnd(8, "", "S", "S", "S", "S", "S", "", 2, New Date(2024, 7, 1)))
+    End Sub
+
+End Class
