@@ -7,19 +7,19 @@ Imports System.Reflection
 Public Class AccountsTests
 
     ''' <summary>Runs a private handler of form F, as the key that raises it does.</summary>
-    Private Shared Sub Raise(ByVal F As Form, ByVal Name As String, ParamArray Args() As Object)
+    Friend Shared Sub Raise(ByVal F As Form, ByVal Name As String, ParamArray Args() As Object)
         F.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, Args)
     End Sub
 
     ''' <summary>Types Text into a voucher grid cell as a user does: F2 on the cell, the text, Enter.</summary>
-    Private Shared Sub Type_Cell(ByVal F As Form, ByVal DG As DataGridView, ByVal Editor As TextBox, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
+    Friend Shared Sub Type_Cell(ByVal F As Form, ByVal DG As DataGridView, ByVal Editor As TextBox, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
         DG.CurrentCell = DG.Item(Col, Row)
         Raise(F, "DG_KeyDown", DG, New KeyEventArgs(Keys.F2))
         Editor.Text = Text
         Raise(F, "Text1_KeyDown", Editor, New KeyEventArgs(Keys.Enter))
     End Sub
 
-    Private Shared Function Balance(ByVal Code As String) As String
+    Friend Shared Function Balance(ByVal Code As String) As String
         Return CStr(FilesTests.Scalar("SELECT CONCAT(ROUND(Maden), '/', ROUND(Daen)) FROM ACC_A WHERE Code = '" & Code & "'"))
     End Function
 

@@ -1,0 +1,54 @@
+''' <summary>
+''' Accounts and daily movements, second part: cash vouchers, receipts and payments, the customers
+''' table, the account and customer statements, the final accounts and the daily movement screens,
+''' run from FrmMain's menus.
+''' </summary>
+Public Class Accounts2Tests
+
+    ''' <summary>Debits less credits of each account, as ACC_A holds them.</summary>
+    Friend Shared Function Net(ParamArray Codes() As String) As String
+        Return String.Join(" ", Codes.Select(Function(C) CStr(FilesTests.Scalar("SELECT ROUND(Maden - Daen) FROM ACC_A WHERE Code = '" & C & "'"))))
+    End Function
+
+    <Fact>
+    Public Sub Q2_Cash_Voucher_Needs_Cash_Box_Posts_Two_Lines_And_Delete_Takes_Them_Back()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Users_Check(37) = True
+        Dim Posted As String = ""
+        Ui.When(Of FrmQAE2)(Sub(F)
+                                Try
+                                    F.P05.PerformClick()
+                                    Posted = Net("601", "203", "101")
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                    F.P03.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmQNE2)(Sub(F)
+                                Try
+                                    F.CodeD.Text = ""
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "601")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 0, "30")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 1, "203")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 1, "20")
+                                    F.CmdSave.PerformClick()
+                                    F.CodeD.Text = "101"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Dim Before = Net("601", "203", "101")
+        Dim Expected = String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D)))
+        Ui.Click(Ui.Start().MenuQ2)
+        Users_Check(37) = False
+        Assert.Contains("You may not save, without the cash box account", Ui.Messages)
+        Assert.Equal(Expected, Posted)
+        Assert.Equal(Before, Net("601", "203", "101"))
+        Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Cash Voucher'")))
+    End Sub
+
+End Class
