@@ -51,4 +51,65 @@ Public Class Accounts2Tests
         Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Cash Voucher'")))
     End Sub
 
+    <Fact>
+    Public Sub Q3_Receipt_Needs_Account_Posts_And_Edit_Reposts()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = 0
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                Try
+                                    F.CodeD.Text = "101"
+                                    F.Amount.Text = "70"
+                                    F.CmdSave.PerformClick()
+                                    F.SCode.Text = "302"
+                                    F.CmdSave.PerformClick()
+                                    F.Amount.Text = "50"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Dim Before = Net("101", "302")
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+        Assert.Contains("You may not save, without the account Name", Ui.Messages)
+        Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({50, -50}, Function(B, D) CStr(Val(B) + D))), Net("101", "302"))
+        Assert.Equal("50/1", CStr(FilesTests.Scalar("SELECT CONCAT(SUM(Maden), '/', COUNT(*)) FROM ACC_D WHERE NoInvE = 'Receipt Voucher' AND Send = 1")))
+    End Sub
+
+    <Fact>
+    Public Sub Q3_Arabic_Payment_Posts()
+        FilesTests.Open_Company("admin", "secret")
+        Users_Check(37) = True
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA3)(Sub(F)
+                                    F.NoInv.SelectedIndex = 1
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA3)(Sub(F)
+                                    Try
+                                        F.CodeD.Text = "101"
+                                        F.SCode.Text = "203"
+                                        F.Amount.Text = "15"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Dim Before = Net("101", "203")
+            Ui.Click(Ui.Start().MenuQ3)
+            Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-15, 15}, Function(B, D) CStr(Val(B) + D))), Net("101", "203"))
+        Finally
+            xLang = 1
+            Users_Check(37) = False
+        End Try
+    End Sub
+
 End Class
