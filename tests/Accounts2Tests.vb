@@ -112,4 +112,40 @@ Public Class Accounts2Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub A2_Explore()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Info As String = ""
+        Ui.When(Of FrmAAE2)(Sub(F)
+                                F.SCode.Text = "101"
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE2)(Sub(F)
+                                Try
+                                    Info = F.Maden.Text & "|" & F.Daen.Text & "|" & F.Rased.Text & "|" & F.DG.RowCount
+                                    For Each C As DataGridViewColumn In F.DG.Columns
+                                        Info &= "|" & C.DataPropertyName
+                                    Next
+                                    For Each R As DataGridViewRow In F.DG.Rows
+                                        Info &= vbLf
+                                        For Each Cl As DataGridViewCell In R.Cells
+                                            Info &= Cl.FormattedValue & ";"
+                                        Next
+                                    Next
+                                    Dim P = Process.Start(New ProcessStartInfo("sh", "-c 'for t in $(sqlite3 Temp/Temp.mdb .tables); do echo == $t; sqlite3 -header Temp/Temp.mdb ""select * from [$t]""; done > /tmp/a2temp.txt 2>&1'") With {.UseShellExecute = False, .WorkingDirectory = Application.StartupPath})
+                                    P.WaitForExit()
+                                    F.P12.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+        Ui.Click(Ui.Start().MenuA2)
+        For Each F As Form In Application.OpenForms
+            Info &= vbLf & F.Name & ":" & F.Text
+        Next
+        IO.File.WriteAllText("/tmp/a2info.txt", Info)
+    End Sub
+
 End Class

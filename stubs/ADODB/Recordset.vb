@@ -13,6 +13,7 @@ Namespace Global.ADODB
         Private Connection As SQLiteConnection
         Private Table As String
         Friend ReadOnly Names As New List(Of String)
+        Private ReadOnly Types As New List(Of String)
         Private ReadOnly Rows As New List(Of Object())
         Private ReadOnly Changed As New List(Of Integer)
         Private Adding As Boolean
@@ -40,6 +41,7 @@ Namespace Global.ADODB
             Using Cmd As New SQLiteCommand(Sql, ActiveConnection.Inner), Reader As SQLiteDataReader = Cmd.ExecuteReader()
                 For i As Integer = 0 To Reader.FieldCount - 1
                     Names.Add(Reader.GetName(i))
+                    Types.Add(Reader.GetDataTypeName(i))
                 Next
                 While Reader.Read()
                     Dim Row(Reader.FieldCount - 1) As Object
@@ -94,6 +96,8 @@ Namespace Global.ADODB
                 Return Rows(Position)(Index)
             End Get
             Set(ByVal NewValue As Object)
+                ' A date field takes a date written as text as the date, as Jet's field does.
+                If TypeOf NewValue Is String AndAlso Types(Index) = "DATETIME" AndAlso IsDate(NewValue) Then NewValue = CDate(NewValue)
                 Rows(Position)(Index) = NewValue
                 If Not Changed.Contains(Index) Then Changed.Add(Index)
             End Set
@@ -126,6 +130,7 @@ Namespace Global.ADODB
 
         Public Sub Close()
             Names.Clear()
+            Types.Clear()
             Rows.Clear()
             Changed.Clear()
             Adding = False
