@@ -1,0 +1,93 @@
+''' <summary>
+''' Warehouses menu: the products table and card (B1) and the opening stock (B3), run from FrmMain's
+''' menu; the stock quantities and the Stock_F_G movement columns that the reports read.
+''' </summary>
+Public Class StockTests
+
+    Private Shared Sub Login()
+        FilesTests.Open_Company("admin", "secret")
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '1', 'Drinks', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Drinks')")
+    End Sub
+
+    ''' <summary>Fills a new product card and saves it.</summary>
+    Private Shared Sub Card(ByVal F As FrmBNE1, ByVal Code As String, ByVal Name As String, ByVal Price As String)
+        F.SCode.Text = Code
+        F.NameA.Text = Name
+        F.SGroup.Text = "Drinks"
+        F.Type2.Text = "Box"
+        F.NumType.Text = "10"
+        F.Sale01.Text = Price
+        F.CmdSave.PerformClick()
+    End Sub
+
+    Private Shared Function Product(ByVal Code As String, ByVal Field As String) As String
+        Return CStr(FilesTests.Scalar("SELECT IFNULL(MAX(" & Field & "), '-') FROM Stock_A WHERE Code = '" & Code & "'"))
+    End Function
+
+    <Fact>
+    Public Sub B1_Products_Add_Edit_Delete()
+        Login()
+        Ui.Messages.Clear()
+        Dim Rows As Integer
+        Ui.When(Of FrmBAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.P05.PerformClick()
+                                Rows = F.DG.RowCount
+                                ' Edit the first product (sorted by code), then delete the second.
+                                F.DG.CurrentCell = F.DG.Rows(0).Cells(1)
+                                F.P04.PerformClick()
+                                F.DG.ClearSelection()
+                                F.DG.Rows(1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmBNE1)(Sub(F)
+                                F.CmdSave.PerformClick()
+                                Card(F, "101", "Tea", "5")
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmBNE1)(Sub(F)
+                                Card(F, "102", "Juice", "7")
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmBNE1)(Sub(F)
+                                F.Sale01.Text = "6"
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB1)
+        Assert.Contains("Type the product name !", Ui.Messages)
+        Assert.Equal(2 + CInt(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_A WHERE Code NOT IN ('101', '102')")), Rows)
+        Assert.Equal("Tea", Product("101", "NameA"))
+        Assert.Equal(6.0, CDbl(Product("101", "Sale01")))
+        Assert.Equal("-", Product("102", "NameA"))
+        Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT CAST(Net AS SIGNED) FROM Users WHERE UserName = 'admin'")))
+    End Sub
+
+    <Fact>
+    Public Sub B3_Opening_Inventory_Sets_Stock()
+        Login()
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money) SELECT '201', 'Milk', 'Drinks', 'Piece', 'Box', 10, 'SYP' FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '201')")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmBNE3)(Sub(F)
+                                Dim Lines = {New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "20", "Piece", "2", "40"},
+                                             New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "3", "Box", "15", "45"}}
+                                For R = 0 To 1
+                                    For C = 0 To 11
+                                        F.DG1.Item(C, R).Value = Lines(R)(C)
+                                    Next
+                                Next
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB3)
+        ' The account shown by default (First Period Inventory) is taken without retyping it.
+        Assert.DoesNotContain("You cannot save, without the account entry", Ui.Messages)
+        ' Not confirmed (settings 12 and 37 off): the quantities go to the unposted U counters.
+        Assert.Equal("20 3 20 3 0", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', UFNum1 + 0, UFNum2 + 0, UNumNow1 + 0, UNumNow2 + 0, FNum1 + 0) FROM Stock_A WHERE Code = '201'")))
+        Assert.Equal("20 3", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', SUM(UFNum1), SUM(UFNum2)) FROM Stock_B WHERE Code = '201' And Stock = 'Warehouse'")))
+        ' The movement view that the reports read: opening stock comes in, at its cost.
+        Assert.Equal("23 0 85 85 0", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', SUM(QtyIn), SUM(QtyOut), SUM(SFQty), SUM(SumIn3), SUM(SumIn1)) FROM Stock_F_G WHERE G_Code = '201'")))
+    End Sub
+
+End Class
