@@ -112,29 +112,47 @@ Public Class Accounts2Tests
         End Try
     End Sub
 
+    ''' <summary>Saves and posts a receipt (Kind 0) or payment (Kind 1) through Daily Movements > Receipts.</summary>
+    Friend Shared Sub Post_Receipt(ByVal Kind As Integer, ByVal Cash As String, ByVal Account As String, ByVal Amount As Integer)
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = Kind
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                F.CodeD.Text = Cash
+                                F.SCode.Text = Account
+                                F.Amount.Text = CStr(Amount)
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+    End Sub
+
+    ''' <summary>The statement's rows as "Maden/Daen/Rased SRased", and its three totals.</summary>
+    Private Shared Function Statement(ByVal DG As DataGridView, ByVal Maden As ToolStripItem, ByVal Daen As ToolStripItem, ByVal Rased As ToolStripItem) As List(Of String)
+        Dim Col = Function(Name As String) DG.Columns.Cast(Of DataGridViewColumn)().First(Function(C) C.DataPropertyName = Name).Index
+        Dim Lines = DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(Col("Maden")).Value & "/" & R.Cells(Col("Daen")).Value & "/" & R.Cells(Col("Rased")).Value & " " & R.Cells(Col("SRased")).Value)).ToList()
+        Lines.Add(Maden.Text & " " & Daen.Text & " " & Rased.Text)
+        Return Lines
+    End Function
+
     <Fact>
-    Public Sub A2_Explore()
+    Public Sub A2_Account_Statement_Runs_The_Balance_And_Reaches_The_Report()
         FilesTests.Open_Company("admin", "secret")
-        Dim Info As String = ""
+        Post_Receipt(0, "102", "601", 80)
+        Post_Receipt(1, "102", "601", 30)
+        Dim Lines As List(Of String) = Nothing
         Ui.When(Of FrmAAE2)(Sub(F)
-                                F.SCode.Text = "101"
+                                F.SCode.Text = "102"
                                 F.CmdOk.PerformClick()
                                 F.Close()
                             End Sub)
         Ui.When(Of FrmANE2)(Sub(F)
                                 Try
-                                    Info = F.Maden.Text & "|" & F.Daen.Text & "|" & F.Rased.Text & "|" & F.DG.RowCount
-                                    For Each C As DataGridViewColumn In F.DG.Columns
-                                        Info &= "|" & C.DataPropertyName
-                                    Next
-                                    For Each R As DataGridViewRow In F.DG.Rows
-                                        Info &= vbLf
-                                        For Each Cl As DataGridViewCell In R.Cells
-                                            Info &= Cl.FormattedValue & ";"
-                                        Next
-                                    Next
-                                    Dim P = Process.Start(New ProcessStartInfo("sh", "-c 'for t in $(sqlite3 Temp/Temp.mdb .tables); do echo == $t; sqlite3 -header Temp/Temp.mdb ""select * from [$t]""; done > /tmp/a2temp.txt 2>&1'") With {.UseShellExecute = False, .WorkingDirectory = Application.StartupPath})
-                                    P.WaitForExit()
+                                    Lines = Statement(F.DG, F.Maden, F.Daen, F.Rased)
                                     F.P12.PerformClick()
                                 Finally
                                     F.Close()
@@ -142,10 +160,46 @@ Public Class Accounts2Tests
                             End Sub)
         Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
         Ui.Click(Ui.Start().MenuA2)
-        For Each F As Form In Application.OpenForms
-            Info &= vbLf & F.Name & ":" & F.Text
+        ' Each row's balance is the one before it plus its debit less its credit; the totals are the account's.
+        Dim Run As Double = 0
+        For Each L In Lines.Take(Lines.Count - 1)
+            Dim P = L.Split("/"c, " "c)
+            Run += Val(P(0)) - Val(P(1))
+            Assert.Equal(Math.Abs(Run) & " " & If(Run >= 0, "Debit", "Credit"), P(2) & " " & P(3))
         Next
-        IO.File.WriteAllText("/tmp/a2info.txt", Info)
+        Dim Totals = CStr(FilesTests.Scalar("SELECT CONCAT(FORMAT(Maden, 2), ' ', FORMAT(Daen, 2), ' ', FORMAT(ABS(Maden - Daen), 2)) FROM ACC_A WHERE Code = '102'")).Split(" "c)
+        Assert.Equal("Debits Total : " & Totals(0) & " Credits Total : " & Totals(1) & " Balance : " & Totals(2) & " Debit", Lines.Last())
+        Assert.Contains("80/0/80 Debit", Lines)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "FrmAN2")
+            Assert.Equal(Lines.Count - 1, DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A2_Arabic_Account_Statement_Lists_The_Movements()
+        FilesTests.Open_Company("admin", "secret")
+        Post_Receipt(0, "101", "302", 12)
+        Dim Lines As List(Of String) = Nothing
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA2)(Sub(F)
+                                    F.SCode.Text = "302"
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmANA2)(Sub(F)
+                                    Lines = Statement(F.DG, F.Maden, F.Daen, F.Rased)
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Contains("0/12/", String.Join("|", Lines))
     End Sub
 
 End Class

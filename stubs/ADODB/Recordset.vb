@@ -96,8 +96,9 @@ Namespace Global.ADODB
                 Return Rows(Position)(Index)
             End Get
             Set(ByVal NewValue As Object)
-                ' A date field takes a date written as text as the date, as Jet's field does.
-                If TypeOf NewValue Is String AndAlso Types(Index) = "DATETIME" AndAlso IsDate(NewValue) Then NewValue = CDate(NewValue)
+                ' A date field takes a date written as text as the date, as Jet's field does, and
+                ' refuses other text (left Null).
+                If TypeOf NewValue Is String AndAlso Types(Index) = "DATETIME" Then NewValue = If(IsDate(NewValue), CObj(CDate(NewValue)), DBNull.Value)
                 Rows(Position)(Index) = NewValue
                 If Not Changed.Contains(Index) Then Changed.Add(Index)
             End Set

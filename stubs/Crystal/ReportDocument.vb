@@ -54,8 +54,12 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
             RptName = filename
         End Sub
 
+        ''' <summary>
+        ''' The rows are copied, as the report takes them in: a caller that clears its data set after
+        ''' showing the report leaves the report's rows be.
+        ''' </summary>
         Public Sub SetDataSource(ByVal dataSet As DataSet)
-            Data = dataSet
+            Data = dataSet.Copy()
         End Sub
 
         Friend ReadOnly Property DataSource As DataSet
