@@ -241,4 +241,42 @@ Public Class Accounts2Tests
         Assert.True(Val(M.Groups(2).Value) >= 7)
     End Sub
 
+    <Fact>
+    Public Sub A5_Customers_Table_Adds_Main_And_Sub_And_Keeps_A_Main_With_Subs()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Try
+                                    F.P05.PerformClick()
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "C1").Selected = True
+                                    F.P03.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmANE5)(Sub(F)
+                                Try
+                                    F.Option1.Checked = True
+                                    F.SCode.Text = "C1"
+                                    F.CmdSave.PerformClick()
+                                    F.SName.Text = "Regulars"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdNew.PerformClick()
+                                    F.Option2.Checked = True
+                                    F.CodeR.Text = "C1"
+                                    F.SCode.Text = "C101"
+                                    F.SName.Text = "Ali"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Assert.Contains("Type customer name !", Ui.Messages)
+        Assert.Contains("You can't delete the customer for the existence of the customers of subsidiary", Ui.Messages)
+        Assert.Equal("Ali:C1:Regulars:2:0", CStr(FilesTests.Scalar("SELECT CONCAT(Name, ':', CodeR, ':', NameR, ':', Mos, ':', NoName) FROM ACC_B WHERE Code = 'C101'")))
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_B WHERE Code = 'C1' AND NoName = 1")))
+    End Sub
+
 End Class
