@@ -1,0 +1,260 @@
+''' <summary>
+''' Accounts and daily movements, second part: cash vouchers, receipts and payments, the customers
+''' table, the account and customer statements, the final accounts and the daily movement screens,
+''' run from FrmMain's menus.
+''' </summary>
+Public Class Accounts2Tests
+
+    ''' <summary>Debits less credits of each account, as ACC_A holds them.</summary>
+    Friend Shared Function Net(ParamArray Codes() As String) As String
+        Return String.Join(" ", Codes.Select(Function(C) CStr(FilesTests.Scalar("SELECT ROUND(Maden - Daen) FROM ACC_A WHERE Code = '" & C & "'"))))
+    End Function
+
+    <Fact>
+    Public Sub Q2_Cash_Voucher_Needs_Cash_Box_Posts_Two_Lines_And_Delete_Takes_Them_Back()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Users_Check(37) = True
+        Dim Posted As String = ""
+        Ui.When(Of FrmQAE2)(Sub(F)
+                                Try
+                                    F.P05.PerformClick()
+                                    Posted = Net("601", "203", "101")
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                    F.P03.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmQNE2)(Sub(F)
+                                Try
+                                    F.CodeD.Text = ""
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "601")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 0, "30")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 1, "203")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 1, "20")
+                                    F.CmdSave.PerformClick()
+                                    F.CodeD.Text = "101"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Dim Before = Net("601", "203", "101")
+        Dim Expected = String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D)))
+        Ui.Click(Ui.Start().MenuQ2)
+        Users_Check(37) = False
+        Assert.Contains("You may not save, without the cash box account", Ui.Messages)
+        Assert.Equal(Expected, Posted)
+        Assert.Equal(Before, Net("601", "203", "101"))
+        Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Cash Voucher'")))
+    End Sub
+
+    <Fact>
+    Public Sub Q3_Receipt_Needs_Account_Posts_And_Edit_Reposts()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = 0
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                Try
+                                    F.CodeD.Text = "101"
+                                    F.Amount.Text = "70"
+                                    F.CmdSave.PerformClick()
+                                    F.SCode.Text = "302"
+                                    F.CmdSave.PerformClick()
+                                    F.Amount.Text = "50"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Dim Before = Net("101", "302")
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+        Assert.Contains("You may not save, without the account Name", Ui.Messages)
+        Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({50, -50}, Function(B, D) CStr(Val(B) + D))), Net("101", "302"))
+        Assert.Equal("1/0", CStr(FilesTests.Scalar("SELECT CONCAT(SUM(Daen = 50), '/', SUM(Daen = 70)) FROM ACC_E WHERE Code = '302'")))
+    End Sub
+
+    <Fact>
+    Public Sub Q3_Arabic_Payment_Posts()
+        FilesTests.Open_Company("admin", "secret")
+        Users_Check(37) = True
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA3)(Sub(F)
+                                    F.NoInv.SelectedIndex = 1
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA3)(Sub(F)
+                                    Try
+                                        F.CodeD.Text = "101"
+                                        F.SCode.Text = "203"
+                                        F.Amount.Text = "15"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Dim Before = Net("101", "203")
+            Ui.Click(Ui.Start().MenuQ3)
+            Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-15, 15}, Function(B, D) CStr(Val(B) + D))), Net("101", "203"))
+        Finally
+            xLang = 1
+            Users_Check(37) = False
+        End Try
+    End Sub
+
+    ''' <summary>Saves and posts a receipt (Kind 0) or payment (Kind 1) through Daily Movements > Receipts.</summary>
+    Friend Shared Sub Post_Receipt(ByVal Kind As Integer, ByVal Cash As String, ByVal Account As String, ByVal Amount As Integer)
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = Kind
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                F.CodeD.Text = Cash
+                                F.SCode.Text = Account
+                                F.Amount.Text = CStr(Amount)
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+    End Sub
+
+    ''' <summary>The statement's rows as "Maden/Daen/Rased SRased", and its three totals.</summary>
+    Private Shared Function Statement(ByVal DG As DataGridView, ByVal Maden As ToolStripItem, ByVal Daen As ToolStripItem, ByVal Rased As ToolStripItem) As List(Of String)
+        Dim Col = Function(Name As String) DG.Columns.Cast(Of DataGridViewColumn)().First(Function(C) C.DataPropertyName = Name).Index
+        Dim Lines = DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(Col("Maden")).Value & "/" & R.Cells(Col("Daen")).Value & "/" & R.Cells(Col("Rased")).Value & " " & R.Cells(Col("SRased")).Value)).ToList()
+        Lines.Add(Maden.Text & " " & Daen.Text & " " & Rased.Text)
+        Return Lines
+    End Function
+
+    <Fact>
+    Public Sub A2_Account_Statement_Runs_The_Balance_And_Reaches_The_Report()
+        FilesTests.Open_Company("admin", "secret")
+        Post_Receipt(0, "102", "601", 80)
+        Post_Receipt(1, "102", "601", 30)
+        Dim Lines As List(Of String) = Nothing
+        Ui.When(Of FrmAAE2)(Sub(F)
+                                F.SCode.Text = "102"
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE2)(Sub(F)
+                                Try
+                                    Lines = Statement(F.DG, F.Maden, F.Daen, F.Rased)
+                                    F.P12.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+        Ui.Click(Ui.Start().MenuA2)
+        ' Each row's balance is the one before it plus its debit less its credit; the totals are the account's.
+        Dim Run As Double = 0
+        For Each L In Lines.Take(Lines.Count - 1)
+            Dim P = L.Split("/"c, " "c)
+            Run += Val(P(0)) - Val(P(1))
+            Assert.Equal(Math.Abs(Run) & " " & If(Run >= 0, "Debit", "Credit"), P(2) & " " & P(3))
+        Next
+        Dim Totals = CStr(FilesTests.Scalar("SELECT CONCAT(FORMAT(Maden, 2), ' ', FORMAT(Daen, 2), ' ', FORMAT(ABS(Maden - Daen), 2)) FROM ACC_A WHERE Code = '102'")).Split(" "c)
+        Assert.Equal("Debits Total : " & Totals(0) & " Credits Total : " & Totals(1) & " Balance : " & Totals(2) & " Debit", Lines.Last())
+        Assert.Contains("80/0/80 Debit", Lines)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "FrmAN2")
+            Assert.Equal(Lines.Count - 1, DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A2_Arabic_Account_Statement_Lists_The_Movements()
+        FilesTests.Open_Company("admin", "secret")
+        Post_Receipt(0, "101", "302", 12)
+        Dim Lines As List(Of String) = Nothing
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA2)(Sub(F)
+                                    F.SCode.Text = "302"
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmANA2)(Sub(F)
+                                    Lines = Statement(F.DG, F.Maden, F.Daen, F.Rased)
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Contains("0/12/", String.Join("|", Lines))
+    End Sub
+
+    <Fact>
+    Public Sub Q4_Daily_Movement_Lists_And_Totals_The_Posted_Lines()
+        FilesTests.Open_Company("admin", "secret")
+        Post_Receipt(0, "101", "203", 7)
+        Dim Shown As String = ""
+        Ui.When(Of FrmQAE4)(Sub(F)
+                                Shown = F.TQty.Text & " " & F.Maden.Text & " " & F.Daen.Text
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ4)
+        ' Every posted line shows with its other side, so the day's debits and credits agree.
+        Dim M = System.Text.RegularExpressions.Regex.Match(Shown, "^Movement Total : (\d+) Debits Total : ([\d.]+) Credits Total : ([\d.]+)$")
+        Assert.True(Val(M.Groups(1).Value) >= 1)
+        Assert.Equal(M.Groups(2).Value, M.Groups(3).Value)
+        Assert.True(Val(M.Groups(2).Value) >= 7)
+    End Sub
+
+    <Fact>
+    Public Sub A5_Customers_Table_Adds_Main_And_Sub_And_Keeps_A_Main_With_Subs()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Try
+                                    F.P05.PerformClick()
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "C1").Selected = True
+                                    F.P03.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmANE5)(Sub(F)
+                                Try
+                                    F.Option1.Checked = True
+                                    F.SCode.Text = "C1"
+                                    F.CmdSave.PerformClick()
+                                    F.SName.Text = "Regulars"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdNew.PerformClick()
+                                    F.Option2.Checked = True
+                                    F.CodeR.Text = "C1"
+                                    F.SCode.Text = "C101"
+                                    F.SName.Text = "Ali"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Assert.Contains("Type customer name !", Ui.Messages)
+        Assert.Contains("You can't delete the customer for the existence of the customers of subsidiary", Ui.Messages)
+        Assert.Equal("Ali:C1:Regulars:2:0", CStr(FilesTests.Scalar("SELECT CONCAT(Name, ':', CodeR, ':', NameR, ':', Mos, ':', NoName) FROM ACC_B WHERE Code = 'C101'")))
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_B WHERE Code = 'C1' AND NoName = 1")))
+    End Sub
+
+End Class
