@@ -118,7 +118,7 @@ Public Class FrmBNA2
                     a = a + 1
 
                     .Item(0, a).Value = TempDG(0, j).Value 'num
-                    If TempDG(0, j).Visible = True Then .Item(1, a).Value = TempDG(1, j).Value Else .Item(1, a).Value = Users_Stock 'stock
+                    If TempDG(1, j).Visible = True Then .Item(1, a).Value = TempDG(1, j).Value Else .Item(1, a).Value = Users_Stock 'stock
 
                     .Item(6, a).Value = "" 'color
                     .Item(2, a).Value = TempDG(2, j).Value

@@ -78,7 +78,7 @@ Public Class FrmBNE2
                 If Not Val(TempDG(35, j).Value) = 0 Then
                     .RowCount = .RowCount + 1 : t_Rec = t_Rec + 1 : .Item(0, t_Rec).Value = TempDG(0, j).Value
 
-                    If TempDG(0, j).Visible = True Then
+                    If TempDG(1, j).Visible = True Then
                         .Item(1, t_Rec).Value = TempDG(1, j).Value
                     Else
                         .Item(1, t_Rec).Value = Users_Stock
