@@ -16,9 +16,11 @@ Public Class StockReportsTests
         Ui.When(Of FrmBNE3)(Sub(F)
                                 Dim Lines = {New Object() {"Warehouse", "Drinks", "301", "Cola", "", "", "", "", "10", "Piece", "3", "30"},
                                              New Object() {"Warehouse", "Drinks", "301", "Cola", "", "", "", "", "2", "Box", "25", "50"}}
+                                ' The opening stock is one document: lines go after those already in it.
+                                Dim First = Enumerable.Range(0, F.DG1.RowCount).First(Function(R) CStr(F.DG1.Item(2, R).Value) = "")
                                 For R = 0 To 1
                                     For C = 0 To 11
-                                        F.DG1.Item(C, R).Value = Lines(R)(C)
+                                        F.DG1.Item(C, First + R).Value = Lines(R)(C)
                                     Next
                                 Next
                                 F.CmdSave.PerformClick()
@@ -71,6 +73,36 @@ Public Class StockReportsTests
         Assert.Equal(2, Rows)
         Assert.Equal("Warehouse", Store)
         Assert.Equal("2 Piece Warehouse", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', Qty + 0, Type, Stock) FROM Stock_F_G WHERE NoInv = 'إخراج' AND G_Code = '301'")))
+    End Sub
+
+    ''' <summary>Narrows a report to product Cola, refreshes it and gives its status line.</summary>
+    Private Shared Function Cola(ByVal F As Form, ByVal BName As TextBox, ByVal Refresh As ToolStripItem, ByVal Totals As StatusStrip) As String
+        Try
+            BName.Text = "Cola"
+            Refresh.PerformClick()
+            Return Texts(Totals)
+        Finally
+            F.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub B41_To_B49_Movement_Totals()
+        Opening_Stock()
+        Dim T(5) As String
+        Ui.When(Of FrmBAE41)(Sub(F) T(0) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB41)
+        Ui.When(Of FrmBAE42)(Sub(F) T(1) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB42)
+        Ui.When(Of FrmBAE43)(Sub(F) T(2) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB43)
+        Ui.When(Of FrmBAE47)(Sub(F) T(3) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB47)
+        Ui.When(Of FrmBAE48)(Sub(F) T(4) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB48)
+        Ui.When(Of FrmBAE49)(Sub(F) T(5) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB49)
+        ' 12 in: 10 pieces and 2 boxes, costing 30 + 50.
+        For I = 0 To 2
+            Assert.StartsWith("Total In : 12 ; Input Value : 80 ;", T(I))
+        Next
+        For I = 3 To 5
+            Assert.StartsWith("Opening Cost : 80 ; Input Cost : 0 ;", T(I))
+        Next
     End Sub
 
 End Class

@@ -72,9 +72,11 @@ Public Class StockTests
         Ui.When(Of FrmBNE3)(Sub(F)
                                 Dim Lines = {New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "20", "Piece", "2", "40"},
                                              New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "3", "Box", "15", "45"}}
+                                ' The opening stock is one document: lines go after those already in it.
+                                Dim First = Enumerable.Range(0, F.DG1.RowCount).First(Function(R) CStr(F.DG1.Item(2, R).Value) = "")
                                 For R = 0 To 1
                                     For C = 0 To 11
-                                        F.DG1.Item(C, R).Value = Lines(R)(C)
+                                        F.DG1.Item(C, First + R).Value = Lines(R)(C)
                                     Next
                                 Next
                                 F.CmdSave.PerformClick()
