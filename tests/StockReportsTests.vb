@@ -1,0 +1,108 @@
+Imports System.Reflection
+
+''' <summary>
+''' Warehouses menu: warehouse inventory (B2) and the movement reports (B4), run from FrmMain's menu
+''' on opening stock entered through First Period Inventory (B3): 10 Piece at 3 and 2 Box at 25 of
+''' product 301, in warehouse "Warehouse".
+''' </summary>
+Public Class StockReportsTests
+
+    Private Shared Entered As Boolean
+
+    Private Shared Sub Opening_Stock()
+        FilesTests.Open_Company("admin", "secret")
+        If Entered Then Return
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NoPec, NoPecE, SGroup, Type1, Type2, NumType, Money, Sale01, Sale11) SELECT '301', 'Cola', 'مخزنية', 'Stock', 'Drinks', 'Piece', 'Box', 10, 'SYP', 5, 50 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '301')")
+        Ui.When(Of FrmBNE3)(Sub(F)
+                                Dim Lines = {New Object() {"Warehouse", "Drinks", "301", "Cola", "", "", "", "", "10", "Piece", "3", "30"},
+                                             New Object() {"Warehouse", "Drinks", "301", "Cola", "", "", "", "", "2", "Box", "25", "50"}}
+                                ' The opening stock is one document: lines go after those already in it.
+                                Dim First = Enumerable.Range(0, F.DG1.RowCount).First(Function(R) CStr(F.DG1.Item(2, R).Value) = "")
+                                For R = 0 To 1
+                                    For C = 0 To 11
+                                        F.DG1.Item(C, First + R).Value = Lines(R)(C)
+                                    Next
+                                Next
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB3)
+        Entered = True
+    End Sub
+
+    ''' <summary>Raises a control's event through the form's own handler, as a key press does.</summary>
+    Private Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
+        F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
+    End Sub
+
+    Private Shared Function Texts(ByVal S As StatusStrip) As String
+        Return String.Join(" ; ", S.Items.Cast(Of ToolStripItem).Select(Function(X) X.Text))
+    End Function
+
+    <Fact>
+    Public Sub B2_Warehouse_Inventory_Totals_And_Adjustment()
+        Opening_Stock()
+        Dim Totals As String = "", Rows As Integer, Store As String = ""
+        Ui.When(Of FrmBAE2)(Sub(F)
+                                F.SCode.Text = "301"
+                                F.Option6.Checked = True
+                                F.PriceType.Text = "Eat in Price"
+                                ' Not confirmed: the opening stock is in the unposted counters.
+                                F.Check4.Checked = False
+                                Totals = Texts(F.SubTotal)
+                                F.P12.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmBNE2)(Sub(F)
+                                Try
+                                    Rows = F.DG.RowCount
+                                    Store = CStr(F.DG.Item(1, 1).Value)
+                                    ' The count finds 8 pieces where 10 were: 2 go out.
+                                    F.DG.CurrentCell = F.DG.Item(8, 0)
+                                    Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.F2))
+                                    F.Text1.Text = "8"
+                                    Raise(F, "Text1_KeyDown", F.Text1, New KeyEventArgs(Keys.Enter))
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F) F.Close())
+        Ui.Click(Ui.Start().MenuB2)
+        Assert.Equal("Products Total : 1 ; Total Amount : 150 SYP", Totals)
+        Assert.Equal(2, Rows)
+        Assert.Equal("Warehouse", Store)
+        Assert.Equal("2 Piece Warehouse", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', Qty + 0, Type, Stock) FROM Stock_F_G WHERE NoInv = 'إخراج' AND G_Code = '301'")))
+    End Sub
+
+    ''' <summary>Narrows a report to product Cola, refreshes it and gives its status line.</summary>
+    Private Shared Function Cola(ByVal F As Form, ByVal BName As TextBox, ByVal Refresh As ToolStripItem, ByVal Totals As StatusStrip) As String
+        Try
+            BName.Text = "Cola"
+            Refresh.PerformClick()
+            Return Texts(Totals)
+        Finally
+            F.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub B41_To_B49_Movement_Totals()
+        Opening_Stock()
+        Dim T(5) As String
+        Ui.When(Of FrmBAE41)(Sub(F) T(0) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB41)
+        Ui.When(Of FrmBAE42)(Sub(F) T(1) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB42)
+        Ui.When(Of FrmBAE43)(Sub(F) T(2) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB43)
+        Ui.When(Of FrmBAE47)(Sub(F) T(3) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB47)
+        Ui.When(Of FrmBAE48)(Sub(F) T(4) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB48)
+        Ui.When(Of FrmBAE49)(Sub(F) T(5) = Cola(F, F.BName, F.P07, F.SubTotal)) : Ui.Click(Ui.Start().MenuB49)
+        ' 12 in: 10 pieces and 2 boxes, costing 30 + 50.
+        For I = 0 To 2
+            Assert.StartsWith("Total In : 12 ; Input Value : 80 ;", T(I))
+        Next
+        For I = 3 To 5
+            Assert.StartsWith("Opening Cost : 80 ; Input Cost : 0 ;", T(I))
+        Next
+    End Sub
+
+End Class
