@@ -133,7 +133,7 @@ Partial Public Class FrmQUABELIX2
         dano = False
         SDate.Value = Now.Date
         NoInv.Text = tNoInv
-        TSale.SelectedIndex = NoInv.SelectedIndex
+        TSale.SelectedIndex = NoInv.SelectedIndex : CodeInv = NoInv.SelectedIndex + 8
         Payment = 0
         Audit.Checked = Not Users_EmpChk(95)
         Send = False

@@ -122,7 +122,7 @@ Partial Public Class FrmSNE2
         On Error Resume Next
         PCash.Text = 0 : PCredit.Text = 0 : PDebit.Text = 0 : dano = False
         SDate.Value = Now.Date
-        NoInv.Text = tNoInv : TSale.SelectedIndex = NoInv.SelectedIndex : Payment = 0
+        NoInv.Text = tNoInv : TSale.SelectedIndex = NoInv.SelectedIndex : Payment = 0 : CodeInv = NoInv.SelectedIndex + 8
         Audit.Checked = Not Users_EmpChk(95)
         Send = False
         NumB = 0 : NumInv.Text = "" : Note.Text = "" : Discount.Text = 0

@@ -1,0 +1,75 @@
+Imports System.Reflection
+
+''' <summary>
+''' Invoices menu, point of sale and the documents beside it: I2 Point of Sale Cash (list FrmSAE2,
+''' sale FrmSNE2), I3 Collection, I4 Transfers, I5 Quotes, I71..I76 purchases and expenses, their VAT
+''' list and payment; stock, totals, VAT and payment that they post.
+''' </summary>
+Public Class PosTests
+
+    ''' <summary>Logs in; two products (the product card is tested in StockTests) in the warehouse.</summary>
+    Private Shared Sub Login()
+        FilesTests.Open_Company("admin", "secret")
+        ' The screens size themselves from the main window, which a user keeps at the screen's size.
+        Ui.Start().Bounds = Screen.PrimaryScreen.WorkingArea
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '9', 'Meals', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Meals')")
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P1')")
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P2')")
+        Ui.Messages.Clear()
+    End Sub
+
+    ''' <summary>Types Text into a grid cell as a user does: a key on the cell opens the editor, Enter writes it.</summary>
+    Friend Shared Sub Type(ByVal Grid As DataGridView, ByVal Editor As Control, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
+        Grid.CurrentCell = Grid(Col, Row)
+        ' The key whose code is F2's opens the editor holding the cell's value, without SendKeys.
+        Fire(Grid, "OnKeyPress", New KeyPressEventArgs(ChrW(Keys.F2)))
+        Editor.Text = Text
+        Fire(Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    Private Shared Sub Fire(ByVal C As Control, ByVal Name As String, ByVal E As EventArgs)
+        C.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {E.GetType()}, Nothing).Invoke(C, {E})
+    End Sub
+
+    <Fact>
+    Public Sub I2_Point_Of_Sale_Sells_And_Totals()
+        Login()
+        Dim Totals As String = ""
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 1
+                                F.P05.PerformClick()
+                                F.P07.PerformClick()
+                                Totals = F.TQty.Text & "|" & F.TCash.Text & "|" & F.TCredit.Text & "|" & F.TDebit.Text & "|" & F.STotal.Text
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE2)(Sub(F)
+                                Try
+                                Console.WriteLine("ROWS " & F.DG1.RowCount & " " & F.DG2.RowCount)
+                                Type(F.DG1, F.Text1, 2, 0, "P1")
+                                Type(F.DG1, F.Text1, 8, 0, "2")
+                                Console.WriteLine("R0 " & F.Total.Text & " " & F.DG1.RowCount & " cur " & F.DG1.CurrentCell.ColumnIndex & "," & F.DG1.CurrentCell.RowIndex & " vis " & F.DG1.Columns(2).Visible & F.DG1.Rows(1).Visible)
+                                Type(F.DG1, F.Text1, 2, 1, "P2")
+                                Console.WriteLine("R1 " & F.Total.Text)
+                                F.CmdSave.PerformClick()
+                                F.SCode.Text = "101"
+                                F.PCash.Text = "20"
+                                F.PCredit.Text = "5"
+                                Console.WriteLine("SNE2 " & F.Total.Text & " " & F.SolNet.Text & " " & F.PDebit.Text & " " & F.Betwen.Text & " NoInv=" & F.NoInv.Text)
+                                F.CmdSave.PerformClick()
+                                Catch Ex As Exception
+                                Console.WriteLine("EX " & Ex.ToString())
+                                End Try
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI2)
+        Console.WriteLine("TOTALS " & Totals)
+        Console.WriteLine("MSG " & String.Join(" | ", Ui.Messages))
+        Assert.Contains("You cannot save, without the account entry", Ui.Messages)
+        ' Eat in (tables) is kind 8; 29 paid 20 in cash, 5 by card, 4 left on credit.
+        Assert.Equal("8 29 20 25", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', CodeInv, SolNet + 0, SolD + 0, SolPay + 0) FROM Stock_F WHERE CodeInv = 8")))
+        Assert.Equal("Invoices Total : 1|Cash : 20|Credit Card : 5|Credit : 4|Total Amount : 29", Totals)
+        ' Saved unconfirmed: the sold quantities wait as unposted.
+        Assert.Equal("2 1", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(UNumOut1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')")))
+    End Sub
+
+End Class
