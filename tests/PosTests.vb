@@ -44,32 +44,58 @@ Public Class PosTests
                             End Sub)
         Ui.When(Of FrmSNE2)(Sub(F)
                                 Try
-                                Console.WriteLine("ROWS " & F.DG1.RowCount & " " & F.DG2.RowCount)
-                                Type(F.DG1, F.Text1, 2, 0, "P1")
+                                    Type(F.DG1, F.Text1, 2, 0, "P1")
                                 Type(F.DG1, F.Text1, 8, 0, "2")
-                                Console.WriteLine("R0 " & F.Total.Text & " " & F.DG1.RowCount & " cur " & F.DG1.CurrentCell.ColumnIndex & "," & F.DG1.CurrentCell.RowIndex & " vis " & F.DG1.Columns(2).Visible & F.DG1.Rows(1).Visible)
                                 Type(F.DG1, F.Text1, 2, 1, "P2")
-                                Console.WriteLine("R1 " & F.Total.Text)
                                 F.CmdSave.PerformClick()
                                 F.SCode.Text = "101"
                                 F.PCash.Text = "20"
                                 F.PCredit.Text = "5"
-                                Console.WriteLine("SNE2 " & F.Total.Text & " " & F.SolNet.Text & " " & F.PDebit.Text & " " & F.Betwen.Text & " NoInv=" & F.NoInv.Text)
                                 F.CmdSave.PerformClick()
-                                Catch Ex As Exception
-                                Console.WriteLine("EX " & Ex.ToString())
+                                Finally
+                                    F.Close()
                                 End Try
-                                F.Close()
                             End Sub)
         Ui.Click(Ui.Start().MenuI2)
-        Console.WriteLine("TOTALS " & Totals)
-        Console.WriteLine("MSG " & String.Join(" | ", Ui.Messages))
         Assert.Contains("You cannot save, without the account entry", Ui.Messages)
         ' Eat in (tables) is kind 8; 29 paid 20 in cash, 5 by card, 4 left on credit.
         Assert.Equal("8 29 20 25", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', CodeInv, SolNet + 0, SolD + 0, SolPay + 0) FROM Stock_F WHERE CodeInv = 8")))
         Assert.Equal("Invoices Total : 1|Cash : 20|Credit Card : 5|Credit : 4|Total Amount : 29", Totals)
         ' Saved unconfirmed: the sold quantities wait as unposted.
         Assert.Equal("2 1", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(UNumOut1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')")))
+    End Sub
+
+    <Fact>
+    Public Sub I2_Arabic_Sale_Then_Invoices_Collecting()
+        Login()
+        Dim Before = CDbl(FilesTests.Scalar("SELECT IFNULL(SUM(SolNet), 0) FROM Stock_F WHERE CodeInv = 8"))
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 1
+                                    F.P05.PerformClick()
+                                    F.P07.PerformClick()
+                                    F.P10.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX2)(Sub(F)
+                                         Try
+                                             Type(F.DG1, F.Text1, 2, 0, "P2")
+                                             Type(F.DG1, F.Text1, 8, 0, "2")
+                                             F.SCode.Text = "101"
+                                             F.PCash.Text = "10"
+                                             F.CmdSave.PerformClick()
+                                         Finally
+                                             F.Close()
+                                         End Try
+                                     End Sub)
+            Ui.When(Of FrmCollA)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            xLang = 1
+        End Try
+        ' The day's table sales are gathered into one invoice that keeps their total.
+        Assert.Equal("1 " & (Before + 10), CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', COUNT(*), SUM(SolNet) + 0) FROM Stock_F WHERE CodeInv = 8")))
     End Sub
 
 End Class
