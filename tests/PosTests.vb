@@ -98,4 +98,27 @@ Public Class PosTests
         Assert.Equal("1 " & (Before + 10), CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', COUNT(*), SUM(SolNet) + 0) FROM Stock_F WHERE CodeInv = 8")))
     End Sub
 
+    <Fact>
+    Public Sub I5_Quote_Saves_Its_Lines()
+        Login()
+        Ui.When(Of FrmSAE5)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE5)(Sub(F)
+                                Try
+                                    ' The price list is picked first; a line's price comes from it.
+                                    F.TSale.SelectedIndex = 0
+                                    Type(F.DG, F.Text1, 2, 0, "P1")
+                                    Type(F.DG, F.Text1, 2, 1, "P2")
+                                    F.SCode.Text = "101"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI5)
+        Assert.Equal("17", CStr(FilesTests.Scalar("SELECT SUM(Total) + 0 FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 4)")))
+    End Sub
+
 End Class
