@@ -10,8 +10,6 @@ Public Class PosTests
     ''' <summary>Logs in; two products (the product card is tested in StockTests) in the warehouse.</summary>
     Private Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
-        ' The screens size themselves from the main window, which a user keeps at the screen's size.
-        Ui.Start().Bounds = Screen.PrimaryScreen.WorkingArea
         FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '9', 'Meals', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Meals')")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P1')")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P2')")

@@ -17,8 +17,12 @@ Public Module Ui
     ''' <summary>The main window, loaded once with the shipped settings.</summary>
     Public Function Start() As FrmMain
         If Main Is Nothing Then
+            Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
+            IO.File.Copy(IO.Path.Combine(Dir, "DataBase.Mdb.orig"), IO.Path.Combine(Dir, "DataBase.Mdb"), True)
             Main = RESTAURANT.My.MyProject.Forms.FrmMain
             Main.Timer1.Interval = Integer.MaxValue
+            ' The screens size themselves from the main window, which a user keeps at the screen's size.
+            Main.Bounds = Screen.PrimaryScreen.WorkingArea
             Main.Show()
             Application.DoEvents()
             Pump = New Timer With {.Interval = 50}
