@@ -26,7 +26,7 @@ Public Class ExpExcelE
         Dim Ws As Microsoft.Office.Interop.Excel.Worksheet
         Dim CLSID_EXCELAPP As Guid = New Guid("00024500-0000-0000-C000-000000000046")
 
-        App = Activator.CreateInstance(Type.GetTypeFromCLSID(CLSID_EXCELAPP))
+        App = CreateObject("Excel.Application")
         Me.Cursor = Cursors.WaitCursor
 
         Wb = App.Workbooks.Add
