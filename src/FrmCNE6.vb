@@ -142,14 +142,12 @@ Public Class FrmCNE6
             SCode.Focus()
             SCode.SelectAll()
             Ok = False
-            Exit Sub
         Else
             If SName.Text.Trim = "" Then
                 MsgBox("Type the warehouse name !", vbExclamation, STitle)
                 SName.Focus()
                 SName.SelectAll()
                 Ok = False
-                Exit Sub
             Else
                 Is_Older()
                 If Ok = True Then

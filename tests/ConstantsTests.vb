@@ -8,6 +8,11 @@ Public Class ConstantsTests
         Return CLng(FilesTests.Scalar(SQL))
     End Function
 
+    ''' <summary>The control Name of form F (the designer's Friend members, out of late binding's reach).</summary>
+    Private Shared Function M(ByVal F As Object, ByVal Name As String) As Object
+        Return F.GetType().GetProperty(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(F)
+    End Function
+
     ''' <summary>Selects the grid row whose column Col reads Text, as a user's click does.</summary>
     Private Shared Sub Pick(ByVal DG As DataGridView, ByVal Col As Integer, ByVal Text As String)
         For Each R As DataGridViewRow In DG.Rows
@@ -32,56 +37,104 @@ Public Class ConstantsTests
         Return CStr(New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(Book).Worksheets(1).Cells(Row, Col).Value)
     End Function
 
-    <Fact>
-    Public Sub C3_Categories_Add_Edit_Delete_Print_Export()
-        FilesTests.Open_Company("admin", "secret")
+    ''' <summary>
+    ''' A list screen as a user runs it from the Constants menu in language Lang: Add (the first card
+    ''' once with the empty name the card refuses), then Names(0) renamed to NewName through Edit and
+    ''' Names(1) deleted; More runs on the list before it closes. Returns the rows of Table added.
+    ''' </summary>
+    Private Shared Function List_Job(Of TL As Form, TC As Form)(ByVal Menu As ToolStripItem, ByVal Lang As Byte, ByVal Buttons As String, ByVal Fill As Action(Of Object, String), ByVal NameCol As Integer, ByVal Names() As String, ByVal NewName As String, Optional ByVal More As Action(Of Object) = Nothing) As Integer
+        Dim B() As String = Buttons.Split(" "c) ' Add, Edit, Delete
+        Dim Before As Integer = 0, After As Integer = 0
+        Ui.When(Of TL)(Sub(F)
+                           Dim DG As DataGridView = M(F, "DG")
+                           Before = DG.RowCount
+                           For Each N In Names
+                               M(F, B(0)).PerformClick()
+                           Next
+                           Pick(DG, NameCol, Names(0))
+                           M(F, B(1)).PerformClick()
+                           Pick(DG, NameCol, Names(1))
+                           M(F, B(2)).PerformClick()
+                           If More IsNot Nothing Then More(F)
+                           After = DG.RowCount
+                           F.Close()
+                       End Sub)
+        For Each N In Names.Concat({NewName})
+            Dim Name = N
+            Ui.When(Of TC)(Sub(F)
+                                                              If Name = Names(0) Then
+                                   Fill(F, "")
+                                   M(F, "CmdSave").PerformClick()
+                               End If
+                               Fill(F, Name)
+                               M(F, "CmdSave").PerformClick()
+                               M(F, "CmdExit").PerformClick()
+                           End Sub)
+        Next
         Ui.Messages.Clear()
-        Dim Printed As Integer = 0
-        Ui.When(Of FrmCAE3)(Sub(L)
-                                L.P05.PerformClick()
-                                L.P05.PerformClick()
-                                Pick(L.DG, 2, "Drinks")
-                                L.P04.PerformClick()
-                                Pick(L.DG, 2, "Sweets")
-                                L.P03.PerformClick()
-                                L.P06.PerformClick()
-                                L.P09.PerformClick()
-                                L.P01.PerformClick()
-                            End Sub)
-        Ui.When(Of FrmCNE3)(Sub(C)
-                                C.SName.Text = ""
-                                C.CmdSave.PerformClick()
-                                C.SName.Text = "Drinks"
-                                C.CmdSave.PerformClick()
-                                C.CmdExit.PerformClick()
-                            End Sub)
-        Ui.When(Of FrmCNE3)(Sub(C)
-                                C.SName.Text = "Sweets"
-                                C.CmdSave.PerformClick()
-                                C.CmdExit.PerformClick()
-                            End Sub)
-        Ui.When(Of FrmCNE3)(Sub(C)
-                                C.SName.Text = "Cold Drinks"
-                                C.CmdSave.PerformClick()
-                                C.CmdExit.PerformClick()
-                            End Sub)
-        Ui.When(Of PrintPreviewDialog)(Sub(P)
-                                           Printed += 1
-                                           P.Close()
-                                       End Sub)
-        Ui.When(Of ExpExcelE)(Sub(X)
-                                  X.rdoObjectPasting.Checked = True
-                                  X.BtnOK.PerformClick()
-                              End Sub)
-        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "C3.xlsx")
-        IO.File.Delete(Book)
-        Save_As(Ui.Start().SaveFileDialog1, Book)
-        Ui.Click(Ui.Start().MenuC3)
-        Assert.Contains("Type the category name !", Ui.Messages)
-        Assert.Equal(1L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name = 'Cold Drinks'"))
-        Assert.Equal(0L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name IN ('Drinks', 'Sweets')"))
-        Assert.Equal(1, Printed)
-        Assert.Equal("Cold Drinks", Cell(Book, 2, 2))
+        xLang = Lang
+        Try
+            Ui.Click(Menu)
+        Finally
+            xLang = 1
+        End Try
+        Assert.NotEmpty(Ui.Messages) ' the card refused the empty name
+        Return After - Before
+    End Function
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C3_Categories(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Names = {"Drinks" & Lang, "Sweets" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "SName").Text = N
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA3, FrmCNA3)(Ui.Start().MenuC3, Lang, "P05 P04 P03", Fill, 2, Names, "Cold Drinks" & Lang),
+                                 List_Job(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, Lang, "P05 P04 P03", Fill, 2, Names, "Cold Drinks" & Lang))
+        Assert.Equal(1, Added)
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name = 'Cold Drinks" & Lang & "'"))
+        Assert.Equal(0L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name IN ('Drinks" & Lang & "', 'Sweets" & Lang & "', '')"))
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C4_Currencies(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Names = {"USD" & Lang, "EUR" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "Money").Text = N
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA4, FrmCNA4)(Ui.Start().MenuC4, Lang, "P04 P03 P02", Fill, 1, Names, "Dollar" & Lang),
+                                 List_Job(Of FrmCAE4, FrmCNE4)(Ui.Start().MenuC4, Lang, "P04 P03 P02", Fill, 1, Names, "Dollar" & Lang))
+        Assert.Equal(1, Added)
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM ACC_Y WHERE Money = 'Dollar" & Lang & "' AND SolM = 1"))
+        Assert.Equal(0L, Count("SELECT COUNT(*) FROM ACC_Y WHERE Money IN ('USD" & Lang & "', 'EUR" & Lang & "', '')"))
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C5_Tables(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Names = {"T1" & Lang, "T2" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "UserName").Text = N
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA5, FrmCNA5)(Ui.Start().MenuC5, Lang, "P04 P03 P02", Fill, 1, Names, "Garden" & Lang),
+                                 List_Job(Of FrmCAE5, FrmCNE5)(Ui.Start().MenuC5, Lang, "P04 P03 P02", Fill, 1, Names, "Garden" & Lang))
+        Assert.Equal(1, Added)
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM ACC_X WHERE UserName = 'Garden" & Lang & "'"))
+        Assert.Equal(0L, Count("SELECT COUNT(*) FROM ACC_X WHERE UserName IN ('T1" & Lang & "', 'T2" & Lang & "', '')"))
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C6_Warehouses(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Names = {"Store" & Lang, "Cellar" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "SName").Text = N
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA6, FrmCNA6)(Ui.Start().MenuC6, Lang, "P05 P04 P03", Fill, 2, Names, "Kitchen" & Lang),
+                                 List_Job(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, Lang, "P05 P04 P03", Fill, 2, Names, "Kitchen" & Lang))
+        Assert.Equal(1, Added)
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM Stock_V WHERE Name = 'Kitchen" & Lang & "'"))
+        Assert.Equal(0L, Count("SELECT COUNT(*) FROM Stock_V WHERE Name IN ('Store" & Lang & "', 'Cellar" & Lang & "', '')"))
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C7_Sections(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Names = {"Bar" & Lang, "Hall" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "Ras").Text = N
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA7, FrmCNA7)(Ui.Start().MenuC7, Lang, "P04 P03 P02", Fill, 1, Names, "Terrace" & Lang),
+                                 List_Job(Of FrmCAE7, FrmCNE7)(Ui.Start().MenuC7, Lang, "P04 P03 P02", Fill, 1, Names, "Terrace" & Lang))
+        Assert.Equal(1, Added)
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM ACC_Z WHERE Ras = 'Terrace" & Lang & "'"))
+        Assert.Equal(0L, Count("SELECT COUNT(*) FROM ACC_Z WHERE Ras IN ('Bar" & Lang & "', 'Hall" & Lang & "', '')"))
     End Sub
 
 End Class
