@@ -33,8 +33,13 @@ Public Class ConstantsTests
         GetType(Ui).GetMethod("When").MakeGenericMethod(T).Invoke(Nothing, New Object() {Act})
     End Sub
 
-    Private Shared Function Cell(ByVal Book As String, ByVal Row As Integer, ByVal Col As Integer) As String
-        Return CStr(New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(Book).Worksheets(1).Cells(Row, Col).Value)
+    ''' <summary>The texts of column Col of the workbook's first sheet, from the first row to the first empty cell.</summary>
+    Private Shared Function Column(ByVal Book As String, ByVal Col As Integer) As List(Of String)
+        Dim Sheet = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(Book).Worksheets(1), Texts As New List(Of String)
+        Do While CStr(Sheet.Cells(Texts.Count + 1, Col).Value) <> ""
+            Texts.Add(CStr(Sheet.Cells(Texts.Count + 1, Col).Value))
+        Loop
+        Return Texts
     End Function
 
     ''' <summary>
@@ -82,15 +87,42 @@ Public Class ConstantsTests
         Return After - Before
     End Function
 
+    ''' <summary>
+    ''' Print (P06) and Excel export (P09) of a list: the printout reaches the print preview, and the
+    ''' export writes Book through Save As (Object Pasting) or, Basic, fills Excel's sheet on screen.
+    ''' </summary>
+    Private Shared Previews As Integer
+
+    Private Shared Function Print_Export(ByVal Lang As Byte, ByVal Book As String, ByVal Basic As Boolean) As Action(Of Object)
+        Dim Go As Action(Of Form) = Sub(X)
+                                        If Not Basic Then M(X, "rdoObjectPasting").Checked = True
+                                        M(X, "BtnOK").PerformClick()
+                                    End Sub
+        If Lang = 0 Then Ui.When(Of ExpExcelA)(Go) Else Ui.When(Of ExpExcelE)(Go)
+        Ui.When(Of PrintPreviewDialog)(Sub(P)
+                                           Previews += 1
+                                           P.Close()
+                                       End Sub)
+        If Not Basic Then IO.File.Delete(Book) : Save_As(Ui.Start().SaveFileDialog1, Book)
+        Return Sub(L)
+                   M(L, "P06").PerformClick()
+                   M(L, "P09").PerformClick()
+               End Sub
+    End Function
+
     <Theory, InlineData(1), InlineData(0)>
     Public Sub C3_Categories(ByVal Lang As Byte)
         FilesTests.Open_Company("admin", "secret")
         Dim Names = {"Drinks" & Lang, "Sweets" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "SName").Text = N
-        Dim Added = If(Lang = 0, List_Job(Of FrmCAA3, FrmCNA3)(Ui.Start().MenuC3, Lang, "P05 P04 P03", Fill, 2, Names, "Cold Drinks" & Lang),
-                                 List_Job(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, Lang, "P05 P04 P03", Fill, 2, Names, "Cold Drinks" & Lang))
+        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "C3.xlsx"), Export = Print_Export(Lang, Book, False)
+        Previews = 0
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA3, FrmCNA3)(Ui.Start().MenuC3, Lang, "P05 P04 P03", Fill, 2, Names, "Cold Drinks" & Lang, Export),
+                                 List_Job(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, Lang, "P05 P04 P03", Fill, 2, Names, "Cold Drinks" & Lang, Export))
         Assert.Equal(1, Added)
         Assert.Equal(1L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name = 'Cold Drinks" & Lang & "'"))
         Assert.Equal(0L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name IN ('Drinks" & Lang & "', 'Sweets" & Lang & "', '')"))
+        Assert.Contains("Cold Drinks" & Lang, Column(Book, 2))
+        Assert.Equal(1, Previews)
     End Sub
 
     <Theory, InlineData(1), InlineData(0)>
@@ -118,11 +150,13 @@ Public Class ConstantsTests
     <Theory, InlineData(1), InlineData(0)>
     Public Sub C6_Warehouses(ByVal Lang As Byte)
         FilesTests.Open_Company("admin", "secret")
+        Previews = 0
         Dim Names = {"Store" & Lang, "Cellar" & Lang}, Fill As Action(Of Object, String) = Sub(C, N) M(C, "SName").Text = N
-        Dim Added = If(Lang = 0, List_Job(Of FrmCAA6, FrmCNA6)(Ui.Start().MenuC6, Lang, "P05 P04 P03", Fill, 2, Names, "Kitchen" & Lang),
-                                 List_Job(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, Lang, "P05 P04 P03", Fill, 2, Names, "Kitchen" & Lang))
+        Dim Added = If(Lang = 0, List_Job(Of FrmCAA6, FrmCNA6)(Ui.Start().MenuC6, Lang, "P05 P04 P03", Fill, 2, Names, "Kitchen" & Lang, Print_Export(Lang, "", True)),
+                                 List_Job(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, Lang, "P05 P04 P03", Fill, 2, Names, "Kitchen" & Lang, Print_Export(Lang, "", True)))
         Assert.Equal(1, Added)
         Assert.Equal(1L, Count("SELECT COUNT(*) FROM Stock_V WHERE Name = 'Kitchen" & Lang & "'"))
+        Assert.Equal(1, Previews)
         Assert.Equal(0L, Count("SELECT COUNT(*) FROM Stock_V WHERE Name IN ('Store" & Lang & "', 'Cellar" & Lang & "', '')"))
     End Sub
 
