@@ -32,7 +32,7 @@ Partial Public Class FrmCNA2
 
     Dim NumRec As Long
     Dim PassW As String
-    Dim List_Id As ListBox
+    Dim List_Id As New ListBox
     Dim CheckList(), ChkEmpList() As Boolean
 
 

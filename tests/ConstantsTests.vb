@@ -110,6 +110,65 @@ Public Class ConstantsTests
                End Sub
     End Function
 
+    ''' <summary>
+    ''' Users Manager in language Lang (TU its form): Act runs on the screen, which then closes.
+    ''' </summary>
+    Private Shared Sub Users(Of TU As Form)(ByVal Lang As Byte, ByVal Act As Action(Of Object))
+        Ui.When(Of TU)(Sub(F)
+                           Act(F)
+                           F.Close()
+                       End Sub)
+        xLang = Lang
+        Try
+            Ui.Click(Ui.Start().MenuC2)
+        Finally
+            xLang = 1
+        End Try
+    End Sub
+
+    <Theory, InlineData(1)> ' FrmCNA2 (Arabic) has no designer yet: its controls are never made
+    Public Sub C2_Users_Add_Login_Restricted_Delete(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Name = "cashier" & Lang
+        Dim Add As Action(Of Object) = Sub(F)
+                                           M(F, "CmdNew").PerformClick()
+                                           M(F, "UserName").Text = Name
+                                           M(F, "NewPass").Text = "pw"
+                                           M(F, "Check0").Checked = False
+                                           M(F, "List1").SelectedIndex = 15 ' Currencies List: view, edit, add, delete
+                                           M(F, "Check3").Checked = False
+                                           M(F, "Check4").Checked = False
+                                           M(F, "CmdSave").PerformClick()
+                                       End Sub
+        If Lang = 0 Then Users(Of FrmCNA2)(Lang, Add) Else Users(Of FrmCNE2)(Lang, Add)
+        Dim Number = Count("SELECT Number FROM Users WHERE UserName = '" & Name & "' AND PassWord = 'pw'")
+        Assert.Equal(0L, Count("SELECT U141 + 2 * U142 + 4 * (1 - U140) + 8 * Code FROM Users WHERE Number = " & Number))
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM Constants WHERE Number = " & Number))
+
+        FilesTests.Open_Company(Name, "pw")
+        Dim Buttons As String = ""
+        Try
+            Assert.Equal(Name, Users_UserName)
+            Assert.False(Users_CheckL(141))
+            Ui.When(Of FrmCAE4)(Sub(L)
+                                    Buttons = L.P04.Enabled & " " & L.P03.Enabled & " " & L.P02.Enabled
+                                    L.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuC4)
+        Finally
+            FilesTests.Open_Company("admin", "secret")
+        End Try
+        Assert.Equal("False True False", Buttons) ' no add, edit, no delete
+        Assert.Equal("admin", Users_UserName)
+
+        Dim Del As Action(Of Object) = Sub(F)
+                                           M(F, "Users_List").SelectedItem = Name
+                                           M(F, "CmdDel").PerformClick()
+                                       End Sub
+        If Lang = 0 Then Users(Of FrmCNA2)(Lang, Del) Else Users(Of FrmCNE2)(Lang, Del)
+        Assert.Equal(0L, Count("SELECT COUNT(*) FROM Users WHERE Number = " & Number) + Count("SELECT COUNT(*) FROM Constants WHERE Number = " & Number))
+    End Sub
+
     <Theory, InlineData(1), InlineData(0)>
     Public Sub C3_Categories(ByVal Lang As Byte)
         FilesTests.Open_Company("admin", "secret")
