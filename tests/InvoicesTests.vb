@@ -1,0 +1,122 @@
+Imports System.Reflection
+
+''' <summary>
+''' Invoices menu: product invoices (I11 to I14) entered, saved, edited, deleted and printed through
+''' FrmSAE1/FrmSNE1 and their Arabic twins, with the stock and the accounts they post to.
+''' </summary>
+Public Class InvoicesTests
+
+    Private Shared Sub Login()
+        FilesTests.Open_Company("admin", "secret")
+        ' The screens size themselves to the main window, which a user has maximized.
+        Ui.Start().Size = New Drawing.Size(1280, 1000)
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '1', 'Drinks', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Drinks')")
+        If CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_A WHERE Code IN ('501', '602')")) < 2 Then
+            ' The products, made through the product card as a user makes them.
+            For Each P In {({"501", "Tea", "5"}), ({"602", "Juice", "7"})}
+                Ui.When(Of FrmBNE1)(Sub(F)
+                                        F.SCode.Text = P(0)
+                                        F.NameA.Text = P(1)
+                                        F.SGroup.Text = "Drinks"
+                                        F.Type2.Text = "Box"
+                                        F.NumType.Text = "10"
+                                        F.Sale01.Text = P(2)
+                                        F.CmdSave.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmBAE1)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.Click(Ui.Start().MenuB1)
+            Next
+        End If
+    End Sub
+
+    ''' <summary>Runs a handler of the form as the key or click it handles would.</summary>
+    Private Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
+        F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
+    End Sub
+
+    ''' <summary>F2 on a cell of the items grid, the value typed into the editor that opens, Enter.</summary>
+    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String)
+        Dim DG = CType(F.Controls.Find("DG1", True)(0), DataGridView)
+        DG.CurrentCell = DG.Item(Col, Row)
+        Raise(F, "DG1_KeyDown", DG, New KeyEventArgs(Keys.F2))
+        Dim T = F.Controls.Find("Text1", True)(0)
+        If Not T.Visible Then T = F.Controls.Find("ACombo1", True)(0)
+        T.Text = Value
+        Raise(F, T.Name & "_KeyDown", T, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    Private Shared Function Sql(ByVal Text As String) As String
+        Return CStr(FilesTests.Scalar(Text))
+    End Function
+
+    <Fact>
+    Public Sub I12_Purchase_Invoice_Save_Edit_Delete()
+        Login()
+        Ui.Messages.Clear()
+        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F"))
+        Dim Listed As Integer
+        ' A new invoice: two products typed into the grid, saved.
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                Listed = F.DG.RowCount
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                F.NoInv.Text = "Purchases"
+                                F.SCode.Text = "101"
+                                Type(F, 2, 0, "501")
+                                Type(F, 8, 0, "4")
+                                Type(F, 12, 0, "3")
+                                Type(F, 2, 1, "602")
+                                Type(F, 8, 1, "2")
+                                Type(F, 12, 1, "6")
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI12)
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        Assert.Equal(Before + 1, CLng(Sql("SELECT COUNT(*) FROM Stock_F")))
+        Assert.Equal(Listed, Before + 1)
+        Assert.Equal("Purchases 24 24", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, SolNet + 0) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("501:4x3=12 602:2x6=12", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Qty + 0, 'x', UPrice + 0, '=', Total + 0) ORDER BY Num SEPARATOR ' ') FROM Stock_G WHERE Number = " & Inv))
+        ' The journal: purchases debited, the cash box credited, in balance.
+        Dim Jv = Sql("SELECT NumRec FROM Stock_F WHERE Number = " & Inv)
+        Assert.Equal("24 24", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = " & Jv))
+        Assert.Equal("101:0-24 402:24-0", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE Number = " & Jv & " And (Maden <> 0 Or Daen <> 0)"))
+        ' Not confirmed: the quantities go to the unposted counters of the product and its warehouse.
+        Assert.Equal("4 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
+        Assert.Equal("4 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('501', '602')"))
+
+        ' Edit from the list: the first line's quantity becomes 5.
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.DG.CurrentCell = F.DG.Rows(F.DG.RowCount - 1).Cells(1)
+                                F.P04.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Type(F, 8, 0, "5")
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI12)
+        Assert.Equal("27", Sql("SELECT SolNet + 0 FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("5 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
+        Assert.Equal("27 27", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = " & Jv))
+
+        ' Delete from the list: invoice, lines and journal go, the stock comes back.
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.DG.ClearSelection()
+                                F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI12)
+        Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', (SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM Stock_G WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM ACC_D WHERE Number = " & Jv & "))"))
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+End Class
