@@ -92,18 +92,21 @@ Public Class EmployeesTests
         Assert.Contains("You may not save, without the employee name", Ui.Messages)
     End Sub
 
+    Private Shared Ali As Double
+
     ''' <summary>
-    ''' E4: the wages sheet of this month, filled from the hours. Ali (3000 a month, 8 hours a day):
-    ''' rate 3000 / (working days x 8), hours 9 plus 8 for each Friday, extra 30 minutes at the rate.
-    ''' Omar (20 an hour): 9 hours and 30 minutes extra, no week-end hours of his own.
+    ''' E4, once a run: the wages sheet of this month, filled from the hours and saved with the
+    ''' company's "ask before posting" option on (answered Yes), so the employees' balances move.
+    ''' Ali (3000 a month, 8 hours a day): rate 3000 / (working days x 8), hours 9 plus 8 for each
+    ''' Friday, extra 30 minutes at the rate. Omar (20 an hour): 9 hours and 30 minutes extra.
     ''' </summary>
-    <Fact>
-    Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
+    Private Shared Sub Credit()
         Staff()
+        If Ali <> 0 Then Return
         Dim M As New Date(Date.Today.Year, Date.Today.Month, 1)
         Dim Fridays = Enumerable.Range(0, Date.DaysInMonth(M.Year, M.Month)).Count(Function(D) M.AddDays(D).DayOfWeek = DayOfWeek.Friday)
         Dim Rate = Math.Round(3000 / ((Date.DaysInMonth(M.Year, M.Month) - Fridays) * 8), 2)
-        Dim Ali = Math.Round(Rate * (9 + 8 * Fridays) + Math.Round(0.5 * Rate, 2), 2)
+        Ali = Math.Round(Rate * (9 + 8 * Fridays) + Math.Round(0.5 * Rate, 2), 2)
         Ui.When(Of FrmEAE4)(Sub(L)
                                 L.SMonth.Text = CStr(M.Month)
                                 L.P05.PerformClick() : L.Close()
@@ -113,11 +116,95 @@ Public Class EmployeesTests
                                 C.CmdSave.PerformClick() : C.Close()
                             End Sub)
         Ui.When(Of OptionsE)(Sub(O) O.BtnOK.PerformClick())
-        Ui.Click(Ui.Start().MenuE4)
+        MdlConnection.Users_Check(37) = True
+        Try
+            Ui.Click(Ui.Start().MenuE4)
+        Finally
+            MdlConnection.Users_Check(37) = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
+        Credit()
         Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Wages > 0"))
         Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Wages > 0"))
         Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages'"))
         Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203'"))
+    End Sub
+
+    ''' <summary>
+    ''' Posting rule: a sheet confirmed at the question is posted and credits each employee with his
+    ''' wages; E5 then pays them from the cash box (after refusing a save with no cash account): the
+    ''' payment equals the wages credited and brings both balances back to 0.
+    ''' </summary>
+    <Fact>
+    Public Sub E4_E5_Confirmed_Wages_Credit_Employees_And_Payment_Settles_Them()
+        Credit()
+        Assert.Contains("Do you want to confirm table ?", Ui.Messages)
+        Assert.Equal(1.0, N("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Credit Wages' AND Send = 1"))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_B WHERE Code IN ('1', '2')"))
+        Pay()
+        Assert.Contains("You cannot save, without the cash account", Ui.Messages)
+        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Pay Wages' AND Send = 1"))
+        Assert.Equal(Ali + 190, N("SELECT SPaid FROM Emp_B WHERE SSum = " & (Ali + 190)))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Maden) FROM ACC_B WHERE Code IN ('1', '2')"))
+        Assert.Equal(0.0, N("SELECT SUM(ABS(Rased)) FROM ACC_B WHERE Code IN ('1', '2')"))
+    End Sub
+
+    Private Shared Paid As Boolean
+
+    ''' <summary>E5, once a run: the credited sheet is paid in full from the cash box, confirmed at the question.</summary>
+    Private Shared Sub Pay()
+        Credit()
+        If Paid Then Return
+        Paid = True
+        Ui.When(Of FrmEAE5)(Sub(L)
+                                L.P04.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE5)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.Code3.Text = "101"
+                                For R = 0 To 1
+                                    AccountsTests.Type_Cell(C, C.DG, C.Text1, 7, R, CStr(C.DG.Item(5, R).Value))
+                                Next
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        MdlConnection.Users_Check(37) = True
+        Try
+            Ui.Click(Ui.Start().MenuE5)
+        Finally
+            MdlConnection.Users_Check(37) = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' E2: Ali's account, picked from the search list (F4), shows the posted wages credit and their
+    ''' payment, with totals and a balance of 0.
+    ''' </summary>
+    <Fact>
+    Public Sub E2_Individual_Account_Lists_Wages_And_Payment()
+        Pay()
+        Dim Rows = 0, Totals = ""
+        Ui.When(Of FrmEAE2)(Sub(F)
+                                AccountsTests.Raise(F, "SCode_KeyDown", F.SCode, New KeyEventArgs(Keys.F4))
+                                F.CmdOk.PerformClick() : F.Close()
+                            End Sub)
+        Ui.When(Of FrmELE1)(Sub(L)
+                                For Each R As DataGridViewRow In L.DG.Rows
+                                    If CStr(R.Cells(1).Value) = "1" Then L.DG.CurrentCell = R.Cells(1)
+                                Next
+                                L.P03.PerformClick()
+                            End Sub)
+        Ui.When(Of FrmENE2)(Sub(S)
+                                Rows = S.DG.RowCount
+                                Totals = S.Maden.Text & " " & S.Daen.Text & " " & S.Rased.Text
+                                S.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE2)
+        Assert.Equal(2, Rows)
+        Dim A = Format(Ali, "0.00")
+        Assert.Equal("Debits Total : " & A & " Credits Total : " & A & " Balance : 0.00 ", Totals)
     End Sub
 
     ''' <summary>E6: an advance to Omar from the cash box is posted as a balanced voucher; a card with no employee is refused.</summary>
