@@ -127,10 +127,11 @@ Public Class EmployeesTests
     <Fact>
     Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
         Credit()
-        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Wages > 0"))
-        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Wages > 0"))
-        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages'"))
-        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203'"))
+        Dim Sheet = N("SELECT Number FROM Emp_B WHERE SMonth = " & Date.Today.Month)
+        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Number = " & Sheet))
+        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Number = " & Sheet))
+        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages' AND Send = 1"))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203' AND Number = (SELECT Number FROM ACC_D WHERE NoInvE = 'Credit Wages' AND Send = 1)"))
     End Sub
 
     ''' <summary>
@@ -160,6 +161,9 @@ Public Class EmployeesTests
         If Paid Then Return
         Paid = True
         Ui.When(Of FrmEAE5)(Sub(L)
+                                For Each R As DataGridViewRow In L.DG.Rows
+                                    If CInt(R.Cells(2).Value) = Date.Today.Month Then L.DG.CurrentCell = R.Cells(1)
+                                Next
                                 L.P04.PerformClick() : L.Close()
                             End Sub)
         Ui.When(Of FrmENE5)(Sub(C)
@@ -205,6 +209,100 @@ Public Class EmployeesTests
         Assert.Equal(2, Rows)
         Dim A = Format(Ali, "0.00")
         Assert.Equal("Debits Total : " & A & " Credits Total : " & A & " Balance : 0.00 ", Totals)
+    End Sub
+
+    ''' <summary>
+    ''' E3 import, as the company's settings ask (Users_Text07 "Excel File", the columns set in the
+    ''' options): a workbook of code, date, in and out is read through the Excel stand-in and each row
+    ''' becomes a day's hours, Ali's 08:00-17:00 on a working day of his 480-minute shift giving 30 minutes extra.
+    ''' The day lies in another month than this one, so the wages sheet of E4 does not see it.
+    ''' </summary>
+    <Fact>
+    Public Sub E3_Excel_Import_Saves_The_Hours()
+        Staff()
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 3)
+        If D.DayOfWeek = DayOfWeek.Friday Then D = D.AddDays(-1)
+        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "hours.xlsx")
+        Dim W = New Microsoft.Office.Interop.Excel.Application().Workbooks.Add()
+        Dim Cells = {"Code", "Date", "In", "Out", "1", Format(D, "dd/MM/yyyy"), "08:00", "17:00", "2", Format(D, "dd/MM/yyyy"), "09:00", "12:00"}
+        For I = 0 To Cells.Length - 1
+            W.Worksheets(1).Cells(I \ 4 + 1, I Mod 4 + 1).Value = Cells(I)
+        Next
+        W.SaveAs(Book)
+        Dim Old = {Users_Text08, Users_Text10, Users_Text12, Users_Text14}
+        Users_Text08 = "1" : Users_Text10 = "2" : Users_Text12 = "3" : Users_Text14 = "4"
+        Ui.When(Of FrmEAE3)(Sub(L)
+                                L.P11.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmExcelE)(Sub(X)
+                                  ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Book)
+                                  X.CmdBrowse.PerformClick()
+                                  X.CmdOk.PerformClick()
+                              End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuE3)
+        Finally
+            Users_Text08 = Old(0) : Users_Text10 = Old(1) : Users_Text12 = Old(2) : Users_Text14 = Old(3)
+        End Try
+        Dim Day = " AND Date = '" & Format(D, "yyyy-MM-dd") & "'"
+        Assert.Equal(540.0, N("SELECT Times FROM Emp_A WHERE CCode = '1'" & Day))
+        Assert.Equal(30.0, N("SELECT Times1 FROM Emp_A WHERE CCode = '1'" & Day))
+        Assert.Equal(180.0, N("SELECT Times FROM Emp_A WHERE CCode = '2'" & Day))
+    End Sub
+
+    ''' <summary>
+    ''' The Arabic screens: E1 saves a third employee (after refusing an empty card), E3 imports a
+    ''' clock file of two punches through FrmEIA3 (settings other than "Excel File": fixed-width text,
+    ''' code, date and time at the set positions), E4 saves a sheet for another month (unposted).
+    ''' </summary>
+    <Fact>
+    Public Sub Arabic_E1_E3_E4_Save()
+        Staff()
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 5)
+        Dim Clock = IO.Path.Combine(IO.Path.GetTempPath(), "clock.txt")
+        IO.File.WriteAllLines(Clock, {"Code Date      Time", "    3" & Format(D, "dd/MM/yyyy") & "10:00", "    3" & Format(D, "dd/MM/yyyy") & "14:30"})
+        Dim Old = {Users_Text07, Users_Text08, Users_Text09, Users_Text10, Users_Text11, Users_Text12, Users_Text13}
+        Users_Text07 = "" : Users_Text08 = "1" : Users_Text09 = "5" : Users_Text10 = "6" : Users_Text11 = "10" : Users_Text12 = "16" : Users_Text13 = "5"
+        Dim M = If(Date.Today.Month = 1, 2, Date.Today.Month - 1)
+        MdlConnection.xLang = 0
+        Try
+            Ui.When(Of FrmEAA1)(Sub(L)
+                                    L.P05.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmENA1)(Sub(C)
+                                    C.CmdSave.PerformClick()
+                                    C.SCode.Text = "3" : C.SName.Text = "Sami" : C.E_Salary.Text = "10" : C.Option1.Checked = True
+                                    C.CmdSave.PerformClick() : C.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE1)
+            Ui.When(Of FrmEAA3)(Sub(L)
+                                    L.P11.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmEIA3)(Sub(X)
+                                    X.FDate.Value = D : X.TDate.Value = D
+                                    ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Clock)
+                                    X.CmdEdit.PerformClick()
+                                    X.CmdOk.PerformClick()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE3)
+            Ui.When(Of FrmEAA4)(Sub(L)
+                                    L.SMonth.Text = CStr(M)
+                                    L.P05.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmENA4)(Sub(C)
+                                    C.CmdFields.PerformClick()
+                                    C.CmdSave.PerformClick() : C.Close()
+                                End Sub)
+            Ui.When(Of OptionsA)(Sub(O) O.BtnOK.PerformClick())
+            Ui.Click(Ui.Start().MenuE4)
+        Finally
+            MdlConnection.xLang = 1
+            Users_Text07 = Old(0) : Users_Text08 = Old(1) : Users_Text09 = Old(2) : Users_Text10 = Old(3) : Users_Text11 = Old(4) : Users_Text12 = Old(5) : Users_Text13 = Old(6)
+        End Try
+        Assert.Contains("أدخل إسم الموظف أولاً", Ui.Messages)
+        Assert.Equal("Sami", FilesTests.Scalar("SELECT Name FROM ACC_B WHERE Code = '3'"))
+        Assert.Equal(270.0, N("SELECT Times FROM Emp_A WHERE CCode = '3' AND Date = '" & Format(D, "yyyy-MM-dd") & "'"))
+        Assert.Equal(3.0, N("SELECT SQty FROM Emp_B WHERE SMonth = " & M))
     End Sub
 
     ''' <summary>E6: an advance to Omar from the cash box is posted as a balanced voucher; a card with no employee is refused.</summary>
