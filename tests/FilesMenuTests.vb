@@ -293,6 +293,52 @@ Public Class FilesMenuTests
     End Sub
 
     ''' <summary>Rows of a table in a copy file (an SQLite file, as the Jet stand-in writes it).</summary>
+    ''' <summary>
+    ''' The Arabic screens of Database Export (the accounts to an Access file), Database Import (the
+    ''' rows of that file's date range back in, an account deleted since returning) and the reminders.
+    ''' </summary>
+    <Fact>
+    Public Sub Arabic_Export_Import_And_Reminders()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Dim Mdb = IO.Path.Combine(Dir, "exportA.MDB"), Rows As Integer = -1
+        Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
+        Exec("DELETE FROM Panel")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', CURDATE() + INTERVAL 2 DAY)")
+        xLang = 0
+        Try
+            Ui.When(Of FrmExpA1)(Sub(F)
+                                     F.CheckBox1.Checked = True
+                                     FileAnswer(Main.SaveFileDialog1, Mdb)
+                                     F.CmdSave.PerformClick()
+                                 End Sub)
+            Ui.Click(Main.MenuF9)
+            Assert.Equal(Accounts, SQLiteCount(Mdb, "ACC_A"))
+            Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
+            Ui.When(Of FrmImpA2)(Sub(F)
+                                     F.RadioButton2.Checked = True
+                                     F.FDate.Value = Today.AddYears(-1)
+                                     F.TDate.Value = Today.AddDays(1)
+                                     FileAnswer(Main.OpenFileDialog1, Mdb, 1)
+                                     F.CmdEdit.PerformClick()
+                                     F.CmdOk.PerformClick()
+                                     F.CmdCancel.PerformClick()
+                                 End Sub)
+            Ui.Click(Main.MenuF7)
+            Ui.When(Of FrmPanelA)(Sub(F)
+                                      Rows = F.DG.RowCount
+                                      F.CmdExit.PerformClick()
+                                  End Sub)
+            GetType(FrmMain).GetMethod("Panel1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.Label1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(Accounts, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")))
+        Assert.True(Rows >= 1)
+        Exec("DELETE FROM Panel")
+        FilesTests.Open_Company("admin", "secret")
+    End Sub
+
     Private Shared Function SQLiteCount(ByVal File As String, ByVal Table As String) As Long
         Dim P As New Process With {.StartInfo = New ProcessStartInfo("sqlite3", """" & File & """ ""SELECT COUNT(*) FROM [" & Table & "]""") With {.RedirectStandardOutput = True, .UseShellExecute = False}}
         P.Start()
