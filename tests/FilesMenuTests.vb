@@ -303,6 +303,7 @@ Public Class FilesMenuTests
         Dim Main = Ui.Start()
         Dim Mdb = IO.Path.Combine(Dir, "exportA.MDB"), Rows As Integer = -1
         Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
+        Exec("UPDATE ACC_A SET Tools = 0")
         Exec("DELETE FROM Panel")
         Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', CURDATE() + INTERVAL 2 DAY)")
         xLang = 0
