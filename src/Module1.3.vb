@@ -166,12 +166,14 @@ Partial Module Module1
         End If
         STable = ""
         For Each Row As DataRow In DT.Rows
-            Field_List.Items.Add(Row("Field_Name").ToString)
+            ' An entry such as "Sum(SFQty) AS SFQty" is selected whole and known by its name after AS.
+            Dim P As Integer = InStrRev(Row("Field_Name").ToString, " AS ")
+            Field_List.Items.Add(If(P > 0, Mid(Row("Field_Name").ToString, P + 4), Row("Field_Name").ToString))
             Caption1_List.Items.Add(Row("Field_Caption1").ToString)
             Caption2_List.Items.Add(Row("Field_Caption2").ToString)
             Width_List.Items.Add(Row("Field_Width").ToString)
             If STable <> "" Then STable = STable & ", "
-            If DatabaseType = 2 Then
+            If DatabaseType = 2 Or P > 0 Then
                 STable = STable & Row("Field_Name").ToString
             Else
                 STable = STable & "[" & Replace(Row("Field_Name").ToString, ".", "].[") & "]"

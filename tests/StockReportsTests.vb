@@ -12,6 +12,7 @@ Public Class StockReportsTests
     Private Shared Sub Opening_Stock()
         FilesTests.Open_Company("admin", "secret")
         If Entered Then Return
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('1', 'Drinks', '', 'admin', NOW())")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NoPec, NoPecE, SGroup, Type1, Type2, NumType, Money, Sale01, Sale11) SELECT '301', 'Cola', 'مخزنية', 'Stock', 'Drinks', 'Piece', 'Box', 10, 'SYP', 5, 50 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '301')")
         Ui.When(Of FrmBNE3)(Sub(F)
                                 Dim Lines = {New Object() {"Warehouse", "Drinks", "301", "Cola", "", "", "", "", "10", "Piece", "3", "30"},
@@ -102,6 +103,72 @@ Public Class StockReportsTests
         Next
         For I = 3 To 5
             Assert.StartsWith("Opening Cost : 80 ; Input Cost : 0 ;", T(I))
+        Next
+    End Sub
+
+    ''' <summary>The statement grid's visible headers, its rows and its status line.</summary>
+    Private Shared Function Statement(ByVal DG As DataGridView, ByVal Totals As StatusStrip) As String
+        Dim Heads = DG.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).Select(Function(C) C.HeaderText)
+        Return String.Join(",", Heads) & "|" & DG.RowCount & "|" & Texts(Totals)
+    End Function
+
+    <Fact>
+    Public Sub B44_To_B46_Statements_List_The_Movements_And_Reach_The_Report()
+        Opening_Stock()
+        Dim T(2) As String, Rows As Integer = -1
+        Ui.When(Of FrmBAE44)(Sub(F)
+                                 F.BCode.Text = "301"
+                                 F.Check09.Checked = True
+                                 F.FDate.Value = Today.AddYears(-1)
+                                 F.CmdOk.PerformClick()
+                                 F.Close()
+                             End Sub)
+        Ui.When(Of FrmBNE44)(Sub(F)
+                                 Try
+                                     T(0) = Statement(F.DG, F.SubTotal)
+                                     F.P12.PerformClick()
+                                 Finally
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+        Ui.Click(Ui.Start().MenuB44)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(P) P.Text = "FrmIN24")
+            Rows = DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count
+        Finally
+            Report.Close()
+        End Try
+        Ui.When(Of FrmBAE45)(Sub(F)
+                                 F.SGroup.Text = "Drinks"
+                                 F.Check09.Checked = True
+                                 F.FDate.Value = Today.AddYears(-1)
+                                 F.CmdOk.PerformClick()
+                                 F.Close()
+                             End Sub)
+        Ui.When(Of FrmBNE45)(Sub(F)
+                                 T(1) = Statement(F.DG, F.SubTotal)
+                                 F.Close()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB45)
+        Ui.When(Of FrmBAE46)(Sub(F)
+                                 F.SStock.Text = "Warehouse"
+                                 F.Check09.Checked = True
+                                 F.FDate.Value = Today.AddYears(-1)
+                                 F.CmdOk.PerformClick()
+                                 F.Close()
+                             End Sub)
+        Ui.When(Of FrmBNE46)(Sub(F)
+                                 T(2) = Statement(F.DG, F.SubTotal)
+                                 F.Close()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB46)
+        ' One product: a line per unit with its running balance; a category or a warehouse: a line per document.
+        Assert.Equal("Date,Document,Document No,Account Code,Account,Unit,Qty In,Qty Out,Unit Price,Total,Balance 1|2|Total In : 2/10 ; Input Value : 80.00 ;", T(0).Substring(0, T(0).IndexOf(" Total Out")))
+        Assert.Equal(2, Rows)
+        For I = 1 To 2
+            Assert.StartsWith("Date,Document,Document No,Account Code,Account,Qty In,Qty Out,Total,Note|1|Total In : 12 ; Input Value : 80.00 ;", T(I))
         Next
     End Sub
 

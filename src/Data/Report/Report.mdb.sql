@@ -18,6 +18,12 @@ INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (12, 'كشف حساب
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (112, 'Customer Statement', 'Rep112.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (13, 'كشف حساب زبون مع الفواتير', 'Rep13.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (113, 'Customer Statement With Invoices', 'Rep113.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (66, 'حركة مادة محددة', 'Rep66.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (166, 'Product Statement', 'Rep166.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (67, 'حركة مجموعة محددة', 'Rep67.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (167, 'Category Statement', 'Rep167.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (68, 'حركة مستودع محدد', 'Rep68.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (168, 'Warehouse Statement', 'Rep168.rpt');
 -- Database Repair (FrmMain.MenuF4) empties the same holding tables here, and FrmANE2/FrmBNE44 fill
 -- FrmAN2/FrmIN24 here (INSERT INTO ... IN Report.mdb): Report.mdb holds the tables of Temp.mdb too.
 .read Data/Temp/Temp.mdb.sql
