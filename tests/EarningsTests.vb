@@ -1,0 +1,81 @@
+''' <summary>
+''' Warehouses menu: earnings (B5), various (B6) and sales (B7) reports, read from FrmMain's menu
+''' after one sale entered through the point of sale: 2 Pizza at 12 and 1 Salad at 5.
+''' </summary>
+Public Class EarningsTests
+
+    Private Shared Sold As Boolean
+
+    Private Shared Sub Sale()
+        FilesTests.Open_Company("admin", "secret")
+        If Sold Then Return
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('9', 'Meals', '', 'admin', NOW())")
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) VALUES ('P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1), ('P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1)")
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 1
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE2)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG1, F.Text1, 2, 0, "P1")
+                                    PosTests.Type(F.DG1, F.Text1, 8, 0, "2")
+                                    PosTests.Type(F.DG1, F.Text1, 2, 1, "P2")
+                                    F.SCode.Text = "101"
+                                    F.PCash.Text = "29"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI2)
+        Sold = True
+    End Sub
+
+    ''' <summary>Opens a report from the menu, refreshes it and gives its visible headers, rows and status line.</summary>
+    Private Shared Function Report(Of T As Form)(ByVal Item As ToolStripMenuItem) As String
+        Dim Result As String = ""
+        Ui.When(Of T)(Sub(F)
+                          Try
+                              Dim Refresh = F.Controls.OfType(Of ToolStrip)().SelectMany(Function(B) B.Items.Cast(Of ToolStripItem)()).FirstOrDefault(Function(I) I.Name = "P07")
+                              If Refresh IsNot Nothing Then Refresh.PerformClick()
+                              Dim DG = CType(F.Controls.Find("DG", True)(0), DataGridView)
+                              Dim Heads = DG.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).Select(Function(C) C.HeaderText)
+                              Dim S = CType(F.Controls.Find("SubTotal", True)(0), StatusStrip)
+                              Result = String.Join(",", Heads) & "|" & DG.RowCount & "|" & String.Join(" ; ", S.Items.Cast(Of ToolStripItem).Select(Function(X) X.Text))
+                          Catch E As Exception
+                              Result = E.ToString()
+                          Finally
+                              F.Close()
+                          End Try
+                      End Sub)
+        Ui.Click(Item)
+        Return Result
+    End Function
+
+    <Fact>
+    Public Sub B51_To_B55_Earnings_Follow_The_Sale()
+        Sale()
+        Dim M = Ui.Start()
+        Assert.Equal("Code,Name,Foreign Name,Category,Unit,Qty Out,Qty Now,Purchase Price,Sale Price,Profit|2|Products Total : 2 ; Profit Total : 0", Report(Of FrmBAE51)(M.MenuB51))
+        Assert.Equal("Code,Name,Purchases,Sales,Profit|1|Purchases Total : 0 ; Sales Total : 29 ; Profits Total : 0", Report(Of FrmBAE52)(M.MenuB52))
+        ' The sale has no customer: the customers list is empty.
+        Assert.StartsWith("Customer Code,Customer,Purchases,Sales,Profit|0|", Report(Of FrmBAE53)(M.MenuB53))
+        Assert.Equal("Date,Document,Document No,Code,Name,Customer Code,Customer,Currency,Net,Profit|1|Invoices Total : 1 ; Total Amount : 29 ; Profits Total : 0", Report(Of FrmBAE54)(M.MenuB54))
+        Assert.StartsWith("Date,Document,Document No,Code,Name,Customer Code,Customer,Currency,Net,VAT|", Report(Of FrmBAE55)(M.MenuB55))
+    End Sub
+
+    <Fact>
+    Public Sub B61_To_B75_Movement_And_Sales_Reports_Follow_The_Sale()
+        Sale()
+        Dim M = Ui.Start()
+        ' Both products moved: none is rigid; both are among the most moved.
+        Assert.StartsWith("Warehouse,Category,Product Code,Product Name,Unit,Qty In,Qty Out,Qty Now,", Report(Of FrmBAE61)(M.MenuB61))
+        Assert.Contains("|0|", Report(Of FrmBAE61)(M.MenuB61))
+        Assert.Contains("|2|Opening Cost : 0 ; Input Cost : 0 ; Output Cost : 29 ; Output Value : 29 ;", Report(Of FrmBAE62)(M.MenuB62))
+        Assert.Equal("Category,Product Name,Type,Qty,Total Amount,Invoice Type|2|Cash : 29 ; Credit Card : 0 ; Credit : 0 ; Discount : 0 ; VAT : 0 ; Extra : 0 ; Grand Total : 29", Report(Of FrmBAE71)(M.MenuB71))
+        Assert.Equal("Category,Qty,Total Amount,Invoice Type|1|Cash : 29 ; Credit Card : 0 ; Credit : 0 ; Discount : 0 ; VAT : 0 ; Extra : 0 ; Grand Total : 29", Report(Of FrmBAE72)(M.MenuB72))
+        Assert.Equal("Day,Month,Year,Eat In Sale,Takeaway Sale,Delivery Sale,Total Sales,Invoices Qty|1|Eat In : 29 ; Takeaway : 0 ; Delivery : 0 ; Total Sales : 29", Report(Of FrmBAE75)(M.MenuB75))
+    End Sub
+
+End Class
