@@ -92,4 +92,27 @@ Public Class StockTests
         Assert.Equal("23 0 85 85 0", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', SUM(QtyIn), SUM(QtyOut), SUM(SFQty), SUM(SumIn3), SUM(SumIn1)) FROM Stock_F_G WHERE G_Code = '201'")))
     End Sub
 
+    <Fact>
+    Public Sub B3_Second_Save_Keeps_The_First_Lines()
+        Login()
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money) VALUES ('211', 'Water', 'Drinks', 'Piece', 'Box', 10, 'SYP'), ('212', 'Soda', 'Drinks', 'Piece', 'Box', 10, 'SYP')")
+        Dim Before = CDbl(FilesTests.Scalar("SELECT IFNULL(SUM(Total), 0) FROM Stock_F WHERE CodeInv = 5"))
+        For Each Code In {"211", "212"}
+            Ui.When(Of FrmBNE3)(Sub(F)
+                                    Dim First = Enumerable.Range(0, F.DG1.RowCount).First(Function(R) CStr(F.DG1.Item(2, R).Value) = "")
+                                    Dim Line = New Object() {"Warehouse", "Drinks", Code, "", "", "", "", "", "2", "Piece", "3", "6"}
+                                    For C = 0 To 11
+                                        F.DG1.Item(C, First).Value = Line(C)
+                                    Next
+                                    F.CmdSave.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuB3)
+        Next
+        ' One opening document holds both lines and their total; the first product's stock is not lost.
+        Assert.Equal("1 " & (Before + 12), CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', COUNT(*), SUM(Total) + 0) FROM Stock_F WHERE CodeInv = 5")))
+        Assert.Equal("211 212", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(Code ORDER BY Code SEPARATOR ' ') FROM Stock_G WHERE Code IN ('211', '212')")))
+        Assert.Equal("2 2", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(UFNum1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('211', '212')")))
+    End Sub
+
 End Class
