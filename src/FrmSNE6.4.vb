@@ -19,7 +19,7 @@ Partial Public Class FrmSNE6
         Dim DG2 As DataGridView
 
         '--------------------------------------------------------------------------------------------
-        If NoInv.Text = "Quote" Or NoInv.Text = "Purchases Order" Then
+        If NoInv.Text = "Quote" Or NoInv.Text = "Purchase Order" Then
             ' Quotes and purchase orders get no journal lines: the grid is emptied and 50 blank
             ' rows are added.
             DG2 = Me.DG2

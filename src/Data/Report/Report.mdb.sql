@@ -18,6 +18,12 @@ INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (12, 'كشف حساب
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (112, 'Customer Statement', 'Rep112.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (13, 'كشف حساب زبون مع الفواتير', 'Rep13.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (113, 'Customer Statement With Invoices', 'Rep113.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (59, 'الفواتير الموجزة', 'Rep59.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (159, 'Summary Invoices', 'Rep159.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (60, 'فاتورة موجزة', 'Rep60.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (160, 'Summary Invoice', 'Rep160.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (74, 'الفواتير المسددة', 'Rep74.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (174, 'Paid Invoices List', 'Rep174.rpt');
 -- Database Repair (FrmMain.MenuF4) empties the same holding tables here, and FrmANE2/FrmBNE44 fill
 -- FrmAN2/FrmIN24 here (INSERT INTO ... IN Report.mdb): Report.mdb holds the tables of Temp.mdb too.
 .read Data/Temp/Temp.mdb.sql
