@@ -162,6 +162,7 @@ Public Class SummaryInvoicesTests
             ' The invoice is picked by its number; 20 of its 35 is paid in cash, Enter at the row's end saves.
             Ui.When(Of FrmSPE6)(Sub(F)
                                     F.P05.PerformClick()
+                                    F.SNumDoc.Text = "P7"
                                     F.P07.PerformClick()
                                     Listed = F.TQty.Text & "|" & F.Total.Text
                                     F.Close()
@@ -178,10 +179,21 @@ Public Class SummaryInvoicesTests
                                 End Sub)
             Ui.Click(Ui.Start().MenuI67)
             Assert.Equal("35 20", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolD + 0) FROM Stock_L WHERE Number = " & Inv))
-            Assert.Equal("Receipt Voucher 20 Partly Paid", Sql("SELECT CONCAT_WS(' ', NoInvE, Maden + 0, Note) FROM ACC_D WHERE Code = 2"))
+            Assert.Equal("Receipt Voucher 20 Partly Paid", Sql("SELECT CONCAT_WS(' ', NoInvE, Maden + 0, Note) FROM ACC_D WHERE Code = 2 And NoInvE = 'Receipt Voucher'"))
             ' Cash is debited and the customer credited with what was paid.
             Assert.Equal({Before(0) + 20, Before(1) + 20}, Moved())
             Assert.Equal("Payments Total : 1|Total Amount : 20", Listed)
+            ' Deleting the payment from the list gives the invoice its balance back.
+            Ui.When(Of FrmSPE6)(Sub(F)
+                                    F.SNumDoc.Text = "P7"
+                                    F.P07.PerformClick()
+                                    F.DG.Rows(0).Selected = True
+                                    F.P03.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI67)
+            Assert.Equal("35 0 0", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolD + 0, (SELECT COUNT(*) FROM ACC_D WHERE Code = 2 And NoInvE = 'Receipt Voucher')) FROM Stock_L WHERE Number = " & Inv))
+            Assert.Equal(Before, Moved())
         Finally
             Users_Check(12) = False
         End Try
@@ -201,21 +213,40 @@ Public Class SummaryInvoicesTests
                                          Try
                                              Lines(F, {"Flour", "5", "3"}, {"Oil", "2", "8"})
                                              F.SCode.Text = "102"
+                                             F.NumInv.Text = "A1"
                                              F.CmdSave.PerformClick()
                                          Finally
                                              F.Close()
                                          End Try
                                      End Sub)
             Ui.Click(Ui.Start().MenuI62)
+            ' I67 in Arabic: the purchase is paid in full, 31, from the cash box.
+            Users_Check(12) = True
+            Ui.When(Of FrmSPA6)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSQA6)(Sub(F)
+                                    Try
+                                        PosTests.Type(F.DG, F.Text1, 3, 0, "A1")
+                                        F.DG.CurrentCell = F.DG(11, 0)
+                                        AccountsTests.Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI67)
         Finally
             xLang = 1
             Users_Check(37) = False
+            Users_Check(12) = False
         End Try
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_L")
-        Assert.Equal(1, Ui.Messages.Count)
-        Assert.Equal("مشتريات 31 1", Sql("SELECT CONCAT_WS(' ', NoInv, SolNet + 0, Send + 0) FROM Stock_L WHERE Number = " & Inv))
+        Assert.Contains("هل تريد ترحيل الفاتورة ؟", Ui.Messages)
+        Assert.Equal("مشتريات 31 31 1", Sql("SELECT CONCAT_WS(' ', NoInv, SolNet + 0, SolD + 0, Send + 0) FROM Stock_L WHERE Number = " & Inv))
         Assert.Equal("402:31-0 102:0-31", Journal(Inv))
-        Assert.Equal("0/31", AccountsTests.Balance("102"))
+        Assert.Equal("Payment Voucher 31", Sql("SELECT CONCAT_WS(' ', NoInvE, Daen + 0) FROM ACC_D WHERE Code = 2 And NoInvE = 'Payment Voucher'"))
+        Assert.Equal("31/31", AccountsTests.Balance("102"))
         ' I65 lists every kind.
         Dim Listed As Integer
         Ui.When(Of FrmSAE6)(Sub(F)
