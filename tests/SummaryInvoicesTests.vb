@@ -247,14 +247,23 @@ Public Class SummaryInvoicesTests
         Assert.Equal("402:31-0 102:0-31", Journal(Inv))
         Assert.Equal("Payment Voucher 31", Sql("SELECT CONCAT_WS(' ', NoInvE, Daen + 0) FROM ACC_D WHERE Code = 2 And NoInvE = 'Payment Voucher'"))
         Assert.Equal("31/31", AccountsTests.Balance("102"))
-        ' I65 lists every kind.
+        ' I65 lists every kind, and its report gets every invoice's lines.
         Dim Listed As Integer
         Ui.When(Of FrmSAE6)(Sub(F)
                                 Listed = F.DG.RowCount
+                                F.P10.PerformClick()
                                 F.Close()
                             End Sub)
+        Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
         Ui.Click(Ui.Start().MenuI65)
         Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM Stock_L")), Listed)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Grids = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().SelectMany(Function(T) T.Controls.OfType(Of DataGridView)())
+            Assert.Contains(Grids, Function(G) DirectCast(G.DataSource, DataTable).TableName = "Stock_L_M" AndAlso DirectCast(G.DataSource, DataTable).Rows.Count = CInt(Sql("SELECT COUNT(*) FROM Stock_M")))
+        Finally
+            Report.Close()
+        End Try
     End Sub
 
 End Class
