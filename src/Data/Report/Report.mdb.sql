@@ -24,6 +24,12 @@ INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (67, 'حركة مجم
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (167, 'Category Statement', 'Rep167.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (68, 'حركة مستودع محدد', 'Rep68.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (168, 'Warehouse Statement', 'Rep168.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (59, 'الفواتير الموجزة', 'Rep59.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (159, 'Summary Invoices', 'Rep159.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (60, 'فاتورة موجزة', 'Rep60.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (160, 'Summary Invoice', 'Rep160.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (74, 'الفواتير المسددة', 'Rep74.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (174, 'Paid Invoices List', 'Rep174.rpt');
 -- Database Repair (FrmMain.MenuF4) empties the same holding tables here, and FrmANE2/FrmBNE44 fill
 -- FrmAN2/FrmIN24 here (INSERT INTO ... IN Report.mdb): Report.mdb holds the tables of Temp.mdb too.
 .read Data/Temp/Temp.mdb.sql
