@@ -657,6 +657,7 @@ Public Class FrmSQA7
                 ''''''''''''''''''''''''''''''''''''''''''''''''''
                 Data_UpDate("Stock_L", "[CCode] = '" & SqlText(.Item(8, Row).Value) & "', " & _
                     "[Audit] = " & Change_To_String(True), " Where [Number] = " & Val(.Item(15, Row).Value))
+                Is_Save(19) = True
             End If
         End With
         ' Just before this, the invoice's Stock_L record gets the payment method in CCode and
@@ -821,6 +822,7 @@ Public Class FrmSQA7
                     ''''''''''''''''''''''''''''''''''''''''''''''''''
                     Data_UpDate("Stock_L", "[CCode] = '" & SqlText(.Item(8, Row).Value) & "', " & _
                         "[Audit] = " & Change_To_String(True), " Where [Number] = " & Val(.Item(15, Row).Value))
+                    Is_Save(19) = True
                 End If
             Next
         End With

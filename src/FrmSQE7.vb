@@ -543,6 +543,7 @@ Public Class FrmSQE7
 
                 Data_UpDate("Stock_L", "[CCode] = '" & Replace(.Item(8, Row).Value, "'", "''") & "', " & _
                                        "[Audit] = " & Change_To_String(True), " Where [Number] = " & Val(.Item(15, Row).Value))
+                Is_Save(19) = True
             End If
 
         End With
@@ -698,6 +699,7 @@ Public Class FrmSQE7
 
                     Data_UpDate("Stock_L", "[CCode] = '" & Replace(.Item(8, ii).Value, "'", "''") & "', " & _
                                            "[Audit] = " & Change_To_String(True), " Where [Number] = " & Val(.Item(15, ii).Value))
+                    Is_Save(19) = True
                 End If
 
             Next ii

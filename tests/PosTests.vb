@@ -8,7 +8,7 @@ Imports System.Reflection
 Public Class PosTests
 
     ''' <summary>Logs in; two products (the product card is tested in StockTests) in the warehouse.</summary>
-    Private Shared Sub Login()
+    Friend Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
         FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '9', 'Meals', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Meals')")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P1')")

@@ -1,0 +1,127 @@
+''' <summary>
+''' Invoices menu, the documents beside the point of sale: I3 Collection, I4 Transfers, I71..I74
+''' purchases and expenses (one line an invoice), I75 their VAT list and I76 their payment.
+''' </summary>
+Public Class Pos2Tests
+
+    Private Shared Function Sql(ByVal Text As String) As String
+        Return CStr(FilesTests.Scalar(Text))
+    End Function
+
+    ''' <summary>Each Stock_L invoice as NumInv:Total/VAT/Net, and its journal lines as Code:Debit-Credit.</summary>
+    Private Shared Function Invoices(ByVal Kind As String) As String
+        Return Sql("SELECT GROUP_CONCAT(CONCAT(L.NumInv, ':', L.Total + 0, '/', L.SolH + 0, '/', L.SolNet + 0, ' ', (SELECT GROUP_CONCAT(CONCAT(E.Code, ':', E.Maden + 0, '-', E.Daen + 0) ORDER BY E.Num SEPARATOR ' ') FROM ACC_E E WHERE E.Number = L.NumRec)) ORDER BY L.Number SEPARATOR ' | ') FROM Stock_L L WHERE L.NoInvE = '" & Kind & "'")
+    End Function
+
+    <Fact>
+    Public Sub I71_Purchases_Then_VAT_List_And_Payment()
+        PosTests.Login()
+        ' VAT in use: its columns show in the grid.
+        Users_Check(17) = True
+        Dim Totals As String = ""
+        Ui.When(Of FrmSAE7)(Sub(F)
+                                F.P05.PerformClick()
+                                Totals = F.TQty.Text & "|" & F.STotal.Text & "|" & F.SBalance.Text
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSME7)(Sub(F)
+                                Try
+                                    ' One invoice a line: the supplier's account, the number, the amount, VAT %.
+                                    PosTests.Type(F.DG, F.Text1, 1, 0, "101")
+                                    PosTests.Type(F.DG, F.Text1, 3, 0, "A1")
+                                    PosTests.Type(F.DG, F.Text1, 6, 0, "100")
+                                    PosTests.Type(F.DG, F.Text1, 7, 0, "10")
+                                    PosTests.Type(F.DG, F.Text1, 1, 1, "101")
+                                    PosTests.Type(F.DG, F.Text1, 3, 1, "A2")
+                                    PosTests.Type(F.DG, F.Text1, 6, 1, "50")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Dim VAT As String = ""
+        Ui.When(Of FrmSVE7)(Sub(F)
+                                VAT = F.TQty.Text & "|" & F.STotal.Text & "|" & F.MVAT.Text
+                                F.Close()
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI71)
+            Ui.Click(Ui.Start().MenuI75)
+        Finally
+            Users_Check(17) = False
+        End Try
+        ' Purchases (402) and VAT (202) debited, the supplier credited with the net.
+        Assert.Equal("A1:100/10/110 402:100-0 202:10-0 101:0-110 | A2:50/0/50 402:50-0 101:0-50", Invoices("Purchase Invoice"))
+        Assert.Equal("Invoices Total : 2|Total Amount : 150|Total Balance : 150", Totals)
+        ' The VAT list holds only the invoices that carry VAT.
+        Assert.Equal("Invoices Total : 1|Total Amount : 110|VAT Amount : 10", VAT)
+
+        ' I76: 60 of invoice A1 paid in cash, posted; the payments list shows it.
+        Users_Check(12) = True
+        Dim Listed As Integer
+        Ui.When(Of FrmSPE7)(Sub(F)
+                                F.P05.PerformClick()
+                                Listed = F.DG.RowCount
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSQE7)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 3, 0, "A1")
+                                    PosTests.Type(F.DG, F.Text1, 5, 0, "60")
+                                    ' Enter on the row's last column saves it.
+                                    PosTests.Type(F.DG, F.Text1, 11, 0, CStr(F.DG(11, 0).Value))
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI76)
+        Finally
+            Users_Check(12) = False
+        End Try
+        Assert.Equal(1, Listed)
+        Assert.Equal("A1 60 Cash", Sql("SELECT CONCAT_WS(' ', NumInv, SolD + 0, CCode) FROM Stock_L WHERE SolD <> 0"))
+        Assert.Equal("Payment Voucher 60 101:60-0", Sql("SELECT CONCAT(D.NoInvE, ' ', D.Daen + 0, ' ', E.Code, ':', E.Maden + 0, '-', E.Daen + 0) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher'"))
+    End Sub
+
+    <Fact>
+    Public Sub I73_Arabic_Expenses_Save_Then_Edit()
+        PosTests.Login()
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA7)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.DG.CurrentCell = F.DG(1, 0)
+                                    F.P04.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSMA7)(Sub(F)
+                                    Try
+                                        ' A new company names no expenses account: the user types it.
+                                        F.E_Code.Text = "601"
+                                        PosTests.Type(F.DG, F.Text1, 1, 0, "101")
+                                        PosTests.Type(F.DG, F.Text1, 3, 0, "E1")
+                                        PosTests.Type(F.DG, F.Text1, 6, 0, "30")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmQUABELIX7)(Sub(F)
+                                         Try
+                                             F.Total.Text = "45"
+                                             F.CmdSave.PerformClick()
+                                         Finally
+                                             F.Close()
+                                         End Try
+                                     End Sub)
+            Ui.Click(Ui.Start().MenuI73)
+        Finally
+            xLang = 1
+        End Try
+        ' Saved from the list's new card, then edited in the invoice card: its journal follows the new amount.
+        Assert.Equal("E1:45/0/45 601:45-0 101:0-45", Invoices("Expenses Invoice"))
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+End Class
