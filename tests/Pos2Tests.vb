@@ -13,6 +13,11 @@ Public Class Pos2Tests
         Return Sql("SELECT GROUP_CONCAT(CONCAT(L.NumInv, ':', L.Total + 0, '/', L.SolH + 0, '/', L.SolNet + 0, ' ', (SELECT GROUP_CONCAT(CONCAT(E.Code, ':', E.Maden + 0, '-', E.Daen + 0) ORDER BY E.Num SEPARATOR ' ') FROM ACC_E E WHERE E.Number = L.NumRec)) ORDER BY L.Number SEPARATOR ' | ') FROM Stock_L L WHERE L.NoInvE = '" & Kind & "'")
     End Function
 
+    ''' <summary>Posted quantities of the first unit per product and warehouse.</summary>
+    Private Shared Function Stock_B() As String
+        Return Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Code, Stock, NumNow1 + 0) ORDER BY Code, Stock SEPARATOR '|') FROM Stock_B WHERE Code IN ('P1', 'P2') AND (NumNow1 <> 0 OR Stock <> 'Warehouse')")
+    End Function
+
     <Fact>
     Public Sub I71_Purchases_Then_VAT_List_And_Payment()
         PosTests.Login()
@@ -121,6 +126,63 @@ Public Class Pos2Tests
         End Try
         ' Saved from the list's new card, then edited in the invoice card: its journal follows the new amount.
         Assert.Equal("E1:45/0/45 601:45-0 101:0-45", Invoices("Expenses Invoice"))
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub I4_Transfer_Moves_Stock_Between_Warehouses()
+        PosTests.Login()
+        FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
+        Dim Listed As Integer
+        Users_Check(12) = True
+        Ui.When(Of FrmSAE4)(Sub(F)
+                                F.P05.PerformClick()
+                                Listed = F.DG.RowCount
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE4)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 2, 0, "P1")
+                                    PosTests.Type(F.DG, F.Text1, 8, 0, "3")
+                                    PosTests.Type(F.DG, F.ACombo1, 10, 0, "Kitchen")
+                                    PosTests.Type(F.DG, F.Text1, 2, 1, "P2")
+                                    PosTests.Type(F.DG, F.ACombo1, 10, 1, "Kitchen")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI4)
+        Finally
+            Users_Check(12) = False
+        End Try
+        Assert.Equal(1, Listed)
+        ' A line is two Stock_G rows, out of the user's warehouse and into the other.
+        Assert.Equal("Warehouse P1 3|Kitchen P1 3 X|Warehouse P2 1|Kitchen P2 1 X", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Stock, Code, Qty + 0, NULLIF(TypeE, '')) ORDER BY Num SEPARATOR '|') FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 7)"))
+        Assert.Equal("P1 Kitchen 3|P1 Warehouse -3|P2 Kitchen 1|P2 Warehouse -1", Stock_B())
+
+        ' Edited from the list: the old movement is taken back before the new one is made.
+        Users_Check(12) = True
+        Ui.When(Of FrmSAE4)(Sub(F)
+                                F.DG.CurrentCell = F.DG(1, F.DG.RowCount - 1)
+                                F.P04.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE4)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 8, 0, "2")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI4)
+        Finally
+            Users_Check(12) = False
+        End Try
+        Assert.Equal("P1 Kitchen 2|P1 Warehouse -2|P2 Kitchen 1|P2 Warehouse -1", Stock_B())
         Assert.Empty(Ui.Messages)
     End Sub
 
