@@ -5,7 +5,7 @@
 Public Class Pos2Tests
 
     Private Shared Function Sql(ByVal Text As String) As String
-        Return CStr(FilesTests.Scalar(Text))
+        Return Convert.ToString(FilesTests.Scalar(Text))
     End Function
 
     ''' <summary>Each Stock_L invoice as NumInv:Total/VAT/Net, and its journal lines as Code:Debit-Credit.</summary>
@@ -13,9 +13,13 @@ Public Class Pos2Tests
         Return Sql("SELECT GROUP_CONCAT(CONCAT(L.NumInv, ':', L.Total + 0, '/', L.SolH + 0, '/', L.SolNet + 0, ' ', (SELECT GROUP_CONCAT(CONCAT(E.Code, ':', E.Maden + 0, '-', E.Daen + 0) ORDER BY E.Num SEPARATOR ' ') FROM ACC_E E WHERE E.Number = L.NumRec)) ORDER BY L.Number SEPARATOR ' | ') FROM Stock_L L WHERE L.NoInvE = '" & Kind & "'")
     End Function
 
-    ''' <summary>Posted quantities of the first unit per product and warehouse.</summary>
-    Private Shared Function Stock_B() As String
-        Return Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Code, Stock, NumNow1 + 0) ORDER BY Code, Stock SEPARATOR '|') FROM Stock_B WHERE Code IN ('P1', 'P2') AND (NumNow1 <> 0 OR Stock <> 'Warehouse')")
+    ''' <summary>Posted quantities of P1 and P2 (first unit) in the two warehouses, as P1 Warehouse|P1 Kitchen|P2 Warehouse|P2 Kitchen.</summary>
+    Private Shared Function Stock_B() As Double()
+        Return (From P In {"P1", "P2"} From W In {"Warehouse", "Kitchen"} Select Val(Sql("SELECT NumNow1 FROM Stock_B WHERE Code = '" & P & "' AND Stock = '" & W & "'"))).ToArray()
+    End Function
+
+    Private Shared Function Moved(ByVal Before() As Double) As String
+        Return String.Join(" ", Stock_B().Select(Function(Q, I) Q - Before(I)))
     End Function
 
     <Fact>
@@ -133,6 +137,7 @@ Public Class Pos2Tests
     Public Sub I4_Transfer_Moves_Stock_Between_Warehouses()
         PosTests.Login()
         FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
+        Dim Before = Stock_B()
         Dim Listed As Integer
         Users_Check(12) = True
         Ui.When(Of FrmSAE4)(Sub(F)
@@ -160,7 +165,7 @@ Public Class Pos2Tests
         Assert.Equal(1, Listed)
         ' A line is two Stock_G rows, out of the user's warehouse and into the other.
         Assert.Equal("Warehouse P1 3|Kitchen P1 3 X|Warehouse P2 1|Kitchen P2 1 X", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Stock, Code, Qty + 0, NULLIF(TypeE, '')) ORDER BY Num SEPARATOR '|') FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 7)"))
-        Assert.Equal("P1 Kitchen 3|P1 Warehouse -3|P2 Kitchen 1|P2 Warehouse -1", Stock_B())
+        Assert.Equal("-3 3 -1 1", Moved(Before))
 
         ' Edited from the list: the old movement is taken back before the new one is made.
         Users_Check(12) = True
@@ -182,7 +187,45 @@ Public Class Pos2Tests
         Finally
             Users_Check(12) = False
         End Try
-        Assert.Equal("P1 Kitchen 2|P1 Warehouse -2|P2 Kitchen 1|P2 Warehouse -1", Stock_B())
+        Assert.Equal("-2 2 -1 1", Moved(Before))
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub I3_Collection_Makes_A_Product_From_Others()
+        PosTests.Login()
+        Dim Before = Stock_B()
+        Dim Totals = Sql("SELECT GROUP_CONCAT(NumNow1 ORDER BY Code) FROM Stock_A WHERE Code IN ('P1', 'P2')").Split(","c)
+        Dim Kind As String = ""
+        Users_Check(12) = True
+        Ui.When(Of FrmSAE3)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE3)(Sub(F)
+                                Try
+                                    Kind = F.NoInv.Text
+                                    ' Used: 2 of P1 (first tab); made: 4 of P2 (second tab).
+                                    PosTests.Type(F.DG1, F.Text1, 2, 0, "P1")
+                                    PosTests.Type(F.DG1, F.Text1, 8, 0, "2")
+                                    F.TabControl1.SelectedIndex = 1
+                                    PosTests.Type(F.DG2, F.Text2, 2, 0, "P2")
+                                    PosTests.Type(F.DG2, F.Text2, 8, 0, "4")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI3)
+        Finally
+            Users_Check(12) = False
+        End Try
+        Assert.Equal("Collection Of Items", Kind)
+        Assert.Equal("Collection Of Items", Sql("SELECT NoInvE FROM Stock_F WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 6)"))
+        ' Posted: the materials leave the warehouse, the product comes in.
+        Assert.Equal("-2 0 4 0", Moved(Before))
+        Assert.Equal((Val(Totals(0)) - 2) & " " & (Val(Totals(1)) + 4), Sql("SELECT GROUP_CONCAT(NumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')"))
         Assert.Empty(Ui.Messages)
     End Sub
 
