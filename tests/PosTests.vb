@@ -61,6 +61,8 @@ Public Class PosTests
         Assert.Equal("Invoices Total : 1|Cash : 20|Credit Card : 5|Credit : 4|Total Amount : 29", Totals)
         ' Saved unconfirmed: the sold quantities wait as unposted.
         Assert.Equal("2 1", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(UNumOut1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')")))
+        ' And so they do in the user's warehouse.
+        Assert.Equal("2 1", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(UNumOut1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('P1', 'P2') AND Stock = 'Warehouse'")))
     End Sub
 
     <Fact>
