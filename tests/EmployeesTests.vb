@@ -92,18 +92,21 @@ Public Class EmployeesTests
         Assert.Contains("You may not save, without the employee name", Ui.Messages)
     End Sub
 
+    Private Shared Ali As Double
+
     ''' <summary>
-    ''' E4: the wages sheet of this month, filled from the hours. Ali (3000 a month, 8 hours a day):
-    ''' rate 3000 / (working days x 8), hours 9 plus 8 for each Friday, extra 30 minutes at the rate.
-    ''' Omar (20 an hour): 9 hours and 30 minutes extra, no week-end hours of his own.
+    ''' E4, once a run: the wages sheet of this month, filled from the hours and saved with the
+    ''' company's "ask before posting" option on (answered Yes), so the employees' balances move.
+    ''' Ali (3000 a month, 8 hours a day): rate 3000 / (working days x 8), hours 9 plus 8 for each
+    ''' Friday, extra 30 minutes at the rate. Omar (20 an hour): 9 hours and 30 minutes extra.
     ''' </summary>
-    <Fact>
-    Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
+    Private Shared Sub Credit()
         Staff()
+        If Ali <> 0 Then Return
         Dim M As New Date(Date.Today.Year, Date.Today.Month, 1)
         Dim Fridays = Enumerable.Range(0, Date.DaysInMonth(M.Year, M.Month)).Count(Function(D) M.AddDays(D).DayOfWeek = DayOfWeek.Friday)
         Dim Rate = Math.Round(3000 / ((Date.DaysInMonth(M.Year, M.Month) - Fridays) * 8), 2)
-        Dim Ali = Math.Round(Rate * (9 + 8 * Fridays) + Math.Round(0.5 * Rate, 2), 2)
+        Ali = Math.Round(Rate * (9 + 8 * Fridays) + Math.Round(0.5 * Rate, 2), 2)
         Ui.When(Of FrmEAE4)(Sub(L)
                                 L.SMonth.Text = CStr(M.Month)
                                 L.P05.PerformClick() : L.Close()
@@ -113,11 +116,193 @@ Public Class EmployeesTests
                                 C.CmdSave.PerformClick() : C.Close()
                             End Sub)
         Ui.When(Of OptionsE)(Sub(O) O.BtnOK.PerformClick())
-        Ui.Click(Ui.Start().MenuE4)
-        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Wages > 0"))
-        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Wages > 0"))
-        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages'"))
-        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203'"))
+        MdlConnection.Users_Check(37) = True
+        Try
+            Ui.Click(Ui.Start().MenuE4)
+        Finally
+            MdlConnection.Users_Check(37) = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub E4_Credit_Wages_Follow_Hours_And_Week_Ends()
+        Credit()
+        Dim Sheet = N("SELECT Number FROM Emp_B WHERE SMonth = " & Date.Today.Month)
+        Assert.Equal(Ali, N("SELECT Wages FROM Emp_C WHERE CCode = '1' AND Number = " & Sheet))
+        Assert.Equal(190.0, N("SELECT Wages FROM Emp_C WHERE CCode = '2' AND Number = " & Sheet))
+        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Credit Wages' AND Send = 1"))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_E WHERE Code = '203' AND Number = (SELECT Number FROM ACC_D WHERE NoInvE = 'Credit Wages' AND Send = 1)"))
+    End Sub
+
+    ''' <summary>
+    ''' Posting rule: a sheet confirmed at the question is posted and credits each employee with his
+    ''' wages; E5 then pays them from the cash box (after refusing a save with no cash account): the
+    ''' payment equals the wages credited and brings both balances back to 0.
+    ''' </summary>
+    <Fact>
+    Public Sub E4_E5_Confirmed_Wages_Credit_Employees_And_Payment_Settles_Them()
+        Credit()
+        Assert.Contains("Do you want to confirm table ?", Ui.Messages)
+        Assert.Equal(1.0, N("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Credit Wages' AND Send = 1"))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Daen) FROM ACC_B WHERE Code IN ('1', '2')"))
+        Pay()
+        Assert.Contains("You cannot save, without the cash account", Ui.Messages)
+        Assert.Equal(Ali + 190, N("SELECT Daen FROM ACC_D WHERE NoInvE = 'Pay Wages' AND Send = 1"))
+        Assert.Equal(Ali + 190, N("SELECT SPaid FROM Emp_B WHERE SSum = " & (Ali + 190)))
+        Assert.Equal(Ali + 190, N("SELECT SUM(Maden) FROM ACC_B WHERE Code IN ('1', '2')"))
+        Assert.Equal(0.0, N("SELECT SUM(ABS(Rased)) FROM ACC_B WHERE Code IN ('1', '2')"))
+    End Sub
+
+    Private Shared Paid As Boolean
+
+    ''' <summary>E5, once a run: the credited sheet is paid in full from the cash box, confirmed at the question.</summary>
+    Private Shared Sub Pay()
+        Credit()
+        If Paid Then Return
+        Paid = True
+        Ui.When(Of FrmEAE5)(Sub(L)
+                                For Each R As DataGridViewRow In L.DG.Rows
+                                    If CInt(R.Cells(2).Value) = Date.Today.Month Then L.DG.CurrentCell = R.Cells(1)
+                                Next
+                                L.P04.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE5)(Sub(C)
+                                C.CmdSave.PerformClick()
+                                C.Code3.Text = "101"
+                                For R = 0 To 1
+                                    AccountsTests.Type_Cell(C, C.DG, C.Text1, 7, R, CStr(C.DG.Item(5, R).Value))
+                                Next
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        MdlConnection.Users_Check(37) = True
+        Try
+            Ui.Click(Ui.Start().MenuE5)
+        Finally
+            MdlConnection.Users_Check(37) = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' E2: Ali's account, picked from the search list (F4), shows the posted wages credit and their
+    ''' payment, with totals and a balance of 0.
+    ''' </summary>
+    <Fact>
+    Public Sub E2_Individual_Account_Lists_Wages_And_Payment()
+        Pay()
+        Dim Rows = 0, Totals = ""
+        Ui.When(Of FrmEAE2)(Sub(F)
+                                AccountsTests.Raise(F, "SCode_KeyDown", F.SCode, New KeyEventArgs(Keys.F4))
+                                F.CmdOk.PerformClick() : F.Close()
+                            End Sub)
+        Ui.When(Of FrmELE1)(Sub(L)
+                                For Each R As DataGridViewRow In L.DG.Rows
+                                    If CStr(R.Cells(1).Value) = "1" Then L.DG.CurrentCell = R.Cells(1)
+                                Next
+                                L.P03.PerformClick()
+                            End Sub)
+        Ui.When(Of FrmENE2)(Sub(S)
+                                Rows = S.DG.RowCount
+                                Totals = S.Maden.Text & " " & S.Daen.Text & " " & S.Rased.Text
+                                S.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE2)
+        Assert.Equal(2, Rows)
+        Dim A = Format(Ali, "0.00")
+        Assert.Equal("Debits Total : " & A & " Credits Total : " & A & " Balance : 0.00 ", Totals)
+    End Sub
+
+    ''' <summary>
+    ''' E3 import, as the company's settings ask (Users_Text07 "Excel File", the columns set in the
+    ''' options): a workbook of code, date, in and out is read through the Excel stand-in and each row
+    ''' becomes a day's hours, Ali's 08:00-17:00 on a working day of his 480-minute shift giving 30 minutes extra.
+    ''' The day lies in another month than this one, so the wages sheet of E4 does not see it.
+    ''' </summary>
+    <Fact>
+    Public Sub E3_Excel_Import_Saves_The_Hours()
+        Staff()
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 3)
+        If D.DayOfWeek = DayOfWeek.Friday Then D = D.AddDays(-1)
+        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "hours.xlsx")
+        Dim W = New Microsoft.Office.Interop.Excel.Application().Workbooks.Add()
+        Dim Cells = {"Code", "Date", "In", "Out", "1", Format(D, "dd/MM/yyyy"), "08:00", "17:00", "2", Format(D, "dd/MM/yyyy"), "09:00", "12:00"}
+        For I = 0 To Cells.Length - 1
+            W.Worksheets(1).Cells(I \ 4 + 1, I Mod 4 + 1).Value = Cells(I)
+        Next
+        W.SaveAs(Book)
+        Dim Old = {Users_Text08, Users_Text10, Users_Text12, Users_Text14}
+        Users_Text08 = "1" : Users_Text10 = "2" : Users_Text12 = "3" : Users_Text14 = "4"
+        Ui.When(Of FrmEAE3)(Sub(L)
+                                L.P11.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmExcelE)(Sub(X)
+                                  ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Book)
+                                  X.CmdBrowse.PerformClick()
+                                  X.CmdOk.PerformClick()
+                              End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuE3)
+        Finally
+            Users_Text08 = Old(0) : Users_Text10 = Old(1) : Users_Text12 = Old(2) : Users_Text14 = Old(3)
+        End Try
+        Dim Day = " AND Date = '" & Format(D, "yyyy-MM-dd") & "'"
+        Assert.Equal(540.0, N("SELECT Times FROM Emp_A WHERE CCode = '1'" & Day))
+        Assert.Equal(30.0, N("SELECT Times1 FROM Emp_A WHERE CCode = '1'" & Day))
+        Assert.Equal(180.0, N("SELECT Times FROM Emp_A WHERE CCode = '2'" & Day))
+    End Sub
+
+    ''' <summary>
+    ''' The Arabic screens: E1 saves a third employee (after refusing an empty card), E3 imports a
+    ''' clock file of two punches through FrmEIA3 (settings other than "Excel File": fixed-width text,
+    ''' code, date and time at the set positions), E4 saves a sheet for another month (unposted).
+    ''' </summary>
+    <Fact>
+    Public Sub Arabic_E1_E3_E4_Save()
+        Staff()
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 5)
+        Dim Clock = IO.Path.Combine(IO.Path.GetTempPath(), "clock.txt")
+        IO.File.WriteAllLines(Clock, {"Code Date      Time", "    3" & Format(D, "dd/MM/yyyy") & "10:00", "    3" & Format(D, "dd/MM/yyyy") & "14:30"})
+        Dim Old = {Users_Text07, Users_Text08, Users_Text09, Users_Text10, Users_Text11, Users_Text12, Users_Text13}
+        Users_Text07 = "" : Users_Text08 = "1" : Users_Text09 = "5" : Users_Text10 = "6" : Users_Text11 = "10" : Users_Text12 = "16" : Users_Text13 = "5"
+        Dim M = If(Date.Today.Month = 1, 2, Date.Today.Month - 1)
+        MdlConnection.xLang = 0
+        Try
+            Ui.When(Of FrmEAA1)(Sub(L)
+                                    L.P05.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmENA1)(Sub(C)
+                                    C.CmdSave.PerformClick()
+                                    C.SCode.Text = "3" : C.SName.Text = "Sami" : C.E_Salary.Text = "10" : C.Option1.Checked = True
+                                    C.CmdSave.PerformClick() : C.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE1)
+            Ui.When(Of FrmEAA3)(Sub(L)
+                                    L.P11.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmEIA3)(Sub(X)
+                                    X.FDate.Value = D : X.TDate.Value = D
+                                    ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Clock)
+                                    X.CmdEdit.PerformClick()
+                                    X.CmdOk.PerformClick()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE3)
+            Ui.When(Of FrmEAA4)(Sub(L)
+                                    L.SMonth.Text = CStr(M)
+                                    L.P05.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmENA4)(Sub(C)
+                                    C.CmdFields.PerformClick()
+                                    C.CmdSave.PerformClick() : C.Close()
+                                End Sub)
+            Ui.When(Of OptionsA)(Sub(O) O.BtnOK.PerformClick())
+            Ui.Click(Ui.Start().MenuE4)
+        Finally
+            MdlConnection.xLang = 1
+            Users_Text07 = Old(0) : Users_Text08 = Old(1) : Users_Text09 = Old(2) : Users_Text10 = Old(3) : Users_Text11 = Old(4) : Users_Text12 = Old(5) : Users_Text13 = Old(6)
+        End Try
+        Assert.Contains("أدخل إسم الموظف أولاً", Ui.Messages)
+        Assert.Equal("Sami", FilesTests.Scalar("SELECT Name FROM ACC_B WHERE Code = '3'"))
+        Assert.Equal(270.0, N("SELECT Times FROM Emp_A WHERE CCode = '3' AND Date = '" & Format(D, "yyyy-MM-dd") & "'"))
+        Assert.Equal(3.0, N("SELECT SQty FROM Emp_B WHERE SMonth = " & M))
     End Sub
 
     ''' <summary>E6: an advance to Omar from the cash box is posted as a balanced voucher; a card with no employee is refused.</summary>
