@@ -12,6 +12,9 @@ Public Module Ui
     Private ReadOnly Actions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly Busy As New HashSet(Of Form)
     Private WithEvents Pump As Timer
+    ' Mono marks a form shown once its Load has returned; a Load that pumps messages (DoEvents while
+    ' it fills a grid) would otherwise let an action run on a half-filled form.
+    Private ReadOnly Loaded As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.Instance Or BindingFlags.NonPublic)
     Private Main As FrmMain
 
     ''' <summary>The main window, loaded once with the shipped settings.</summary>
@@ -55,6 +58,7 @@ Public Module Ui
         F = Shown.LastOrDefault(Function(O) O.Modal AndAlso Not Shown.Any(Function(D) D.Owner Is O))
         If F Is Nothing Then Return
         If Busy.Contains(F) Then Return
+        If Loaded IsNot Nothing AndAlso Not CBool(Loaded.GetValue(F)) Then Return
         For Each A In Actions.ToList()
             If A.Key Is F.GetType() Then
                 Actions.Remove(A)
