@@ -29,4 +29,38 @@ Public Class Accounts3Tests
         Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-4, 4}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "302"))
     End Sub
 
+    ''' <summary>Runs Accounts > The Final Accounts for each statement, giving FrmANE4's three totals.</summary>
+    Friend Shared Function Final_Accounts(ParamArray Kinds() As String) As List(Of String)
+        Dim Totals As New List(Of String)
+        Ui.When(Of FrmAAE4)(Sub(F)
+                                Try
+                                    For Each K In Kinds
+                                        Ui.When(Of FrmANE4)(Sub(N)
+                                                                Totals.Add(N.Maden.Text & " " & N.Daen.Text & " " & N.Betwen.Text)
+                                                                N.Close()
+                                                            End Sub)
+                                        F.NameKh.Text = K
+                                        F.CmdOk.PerformClick()
+                                    Next
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA4)
+        Return Totals
+    End Function
+
+    <Fact>
+    Public Sub A4_Final_Accounts_Balance_For_The_Vouchers_Entered()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(0, "101", "404", 90)
+        Accounts2Tests.Post_Receipt(1, "101", "601", 25)
+        Dim Totals = Final_Accounts("Income Statement", "Balance Sheet")
+        ' The income statement nets the revenue and expense accounts; the balance sheet takes that
+        ' net as its balancing line, so its debits and credits agree.
+        Dim Net = CDbl(FilesTests.Scalar("SELECT SUM(Daen - Maden) FROM ACC_A WHERE NoName = 0 AND NameKhE <> 'Balance Sheet'"))
+        Assert.EndsWith("Net Gains : " & Net, Totals(0))
+        Assert.Matches("^Debits Total : (\d+) Credits Total : \1 Difference$", Totals(1))
+    End Sub
+
 End Class
