@@ -752,16 +752,16 @@ Public Class FrmQNA3
     End Sub
 
     ''' <summary>
-    ''' The ACC_A row is read into a table named ACC_B. Allow is kept for EditCustomer, which uses
-    ''' it to pick the card form.
+    ''' The customer's ACC_B row gives its name and balance. Allow is kept for EditCustomer, which
+    ''' uses it to pick the card form.
     ''' </summary>
     Private Sub CCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CCode.TextChanged
         On Error Resume Next
         If CCode.Text <> "" Then
             If DatabaseType = 0 Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
             Else
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
                 Allow = Val(DS.Tables("ACC_B").Rows(0).Item("Allow").ToString)

@@ -987,11 +987,9 @@ Public Class FrmQNE3
         If CCode.Text <> "" Then
 
             If DatabaseType = 0 Then
-                ' The rows go into DataSet table ACC_B, though they are read from ACC_A, so they
-                ' stay apart from the account lookups.
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
             Else
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)
             End If
 
             '*** Read Data Into Code Field ***

@@ -63,4 +63,85 @@ Public Class Accounts3Tests
         Assert.Matches("^Debits Total : (\d+) Credits Total : \1 Difference$", Totals(1))
     End Sub
 
+    <Fact>
+    Public Sub A7_Customer_Statement_From_The_Customers_Table_Lists_A_Receipt_Of_The_Customer()
+        FilesTests.Open_Company("admin", "secret")
+        ' The customer is made through the Arabic customers table and card.
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA5)(Sub(F)
+                                    Try
+                                        F.P05.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmANA5)(Sub(F)
+                                    Try
+                                        F.Option1.Checked = True
+                                        F.SCode.Text = "K1"
+                                        F.SName.Text = "Regulars"
+                                        F.CmdSave.PerformClick()
+                                        F.CmdNew.PerformClick()
+                                        F.Option2.Checked = True
+                                        F.CodeR.Text = "K1"
+                                        F.SCode.Text = "K101"
+                                        F.SName.Text = "Omar"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA5)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_B WHERE Code = 'K101' AND CodeR = 'K1' AND NoName = 0")))
+
+        ' A receipt names the customer, which the receipt finds among the customers.
+        Dim Named As String = ""
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = 0
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                Try
+                                    F.CodeD.Text = "101"
+                                    F.SCode.Text = "404"
+                                    F.CCode.Text = "K101"
+                                    Named = F.Customer.Text
+                                    F.Amount.Text = "40"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+        Assert.Equal("Omar", Named)
+
+        Dim Shown As String = ""
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Try
+                                    F.DG.Focus()
+                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "K101").Cells(1)
+                                    F.P11.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmAAE7)(Sub(F)
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE7)(Sub(F)
+                                Shown = String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) R.Cells("NoInv").Value & "/" & R.Cells("Daen").Value & "/" & R.Cells("SRased").Value)) & " | " & F.Daen.Text & " " & F.Rased.Text
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Assert.Equal("Receipt Voucher/40/Credit | Credits Total : 40.00 Balance : 40.00 Credit", Shown)
+    End Sub
+
 End Class
