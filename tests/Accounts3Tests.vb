@@ -144,4 +144,73 @@ Public Class Accounts3Tests
         Assert.Equal("Receipt Voucher/40/Credit | Credits Total : 40.00 Balance : 40.00 Credit", Shown)
     End Sub
 
+    <Fact>
+    Public Sub A1_Arabic_Accounts_Table_Adds_Under_Parent()
+        FilesTests.Open_Company("admin", "secret")
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA1)(Sub(F)
+                                    Try
+                                        F.DG.Focus()
+                                        F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells("Code").Value) = "601").Cells("Code")
+                                        F.P05.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmANA1)(Sub(F)
+                                    Try
+                                        F.SName.Text = "Cleaning"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA1)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal("6:2", CStr(FilesTests.Scalar("SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'Cleaning'")))
+    End Sub
+
+    <Fact>
+    Public Sub Q2_Arabic_Cash_Voucher_Posts_And_Q4_Arabic_Daily_Movement_Totals_It()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Before = Accounts2Tests.Net("601", "203", "101")
+        Dim Shown As String = ""
+        Users_Check(37) = True
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA2)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA2)(Sub(F)
+                                    Try
+                                        F.CodeD.Text = "101"
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "601")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 0, "30")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 1, "203")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 1, "20")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ2)
+            Ui.When(Of FrmQAA4)(Sub(F)
+                                    Shown = F.Maden.Text & " " & F.Daen.Text
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ4)
+        Finally
+            xLang = 1
+            Users_Check(37) = False
+        End Try
+        Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "203", "101"))
+        Dim M = System.Text.RegularExpressions.Regex.Match(Shown, "^مجموع مدين : ([\d.]+) .* : ([\d.]+)$")
+        Assert.True(Val(M.Groups(1).Value) >= 50, Shown)
+        Assert.Equal(M.Groups(1).Value, M.Groups(2).Value)
+    End Sub
+
 End Class
