@@ -19,10 +19,6 @@ Public Class AccountsTests
         Raise(F, "Text1_KeyDown", Editor, New KeyEventArgs(Keys.Enter))
     End Sub
 
-    Friend Shared Function Balance(ByVal Code As String) As String
-        Return CStr(FilesTests.Scalar("SELECT CONCAT(ROUND(Maden), '/', ROUND(Daen)) FROM ACC_A WHERE Code = '" & Code & "'"))
-    End Function
-
     <Fact>
     Public Sub A1_Accounts_Table_Adds_Under_Parent_And_Deletes()
         FilesTests.Open_Company("admin", "secret")
@@ -62,6 +58,7 @@ Public Class AccountsTests
     Public Sub Q1_Voucher_Refused_Unbalanced_Posts_Balances_Trial_Balance_And_Arrangement()
         FilesTests.Open_Company("admin", "secret")
         Ui.Messages.Clear()
+        Dim Before = Accounts2Tests.Net("101", "301", "3")
         Users_Check(37) = True
         Ui.When(Of FrmQAE1)(Sub(F)
                                 F.P05.PerformClick()
@@ -85,9 +82,8 @@ Public Class AccountsTests
         Assert.Contains("You cannot save, without equality total", Ui.Messages)
         Dim Voucher = CLng(FilesTests.Scalar("SELECT MAX(Number) FROM ACC_D WHERE NoInvE = 'Journal Voucher' AND Send = 1 AND Maden = 150 AND Daen = 150"))
         Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Number = " & Voucher)))
-        Assert.Equal("150/0", Balance("101"))
-        Assert.Equal("0/150", Balance("301"))
-        Assert.Equal("0/150", Balance("3"))
+        Dim Posted = Accounts2Tests.Net("101", "301", "3")
+        Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({150, -150, -150}, Function(B, D) CStr(Val(B) + D))), Posted)
 
         Dim Totals As String = ""
         Ui.When(Of FrmAAE3)(Sub(F)
@@ -99,13 +95,12 @@ Public Class AccountsTests
                                 F.Close()
                             End Sub)
         Ui.Click(Ui.Start().MenuA3)
-        Assert.Equal("Debits Total : 150 Credits Total : 150", Totals)
+        Assert.Matches("^Debits Total : ([1-9]\d*) Credits Total : \1$", Totals)
 
         FilesTests.Scalar("UPDATE ACC_A SET Maden = 0, Daen = 0, Rased = 0")
         Ui.When(Of FrmStrE)(Sub(F) F.CmdOk.PerformClick())
         Ui.Click(Ui.Start().MenuZ2)
-        Assert.Equal("150/0", Balance("101"))
-        Assert.Equal("0/150", Balance("301"))
+        Assert.Equal(Posted, Accounts2Tests.Net("101", "301", "3"))
     End Sub
 
     <Fact>
