@@ -213,4 +213,26 @@ Public Class Accounts3Tests
         Assert.Equal(M.Groups(1).Value, M.Groups(2).Value)
     End Sub
 
+    <Fact>
+    Public Sub A4_Arabic_Balance_Sheet_Balances()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(0, "101", "404", 35)
+        Dim Totals As String = ""
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA4)(Sub(F)
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmANA4)(Sub(F)
+                                    Totals = F.DG.RowCount & " " & F.Maden.Text & " " & F.Daen.Text
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA4)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Matches("^[1-9]\d* مجموع مدين : ([1-9]\d*) مجموع دائن : \1$", Totals)
+    End Sub
+
 End Class
