@@ -53,7 +53,7 @@ Public Class Accounts3Tests
     <Fact>
     Public Sub A4_Final_Accounts_Balance_For_The_Vouchers_Entered()
         FilesTests.Open_Company("admin", "secret")
-        Accounts2Tests.Post_Receipt(0, "101", "404", 90)
+        Accounts2Tests.Post_Receipt(0, "101", "404", 120)
         Accounts2Tests.Post_Receipt(1, "101", "601", 25)
         Dim Totals = Final_Accounts("Income Statement", "Balance Sheet")
         ' The income statement nets the revenue and expense accounts; the balance sheet takes that

@@ -99,6 +99,9 @@ Namespace Global.ADODB
                 ' A date field takes a date written as text as the date, as Jet's field does, and
                 ' refuses other text (left Null).
                 If TypeOf NewValue Is String AndAlso Types(Index) = "DATETIME" Then NewValue = If(IsDate(NewValue), CObj(CDate(NewValue)), DBNull.Value)
+                ' A number field takes a number written as text as the number, so that it then compares
+                ' and adds as a number.
+                If TypeOf NewValue Is String AndAlso (Types(Index) = "DOUBLE" Or Types(Index) = "INTEGER") AndAlso IsNumeric(NewValue) Then NewValue = CDbl(NewValue)
                 Rows(Position)(Index) = NewValue
                 If Not Changed.Contains(Index) Then Changed.Add(Index)
             End Set
