@@ -1,0 +1,238 @@
+''' <summary>
+''' Accounts and daily movements, third part: the final accounts, the customer statement, the
+''' adjustment of account balances, and the Arabic forms of the chart, customers, cash vouchers and
+''' daily movement, run from FrmMain's menus.
+''' </summary>
+Public Class Accounts3Tests
+
+    <Fact>
+    Public Sub Q7_Adjustment_Posts_Against_The_Chosen_Account()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(1, "101", "601", 10)
+        Dim Before = Accounts2Tests.Net("601", "302")
+        Dim Rows As String = ""
+        Users_Check(12) = True
+        Ui.When(Of FrmQAE7)(Sub(F)
+                                Try
+                                    Rows = String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(1).Value)))
+                                    Dim Row = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "601").Index
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 6, Row, "4")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 7, Row, "302")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ7)
+        Users_Check(12) = False
+        Assert.Contains("601", Rows)
+        Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-4, 4}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "302"))
+    End Sub
+
+    ''' <summary>Runs Accounts > The Final Accounts for each statement, giving FrmANE4's three totals.</summary>
+    Friend Shared Function Final_Accounts(ParamArray Kinds() As String) As List(Of String)
+        Dim Totals As New List(Of String)
+        Ui.When(Of FrmAAE4)(Sub(F)
+                                Try
+                                    For Each K In Kinds
+                                        Ui.When(Of FrmANE4)(Sub(N)
+                                                                Totals.Add(N.Maden.Text & " " & N.Daen.Text & " " & N.Betwen.Text)
+                                                                N.Close()
+                                                            End Sub)
+                                        F.NameKh.Text = K
+                                        F.CmdOk.PerformClick()
+                                    Next
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA4)
+        Return Totals
+    End Function
+
+    <Fact>
+    Public Sub A4_Final_Accounts_Balance_For_The_Vouchers_Entered()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(0, "101", "404", 120)
+        Accounts2Tests.Post_Receipt(1, "101", "601", 25)
+        Dim Totals = Final_Accounts("Income Statement", "Balance Sheet")
+        ' The income statement nets the revenue and expense accounts; the balance sheet takes that
+        ' net as its balancing line, so its debits and credits agree.
+        Dim Net = CDbl(FilesTests.Scalar("SELECT SUM(Daen - Maden) FROM ACC_A WHERE NoName = 0 AND NameKhE <> 'Balance Sheet'"))
+        Assert.EndsWith("Net Gains : " & Net, Totals(0))
+        Assert.Matches("^Debits Total : (\d+) Credits Total : \1 Difference$", Totals(1))
+    End Sub
+
+    <Fact>
+    Public Sub A7_Customer_Statement_From_The_Customers_Table_Lists_A_Receipt_Of_The_Customer()
+        FilesTests.Open_Company("admin", "secret")
+        ' The customer is made through the Arabic customers table and card.
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA5)(Sub(F)
+                                    Try
+                                        F.P05.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmANA5)(Sub(F)
+                                    Try
+                                        F.Option1.Checked = True
+                                        F.SCode.Text = "K1"
+                                        F.SName.Text = "Regulars"
+                                        F.CmdSave.PerformClick()
+                                        F.CmdNew.PerformClick()
+                                        F.Option2.Checked = True
+                                        F.CodeR.Text = "K1"
+                                        F.SCode.Text = "K101"
+                                        F.SName.Text = "Omar"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA5)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_B WHERE Code = 'K101' AND CodeR = 'K1' AND NoName = 0")))
+
+        ' A receipt names the customer, which the receipt finds among the customers.
+        Dim Named As String = ""
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = 0
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                Try
+                                    F.CodeD.Text = "101"
+                                    F.SCode.Text = "404"
+                                    F.CCode.Text = "K101"
+                                    Named = F.Customer.Text
+                                    F.Amount.Text = "40"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+        Assert.Equal("Omar", Named)
+
+        Dim Shown As String = ""
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Try
+                                    F.DG.Focus()
+                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "K101").Cells(1)
+                                    F.P11.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmAAE7)(Sub(F)
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE7)(Sub(F)
+                                Shown = String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) R.Cells("NoInv").Value & "/" & R.Cells("Daen").Value & "/" & R.Cells("SRased").Value)) & " | " & F.Daen.Text & " " & F.Rased.Text
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Assert.Equal("Receipt Voucher/40/Credit | Credits Total : 40.00 Balance : 40.00 Credit", Shown)
+    End Sub
+
+    <Fact>
+    Public Sub A1_Arabic_Accounts_Table_Adds_Under_Parent()
+        FilesTests.Open_Company("admin", "secret")
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA1)(Sub(F)
+                                    Try
+                                        F.DG.Focus()
+                                        F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells("Code").Value) = "601").Cells("Code")
+                                        F.P05.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmANA1)(Sub(F)
+                                    Try
+                                        F.SName.Text = "Cleaning"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA1)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal("6:2", CStr(FilesTests.Scalar("SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'Cleaning'")))
+    End Sub
+
+    <Fact>
+    Public Sub Q2_Arabic_Cash_Voucher_Posts_And_Q4_Arabic_Daily_Movement_Totals_It()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Before = Accounts2Tests.Net("601", "203", "101")
+        Dim Shown As String = ""
+        Users_Check(37) = True
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA2)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA2)(Sub(F)
+                                    Try
+                                        F.CodeD.Text = "101"
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "601")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 0, "30")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 1, "203")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 1, "20")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ2)
+            Ui.When(Of FrmQAA4)(Sub(F)
+                                    Shown = F.Maden.Text & " " & F.Daen.Text
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ4)
+        Finally
+            xLang = 1
+            Users_Check(37) = False
+        End Try
+        Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "203", "101"))
+        Dim M = System.Text.RegularExpressions.Regex.Match(Shown, "^مجموع مدين : ([\d.]+) .* : ([\d.]+)$")
+        Assert.True(Val(M.Groups(1).Value) >= 50, Shown)
+        Assert.Equal(M.Groups(1).Value, M.Groups(2).Value)
+    End Sub
+
+    <Fact>
+    Public Sub A4_Arabic_Balance_Sheet_Balances()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(0, "101", "404", 35)
+        Dim Totals As String = ""
+        xLang = 0
+        Try
+            Ui.When(Of FrmAAA4)(Sub(F)
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmANA4)(Sub(F)
+                                    Totals = F.DG.RowCount & " " & F.Maden.Text & " " & F.Daen.Text
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA4)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Matches("^[1-9]\d* مجموع مدين : ([1-9]\d*) مجموع دائن : \1$", Totals)
+    End Sub
+
+End Class
