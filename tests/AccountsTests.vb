@@ -19,6 +19,10 @@ Public Class AccountsTests
         Raise(F, "Text1_KeyDown", Editor, New KeyEventArgs(Keys.Enter))
     End Sub
 
+    Friend Shared Function Balance(ByVal Code As String) As String
+        Return CStr(FilesTests.Scalar("SELECT CONCAT(ROUND(Maden), '/', ROUND(Daen)) FROM ACC_A WHERE Code = '" & Code & "'"))
+    End Function
+
     <Fact>
     Public Sub A1_Accounts_Table_Adds_Under_Parent_And_Deletes()
         FilesTests.Open_Company("admin", "secret")
