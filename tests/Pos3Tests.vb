@@ -1,0 +1,109 @@
+''' <summary>
+''' Invoices menu, the documents beside the point of sale in their Arabic screens (I3, I4, I71 with
+''' its VAT list I75 and payment I76), and the English purchase returns I72 and all invoices I74.
+''' </summary>
+Public Class Pos3Tests
+
+    Private Shared Function Sql(ByVal Text As String) As String
+        Return Convert.ToString(FilesTests.Scalar(Text))
+    End Function
+
+    ''' <summary>
+    ''' Arabic, posted: I3 uses 2 of P1 to make 4 of P2, I4 moves 3 of P1 to the kitchen, I71 a
+    ''' purchase of 100 with 10% VAT that I75 lists and I76 pays 60 of, the invoice picked with F4.
+    ''' </summary>
+    <Fact>
+    Public Sub Arabic_Collection_Transfer_Purchase_VAT_List_And_Payment()
+        PosTests.Login()
+        FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
+        Dim VAT As String = "", Listed As Integer
+        xLang = 0
+        Users_Check(12) = True
+        Users_Check(17) = True
+        Try
+            Ui.When(Of FrmSAA3)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX3)(Sub(F)
+                                         Try
+                                             PosTests.Type(F.DG1, F.Text1, 2, 0, "P1")
+                                             PosTests.Type(F.DG1, F.Text1, 8, 0, "2")
+                                             F.TabControl1.SelectedIndex = 1
+                                             PosTests.Type(F.DG2, F.Text2, 2, 0, "P2")
+                                             PosTests.Type(F.DG2, F.Text2, 8, 0, "4")
+                                             F.CmdSave.PerformClick()
+                                         Finally
+                                             F.Close()
+                                         End Try
+                                     End Sub)
+            Ui.Click(Ui.Start().MenuI3)
+            Ui.When(Of FrmSAA4)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX4)(Sub(F)
+                                         Try
+                                             PosTests.Type(F.DG, F.Text1, 2, 0, "P1")
+                                             PosTests.Type(F.DG, F.Text1, 8, 0, "3")
+                                             PosTests.Type(F.DG, F.ACombo1, 10, 0, "Kitchen")
+                                             F.CmdSave.PerformClick()
+                                         Finally
+                                             F.Close()
+                                         End Try
+                                     End Sub)
+            Ui.Click(Ui.Start().MenuI4)
+            Ui.When(Of FrmSAA7)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSMA7)(Sub(F)
+                                    Try
+                                        PosTests.Type(F.DG, F.Text1, 1, 0, "101")
+                                        PosTests.Type(F.DG, F.Text1, 3, 0, "B1")
+                                        PosTests.Type(F.DG, F.Text1, 6, 0, "100")
+                                        PosTests.Type(F.DG, F.Text1, 7, 0, "10")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI71)
+            Ui.When(Of FrmSVA7)(Sub(F)
+                                    VAT = F.TQty.Text & "|" & F.STotal.Text & "|" & F.MVAT.Text
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI75)
+            Ui.When(Of FrmSPA7)(Sub(F)
+                                    F.P05.PerformClick()
+                                    Listed = F.DG.RowCount
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSQA7)(Sub(F)
+                                    Try
+                                        F.DG.CurrentCell = F.DG(3, 0)
+                                        AccountsTests.Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.F4))
+                                        PosTests.Type(F.DG, F.Text1, 5, 0, "60")
+                                        PosTests.Type(F.DG, F.Text1, 11, 0, CStr(F.DG(11, 0).Value))
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmSLA7)(Sub(F) F.P03.PerformClick())
+            Ui.Click(Ui.Start().MenuI76)
+        Finally
+            xLang = 1
+            Users_Check(12) = False
+            Users_Check(17) = False
+        End Try
+        Assert.Empty(Ui.Messages)
+        Assert.Equal("6 Collection Of Items|7 Transfers Of Items", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CodeInv, NoInvE) ORDER BY Number SEPARATOR '|') FROM Stock_F WHERE Send = 1"))
+        ' Posted: P1 Warehouse, P1 Kitchen, P2 Warehouse.
+        Assert.Equal("-5 3 4", Sql("SELECT CONCAT_WS(' ', (SELECT NumNow1 + 0 FROM Stock_B WHERE Code = 'P1' AND Stock = 'Warehouse'), (SELECT NumNow1 + 0 FROM Stock_B WHERE Code = 'P1' AND Stock = 'Kitchen'), (SELECT NumNow1 + 0 FROM Stock_B WHERE Code = 'P2' AND Stock = 'Warehouse'))"))
+        Assert.Equal("عدد الفواتير : 1|صافي الفواتير : 110|إجمالي الضريبة : 10", VAT)
+        Assert.Equal(1, Listed)
+        Assert.Equal("B1 110 60 Cash", Sql("SELECT CONCAT_WS(' ', NumInv, SolNet + 0, SolD + 0, CCode) FROM Stock_L WHERE NumInv = 'B1'"))
+        Assert.Equal("60 101:60-0", Sql("SELECT CONCAT(D.Daen + 0, ' ', E.Code, ':', E.Maden + 0, '-', E.Daen + 0) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher'"))
+    End Sub
+
+End Class
