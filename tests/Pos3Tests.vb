@@ -89,7 +89,10 @@ Public Class Pos3Tests
                                         F.Close()
                                     End Try
                                 End Sub)
-            Ui.When(Of FrmSLA7)(Sub(F) F.P03.PerformClick())
+            Ui.When(Of FrmSLA7)(Sub(F)
+                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().Last(Function(R) R.Cells.Cast(Of DataGridViewCell)().Any(Function(C) Convert.ToString(C.Value) = "B1")).Cells(1)
+                                    F.P03.PerformClick()
+                                End Sub)
             Ui.Click(Ui.Start().MenuI76)
         Finally
             xLang = 1
@@ -104,6 +107,60 @@ Public Class Pos3Tests
         Assert.Equal(1, Listed)
         Assert.Equal("B1 110 60 Cash", Sql("SELECT CONCAT_WS(' ', NumInv, SolNet + 0, SolD + 0, CCode) FROM Stock_L WHERE NumInv = 'B1'"))
         Assert.Equal("60 101:60-0", Sql("SELECT CONCAT(D.Daen + 0, ' ', E.Code, ':', E.Maden + 0, '-', E.Daen + 0) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher'"))
+    End Sub
+
+    ''' <summary>
+    ''' I72 two purchase returns, confirmed at the question; I74 lists them beside the other kinds and
+    ''' edits one from the list: its journal follows the new amount.
+    ''' </summary>
+    <Fact>
+    Public Sub I72_Purchase_Returns_Then_All_Invoices_Edit_One()
+        PosTests.Login()
+        Ui.When(Of FrmSAE7)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSME7)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 1, 0, "101")
+                                    PosTests.Type(F.DG, F.Text1, 3, 0, "R1")
+                                    PosTests.Type(F.DG, F.Text1, 6, 0, "40")
+                                    PosTests.Type(F.DG, F.Text1, 1, 1, "101")
+                                    PosTests.Type(F.DG, F.Text1, 3, 1, "R2")
+                                    PosTests.Type(F.DG, F.Text1, 6, 1, "20")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Users_Check(37) = True
+        Try
+            Ui.Click(Ui.Start().MenuI72)
+        Finally
+            Users_Check(37) = False
+        End Try
+        Dim Kinds As String = "", Totals As String = ""
+        Ui.When(Of FrmSAE7)(Sub(F)
+                                Kinds = String.Join("|", F.NoInv.Items.Cast(Of String)())
+                                Totals = F.TQty.Text & "|" & F.STotal.Text
+                                F.DG.CurrentCell = F.DG(1, 0)
+                                F.P04.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE7)(Sub(F)
+                                Try
+                                    F.Total.Text = "45"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI74)
+        Assert.Equal("Do you want to confirm invoices ?", String.Join(" ", Ui.Messages))
+        Assert.Equal("|Purchase Invoice|Purchase Return|Expenses Invoice", Kinds)
+        Assert.Equal("Invoices Total : 2|Total Amount : 60", Totals)
+        ' The supplier debited, purchase returns (403) credited; R1 edited to 45.
+        Assert.Equal("R1:45/45 1 101:45-0 403:0-45 | R2:20/20 1 101:20-0 403:0-20", Sql("SELECT GROUP_CONCAT(CONCAT(L.NumInv, ':', L.Total + 0, '/', L.SolNet + 0, ' ', L.Send + 0, ' ', (SELECT GROUP_CONCAT(CONCAT(E.Code, ':', E.Maden + 0, '-', E.Daen + 0) ORDER BY E.Num SEPARATOR ' ') FROM ACC_E E WHERE E.Number = L.NumRec)) ORDER BY L.Number SEPARATOR ' | ') FROM Stock_L L WHERE L.NoInvE = 'Purchase Return'"))
     End Sub
 
 End Class
