@@ -305,6 +305,35 @@ Public Class EmployeesTests
         Assert.Equal(3.0, N("SELECT SQty FROM Emp_B WHERE SMonth = " & M))
     End Sub
 
+    ''' <summary>
+    ''' E3 import in English with settings other than "Excel File": FrmEIE3 reads a fixed-width clock
+    ''' file (code, date and time at the set positions); Omar's two punches give a day of 270 minutes.
+    ''' </summary>
+    <Fact>
+    Public Sub E3_Clock_File_Import_Saves_The_Hours()
+        Staff()
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 7)
+        Dim Clock = IO.Path.Combine(IO.Path.GetTempPath(), "clock-e.txt")
+        IO.File.WriteAllLines(Clock, {"Code Date      Time", "    2" & Format(D, "dd/MM/yyyy") & "10:00", "    2" & Format(D, "dd/MM/yyyy") & "14:30"})
+        Dim Old = {Users_Text07, Users_Text08, Users_Text09, Users_Text10, Users_Text11, Users_Text12, Users_Text13}
+        Users_Text07 = "" : Users_Text08 = "1" : Users_Text09 = "5" : Users_Text10 = "6" : Users_Text11 = "10" : Users_Text12 = "16" : Users_Text13 = "5"
+        Ui.When(Of FrmEAE3)(Sub(L)
+                                L.P11.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmEIE3)(Sub(X)
+                                X.FDate.Value = D : X.TDate.Value = D
+                                ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Clock)
+                                X.CmdEdit.PerformClick()
+                                X.CmdOk.PerformClick()
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuE3)
+        Finally
+            Users_Text07 = Old(0) : Users_Text08 = Old(1) : Users_Text09 = Old(2) : Users_Text10 = Old(3) : Users_Text11 = Old(4) : Users_Text12 = Old(5) : Users_Text13 = Old(6)
+        End Try
+        Assert.Equal(270.0, N("SELECT Times FROM Emp_A WHERE CCode = '2' AND Date = '" & Format(D, "yyyy-MM-dd") & "'"))
+    End Sub
+
     ''' <summary>E6: an advance to Omar from the cash box is posted as a balanced voucher; a card with no employee is refused.</summary>
     <Fact>
     Public Sub E6_Employees_Advances_Posts_An_Advance()
