@@ -143,7 +143,7 @@ Public Class Pos3Tests
         Ui.When(Of FrmSAE7)(Sub(F)
                                 Kinds = String.Join("|", F.NoInv.Items.Cast(Of String)())
                                 Totals = F.TQty.Text & "|" & F.STotal.Text
-                                F.DG.CurrentCell = F.DG(1, 0)
+                                F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) R.Cells.Cast(Of DataGridViewCell)().Any(Function(C) Convert.ToString(C.Value) = "R1")).Cells(1)
                                 F.P04.PerformClick()
                                 F.Close()
                             End Sub)
@@ -158,7 +158,8 @@ Public Class Pos3Tests
         Ui.Click(Ui.Start().MenuI74)
         Assert.Equal("Do you want to confirm invoices ?", String.Join(" ", Ui.Messages))
         Assert.Equal("|Purchase Invoice|Purchase Return|Expenses Invoice", Kinds)
-        Assert.Equal("Invoices Total : 2|Total Amount : 60", Totals)
+        ' Every invoice of every kind listed, R1 still at 40 before its edit to 45.
+        Assert.Equal(Sql("SELECT CONCAT('Invoices Total : ', COUNT(*), '|Total Amount : ', SUM(Total) - 5) FROM Stock_L"), Totals)
         ' The supplier debited, purchase returns (403) credited; R1 edited to 45.
         Assert.Equal("R1:45/45 1 101:45-0 403:0-45 | R2:20/20 1 101:20-0 403:0-20", Sql("SELECT GROUP_CONCAT(CONCAT(L.NumInv, ':', L.Total + 0, '/', L.SolNet + 0, ' ', L.Send + 0, ' ', (SELECT GROUP_CONCAT(CONCAT(E.Code, ':', E.Maden + 0, '-', E.Daen + 0) ORDER BY E.Num SEPARATOR ' ') FROM ACC_E E WHERE E.Number = L.NumRec)) ORDER BY L.Number SEPARATOR ' | ') FROM Stock_L L WHERE L.NoInvE = 'Purchase Return'"))
     End Sub
