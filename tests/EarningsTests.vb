@@ -33,7 +33,7 @@ Public Class EarningsTests
     End Sub
 
     ''' <summary>Opens a report from the menu, refreshes it and gives its visible headers, rows and status line.</summary>
-    Private Shared Function Report(Of T As Form)(ByVal Item As ToolStripMenuItem) As String
+    Friend Shared Function Report(Of T As Form)(ByVal Item As ToolStripMenuItem) As String
         Dim Result As String = ""
         Ui.When(Of T)(Sub(F)
                           Try
@@ -76,6 +76,67 @@ Public Class EarningsTests
         Assert.Equal("Category,Product Name,Type,Qty,Total Amount,Invoice Type|2|Cash : 29 ; Credit Card : 0 ; Credit : 0 ; Discount : 0 ; VAT : 0 ; Extra : 0 ; Grand Total : 29", Report(Of FrmBAE71)(M.MenuB71))
         Assert.Equal("Category,Qty,Total Amount,Invoice Type|1|Cash : 29 ; Credit Card : 0 ; Credit : 0 ; Discount : 0 ; VAT : 0 ; Extra : 0 ; Grand Total : 29", Report(Of FrmBAE72)(M.MenuB72))
         Assert.Equal("Day,Month,Year,Eat In Sale,Takeaway Sale,Delivery Sale,Total Sales,Invoices Qty|1|Eat In : 29 ; Takeaway : 0 ; Delivery : 0 ; Total Sales : 29", Report(Of FrmBAE75)(M.MenuB75))
+    End Sub
+
+    ''' <summary>The Z report's grid and totals as text.</summary>
+    Private Shared Function Z(ByVal DG As DataGridView, ParamArray Totals() As Control) As String
+        Dim Rows = Enumerable.Range(0, DG.RowCount).Select(Function(R) String.Join(",", Enumerable.Range(0, 7).Select(Function(C) DG.Item(C, R).Value)))
+        Return String.Join(";", Rows) & "|" & String.Join(" ", Totals.Select(Function(T) T.Text))
+    End Function
+
+    <Fact>
+    Public Sub B73_Z_Report_Totals_The_Day_Is_Saved_And_Listed_In_B74()
+        Sale()
+        Dim Day = CDate(FilesTests.Scalar("SELECT MAX(Date) FROM Stock_F"))
+        Dim T(3) As String, Previews As Integer
+        Ui.When(Of FrmBAE73)(Sub(F)
+                                 Try
+                                     ' A sale made before 6 in the morning belongs to the day before.
+                                     F.SDate.Value = Day
+                                     T(0) = Z(F.DG, F.Money, F.SolM, F.RMoney, F.Total) & "|" & F.SEatin.Text
+                                     F.CmdSave.PerformClick()
+                                     F.P06.PerformClick()
+                                 Finally
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.When(Of PrintPreviewDialog)(Sub(P)
+                                           Previews += 1
+                                           P.Close()
+                                       End Sub)
+        Ui.Click(Ui.Start().MenuB73)
+        Ui.When(Of FrmBAE74)(Sub(F)
+                                 T(1) = F.DG.RowCount & " " & F.DG.Item(1, 0).Value & " " & F.TQty.Text & " " & F.Total.Text
+                                 F.Close()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB74)
+        ' The Arabic screens read the saved report back from its lines.
+        xLang = 0
+        Try
+            Ui.When(Of FrmBAA73)(Sub(F)
+                                     Try
+                                         F.NumInv.Text = "Z1000001"
+                                         T(2) = Z(F.DG, F.Money, F.Total)
+                                     Finally
+                                         F.Close()
+                                     End Try
+                                 End Sub)
+            Ui.Click(Ui.Start().MenuB73)
+            Ui.When(Of FrmBAA74)(Sub(F)
+                                     T(3) = F.DG.RowCount & " " & F.Total.Text
+                                     F.Close()
+                                 End Sub)
+            Ui.Click(Ui.Start().MenuB74)
+        Finally
+            xLang = 1
+        End Try
+        ' The category's display name (Stock_W.UserName) stands for it; eat in, paid in cash.
+        Assert.Equal("Eat in,admin,29,0,Cash,08,0|29 0 0 29|Eat in : 29", T(0))
+        Assert.Equal(1, Previews)
+        Assert.Equal("Z1000001 29 29 29 admin", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', S.NumInv, S.Total + 0, S.Money + 0, J.Payment + 0, J.Note) FROM ACC_S S JOIN Stock_J J ON J.NumInv = S.Number")))
+        Assert.Equal("1 Z1000001 Reports : 1 29", T(1))
+        Assert.Equal("طاولات,admin,29,0,نقداً,08,0|29 29", T(2))
+        Assert.Equal("1 29", T(3))
     End Sub
 
 End Class

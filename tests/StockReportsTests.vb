@@ -172,4 +172,31 @@ Public Class StockReportsTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub B2_Arabic_Warehouse_Inventory()
+        Opening_Stock()
+        Dim Totals As String = "", Rows As Integer
+        xLang = 0
+        Try
+            Ui.When(Of FrmBAA2)(Sub(F)
+                                    F.SCode.Text = "301"
+                                    F.Option6.Checked = True
+                                    F.PriceType.Text = "مبيع طاولة"
+                                    F.Check4.Checked = False
+                                    Totals = Texts(F.SubTotal)
+                                    F.P12.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmBNA2)(Sub(F)
+                                    Rows = F.DG.RowCount
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuB2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal("عدد المواد : 1 ; القيمة الإجمالية : 150 SYP", Totals)
+        Assert.Equal(2, Rows)
+    End Sub
+
 End Class

@@ -115,4 +115,26 @@ Public Class StockTests
         Assert.Equal("2 2", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(UFNum1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('211', '212')")))
     End Sub
 
+    <Fact>
+    Public Sub B1_Change_Prices_Of_The_Listed_Category()
+        Login()
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('2', 'Sweets', '', '', NOW())")
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money, Sale01) VALUES ('C1', 'Cake', 'Sweets', 'Piece', 'Box', 10, 'SYP', 5), ('C2', 'Tart', 'Sweets', 'Piece', 'Box', 10, 'SYP', 7.5), ('C3', 'Lemonade', 'Drinks', 'Piece', 'Box', 10, 'SYP', 9)")
+        Ui.When(Of FrmBAE1)(Sub(F)
+                                F.SGroup.Text = "Sweets"
+                                F.P07.PerformClick()
+                                F.P13.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmChangeE)(Sub(F)
+                                   F.List1.SelectedItem = "Eat in Price Type1"
+                                   F.ComboBox1.SelectedItem = "= Field × Value"
+                                   F.Text1.Text = "2"
+                                   F.OK_Button.PerformClick()
+                               End Sub)
+        Ui.Click(Ui.Start().MenuB1)
+        ' Only the listed category's products change.
+        Assert.Equal("10 15 9", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(Sale01 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('C1', 'C2', 'C3')")))
+    End Sub
+
 End Class
