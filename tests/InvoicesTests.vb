@@ -116,6 +116,8 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', (SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM Stock_G WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM ACC_D WHERE Number = " & Jv & "))"))
+        Assert.Equal("0 0", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
+        Assert.Equal("0 0", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('501', '602')"))
         Assert.Empty(Ui.Messages)
     End Sub
 
