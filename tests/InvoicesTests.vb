@@ -57,7 +57,7 @@ Public Class InvoicesTests
     Public Sub I12_Purchase_Invoice_Save_Edit_Delete()
         Login()
         Ui.Messages.Clear()
-        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F"))
+        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F WHERE NoInvE = 'Purchases'"))
         Dim Listed As Integer
         ' A new invoice: two products typed into the grid, saved.
         Ui.When(Of FrmSAE1)(Sub(F)
@@ -79,7 +79,7 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
-        Assert.Equal(Before + 1, CLng(Sql("SELECT COUNT(*) FROM Stock_F")))
+        Assert.Equal(Before + 1, CLng(Sql("SELECT COUNT(*) FROM Stock_F WHERE NoInvE = 'Purchases'")))
         Assert.Equal(Listed, Before + 1)
         Assert.Equal("Purchases 24 24", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, SolNet + 0) FROM Stock_F WHERE Number = " & Inv))
         Assert.Equal("501:4x3=12 602:2x6=12", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Qty + 0, 'x', UPrice + 0, '=', Total + 0) ORDER BY Num SEPARATOR ' ') FROM Stock_G WHERE Number = " & Inv))
@@ -119,6 +119,147 @@ Public Class InvoicesTests
         Assert.Equal("0 0", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
         Assert.Equal("0 0", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('501', '602')"))
         Assert.Empty(Ui.Messages)
+    End Sub
+
+    ''' <summary>A customer account under 104 Customers, as the chart of accounts adds one.</summary>
+    Private Shared Sub Customer(ByVal Code As String)
+        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, NoName, SNoName, SNoNameE, CodeR, Mos, Money, RMoney, Kind, KindE, Maden, Daen, Bak, Rased, TSale, TSaleE, TPay, TPayE) SELECT '" & Code & "', 'Customer', 0, SNoName, SNoNameE, '104', 2, Money, RMoney, Kind, KindE, 0, 0, 0, 0, '', '', '', '' FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '" & Code & "')")
+    End Sub
+
+    ''' <summary>A stock counter of product 501 then of its warehouse row, then of 602 and its warehouse row.</summary>
+    Private Shared Function Stock(ByVal Column As String) As Double()
+        Return {"501", "602"}.SelectMany(Function(C) {Val(Sql("SELECT " & Column & " FROM Stock_A WHERE Code = '" & C & "'")), Val(Sql("SELECT IFNULL(SUM(" & Column & "), 0) FROM Stock_B WHERE Code = '" & C & "'"))}).ToArray()
+    End Function
+
+    ''' <summary>Debit less credit of accounts.</summary>
+    Private Shared Function Balances(ParamArray Codes() As String) As String
+        Return String.Join(" ", Codes.Select(Function(C) Sql("SELECT ROUND(Maden - Daen, 2) + 0 FROM ACC_A WHERE Code = '" & C & "'")))
+    End Function
+
+    <Fact>
+    Public Sub I11_Sales_Invoice_Posts_On_Credit_Prints_And_Deletes()
+        Login()
+        Customer("10401")
+        Ui.Messages.Clear()
+        Dim Out = Stock("NumOut1"), Now1 = Stock("NumNow1"), Sales = Balances("404")
+        Dim Shown As String = ""
+        Users_Check(37) = True
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    ' The sale price comes from the product card: 3 at 5, 2 at 7.
+                                    Type(F, 2, 0, "501")
+                                    Type(F, 8, 0, "3")
+                                    Type(F, 2, 1, "602")
+                                    Type(F, 8, 1, "2")
+                                    F.CmdSave.PerformClick()
+                                    F.SCode.Text = "10401"
+                                    F.TPay.Text = "Credit"
+                                    F.CmdSave.PerformClick()
+                                    Shown = F.SolNet.Text & " " & F.SolD.Text & " " & F.Balance.Text
+                                    F.CmdPrint.PerformClick()
+                                Finally
+                                    Users_Check(37) = False
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+        Ui.Click(Ui.Start().MenuI11)
+        Assert.Equal({"You cannot save, without the account entry", "Do you want to confirm invoice ?"}, Ui.Messages)
+        ' On credit: nothing paid, the whole net left as the balance.
+        Assert.Equal("29 0 29", Shown)
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        Assert.Equal("Sales Credit 1 0 29", Sql("SELECT CONCAT_WS(' ', NoInvE, TPayE, Send, SolD + 0, SolNet + 0) FROM Stock_F WHERE Number = " & Inv))
+        ' Confirmed: the stock goes out of the product and its warehouse, the customer owes the sale.
+        Assert.Equal(Out.Select(Function(V, I) V + {3, 3, 2, 2}(I)), Stock("NumOut1"))
+        Assert.Equal(Now1.Select(Function(V, I) V - {3, 3, 2, 2}(I)), Stock("NumNow1"))
+        Assert.Equal("29 " & (Val(Sales) - 29), Balances("10401", "404"))
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "Stock_F_G")
+            Assert.Equal(2, DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
+
+        ' Deleted from the list: the posted stock and balances are taken back.
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.DG.ClearSelection()
+                                F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI11)
+        Assert.Equal("0", Sql("SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal(Out, Stock("NumOut1"))
+        Assert.Equal(Now1, Stock("NumNow1"))
+        Assert.Equal("0 " & Sales, Balances("10401", "404"))
+    End Sub
+
+    <Fact>
+    Public Sub I11_Arabic_Cash_Sale_Adds_VAT()
+        Login()
+        Customer("10402")
+        Ui.Messages.Clear()
+        FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
+        Dim Before = Balances("101", "404", "202").Split(" "c), Out = Stock("NumOut1")
+        Dim Shown As String = ""
+        Users_Check(12) = True
+        Users_Check(17) = True
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX1)(Sub(F)
+                                         Try
+                                             F.Audit.Checked = True
+                                             Type(F, 2, 0, "501")
+                                             Type(F, 8, 0, "2")
+                                             Type(F, 2, 1, "602")
+                                             Type(F, 8, 1, "4")
+                                             F.SCode.Text = "10402"
+                                             F.TPay.Text = "نقدي"
+                                             F.CmdSave.PerformClick()
+                                             Shown = F.Total.Text & " " & F.SolNet.Text & " " & F.SolD.Text
+                                         Finally
+                                             F.Close()
+                                         End Try
+                                     End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+        Finally
+            xLang = 1
+            Users_Check(12) = False
+            Users_Check(17) = False
+        End Try
+        ' VAT of 10% on the juice is added on top (Audit): 38 + 2.8; paid in cash, so nothing is left owing.
+        Assert.Equal("38 40.8 40.8", Shown)
+        Assert.Empty(Ui.Messages)
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        Assert.Equal("Cash 1 2.8 40.8", Sql("SELECT CONCAT_WS(' ', TPayE, Send, MVAT + 0, SolD + 0) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("101:40.8-0 10402:0-40.8 10402:40.8-0 202:0-2.8 404:0-38", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE (Maden <> 0 Or Daen <> 0) And Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
+        Assert.Equal("0 " & (Val(Before(0)) + 40.8) & " " & (Val(Before(1)) - 38) & " " & (Val(Before(2)) - 2.8), Balances("10402", "101", "404", "202"))
+        Assert.Equal(Out.Select(Function(V, I) V + {2, 2, 4, 4}(I)), Stock("NumOut1"))
+
+        ' Deleted from the Arabic list: balances and stock come back.
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                    F.P03.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal("0 " & String.Join(" ", Before), Balances("10402", "101", "404", "202"))
+        Assert.Equal(Out, Stock("NumOut1"))
     End Sub
 
 End Class

@@ -18,6 +18,14 @@ INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (12, 'كشف حساب
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (112, 'Customer Statement', 'Rep112.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (13, 'كشف حساب زبون مع الفواتير', 'Rep13.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (113, 'Customer Statement With Invoices', 'Rep113.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (53, 'فواتير المنتجات', 'Rep53.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (153, 'Product Invoices', 'Rep153.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (54, 'فاتورة', 'Rep54.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (154, 'Invoice', 'Rep154.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (55, 'قيد الفاتورة', 'Rep55.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (155, 'Invoice Entry', 'Rep155.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (75, 'تسديد الفواتير', 'Rep75.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (175, 'Invoices Payment', 'Rep175.rpt');
 -- Database Repair (FrmMain.MenuF4) empties the same holding tables here, and FrmANE2/FrmBNE44 fill
 -- FrmAN2/FrmIN24 here (INSERT INTO ... IN Report.mdb): Report.mdb holds the tables of Temp.mdb too.
 .read Data/Temp/Temp.mdb.sql
