@@ -38,11 +38,11 @@ Public Class InvoicesTests
         F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
     End Sub
 
-    ''' <summary>F2 on a cell of the items grid, the value typed into the editor that opens, Enter.</summary>
-    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String)
-        Dim DG = CType(F.Controls.Find("DG1", True)(0), DataGridView)
+    ''' <summary>F2 on a cell of the items grid (or of another grid), the value typed into the editor that opens, Enter.</summary>
+    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
+        Dim DG = CType(F.Controls.Find(Grid, True)(0), DataGridView)
         DG.CurrentCell = DG.Item(Col, Row)
-        Raise(F, "DG1_KeyDown", DG, New KeyEventArgs(Keys.F2))
+        Raise(F, Grid & "_KeyDown", DG, New KeyEventArgs(Keys.F2))
         Dim T = F.Controls.Find("Text1", True)(0)
         If Not T.Visible Then T = F.Controls.Find("ACombo1", True)(0)
         T.Text = Value
@@ -57,7 +57,7 @@ Public Class InvoicesTests
     Public Sub I12_Purchase_Invoice_Save_Edit_Delete()
         Login()
         Ui.Messages.Clear()
-        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F WHERE NoInvE = 'Purchases'"))
+        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F WHERE NoInvE = 'Purchases'")), U = Stock("UNumNow1")
         Dim Listed As Integer
         ' A new invoice: two products typed into the grid, saved.
         Ui.When(Of FrmSAE1)(Sub(F)
@@ -88,8 +88,7 @@ Public Class InvoicesTests
         Assert.Equal("24 24", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = " & Jv))
         Assert.Equal("101:0-24 402:24-0", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE Number = " & Jv & " And (Maden <> 0 Or Daen <> 0)"))
         ' Not confirmed: the quantities go to the unposted counters of the product and its warehouse.
-        Assert.Equal("4 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
-        Assert.Equal("4 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('501', '602')"))
+        Assert.Equal(U.Select(Function(V, I) V + {4, 4, 2, 2}(I)), Stock("UNumNow1"))
 
         ' Edit from the list: the first line's quantity becomes 5.
         Ui.When(Of FrmSAE1)(Sub(F)
@@ -104,7 +103,7 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Assert.Equal("27", Sql("SELECT SolNet + 0 FROM Stock_F WHERE Number = " & Inv))
-        Assert.Equal("5 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
+        Assert.Equal(U.Select(Function(V, I) V + {5, 5, 2, 2}(I)), Stock("UNumNow1"))
         Assert.Equal("27 27", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = " & Jv))
 
         ' Delete from the list: invoice, lines and journal go, the stock comes back.
@@ -116,8 +115,7 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', (SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM Stock_G WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM ACC_D WHERE Number = " & Jv & "))"))
-        Assert.Equal("0 0", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
-        Assert.Equal("0 0", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('501', '602')"))
+        Assert.Equal(U, Stock("UNumNow1"))
         Assert.Empty(Ui.Messages)
     End Sub
 
@@ -260,6 +258,99 @@ Public Class InvoicesTests
         End Try
         Assert.Equal("0 " & String.Join(" ", Before), Balances("10402", "101", "404", "202"))
         Assert.Equal(Out, Stock("NumOut1"))
+    End Sub
+
+    <Fact>
+    Public Sub I13_Products_In_With_Price_List_Expenses_And_Images_Then_I14_All_Invoices()
+        Login()
+        Ui.Messages.Clear()
+        Dim NumIn = Stock("NumIn1"), Value = Stock("Rased1")
+        Dim Prices As New List(Of String)
+        Users_Check(12) = True
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.NoInv.Text = "Products In"
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    Type(F, 2, 0, "501")
+                                    Type(F, 8, 0, "10")
+                                    ' F4 on the price: the product's prices are offered, the first taken.
+                                    F.DG1.CurrentCell = F.DG1.Item(12, 0)
+                                    Raise(F, "DG1_KeyDown", F.DG1, New KeyEventArgs(Keys.F4))
+                                    Type(F, 2, 1, "602")
+                                    Type(F, 8, 1, "5")
+                                    Type(F, 12, 1, "6")
+                                    F.SCode.Text = "101"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdExp.PerformClick()
+                                    F.CmdSave.PerformClick()
+                                    F.CmdImage.PerformClick()
+                                Finally
+                                    Users_Check(12) = False
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmPriceE)(Sub(F)
+                                  Prices.AddRange(F.List1.Items.Cast(Of String)())
+                                  F.OK_Button.PerformClick()
+                              End Sub)
+        Ui.When(Of FrmSEE1)(Sub(F)
+                                Type(F, 0, 0, "Freight", "DG")
+                                Type(F, 1, 0, "6", "DG")
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSEE4)(Sub(F)
+                                Type(F, 0, 0, "Delivery note", "DG")
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI13)
+        Assert.Empty(Ui.Messages)
+        Assert.Equal("Eat in Price = 5", Prices(0))
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        ' The price taken from the list; the expenses add to the net and the journal.
+        Assert.Equal("501:10x5=50 602:5x6=30", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Qty + 0, 'x', UPrice + 0, '=', Total + 0) ORDER BY Num SEPARATOR ' ') FROM Stock_G WHERE Number = " & Inv))
+        Assert.Equal("Products In 80 6 86 1", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, SolOther + 0, SolNet + 0, Send) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("Delivery note:-1 Freight:6", Sql("SELECT GROUP_CONCAT(CONCAT(SDesc, ':', Amount + 0) ORDER BY Amount SEPARATOR ' ') FROM Stock_I WHERE Number = " & Inv))
+        Assert.Equal("101:0-86 406:86-0", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE (Maden <> 0 Or Daen <> 0) And Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
+        ' Confirmed: the quantities come in, and each line's value carries its share of the expenses (6 over 80).
+        Assert.Equal(NumIn.Select(Function(V, I) V + {10, 10, 5, 5}(I)), Stock("NumIn1"))
+        Assert.Equal(Value.Select(Function(V, I) V + {53.75, 53.75, 32.25, 32.25}(I)), Stock("Rased1"))
+
+        ' I14 All Invoices, in Arabic: every kind is listed, and the list prints as a grid and as a report.
+        Dim Listed As Integer, Printed As String = ""
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    Try
+                                        Listed = F.DG.RowCount
+                                        F.P06.PerformClick()
+                                        F.P10.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of PrintPreviewDialog)(Sub(P)
+                                               Printed = P.Document.DocumentName
+                                               P.Close()
+                                           End Sub)
+            Ui.When(Of FrmRepA)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI14)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM Stock_F WHERE CodeInv < 3")), Listed)
+        Assert.Equal("* قائمة فواتير المواد اليومية *", Printed)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "Stock_F_G")
+            Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM Stock_F_G WHERE CodeInv < 3")), DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
     End Sub
 
 End Class
