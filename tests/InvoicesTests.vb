@@ -353,4 +353,77 @@ Public Class InvoicesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub I15_Invoices_Payment_Pays_A_Credit_Sale()
+        Login()
+        Customer("10403")
+        Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1
+        Users_Check(12) = True
+        Users_Check(3) = True
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "2")
+                                        F.NumInv.Text = "S15"
+                                        F.SCode.Text = "10403"
+                                        F.TPay.Text = "Credit"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Ui.Messages.Clear()
+            Ui.When(Of FrmSPE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSQE1)(Sub(F)
+                                    Try
+                                        ' The customer, then Enter into the invoice column: the customer's unpaid invoices are offered.
+                                        Type(F, 1, 0, "10403", "DG")
+                                        Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                        Type(F, 5, 0, "4", "DG")
+                                    Finally
+                                        F.CmdExit.PerformClick()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmSLE1)(Sub(F)
+                                    Offered = F.DG.RowCount
+                                    F.P03.PerformClick()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI15)
+            ' The list shows the payment when opened again, and prints it as a report.
+            Ui.When(Of FrmSPE1)(Sub(F)
+                                    Listed = F.DG.RowCount
+                                    F.P10.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI15)
+        Finally
+            Users_Check(12) = False
+            Users_Check(3) = False
+        End Try
+        Assert.Equal({"Do you want to save before closing ?"}, Ui.Messages)
+        Assert.Equal(1, Offered)
+        Assert.Equal(1, Listed)
+        ' 4 of the 10 paid: the invoice keeps it, a receipt voucher takes it from the customer into the cash box.
+        Assert.Equal("10 4", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolPay + 0) FROM Stock_F WHERE NumInv = 'S15'"))
+        Assert.Equal("Receipt Voucher 4 101 1", Sql("SELECT CONCAT_WS(' ', NoInvE, Maden + 0, CodeD, Send) FROM ACC_D WHERE NoInvE = 'Receipt Voucher'"))
+        Assert.Equal("6 " & (Val(Cash) + 4), Balances("10403", "101"))
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "ACC_D_E")
+            Assert.Equal(1, DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
+    End Sub
+
 End Class
