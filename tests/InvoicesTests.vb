@@ -357,7 +357,7 @@ Public Class InvoicesTests
     Public Sub I15_Invoices_Payment_Pays_A_Credit_Sale()
         Login()
         Customer("10403")
-        Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1
+        Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1, Rest As String = ""
         Users_Check(12) = True
         Users_Check(3) = True
         Try
@@ -406,17 +406,36 @@ Public Class InvoicesTests
                                 End Sub)
             Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
             Ui.Click(Ui.Start().MenuI15)
+            ' The rest, 6, paid in Arabic.
+            xLang = 0
+            Ui.When(Of FrmSPA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSQA1)(Sub(F)
+                                    Try
+                                        Type(F, 1, 0, "10403", "DG")
+                                        Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                        Rest = F.DG.Item(5, 0).Value
+                                    Finally
+                                        F.CmdExit.PerformClick()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmSLA1)(Sub(F) F.P03.PerformClick())
+            Ui.Click(Ui.Start().MenuI15)
         Finally
+            xLang = 1
             Users_Check(12) = False
             Users_Check(3) = False
         End Try
-        Assert.Equal({"Do you want to save before closing ?"}, Ui.Messages)
+        Assert.Equal(2, Ui.Messages.Count)
         Assert.Equal(1, Offered)
         Assert.Equal(1, Listed)
-        ' 4 of the 10 paid: the invoice keeps it, a receipt voucher takes it from the customer into the cash box.
-        Assert.Equal("10 4", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolPay + 0) FROM Stock_F WHERE NumInv = 'S15'"))
-        Assert.Equal("Receipt Voucher 4 101 1", Sql("SELECT CONCAT_WS(' ', NoInvE, Maden + 0, CodeD, Send) FROM ACC_D WHERE NoInvE = 'Receipt Voucher'"))
-        Assert.Equal("6 " & (Val(Cash) + 4), Balances("10403", "101"))
+        ' 4 of the 10 paid, then the 6 left: the invoice keeps what was paid, each receipt voucher takes it from the customer into the cash box.
+        Assert.Equal("6", Rest)
+        Assert.Equal("10 10", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolPay + 0) FROM Stock_F WHERE NumInv = 'S15'"))
+        Assert.Equal("4 101 1, 6 101 1", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Maden + 0, CodeD, Send) ORDER BY Number SEPARATOR ', ') FROM ACC_D WHERE NoInvE = 'Receipt Voucher'"))
+        Assert.Equal("0 " & (Val(Cash) + 10), Balances("10403", "101"))
         Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
         Try
             Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "ACC_D_E")
