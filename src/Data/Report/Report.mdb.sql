@@ -2,6 +2,14 @@
 -- The holding tables the reports read through ReportCon live in Temp\Temp.mdb (see there).
 CREATE TABLE [Report] ([Number] INTEGER PRIMARY KEY AUTOINCREMENT, [Code] INTEGER DEFAULT 0, [RepName] TEXT DEFAULT '', [RepFile] TEXT DEFAULT '');
 -- One report a code (the ...A forms ask for code N, the ...E forms for 100 + N); the Crystal stand-in does not read the file.
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (53, 'فواتير المنتجات', 'Rep53.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (153, 'Product Invoices', 'Rep153.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (54, 'فاتورة', 'Rep54.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (154, 'Invoice', 'Rep154.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (55, 'قيد الفاتورة', 'Rep55.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (155, 'Invoice Entry', 'Rep155.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (75, 'تسديد الفواتير', 'Rep75.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (175, 'Invoices Payment', 'Rep175.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (2, 'الزبائن', 'Rep2.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (102, 'Customers', 'Rep102.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (4, 'سند نقدي', 'Rep4.rpt');
@@ -18,14 +26,6 @@ INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (12, 'كشف حساب
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (112, 'Customer Statement', 'Rep112.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (13, 'كشف حساب زبون مع الفواتير', 'Rep13.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (113, 'Customer Statement With Invoices', 'Rep113.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (53, 'فواتير المنتجات', 'Rep53.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (153, 'Product Invoices', 'Rep153.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (54, 'فاتورة', 'Rep54.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (154, 'Invoice', 'Rep154.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (55, 'قيد الفاتورة', 'Rep55.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (155, 'Invoice Entry', 'Rep155.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (75, 'تسديد الفواتير', 'Rep75.rpt');
-INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (175, 'Invoices Payment', 'Rep175.rpt');
 -- Database Repair (FrmMain.MenuF4) empties the same holding tables here, and FrmANE2/FrmBNE44 fill
 -- FrmAN2/FrmIN24 here (INSERT INTO ... IN Report.mdb): Report.mdb holds the tables of Temp.mdb too.
 .read Data/Temp/Temp.mdb.sql
