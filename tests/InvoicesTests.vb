@@ -38,11 +38,11 @@ Public Class InvoicesTests
         F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
     End Sub
 
-    ''' <summary>F2 on a cell of the items grid, the value typed into the editor that opens, Enter.</summary>
-    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String)
-        Dim DG = CType(F.Controls.Find("DG1", True)(0), DataGridView)
+    ''' <summary>F2 on a cell of the items grid (or of another grid), the value typed into the editor that opens, Enter.</summary>
+    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
+        Dim DG = CType(F.Controls.Find(Grid, True)(0), DataGridView)
         DG.CurrentCell = DG.Item(Col, Row)
-        Raise(F, "DG1_KeyDown", DG, New KeyEventArgs(Keys.F2))
+        Raise(F, Grid & "_KeyDown", DG, New KeyEventArgs(Keys.F2))
         Dim T = F.Controls.Find("Text1", True)(0)
         If Not T.Visible Then T = F.Controls.Find("ACombo1", True)(0)
         T.Text = Value
@@ -57,7 +57,7 @@ Public Class InvoicesTests
     Public Sub I12_Purchase_Invoice_Save_Edit_Delete()
         Login()
         Ui.Messages.Clear()
-        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F"))
+        Dim Before = CLng(Sql("SELECT COUNT(*) FROM Stock_F WHERE NoInvE = 'Purchases'")), U = Stock("UNumNow1")
         Dim Listed As Integer
         ' A new invoice: two products typed into the grid, saved.
         Ui.When(Of FrmSAE1)(Sub(F)
@@ -79,7 +79,7 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
-        Assert.Equal(Before + 1, CLng(Sql("SELECT COUNT(*) FROM Stock_F")))
+        Assert.Equal(Before + 1, CLng(Sql("SELECT COUNT(*) FROM Stock_F WHERE NoInvE = 'Purchases'")))
         Assert.Equal(Listed, Before + 1)
         Assert.Equal("Purchases 24 24", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, SolNet + 0) FROM Stock_F WHERE Number = " & Inv))
         Assert.Equal("501:4x3=12 602:2x6=12", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Qty + 0, 'x', UPrice + 0, '=', Total + 0) ORDER BY Num SEPARATOR ' ') FROM Stock_G WHERE Number = " & Inv))
@@ -88,8 +88,7 @@ Public Class InvoicesTests
         Assert.Equal("24 24", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = " & Jv))
         Assert.Equal("101:0-24 402:24-0", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE Number = " & Jv & " And (Maden <> 0 Or Daen <> 0)"))
         ' Not confirmed: the quantities go to the unposted counters of the product and its warehouse.
-        Assert.Equal("4 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
-        Assert.Equal("4 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_B WHERE Code IN ('501', '602')"))
+        Assert.Equal(U.Select(Function(V, I) V + {4, 4, 2, 2}(I)), Stock("UNumNow1"))
 
         ' Edit from the list: the first line's quantity becomes 5.
         Ui.When(Of FrmSAE1)(Sub(F)
@@ -104,7 +103,7 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Assert.Equal("27", Sql("SELECT SolNet + 0 FROM Stock_F WHERE Number = " & Inv))
-        Assert.Equal("5 2", Sql("SELECT GROUP_CONCAT(UNumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('501', '602')"))
+        Assert.Equal(U.Select(Function(V, I) V + {5, 5, 2, 2}(I)), Stock("UNumNow1"))
         Assert.Equal("27 27", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = " & Jv))
 
         ' Delete from the list: invoice, lines and journal go, the stock comes back.
@@ -116,7 +115,334 @@ Public Class InvoicesTests
                             End Sub)
         Ui.Click(Ui.Start().MenuI12)
         Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', (SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM Stock_G WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM ACC_D WHERE Number = " & Jv & "))"))
+        Assert.Equal(U, Stock("UNumNow1"))
         Assert.Empty(Ui.Messages)
+    End Sub
+
+    ''' <summary>A customer account under 104 Customers, as the chart of accounts adds one.</summary>
+    Private Shared Sub Customer(ByVal Code As String)
+        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, NoName, SNoName, SNoNameE, CodeR, Mos, Money, RMoney, Kind, KindE, Maden, Daen, Bak, Rased, TSale, TSaleE, TPay, TPayE) SELECT '" & Code & "', 'Customer', 0, SNoName, SNoNameE, '104', 2, Money, RMoney, Kind, KindE, 0, 0, 0, 0, '', '', '', '' FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '" & Code & "')")
+    End Sub
+
+    ''' <summary>A stock counter of product 501 then of its warehouse row, then of 602 and its warehouse row.</summary>
+    Private Shared Function Stock(ByVal Column As String) As Double()
+        Return {"501", "602"}.SelectMany(Function(C) {Val(Sql("SELECT " & Column & " FROM Stock_A WHERE Code = '" & C & "'")), Val(Sql("SELECT IFNULL(SUM(" & Column & "), 0) FROM Stock_B WHERE Code = '" & C & "'"))}).ToArray()
+    End Function
+
+    ''' <summary>Debit less credit of accounts.</summary>
+    Private Shared Function Balances(ParamArray Codes() As String) As String
+        Return String.Join(" ", Codes.Select(Function(C) Sql("SELECT ROUND(Maden - Daen, 2) + 0 FROM ACC_A WHERE Code = '" & C & "'")))
+    End Function
+
+    <Fact>
+    Public Sub I11_Sales_Invoice_Posts_On_Credit_Prints_And_Deletes()
+        Login()
+        Customer("10401")
+        Ui.Messages.Clear()
+        Dim Out = Stock("NumOut1"), Now1 = Stock("NumNow1"), Sales = Balances("404")
+        Dim Shown As String = ""
+        Users_Check(37) = True
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    ' The sale price comes from the product card: 3 at 5, 2 at 7.
+                                    Type(F, 2, 0, "501")
+                                    Type(F, 8, 0, "3")
+                                    Type(F, 2, 1, "602")
+                                    Type(F, 8, 1, "2")
+                                    F.CmdSave.PerformClick()
+                                    F.SCode.Text = "10401"
+                                    F.TPay.Text = "Credit"
+                                    F.CmdSave.PerformClick()
+                                    Shown = F.SolNet.Text & " " & F.SolD.Text & " " & F.Balance.Text
+                                    F.CmdPrint.PerformClick()
+                                Finally
+                                    Users_Check(37) = False
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+        Ui.Click(Ui.Start().MenuI11)
+        Assert.Equal({"You cannot save, without the account entry", "Do you want to confirm invoice ?"}, Ui.Messages)
+        ' On credit: nothing paid, the whole net left as the balance.
+        Assert.Equal("29 0 29", Shown)
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        Assert.Equal("Sales Credit 1 0 29", Sql("SELECT CONCAT_WS(' ', NoInvE, TPayE, Send, SolD + 0, SolNet + 0) FROM Stock_F WHERE Number = " & Inv))
+        ' Confirmed: the stock goes out of the product and its warehouse, the customer owes the sale.
+        Assert.Equal(Out.Select(Function(V, I) V + {3, 3, 2, 2}(I)), Stock("NumOut1"))
+        Assert.Equal(Now1.Select(Function(V, I) V - {3, 3, 2, 2}(I)), Stock("NumNow1"))
+        Assert.Equal("29 " & (Val(Sales) - 29), Balances("10401", "404"))
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "Stock_F_G")
+            Assert.Equal(2, DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
+
+        ' Deleted from the list: the posted stock and balances are taken back.
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.DG.ClearSelection()
+                                F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI11)
+        Assert.Equal("0", Sql("SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal(Out, Stock("NumOut1"))
+        Assert.Equal(Now1, Stock("NumNow1"))
+        Assert.Equal("0 " & Sales, Balances("10401", "404"))
+    End Sub
+
+    <Fact>
+    Public Sub I11_Arabic_Cash_Sale_Adds_VAT()
+        Login()
+        Customer("10402")
+        Ui.Messages.Clear()
+        FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
+        Dim Before = Balances("101", "404", "202").Split(" "c), Out = Stock("NumOut1")
+        Dim Shown As String = ""
+        Users_Check(12) = True
+        Users_Check(17) = True
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX1)(Sub(F)
+                                         Try
+                                             F.Audit.Checked = True
+                                             Type(F, 2, 0, "501")
+                                             Type(F, 8, 0, "2")
+                                             Type(F, 2, 1, "602")
+                                             Type(F, 8, 1, "4")
+                                             F.SCode.Text = "10402"
+                                             F.TPay.Text = "نقدي"
+                                             F.CmdSave.PerformClick()
+                                             Shown = F.Total.Text & " " & F.SolNet.Text & " " & F.SolD.Text
+                                         Finally
+                                             F.Close()
+                                         End Try
+                                     End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+        Finally
+            xLang = 1
+            Users_Check(12) = False
+            Users_Check(17) = False
+        End Try
+        ' VAT of 10% on the juice is added on top (Audit): 38 + 2.8; paid in cash, so nothing is left owing.
+        Assert.Equal("38 40.8 40.8", Shown)
+        Assert.Empty(Ui.Messages)
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        Assert.Equal("Cash 1 2.8 40.8", Sql("SELECT CONCAT_WS(' ', TPayE, Send, MVAT + 0, SolD + 0) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("101:40.8-0 10402:0-40.8 10402:40.8-0 202:0-2.8 404:0-38", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE (Maden <> 0 Or Daen <> 0) And Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
+        Assert.Equal("0 " & (Val(Before(0)) + 40.8) & " " & (Val(Before(1)) - 38) & " " & (Val(Before(2)) - 2.8), Balances("10402", "101", "404", "202"))
+        Assert.Equal(Out.Select(Function(V, I) V + {2, 2, 4, 4}(I)), Stock("NumOut1"))
+
+        ' Deleted from the Arabic list: balances and stock come back.
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                    F.P03.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal("0 " & String.Join(" ", Before), Balances("10402", "101", "404", "202"))
+        Assert.Equal(Out, Stock("NumOut1"))
+    End Sub
+
+    <Fact>
+    Public Sub I13_Products_In_With_Price_List_Expenses_And_Images_Then_I14_All_Invoices()
+        Login()
+        Ui.Messages.Clear()
+        Dim NumIn = Stock("NumIn1"), Value = Stock("Rased1")
+        Dim Prices As New List(Of String)
+        Users_Check(12) = True
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.NoInv.Text = "Products In"
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    Type(F, 2, 0, "501")
+                                    Type(F, 8, 0, "10")
+                                    ' F4 on the price: the product's prices are offered, the first taken.
+                                    F.DG1.CurrentCell = F.DG1.Item(12, 0)
+                                    Raise(F, "DG1_KeyDown", F.DG1, New KeyEventArgs(Keys.F4))
+                                    Type(F, 2, 1, "602")
+                                    Type(F, 8, 1, "5")
+                                    Type(F, 12, 1, "6")
+                                    F.SCode.Text = "101"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdExp.PerformClick()
+                                    F.CmdSave.PerformClick()
+                                    F.CmdImage.PerformClick()
+                                Finally
+                                    Users_Check(12) = False
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmPriceE)(Sub(F)
+                                  Prices.AddRange(F.List1.Items.Cast(Of String)())
+                                  F.OK_Button.PerformClick()
+                              End Sub)
+        Ui.When(Of FrmSEE1)(Sub(F)
+                                Type(F, 0, 0, "Freight", "DG")
+                                Type(F, 1, 0, "6", "DG")
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSEE4)(Sub(F)
+                                Type(F, 0, 0, "Delivery note", "DG")
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI13)
+        Assert.Empty(Ui.Messages)
+        Assert.Equal("Eat in Price = 5", Prices(0))
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        ' The price taken from the list; the expenses add to the net and the journal.
+        Assert.Equal("501:10x5=50 602:5x6=30", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Qty + 0, 'x', UPrice + 0, '=', Total + 0) ORDER BY Num SEPARATOR ' ') FROM Stock_G WHERE Number = " & Inv))
+        Assert.Equal("Products In 80 6 86 1", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, SolOther + 0, SolNet + 0, Send) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("Delivery note:-1 Freight:6", Sql("SELECT GROUP_CONCAT(CONCAT(SDesc, ':', Amount + 0) ORDER BY Amount SEPARATOR ' ') FROM Stock_I WHERE Number = " & Inv))
+        Assert.Equal("101:0-86 406:86-0", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Code SEPARATOR ' ') FROM ACC_E WHERE (Maden <> 0 Or Daen <> 0) And Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
+        ' Confirmed: the quantities come in, and each line's value carries its share of the expenses (6 over 80).
+        Assert.Equal(NumIn.Select(Function(V, I) V + {10, 10, 5, 5}(I)), Stock("NumIn1"))
+        Assert.Equal(Value.Select(Function(V, I) V + {53.75, 53.75, 32.25, 32.25}(I)), Stock("Rased1"))
+
+        ' I14 All Invoices, in Arabic: every kind is listed, and the list prints as a grid and as a report.
+        Dim Listed As Integer, Printed As String = ""
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    Try
+                                        Listed = F.DG.RowCount
+                                        F.P06.PerformClick()
+                                        F.P10.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of PrintPreviewDialog)(Sub(P)
+                                               Printed = P.Document.DocumentName
+                                               P.Close()
+                                           End Sub)
+            Ui.When(Of FrmRepA)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI14)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM Stock_F WHERE CodeInv < 3")), Listed)
+        Assert.Equal("* قائمة فواتير المواد اليومية *", Printed)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "Stock_F_G")
+            Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM Stock_F_G WHERE CodeInv < 3")), DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub I15_Invoices_Payment_Pays_A_Credit_Sale()
+        Login()
+        Customer("10403")
+        Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1, Rest As String = ""
+        Users_Check(12) = True
+        Users_Check(3) = True
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "2")
+                                        F.NumInv.Text = "S15"
+                                        F.SCode.Text = "10403"
+                                        F.TPay.Text = "Credit"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Ui.Messages.Clear()
+            Ui.When(Of FrmSPE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSQE1)(Sub(F)
+                                    Try
+                                        ' The customer, then Enter into the invoice column: the customer's unpaid invoices are offered.
+                                        Type(F, 1, 0, "10403", "DG")
+                                        Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                        Type(F, 5, 0, "4", "DG")
+                                    Finally
+                                        F.CmdExit.PerformClick()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmSLE1)(Sub(F)
+                                    Offered = F.DG.RowCount
+                                    F.P03.PerformClick()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI15)
+            ' The list shows the payment when opened again, and prints it as a report.
+            Ui.When(Of FrmSPE1)(Sub(F)
+                                    Listed = F.DG.RowCount
+                                    F.P10.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI15)
+            ' The rest, 6, paid in Arabic.
+            xLang = 0
+            Ui.When(Of FrmSPA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSQA1)(Sub(F)
+                                    Try
+                                        Type(F, 1, 0, "10403", "DG")
+                                        Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                        Rest = F.DG.Item(5, 0).Value
+                                    Finally
+                                        F.CmdExit.PerformClick()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmSLA1)(Sub(F) F.P03.PerformClick())
+            Ui.Click(Ui.Start().MenuI15)
+        Finally
+            xLang = 1
+            Users_Check(12) = False
+            Users_Check(3) = False
+        End Try
+        Assert.Equal(2, Ui.Messages.Count)
+        Assert.Equal(1, Offered)
+        Assert.Equal(1, Listed)
+        ' 4 of the 10 paid, then the 6 left: the invoice keeps what was paid, each receipt voucher takes it from the customer into the cash box.
+        Assert.Equal("6", Rest)
+        Assert.Equal("10 10", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolPay + 0) FROM Stock_F WHERE NumInv = 'S15'"))
+        Assert.Equal("4 101 1, 6 101 1", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Maden + 0, CodeD, Send) ORDER BY Number SEPARATOR ', ') FROM ACC_D WHERE NoInvE = 'Receipt Voucher'"))
+        Assert.Equal("0 " & (Val(Cash) + 10), Balances("10403", "101"))
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "ACC_D_E")
+            Assert.Equal(1, DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows.Count)
+        Finally
+            Report.Close()
+        End Try
     End Sub
 
 End Class
