@@ -33,7 +33,7 @@ Partial Public Class FrmCNA2
     Dim NumRec As Long
     Dim PassW As String
     Dim List_Id As New ListBox
-    Dim CheckList(), ChkEmpList() As Boolean
+    Dim CheckList(169), ChkEmpList(100) As Boolean
 
 
     Private Sub Read_Users()

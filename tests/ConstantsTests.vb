@@ -126,7 +126,7 @@ Public Class ConstantsTests
         End Try
     End Sub
 
-    <Theory, InlineData(1)> ' FrmCNA2 (Arabic) has no designer yet: its controls are never made
+    <Theory, InlineData(1), InlineData(0)>
     Public Sub C2_Users_Add_Login_Restricted_Delete(ByVal Lang As Byte)
         FilesTests.Open_Company("admin", "secret")
         Dim Name = "cashier" & Lang
