@@ -111,19 +111,50 @@ Public Class ConstantsTests
     End Function
 
     ''' <summary>
-    ''' Users Manager in language Lang (TU its form): Act runs on the screen, which then closes.
+    ''' Users Manager (or the screen of Menu) in language Lang (TU its form): Act runs on the screen, which then closes.
     ''' </summary>
-    Private Shared Sub Users(Of TU As Form)(ByVal Lang As Byte, ByVal Act As Action(Of Object))
+    Private Shared Sub Users(Of TU As Form)(ByVal Lang As Byte, ByVal Act As Action(Of Object), Optional ByVal Menu As ToolStripItem = Nothing)
         Ui.When(Of TU)(Sub(F)
                            Act(F)
                            F.Close()
                        End Sub)
         xLang = Lang
         Try
-            Ui.Click(Ui.Start().MenuC2)
+            Ui.Click(If(Menu, Ui.Start().MenuC2))
         Finally
             xLang = 1
         End Try
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C1_Public_Constants_Saved_And_Read_Back(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Code = CStr(FilesTests.Scalar("SELECT Code FROM ACC_A WHERE Code <> '' ORDER BY Number LIMIT 1")), Shown As String = ""
+        Dim Act As Action(Of Object) = Sub(F)
+                                           M(F, "Code1").Text = "nothing"  ' an unknown account: no name
+                                           Shown = M(F, "Name1").Text
+                                           M(F, "Code1").Text = Code
+                                           M(F, "txtUsers_ACC_T_VAT").Text = "1" & Lang & ".5"
+                                           M(F, "txtUsers_ACC_T_InvDigit").Text = "5"
+                                           M(F, "ACC_T_Users_Header0").Text = "Head" & Lang
+                                           M(F, "ACC_T_Users_Footer4").Text = "Foot" & Lang
+                                           M(F, "txtUsers_ACC_T_ToEmail").Text = "boss" & Lang & "@example.com"
+                                           M(F, "Option" & (2 - Lang)).Checked = True
+                                           M(F, "Title1").Text = "Title" & Lang
+                                           M(F, "CmdSave").PerformClick()
+                                       End Sub
+        If Lang = 0 Then Users(Of FrmCNA1)(Lang, Act, Ui.Start().MenuC1) Else Users(Of FrmCNE1)(Lang, Act, Ui.Start().MenuC1)
+        Assert.Equal("", Shown)
+        Assert.Equal(Code, Users_Code1)
+        Assert.Equal(CStr(FilesTests.Scalar("SELECT Name FROM ACC_A WHERE Code = '" & Code & "'")), Users_Name1)
+        Assert.True(Users_NumCode1 > 0)
+        Assert.Equal(10 + Lang + 0.5, Val(Users_ACC_T_VAT))
+        Assert.Equal("00000", tUsers_ACC_T_InvDigit)
+        Assert.Equal("Head" & Lang, Users_ACC_T_Users_Header(0))
+        Assert.Equal("Foot" & Lang, Users_ACC_T_Users_Footer(4))
+        Assert.Equal("boss" & Lang & "@example.com " & If(Lang = 1, "Outlook", "GMail"), Users_ACC_T_ToEmail & " " & Users_ACC_T_EmailType)
+        Assert.Equal("Title" & Lang, Users_Title1)
+        Assert.Equal("Title" & Lang, CStr(FilesTests.Scalar("SELECT Title1 FROM Constants WHERE Number = " & Users_Number)))
     End Sub
 
     <Theory, InlineData(1), InlineData(0)>
