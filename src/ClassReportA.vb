@@ -98,7 +98,7 @@ Public Class ClassReportA
             ElseIf FrmRepA.Send_Email = True Then
 
                 Dim DiskOpts As New DiskFileDestinationOptions
-                DiskOpts.DiskFileName = Application.StartupPath & "\TEMP\" & FrmRepA.Report_Name & ".PDF"
+                DiskOpts.DiskFileName = Application.StartupPath & "\Temp\" & FrmRepA.Report_Name & ".PDF"
                 With rptob.ExportOptions
                     .DestinationOptions = DiskOpts
                     .ExportDestinationType = ExportDestinationType.DiskFile

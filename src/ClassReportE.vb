@@ -122,7 +122,7 @@ Public Class ClassReportE
                 Dim DestinationOptions As New CrystalDecisions.Shared.DiskFileDestinationOptions
                 ' The file path depends only on the report name, so the same report always exports
                 ' to the same file.
-                DestinationOptions.DiskFileName = Application.StartupPath & "\TEMP\" & frm1.Report_Name & ".PDF"
+                DestinationOptions.DiskFileName = Application.StartupPath & "\Temp\" & frm1.Report_Name & ".PDF"
                 With myReportDocument.ExportOptions
                     .DestinationOptions = DestinationOptions
                     .ExportDestinationType = CrystalDecisions.Shared.ExportDestinationType.DiskFile

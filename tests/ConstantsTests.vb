@@ -261,4 +261,99 @@ Public Class ConstantsTests
         Assert.Equal(0L, Count("SELECT COUNT(*) FROM ACC_Z WHERE Ras IN ('Bar" & Lang & "', 'Hall" & Lang & "', '')"))
     End Sub
 
+    ''' <summary>The accounts table (MenuA1), a list screen, in language Lang: Act runs on it, which then closes.</summary>
+    Private Shared Sub Accounts(ByVal Lang As Byte, ByVal Act As Action(Of Object))
+        If Lang = 0 Then Users(Of FrmAAA1)(Lang, Act, Ui.Start().MenuA1) Else Users(Of FrmAAE1)(Lang, Act, Ui.Start().MenuA1)
+    End Sub
+
+    ''' <summary>The next report dialog (FrmRepA/E) of language Lang takes output Box (CheckBox3 PDF, CheckBox4 e-mail, "" preview).</summary>
+    Private Shared Sub Report_To(ByVal Lang As Byte, ByVal Box As String)
+        Dim Go As Action(Of Form) = Sub(F)
+                                        For Each B In {"CheckBox2", "CheckBox3", "CheckBox4"}
+                                            M(F, B).Checked = (B = Box)
+                                        Next
+                                        M(F, "CmdOk").PerformClick()
+                                    End Sub
+        If Lang = 0 Then Ui.When(Of FrmRepA)(Go) Else Ui.When(Of FrmRepE)(Go)
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub List_Filter_Narrows_The_Grid_And_Its_Report(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Pick As Action(Of Form) = Sub(F)
+                                          M(F, "List1").SelectedIndex = 0 ' Code
+                                          M(F, "List1").SetItemChecked(0, True)
+                                          M(F, "Text1").Text = "101"
+                                          M(F, "OK_Button").PerformClick()
+                                      End Sub
+        If Lang = 0 Then Ui.When(Of FrmFilterA)(Pick) Else Ui.When(Of FrmFilterE)(Pick)
+        Report_To(Lang, "")
+        Dim Before As Integer = 0, After As String = ""
+        Accounts(Lang, Sub(F)
+                           Before = M(F, "DG").RowCount
+                           M(F, "P02").PerformClick()
+                           After = M(F, "DG").RowCount & " " & M(F, "DG").Item(1, 0).Value
+                           M(F, "P10").PerformClick()
+                       End Sub)
+        Assert.True(Before > 1)
+        Assert.Equal("1 101", After)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "ACC_A")
+            Dim Rows = DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows
+            Assert.Equal("101", CStr(Rows.Cast(Of DataRow)().Single()("Code")))
+        Finally
+            Report.Close()
+        End Try
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub List_Columns_Hidden_Then_Default(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Hide As Action(Of Form) = Sub(F)
+                                          M(F, "List1").SetItemChecked(1, False) ' Code R
+                                          M(F, "CmdOk").PerformClick()
+                                      End Sub
+        Dim Def As Action(Of Form) = Sub(F)
+                                         M(F, "CmdDef").PerformClick()
+                                         M(F, "CmdOk").PerformClick()
+                                     End Sub
+        If Lang = 0 Then Ui.When(Of FrmFixedA)(Hide) : Ui.When(Of FrmFixedA)(Def) Else Ui.When(Of FrmFixedE)(Hide) : Ui.When(Of FrmFixedE)(Def)
+        Dim Shown As String = ""
+        Accounts(Lang, Sub(F)
+                           Dim DG As DataGridView = M(F, "DG")
+                           M(F, "P08").PerformClick()
+                           Shown = DG.Columns("CodeR").Visible & " " & DG.Columns("Code").Visible
+                           M(F, "P08").PerformClick()
+                           Shown &= " " & DG.Columns("CodeR").Visible
+                       End Sub)
+        Assert.Equal("False True True", Shown)
+    End Sub
+
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub List_Report_Saved_As_PDF_And_Emailed(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Pdf = IO.Path.Combine(IO.Path.GetTempPath(), "Accounts" & Lang & ".pdf"), Outbox = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Outbox")
+        IO.File.Delete(Pdf)
+        IO.Directory.CreateDirectory(Outbox)
+        Dim Sent = IO.Directory.GetFiles(Outbox).Length
+        Ui.Messages.Clear()
+        Report_To(Lang, "CheckBox3")
+        Save_As(Ui.Start().SaveFileDialog1, Pdf)
+        Report_To(Lang, "CheckBox4")
+        Dim Send As Action(Of Form) = Sub(F) M(F, "CmdOk").PerformClick()
+        If Lang = 0 Then Ui.When(Of FrmOutlookA)(Send) Else Ui.When(Of FrmOutlookE)(Send)
+        Users_ACC_T_EmailType = "Outlook" : Users_ACC_T_ToEmail = "boss@example.com"
+        Accounts(Lang, Sub(F)
+                           M(F, "P10").PerformClick()
+                           M(F, "P10").PerformClick()
+                       End Sub)
+        Assert.Equal(1, Ui.Messages.Count) ' "File Saved", and no "report file not found"
+        Assert.StartsWith("%PDF", IO.File.ReadAllText(Pdf))
+        Dim Mail = IO.Directory.GetFiles(Outbox).OrderBy(Function(N) IO.File.GetLastWriteTime(N)).Last()
+        Assert.Equal(Sent + 1, IO.Directory.GetFiles(Outbox).Length)
+        Assert.Contains("To: boss@example.com", IO.File.ReadAllText(Mail))
+        Assert.Contains(".PDF", IO.File.ReadAllText(Mail))
+    End Sub
+
 End Class

@@ -2,6 +2,8 @@
 -- The holding tables the reports read through ReportCon live in Temp\Temp.mdb (see there).
 CREATE TABLE [Report] ([Number] INTEGER PRIMARY KEY AUTOINCREMENT, [Code] INTEGER DEFAULT 0, [RepName] TEXT DEFAULT '', [RepFile] TEXT DEFAULT '');
 -- One report a code (the ...A forms ask for code N, the ...E forms for 100 + N); the Crystal stand-in does not read the file.
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (1, 'جدول الحسابات', 'Rep1.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (101, 'Accounts Table', 'Rep101.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (2, 'الزبائن', 'Rep2.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (102, 'Customers', 'Rep102.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (4, 'سند نقدي', 'Rep4.rpt');
