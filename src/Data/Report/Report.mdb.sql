@@ -10,6 +10,8 @@ INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (55, 'قيد الفا
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (155, 'Invoice Entry', 'Rep155.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (75, 'تسديد الفواتير', 'Rep75.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (175, 'Invoices Payment', 'Rep175.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (1, 'جدول الحسابات', 'Rep1.rpt');
+INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (101, 'Accounts Table', 'Rep101.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (2, 'الزبائن', 'Rep2.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (102, 'Customers', 'Rep102.rpt');
 INSERT INTO [Report] ([Code], [RepName], [RepFile]) VALUES (4, 'سند نقدي', 'Rep4.rpt');
