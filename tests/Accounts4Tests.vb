@@ -65,4 +65,87 @@ Public Class Accounts4Tests
         End Try
     End Sub
 
+    ''' <summary>When the statement opens: the customer FrmAAE7 starts with, then FrmANE7's "NoInv/Daen/SRased" rows and totals.</summary>
+    Private Shared Sub Statement(ByVal Shown As List(Of String))
+        Ui.When(Of FrmAAE7)(Sub(F)
+                                Shown.Add(F.SCode.Text & " " & F.SName.Text)
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE7)(Sub(F)
+                                Shown.Add(String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) R.Cells("NoInv").Value & "/" & R.Cells("Daen").Value & "/" & R.Cells("SRased").Value)) & " | " & F.Daen.Text & " " & F.Rased.Text)
+                                F.Close()
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A7_Customer_Statement_From_A_Receipt_And_From_An_Invoice()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE5)(Sub(F)
+                                Try
+                                    F.Option1.Checked = True
+                                    F.SCode.Text = "G1"
+                                    F.SName.Text = "Regulars"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdNew.PerformClick()
+                                    F.Option2.Checked = True
+                                    F.CodeR.Text = "G1"
+                                    F.SCode.Text = "G101"
+                                    F.SName.Text = "Huda"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+
+        ' A receipt for the customer, then its Statement item from the customer label's menu.
+        Dim Shown As New List(Of String)
+        Users_Check(37) = True
+        Ui.When(Of FrmQAE3)(Sub(F)
+                                F.NoInv.SelectedIndex = 0
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE3)(Sub(F)
+                                Try
+                                    F.CodeD.Text = "101"
+                                    F.SCode.Text = "404"
+                                    F.CCode.Text = "G101"
+                                    F.Amount.Text = "40"
+                                    F.CmdSave.PerformClick()
+                                    AccountsTests.Raise(F, "Label11_MouseDown", F.Label11, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                                    F.MoveCustomer.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Statement(Shown)
+        Ui.Click(Ui.Start().MenuQ3)
+        Users_Check(37) = False
+
+        ' A new sales invoice names the customer; the same item shows the same statement.
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    F.CCode.Text = "G101"
+                                    AccountsTests.Raise(F, "Label9_MouseDown", F.Label9, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                                    F.MoveCustomer.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Statement(Shown)
+        Ui.Click(Ui.Start().MenuI11)
+        Dim Receipt = "G101 Huda|Receipt Voucher/40/Credit | Credits Total : 40.00 Balance : 40.00 Credit"
+        Assert.Equal(Receipt & "|" & Receipt, String.Join("|", Shown))
+    End Sub
+
 End Class
