@@ -46,10 +46,18 @@ Public Class StockArabicTests
                                     F.Close()
                                 End Sub)
             Ui.Click(Ui.Start().MenuB3)
+            ' Opened again, the saved document comes back with both journal lines and saves as it is.
+            Ui.When(Of FrmBNA3)(Sub(F)
+                                    F.CmdSave.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuB3)
         Finally
             xLang = 1
         End Try
         Assert.Contains("أدخل إسم المادة أولاً", Ui.Messages)
+        Assert.DoesNotContain("لا تستطيع التخزين والترحيل دون مساواة المجاميع", Ui.Messages)
+        Assert.Equal("2 10 10", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', COUNT(*), SUM(Maden) + 0, SUM(Daen) + 0) FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_F WHERE CodeInv = 5)")))
         Assert.Equal("شاي Drinks علبة 4 5", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', NameA, SGroup, Type2, Sale01 + 0, UFNum1 + 0) FROM Stock_A WHERE Code = '401'")))
     End Sub
 
