@@ -217,10 +217,12 @@ Public Class EmployeesTests
     ''' becomes a day's hours, Ali's 08:00-17:00 on a working day of his 480-minute shift giving 30 minutes extra.
     ''' The day lies in another month than this one, so the wages sheet of E4 does not see it.
     ''' </summary>
-    <Fact>
-    Public Sub E3_Excel_Import_Saves_The_Hours()
+    <Theory>
+    <InlineData(1)>
+    <InlineData(0)>
+    Public Sub E3_Excel_Import_Saves_The_Hours(ByVal Lang As Byte)
         Staff()
-        Dim D = Date.Today.AddDays(-Date.Today.Day - 3)
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 3 - 7 * (1 - Lang))
         If D.DayOfWeek = DayOfWeek.Friday Then D = D.AddDays(-1)
         Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "hours.xlsx")
         Dim W = New Microsoft.Office.Interop.Excel.Application().Workbooks.Add()
@@ -231,17 +233,27 @@ Public Class EmployeesTests
         W.SaveAs(Book)
         Dim Old = {Users_Text08, Users_Text10, Users_Text12, Users_Text14}
         Users_Text08 = "1" : Users_Text10 = "2" : Users_Text12 = "3" : Users_Text14 = "4"
-        Ui.When(Of FrmEAE3)(Sub(L)
-                                L.P11.PerformClick() : L.Close()
-                            End Sub)
-        Ui.When(Of FrmExcelE)(Sub(X)
-                                  ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Book)
-                                  X.CmdBrowse.PerformClick()
-                                  X.CmdOk.PerformClick()
-                              End Sub)
+        Dim Pick As Action(Of Button, Button) = Sub(Browse, Ok)
+                                                     ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Book)
+                                                     Browse.PerformClick()
+                                                     Ok.PerformClick()
+                                                 End Sub
+        If Lang = 1 Then
+            Ui.When(Of FrmEAE3)(Sub(L)
+                                    L.P11.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmExcelE)(Sub(X) Pick(X.CmdBrowse, X.CmdOk))
+        Else
+            Ui.When(Of FrmEAA3)(Sub(L)
+                                    L.P11.PerformClick() : L.Close()
+                                End Sub)
+            Ui.When(Of FrmExcelA)(Sub(X) Pick(X.CmdBrowse, X.CmdOk))
+        End If
+        MdlConnection.xLang = Lang
         Try
             Ui.Click(Ui.Start().MenuE3)
         Finally
+            MdlConnection.xLang = 1
             Users_Text08 = Old(0) : Users_Text10 = Old(1) : Users_Text12 = Old(2) : Users_Text14 = Old(3)
         End Try
         Dim Day = " AND Date = '" & Format(D, "yyyy-MM-dd") & "'"
