@@ -47,6 +47,9 @@ Public Class FrmSEA3
                 .Item(2, J).Value = DS.Tables("Stock_D").Rows(J).Item("SolM").ToString
             End With 'With DG
         Next J
+        ' Users cannot add rows, so 50 blank rows are appended as room for new rates; S_Save
+        ' skips them while their currency is empty.
+        DG.RowCount += 50
         ' DS is reused by Check_Evdario, so its rows are cleared once copied into the grid.
         DS.Clear()
     End Sub

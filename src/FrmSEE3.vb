@@ -33,6 +33,9 @@ Public Class FrmSEE3
                 .Item(1, I).Value = DS.Tables("Stock_D").Rows(I).Item("Type").ToString
                 .Item(2, I).Value = DS.Tables("Stock_D").Rows(I).Item("SolM").ToString
             Next I
+            ' Users cannot add rows, so 50 blank rows are appended as room for new rates; S_Save
+            ' skips them while their currency is empty.
+            .RowCount += 50
             ' DS is shared with Check_Wafa. Clearing it keeps one query's rows from mixing into
             ' the next.
             DS.Clear()

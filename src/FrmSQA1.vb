@@ -487,6 +487,7 @@ Public Class FrmSQA1
                         Call Ins_To_Pay(Val(.Item(5, Row).Value), 0, Val(.Item(15, Row).Value), False, Val(.Item(7, Row).Value), NumRec, m_Date, .Item(1, Row).Value, .Item(2, Row).Value, Val(.Item(14, Row).Value))
                     End If
                 End If
+                Is_Save(19) = True
             End If
         End With
         Call Close_Net()
@@ -617,6 +618,7 @@ Public Class FrmSQA1
                             Call Ins_To_Pay(Val(.Item(5, i1).Value), 0, Val(.Item(15, i1).Value), False, Val(.Item(7, i1).Value), NumRec, m_Date, .Item(1, i1).Value, .Item(2, i1).Value, Val(.Item(14, i1).Value))
                         End If
                     End If
+                    Is_Save(19) = True
                 End If
             Next
         End With

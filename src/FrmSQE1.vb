@@ -380,6 +380,7 @@ Public Class FrmSQE1
                         Call Ins_To_Pay(Val(.Item(5, Row).Value), 0, Val(.Item(15, Row).Value), False, Val(.Item(7, Row).Value), NumRec, SDate, .Item(1, Row).Value, .Item(2, Row).Value, Val(.Item(14, Row).Value))
                     End If
                 End If
+                Is_Save(19) = True
             End If
         End With
         Call Close_Net()
@@ -464,6 +465,7 @@ Public Class FrmSQE1
                             Call Ins_To_Pay(Val(DG.Item(5, j).Value), 0, Val(DG.Item(15, j).Value), False, Val(DG.Item(7, j).Value), NumRec, SDate, DG.Item(1, j).Value, DG.Item(2, j).Value, Val(DG.Item(14, j).Value))
                         End If
                     End If
+                    Is_Save(19) = True
                 End If
             Next
         End With

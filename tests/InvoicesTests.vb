@@ -158,9 +158,20 @@ Public Class InvoicesTests
                                     F.TPay.Text = "Credit"
                                     F.CmdSave.PerformClick()
                                     Shown = F.SolNet.Text & " " & F.SolD.Text & " " & F.Balance.Text
+                                    Raise(F, "Label40_Click", F.Label40, EventArgs.Empty)
                                     F.CmdPrint.PerformClick()
                                 Finally
                                     Users_Check(37) = False
+                                    F.Close()
+                                End Try
+                            End Sub)
+        ' The invoice's currency rates: a rate typed on the grid's first blank row.
+        Ui.When(Of FrmSEE3)(Sub(F)
+                                Try
+                                    Type(F, 0, 0, "SYP", "DG")
+                                    Type(F, 2, 0, "1500", "DG")
+                                    F.CmdSave.PerformClick()
+                                Finally
                                     F.Close()
                                 End Try
                             End Sub)
@@ -171,6 +182,7 @@ Public Class InvoicesTests
         Assert.Equal("29 0 29", Shown)
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
         Assert.Equal("Sales Credit 1 0 29", Sql("SELECT CONCAT_WS(' ', NoInvE, TPayE, Send, SolD + 0, SolNet + 0) FROM Stock_F WHERE Number = " & Inv))
+        Assert.Equal("SYP SYP 1500", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', Money, Type, SolM + 0)) FROM Stock_D WHERE CodeB = '' AND NumInv = " & Inv))
         ' Confirmed: the stock goes out of the product and its warehouse, the customer owes the sale.
         Assert.Equal(Out.Select(Function(V, I) V + {3, 3, 2, 2}(I)), Stock("NumOut1"))
         Assert.Equal(Now1.Select(Function(V, I) V - {3, 3, 2, 2}(I)), Stock("NumNow1"))
@@ -358,6 +370,7 @@ Public Class InvoicesTests
         Login()
         Customer("10403")
         Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1, Rest As String = ""
+        Dim Shown As Integer = -1, ShownA As Integer = -1
         Users_Check(12) = True
         Users_Check(3) = True
         Try
@@ -381,6 +394,7 @@ Public Class InvoicesTests
             Ui.Messages.Clear()
             Ui.When(Of FrmSPE1)(Sub(F)
                                     F.P05.PerformClick()
+                                    Shown = F.DG.RowCount
                                     F.Close()
                                 End Sub)
             Ui.When(Of FrmSQE1)(Sub(F)
@@ -410,6 +424,7 @@ Public Class InvoicesTests
             xLang = 0
             Ui.When(Of FrmSPA1)(Sub(F)
                                     F.P05.PerformClick()
+                                    ShownA = F.DG.RowCount
                                     F.Close()
                                 End Sub)
             Ui.When(Of FrmSQA1)(Sub(F)
@@ -431,6 +446,8 @@ Public Class InvoicesTests
         Assert.Equal(2, Ui.Messages.Count)
         Assert.Equal(1, Offered)
         Assert.Equal(1, Listed)
+        ' The list refreshes itself when the card closes after a save.
+        Assert.Equal("1 2", Shown & " " & ShownA)
         ' 4 of the 10 paid, then the 6 left: the invoice keeps what was paid, each receipt voucher takes it from the customer into the cash box.
         Assert.Equal("6", Rest)
         Assert.Equal("10 10", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolPay + 0) FROM Stock_F WHERE NumInv = 'S15'"))

@@ -188,6 +188,10 @@ Public Class Pos2Tests
             Users_Check(12) = False
         End Try
         Assert.Equal("-2 2 -1 1", Moved(Before))
+        ' Posted, the counters of every document (U) move as the posted ones: a transfer takes the
+        ' quantity off the In of one warehouse and adds it to the other's, the item's totals stay.
+        Assert.Equal("0", Sql("SELECT COUNT(*) FROM Stock_B WHERE UNumIn1 <> NumIn1 OR UNumOut1 <> NumOut1 OR UNumNow1 <> NumNow1"))
+        Assert.Equal("0", Sql("SELECT COUNT(*) FROM Stock_A WHERE UNumIn1 <> NumIn1 OR UNumOut1 <> NumOut1 OR UNumNow1 <> NumNow1"))
         Assert.Empty(Ui.Messages)
     End Sub
 
@@ -226,6 +230,7 @@ Public Class Pos2Tests
         ' Posted: the materials leave the warehouse, the product comes in.
         Assert.Equal("-2 0 4 0", Moved(Before))
         Assert.Equal((Val(Totals(0)) - 2) & " " & (Val(Totals(1)) + 4), Sql("SELECT GROUP_CONCAT(NumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')"))
+        Assert.Equal("0", Sql("SELECT COUNT(*) FROM Stock_A A JOIN Stock_B B ON B.Code = A.Code WHERE A.Code IN ('P1', 'P2') AND (A.UNumIn1 <> A.NumIn1 OR A.UNumOut1 <> A.NumOut1 OR B.UNumIn1 <> B.NumIn1 OR B.UNumOut1 <> B.NumOut1)"))
         Assert.Empty(Ui.Messages)
     End Sub
 
