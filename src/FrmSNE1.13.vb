@@ -273,24 +273,13 @@ Partial Public Class FrmSNE1
 #Region "Commands"
 
     ''' <summary>
-    ''' A command on the open connection of DatabaseType (0 SQL Server, 1 Access, 2 MySQL) with
-    ''' Values bound to @P0, @P1 and so on. Access binds "?" by position, so there the names
-    ''' become "?" in the same order; MySQL gets the text without brackets. Nothing is bound as "".
+    ''' Data_Command, with Nothing bound as "".
     ''' </summary>
     Private Function Sql_Command(ByVal SQL As String, ByVal ParamArray Values() As Object) As Object
-        Dim Cmd As Object
-        If DatabaseType = 0 Then
-            Cmd = New SqlClient.SqlCommand(SQL, GSQLConnection)
-        ElseIf DatabaseType = 1 Then
-            Cmd = New OleDb.OleDbCommand(System.Text.RegularExpressions.Regex.Replace(SQL, "@P[0-9]+", "?"), AccessConnection)
-        Else
-            Cmd = New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SQL), MySQLConnection)
-        End If
         For I As Integer = 0 To Values.Length - 1
             If Values(I) Is Nothing Then Values(I) = ""
-            Cmd.Parameters.AddWithValue("@P" & I, Values(I))
         Next
-        Return Cmd
+        Return Data_Command(SQL, Values)
     End Function
 
     Private Sub Run_Sql(ByVal SQL As String, ByVal ParamArray Values() As Object)

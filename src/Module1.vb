@@ -13,30 +13,28 @@ Partial Module Module1
     ''' that table stay, so callers clear it after use.
     ''' </summary>
     Public Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
-        If DatabaseType = 0 Then
-            Dim DA As New SqlClient.SqlDataAdapter(SQL, GSQLConnection)
-            DA.Fill(DS, STable)
-        ElseIf DatabaseType = 1 Then
-            Dim DA As New OleDb.OleDbDataAdapter(SQL, AccessConnection)
-            DA.Fill(DS, STable)
-        ElseIf DatabaseType = 2 Then
-            Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), MySQLConnection)
-            DA.Fill(DS, STable)
-        End If
+        Fill_DataSet(SQL, STable, DS, GSQLConnection, AccessConnection, MySQLConnection)
     End Sub
 
     ''' <summary>
     ''' Read_To_DataSet on the second database that OldGeneralConnection opened.
     ''' </summary>
     Public Sub Read_To_Old_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
+        Fill_DataSet(SQL, STable, DS, OldGSQLConnection, OldAccessConnection, OldMySQLConnection)
+    End Sub
+
+    ''' <summary>
+    ''' Adds the rows of SQL to table STable of DS through the connection of DatabaseType.
+    ''' </summary>
+    Private Sub Fill_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet, ByVal SConn As SqlClient.SqlConnection, ByVal AConn As OleDb.OleDbConnection, ByVal MConn As MySql.Data.MySqlClient.MySqlConnection)
         If DatabaseType = 0 Then
-            Dim DA As New SqlClient.SqlDataAdapter(SQL, OldGSQLConnection)
+            Dim DA As New SqlClient.SqlDataAdapter(SQL, SConn)
             DA.Fill(DS, STable)
         ElseIf DatabaseType = 1 Then
-            Dim DA As New OleDb.OleDbDataAdapter(SQL, OldAccessConnection)
+            Dim DA As New OleDb.OleDbDataAdapter(SQL, AConn)
             DA.Fill(DS, STable)
         ElseIf DatabaseType = 2 Then
-            Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), OldMySQLConnection)
+            Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), MConn)
             DA.Fill(DS, STable)
         End If
     End Sub
@@ -64,22 +62,6 @@ Partial Module Module1
 
 #Region "Write"
     ''' <summary>
-    ''' Runs a statement that returns no rows on the current database.
-    ''' </summary>
-    Private Sub Run_Data_Sql(ByVal SQL As String)
-        If DatabaseType = 0 Then
-            Dim SCmd As New SqlClient.SqlCommand(SQL, GSQLConnection)
-            SCmd.ExecuteNonQuery()
-        ElseIf DatabaseType = 1 Then
-            Dim ACmd As New OleDb.OleDbCommand(SQL, AccessConnection)
-            ACmd.ExecuteNonQuery()
-        ElseIf DatabaseType = 2 Then
-            Dim MCmd As New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SQL), MySQLConnection)
-            MCmd.ExecuteNonQuery()
-        End If
-    End Sub
-
-    ''' <summary>
     ''' Runs a statement that returns no rows on the import / export database.
     ''' </summary>
     Private Sub Run_tData_Sql(ByVal SQL As String)
@@ -102,21 +84,21 @@ Partial Module Module1
     ''' UPDATE STable SET SSet, then SWhere (" Where ..." or "" for every row).
     ''' </summary>
     Public Sub Data_UpDate(ByVal STable As String, ByVal SSet As String, Optional ByVal SWhere As String = "")
-        Run_Data_Sql("UPDATE [" & STable & "] SET " & SSet & SWhere)
+        Data_Command("UPDATE [" & STable & "] SET " & SSet & SWhere).ExecuteNonQuery()
     End Sub
 
     ''' <summary>
     ''' INSERT INTO STable (SFields) VALUES (SValues), both lists written out by the caller.
     ''' </summary>
     Public Sub Data_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
-        Run_Data_Sql("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")")
+        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")").ExecuteNonQuery()
     End Sub
 
     ''' <summary>
     ''' DELETE FROM STable, then SWhere; without one every row goes.
     ''' </summary>
     Public Sub Data_Delete(ByVal STable As String, Optional ByVal SWhere As String = "")
-        Run_Data_Sql("DELETE FROM [" & STable & "]" & SWhere)
+        Data_Command("DELETE FROM [" & STable & "]" & SWhere).ExecuteNonQuery()
     End Sub
 
     Public Sub tData_UpDate(ByVal STable As String, ByVal SSet As String, Optional ByVal SWhere As String = "")
@@ -131,7 +113,7 @@ Partial Module Module1
     ''' Adds an empty row to STable and returns its Number, which the table numbers by itself; the
     ''' caller then fills the row through Data_UpDate ... Where [Number] = the result. Kind is the
     ''' number each screen gives the table. Every other column gets its empty value: "" for text,
-    ''' 0 for numbers, False for Yes/No, today for dates.
+    ''' 0 for numbers, today for dates; a Yes/No column takes its default.
     ''' </summary>
     Public Function Add_Rec_Empty(ByVal Kind As Integer, ByVal STable As String) As Integer
         Dim DS As New DataSet
@@ -146,41 +128,35 @@ Partial Module Module1
                 If V IsNot Nothing Then
                     If Values.Count > 0 Then SFields &= ", " : SValues &= ", "
                     SFields &= "[" & Col.ColumnName & "]"
-                    SValues &= "@p" & Values.Count
+                    SValues &= "@P" & Values.Count
                     Values.Add(V)
                 End If
             End If
         Next
 
-        Dim SInsert As String = "INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")"
-        Dim SMax As String = "SELECT Max([Number]) FROM [" & STable & "]"
-        Dim I As Integer
+        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", Values.ToArray).ExecuteNonQuery()
+        Return Val(Data_Command("SELECT Max([Number]) FROM [" & STable & "]").ExecuteScalar().ToString)
+    End Function
+
+    ''' <summary>
+    ''' A command on the open connection of DatabaseType, with Values (if any) bound to @P0, @P1 ...
+    ''' OleDb binds "?" by position, so for Access the names become "?" in the same order, and
+    ''' MySQL gets the SQL without brackets.
+    ''' </summary>
+    Public Function Data_Command(ByVal SQL As String, ByVal ParamArray Values() As Object) As Object
+        Dim Cmd As Object
         If DatabaseType = 0 Then
-            Dim SCmd As New SqlClient.SqlCommand(SInsert, GSQLConnection)
-            For I = 0 To Values.Count - 1
-                SCmd.Parameters.AddWithValue("@p" & I, Values(I))
-            Next
-            SCmd.ExecuteNonQuery()
-            SCmd = New SqlClient.SqlCommand(SMax, GSQLConnection)
-            Return Val(SCmd.ExecuteScalar().ToString)
+            Cmd = New SqlClient.SqlCommand(SQL, GSQLConnection)
         ElseIf DatabaseType = 1 Then
-            Dim ACmd As New OleDb.OleDbCommand(SInsert, AccessConnection)
-            For I = 0 To Values.Count - 1
-                ACmd.Parameters.AddWithValue("@p" & I, Values(I))
-            Next
-            ACmd.ExecuteNonQuery()
-            ACmd = New OleDb.OleDbCommand(SMax, AccessConnection)
-            Return Val(ACmd.ExecuteScalar().ToString)
-        ElseIf DatabaseType = 2 Then
-            Dim MCmd As New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SInsert), MySQLConnection)
-            For I = 0 To Values.Count - 1
-                MCmd.Parameters.AddWithValue("@p" & I, Values(I))
-            Next
-            MCmd.ExecuteNonQuery()
-            MCmd = New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SMax), MySQLConnection)
-            Return Val(MCmd.ExecuteScalar().ToString)
+            If Values.Length > 0 Then SQL = System.Text.RegularExpressions.Regex.Replace(SQL, "@P[0-9]+", "?")
+            Cmd = New OleDb.OleDbCommand(SQL, AccessConnection)
+        Else
+            Cmd = New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SQL), MySQLConnection)
         End If
-        Return 0
+        For I As Integer = 0 To Values.Length - 1
+            Cmd.Parameters.AddWithValue("@P" & I, Values(I))
+        Next
+        Return Cmd
     End Function
 
     ''' <summary>
