@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Employees and Services menus: shifts, employees, working hours, wages, advances, and the
-''' telephone book, machines and assets tables, run from FrmMain as a user runs them. The shift,
+''' telephone book, machines and assets tables and About, run from FrmMain as a user runs them. The shift,
 ''' the two employees and their hours are entered once a run, through E7, E1 and E3.
 ''' </summary>
 Public Class EmployeesTests
@@ -400,6 +400,27 @@ Public Class EmployeesTests
         Assert.Equal("555", FilesTests.Scalar("SELECT Phone1 FROM Phones WHERE FirstName = 'Sami'"))
         Assert.Equal("Oven", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'M1' AND Mos = 1"))
         Assert.Equal("Car", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'A1' AND Mos = 2"))
+    End Sub
+
+    ''' <summary>Z3: About shows this computer's ID and offers registration; a registration ID that is not this computer's is refused.</summary>
+    <Fact>
+    Public Sub Z3_About_Shows_The_Computer_ID_And_Refuses_A_Wrong_Registration()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Id As String = "", Offered As Boolean
+        Ui.When(Of FrmAbout)(Sub(A)
+                                 Id = A.LabelVersion.Text : Offered = A.CmdReg.Visible
+                                 ' The registration ID is typed into the InputBox, a plain form.
+                                 Ui.When(Of Form)(Sub(B)
+                                                      B.Controls.OfType(Of TextBox)().First().Text = "12345"
+                                                      B.AcceptButton.PerformClick()
+                                                  End Sub)
+                                 A.CmdReg.PerformClick()
+                                 A.OKButton.PerformClick()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuZ3)
+        Assert.Matches("^Computer ID : \d+$", Id)
+        Assert.True(Offered)
+        Assert.Contains("Incorrect Registration ID !", Ui.Messages)
     End Sub
 
     ''' <summary>The date helpers the wages rest on: days in a month, the week-end day of the settings, an employee's days off.</summary>
