@@ -271,6 +271,8 @@ Partial Public Class FrmQUABELIX3
         ' CodeInv 6 marks this document kind. The SolNet and SolOther stored here are what the
         ' reversal reads back on the next save.
         Data_UpDate("Stock_F", "[NumB] = " & NumB & ", [CodeInv] = 6, [Date] = '" & Format(SDate.Value, S_Date) & "', [NumInv] = '" & SqlStr(NumInv.Text) & "', [NoInv] = '" & SqlStr(NoInv.Text) & "', [NoInvE] = '" & SqlStr(To_English(NoInv.Text)) & "', [Total] = " & Val(Total1.Text) & ", [SolNet] = " & Val(Total2.Text) & ", [SolOther] = " & Val(SolOther.Text) & ", [TSale] = '" & SqlStr(TSale.Text) & "', [TSaleE] = '" & SqlStr(To_English(TSale.Text)) & "', [Note] = '" & SqlStr(Note.Text) & "', [Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", [Send] = " & Change_To_String(Send) & ", [SSend] = '" & Stx & "', [SSendE] = '" & To_English(Stx) & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        ' The lines were booked in the user's currency: the reversal on a later save or delete reads it here.
+        Data_Command("UPDATE [Stock_F] SET [Money] = @P0, [SolM] = @P1 Where [Number] = @P2", Users_Money, Users_SolM, NumRec).ExecuteNonQuery()
         Call Majed()
         Cursor = Cursors.Default
         Text = "تجميع وتفكيك المواد / " & Users_UserName & " - " & NumB

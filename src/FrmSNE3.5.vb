@@ -286,6 +286,8 @@ Partial Public Class FrmSNE3
                                                        "[UserName] = '" & Users_UserName & "', " & _
                                                        "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
+        ' The lines were booked in the user's currency: the reversal on a later save or delete reads it here.
+        Data_Command("UPDATE [Stock_F] SET [Money] = @P0, [SolM] = @P1 Where [Number] = @P2", Users_Money, Users_SolM, NumRec).ExecuteNonQuery()
         Call Majed()
 
         Me.Cursor = Cursors.Default
