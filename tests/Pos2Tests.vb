@@ -232,6 +232,17 @@ Public Class Pos2Tests
         Assert.Equal((Val(Totals(0)) - 2) & " " & (Val(Totals(1)) + 4), Sql("SELECT GROUP_CONCAT(NumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')"))
         Assert.Equal("0", Sql("SELECT COUNT(*) FROM Stock_A A JOIN Stock_B B ON B.Code = A.Code WHERE A.Code IN ('P1', 'P2') AND (A.UNumIn1 <> A.NumIn1 OR A.UNumOut1 <> A.NumOut1 OR B.UNumIn1 <> B.NumIn1 OR B.UNumOut1 <> B.NumOut1)"))
         Assert.Empty(Ui.Messages)
+
+        ' Deleted from the list: it is taken back in the currency its lines were booked in (kept on its header).
+        Ui.When(Of FrmSAE3)(Sub(F)
+                                F.DG.ClearSelection()
+                                F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI3)
+        Assert.Equal("0 0 0 0", Moved(Before))
+        Assert.Equal(Val(Totals(0)) & " " & Val(Totals(1)), Sql("SELECT GROUP_CONCAT(NumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')"))
     End Sub
 
 End Class

@@ -137,45 +137,4 @@ Public Class StockTests
         Assert.Equal("10 15 9", CStr(FilesTests.Scalar("SELECT GROUP_CONCAT(Sale01 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('C1', 'C2', 'C3')")))
     End Sub
 
-    <Fact>
-    Public Sub I3_Deleting_A_Posted_Collection_Takes_Its_Stock_Back()
-        Login()
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money, DefType) VALUES ('231', 'Flour', 'Drinks', 'Piece', 'Box', 10, 'SYP', 1), ('232', 'Bread', 'Drinks', 'Piece', 'Box', 10, 'SYP', 1)")
-        Dim Stock = "SELECT GROUP_CONCAT(CONCAT(NumNow1 + 0, '/', UNumNow1 + 0) ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('231', '232')"
-        Dim Posted As String = ""
-        Users_Check(12) = True
-        Try
-            Ui.When(Of FrmSAE3)(Sub(F)
-                                    F.P05.PerformClick()
-                                    F.Close()
-                                End Sub)
-            Ui.When(Of FrmSNE3)(Sub(F)
-                                    Try
-                                        PosTests.Type(F.DG1, F.Text1, 2, 0, "231")
-                                        PosTests.Type(F.DG1, F.Text1, 8, 0, "2")
-                                        F.TabControl1.SelectedIndex = 1
-                                        PosTests.Type(F.DG2, F.Text2, 2, 0, "232")
-                                        PosTests.Type(F.DG2, F.Text2, 8, 0, "4")
-                                        F.CmdSave.PerformClick()
-                                    Finally
-                                        F.Close()
-                                    End Try
-                                End Sub)
-            Ui.Click(Ui.Start().MenuI3)
-            Posted = CStr(FilesTests.Scalar(Stock))
-            Ui.When(Of FrmSAE3)(Sub(F)
-                                    F.DG.ClearSelection()
-                                    F.DG.Rows(F.DG.RowCount - 1).Selected = True
-                                    F.P03.PerformClick()
-                                    F.Close()
-                                End Sub)
-            Ui.Click(Ui.Start().MenuI3)
-        Finally
-            Users_Check(12) = False
-        End Try
-        ' The collection is reversed in the currency its lines were booked in (kept on its header).
-        Assert.Equal("-2/-2 4/4", Posted)
-        Assert.Equal("0/0 0/0", CStr(FilesTests.Scalar(Stock)))
-    End Sub
-
 End Class
