@@ -2,8 +2,8 @@
 ' alone serves (Mono's GetObject binds no moniker). This module's GetObject is found before
 ' Microsoft.VisualBasic's, so the call stays as it is: "WinMgmts:" gives a service that knows the one
 ' class the program asks for, Win32_BaseBoard, whose single board's SerialNumber is this machine's ID
-' (/etc/machine-id); any other path goes on to Microsoft.VisualBasic. A machine without an ID has no
-' board here, as a machine without WMI has none. Nothing here makes or accepts a registration ID.
+' (/etc/machine-id); any other path goes on to Microsoft.VisualBasic. On a machine without an ID the
+' query fails, as it does on one without WMI. Nothing here makes or accepts a registration ID.
 Imports System.IO
 
 Public Module WinMgmts
