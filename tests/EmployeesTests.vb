@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Employees and Services menus: shifts, employees, working hours, wages, advances, and the
-''' telephone book, machines and assets tables and About, run from FrmMain as a user runs them. The shift,
-''' the two employees and their hours are entered once a run, through E7, E1 and E3.
+''' calculator, telephone book, machines and assets tables and About, run from FrmMain as a user
+''' runs them. The shift, the two employees and their hours are entered once a run, through E7, E1 and E3.
 ''' </summary>
 Public Class EmployeesTests
 
@@ -421,6 +421,32 @@ Public Class EmployeesTests
         Assert.Matches("^Computer ID : \d+$", Id)
         Assert.True(Offered)
         Assert.Contains("Incorrect Registration ID !", Ui.Messages)
+    End Sub
+
+    ''' <summary>Z1: Calculator starts Calc.exe, the stand-in beside the exe (the runner works in that folder, as the README's start does), and FrmMain goes on answering.</summary>
+    <Fact>
+    Public Sub Z1_Calculator_Starts_Calc_And_The_Main_Window_Answers()
+        Dim Main = Ui.Start()
+        Dim Before = Diagnostics.Process.GetProcesses().Select(Function(P) P.Id).ToList()
+        Ui.Click(Main.MenuZ1)
+        Dim Calc As Diagnostics.Process = Nothing
+        Dim T = Now.AddSeconds(10)
+        Do While Calc Is Nothing AndAlso Now < T
+            Threading.Thread.Sleep(100)
+            ' Mono runs it as mono-sgen: its command line names Calc.exe.
+            Calc = Diagnostics.Process.GetProcesses().FirstOrDefault(
+                Function(P) Not Before.Contains(P.Id) AndAlso IO.File.Exists("/proc/" & P.Id & "/cmdline") AndAlso
+                            IO.File.ReadAllText("/proc/" & P.Id & "/cmdline").Contains("Calc.exe"))
+        Loop
+        Try
+            Assert.NotNull(Calc)
+            Dim Answered As Boolean
+            Main.BeginInvoke(New Action(Sub() Answered = True))
+            Application.DoEvents()
+            Assert.True(Answered)
+        Finally
+            If Calc IsNot Nothing Then Calc.Kill() : Calc.WaitForExit()
+        End Try
     End Sub
 
     ''' <summary>The date helpers the wages rest on: days in a month, the week-end day of the settings, an employee's days off.</summary>
