@@ -173,6 +173,52 @@ Public Class StockReportsTests
     End Sub
 
     <Fact>
+    Public Sub B3_And_Q1_Headings_Name_Their_Columns()
+        Opening_Stock()
+        Dim B3 As String = "", Q1 As String = ""
+        Ui.When(Of FrmBNE3)(Sub(F)
+                                B3 = F.DG1.Columns(0).HeaderText & "," & F.DG1.Columns(2).HeaderText & "," & CStr(F.DG1.Item(0, 0).Value) & "," & CStr(F.DG1.Item(2, 0).Value)
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB3)
+        Ui.When(Of FrmQAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE1)(Sub(F)
+                                Q1 = F.DG.Columns(0).HeaderText & "," & F.DG.Columns(1).HeaderText
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ1)
+        Assert.Equal("Warehouse,Product Code,Warehouse,301", B3)
+        Assert.Equal("Debit,Credit", Q1)
+    End Sub
+
+    <Fact>
+    Public Sub B42_Drill_Down_Opens_The_Category_Of_The_Row()
+        Opening_Stock()
+        Dim Category As String = "", Group As String = ""
+        Ui.When(Of FrmBAE42)(Sub(F)
+                                 Try
+                                     F.BName.Text = "Cola"
+                                     F.P07.PerformClick()
+                                     F.DG.CurrentCell = F.DG.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+                                     Category = CStr(F.DG.Rows(0).Cells("SGroup").Value)
+                                     F.P11.PerformClick()
+                                 Finally
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.When(Of FrmBAE45)(Sub(F)
+                                 Group = F.SGroup.Text
+                                 F.Close()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB42)
+        Assert.Equal("Drinks", Category)
+        Assert.Equal(Category, Group)
+    End Sub
+
+    <Fact>
     Public Sub B2_Arabic_Warehouse_Inventory()
         Opening_Stock()
         Dim Totals As String = "", Rows As Integer
