@@ -57,7 +57,7 @@ Public Class EarningsTests
     Public Sub B51_To_B55_Earnings_Follow_The_Sale()
         Sale()
         Dim M = Ui.Start()
-        Assert.Equal("Code,Name,Foreign Name,Category,Unit,Qty Out,Qty Now,Purchase Price,Sale Price,Profit|2|Products Total : 2 ; Profit Total : 0", Report(Of FrmBAE51)(M.MenuB51))
+        Assert.Equal("Code,Name,Foreign Name,Category,Unit,Qty Out,Qty Now,Purchase Price,Sale Price,Profit,Select|2|Products Total : 2 ; Profit Total : 0", Report(Of FrmBAE51)(M.MenuB51))
         Assert.Equal("Code,Name,Purchases,Sales,Profit|1|Purchases Total : 0 ; Sales Total : 29 ; Profits Total : 0", Report(Of FrmBAE52)(M.MenuB52))
         ' The sale has no customer: the customers list is empty.
         Assert.StartsWith("Customer Code,Customer,Purchases,Sales,Profit|0|", Report(Of FrmBAE53)(M.MenuB53))
