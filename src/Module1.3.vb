@@ -143,7 +143,9 @@ Partial Module Module1
     ''' </summary>
     Public Sub Create_Tables(ByVal Name As String, ByVal Kind As Integer)
         dbTemp.Execute(Table_DDL(Name, Temp_Kinds(Kind - 1), 1))
-        dbTemp.Execute("INSERT INTO [Temp] ([Number]) VALUES ('" & Name & "')")
+        Dim Rs As New ADODB.Recordset
+        Open_Rec(dbTemp, Rs, "Select * From [Temp] Where 1 = 0")
+        Rs.AddNew() : Rs.Fields("Number").Value = Name : Rs.Update() : Rs.Close()
     End Sub
 
     ''' <summary>
@@ -153,17 +155,8 @@ Partial Module Module1
     Public Sub Read_Records(ByRef STable As String, ByVal Field_List As ListBox, ByVal Caption1_List As ListBox, ByVal Caption2_List As ListBox, ByVal Width_List As ListBox, ByVal Table_Number As Integer)
         On Error Resume Next
         Dim DT As New DataTable
-        Dim SQL As String = "SELECT * FROM List Where Table_Number = " & Table_Number & " Order By Serial_Number"
-        If DatabaseType = 0 Then
-            Dim R As System.Data.SqlClient.SqlDataReader = New System.Data.SqlClient.SqlCommand(SQL, GSQLConnection).ExecuteReader
-            DT.Load(R) : R.Close()
-        ElseIf DatabaseType = 1 Then
-            Dim R As System.Data.OleDb.OleDbDataReader = New System.Data.OleDb.OleDbCommand(SQL, AccessConnection).ExecuteReader
-            DT.Load(R) : R.Close()
-        ElseIf DatabaseType = 2 Then
-            Dim R As MySql.Data.MySqlClient.MySqlDataReader = New MySql.Data.MySqlClient.MySqlCommand(SQL, MySQLConnection).ExecuteReader
-            DT.Load(R) : R.Close()
-        End If
+        Dim R As IDataReader = Data_Command("SELECT * FROM List Where Table_Number = @P0 Order By Serial_Number", Table_Number).ExecuteReader
+        DT.Load(R) : R.Close()
         STable = ""
         For Each Row As DataRow In DT.Rows
             ' An entry such as "Sum(SFQty) AS SFQty" is selected whole and known by its name after AS.

@@ -24,10 +24,6 @@ Namespace Global.System.Data.OleDb
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal CommandText As String)
-            Me.CommandText = CommandText
-        End Sub
-
         Public Sub New(ByVal CommandText As String, ByVal Connection As OleDbConnection)
             Me.CommandText = CommandText
             Me.Connection = Connection

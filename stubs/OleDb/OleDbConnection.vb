@@ -6,7 +6,6 @@ Imports System.Data.SQLite
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
-        Implements IDisposable
 
         Private Inner As SQLiteConnection
 
@@ -55,10 +54,6 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Close()
             If Inner IsNot Nothing Then Inner.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
 
         Public ReadOnly Property State As ConnectionState

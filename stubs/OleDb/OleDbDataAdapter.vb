@@ -6,7 +6,6 @@ Imports System.Data.SQLite
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbDataAdapter
-        Implements IDisposable
 
         Public Property SelectCommand As OleDbCommand
 
@@ -27,12 +26,6 @@ Namespace Global.System.Data.OleDb
             End Using
         End Function
 
-        Public Function Fill(ByVal DataTable As DataTable) As Integer
-            Using Cmd As SQLiteCommand = SelectCommand.ToSQLite(), Adapter As New SQLiteDataAdapter(Cmd)
-                Return Adapter.Fill(DataTable)
-            End Using
-        End Function
-
         ''' <summary>
         ''' Writes the table's changes through the commands that System.Data.SQLite's adapter has;
         ''' like OleDb's, it has none for changed rows unless they are given.
@@ -43,7 +36,7 @@ Namespace Global.System.Data.OleDb
             End Using
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Sub Dispose()
         End Sub
 
     End Class
