@@ -1,13 +1,13 @@
 ' Stand-in for the Excel program reached through Microsoft.Office.Interop.Excel and
 ' CreateObject("Excel.Application"), which is not to be had here. A plain spreadsheet: a workbook
-' holds worksheets of cell values; SaveAs writes it to the file named, as an Office Open XML workbook
-' when the name ends in .xlsx and as an XML Spreadsheet 2003 file otherwise (LibreOffice opens both);
-' Workbooks.Open reads either kind back. Only values and bold cells are kept.
+' holds worksheets of cell values; SaveAs hands them to the NPOI package, which writes an .xlsx
+' workbook when the name ends in .xlsx and an Excel 97-2003 .xls workbook otherwise;
+' Workbooks.Open reads either kind back through NPOI. Only values and bold cells are kept.
 Imports System.Drawing
 Imports System.IO
-Imports System.IO.Compression
-Imports System.Security
-Imports System.Xml.Linq
+Imports NPOI.HSSF.UserModel
+Imports NPOI.SS.UserModel
+Imports NPOI.XSSF.UserModel
 
 Namespace Global.Microsoft.Office.Interop.Excel
 
@@ -50,18 +50,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Workbooks
-        Implements IEnumerable
         Friend ReadOnly Books As New List(Of Workbook)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Books.Count
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Books.GetEnumerator()
-        End Function
 
         Public Function Add(Optional ByVal Template As Object = Nothing) As Workbook
             Dim Book As New Workbook
@@ -73,13 +62,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public Function Open(ByVal Filename As String) As Workbook
             Dim Book As New Workbook
             Using Fs As New FileStream(Filename, FileMode.Open, FileAccess.Read)
-                If Fs.ReadByte() = &H50 Then
-                    Fs.Position = 0
-                    Book.ReadXlsx(Fs)
-                Else
-                    Fs.Position = 0
-                    Book.ReadXml2003(XDocument.Load(Fs))
-                End If
+                Book.Read(Fs)
             End Using
             Books.Add(Book)
             Return Book
@@ -123,168 +106,64 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Property
 
         Public Sub SaveAs(ByVal Filename As String, Optional ByVal FileFormat As Object = Nothing)
-            If Filename.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
-                WriteXlsx(Filename)
-            Else
-                WriteXml2003(Filename)
-            End If
+            Write(Filename)
         End Sub
 
         Public Sub Close(Optional ByVal SaveChanges As Object = Nothing)
         End Sub
 
-        Private Shared Function Esc(ByVal V As Object) As String
-            Dim S As String = Convert.ToString(V, Globalization.CultureInfo.InvariantCulture)
-            Return SecurityElement.Escape(S)
-        End Function
-
         Private Shared Function IsNumber(ByVal V As Object) As Boolean
             Return TypeOf V Is Double OrElse TypeOf V Is Single OrElse TypeOf V Is Decimal OrElse TypeOf V Is Integer OrElse TypeOf V Is Long OrElse TypeOf V Is Short OrElse TypeOf V Is Byte
         End Function
 
-        Private Sub WriteXml2003(ByVal Filename As String)
-            Dim Sb As New System.Text.StringBuilder
-            Sb.AppendLine("<?xml version=""1.0"" encoding=""utf-8""?>")
-            Sb.AppendLine("<?mso-application progid=""Excel.Sheet""?>")
-            Sb.AppendLine("<Workbook xmlns=""urn:schemas-microsoft-com:office:spreadsheet"" xmlns:ss=""urn:schemas-microsoft-com:office:spreadsheet"">")
-            Sb.AppendLine("<Styles><Style ss:ID=""b""><Font ss:Bold=""1""/></Style></Styles>")
+        ''' <summary>
+        ''' Writes the cells through NPOI: an .xlsx workbook for a name ending in .xlsx, else an Excel
+        ''' 97-2003 .xls workbook.
+        ''' </summary>
+        Private Sub Write(ByVal Filename As String)
+            Dim Book As IWorkbook = If(Filename.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase), CType(New XSSFWorkbook(), IWorkbook), New HSSFWorkbook())
+            Dim BoldStyle = Book.CreateCellStyle()
+            BoldStyle.SetFont(Book.CreateFont())
+            BoldStyle.GetFont(Book).IsBold = True
             For Each Ws As Worksheet In Worksheets
-                Sb.AppendLine("<Worksheet ss:Name=""" & Esc(Ws.Name) & """><Table>")
-                For Each R In Ws.Cells_.Keys.Select(Function(P) P.Y).Distinct().OrderBy(Function(Y) Y)
-                    Sb.Append("<Row ss:Index=""" & R & """>")
-                    For Each P In Ws.Cells_.Keys.Where(Function(K) K.Y = R).OrderBy(Function(K) K.X)
-                        Dim V = Ws.Cells_(P)
-                        Sb.Append("<Cell ss:Index=""" & P.X & """" & If(Ws.Bold.Contains(P), " ss:StyleID=""b""", "") & "><Data ss:Type=""" & If(IsNumber(V), "Number", "String") & """>" & Esc(V) & "</Data></Cell>")
-                    Next
-                    Sb.AppendLine("</Row>")
+                Dim Sheet = Book.CreateSheet(Ws.Name)
+                For Each P In Ws.Cells_.Keys
+                    Dim Row = If(Sheet.GetRow(P.Y - 1), Sheet.CreateRow(P.Y - 1))
+                    Dim Cell = Row.CreateCell(P.X - 1)
+                    Dim V = Ws.Cells_(P)
+                    If IsNumber(V) Then Cell.SetCellValue(CDbl(V)) Else Cell.SetCellValue(Convert.ToString(V, Globalization.CultureInfo.InvariantCulture))
+                    If Ws.Bold.Contains(P) Then Cell.CellStyle = BoldStyle
                 Next
-                Sb.AppendLine("</Table></Worksheet>")
             Next
-            Sb.AppendLine("</Workbook>")
-            File.WriteAllText(Filename, Sb.ToString(), New System.Text.UTF8Encoding(False))
-        End Sub
-
-        Private Shared Function ColName(ByVal C As Integer) As String
-            Dim S As String = ""
-            Do While C > 0
-                S = Chr(65 + (C - 1) Mod 26) & S
-                C = (C - 1) \ 26
-            Loop
-            Return S
-        End Function
-
-        Private Sub WriteXlsx(ByVal Filename As String)
-            Using Fs As New FileStream(Filename, FileMode.Create), Zip As New ZipArchive(Fs, ZipArchiveMode.Create)
-                Dim Put = Sub(Name As String, Text As String)
-                              Using W As New StreamWriter(Zip.CreateEntry(Name).Open(), New System.Text.UTF8Encoding(False))
-                                  W.Write("<?xml version=""1.0"" encoding=""UTF-8"" standalone=""yes""?>" & vbLf & Text)
-                              End Using
-                          End Sub
-                Dim Types As String = "", Sheets As String = "", Rels As String = ""
-                For I = 1 To Worksheets.Count
-                    Types &= "<Override PartName=""/xl/worksheets/sheet" & I & ".xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml""/>"
-                    Sheets &= "<sheet name=""" & Esc(Worksheets(I).Name) & """ sheetId=""" & I & """ r:id=""rId" & I & """/>"
-                    Rels &= "<Relationship Id=""rId" & I & """ Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet"" Target=""worksheets/sheet" & I & ".xml""/>"
-                Next
-                Rels &= "<Relationship Id=""rIdS"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/styles"" Target=""styles.xml""/>"
-                Put("[Content_Types].xml", "<Types xmlns=""http://schemas.openxmlformats.org/package/2006/content-types""><Default Extension=""rels"" ContentType=""application/vnd.openxmlformats-package.relationships+xml""/><Default Extension=""xml"" ContentType=""application/xml""/><Override PartName=""/xl/workbook.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml""/><Override PartName=""/xl/styles.xml"" ContentType=""application/vnd.openxmlformats-officedocument.spreadsheetml.styles+xml""/>" & Types & "</Types>")
-                Put("_rels/.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Id=""rId1"" Type=""http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument"" Target=""xl/workbook.xml""/></Relationships>")
-                Put("xl/workbook.xml", "<workbook xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main"" xmlns:r=""http://schemas.openxmlformats.org/officeDocument/2006/relationships""><sheets>" & Sheets & "</sheets></workbook>")
-                Put("xl/_rels/workbook.xml.rels", "<Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships"">" & Rels & "</Relationships>")
-                Put("xl/styles.xml", "<styleSheet xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main""><fonts count=""2""><font/><font><b/></font></fonts><fills count=""1""><fill/></fills><borders count=""1""><border/></borders><cellStyleXfs count=""1""><xf/></cellStyleXfs><cellXfs count=""2""><xf/><xf fontId=""1"" applyFont=""1""/></cellXfs></styleSheet>")
-                For I = 1 To Worksheets.Count
-                    Dim Ws = Worksheets(I)
-                    Dim Sb As New System.Text.StringBuilder("<worksheet xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main""><sheetData>")
-                    For Each R In Ws.Cells_.Keys.Select(Function(P) P.Y).Distinct().OrderBy(Function(Y) Y)
-                        Sb.Append("<row r=""" & R & """>")
-                        For Each P In Ws.Cells_.Keys.Where(Function(K) K.Y = R).OrderBy(Function(K) K.X)
-                            Dim V = Ws.Cells_(P)
-                            Dim Ref As String = ColName(P.X) & R & """" & If(Ws.Bold.Contains(P), " s=""1""", "")
-                            If IsNumber(V) Then
-                                Sb.Append("<c r=""" & Ref & "><v>" & Esc(V) & "</v></c>")
-                            Else
-                                Sb.Append("<c r=""" & Ref & " t=""inlineStr""><is><t xml:space=""preserve"">" & Esc(V) & "</t></is></c>")
-                            End If
-                        Next
-                        Sb.Append("</row>")
-                    Next
-                    Put("xl/worksheets/sheet" & I & ".xml", Sb.ToString() & "</sheetData></worksheet>")
-                Next
+            Using Fs As New FileStream(Filename, FileMode.Create)
+                Book.Write(Fs)
             End Using
         End Sub
 
-        Friend Sub ReadXml2003(ByVal Doc As XDocument)
-            Dim Ns As XNamespace = "urn:schemas-microsoft-com:office:spreadsheet"
-            For Each WsX In Doc.Root.Elements(Ns + "Worksheet")
-                Dim Ws As New Worksheet(Me, CStr(WsX.Attribute(Ns + "Name")))
-                Dim R As Integer = 0
-                For Each RowX In WsX.Elements(Ns + "Table").Elements(Ns + "Row")
-                    R = If(RowX.Attribute(Ns + "Index") Is Nothing, R + 1, CInt(RowX.Attribute(Ns + "Index")))
-                    Dim C As Integer = 0
-                    For Each CellX In RowX.Elements(Ns + "Cell")
-                        C = If(CellX.Attribute(Ns + "Index") Is Nothing, C + 1, CInt(CellX.Attribute(Ns + "Index")))
-                        Dim D = CellX.Element(Ns + "Data")
-                        If D Is Nothing Then Continue For
-                        If CStr(D.Attribute(Ns + "Type")) = "Number" Then
-                            Ws.Cells_(New Point(C, R)) = Double.Parse(D.Value, Globalization.CultureInfo.InvariantCulture)
-                        Else
-                            Ws.Cells_(New Point(C, R)) = D.Value
-                        End If
+        ''' <summary>
+        ''' Reads every sheet's values (numbers, text, true/false, a formula's last result) through NPOI,
+        ''' which opens .xlsx and .xls workbooks.
+        ''' </summary>
+        Friend Sub Read(ByVal Fs As Stream)
+            Dim Book As IWorkbook = WorkbookFactory.Create(Fs)
+            For I = 0 To Book.NumberOfSheets - 1
+                Dim Sheet = Book.GetSheetAt(I)
+                Dim Ws As New Worksheet(Me, Sheet.SheetName)
+                For Each Row As IRow In Sheet
+                    For Each Cell In Row.Cells
+                        Dim P As New Point(Cell.ColumnIndex + 1, Cell.RowIndex + 1)
+                        Select Case If(Cell.CellType = CellType.Formula, Cell.CachedFormulaResultType, Cell.CellType)
+                            Case CellType.Numeric
+                                Ws.Cells_(P) = Cell.NumericCellValue
+                            Case CellType.String
+                                Ws.Cells_(P) = Cell.StringCellValue
+                            Case CellType.Boolean
+                                Ws.Cells_(P) = Cell.BooleanCellValue
+                        End Select
                     Next
                 Next
                 Worksheets.Sheets_.Add(Ws)
             Next
-        End Sub
-
-        Friend Sub ReadXlsx(ByVal Fs As Stream)
-            Dim M As XNamespace = "http://schemas.openxmlformats.org/spreadsheetml/2006/main"
-            Dim Rn As XNamespace = "http://schemas.openxmlformats.org/officeDocument/2006/relationships"
-            Dim Pr As XNamespace = "http://schemas.openxmlformats.org/package/2006/relationships"
-            Using Zip As New ZipArchive(Fs, ZipArchiveMode.Read)
-                Dim Part = Function(Name As String) As XDocument
-                               Dim E = Zip.GetEntry(Name)
-                               If E Is Nothing Then Return Nothing
-                               Using S = E.Open()
-                                   Return XDocument.Load(S)
-                               End Using
-                           End Function
-                Dim Shared_ As New List(Of String)
-                Dim Sst = Part("xl/sharedStrings.xml")
-                If Sst IsNot Nothing Then
-                    For Each Si In Sst.Root.Elements(M + "si")
-                        Shared_.Add(String.Concat(Si.Descendants(M + "t").Select(Function(T) T.Value)))
-                    Next
-                End If
-                Dim Rels = Part("xl/_rels/workbook.xml.rels").Root.Elements(Pr + "Relationship").ToDictionary(Function(E) CStr(E.Attribute("Id")), Function(E) CStr(E.Attribute("Target")))
-                For Each Sh In Part("xl/workbook.xml").Root.Element(M + "sheets").Elements(M + "sheet")
-                    Dim Ws As New Worksheet(Me, CStr(Sh.Attribute("name")))
-                    Dim Target As String = Rels(CStr(Sh.Attribute(Rn + "id"))).TrimStart("/"c)
-                    If Not Target.StartsWith("xl/") Then Target = "xl/" & Target
-                    For Each CX In Part(Target).Descendants(M + "c")
-                        Dim Ref As String = CStr(CX.Attribute("r"))
-                        Dim Col As Integer = 0, I As Integer = 0
-                        Do While Char.IsLetter(Ref(I))
-                            Col = Col * 26 + Asc(Char.ToUpper(Ref(I))) - 64
-                            I += 1
-                        Loop
-                        Dim P As New Point(Col, CInt(Ref.Substring(I)))
-                        Dim V As String = CStr(CX.Element(M + "v"))
-                        Select Case CStr(CX.Attribute("t"))
-                            Case "s"
-                                Ws.Cells_(P) = Shared_(CInt(V))
-                            Case "inlineStr"
-                                Ws.Cells_(P) = String.Concat(CX.Descendants(M + "t").Select(Function(T) T.Value))
-                            Case "str", "e"
-                                Ws.Cells_(P) = V
-                            Case "b"
-                                Ws.Cells_(P) = (V = "1")
-                            Case Else
-                                If V IsNot Nothing Then Ws.Cells_(P) = Double.Parse(V, Globalization.CultureInfo.InvariantCulture)
-                        End Select
-                    Next
-                    Worksheets.Sheets_.Add(Ws)
-                Next
-            End Using
         End Sub
     End Class
 
