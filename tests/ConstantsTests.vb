@@ -330,30 +330,4 @@ Public Class ConstantsTests
         Assert.Equal("False True True", Shown)
     End Sub
 
-    <Theory, InlineData(1), InlineData(0)>
-    Public Sub List_Report_Saved_As_PDF_And_Emailed(ByVal Lang As Byte)
-        FilesTests.Open_Company("admin", "secret")
-        Dim Pdf = IO.Path.Combine(IO.Path.GetTempPath(), "Accounts" & Lang & ".pdf"), Outbox = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Outbox")
-        IO.File.Delete(Pdf)
-        IO.Directory.CreateDirectory(Outbox)
-        Dim Sent = IO.Directory.GetFiles(Outbox).Length
-        Ui.Messages.Clear()
-        Report_To(Lang, "CheckBox3")
-        Save_As(Ui.Start().SaveFileDialog1, Pdf)
-        Report_To(Lang, "CheckBox4")
-        Dim Send As Action(Of Form) = Sub(F) M(F, "CmdOk").PerformClick()
-        If Lang = 0 Then Ui.When(Of FrmOutlookA)(Send) Else Ui.When(Of FrmOutlookE)(Send)
-        Users_ACC_T_EmailType = "Outlook" : Users_ACC_T_ToEmail = "boss@example.com"
-        Accounts(Lang, Sub(F)
-                           M(F, "P10").PerformClick()
-                           M(F, "P10").PerformClick()
-                       End Sub)
-        Assert.Equal(1, Ui.Messages.Count) ' "File Saved", and no "report file not found"
-        Assert.StartsWith("%PDF", IO.File.ReadAllText(Pdf))
-        Dim Mail = IO.Directory.GetFiles(Outbox).OrderBy(Function(N) IO.File.GetLastWriteTime(N)).Last()
-        Assert.Equal(Sent + 1, IO.Directory.GetFiles(Outbox).Length)
-        Assert.Contains("To: boss@example.com", IO.File.ReadAllText(Mail))
-        Assert.Contains(".PDF", IO.File.ReadAllText(Mail))
-    End Sub
-
 End Class

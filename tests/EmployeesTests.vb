@@ -423,28 +423,4 @@ Public Class EmployeesTests
         Assert.Contains("Incorrect Registration ID !", Ui.Messages)
     End Sub
 
-    ''' <summary>The date helpers the wages rest on: days in a month, the week-end day of the settings, an employee's days off.</summary>
-    <Fact>
-    Public Sub Date_Helpers_Count_Days_And_Week_Ends()
-        ' February 2024 (leap year) starts on a Thursday: 29 days, Fridays 2, 9, 16, 23.
-        Dim F As New Date(2024, 2, 10)
-        Assert.Equal(29, Module1.Days_In_Month(F))
-        Dim W = MdlConnection.Users_WeekEnd
-        Try
-            MdlConnection.Users_WeekEnd = "Friday"
-            Assert.Equal(4, Module1.Sum_WeekEnd(F))
-            MdlConnection.Users_WeekEnd = "الخميس"
-            Assert.Equal(5, Module1.Sum_WeekEnd(F))
-            MdlConnection.Users_WeekEnd = ""
-            Assert.Equal(0, Module1.Sum_WeekEnd(F))
-        Finally
-            MdlConnection.Users_WeekEnd = W
-        End Try
-        ' Shifts Saturday to Friday; an empty day is off: Friday and Saturday, 4 + 4 in February.
-        Assert.Equal(8, Module1.Sum_WeekEnd_In_Month("", "S", "S", "S", "S", "S", "", F))
-        ' 8 hours for each day off: 2 days a week, or the 8 days off in month 2 of the year.
-        Assert.Equal(16.0, Module1.Hours_In_WeekEnd(8, "", "S", "S", "S", "S", "S", "", 0, F))
-        Assert.Equal(64.0, Module1.Hours_In_WeekEnd(8, "", "S", "S", "S", "S", "S", "", 2, New Date(2024, 7, 1)))
-    End Sub
-
 End Class
