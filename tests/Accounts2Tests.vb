@@ -14,7 +14,7 @@ Public Class Accounts2Tests
     Public Sub Q2_Cash_Voucher_Needs_Cash_Box_Posts_Two_Lines_And_Delete_Takes_Them_Back()
         FilesTests.Open_Company("admin", "secret")
         Ui.Messages.Clear()
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         Dim Posted As String = ""
         Ui.When(Of FrmQAE2)(Sub(F)
                                 Try
@@ -44,7 +44,7 @@ Public Class Accounts2Tests
         Dim Before = Net("601", "203", "101")
         Dim Expected = String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D)))
         Ui.Click(Ui.Start().MenuQ2)
-        Users_Check(37) = False
+        Ui.Checks(False, 37)
         Assert.Contains("You may not save, without the cash box account", Ui.Messages)
         Assert.Equal(Expected, Posted)
         Assert.Equal(Before, Net("601", "203", "101"))
@@ -55,7 +55,7 @@ Public Class Accounts2Tests
     Public Sub Q3_Receipt_Needs_Account_Posts_And_Edit_Reposts()
         FilesTests.Open_Company("admin", "secret")
         Ui.Messages.Clear()
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         Ui.When(Of FrmQAE3)(Sub(F)
                                 F.NoInv.SelectedIndex = 0
                                 F.P05.PerformClick()
@@ -76,7 +76,7 @@ Public Class Accounts2Tests
                             End Sub)
         Dim Before = Net("101", "302")
         Ui.Click(Ui.Start().MenuQ3)
-        Users_Check(37) = False
+        Ui.Checks(False, 37)
         Assert.Contains("You may not save, without the account Name", Ui.Messages)
         Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({50, -50}, Function(B, D) CStr(Val(B) + D))), Net("101", "302"))
         Assert.Equal("1/0", CStr(FilesTests.Scalar("SELECT CONCAT(SUM(Daen = 50), '/', SUM(Daen = 70)) FROM ACC_E WHERE Code = '302'")))
@@ -85,7 +85,7 @@ Public Class Accounts2Tests
     <Fact>
     Public Sub Q3_Arabic_Payment_Posts()
         FilesTests.Open_Company("admin", "secret")
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         xLang = 0
         Try
             Ui.When(Of FrmQAA3)(Sub(F)
@@ -108,13 +108,13 @@ Public Class Accounts2Tests
             Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-15, 15}, Function(B, D) CStr(Val(B) + D))), Net("101", "203"))
         Finally
             xLang = 1
-            Users_Check(37) = False
+            Ui.Checks(False, 37)
         End Try
     End Sub
 
     ''' <summary>Saves and posts a receipt (Kind 0) or payment (Kind 1) through Daily Movements > Receipts.</summary>
     Friend Shared Sub Post_Receipt(ByVal Kind As Integer, ByVal Cash As String, ByVal Account As String, ByVal Amount As Integer)
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         Ui.When(Of FrmQAE3)(Sub(F)
                                 F.NoInv.SelectedIndex = Kind
                                 F.P05.PerformClick()
@@ -128,7 +128,7 @@ Public Class Accounts2Tests
                                 F.Close()
                             End Sub)
         Ui.Click(Ui.Start().MenuQ3)
-        Users_Check(37) = False
+        Ui.Checks(False, 37)
     End Sub
 
     ''' <summary>The statement's rows as "Maden/Daen/Rased SRased", and its three totals.</summary>

@@ -11,7 +11,7 @@ Public Class Accounts3Tests
         Accounts2Tests.Post_Receipt(1, "101", "601", 10)
         Dim Before = Accounts2Tests.Net("601", "302")
         Dim Rows As String = ""
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Ui.When(Of FrmQAE7)(Sub(F)
                                 Try
                                     Rows = String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(1).Value)))
@@ -24,7 +24,7 @@ Public Class Accounts3Tests
                                 End Try
                             End Sub)
         Ui.Click(Ui.Start().MenuQ7)
-        Users_Check(12) = False
+        Ui.Checks(False, 12)
         Assert.Contains("601", Rows)
         Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-4, 4}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "302"))
     End Sub
@@ -97,7 +97,7 @@ Public Class Accounts3Tests
         FilesTests.Open_Company("admin", "secret")
         Dim Before = Accounts2Tests.Net("601", "203", "101")
         Dim Shown As String = ""
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         xLang = 0
         Try
             Ui.When(Of FrmQAA2)(Sub(F)
@@ -124,7 +124,7 @@ Public Class Accounts3Tests
             Ui.Click(Ui.Start().MenuQ4)
         Finally
             xLang = 1
-            Users_Check(37) = False
+            Ui.Checks(False, 37)
         End Try
         Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "203", "101"))
         Dim M = System.Text.RegularExpressions.Regex.Match(Shown, "^مجموع مدين : ([\d.]+) .* : ([\d.]+)$")

@@ -105,7 +105,7 @@ Public Class Accounts4Tests
 
         ' A receipt for the customer, then its Statement item from the customer label's menu.
         Dim Shown As New List(Of String)
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         Ui.When(Of FrmQAE3)(Sub(F)
                                 F.NoInv.SelectedIndex = 0
                                 F.P05.PerformClick()
@@ -126,7 +126,7 @@ Public Class Accounts4Tests
                             End Sub)
         Statement(Shown)
         Ui.Click(Ui.Start().MenuQ3)
-        Users_Check(37) = False
+        Ui.Checks(False, 37)
 
         ' A new sales invoice names the customer; the same item shows the same statement.
         Ui.When(Of FrmSAE1)(Sub(F)

@@ -63,7 +63,7 @@ Public Class AccountsTests
         FilesTests.Open_Company("admin", "secret")
         Ui.Messages.Clear()
         Dim Before = Accounts2Tests.Net("101", "301", "3")
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         Ui.When(Of FrmQAE1)(Sub(F)
                                 F.P05.PerformClick()
                                 F.Close()
@@ -82,7 +82,7 @@ Public Class AccountsTests
                                 End Try
                             End Sub)
         Ui.Click(Ui.Start().MenuQ1)
-        Users_Check(37) = False
+        Ui.Checks(False, 37)
         Assert.Contains("You cannot save, without equality total", Ui.Messages)
         Dim Voucher = CLng(FilesTests.Scalar("SELECT MAX(Number) FROM ACC_D WHERE NoInvE = 'Journal Voucher' AND Send = 1 AND Maden = 150 AND Daen = 150"))
         Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Number = " & Voucher)))

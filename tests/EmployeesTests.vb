@@ -116,11 +116,11 @@ Public Class EmployeesTests
                                 C.CmdSave.PerformClick() : C.Close()
                             End Sub)
         Ui.When(Of OptionsE)(Sub(O) O.BtnOK.PerformClick())
-        MdlConnection.Users_Check(37) = True
+        Ui.Checks(True, 37)
         Try
             Ui.Click(Ui.Start().MenuE4)
         Finally
-            MdlConnection.Users_Check(37) = False
+            Ui.Checks(False, 37)
         End Try
     End Sub
 
@@ -174,11 +174,11 @@ Public Class EmployeesTests
                                 Next
                                 C.CmdSave.PerformClick() : C.Close()
                             End Sub)
-        MdlConnection.Users_Check(37) = True
+        Ui.Checks(True, 37)
         Try
             Ui.Click(Ui.Start().MenuE5)
         Finally
-            MdlConnection.Users_Check(37) = False
+            Ui.Checks(False, 37)
         End Try
     End Sub
 

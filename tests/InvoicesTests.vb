@@ -217,8 +217,7 @@ Public Class InvoicesTests
         FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
         Dim Before = Balances("101", "404", "202").Split(" "c), Out = Stock("NumOut1")
         Dim Shown As String = ""
-        Users_Check(12) = True
-        Users_Check(17) = True
+        Ui.Checks(True, 12, 17)
         xLang = 0
         Try
             Ui.When(Of FrmSAA1)(Sub(F)
@@ -243,8 +242,7 @@ Public Class InvoicesTests
             Ui.Click(Ui.Start().MenuI11)
         Finally
             xLang = 1
-            Users_Check(12) = False
-            Users_Check(17) = False
+            Ui.Checks(False, 12, 17)
         End Try
         ' VAT of 10% on the juice is added on top (Audit): 38 + 2.8; paid in cash, so nothing is left owing.
         Assert.Equal("38 40.8 40.8", Shown)
@@ -371,8 +369,7 @@ Public Class InvoicesTests
         Customer("10403")
         Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1, Rest As String = ""
         Dim Shown As Integer = -1, ShownA As Integer = -1
-        Users_Check(12) = True
-        Users_Check(3) = True
+        Ui.Checks(True, 12, 3)
         Try
             Ui.When(Of FrmSAE1)(Sub(F)
                                     F.P05.PerformClick()
@@ -440,8 +437,7 @@ Public Class InvoicesTests
             Ui.Click(Ui.Start().MenuI15)
         Finally
             xLang = 1
-            Users_Check(12) = False
-            Users_Check(3) = False
+            Ui.Checks(False, 12, 3)
         End Try
         Assert.Equal(2, Ui.Messages.Count)
         Assert.Equal(1, Offered)

@@ -26,7 +26,7 @@ Public Class Pos2Tests
     Public Sub I71_Purchases_Then_VAT_List_And_Payment()
         PosTests.Login()
         ' VAT in use: its columns show in the grid.
-        Users_Check(17) = True
+        Ui.Checks(True, 17)
         Dim Totals As String = ""
         Ui.When(Of FrmSAE7)(Sub(F)
                                 F.P05.PerformClick()
@@ -57,7 +57,7 @@ Public Class Pos2Tests
             Ui.Click(Ui.Start().MenuI71)
             Ui.Click(Ui.Start().MenuI75)
         Finally
-            Users_Check(17) = False
+            Ui.Checks(False, 17)
         End Try
         ' Purchases (402) and VAT (202) debited, the supplier credited with the net.
         Assert.Equal("A1:100/10/110 402:100-0 202:10-0 101:0-110 | A2:50/0/50 402:50-0 101:0-50", Invoices("Purchase Invoice"))
@@ -66,7 +66,7 @@ Public Class Pos2Tests
         Assert.Equal("Invoices Total : 1|Total Amount : 110|VAT Amount : 10", VAT)
 
         ' I76: 60 of invoice A1 paid in cash, posted; the payments list shows it.
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Dim Listed As Integer
         Ui.When(Of FrmSPE7)(Sub(F)
                                 F.P05.PerformClick()
@@ -86,7 +86,7 @@ Public Class Pos2Tests
         Try
             Ui.Click(Ui.Start().MenuI76)
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
         Assert.Equal(1, Listed)
         Assert.Equal("A1 60 Cash", Sql("SELECT CONCAT_WS(' ', NumInv, SolD + 0, CCode) FROM Stock_L WHERE SolD <> 0"))
@@ -139,7 +139,7 @@ Public Class Pos2Tests
         FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
         Dim Before = Stock_B()
         Dim Listed As Integer
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Ui.When(Of FrmSAE4)(Sub(F)
                                 F.P05.PerformClick()
                                 Listed = F.DG.RowCount
@@ -160,7 +160,7 @@ Public Class Pos2Tests
         Try
             Ui.Click(Ui.Start().MenuI4)
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
         Assert.Equal(1, Listed)
         ' A line is two Stock_G rows, out of the user's warehouse and into the other.
@@ -168,7 +168,7 @@ Public Class Pos2Tests
         Assert.Equal("-3 3 -1 1", Moved(Before))
 
         ' Edited from the list: the old movement is taken back before the new one is made.
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Ui.When(Of FrmSAE4)(Sub(F)
                                 F.DG.CurrentCell = F.DG(1, F.DG.RowCount - 1)
                                 F.P04.PerformClick()
@@ -185,7 +185,7 @@ Public Class Pos2Tests
         Try
             Ui.Click(Ui.Start().MenuI4)
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
         Assert.Equal("-2 2 -1 1", Moved(Before))
         ' Posted, the counters of every document (U) move as the posted ones: a transfer takes the
@@ -201,7 +201,7 @@ Public Class Pos2Tests
         Dim Before = Stock_B()
         Dim Totals = Sql("SELECT GROUP_CONCAT(NumNow1 ORDER BY Code) FROM Stock_A WHERE Code IN ('P1', 'P2')").Split(","c)
         Dim Kind As String = ""
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Ui.When(Of FrmSAE3)(Sub(F)
                                 F.P05.PerformClick()
                                 F.Close()
@@ -223,7 +223,7 @@ Public Class Pos2Tests
         Try
             Ui.Click(Ui.Start().MenuI3)
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
         Assert.Equal("Collection Of Items", Kind)
         Assert.Equal("Collection Of Items", Sql("SELECT NoInvE FROM Stock_F WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 6)"))

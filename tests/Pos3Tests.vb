@@ -18,8 +18,7 @@ Public Class Pos3Tests
         FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
         Dim VAT As String = "", Listed As Integer
         xLang = 0
-        Users_Check(12) = True
-        Users_Check(17) = True
+        Ui.Checks(True, 12, 17)
         Try
             Ui.When(Of FrmSAA3)(Sub(F)
                                     F.P05.PerformClick()
@@ -96,8 +95,7 @@ Public Class Pos3Tests
             Ui.Click(Ui.Start().MenuI76)
         Finally
             xLang = 1
-            Users_Check(12) = False
-            Users_Check(17) = False
+            Ui.Checks(False, 12, 17)
         End Try
         Assert.Empty(Ui.Messages)
         Assert.Equal("6 Collection Of Items|7 Transfers Of Items", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CodeInv, NoInvE) ORDER BY Number SEPARATOR '|') FROM Stock_F WHERE Send = 1"))
@@ -133,11 +131,11 @@ Public Class Pos3Tests
                                     F.Close()
                                 End Try
                             End Sub)
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         Try
             Ui.Click(Ui.Start().MenuI72)
         Finally
-            Users_Check(37) = False
+            Ui.Checks(False, 37)
         End Try
         Dim Kinds As String = "", Totals As String = ""
         Ui.When(Of FrmSAE7)(Sub(F)

@@ -9,7 +9,7 @@ Public Class ProfitTests
         FilesTests.Open_Company("admin", "secret")
         FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('9', 'Meals', '', '', NOW())")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType, NoTK, NoTKE, Pur02, Pur12) VALUES ('P7', 'Pasta', 'Pasta', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1, 'آخر سعر تكلفة', 'Last Cost Price', 4, 0.4)")
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Try
             Ui.When(Of FrmSAE2)(Sub(F)
                                     F.CodeInv.SelectedIndex = 1
@@ -29,7 +29,7 @@ Public Class ProfitTests
                                 End Sub)
             Ui.Click(Ui.Start().MenuI2)
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
         ' 2 sold at 12 that cost 4 each: 16 profit on the line, the invoice and the product; 8 cost.
         Assert.Equal("16 16 16", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', G.SolRet + 0, F.SolRet + 0, A.SolRet + 0) FROM Stock_G G JOIN Stock_F F ON F.Number = G.Number JOIN Stock_A A ON A.Code = G.Code")))

@@ -34,7 +34,7 @@ Public Class SummaryInvoicesTests
     <Fact>
     Public Sub I61_Sales_Summary_Invoice_Save_Edit_Print_Delete()
         Login()
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Try
             Ui.When(Of FrmSAE6)(Sub(F)
                                     F.P05.PerformClick()
@@ -98,7 +98,7 @@ Public Class SummaryInvoicesTests
             Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', (SELECT COUNT(*) FROM Stock_L WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM Stock_M WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM ACC_D WHERE NumInv = " & Inv & " And Code = 9))"))
             Assert.Equal("0/0 0/0", AccountsTests.Balance("1041") & " " & AccountsTests.Balance("404"))
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
     End Sub
 
@@ -125,8 +125,7 @@ Public Class SummaryInvoicesTests
     <Fact>
     Public Sub VAT_Discount_And_Payment_On_Entry_Post_Balanced_Orders_Post_Nothing()
         Login()
-        Users_Check(12) = True
-        Users_Check(17) = True
+        Ui.Checks(True, 12, 17)
         Try
             ' Column 3 holds each line's VAT percent; the discount takes its share of the VAT off.
             Dim Inv = Enter_Invoice(Ui.Start().MenuI61, "1041", "V1", Sub(F)
@@ -141,8 +140,7 @@ Public Class SummaryInvoicesTests
             Assert.Equal("1041:200-0 404:0-188.26 501:20-0 1041:0-20 101:50-0 1041:0-50 202:0-11.74", Journal(Inv))
             Assert.Equal("270 270", Sql("SELECT CONCAT_WS(' ', Maden + 0, Daen + 0) FROM ACC_D WHERE Number = (SELECT NumRec FROM Stock_L WHERE Number = " & Inv & ")"))
         Finally
-            Users_Check(12) = False
-            Users_Check(17) = False
+            Ui.Checks(False, 12, 17)
         End Try
         ' A purchase order (and a quote) is a list of lines with no journal lines.
         Dim Order = Enter_Invoice(Ui.Start().MenuI64, "101", "O1", Sub(F) Lines(F, {"Flour", "5", "3"}, {"Oil", "2", "8"}))
@@ -153,7 +151,7 @@ Public Class SummaryInvoicesTests
     <Fact>
     Public Sub I67_Payment_Settles_A_Credit_Summary_Invoice()
         Login()
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Try
             Dim Inv = Enter_Invoice(Ui.Start().MenuI61, "1041", "P7", Sub(F) Lines(F, {"Lunch", "2", "10"}, {"Dinner", "3", "5"}))
             Dim Moved = Function() Sql("SELECT CONCAT((SELECT Daen FROM ACC_A WHERE Code = '1041') + 0, ' ', (SELECT Maden FROM ACC_A WHERE Code = '101') + 0)").Split(" "c).Select(Function(V) Val(V)).ToArray()
@@ -195,14 +193,14 @@ Public Class SummaryInvoicesTests
             Assert.Equal("35 0 0", Sql("SELECT CONCAT_WS(' ', SolNet + 0, SolD + 0, (SELECT COUNT(*) FROM ACC_D WHERE Code = 2 And NoInvE = 'Receipt Voucher')) FROM Stock_L WHERE Number = " & Inv))
             Assert.Equal(Before, Moved())
         Finally
-            Users_Check(12) = False
+            Ui.Checks(False, 12)
         End Try
     End Sub
 
     <Fact>
     Public Sub I62_Arabic_Purchases_Summary_Invoice_Asks_To_Confirm_Then_Posts()
         Login()
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         xLang = 0
         Try
             Ui.When(Of FrmSAA6)(Sub(F)
@@ -221,7 +219,7 @@ Public Class SummaryInvoicesTests
                                      End Sub)
             Ui.Click(Ui.Start().MenuI62)
             ' I67 in Arabic: the purchase is paid in full, 31, from the cash box.
-            Users_Check(12) = True
+            Ui.Checks(True, 12)
             Ui.When(Of FrmSPA6)(Sub(F)
                                     F.P05.PerformClick()
                                     F.Close()
@@ -238,8 +236,7 @@ Public Class SummaryInvoicesTests
             Ui.Click(Ui.Start().MenuI67)
         Finally
             xLang = 1
-            Users_Check(37) = False
-            Users_Check(12) = False
+            Ui.Checks(False, 37, 12)
         End Try
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_L")
         Assert.Contains("هل تريد ترحيل الفاتورة ؟", Ui.Messages)

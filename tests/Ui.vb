@@ -45,6 +45,22 @@ Public Module Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' The company's constants check boxes CheckN (Users_Check) set to Value and saved through C1 in
+    ''' the language in force, as a user sets them.
+    ''' </summary>
+    Public Sub Checks(ByVal Value As Boolean, ByVal ParamArray N() As Integer)
+        Dim Act As Action(Of Form) = Sub(F)
+                                         For Each I In N
+                                             CType(F.Controls.Find("Check" & I, True)(0), CheckBox).Checked = Value
+                                         Next
+                                         CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                                         F.Close()
+                                     End Sub
+        If MdlConnection.xLang = 0 Then [When](Of FrmCNA1)(Act) Else [When](Of FrmCNE1)(Act)
+        Click(Start().MenuC1)
+    End Sub
+
     Private Sub Pump_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Pump.Tick
         ' A message box is answered first; otherwise the form a user can work in is the shown form
         ' that owns no other shown form (a dialog's owner waits behind it).
