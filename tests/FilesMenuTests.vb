@@ -62,7 +62,15 @@ Public Class FilesMenuTests
     Public Sub Login_Refuses_Wrong_Password_And_Menus_Follow_User_Rights()
         FilesTests.Open_Company("admin", "secret")
         Exec("DELETE FROM Users WHERE UserName = 'clerk'")
-        Exec("CREATE TEMPORARY TABLE T SELECT * FROM Users WHERE UserName = 'admin'; UPDATE T SET Number = Number + 1000, UserName = 'clerk', Password = 'pw', Code = 0, U169 = 0; INSERT INTO Users SELECT * FROM T")
+        ' The clerk is made in C2 Users Manager: no administrator, and without the Files menu's right (List item 27).
+        Ui.When(Of FrmCNE2)(Sub(F)
+                                F.CmdNew.PerformClick()
+                                F.UserName.Text = "clerk" : F.NewPass.Text = "pw" : F.Check0.Checked = False
+                                F.List1.SelectedIndex = 27 : F.Check1.Checked = False
+                                F.CmdSave.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuC2)
         Dim Main = Ui.Start()
         Ui.Messages.Clear()
         Ui.When(Of FrmOpenE)(Sub(F)
