@@ -9,7 +9,7 @@ Public Class EarningsTests
     Private Shared Sub Sale()
         FilesTests.Open_Company("admin", "secret")
         If Sold Then Return
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('9', 'Meals', '', 'admin', NOW())")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Meals", Sub(C) C.UserName.Text = "admin")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) VALUES ('P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1), ('P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1)")
         Ui.When(Of FrmSAE2)(Sub(F)
                                 F.CodeInv.SelectedIndex = 1

@@ -10,7 +10,7 @@ Public Class InvoicesTests
         FilesTests.Open_Company("admin", "secret")
         ' The screens size themselves to the main window, which a user has maximized.
         Ui.Start().Size = New Drawing.Size(1280, 1000)
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '1', 'Drinks', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Drinks')")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Drinks")
         If CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_A WHERE Code IN ('501', '602')")) < 2 Then
             ' The products, made through the product card as a user makes them.
             For Each P In {({"501", "Tea", "5"}), ({"602", "Juice", "7"})}

@@ -136,7 +136,7 @@ Public Class Pos2Tests
     <Fact>
     Public Sub I4_Transfer_Moves_Stock_Between_Warehouses()
         PosTests.Login()
-        FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
+        Ui.Add(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, "Stock_V", "Kitchen")
         Dim Before = Stock_B()
         Dim Listed As Integer
         Ui.Checks(True, 12)

@@ -15,7 +15,7 @@ Public Class Pos3Tests
     <Fact>
     Public Sub Arabic_Collection_Transfer_Purchase_VAT_List_And_Payment()
         PosTests.Login()
-        FilesTests.Scalar("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) SELECT '1002', 'Kitchen', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_V WHERE Name = 'Kitchen')")
+        Ui.Add(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, "Stock_V", "Kitchen")
         Dim VAT As String = "", Listed As Integer
         xLang = 0
         Ui.Checks(True, 12, 17)

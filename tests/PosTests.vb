@@ -10,7 +10,7 @@ Public Class PosTests
     ''' <summary>Logs in; two products (the product card is tested in StockTests) in the warehouse.</summary>
     Friend Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '9', 'Meals', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Meals')")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Meals")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P1')")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P2')")
         Ui.Messages.Clear()

@@ -7,7 +7,7 @@ Public Class ProfitTests
     <Fact>
     Public Sub Posted_Sale_Costs_The_Products_Last_Cost_Price()
         FilesTests.Open_Company("admin", "secret")
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('9', 'Meals', '', '', NOW())")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Meals")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType, NoTK, NoTKE, Pur02, Pur12) VALUES ('P7', 'Pasta', 'Pasta', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1, 'آخر سعر تكلفة', 'Last Cost Price', 4, 0.4)")
         Ui.Checks(True, 12)
         Try

@@ -7,7 +7,7 @@ Public Class StockArabicTests
     <Fact>
     Public Sub B1_B3_Arabic_Card_Change_Prices_And_Opening_Stock()
         FilesTests.Open_Company("admin", "secret")
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('1', 'Drinks', '', '', NOW())")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Drinks")
         Ui.Messages.Clear()
         xLang = 0
         Try

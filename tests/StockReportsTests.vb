@@ -12,7 +12,7 @@ Public Class StockReportsTests
     Private Shared Sub Opening_Stock()
         FilesTests.Open_Company("admin", "secret")
         If Entered Then Return
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('1', 'Drinks', '', 'admin', NOW())")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Drinks")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NoPec, NoPecE, SGroup, Type1, Type2, NumType, Money, Sale01, Sale11) SELECT '301', 'Cola', 'مخزنية', 'Stock', 'Drinks', 'Piece', 'Box', 10, 'SYP', 5, 50 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '301')")
         Ui.When(Of FrmBNE3)(Sub(F)
                                 Dim Lines = {New Object() {"Warehouse", "Drinks", "301", "Cola", "", "", "", "", "10", "Piece", "3", "30"},

@@ -6,7 +6,7 @@ Public Class StockTests
 
     Private Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '1', 'Drinks', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Drinks')")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Drinks")
     End Sub
 
     ''' <summary>Fills a new product card and saves it.</summary>
@@ -118,7 +118,7 @@ Public Class StockTests
     <Fact>
     Public Sub B1_Change_Prices_Of_The_Listed_Category()
         Login()
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) VALUES ('2', 'Sweets', '', '', NOW())")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Sweets")
         FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money, Sale01) VALUES ('C1', 'Cake', 'Sweets', 'Piece', 'Box', 10, 'SYP', 5), ('C2', 'Tart', 'Sweets', 'Piece', 'Box', 10, 'SYP', 7.5), ('C3', 'Lemonade', 'Drinks', 'Piece', 'Box', 10, 'SYP', 9)")
         Ui.When(Of FrmBAE1)(Sub(F)
                                 F.SGroup.Text = "Sweets"

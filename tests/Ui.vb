@@ -61,6 +61,26 @@ Public Module Ui
         Click(Start().MenuC1)
     End Sub
 
+    ''' <summary>
+    ''' A row named Name in Table, unless one is there, made as a user makes it: Add (P05) on Menu's
+    ''' list (TL) opens its card (TC), whose name (SName) is filled, with what More fills, and saved.
+    ''' </summary>
+    Public Sub Add(Of TL As Form, TC As Form)(ByVal Menu As ToolStripItem, ByVal Table As String, ByVal Name As String, Optional ByVal More As Action(Of TC) = Nothing)
+        If CLng(FilesTests.Scalar("SELECT COUNT(*) FROM " & Table & " WHERE Name = '" & Name & "'")) > 0 Then Return
+        Dim Member = Function(F As Form, Field As String) F.GetType().GetProperty(Field, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(F)
+        [When](Of TL)(Sub(L)
+                          Member(L, "P05").PerformClick()
+                          L.Close()
+                      End Sub)
+        [When](Of TC)(Sub(C)
+                          Member(C, "SName").Text = Name
+                          If More IsNot Nothing Then More(C)
+                          Member(C, "CmdSave").PerformClick()
+                          C.Close()
+                      End Sub)
+        Click(Menu)
+    End Sub
+
     Private Sub Pump_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Pump.Tick
         ' A message box is answered first; otherwise the form a user can work in is the shown form
         ' that owns no other shown form (a dialog's owner waits behind it).
