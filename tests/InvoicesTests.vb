@@ -119,9 +119,20 @@ Public Class InvoicesTests
         Assert.Empty(Ui.Messages)
     End Sub
 
-    ''' <summary>A customer account under 104 Customers, as the chart of accounts adds one.</summary>
-    Private Shared Sub Customer(ByVal Code As String)
-        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, NoName, SNoName, SNoNameE, CodeR, Mos, Money, RMoney, Kind, KindE, Maden, Daen, Bak, Rased, TSale, TSaleE, TPay, TPayE) SELECT '" & Code & "', 'Customer', 0, SNoName, SNoNameE, '104', 2, Money, RMoney, Kind, KindE, 0, 0, 0, 0, '', '', '', '' FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '" & Code & "')")
+    ''' <summary>A customer account under 104 Customers, added in the chart of accounts (A1) as a user adds one.</summary>
+    Friend Shared Sub Customer(ByVal Code As String, Optional ByVal Name As String = "Customer")
+        If CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A WHERE Code = '" & Code & "'")) > 0 Then Return
+        Ui.When(Of FrmAAE1)(Sub(F)
+                                F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "104").Cells(1)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE1)(Sub(C)
+                                C.Option2.Checked = True : C.CodeR.Text = "104" : C.SCode.Text = Code : C.SName.Text = Name
+                                C.CmdSave.PerformClick()
+                                C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA1)
     End Sub
 
     ''' <summary>A stock counter of product 501 then of its warehouse row, then of 602 and its warehouse row.</summary>

@@ -8,8 +8,7 @@ Public Class SummaryInvoicesTests
     ''' <summary>Logs in; a customer account, Ali (1041), under Customers.</summary>
     Private Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
-        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, CodeR, NoName, Mos, NameR, Kind, KindE, NameKh, NameKhE, SNoName, SNoNameE, Date, LastDate) SELECT '1041', 'Ali', CodeR, 0, 3, 'Customers', Kind, KindE, NameKh, NameKhE, 'فرعي', 'Part', NOW(), NOW() FROM ACC_A WHERE Code = '104' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '1041')")
-        FilesTests.Scalar("UPDATE ACC_A SET CodeR = '104' WHERE Code = '1041'")
+        InvoicesTests.Customer("1041", "Ali")
         Ui.Messages.Clear()
     End Sub
 
