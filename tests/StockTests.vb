@@ -10,10 +10,10 @@ Public Class StockTests
     End Sub
 
     ''' <summary>Fills a new product card and saves it.</summary>
-    Private Shared Sub Card(ByVal F As FrmBNE1, ByVal Code As String, ByVal Name As String, ByVal Price As String)
+    Private Shared Sub Card(ByVal F As FrmBNE1, ByVal Code As String, ByVal Name As String, ByVal Price As String, Optional ByVal Group As String = "Drinks")
         F.SCode.Text = Code
         F.NameA.Text = Name
-        F.SGroup.Text = "Drinks"
+        F.SGroup.Text = Group
         F.Type2.Text = "Box"
         F.NumType.Text = "10"
         F.Sale01.Text = Price
@@ -23,6 +23,24 @@ Public Class StockTests
     Private Shared Function Product(ByVal Code As String, ByVal Field As String) As String
         Return CStr(FilesTests.Scalar("SELECT IFNULL(MAX(" & Field & "), '-') FROM Stock_A WHERE Code = '" & Code & "'"))
     End Function
+
+    ''' <summary>Products of category Group, each a code, name and price, added through B1's card as a user adds them, unless there.</summary>
+    Private Shared Sub Products(ByVal Group As String, ByVal ParamArray Items() As String)
+        Dim Missing = Enumerable.Range(0, Items.Length \ 3).Where(Function(I) Product(Items(3 * I), "NameA") = "-").ToList()
+        Ui.When(Of FrmBAE1)(Sub(F)
+                                For Each I In Missing
+                                    F.P05.PerformClick()
+                                Next
+                                F.Close()
+                            End Sub)
+        For Each I In Missing
+            Ui.When(Of FrmBNE1)(Sub(F)
+                                    Card(F, Items(3 * I), Items(3 * I + 1), Items(3 * I + 2), Group)
+                                    F.Close()
+                                End Sub)
+        Next
+        Ui.Click(Ui.Start().MenuB1)
+    End Sub
 
     <Fact>
     Public Sub B1_Products_Add_Edit_Delete()
@@ -67,7 +85,7 @@ Public Class StockTests
     <Fact>
     Public Sub B3_Opening_Inventory_Sets_Stock()
         Login()
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money) SELECT '201', 'Milk', 'Drinks', 'Piece', 'Box', 10, 'SYP' FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '201')")
+        Products("Drinks", "201", "Milk", "")
         Ui.Messages.Clear()
         Ui.When(Of FrmBNE3)(Sub(F)
                                 Dim Lines = {New Object() {"Warehouse", "Drinks", "201", "Milk", "", "", "", "", "20", "Piece", "2", "40"},
@@ -95,7 +113,7 @@ Public Class StockTests
     <Fact>
     Public Sub B3_Second_Save_Keeps_The_First_Lines()
         Login()
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money) VALUES ('211', 'Water', 'Drinks', 'Piece', 'Box', 10, 'SYP'), ('212', 'Soda', 'Drinks', 'Piece', 'Box', 10, 'SYP')")
+        Products("Drinks", "211", "Water", "", "212", "Soda", "")
         Dim Before = CDbl(FilesTests.Scalar("SELECT IFNULL(SUM(Total), 0) FROM Stock_F WHERE CodeInv = 5"))
         For Each Code In {"211", "212"}
             Ui.When(Of FrmBNE3)(Sub(F)
@@ -119,7 +137,8 @@ Public Class StockTests
     Public Sub B1_Change_Prices_Of_The_Listed_Category()
         Login()
         Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Sweets")
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, SGroup, Type1, Type2, NumType, Money, Sale01) VALUES ('C1', 'Cake', 'Sweets', 'Piece', 'Box', 10, 'SYP', 5), ('C2', 'Tart', 'Sweets', 'Piece', 'Box', 10, 'SYP', 7.5), ('C3', 'Lemonade', 'Drinks', 'Piece', 'Box', 10, 'SYP', 9)")
+        Products("Sweets", "C1", "Cake", "5", "C2", "Tart", "7.5")
+        Products("Drinks", "C3", "Lemonade", "9")
         Ui.When(Of FrmBAE1)(Sub(F)
                                 F.SGroup.Text = "Sweets"
                                 F.P07.PerformClick()
