@@ -10,7 +10,7 @@ Public Class EarningsTests
         FilesTests.Open_Company("admin", "secret")
         If Sold Then Return
         Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Meals", Sub(C) C.UserName.Text = "admin")
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) VALUES ('P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1), ('P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1)")
+        StockTests.Products("Meals", "P1", "Pizza", "12", "P2", "Salad", "5")
         Ui.When(Of FrmSAE2)(Sub(F)
                                 F.CodeInv.SelectedIndex = 1
                                 F.P05.PerformClick()

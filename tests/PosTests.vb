@@ -7,12 +7,11 @@ Imports System.Reflection
 ''' </summary>
 Public Class PosTests
 
-    ''' <summary>Logs in; two products (the product card is tested in StockTests) in the warehouse.</summary>
+    ''' <summary>Logs in; two products, added through the product card, in the warehouse.</summary>
     Friend Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
         Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Meals")
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P1', 'Pizza', 'Pizza', 'Meals', 'Piece', 'Box', 10, 'SYP', 12, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P1')")
-        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, DefType) SELECT 'P2', 'Salad', 'Salad', 'Meals', 'Piece', 'Box', 10, 'SYP', 5, 1 FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = 'P2')")
+        StockTests.Products("Meals", "P1", "Pizza", "12", "P2", "Salad", "5")
         Ui.Messages.Clear()
     End Sub
 

@@ -24,8 +24,8 @@ Public Class StockTests
         Return CStr(FilesTests.Scalar("SELECT IFNULL(MAX(" & Field & "), '-') FROM Stock_A WHERE Code = '" & Code & "'"))
     End Function
 
-    ''' <summary>Products of category Group, each a code, name and price, added through B1's card as a user adds them, unless there.</summary>
-    Private Shared Sub Products(ByVal Group As String, ByVal ParamArray Items() As String)
+    ''' <summary>Products of category Group, each a code, name (Arabic and English) and price, added through B1's card as a user adds them, unless there.</summary>
+    Friend Shared Sub Products(ByVal Group As String, ByVal ParamArray Items() As String)
         Dim Missing = Enumerable.Range(0, Items.Length \ 3).Where(Function(I) Product(Items(3 * I), "NameA") = "-").ToList()
         Ui.When(Of FrmBAE1)(Sub(F)
                                 For Each I In Missing
@@ -35,6 +35,7 @@ Public Class StockTests
                             End Sub)
         For Each I In Missing
             Ui.When(Of FrmBNE1)(Sub(F)
+                                    F.NameE.Text = Items(3 * I + 1)
                                     Card(F, Items(3 * I), Items(3 * I + 1), Items(3 * I + 2), Group)
                                     F.Close()
                                 End Sub)
