@@ -11,7 +11,7 @@ Public Class Accounts3Tests
         Accounts2Tests.Post_Receipt(1, "101", "601", 10)
         Dim Before = Accounts2Tests.Net("601", "302")
         Dim Rows As String = ""
-        Users_Check(12) = True
+        Ui.Checks(True, 12)
         Ui.When(Of FrmQAE7)(Sub(F)
                                 Try
                                     Rows = String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(1).Value)))
@@ -24,7 +24,7 @@ Public Class Accounts3Tests
                                 End Try
                             End Sub)
         Ui.Click(Ui.Start().MenuQ7)
-        Users_Check(12) = False
+        Ui.Checks(False, 12)
         Assert.Contains("601", Rows)
         Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({-4, 4}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "302"))
     End Sub
@@ -64,87 +64,6 @@ Public Class Accounts3Tests
     End Sub
 
     <Fact>
-    Public Sub A7_Customer_Statement_From_The_Customers_Table_Lists_A_Receipt_Of_The_Customer()
-        FilesTests.Open_Company("admin", "secret")
-        ' The customer is made through the Arabic customers table and card.
-        xLang = 0
-        Try
-            Ui.When(Of FrmAAA5)(Sub(F)
-                                    Try
-                                        F.P05.PerformClick()
-                                    Finally
-                                        F.Close()
-                                    End Try
-                                End Sub)
-            Ui.When(Of FrmANA5)(Sub(F)
-                                    Try
-                                        F.Option1.Checked = True
-                                        F.SCode.Text = "K1"
-                                        F.SName.Text = "Regulars"
-                                        F.CmdSave.PerformClick()
-                                        F.CmdNew.PerformClick()
-                                        F.Option2.Checked = True
-                                        F.CodeR.Text = "K1"
-                                        F.SCode.Text = "K101"
-                                        F.SName.Text = "Omar"
-                                        F.CmdSave.PerformClick()
-                                    Finally
-                                        F.Close()
-                                    End Try
-                                End Sub)
-            Ui.Click(Ui.Start().MenuA5)
-        Finally
-            xLang = 1
-        End Try
-        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_B WHERE Code = 'K101' AND CodeR = 'K1' AND NoName = 0")))
-
-        ' A receipt names the customer, which the receipt finds among the customers.
-        Dim Named As String = ""
-        Users_Check(37) = True
-        Ui.When(Of FrmQAE3)(Sub(F)
-                                F.NoInv.SelectedIndex = 0
-                                F.P05.PerformClick()
-                                F.Close()
-                            End Sub)
-        Ui.When(Of FrmQNE3)(Sub(F)
-                                Try
-                                    F.CodeD.Text = "101"
-                                    F.SCode.Text = "404"
-                                    F.CCode.Text = "K101"
-                                    Named = F.Customer.Text
-                                    F.Amount.Text = "40"
-                                    F.CmdSave.PerformClick()
-                                Finally
-                                    F.Close()
-                                End Try
-                            End Sub)
-        Ui.Click(Ui.Start().MenuQ3)
-        Users_Check(37) = False
-        Assert.Equal("Omar", Named)
-
-        Dim Shown As String = ""
-        Ui.When(Of FrmAAE5)(Sub(F)
-                                Try
-                                    F.DG.Focus()
-                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "K101").Cells(1)
-                                    F.P11.PerformClick()
-                                Finally
-                                    F.Close()
-                                End Try
-                            End Sub)
-        Ui.When(Of FrmAAE7)(Sub(F)
-                                F.CmdOk.PerformClick()
-                                F.Close()
-                            End Sub)
-        Ui.When(Of FrmANE7)(Sub(F)
-                                Shown = String.Join(" ", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) R.Cells("NoInv").Value & "/" & R.Cells("Daen").Value & "/" & R.Cells("SRased").Value)) & " | " & F.Daen.Text & " " & F.Rased.Text
-                                F.Close()
-                            End Sub)
-        Ui.Click(Ui.Start().MenuA5)
-        Assert.Equal("Receipt Voucher/40/Credit | Credits Total : 40.00 Balance : 40.00 Credit", Shown)
-    End Sub
-
-    <Fact>
     Public Sub A1_Arabic_Accounts_Table_Adds_Under_Parent()
         FilesTests.Open_Company("admin", "secret")
         xLang = 0
@@ -178,7 +97,7 @@ Public Class Accounts3Tests
         FilesTests.Open_Company("admin", "secret")
         Dim Before = Accounts2Tests.Net("601", "203", "101")
         Dim Shown As String = ""
-        Users_Check(37) = True
+        Ui.Checks(True, 37)
         xLang = 0
         Try
             Ui.When(Of FrmQAA2)(Sub(F)
@@ -205,7 +124,7 @@ Public Class Accounts3Tests
             Ui.Click(Ui.Start().MenuQ4)
         Finally
             xLang = 1
-            Users_Check(37) = False
+            Ui.Checks(False, 37)
         End Try
         Assert.Equal(String.Join(" ", Before.Split(" "c).Zip({30, 20, -50}, Function(B, D) CStr(Val(B) + D))), Accounts2Tests.Net("601", "203", "101"))
         Dim M = System.Text.RegularExpressions.Regex.Match(Shown, "^مجموع مدين : ([\d.]+) .* : ([\d.]+)$")

@@ -10,7 +10,7 @@ Public Class InvoicesTests
         FilesTests.Open_Company("admin", "secret")
         ' The screens size themselves to the main window, which a user has maximized.
         Ui.Start().Size = New Drawing.Size(1280, 1000)
-        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, Note, UserName, LastDate) SELECT '1', 'Drinks', '', 'admin', NOW() FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_W WHERE Name = 'Drinks')")
+        Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Drinks")
         If CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_A WHERE Code IN ('501', '602')")) < 2 Then
             ' The products, made through the product card as a user makes them.
             For Each P In {({"501", "Tea", "5"}), ({"602", "Juice", "7"})}
@@ -119,9 +119,20 @@ Public Class InvoicesTests
         Assert.Empty(Ui.Messages)
     End Sub
 
-    ''' <summary>A customer account under 104 Customers, as the chart of accounts adds one.</summary>
-    Private Shared Sub Customer(ByVal Code As String)
-        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, NoName, SNoName, SNoNameE, CodeR, Mos, Money, RMoney, Kind, KindE, Maden, Daen, Bak, Rased, TSale, TSaleE, TPay, TPayE) SELECT '" & Code & "', 'Customer', 0, SNoName, SNoNameE, '104', 2, Money, RMoney, Kind, KindE, 0, 0, 0, 0, '', '', '', '' FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '" & Code & "')")
+    ''' <summary>A customer account under 104 Customers, added in the chart of accounts (A1) as a user adds one.</summary>
+    Friend Shared Sub Customer(ByVal Code As String, Optional ByVal Name As String = "Customer")
+        If CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A WHERE Code = '" & Code & "'")) > 0 Then Return
+        Ui.When(Of FrmAAE1)(Sub(F)
+                                F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "104").Cells(1)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE1)(Sub(C)
+                                C.Option2.Checked = True : C.CodeR.Text = "104" : C.SCode.Text = Code : C.SName.Text = Name
+                                C.CmdSave.PerformClick()
+                                C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA1)
     End Sub
 
     ''' <summary>A stock counter of product 501 then of its warehouse row, then of 602 and its warehouse row.</summary>
@@ -217,8 +228,7 @@ Public Class InvoicesTests
         FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
         Dim Before = Balances("101", "404", "202").Split(" "c), Out = Stock("NumOut1")
         Dim Shown As String = ""
-        Users_Check(12) = True
-        Users_Check(17) = True
+        Ui.Checks(True, 12, 17)
         xLang = 0
         Try
             Ui.When(Of FrmSAA1)(Sub(F)
@@ -243,8 +253,7 @@ Public Class InvoicesTests
             Ui.Click(Ui.Start().MenuI11)
         Finally
             xLang = 1
-            Users_Check(12) = False
-            Users_Check(17) = False
+            Ui.Checks(False, 12, 17)
         End Try
         ' VAT of 10% on the juice is added on top (Audit): 38 + 2.8; paid in cash, so nothing is left owing.
         Assert.Equal("38 40.8 40.8", Shown)
@@ -371,8 +380,7 @@ Public Class InvoicesTests
         Customer("10403")
         Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1, Rest As String = ""
         Dim Shown As Integer = -1, ShownA As Integer = -1
-        Users_Check(12) = True
-        Users_Check(3) = True
+        Ui.Checks(True, 12, 3)
         Try
             Ui.When(Of FrmSAE1)(Sub(F)
                                     F.P05.PerformClick()
@@ -440,8 +448,7 @@ Public Class InvoicesTests
             Ui.Click(Ui.Start().MenuI15)
         Finally
             xLang = 1
-            Users_Check(12) = False
-            Users_Check(3) = False
+            Ui.Checks(False, 12, 3)
         End Try
         Assert.Equal(2, Ui.Messages.Count)
         Assert.Equal(1, Offered)
