@@ -134,4 +134,52 @@ Public Class AccountsTests
         Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Code IN ('102', '202') AND (Maden = 40 OR Daen = 40)")))
     End Sub
 
+    ''' <summary>Q7 adjustments, in Arabic and in English, are numbered as journal vouchers, so a Q1 voucher saves with the number its card offers.</summary>
+    <Fact>
+    Public Sub Q7_Adjustments_Take_Journal_Numbers_And_Q1_Saves_With_The_Offered_One()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(1, "101", "601", 10)
+        Ui.Messages.Clear()
+        Dim Adjust = Sub(F As Form, DG As DataGridView, T As TextBox, Save As Button)
+                         Try
+                             Dim Row = DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "601").Index
+                             Type_Cell(F, DG, T, 6, Row, "1")
+                             Type_Cell(F, DG, T, 7, Row, "302")
+                             Save.PerformClick()
+                         Finally
+                             F.Close()
+                         End Try
+                     End Sub
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA7)(Sub(F) Adjust(F, F.DG, F.Text1, F.CmdSave))
+            Ui.Click(Ui.Start().MenuQ7)
+        Finally
+            xLang = 1
+        End Try
+        Ui.When(Of FrmQAE7)(Sub(F) Adjust(F, F.DG, F.Text1, F.CmdSave))
+        Ui.Click(Ui.Start().MenuQ7)
+        Dim Offered As String = ""
+        Ui.When(Of FrmQAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE1)(Sub(F)
+                                Try
+                                    Offered = F.SNumRec.Text
+                                    Type_Cell(F, F.DG, F.Text1, 2, 0, "101")
+                                    Type_Cell(F, F.DG, F.Text1, 0, 0, "5")
+                                    Type_Cell(F, F.DG, F.Text1, 2, 1, "601")
+                                    Type_Cell(F, F.DG, F.Text1, 1, 1, "5")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ1)
+        Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Journal Voucher' AND Maden = 1 AND Daen = 1")))
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D WHERE NoInvE = 'Journal Voucher' AND Maden = 5 AND NumRec = '" & Offered & "'")))
+        Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) - COUNT(DISTINCT NumRec) FROM ACC_D WHERE NoInvE = 'Journal Voucher'")))
+    End Sub
+
 End Class
