@@ -95,7 +95,7 @@ Public Class FrmZNA6
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
-            MySQLCmd.CommandText = "Select Number From Employee Where [Code] = @Code And Mos = 1"
+            MySQLCmd.CommandText = "Select Number From Employee Where Code = @Code And Mos = 1"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
             MyDR = MySQLCmd.ExecuteReader

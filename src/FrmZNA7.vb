@@ -79,7 +79,7 @@ Public Class FrmZNA7
             AccessDR.Close()
 
         ElseIf DatabaseType = 2 Then
-            MySQLCmd.CommandText = "Select Number From Employee Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And Mos = 2"
+            MySQLCmd.CommandText = "Select Number From Employee Where Code = '" & Replace(SCode.Text, "'", "''") & "' And Mos = 2"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If Not MyDR.HasRows Then

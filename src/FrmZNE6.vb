@@ -63,7 +63,7 @@ Public Class FrmZNE6
             End If
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
-            MySQLCmd.CommandText = "Select Number From Employee Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And Mos = 1"
+            MySQLCmd.CommandText = "Select Number From Employee Where Code = '" & SCode.Text.Replace("'", "''") & "' And Mos = 1"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then
                 Ok = True

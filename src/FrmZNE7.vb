@@ -62,7 +62,7 @@ Public Class FrmZNE7
             End If
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
-            MySQLCmd.CommandText = "Select Number From Employee Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And Mos = 2"
+            MySQLCmd.CommandText = "Select Number From Employee Where Code = '" & SCode.Text.Replace("'", "''") & "' And Mos = 2"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then
                 Ok = True

@@ -402,6 +402,38 @@ Public Class EmployeesTests
         Assert.Equal("Car", FilesTests.Scalar("SELECT NameA FROM Employee WHERE Code = 'A1' AND Mos = 2"))
     End Sub
 
+    ''' <summary>Z6 in English and Z7 in Arabic: a second card with a code already saved is refused.</summary>
+    <Fact>
+    Public Sub Z6_Z7_Refuse_A_Code_That_Exists()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmZAE6)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE6)(Sub(C)
+                                C.SCode.Text = "M7" : C.NameA.Text = "Oven" : C.CmdSave.PerformClick()
+                                C.CmdNew.PerformClick()
+                                C.SCode.Text = "M7" : C.NameA.Text = "Grill" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuZ6)
+        MdlConnection.xLang = 0
+        Ui.When(Of FrmZAA7)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNA7)(Sub(C)
+                                C.SCode.Text = "A7" : C.NameA.Text = "Car" : C.CmdSave.PerformClick()
+                                C.CmdNew.PerformClick()
+                                C.SCode.Text = "A7" : C.NameA.Text = "Van" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuZ7)
+        Finally
+            MdlConnection.xLang = 1
+        End Try
+        Assert.Equal({"Vel No entry already exists", "رمز الموجودات المدخل موجود مسبقاً"}, Ui.Messages)
+        Assert.Equal("Oven Car", FilesTests.Scalar("SELECT GROUP_CONCAT(NameA ORDER BY Mos SEPARATOR ' ') FROM Employee WHERE Code IN ('M7', 'A7')"))
+    End Sub
+
     ''' <summary>Z3: About shows this computer's ID and offers registration; a registration ID that is not this computer's is refused.</summary>
     <Fact>
     Public Sub Z3_About_Shows_The_Computer_ID_And_Refuses_A_Wrong_Registration()
