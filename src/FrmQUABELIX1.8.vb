@@ -21,6 +21,7 @@ Partial Public Class FrmQUABELIX1
         ' SolD 15 gives 115.
         SolPay.Text = RemoveItemsAndAccountsBalance(NumRec, NumQ, ACC_D_NumB, Val(SolPay.Text))
         SolPay.Text = Val(SolPay.Text) + Val(SolD.Text)
+        Balance.Text = Math.Round(Val(SolNet.Text) - Val(SolPay.Text), Users_Digits)
         ' A new invoice gets NumB read before its empty Stock_F record is created, because NumB is
         ' written back into the header at the end.
         If NumRec = 0 Then

@@ -24,6 +24,7 @@ Partial Public Class FrmSNE1
         ' SolPay becomes the value handed back for this invoice plus SolD.
         SolPay.Text = RemoveItemsAndAccountsBalance(NumRec, NumQ, ACC_D_NumB, Val(SolPay.Text))
         SolPay.Text = Val(SolPay.Text) + Val(SolD.Text)
+        Balance.Text = Math.Round(Val(SolNet.Text) - Val(SolPay.Text), Users_Digits)
         If NumRec = 0 Then
             Read_NumB_Stock_F(CodeInv, NumB, "")
             NumRec = Add_Rec_Empty(13, "Stock_F")

@@ -119,6 +119,46 @@ Public Class InvoicesTests
         Assert.Empty(Ui.Messages)
     End Sub
 
+    ''' <summary>I11 in English and in Arabic, 2 x 5 on credit with 4 paid: after Save the Balance box shows the 6 left.</summary>
+    <Fact>
+    Public Sub I11_Part_Paid_Sale_Shows_The_Balance_Left_After_Save()
+        Login()
+        Customer("10404")
+        Dim Shown As New List(Of String)
+        Dim Sale = Sub(F As Form, Credit As String, Balance As TextBox)
+                       Try
+                           Type(F, 2, 0, "501")
+                           Type(F, 8, 0, "2")
+                           F.Controls.Find("SCode", True)(0).Text = "10404"
+                           F.Controls.Find("TPay", True)(0).Text = Credit
+                           F.Controls.Find("SolD", True)(0).Text = "4"
+                           CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                           Shown.Add(Balance.Text)
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F) Sale(F, "Credit", F.Balance))
+        Ui.Click(Ui.Start().MenuI11)
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX1)(Sub(F) Sale(F, "على الحساب", F.Balance))
+            Ui.Click(Ui.Start().MenuI11)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal({"6", "6"}, Shown)
+        Assert.Equal("10 4, 10 4", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', SolNet + 0, SolPay + 0) SEPARATOR ', ') FROM Stock_F WHERE Code = '10404'"))
+    End Sub
+
     ''' <summary>A customer account under 104 Customers, as the chart of accounts adds one.</summary>
     Private Shared Sub Customer(ByVal Code As String)
         FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, NoName, SNoName, SNoNameE, CodeR, Mos, Money, RMoney, Kind, KindE, Maden, Daen, Bak, Rased, TSale, TSaleE, TPay, TPayE) SELECT '" & Code & "', 'Customer', 0, SNoName, SNoNameE, '104', 2, Money, RMoney, Kind, KindE, 0, 0, 0, 0, '', '', '', '' FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '" & Code & "')")
