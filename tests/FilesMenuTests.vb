@@ -196,6 +196,48 @@ Public Class FilesMenuTests
         Assert.Equal(FilesTests.Company, DataName)
     End Sub
 
+    ''' <summary>F8 SQLite copy, then F7 import of its attached tables in English and in Arabic: a telephone book entry deleted since comes back each time.</summary>
+    <Fact>
+    Public Sub Copy_To_SQLite_File_And_Import_Brings_Back_The_Phone_Book()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Ui.When(Of FrmZAE4)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE4)(Sub(C)
+                                C.FirstName.Text = "Nadia" : C.Phone1.Text = "777" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Main.MenuZ4)
+        Dim Db = IO.Path.Combine(Dir, "phones.db")
+        FileAnswer(Main.SaveFileDialog1, Db)
+        Ui.Click(Main.MenuF8)
+        Dim Found As New List(Of String)
+        Dim Import = Sub(F As Form)
+                         Dim C = Function(N As String) F.Controls.Find(N, True)(0)
+                         CType(C("RadioButton2"), RadioButton).Checked = True
+                         CType(C("Check1"), CheckBox).Checked = True
+                         CType(C("FDate"), DateTimePicker).Value = Today.AddYears(-1)
+                         CType(C("TDate"), DateTimePicker).Value = Today.AddDays(1)
+                         FileAnswer(Main.OpenFileDialog1, Db, 3)
+                         CType(C("CmdEdit"), Button).PerformClick()
+                         CType(C("CmdOk"), Button).PerformClick()
+                         CType(C("CmdCancel"), Button).PerformClick()
+                     End Sub
+        For Each Lang As Byte In {1, 0}
+            Exec("DELETE FROM Phones WHERE FirstName = 'Nadia'")
+            xLang = Lang
+            Try
+                If Lang = 1 Then Ui.When(Of FrmImpE2)(Sub(F) Import(F)) Else Ui.When(Of FrmImpA2)(Sub(F) Import(F))
+                Ui.Click(Main.MenuF7)
+            Finally
+                xLang = 1
+            End Try
+            Found.Add(FilesTests.Scalar("SELECT GROUP_CONCAT(Phone1) FROM Phones WHERE FirstName = 'Nadia'") & "")
+        Next
+        Assert.Equal({"777", "777"}, Found)
+        FilesTests.Open_Company("admin", "secret")
+    End Sub
+
     <Fact>
     Public Sub Export_Writes_The_Accounts_To_An_Access_File()
         FilesTests.Open_Company("admin", "secret")
