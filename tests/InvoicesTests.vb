@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class InvoicesTests
 
-    Private Shared Sub Login()
+    Friend Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
         ' The screens size themselves to the main window, which a user has maximized.
         Ui.Start().Size = New Drawing.Size(1280, 1000)
@@ -34,12 +34,12 @@ Public Class InvoicesTests
     End Sub
 
     ''' <summary>Runs a handler of the form as the key or click it handles would.</summary>
-    Private Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
+    Friend Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
         F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
     End Sub
 
     ''' <summary>F2 on a cell of the items grid (or of another grid), the value typed into the editor that opens, Enter.</summary>
-    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
+    Friend Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
         Dim DG = CType(F.Controls.Find(Grid, True)(0), DataGridView)
         DG.CurrentCell = DG.Item(Col, Row)
         Raise(F, Grid & "_KeyDown", DG, New KeyEventArgs(Keys.F2))
@@ -160,7 +160,7 @@ Public Class InvoicesTests
     End Sub
 
     ''' <summary>A customer account under 104 Customers, as the chart of accounts adds one.</summary>
-    Private Shared Sub Customer(ByVal Code As String)
+    Friend Shared Sub Customer(ByVal Code As String)
         FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, NoName, SNoName, SNoNameE, CodeR, Mos, Money, RMoney, Kind, KindE, Maden, Daen, Bak, Rased, TSale, TSaleE, TPay, TPayE) SELECT '" & Code & "', 'Customer', 0, SNoName, SNoNameE, '104', 2, Money, RMoney, Kind, KindE, 0, 0, 0, 0, '', '', '', '' FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '" & Code & "')")
     End Sub
 
