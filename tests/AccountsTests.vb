@@ -139,7 +139,6 @@ Public Class AccountsTests
     Public Sub Q7_Adjustments_Take_Journal_Numbers_And_Q1_Saves_With_The_Offered_One()
         FilesTests.Open_Company("admin", "secret")
         Accounts2Tests.Post_Receipt(1, "101", "601", 10)
-        Ui.Messages.Clear()
         Dim Adjust = Sub(F As Form, DG As DataGridView, T As TextBox, Save As Button)
                          Try
                              Dim Row = DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "601").Index

@@ -406,7 +406,7 @@ Public Class EmployeesTests
     <Fact>
     Public Sub Z6_Z7_Refuse_A_Code_That_Exists()
         FilesTests.Open_Company("admin", "secret")
-        Ui.Messages.Clear()
+        Dim Before = Ui.Messages.Count
         Ui.When(Of FrmZAE6)(Sub(L)
                                 L.P05.PerformClick() : L.Close()
                             End Sub)
@@ -430,7 +430,7 @@ Public Class EmployeesTests
         Finally
             MdlConnection.xLang = 1
         End Try
-        Assert.Equal({"Vel No entry already exists", "رمز الموجودات المدخل موجود مسبقاً"}, Ui.Messages)
+        Assert.Equal({"Vel No entry already exists", "رمز الموجودات المدخل موجود مسبقاً"}, Ui.Messages.Skip(Before))
         Assert.Equal("Oven Car", FilesTests.Scalar("SELECT GROUP_CONCAT(NameA ORDER BY Mos SEPARATOR ' ') FROM Employee WHERE Code IN ('M7', 'A7')"))
     End Sub
 
