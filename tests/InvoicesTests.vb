@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class InvoicesTests
 
-    Private Shared Sub Login()
+    Friend Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
         ' The screens size themselves to the main window, which a user has maximized.
         Ui.Start().Size = New Drawing.Size(1280, 1000)
@@ -34,12 +34,12 @@ Public Class InvoicesTests
     End Sub
 
     ''' <summary>Runs a handler of the form as the key or click it handles would.</summary>
-    Private Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
+    Friend Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
         F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
     End Sub
 
     ''' <summary>F2 on a cell of the items grid (or of another grid), the value typed into the editor that opens, Enter.</summary>
-    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
+    Friend Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
         Dim DG = CType(F.Controls.Find(Grid, True)(0), DataGridView)
         DG.CurrentCell = DG.Item(Col, Row)
         Raise(F, Grid & "_KeyDown", DG, New KeyEventArgs(Keys.F2))
@@ -117,6 +117,46 @@ Public Class InvoicesTests
         Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', (SELECT COUNT(*) FROM Stock_F WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM Stock_G WHERE Number = " & Inv & "), (SELECT COUNT(*) FROM ACC_D WHERE Number = " & Jv & "))"))
         Assert.Equal(U, Stock("UNumNow1"))
         Assert.Empty(Ui.Messages)
+    End Sub
+
+    ''' <summary>I11 in English and in Arabic, 2 x 5 on credit with 4 paid: after Save the Balance box shows the 6 left.</summary>
+    <Fact>
+    Public Sub I11_Part_Paid_Sale_Shows_The_Balance_Left_After_Save()
+        Login()
+        Customer("10404")
+        Dim Shown As New List(Of String)
+        Dim Sale = Sub(F As Form, Credit As String, Balance As TextBox)
+                       Try
+                           Type(F, 2, 0, "501")
+                           Type(F, 8, 0, "2")
+                           F.Controls.Find("SCode", True)(0).Text = "10404"
+                           F.Controls.Find("TPay", True)(0).Text = Credit
+                           F.Controls.Find("SolD", True)(0).Text = "4"
+                           CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                           Shown.Add(Balance.Text)
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F) Sale(F, "Credit", F.Balance))
+        Ui.Click(Ui.Start().MenuI11)
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQUABELIX1)(Sub(F) Sale(F, "على الحساب", F.Balance))
+            Ui.Click(Ui.Start().MenuI11)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal({"6", "6"}, Shown)
+        Assert.Equal("10 4, 10 4", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', SolNet + 0, SolPay + 0) SEPARATOR ', ') FROM Stock_F WHERE Code = '10404'"))
     End Sub
 
     ''' <summary>A customer account under 104 Customers, added in the chart of accounts (A1) as a user adds one.</summary>
