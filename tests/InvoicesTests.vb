@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class InvoicesTests
 
-    Friend Shared Sub Login()
+    Private Shared Sub Login()
         FilesTests.Open_Company("admin", "secret")
         ' The screens size themselves to the main window, which a user has maximized.
         Ui.Start().Size = New Drawing.Size(1280, 1000)
@@ -34,12 +34,12 @@ Public Class InvoicesTests
     End Sub
 
     ''' <summary>Runs a handler of the form as the key or click it handles would.</summary>
-    Friend Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
+    Private Shared Sub Raise(ByVal F As Form, ByVal Handler As String, ByVal Sender As Object, ByVal E As EventArgs)
         F.GetType().GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, {Sender, E})
     End Sub
 
     ''' <summary>F2 on a cell of the items grid (or of another grid), the value typed into the editor that opens, Enter.</summary>
-    Friend Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
+    Private Shared Sub Type(ByVal F As Form, ByVal Col As Integer, ByVal Row As Integer, ByVal Value As String, Optional ByVal Grid As String = "DG1")
         Dim DG = CType(F.Controls.Find(Grid, True)(0), DataGridView)
         DG.CurrentCell = DG.Item(Col, Row)
         Raise(F, Grid & "_KeyDown", DG, New KeyEventArgs(Keys.F2))
@@ -414,13 +414,14 @@ Public Class InvoicesTests
         End Try
     End Sub
 
+    ''' <summary>I15 on a new company's own settings, where Close asks whether to save (option 3), the payment screens' only save.</summary>
     <Fact>
     Public Sub I15_Invoices_Payment_Pays_A_Credit_Sale()
         Login()
         Customer("10403")
         Dim Cash = Balances("101"), Offered As Integer = -1, Listed As Integer = -1, Rest As String = ""
         Dim Shown As Integer = -1, ShownA As Integer = -1
-        Ui.Checks(True, 12, 3)
+        Ui.Checks(True, 12)
         Try
             Ui.When(Of FrmSAE1)(Sub(F)
                                     F.P05.PerformClick()
@@ -488,7 +489,7 @@ Public Class InvoicesTests
             Ui.Click(Ui.Start().MenuI15)
         Finally
             xLang = 1
-            Ui.Checks(False, 12, 3)
+            Ui.Checks(False, 12)
         End Try
         Assert.Equal(2, Ui.Messages.Count)
         Assert.Equal(1, Offered)
