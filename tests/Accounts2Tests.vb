@@ -144,7 +144,7 @@ Public Class Accounts2Tests
         FilesTests.Open_Company("admin", "secret")
         Post_Receipt(0, "102", "601", 80)
         Post_Receipt(1, "102", "601", 30)
-        Dim Lines As List(Of String) = Nothing
+        Dim Lines As List(Of String) = Nothing, InView As Boolean
         Ui.When(Of FrmAAE2)(Sub(F)
                                 F.SCode.Text = "102"
                                 F.CmdOk.PerformClick()
@@ -153,6 +153,8 @@ Public Class Accounts2Tests
         Ui.When(Of FrmANE2)(Sub(F)
                                 Try
                                     Lines = Statement(F.DG, F.Maden, F.Daen, F.Rased)
+                                    ' The lines are read from the grid the user sees: it starts inside the window.
+                                    InView = F.ClientRectangle.Contains(F.DG.Location)
                                     F.P12.PerformClick()
                                 Finally
                                     F.Close()
@@ -160,6 +162,7 @@ Public Class Accounts2Tests
                             End Sub)
         Ui.When(Of FrmRepE)(Sub(F) F.CmdOk.PerformClick())
         Ui.Click(Ui.Start().MenuA2)
+        Assert.True(InView)
         ' Each row's balance is the one before it plus its debit less its credit; the totals are the account's.
         Dim Run As Double = 0
         For Each L In Lines.Take(Lines.Count - 1)
