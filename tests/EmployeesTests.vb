@@ -215,7 +215,9 @@ Public Class EmployeesTests
     ''' E3 import, as the company's settings ask (Users_Text07 "Excel File", the columns set in the
     ''' options): a workbook of code, date, in and out is read through the Excel stand-in and each row
     ''' becomes a day's hours, Ali's 08:00-17:00 on a working day of his 480-minute shift giving 30 minutes extra.
-    ''' The day lies in another month than this one, so the wages sheet of E4 does not see it.
+    ''' Then a clock's export, one punch a row in one time column, its dates and times real Excel date
+    ''' cells (.xlsx in English, .xls in Arabic): Omar's 10:00 and 14:30 the day before give 270 minutes.
+    ''' The days lie in another month than this one, so the wages sheet of E4 does not see them.
     ''' </summary>
     <Theory>
     <InlineData(1)>
@@ -231,27 +233,44 @@ Public Class EmployeesTests
             W.Worksheets(1).Cells(I \ 4 + 1, I Mod 4 + 1).Value = Cells(I)
         Next
         W.SaveAs(Book)
+        Dim Clock = IO.Path.Combine(IO.Path.GetTempPath(), "clock." & If(Lang = 1, "xlsx", "xls"))
+        Dim B As NPOI.SS.UserModel.IWorkbook = If(Lang = 1, New NPOI.XSSF.UserModel.XSSFWorkbook(), New NPOI.HSSF.UserModel.HSSFWorkbook())
+        Dim Sheet = B.CreateSheet("Sheet1"), Styles = {B.CreateCellStyle(), B.CreateCellStyle()}
+        Styles(0).DataFormat = B.CreateDataFormat().GetFormat("dd/mm/yyyy") : Styles(1).DataFormat = B.CreateDataFormat().GetFormat("hh:mm")
+        For R = 0 To 2
+            Dim Row = Sheet.CreateRow(R)
+            If R = 0 Then Row.CreateCell(0).SetCellValue("Code") : Row.CreateCell(1).SetCellValue("Date") : Row.CreateCell(2).SetCellValue("Time") : Continue For
+            Row.CreateCell(0).SetCellValue("2")
+            Row.CreateCell(1).SetCellValue(D.AddDays(-1)) : Row.Cells(1).CellStyle = Styles(0)
+            Row.CreateCell(2).SetCellValue({10, 14.5}(R - 1) / 24) : Row.Cells(2).CellStyle = Styles(1)
+        Next
+        Using F As New IO.FileStream(Clock, IO.FileMode.Create)
+            B.Write(F)
+        End Using
         Dim Old = {Users_Text08, Users_Text10, Users_Text12, Users_Text14}
-        Users_Text08 = "1" : Users_Text10 = "2" : Users_Text12 = "3" : Users_Text14 = "4"
-        Dim Pick As Action(Of Button, Button) = Sub(Browse, Ok)
-                                                     ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Book)
-                                                     Browse.PerformClick()
-                                                     Ok.PerformClick()
-                                                 End Sub
-        If Lang = 1 Then
-            Ui.When(Of FrmEAE3)(Sub(L)
-                                    L.P11.PerformClick() : L.Close()
-                                End Sub)
-            Ui.When(Of FrmExcelE)(Sub(X) Pick(X.CmdBrowse, X.CmdOk))
-        Else
-            Ui.When(Of FrmEAA3)(Sub(L)
-                                    L.P11.PerformClick() : L.Close()
-                                End Sub)
-            Ui.When(Of FrmExcelA)(Sub(X) Pick(X.CmdBrowse, X.CmdOk))
-        End If
         MdlConnection.xLang = Lang
         Try
-            Ui.Click(Ui.Start().MenuE3)
+            ' The first workbook's in and out stand in columns 3 and 4; the clock's punches all in 3.
+            For Each Import In {New String() {Book, "4"}, New String() {Clock, "3"}}
+                Users_Text08 = "1" : Users_Text10 = "2" : Users_Text12 = "3" : Users_Text14 = Import(1)
+                Dim Pick As Action(Of Button, Button) = Sub(Browse, Ok)
+                                                             ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Import(0))
+                                                             Browse.PerformClick()
+                                                             Ok.PerformClick()
+                                                         End Sub
+                If Lang = 1 Then
+                    Ui.When(Of FrmEAE3)(Sub(L)
+                                            L.P11.PerformClick() : L.Close()
+                                        End Sub)
+                    Ui.When(Of FrmExcelE)(Sub(X) Pick(X.CmdBrowse, X.CmdOk))
+                Else
+                    Ui.When(Of FrmEAA3)(Sub(L)
+                                            L.P11.PerformClick() : L.Close()
+                                        End Sub)
+                    Ui.When(Of FrmExcelA)(Sub(X) Pick(X.CmdBrowse, X.CmdOk))
+                End If
+                Ui.Click(Ui.Start().MenuE3)
+            Next
         Finally
             MdlConnection.xLang = 1
             Users_Text08 = Old(0) : Users_Text10 = Old(1) : Users_Text12 = Old(2) : Users_Text14 = Old(3)
@@ -260,6 +279,7 @@ Public Class EmployeesTests
         Assert.Equal(540.0, N("SELECT Times FROM Emp_A WHERE CCode = '1'" & Day))
         Assert.Equal(30.0, N("SELECT Times1 FROM Emp_A WHERE CCode = '1'" & Day))
         Assert.Equal(180.0, N("SELECT Times FROM Emp_A WHERE CCode = '2'" & Day))
+        Assert.Equal(270.0, N("SELECT Times FROM Emp_A WHERE CCode = '2' AND Date = '" & Format(D.AddDays(-1), "yyyy-MM-dd") & "'"))
     End Sub
 
     ''' <summary>

@@ -2,7 +2,8 @@
 ' CreateObject("Excel.Application"), which is not to be had here. A plain spreadsheet: a workbook
 ' holds worksheets of cell values; SaveAs hands them to the NPOI package, which writes an .xlsx
 ' workbook when the name ends in .xlsx and an Excel 97-2003 .xls workbook otherwise;
-' Workbooks.Open reads either kind back through NPOI. Only values and bold cells are kept.
+' Workbooks.Open reads either kind back through NPOI. Only values are kept; a date-formatted cell
+' is read as a date, as Excel's Value gives it.
 Imports System.Drawing
 Imports System.IO
 Imports NPOI.HSSF.UserModel
@@ -70,18 +71,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Sheets
-        Implements IEnumerable
         Friend ReadOnly Sheets_ As New List(Of Worksheet)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Sheets_.Count
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Sheets_.GetEnumerator()
-        End Function
 
         ''' <summary>
         ''' A 1-based number or a sheet name (any case); an unknown one throws.
@@ -122,17 +112,13 @@ Namespace Global.Microsoft.Office.Interop.Excel
         ''' </summary>
         Private Sub Write(ByVal Filename As String)
             Dim Book As IWorkbook = If(Filename.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase), CType(New XSSFWorkbook(), IWorkbook), New HSSFWorkbook())
-            Dim BoldStyle = Book.CreateCellStyle()
-            BoldStyle.SetFont(Book.CreateFont())
-            BoldStyle.GetFont(Book).IsBold = True
-            For Each Ws As Worksheet In Worksheets
+            For Each Ws In Worksheets.Sheets_
                 Dim Sheet = Book.CreateSheet(Ws.Name)
                 For Each P In Ws.Cells_.Keys
                     Dim Row = If(Sheet.GetRow(P.Y - 1), Sheet.CreateRow(P.Y - 1))
                     Dim Cell = Row.CreateCell(P.X - 1)
                     Dim V = Ws.Cells_(P)
                     If IsNumber(V) Then Cell.SetCellValue(CDbl(V)) Else Cell.SetCellValue(Convert.ToString(V, Globalization.CultureInfo.InvariantCulture))
-                    If Ws.Bold.Contains(P) Then Cell.CellStyle = BoldStyle
                 Next
             Next
             Using Fs As New FileStream(Filename, FileMode.Create)
@@ -141,8 +127,8 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>
-        ''' Reads every sheet's values (numbers, text, true/false, a formula's last result) through NPOI,
-        ''' which opens .xlsx and .xls workbooks.
+        ''' Reads every sheet's values (numbers, dates for date-formatted numbers, text, true/false, a
+        ''' formula's last result) through NPOI, which opens .xlsx and .xls workbooks.
         ''' </summary>
         Friend Sub Read(ByVal Fs As Stream)
             Dim Book As IWorkbook = WorkbookFactory.Create(Fs)
@@ -154,7 +140,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
                         Dim P As New Point(Cell.ColumnIndex + 1, Cell.RowIndex + 1)
                         Select Case If(Cell.CellType = CellType.Formula, Cell.CachedFormulaResultType, Cell.CellType)
                             Case CellType.Numeric
-                                Ws.Cells_(P) = Cell.NumericCellValue
+                                If DateUtil.IsCellDateFormatted(Cell) Then Ws.Cells_(P) = Cell.DateCellValue Else Ws.Cells_(P) = Cell.NumericCellValue
                             Case CellType.String
                                 Ws.Cells_(P) = Cell.StringCellValue
                             Case CellType.Boolean
@@ -170,7 +156,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
     Public Class Worksheet
         Friend ReadOnly Book As Workbook
         Friend ReadOnly Cells_ As New Dictionary(Of Point, Object)
-        Friend ReadOnly Bold As New HashSet(Of Point)
 
         Public Property Name As String
 
@@ -273,25 +258,10 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>
-        ''' One cell gives its value (Nothing when empty); a block gives a 2-D array. Setting a 2-D array
-        ''' fills the block from its top left cell; any other value goes into every cell, the first
-        ''' element of a 1-D array standing for it.
+        ''' A 2-D array fills the block from its top left cell; any other value goes into every cell,
+        ''' the first element of a 1-D array standing for it.
         ''' </summary>
-        Public Property Value2 As Object
-            Get
-                If NRows = 1 AndAlso NCols = 1 Then
-                    Dim V As Object = Nothing
-                    Sheet.Cells_.TryGetValue(New Point(Column, Row), V)
-                    Return V
-                End If
-                Dim A(NRows - 1, NCols - 1) As Object
-                For R = 0 To NRows - 1
-                    For C = 0 To NCols - 1
-                        Sheet.Cells_.TryGetValue(New Point(Column + C, Row + R), A(R, C))
-                    Next
-                Next
-                Return A
-            End Get
+        Public WriteOnly Property Value2 As Object
             Set(ByVal value As Object)
                 Dim A = TryCast(value, Array)
                 If A IsNot Nothing AndAlso A.Rank = 2 Then
@@ -319,43 +289,39 @@ Namespace Global.Microsoft.Office.Interop.Excel
             End If
         End Sub
 
+        ''' <summary>
+        ''' One cell gives its value (Nothing when empty, a date when a date-formatted cell was read);
+        ''' a block gives a 2-D array. Setting it sets Value2.
+        ''' </summary>
         Public Property Value As Object
             Get
-                Return Value2
-            End Get
-            Set(ByVal value As Object)
-                Value2 = value
-            End Set
-        End Property
-
-        Public Property FormulaR1C1 As Object
-            Get
-                Return Value2
-            End Get
-            Set(ByVal value As Object)
-                Value2 = value
-            End Set
-        End Property
-
-        Public ReadOnly Property Font As Font
-            Get
-                Return New Font(Me)
-            End Get
-        End Property
-
-        Friend Sub SetBold(ByVal On_ As Boolean)
-            For R = Row To Row + NRows - 1
-                For C = Column To Column + NCols - 1
-                    If On_ Then Sheet.Bold.Add(New Point(C, R)) Else Sheet.Bold.Remove(New Point(C, R))
+                If NRows = 1 AndAlso NCols = 1 Then
+                    Dim V As Object = Nothing
+                    Sheet.Cells_.TryGetValue(New Point(Column, Row), V)
+                    Return V
+                End If
+                Dim A(NRows - 1, NCols - 1) As Object
+                For R = 0 To NRows - 1
+                    For C = 0 To NCols - 1
+                        Sheet.Cells_.TryGetValue(New Point(Column + C, Row + R), A(R, C))
+                    Next
                 Next
-            Next
-        End Sub
+                Return A
+            End Get
+            Set(ByVal value As Object)
+                Value2 = value
+            End Set
+        End Property
 
-        Friend Function IsBold() As Boolean
-            Return Sheet.Bold.Contains(New Point(Column, Row))
-        End Function
+        Public WriteOnly Property FormulaR1C1 As Object
+            Set(ByVal value As Object)
+                Value2 = value
+            End Set
+        End Property
 
-        ' Alignment, merging and borders are taken and not kept: the files hold values and bold only.
+        Public ReadOnly Property Font As New Font
+
+        ' Alignment, merging and borders are taken and not kept: the files hold values only.
         Public Property HorizontalAlignment As Object
         Public Property VerticalAlignment As Object
 
@@ -366,25 +332,11 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Taken and not kept: the files hold values only.
+    ''' </summary>
     Public Class Font
-        Private ReadOnly Cells As Range
-
-        Friend Sub New(ByVal Owner As Range)
-            Cells = Owner
-        End Sub
-
         Public Property Bold As Object
-            Get
-                Return Cells.IsBold()
-            End Get
-            Set(ByVal value As Object)
-                Cells.SetBold(CBool(value))
-            End Set
-        End Property
-
-        ''' <summary>
-        ''' Taken and not kept.
-        ''' </summary>
         Public Property ColorIndex As Object
     End Class
 
