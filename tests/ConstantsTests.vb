@@ -307,6 +307,35 @@ Public Class ConstantsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The accounts list's report (P10) saved as a PDF file (CheckBox3), then e-mailed (CheckBox4):
+    ''' the report goes to the file named in Save As, and the Outlook message to the address of the
+    ''' constants carries the report exported to the Temp folder.
+    ''' </summary>
+    <Fact>
+    Public Sub List_Report_Saved_As_PDF_And_Emailed()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Pdf = IO.Path.Combine(IO.Path.GetTempPath(), "Accounts.pdf"), Outbox = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Outbox")
+        IO.File.Delete(Pdf)
+        If IO.Directory.Exists(Outbox) Then IO.Directory.Delete(Outbox, True)
+        Dim Start = Now
+        Report_To(1, "CheckBox3")
+        Save_As(Ui.Start().SaveFileDialog1, Pdf)
+        Report_To(1, "CheckBox4")
+        Ui.When(Of FrmOutlookE)(Sub(F) F.CmdOk.PerformClick())
+        Users_ACC_T_EmailType = "Outlook" : Users_ACC_T_ToEmail = "boss@example.com"
+        Accounts(1, Sub(F)
+                        M(F, "P10").PerformClick()
+                        M(F, "P10").PerformClick()
+                    End Sub)
+        Assert.StartsWith("%PDF", IO.File.ReadAllText(Pdf))
+        Dim Mail = IO.File.ReadAllLines(IO.Directory.GetFiles(Outbox).Single())
+        Assert.Contains("To: boss@example.com", Mail)
+        Dim Attached = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Temp", Mail.Single(Function(L) L.StartsWith("Attachment: ")).Substring(12))
+        Assert.StartsWith("%PDF", IO.File.ReadAllText(Attached))
+        Assert.True(IO.File.GetLastWriteTime(Attached) >= Start)
+    End Sub
+
     <Theory, InlineData(1), InlineData(0)>
     Public Sub List_Columns_Hidden_Then_Default(ByVal Lang As Byte)
         FilesTests.Open_Company("admin", "secret")

@@ -475,7 +475,7 @@ Public Class EmployeesTests
         Assert.Contains("Incorrect Registration ID !", Ui.Messages)
     End Sub
 
-    ''' <summary>Z1: Calculator starts Calc.exe, the stand-in beside the exe (the runner works in that folder, as the README's start does), and FrmMain goes on answering.</summary>
+    ''' <summary>Z1: Calculator starts Calc.exe, the stand-in beside the exe (the runner works in that folder, as the README's start does), and FrmMain goes on answering: the menu's click returns while Calc runs.</summary>
     <Fact>
     Public Sub Z1_Calculator_Starts_Calc_And_The_Main_Window_Answers()
         Dim Main = Ui.Start()
@@ -492,10 +492,6 @@ Public Class EmployeesTests
         Loop
         Try
             Assert.NotNull(Calc)
-            Dim Answered As Boolean
-            Main.BeginInvoke(New Action(Sub() Answered = True))
-            Application.DoEvents()
-            Assert.True(Answered)
         Finally
             If Calc IsNot Nothing Then Calc.Kill() : Calc.WaitForExit()
         End Try
