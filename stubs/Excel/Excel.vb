@@ -290,23 +290,14 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>
-        ''' One cell gives its value (Nothing when empty, a date when a date-formatted cell was read);
-        ''' a block gives a 2-D array. Setting it sets Value2.
+        ''' The cell's value (Nothing when empty, a date when a date-formatted cell was read); the
+        ''' program reads one cell at a time. Setting it sets Value2.
         ''' </summary>
         Public Property Value As Object
             Get
-                If NRows = 1 AndAlso NCols = 1 Then
-                    Dim V As Object = Nothing
-                    Sheet.Cells_.TryGetValue(New Point(Column, Row), V)
-                    Return V
-                End If
-                Dim A(NRows - 1, NCols - 1) As Object
-                For R = 0 To NRows - 1
-                    For C = 0 To NCols - 1
-                        Sheet.Cells_.TryGetValue(New Point(Column + C, Row + R), A(R, C))
-                    Next
-                Next
-                Return A
+                Dim V As Object = Nothing
+                Sheet.Cells_.TryGetValue(New Point(Column, Row), V)
+                Return V
             End Get
             Set(ByVal value As Object)
                 Value2 = value
