@@ -144,7 +144,7 @@ Public Class FrmBAE74
 
                 S_Enabled()
             Else
-                MySQLCmd = New MySqlCommand("SELECT Max(Number) AS MNumber, Count(NumInv) AS CNumInv, Date, Round(Sum([SolD]), 2) AS SCash, Round(Sum([SolPay] - [SolD]), 2) AS SCredit, Round(Sum([SolNet] - [SolPay]), 2) AS SDebit, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), 2) AS SEatin, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), 2) AS STakeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), 2) AS SDelivery, Round(Sum(SolNet), 2) AS STotal, Round(Sum(MVAT), 2) AS SMVAT, Round(Sum(SolH), 2) AS SSolH FROM Stock_F" & SWhere & " Group By Date Order By Date", MySQLConnection)
+                MySQLCmd = New MySqlCommand("SELECT Max(Number) AS MNumber, Count(NumInv) AS CNumInv, Date, Round(Sum(SolD), 2) AS SCash, Round(Sum(SolPay - SolD), 2) AS SCredit, Round(Sum(SolNet - SolPay), 2) AS SDebit, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), 2) AS SEatin, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), 2) AS STakeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), 2) AS SDelivery, Round(Sum(SolNet), 2) AS STotal, Round(Sum(MVAT), 2) AS SMVAT, Round(Sum(SolH), 2) AS SSolH FROM Stock_F" & SWhere & " Group By Date Order By Date", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader()
                 DT2.Load(MyDR)
                 DG.DataSource = DT2
@@ -251,7 +251,7 @@ Public Class FrmBAE74
                     ' decimals each value can reach 9999999999.99.
                     MySQLCmd.CommandText = "Select Sum(CAST(Money AS DECIMAL(12, " & Users_Digits & "))) AS SCash, Sum(SolM) AS SCard, Sum(CAST(RMoney AS DECIMAL(12, " & Users_Digits & "))) AS SCredit, Sum(Total) AS STotal, Sum(CAST(NoInv AS DECIMAL(12, " & Users_Digits & "))) AS SVAT, Sum(CAST(Code1 AS DECIMAL(12, " & Users_Digits & "))) AS Eatin, Sum(CAST(Name1 AS DECIMAL(12, " & Users_Digits & "))) AS Takeaway, Sum(CAST(Code2 AS DECIMAL(12, " & Users_Digits & "))) AS Delivery, Sum(CAST(Name2 AS DECIMAL(12, " & Users_Digits & "))) AS NoVAT From ACC_S" & SWhere
                 Else
-                    MySQLCmd.CommandText = "SELECT Round(Sum([SolD]), 2) AS SCash, Round(Sum([SolPay] - [SolD]), 2) AS SCard, Round(Sum([SolNet] - [SolPay]), 2) AS SCredit, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), 2) AS Eatin, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), 2) AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), 2) AS Delivery, Round(Sum(SolNet), 2) AS STotal, Round(Sum(MVAT), 2) AS SVAT, Round(Sum(SolH), 2) AS NoVAT FROM Stock_F" & SWhere
+                    MySQLCmd.CommandText = "SELECT Round(Sum(SolD), 2) AS SCash, Round(Sum(SolPay - SolD), 2) AS SCard, Round(Sum(SolNet - SolPay), 2) AS SCredit, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), 2) AS Eatin, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), 2) AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), 2) AS Delivery, Round(Sum(SolNet), 2) AS STotal, Round(Sum(MVAT), 2) AS SVAT, Round(Sum(SolH), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
 
                 MyDR = MySQLCmd.ExecuteReader()

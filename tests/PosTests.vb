@@ -97,6 +97,39 @@ Public Class PosTests
         Assert.Equal("1 " & (Before + 10), CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', COUNT(*), SUM(SolNet) + 0) FROM Stock_F WHERE CodeInv = 8")))
     End Sub
 
+    ''' <summary>B74's Daily Totals show a day's point-of-sale takings, a sale of that day among them.</summary>
+    <Fact>
+    Public Sub B74_Daily_Totals_Show_The_Days_Sales()
+        Login()
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 1
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE2)(Sub(F)
+                                Try
+                                    Type(F.DG1, F.Text1, 2, 0, "P1")
+                                    F.SCode.Text = "101"
+                                    F.PCash.Text = "12"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI2)
+        Dim Day = CDate(FilesTests.Scalar("SELECT MAX(Date) FROM Stock_F WHERE CodeInv = 8"))
+        Dim Totals As String = ""
+        Ui.When(Of FrmBAE74)(Sub(F)
+                                 F.FDate.Value = Day
+                                 F.TDate.Value = Day
+                                 F.Option2.Checked = True
+                                 Totals = F.DG.RowCount & " " & F.Cash.Text & " " & F.Card.Text & " " & F.Credit.Text & " " & F.Total.Text
+                                 F.Close()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB74)
+        Assert.Equal(CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', 1, SUM(SolD) + 0, SUM(SolPay - SolD) + 0, SUM(SolNet - SolPay) + 0, SUM(SolNet) + 0) FROM Stock_F WHERE Date = '" & Day.ToString("yyyy-MM-dd") & "'")), Totals)
+    End Sub
+
     <Fact>
     Public Sub I5_Quote_Saves_Its_Lines()
         Login()
