@@ -76,10 +76,10 @@ Public Class FrmQAA4
         If Users_CheckL(61) = False Then SS = SS & " And [Code] <> 5"
         If Users_CheckL(51) = False Then SS = SS & " And [Code] <> 6"
         If Users_CheckL.Item(121) = False Then SS = SS & " And [Code] <> 9"
-        ' This replaces everything built above with SSP(2). The two lines below still append to
-        ' it.
+        ' Without option 36 the private-movements filter SSP(2) is added to the clause, as the
+        ' statements add it.
         If Users_Check(36) = False Then
-            SS = SSP(2)
+            SS = SS & SSP(2)
         End If
         ' Is_SP is False only while the form is loading.
         If Is_SP = False Then SS = SS & " And [Number] = 0"

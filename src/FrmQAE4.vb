@@ -100,11 +100,10 @@ Public Class FrmQAE4
             SS = SS & " And [Code] <> 9"
         End If
 
-        ' This replaces the whole clause built so far, placeholders included, so the values are
-        ' dropped with it. The clauses below are still appended to the replacement.
+        ' Without option 36 the private-movements filter SSP(2) is added to the clause, as the
+        ' statements add it.
         If Users_Check(36) = False Then
-            SS = SSP(2)
-            Filter_Values.Clear()
+            SS = SS & SSP(2)
         End If
 
         ' Is_SP is False only while the form loads. A query built then is limited to Number = 0.

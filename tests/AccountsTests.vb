@@ -134,6 +134,53 @@ Public Class AccountsTests
         Assert.Equal(2L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Code IN ('102', '202') AND (Maden = 40 OR Daen = 40)")))
     End Sub
 
+    ''' <summary>Q4, in English and in Arabic, lists the movements of its dates: of two vouchers, the one dated before them is left out.</summary>
+    <Fact>
+    Public Sub Q4_Lists_Only_The_Movements_Of_Its_Dates()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Numbers As New List(Of String), Listed As New List(Of String())
+        For Each Day In {Today.AddDays(-1), Today}
+            Ui.When(Of FrmQAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNE1)(Sub(F)
+                                    Try
+                                        F.SDate.Value = Day
+                                        Type_Cell(F, F.DG, F.Text1, 2, 0, "101")
+                                        Type_Cell(F, F.DG, F.Text1, 0, 0, "7")
+                                        Type_Cell(F, F.DG, F.Text1, 2, 1, "601")
+                                        Type_Cell(F, F.DG, F.Text1, 1, 1, "7")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ1)
+            Numbers.Add(CStr(FilesTests.Scalar("SELECT MAX(Number) FROM ACC_D")))
+        Next
+        Dim Read = Sub(F As Form, FDate As DateTimePicker, DG As DataGridView)
+                       FDate.Value = Today
+                       Raise(F, "SName_KeyDown", FDate, New KeyEventArgs(Keys.Enter))
+                       Listed.Add(DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(0).Value)).ToArray())
+                       F.Close()
+                   End Sub
+        Ui.When(Of FrmQAE4)(Sub(F) Read(F, F.FDate, F.DG))
+        Ui.Click(Ui.Start().MenuQ4)
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA4)(Sub(F) Read(F, F.FDate, F.DG))
+            Ui.Click(Ui.Start().MenuQ4)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(2, Listed.Count)
+        For Each L In Listed
+            Assert.DoesNotContain(Numbers(0), L)
+            Assert.Contains(Numbers(1), L)
+        Next
+    End Sub
+
     ''' <summary>Q7 adjustments, in Arabic and in English, are numbered as journal vouchers, so a Q1 voucher saves with the number its card offers.</summary>
     <Fact>
     Public Sub Q7_Adjustments_Take_Journal_Numbers_And_Q1_Saves_With_The_Offered_One()
