@@ -190,8 +190,29 @@ Public Class StockReportsTests
                                 F.Close()
                             End Sub)
         Ui.Click(Ui.Start().MenuQ1)
+        ' I6 holds its discount in SolH and the first payment in Discount; I7 its payment method in
+        ' CCode, its category in Customer (sub-category in SalesMan) and its VAT % in Discount.
+        Dim I6 As String = "", I7 As String = ""
+        Ui.When(Of FrmSAE6)(Sub(F)
+                                Try
+                                    I6 = F.DG.Columns("SolH").HeaderText & "," & F.DG.Columns("Discount").HeaderText
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI61)
+        Ui.When(Of FrmSAE7)(Sub(F)
+                                Try
+                                    I7 = String.Join(",", {"CCode", "Customer", "Discount"}.Select(Function(C) F.DG.Columns(C).HeaderText)) & "," & F.Label3.Text & "," & F.Label6.Text
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI71)
         Assert.Equal("Warehouse,Product Code,Warehouse,301", B3)
         Assert.Equal("Debit,Credit", Q1)
+        Assert.Equal("Discount,First Payment", I6)
+        Assert.Equal("Method Of Pay,Category,VAT %,Category,Sub-Category", I7)
     End Sub
 
     <Fact>
