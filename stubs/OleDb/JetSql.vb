@@ -94,6 +94,45 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
+        ''' Jet takes a date written as text (as the regional settings write dates, day first here) that
+        ''' an INSERT or UPDATE puts into or compares with a date column of its table, as a quoted value
+        ''' or as a parameter, as that date: such text becomes the date in the form that #date# becomes.
+        ''' Other text stays text. Cmd's text has been through Rewrite.
+        ''' </summary>
+        Sub TextDates(ByVal Cmd As SQLiteCommand)
+            Dim Sql As String = Cmd.CommandText
+            Dim Target As Match = Regex.Match(Sql, "^\s*(?:INSERT\s+INTO|UPDATE)\s+\[?(\w+)\]?\s*(?:\(([^)]*)\)\s*VALUES\s*\()?", RegexOptions.IgnoreCase)
+            If Not Target.Success Then Return
+            Dim Dates As New List(Of String)
+            Using Info As New SQLiteCommand("PRAGMA table_info([" & Target.Groups(1).Value & "])", Cmd.Connection), R As SQLiteDataReader = Info.ExecuteReader()
+                While R.Read()
+                    If R("type").ToString().StartsWith("DATE", StringComparison.OrdinalIgnoreCase) Then Dates.Add(R("name").ToString().ToUpperInvariant())
+                End While
+            End Using
+            Dim Columns() As String = Regex.Replace(Target.Groups(2).Value, "[\[\]\s]", "").ToUpperInvariant().Split(","c)
+            Dim Marker As Integer = -1
+            Dim Value As MatchEvaluator =
+                Function(M As Match)
+                    If M.Value = "?" Then Marker += 1
+                    ' The column that the value is set into or compared with, else the one of its place in VALUES (...).
+                    Dim Before As String = Sql.Substring(0, M.Index)
+                    Dim Column As String = Regex.Match(Before, "\[?(\w+)\]?\s*(?:=|<>|<=|>=|<|>)\s*$").Groups(1).Value.ToUpperInvariant()
+                    If Column = "" AndAlso Target.Groups(2).Success AndAlso M.Index >= Target.Length Then
+                        Dim Place As Integer = Regex.Replace(Before.Substring(Target.Length), "'(?:[^']|'')*'|[^,]", "").Length
+                        If Place < Columns.Length Then Column = Columns(Place)
+                    End If
+                    Dim Text As Object = If(M.Value <> "?", M.Value.Trim("'"c), If(Marker < Cmd.Parameters.Count, Cmd.Parameters(Marker).Value, Nothing))
+                    Dim D As DateTime
+                    If Not Dates.Contains(Column) OrElse Not TypeOf Text Is String OrElse Not DateTime.TryParse(CStr(Text), CultureInfo.CurrentCulture, DateTimeStyles.None, D) Then Return M.Value
+                    Dim Stored As String = D.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+                    If M.Value <> "?" Then Return "'" & Stored & "'"
+                    Cmd.Parameters(Marker).Value = Stored
+                    Return M.Value
+                End Function
+            Cmd.CommandText = Regex.Replace(Sql, "'(?:[^']|'')*'|\?", Value)
+        End Sub
+
+        ''' <summary>
         ''' A Jet date literal (month/day/year as Jet reads it, or year-month-day, with an optional
         ''' time) as 'yyyy-MM-dd HH:mm:ss'.
         ''' </summary>

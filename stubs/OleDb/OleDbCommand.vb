@@ -30,7 +30,8 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         ''' <summary>
-        ''' The statement as an SQLite command, its values in the order they were added.
+        ''' The statement as an SQLite command, its values in the order they were added, with dates
+        ''' written as text into date columns taken as dates (JetSql.TextDates).
         ''' </summary>
         Friend Function ToSQLite() As SQLiteCommand
             Dim Cmd As New SQLiteCommand(JetSql.Rewrite(CommandText), Connection.SQLite())
@@ -39,6 +40,7 @@ Namespace Global.System.Data.OleDb
                 Value.Value = Parameter.Value
                 Cmd.Parameters.Add(Value)
             Next
+            JetSql.TextDates(Cmd)
             Return Cmd
         End Function
 
