@@ -134,7 +134,13 @@ Partial Module Module1
             End If
         Next
 
-        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", Values.ToArray).ExecuteNonQuery()
+        ' A table of flags only (Emp_Users): every column takes its default, through DEFAULT VALUES
+        ' in SQL Server and on the Jet stand-in (SQLite), through () VALUES () in MySQL.
+        If SFields = "" AndAlso DatabaseType <> 2 Then
+            Data_Command("INSERT INTO [" & STable & "] DEFAULT VALUES").ExecuteNonQuery()
+        Else
+            Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", Values.ToArray).ExecuteNonQuery()
+        End If
         Return Val(Data_Command("SELECT Max([Number]) FROM [" & STable & "]").ExecuteScalar().ToString)
     End Function
 

@@ -51,6 +51,8 @@ Public Class AccessTests
         Assert.Equal("Access Restaurant", Main.SP7.Text)
         Assert.EndsWith("- Access Restaurant", Main.Text)
         Assert.True(Main.MenuA1.Enabled)
+        ' The first user's employee rights (Emp_Users, a table of flags) hold too.
+        Assert.True(Main.MenuE3.Enabled)
     End Sub
 
     ''' <summary>The dates that the voucher card writes as text come back as dates: its list and its statement show it.</summary>
