@@ -675,6 +675,25 @@ Public Class FrmAAA7
                     Next
                     DT2.Clear() : TDataRc.Close()
                     F = F + 1
+                    If DatabaseType = 0 Then
+                        OldGSQLCmd.Parameters.Clear()
+                        OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldGDR = OldGSQLCmd.ExecuteReader
+                        OldGDR.Read() : OldDB = OldGDR("SDataBase")
+                        OldGDR.Close()
+                    ElseIf DatabaseType = 1 Then
+                        OldAccessCmd.Parameters.Clear()
+                        OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldAccessDR = OldAccessCmd.ExecuteReader
+                        OldAccessDR.Read() : OldDB = OldAccessDR("SDataBase")
+                        OldAccessDR.Close()
+                    ElseIf DatabaseType = 2 Then
+                        OldMySQLCmd.Parameters.Clear()
+                        OldMySQLCmd.CommandText = "SELECT * FROM Constants"
+                        OldMyDR = OldMySQLCmd.ExecuteReader
+                        OldMyDR.Read() : OldDB = OldMyDR("SDataBase")
+                        OldMyDR.Close()
+                    End If
                 Else
                     OldDB = "" : F = F - 1
                 End If

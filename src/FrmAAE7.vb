@@ -629,8 +629,8 @@ Public Class FrmAAE7
                 CN = 0
                 Rased = 0
                 LastInv = 0
-                ' In this method the loop ends through the PassGo False branch below, which
-                ' empties DataBase.
+                ' The loop moves on to the database named in this one's Constants, and ends on an
+                ' empty name or through the PassGo False branch below, which empties DataBase.
                 OldGeneralConnection(DataBase, False)
                 If PassGo Then
                     If I = 0 Then
@@ -712,6 +712,25 @@ Public Class FrmAAE7
                     DT2.Clear()
                     TDataRc.Close()
                     I = I + 1
+                    If DatabaseType = 0 Then
+                        OldGSQLCmd.Parameters.Clear()
+                        OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldGDR = OldGSQLCmd.ExecuteReader
+                        OldGDR.Read() : DataBase = OldGDR("SDataBase")
+                        OldGDR.Close()
+                    ElseIf DatabaseType = 1 Then
+                        OldAccessCmd.Parameters.Clear()
+                        OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldAccessDR = OldAccessCmd.ExecuteReader
+                        OldAccessDR.Read() : DataBase = OldAccessDR("SDataBase")
+                        OldAccessDR.Close()
+                    ElseIf DatabaseType = 2 Then
+                        OldMySQLCmd.Parameters.Clear()
+                        OldMySQLCmd.CommandText = "SELECT * FROM Constants"
+                        OldMyDR = OldMySQLCmd.ExecuteReader
+                        OldMyDR.Read() : DataBase = OldMyDR("SDataBase")
+                        OldMyDR.Close()
+                    End If
                 Else
                     DataBase = ""
                     I = I - 1

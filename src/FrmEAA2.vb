@@ -424,6 +424,25 @@ Public Class FrmEAA2
                     DT2.Clear()
                     TDataRc.Close()
                     I += 1
+                    If DatabaseType = 0 Then
+                        OldGSQLCmd.Parameters.Clear()
+                        OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldGDR = OldGSQLCmd.ExecuteReader
+                        OldGDR.Read() : Db = OldGDR("SDataBase")
+                        OldGDR.Close()
+                    ElseIf DatabaseType = 1 Then
+                        OldAccessCmd.Parameters.Clear()
+                        OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldAccessDR = OldAccessCmd.ExecuteReader
+                        OldAccessDR.Read() : Db = OldAccessDR("SDataBase")
+                        OldAccessDR.Close()
+                    ElseIf DatabaseType = 2 Then
+                        OldMySQLCmd.Parameters.Clear()
+                        OldMySQLCmd.CommandText = "SELECT * FROM Constants"
+                        OldMyDR = OldMySQLCmd.ExecuteReader
+                        OldMyDR.Read() : Db = OldMyDR("SDataBase")
+                        OldMyDR.Close()
+                    End If
                 Else
                     Db = ""
                     I -= 1

@@ -401,8 +401,8 @@ Public Class FrmEAE2
             Num = 0
             Old_DB = Users_DataBase
 
-            ' Only the failing branch below empties Old_DB here. Any other exit has to come from
-            ' OldGeneralConnection.
+            ' Each database's Constants name the one before it; the loop ends on an empty name or
+            ' through the failing branch below, which empties Old_DB.
             Do Until Old_DB = ""
                 CN = 0
                 ' Each old database starts its own balance from zero and reads all of the
@@ -446,6 +446,22 @@ Public Class FrmEAE2
                     DT2.Clear()
                     TDataRc.Close()
                     Num += 1
+                    If DatabaseType = 0 Then
+                        OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldGDR = OldGSQLCmd.ExecuteReader
+                        OldGDR.Read() : Old_DB = OldGDR("SDataBase")
+                        OldGDR.Close()
+                    ElseIf DatabaseType = 1 Then
+                        OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
+                        OldAccessDR = OldAccessCmd.ExecuteReader
+                        OldAccessDR.Read() : Old_DB = OldAccessDR("SDataBase")
+                        OldAccessDR.Close()
+                    ElseIf DatabaseType = 2 Then
+                        OldMySQLCmd.CommandText = "SELECT * FROM Constants"
+                        OldMyDR = OldMySQLCmd.ExecuteReader
+                        OldMyDR.Read() : Old_DB = OldMyDR("SDataBase")
+                        OldMyDR.Close()
+                    End If
                 Else
                     Old_DB = ""
                     ' After N loaded databases and one failure, Num ends as N-1. Num is -1 if the
@@ -457,9 +473,9 @@ Public Class FrmEAE2
                 OldMySQLConnection.Close()
             Loop
 
-            ' CN restarts at each database, so Number repeats once two or more were loaded (Num >
-            ' 0). Rows are renumbered 1.. by Date, then Number. With a single database, the
-            ' numbers are already unique.
+            ' CN restarts at each database, so Number repeats once two or more were loaded. Num is N
+            ' when the chain ends on an empty name (N-1 after a failure); above 0, rows are
+            ' renumbered 1.. by Date, then Number.
             If Num > 0 Then
                 CN = 1
                 Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "] Order By [Date], [Number]")
