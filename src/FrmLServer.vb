@@ -41,11 +41,12 @@ Public Class FrmLServer
             Else
 
                 ' SrvrConnectionString is concatenated as is, so it must end with a semicolon. The
-                ' mysql schema is only a fixed connect target, and pooling is off.
-                MySQLConnection = New MySqlConnection(SrvrConnectionString & "Database = mysql; pooling=false;")
-                MySQLCmd = New MySqlCommand("Show Databases", MySQLConnection)
+                ' mysql schema is only a fixed connect target, and pooling is off. The list is read
+                ' through a connection of its own, so the company's connection stays as it is.
+                Dim MySQLConnection As New MySqlConnection(SrvrConnectionString & "Database = mysql; pooling=false;")
+                Dim MySQLCmd As New MySqlCommand("Show Databases", MySQLConnection)
                 MySQLConnection.Open()
-                MyDR = MySQLCmd.ExecuteReader()
+                Dim MyDR As MySqlDataReader = MySQLCmd.ExecuteReader()
                 If MyDR.HasRows Then
                     While MyDR.Read
                         ' SHOW DATABASES returns one column named Database.

@@ -112,8 +112,8 @@ Public Class Accounts2Tests
         End Try
     End Sub
 
-    ''' <summary>Saves and posts a receipt (Kind 0) or payment (Kind 1) through Daily Movements > Receipts.</summary>
-    Friend Shared Sub Post_Receipt(ByVal Kind As Integer, ByVal Cash As String, ByVal Account As String, ByVal Amount As Integer)
+    ''' <summary>Saves and posts a receipt (Kind 0) or payment (Kind 1) through Daily Movements > Receipts, for Customer if one is named.</summary>
+    Friend Shared Sub Post_Receipt(ByVal Kind As Integer, ByVal Cash As String, ByVal Account As String, ByVal Amount As Integer, Optional ByVal Customer As String = "")
         Ui.Checks(True, 37)
         Ui.When(Of FrmQAE3)(Sub(F)
                                 F.NoInv.SelectedIndex = Kind
@@ -123,6 +123,7 @@ Public Class Accounts2Tests
         Ui.When(Of FrmQNE3)(Sub(F)
                                 F.CodeD.Text = Cash
                                 F.SCode.Text = Account
+                                F.CCode.Text = Customer
                                 F.Amount.Text = CStr(Amount)
                                 F.CmdSave.PerformClick()
                                 F.Close()
@@ -203,6 +204,98 @@ Public Class Accounts2Tests
             xLang = 1
         End Try
         Assert.Contains("0/12/", String.Join("|", Lines))
+    End Sub
+
+    ''' <summary>
+    ''' This year is rotated into the next (The Final Accounts), whose Public Constants take this
+    ''' year through Browse and Save as the previous database; there E2's Individual Account with
+    ''' Previous Years shows this year's line above next year's, which open at this year's closing
+    ''' balance, each grid with its running balance.
+    ''' </summary>
+    <Fact>
+    Public Sub E2_Previous_Years_Shows_The_Year_That_Public_Constants_Browse_Saved()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Add(Of FrmEAE1, FrmENE1)(Ui.Start().MenuE1, "ACC_B", "Huda")
+        Dim Code = CStr(FilesTests.Scalar("SELECT Code FROM ACC_B WHERE Name = 'Huda'"))
+        Post_Receipt(0, "101", "404", 40, Code)
+        Dim NextYear = FilesTests.Company & "_YEAR2", Kept = "", Old As List(Of String) = Nothing, Lines As List(Of String) = Nothing
+        Dim Drop = Sub()
+                       Using C As New MySql.Data.MySqlClient.MySqlConnection("Server=localhost;User Id=restaurant;Password=restaurant")
+                           C.Open()
+                           Call New MySql.Data.MySqlClient.MySqlCommand("DROP DATABASE IF EXISTS " & NextYear, C).ExecuteNonQuery()
+                       End Using
+                   End Sub
+        ' One left by a run that was stopped would be refused as existing.
+        Drop()
+        Ui.When(Of FrmAAE4)(Sub(F)
+                                F.NameKh.Text = "Balance Sheet"
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE4)(Sub(F)
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmNDocE)(Sub(F)
+                                 F.SFile.Text = NextYear
+                                 F.OK_Button.PerformClick()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuA4)
+        Ui.When(Of FrmOpenE)(Sub(F)
+                                 F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(2).Value) = NextYear).Cells(1)
+                                 F.CmdOk.PerformClick()
+                             End Sub)
+        Ui.When(Of FrmPassE)(Sub(F)
+                                 F.CmbUserName.Text = "admin"
+                                 F.TxtPassword.Text = "secret"
+                                 F.CmdConnect.PerformClick()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuF2)
+        Dim Server = SrvrConnectionString
+        ' A time limit: past it the server is named at a port that refuses, so that reading the
+        ' earlier years without end stops at the program's own failed connection.
+        Dim Limit As New Timer With {.Interval = 20000}
+        AddHandler Limit.Tick, Sub() SrvrConnectionString = Server & "Port=1;"
+        Try
+            Ui.When(Of FrmCNE1)(Sub(F)
+                                    Try
+                                        F.TabControl1.SelectedTab = F.TabPage3
+                                        F.CmdEdit.PerformClick()
+                                        ' Save works through the company's connection, which the list of databases leaves as it was.
+                                        Kept = MySQLConnection.Database
+                                        If Kept = NextYear Then F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmLServer)(Sub(F)
+                                       F.List1.Text = FilesTests.Company
+                                       F.OK_Button.PerformClick()
+                                   End Sub)
+            Ui.Click(Ui.Start().MenuC1)
+            Assert.Equal(NextYear, Kept)
+            Post_Receipt(1, "101", "404", 15, Code)
+            Ui.When(Of FrmEAE2)(Sub(F)
+                                    F.SCode.Text = Code
+                                    F.Check19.Checked = True
+                                    Limit.Start()
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmENE2)(Sub(F)
+                                    Old = Statement(F.OldDG, F.Maden, F.Daen, F.Rased)
+                                    Lines = Statement(F.DG, F.Maden, F.Daen, F.Rased)
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuE2)
+        Finally
+            Limit.Dispose()
+            SrvrConnectionString = Server
+            FilesTests.Open_Company("admin", "secret")
+            Drop()
+        End Try
+        Assert.Equal({"0/40/40 Credit"}, Old.Take(Old.Count - 1))
+        Assert.Equal({"0/40/40 Credit", "15/0/25 Credit"}, Lines.Take(Lines.Count - 1))
     End Sub
 
     <Fact>
