@@ -88,8 +88,8 @@ Public Class ClassReportE
 
             Dim frm As New FrmReport
             Dim myReportDocument As New CrystalDecisions.CrystalReports.Engine.ReportDocument
-            ' Any failure from here on, not only a missing file, ends in the catch and shows the
-            ' same message.
+            ' Any failure from here on, not only a missing file, ends in the catch, which shows
+            ' the error's own message.
             myReportDocument.Load(Application.StartupPath & "\Report\" & frm1.Report_File)
             myReportDocument.SetDataSource(DataSet1)
             frm.Text = frm1.Report_Name & "  -  " & Application.StartupPath & "\Report\" & frm1.Report_File
@@ -141,9 +141,14 @@ Public Class ClassReportE
             Else
                 frm.Show()
             End If
+            If Not frm.Visible Then
+                frm.Dispose()
+                myReportDocument.Close()
+                myReportDocument.Dispose()
+            End If
             Exit Sub
         Catch ex1 As Exception
-            MsgBox("The reporter file is not found !", MsgBoxStyle.Exclamation, mdlConnection.STitle)
+            MsgBox(ex1.Message, MsgBoxStyle.Exclamation, mdlConnection.STitle)
             Exit Sub
         Finally
         End Try

@@ -62,6 +62,17 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
             Data = dataSet.Copy()
         End Sub
 
+        ''' <summary>
+        ''' The rows given are let go.
+        ''' </summary>
+        Public Sub Close()
+            Data = New DataSet
+        End Sub
+
+        Public Sub Dispose()
+            Close()
+        End Sub
+
         Friend ReadOnly Property DataSource As DataSet
             Get
                 Return Data
