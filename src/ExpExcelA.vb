@@ -62,7 +62,7 @@ Public Class ExpExcelA
                     ' Only non-empty values in columns whose header contains "Date" or the Arabic
                     ' pattern are reformatted as dates.
                     If DG.Item(j, i).Value.ToString <> "" And ((DG.Columns(j).HeaderText Like "*Date*") Or (DG.Columns(j).HeaderText Like "*تاريخ*")) Then
-                        ExSheet.Cells(rowIndex, colIndex).value = Convert.ToDateTime(Format(CDate(DG.Item(j, i).Value.ToString), "dd/MM/yyyy")).GetDateTimeFormats(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat)
+                        ExSheet.Cells(rowIndex, colIndex).value = CDate(DG.Item(j, i).Value)
 
                     Else
                         ExSheet.Cells(rowIndex, colIndex).value = DG.Item(j, i).Value.ToString
@@ -71,13 +71,13 @@ Public Class ExpExcelA
                 colIndex = colIndex + 1
 
             Next j
-            ' After every 65500th sheet row, writing moves to row 1 of the next worksheet. NSheet
+            ' After every 65500th sheet row, writing moves to row 1 of a new worksheet added after the current one. NSheet
             ' is a field and keeps its value between runs.
             If (rowIndex Mod 65500 = 0) Then
                 'this is page break the next data will be reseted to 1
                 rowIndex = 0
                 NSheet = NSheet + 1
-                ExSheet = ExApp.Worksheets(NSheet)
+                ExSheet = ExApp.ActiveWorkbook.Worksheets.Add(After:=ExSheet)
             End If
             colIndex = 1
             rowIndex = rowIndex + 1
@@ -87,15 +87,14 @@ Public Class ExpExcelA
 
         ' Show the new document
         ExApp.Visible = True
-        ExApp.Quit()
         ExApp = Nothing
         ExSheet = Nothing
         Me.Close()
     End Sub
 
     Private Sub cmdObjectPasting()
-        ' Any failing call is skipped silently, including SaveAs, so the success message still
-        ' shows.
+        ' Any failing call is skipped silently; a SaveAs failure is reported instead of the
+        ' success message.
         On Error Resume Next
 
         FrmMain.SaveFileDialog1.Filter = "Excel 2010 Workbook (*.xlsx) | *.xlsx|Excel 97-2003 Workbook (*.xls) | *.xls"
@@ -172,18 +171,26 @@ Public Class ExpExcelA
             Me.Refresh()
 
             ' Index 1 is the .xlsx entry of the filter, saved in the default format.
+            Err.Clear()
             If FrmMain.SaveFileDialog1.FilterIndex = 1 Then
                 xlBook.SaveAs(FrmMain.SaveFileDialog1.FileName)
 
             Else
-                xlBook.SaveAs(FrmMain.SaveFileDialog1.FileName, Microsoft.Office.Interop.Excel.XlFileFormat.xlExcel5)
+                xlBook.SaveAs(FrmMain.SaveFileDialog1.FileName, Microsoft.Office.Interop.Excel.XlFileFormat.xlExcel8)
 
             End If
 
-            xlBook.Close(True)
+            Dim saveError As String = ""
+            If Err.Number <> 0 Then saveError = Err.Description
+
+            xlBook.Close(saveError = "")
             xlBook = Nothing
             xlApp.Quit()
-            MsgBox("تمت عملية التصدير بنجاح", , STitle)
+            If saveError = "" Then
+                MsgBox("تمت عملية التصدير بنجاح", , STitle)
+            Else
+                MsgBox(saveError, MsgBoxStyle.Critical, STitle)
+            End If
             xlApp = Nothing
             GC.Collect()
             Me.Close()

@@ -14,6 +14,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
     Public Enum XlFileFormat
         xlExcel5 = 39
+        xlExcel8 = 56
     End Enum
 
     Public Enum XlLineStyle
@@ -30,6 +31,8 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
         Public Property Visible As Boolean
 
+        Public Property UserControl As Boolean
+
         Public ReadOnly Property Workbooks As Workbooks
             Get
                 Return Books
@@ -42,6 +45,15 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public ReadOnly Property Worksheets As Sheets
             Get
                 Return Books.Books.Last.Worksheets
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The last workbook added or opened.
+        ''' </summary>
+        Public ReadOnly Property ActiveWorkbook As Workbook
+            Get
+                Return Books.Books.Last
             End Get
         End Property
 
@@ -84,6 +96,25 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return Sheets_(CInt(Index) - 1)
             End Get
         End Property
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Sheets_.Count
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' A new worksheet after the one given, named Sheet and the next free number.
+        ''' </summary>
+        Public Function Add(Optional ByVal After As Object = Nothing) As Worksheet
+            Dim N As Integer = Sheets_.Count + 1
+            Do While Sheets_.Exists(Function(S) S.Name = "Sheet" & N)
+                N += 1
+            Loop
+            Dim Ws As New Worksheet(Sheets_(0).Book, "Sheet" & N)
+            Sheets_.Insert(If(After Is Nothing, Sheets_.Count, Sheets_.IndexOf(CType(After, Worksheet)) + 1), Ws)
+            Return Ws
+        End Function
     End Class
 
     Public Class Workbook
