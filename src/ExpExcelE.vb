@@ -18,9 +18,9 @@ Public Class ExpExcelE
     End Sub
 
     Private Sub cmdExport()
-        ' On Error Resume Next skips any failing statement and carries on, so a missing
-        ' spreadsheet application or a bad cell value leaves gaps instead of stopping the export.
-        On Error Resume Next
+        ' Any failing statement stops the export and reports the error, so a missing
+        ' spreadsheet application or a bad cell value does not pass unnoticed.
+        On Error GoTo ExportError
         Dim App As Microsoft.Office.Interop.Excel.Application
         Dim Wb As Microsoft.Office.Interop.Excel.Workbook
         Dim Ws As Microsoft.Office.Interop.Excel.Worksheet
@@ -61,10 +61,10 @@ Public Class ExpExcelE
                         Ws.Cells(ExRow, ExCol) = ""
                     Else
                         ' A column counts as a date column only by its header text matching either
-                        ' pattern. If CDate fails, the statement is skipped and the cell stays
-                        ' empty.
+                        ' pattern. If CDate fails, the export stops and the error is
+                        ' reported.
                         If DG(j, i).Value.ToString <> "" And (DG.Columns(j).HeaderText Like "*Date*" Or DG.Columns(j).HeaderText Like "*تاريخ*") Then
-                            Ws.Cells(ExRow, ExCol) = Convert.ToDateTime(Format(CDate(DG(j, i).Value.ToString), "dd/MM/yyyy")).GetDateTimeFormats(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat)
+                            Ws.Cells(ExRow, ExCol) = CDate(DG(j, i).Value.ToString)
                         Else
                             Ws.Cells(ExRow, ExCol) = DG(j, i).Value.ToString
                         End If
@@ -77,7 +77,8 @@ Public Class ExpExcelE
             If ExRow Mod 65500 = 0 Then
                 ExRow = 0
                 NSheet = NSheet + 1
-                Ws = App.Worksheets(NSheet)
+                If NSheet > Wb.Worksheets.Count Then Wb.Worksheets.Add(After:=Ws)
+                Ws = Wb.Worksheets(NSheet)
             End If
             ExCol = 1
             ExRow = ExRow + 1
@@ -85,14 +86,20 @@ Public Class ExpExcelE
         Next
         Me.Cursor = Cursors.Default
         App.Visible = True
-        App.Quit()
+        App.UserControl = True
         App = Nothing
         Wb = Nothing
         Ws = Nothing
         Me.Close()
+        Exit Sub
+ExportError:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        If Wb IsNot Nothing Then Wb.Close(False)
+        If App IsNot Nothing Then App.Quit()
     End Sub
     Private Sub cmdObjectPasting()
-        On Error Resume Next
+        On Error GoTo PastingError
         FrmMain.SaveFileDialog1.Filter = "Excel 2010 Workbook (*.xlsx) | *.xlsx|Excel 97-2003 Workbook (*.xls) | *.xls"
         FrmMain.SaveFileDialog1.FileName = ""
         FrmMain.SaveFileDialog1.Title = "Save As ..."
@@ -164,7 +171,11 @@ Public Class ExpExcelE
         End With
         Me.Cursor = Cursors.Default
         Me.Refresh()
-        ExcelSheet.SaveAs(FrmMain.SaveFileDialog1.FileName)
+        If FrmMain.SaveFileDialog1.FilterIndex = 2 Then
+            ExcelSheet.SaveAs(FrmMain.SaveFileDialog1.FileName, Microsoft.Office.Interop.Excel.XlFileFormat.xlExcel8)
+        Else
+            ExcelSheet.SaveAs(FrmMain.SaveFileDialog1.FileName)
+        End If
         ExcelSheet.Close(True)
         ExcelSheet = Nothing
         ExcelApp.Quit()
@@ -172,6 +183,12 @@ Public Class ExpExcelE
         ExcelApp = Nothing
         GC.Collect()
         Me.Close()
+        Exit Sub
+PastingError:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        If ExcelSheet IsNot Nothing Then ExcelSheet.Close(False)
+        If ExcelApp IsNot Nothing Then ExcelApp.Quit()
     End Sub
     ''' <summary>
     ''' Maps a 1-based column number to at most two letters, for example 26 to "Z", 27 to "AA" and
