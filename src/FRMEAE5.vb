@@ -186,6 +186,7 @@ Public Class FrmEAE5
             For Each dgSR In DG.SelectedRows
                 T_NumRec = DG.Item(0, dgSR.Index).Value
                 Call Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & T_NumRec, "Emp_B", DS)
+                If DS.Tables("Emp_B") Is Nothing OrElse DS.Tables("Emp_B").Rows.Count = 0 Then Continue For
                 ' NumRec2 is the voucher number of the payment. It must be read here, before the
                 ' Emp_B update below sets it to 0.
                 tNumInv = DS.Tables("Emp_B").Rows(0)("NumRec2").ToString
