@@ -219,7 +219,11 @@ Partial Public Class FrmSNE1
                 FlexKh.Item(3, 1).Value = SName.Text
                 FlexKh.Item(4, 1).Value = "Returned Out"
             Case "Products Out"
-                FlexKh(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                If (Audit.Checked = False) Then
+                    FlexKh(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - MVAT, Users_Digits)
+                Else
+                    FlexKh(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                End If
                 If FlexKh.Item(2, 1).Value = "" Or CH = True Then
                     FlexKh.Item(2, 1).Value = Users_Code10
                     FlexKh.Item(3, 1).Value = Users_Name10
