@@ -248,42 +248,42 @@ Public Class FrmAAA1
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
 
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                 GDR.Close()
 
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
 
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
 
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                 AccessDR.Close()
 
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
 
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
 
-                Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                 MyDR.Close()
 
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
 
-                Daen.Text = "الأرصدة الدائنة : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -488,11 +488,18 @@ Public Class FrmAAA1
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
+            AddHandler FrmANA1.FormClosed, AddressOf ANA1_Closed
             FrmANA1.Show(Me)
         Else
             FrmANA1.ShowDialog(Me)
         End If
 
+        If Is_Save(0) Then
+            Call Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub ANA1_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(0) Then
             Call Flex_Ref()
         End If
@@ -673,6 +680,8 @@ Public Class FrmAAA1
 
     Private Sub Tree1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Tree1.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            Dim N As TreeNode = Tree1.GetNodeAt(e.X, e.Y)
+            If N IsNot Nothing Then Tree1.SelectedNode = N
             PopMnu.Show(MousePosition.X, MousePosition.Y)
         End If
     End Sub
