@@ -813,6 +813,8 @@ Public Class FrmAAA2
         ' no row.
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         For L = 0 To DT2.Rows.Count - 1
+            IsView = False
+            IsInvoice = False
             ' When the account is the entry side (E_Code), the entry keeps its debit and credit.
             ' When the account is only the counter side (CodeD), the entry goes to case 4, which
             ' swaps them.
@@ -933,6 +935,8 @@ Public Class FrmAAA2
                         OldMyDR.Close()
                     End If
                     For M = 0 To DT2.Rows.Count - 1
+                        IsView = False
+                        IsInvoice = False
                         If DT2.Rows(M)("E_Code").ToString = SCode.Text And DT2.Rows(M)("CodeD").ToString <> SCode.Text Then
                             If DT2.Rows(M)("Code").ToString <= 3 Then
                                 IsInvoice = False
@@ -987,6 +991,7 @@ Public Class FrmAAA2
                     DT2.Clear()
                     TDataRc.Close()
                     I_Old = I_Old + 1
+                    S_DataBase = ""
                     ' The next database name is read from the archive just processed, through the
                     ' same command object.
                     If DatabaseType = 0 Then
