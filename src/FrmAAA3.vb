@@ -1,6 +1,7 @@
 Public Class FrmAAA3
     Dim CN As Integer
     Dim Ok As Boolean
+    Dim Built As Boolean
     Dim S1 As String
     Dim S2 As String
     ''' <summary>
@@ -35,7 +36,7 @@ Public Class FrmAAA3
     ''' SSolM.
     ''' </summary>
     Private Sub Add_to_Mezan()
-        On Error Resume Next
+        On Error GoTo 0
         Dim i As Integer
         For i = 0 To DT1.Rows.Count - 1
             Ok = True
@@ -175,9 +176,10 @@ Public Class FrmAAA3
     ''' then the counter pass on CodeD, then optional removal of empty rows.
     ''' </summary>
     Private Sub Mezan()
-        ' A failing statement is skipped and the build continues, so a failed query leaves DT1
-        ' empty instead of stopping. The cursor and title reset at the end still run.
-        On Error Resume Next
+        ' A failing statement stops the build and shows the error; the cursor and title are
+        ' reset and Built stays False.
+        On Error GoTo Mezan_Error
+        Built = False
         S1 = ""
         S2 = ""
         CN = 0
@@ -412,6 +414,21 @@ Public Class FrmAAA3
         Me.Cursor = Cursors.Default
         dbTemp.Close()
         Me.Text = "ميزان المراجعة ..."
+        Built = True
+        Exit Sub
+Mezan_Error:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Resume Mezan_Fail
+Mezan_Fail:
+        On Error Resume Next
+        GDR.Close()
+        AccessDR.Close()
+        MyDR.Close()
+        DT1.Clear()
+        TDataRc.Close()
+        dbTemp.Close()
+        Me.Cursor = Cursors.Default
+        Me.Text = "ميزان المراجعة ..."
     End Sub
 
     ''' <summary>
@@ -575,7 +592,10 @@ Public Class FrmAAA3
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         Dim FrmC As New FrmANA3
         ' Mezan runs first; the globals below are set only afterwards, before FrmC opens.
+        CmdOk.Enabled = False
         Mezan()
+        CmdOk.Enabled = True
+        If Built = False Then Exit Sub
         tCodeR = SMoney.Text
         F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check1.Checked : Checks(2) = Check2.Checked
