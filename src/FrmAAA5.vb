@@ -194,42 +194,42 @@ Public Class FrmAAA5
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                Maden.Text = "الأرصدة المدينة : " & Round(GDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                 GDR.Close()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                Daen.Text = "الأرصدة الدائنة : " & Round(GDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                Maden.Text = "الأرصدة المدينة : " & Round(AccessDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                 AccessDR.Close()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                Daen.Text = "الأرصدة الدائنة : " & Round(AccessDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                Maden.Text = "الأرصدة المدينة : " & Round(MyDR("SMaden"), Users_Digits)
+                Maden.Text = "الأرصدة المدينة : " & Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                 MyDR.Close()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_B" & SWhere & TSFilter & " And SRased = 'دائن' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                Daen.Text = "الأرصدة الدائنة : " & Round(MyDR("SDaen"), Users_Digits)
+                Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -397,42 +397,42 @@ Public Class FrmAAA5
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                    Maden.Text = "الأرصدة المدينة : " & Round(GDR("SMaden"), Users_Digits)
+                    Maden.Text = "الأرصدة المدينة : " & Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                     GDR.Close()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                    Daen.Text = "الأرصدة الدائنة : " & Round(GDR("SDaen"), Users_Digits)
+                    Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                     GDR.Close()
                 ElseIf DatabaseType = 1 Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                    Maden.Text = "الأرصدة المدينة : " & Round(AccessDR("SMaden"), Users_Digits)
+                    Maden.Text = "الأرصدة المدينة : " & Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                     AccessDR.Close()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                    Daen.Text = "الأرصدة الدائنة : " & Round(AccessDR("SDaen"), Users_Digits)
+                    Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
                 ElseIf DatabaseType = 2 Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                    Maden.Text = "الأرصدة المدينة : " & Round(MyDR("SMaden"), Users_Digits)
+                    Maden.Text = "الأرصدة المدينة : " & Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                     MyDR.Close()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_B" & SWhere & TSFilter & " And SRased = 'دائن' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                    Daen.Text = "الأرصدة الدائنة : " & Round(MyDR("SDaen"), Users_Digits)
+                    Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                     MyDR.Close()
                 End If
             Else
