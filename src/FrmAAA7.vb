@@ -13,6 +13,7 @@ Public Class FrmAAA7
     Dim NumCode As Integer
     Dim CN, LastInv As Integer
     Dim IsView, IsLast, IsInvoice As Boolean
+    Dim IsBuilding As Boolean
     ''' <summary>
     ''' Writes rows into the temp table through TDataRc. Sam 0 writes the carried-in balance row.
     ''' Sam 1 writes one movement from DT2 row X. Sam 2 writes that invoice's lines without amounts.
@@ -210,10 +211,12 @@ Public Class FrmAAA7
                                 S7 = ""
                             End If
                         End If
+                        Dim NInv As String = DT2.Rows(X)("NumInv").ToString
+                        If DT2.Rows(X)("NumInv").ToString = 0 Then NInv = DT2.Rows(X)("Number").ToString
                         If Old = True Then
-                            Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("NumInv").ToString & S7 & " Order By [Num]", S6, DS)
+                            Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv & S7 & " Order By [Num]", S6, DS)
                         Else
-                            Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("NumInv").ToString & S7 & " Order By [Num]", S6, DS)
+                            Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv & S7 & " Order By [Num]", S6, DS)
                         End If
                         S4 = "Total" : S5 = "UPrice"
                         Dim K As Integer
@@ -814,7 +817,10 @@ Public Class FrmAAA7
         Dim F As FrmANA7 = New FrmANA7
         ' MoveAC fills the temp tables before FrmANA7 opens. The dialog's choices are handed over
         ' through the shared variables and the Checks array.
+        If IsBuilding Then Exit Sub
+        IsBuilding = True
         MoveAC() : Me.Text = "حركة زبون محدد ..."
+        IsBuilding = False
         tCode = SCode.Text : tName = SName.Text : tCodeR = SMoney.Text : T_NumRec = NumCode
         F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check01.Checked : Checks(2) = Check02.Checked
