@@ -205,7 +205,7 @@ Public Class FrmAAE1
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT.Clear() : DT.Columns.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             ' Stores the Number-only form of the query, with the same filter and order as the
@@ -233,11 +233,12 @@ Public Class FrmAAE1
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Accounts Total : " & DG.Rows.Count
+            Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
             If DatabaseType = 0 Then
                 ' TSFilter is appended right after SWhere, so it must be empty or begin with a
                 ' connective such as " And". The Arabic literals must match the stored SRased and
                 ' SNoName text exactly. If no row matches, Sum returns NULL, Math.Round fails, and
-                ' the label keeps its previous text.
+                ' the label shows 0.
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 ' Rounded to Users_Digits places; for example, 1234.5678 with 2 digits shows
@@ -398,6 +399,7 @@ Public Class FrmAAE1
         ' remaining grid rows.
         If DG.RowCount > 0 Then
             TQty.Text = "Accounts Total : " & DG.Rows.Count
+            Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
@@ -702,6 +704,7 @@ Public Class FrmAAE1
         Me.Cursor = Cursors.Default : Call Close_Net()
     End Sub
     Private Sub MoveAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveAC.Click
+        If Tree1.SelectedNode Is Nothing Then Exit Sub
         Dim FrmAAE2 As FrmAAE2 = New FrmAAE2
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
