@@ -152,6 +152,8 @@ Public Class FrmAAE4
                         ' one level up.
                         tCode = TDataRc.Fields("CodeR").Value
 
+                    Else
+                        tCode = ""
                     End If
                     Application.DoEvents()
                     CN = CN + 1
@@ -315,16 +317,16 @@ Public Class FrmAAE4
         If CheckBox6.Checked = False Then S = " And SSend = 'مرحل'"
 
         If DatabaseType = 0 Then
-            ' The first window covers dates strictly after F_Date1 and strictly before FDate.
-            ' Example: F_Date1 on day 1 and FDate on day 10 gives days 2 to 9. When FDate equals
+            ' The first window covers dates from F_Date1 onwards and strictly before FDate.
+            ' Example: F_Date1 on day 1 and FDate on day 10 gives days 1 to 9. When FDate equals
             ' F_Date1, the window is empty.
-            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] > '" & Format(F_Date1, R_Date) & "' And [Date] < '" & Format(FDate.Value, R_Date) & "'" & S
+            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= '" & Format(F_Date1, R_Date) & "' And [Date] < '" & Format(FDate.Value, R_Date) & "'" & S
 
         ElseIf DatabaseType = 1 Then
-            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] > #" & Format(F_Date1, R_Date) & "# And [Date] < #" & Format(FDate.Value, R_Date) & "#" & S
+            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= #" & Format(F_Date1, R_Date) & "# And [Date] < #" & Format(FDate.Value, R_Date) & "#" & S
 
         ElseIf DatabaseType = 2 Then
-            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية' And CodeInv <> 4 And Date > '" & Format(F_Date1, R_Date) & "' And Date < '" & Format(FDate.Value, R_Date) & "'" & S
+            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية' And CodeInv <> 4 And Date >= '" & Format(F_Date1, R_Date) & "' And Date < '" & Format(FDate.Value, R_Date) & "'" & S
         End If
 
         ' Jared only sets CommandText. It relies on gStr being set just above and on the command
