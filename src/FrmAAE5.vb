@@ -156,29 +156,29 @@ Public Class FrmAAE5
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                Maden.Text = "Debits Balance : " & Math.Round(GDR("SMaden"), Users_Digits)
+                Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                 GDR.Close()
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                Daen.Text = "Credits Balance : " & Math.Round(GDR("SDaen"), Users_Digits)
+                Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
-                Maden.Text = "Debits Balance : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                 AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
-                Daen.Text = "Credits Balance : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-                Maden.Text = "Debits Balance : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                 MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_B" & SWhere & TSFilter & " And SRased = 'دائن' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-                Daen.Text = "Credits Balance : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                 MyDR.Close()
             End If
         Else
@@ -292,29 +292,29 @@ Public Class FrmAAE5
                 If DatabaseType = 0 Then
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                    Maden.Text = "Debits Balance : " & Math.Round(GDR("SMaden"), Users_Digits)
+                    Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                     GDR.Close()
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                    Daen.Text = "Credits Balance : " & Math.Round(GDR("SDaen"), Users_Digits)
+                    Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                     GDR.Close()
                 ElseIf DatabaseType = 1 Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
-                    Maden.Text = "Debits Balance : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                    Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                     AccessDR.Close()
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
-                    Daen.Text = "Credits Balance : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                    Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
                 ElseIf DatabaseType = 2 Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-                    Maden.Text = "Debits Balance : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                    Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                     MyDR.Close()
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_B" & SWhere & TSFilter & " And SRased = 'دائن' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-                    Daen.Text = "Credits Balance : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                    Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                     MyDR.Close()
                 End If
             Else
