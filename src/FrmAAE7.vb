@@ -17,6 +17,7 @@ Public Class FrmAAE7
     ''' and IsInvoice are set before each Add_To_Ti call and copied into the row.
     ''' </summary>
     Dim NumCode, CN, LastInv As Integer, IsView, IsLast, IsInvoice As Boolean
+    Dim InMoveAC As Boolean
 
     ''' <summary>
     ''' Writes statement rows into TDataRc. Sam 0 writes the opening balance, Sam 1 the ledger entry
@@ -561,6 +562,7 @@ Public Class FrmAAE7
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         '---------------------------------------------------------------------
         For J = 0 To DT2.Rows.Count - 1
+            IsView = False
             ' Dispatch per entry. Codes up to 3 and from 11 up, and every code while Check02 is
             ' off, give one statement row (Sam 1). Codes 4 to 10 with Check02 on are invoices.
             ' With Check03 on, the entry row is kept and its lines follow with zero amounts (Sam
@@ -922,9 +924,12 @@ Public Class FrmAAE7
     ''' instead of modal.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+        If InMoveAC Then Exit Sub
         Dim FrmASE8 As New FrmANE7
         '-----------------------------------------------
+        InMoveAC = True
         MoveAC()
+        InMoveAC = False
         Me.Text = "Customer Statement ..."
         ' tCode is also the code this form starts with on its next load.
         tCode = SCode.Text
@@ -949,6 +954,7 @@ Public Class FrmAAE7
             FrmASE8.Show(Me)
         Else
             FrmASE8.ShowDialog(Me)
+            FrmASE8.Dispose()
         End If
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
@@ -969,6 +975,7 @@ Public Class FrmAAE7
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [NoName] = False" & SSP(0), "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
+                FRased = 0
                 FRased = DS.Tables("ACC_B").Rows(0).Item("FRased").ToString
                 SName.Text = DS.Tables("ACC_B").Rows(0).Item("Name").ToString
                 NumCode = Val(DS.Tables("ACC_B").Rows(0).Item("Number").ToString)
