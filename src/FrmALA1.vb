@@ -93,24 +93,24 @@ Public Class FrmALA1
         If CheckBox2.Checked = True Then S1 = S1 & " And Rased <> 0"
 
         If DatabaseType = 0 Then
-            GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & Kind.Text & "%' And [NameKh] Like '%" & NameKh.Text & "%'" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
-            GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & Kind.Text & "%' And [NameKh] Like '%" & NameKh.Text & "%'" & S1 & TSFilter & " Order By [Code]"
+            GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
+            GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
         ElseIf DatabaseType = 1 Then
-            AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & Kind.Text & "%' And [NameKh] Like '%" & NameKh.Text & "%'" & S1 & TSFilter & " Order By [Code]", AccessConnection)
-            GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & Kind.Text & "%' And [NameKh] Like '%" & NameKh.Text & "%'" & S1 & TSFilter & " Order By [Code]"
+            AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]", AccessConnection)
+            GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
         ElseIf DatabaseType = 2 Then
-            MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone3, SSelect FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & Kind.Text & "%' And NameKh Like '%" & NameKh.Text & "%'" & S1 & TSFilter & " Order By Code", MySQLConnection)
-            GSearch(0) = "SELECT Number FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & Kind.Text & "%' And NameKh Like '%" & NameKh.Text & "%'" & S1 & TSFilter & " Order By Code"
+            MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone3, SSelect FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & SqlText(Kind.Text) & "%' And NameKh Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By Code", MySQLConnection)
+            GSearch(0) = "SELECT Number FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & SqlText(Kind.Text) & "%' And NameKh Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
             DG.DataSource = DT
