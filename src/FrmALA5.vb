@@ -87,6 +87,7 @@ Public Class FrmALA5
             GSQLCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
             GSQLCmd.Parameters.AddWithValue("@SName", "%" & SName.Text & "%")
             GDR = GSQLCmd.ExecuteReader()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -97,6 +98,7 @@ Public Class FrmALA5
             AccessCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
             AccessCmd.Parameters.AddWithValue("@SName", "%" & SName.Text & "%")
             AccessDR = AccessCmd.ExecuteReader()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -107,6 +109,7 @@ Public Class FrmALA5
             MySQLCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@SName", "%" & SName.Text & "%")
             MyDR = MySQLCmd.ExecuteReader()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
@@ -221,6 +224,7 @@ Public Class FrmALA5
             Is_Save(1) = False
             Ni = T_NumRec
             Adg.ShowDialog(Me)
+            Adg.Dispose()
             If Is_Save(1) = True Then Write_DG()
         Else
             Dim Adg As New FrmENA1
@@ -228,6 +232,7 @@ Public Class FrmALA5
             Is_Save(23) = False
             Ni = T_NumRec
             Adg.ShowDialog(Me)
+            Adg.Dispose()
             If Is_Save(23) = True Then Write_DG()
         End If
     End Sub
@@ -269,6 +274,7 @@ Public Class FrmALA5
         New_Edit(1) = True
         GSearch(2) = ""
         Adg.ShowDialog(Me)
+        Adg.Dispose()
         If Is_Save(1) = True Then Flex_Ref()
     End Sub
 
