@@ -80,6 +80,7 @@ Public Class FrmALE1
         If CheckBox1.Checked And DatabaseType = 0 Then S1 += " And SP = 'True'"
         If CheckBox1.Checked And DatabaseType <> 0 Then S1 += " And SP = True"
         If CheckBox2.Checked Then S1 += " And Rased <> 0"
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone3], [SSelect] FROM ACC_A" & _
@@ -95,6 +96,7 @@ Public Class FrmALE1
                          " And [NameKhE] Like '%" & SqlStr(NameKhE.Text) & "%'" & S1 & TSFilter & _
                          " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Me.Cursor = Cursors.Default : Exit Sub
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -113,6 +115,7 @@ Public Class FrmALE1
                          " And [NameKhE] Like '%" & SqlStr(NameKhE.Text) & "%'" & S1 & TSFilter & _
                          " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Me.Cursor = Cursors.Default : Exit Sub
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -131,6 +134,7 @@ Public Class FrmALE1
                          " And NameKhE Like '%" & SqlStr(NameKhE.Text) & "%'" & S1 & TSFilter & _
                          " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Me.Cursor = Cursors.Default : Exit Sub
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
