@@ -95,6 +95,7 @@ Public Class FrmALE5
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
 
@@ -104,6 +105,7 @@ Public Class FrmALE5
             DG.DataSource = DT
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -114,6 +116,7 @@ Public Class FrmALE5
             DG.DataSource = DT
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -124,6 +127,7 @@ Public Class FrmALE5
             DG.DataSource = DT
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         End If
