@@ -14,7 +14,7 @@ Partial Public Class FrmANA1
     End Function
 
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo SaveFailed
         MdlConnection.Open_Net()
         Dim Val1 As Boolean
         ' An empty code is generated under the entered main account. With no main account entered,
@@ -122,11 +122,18 @@ Partial Public Class FrmANA1
                 Majed()
             Else
                 MsgBox("رمز الحساب المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", MsgBoxStyle.Exclamation, MdlConnection.STitle)
-                SCode.Text = Read_SCode(MdlConnection.tCodeR, "", "", "", True, "ACC_A")
+                SCode.Text = Read_SCode(If(CodeR.Text = "", MdlConnection.tCodeR, CodeR.Text), "", "", "", True, "ACC_A")
                 SCode.Focus()
                 Ok = False
             End If
         End If
+        MdlConnection.Close_Net()
+        Exit Sub
+SaveFailed:
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, MdlConnection.STitle)
+        On Error GoTo -1
+        On Error Resume Next
         MdlConnection.Close_Net()
     End Sub
 
