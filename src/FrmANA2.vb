@@ -386,7 +386,8 @@ Public Class FrmANA2
         End If
     End Sub
     Private Sub P07_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P07.Click
-        NewDG.Visible = False : Flex_Ref()
+        NewDG.Visible = False : If Index = 2 Then Index = 0
+        Flex_Ref()
     End Sub
     Private Sub P08_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P08.Click
         T_NumRec = 13
@@ -507,7 +508,7 @@ Public Class FrmANA2
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) = True Then
+        If Checks(2) = True And Checks(3) = True Then
             tNumInv = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
@@ -639,7 +640,7 @@ Public Class FrmANA2
 
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0 : NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) = True Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) = True And e.RowIndex >= 0 Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value = True Then
                 Dim oneCell As DataGridViewCell = DG.CurrentCell
                 Dim oneCellRect As Rectangle = DG.GetCellDisplayRectangle(oneCell.ColumnIndex, oneCell.RowIndex, True)
@@ -653,7 +654,7 @@ Public Class FrmANA2
     End Sub
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1 : NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) = True Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) = True And e.RowIndex >= 0 Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value = True Then
                 Dim oneCell As DataGridViewCell = OldDG.CurrentCell
                 Dim oneCellRect As Rectangle = OldDG.GetCellDisplayRectangle(oneCell.ColumnIndex, oneCell.RowIndex, True)
