@@ -260,6 +260,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_A").Rows.Count
                 End If
 
+                Quote_Text(DataSet.Tables("ACC_A"))
                 For J = 0 To DataSet.Tables("ACC_A").Rows.Count - 1
                     T_NumRec = Add_Rec_Empty(10, "ACC_A")
                     Data_UpDate("ACC_A", "[Code] = '" & DataSet.Tables("ACC_A").Rows(J).Item("Code").ToString & _
@@ -2046,7 +2047,8 @@ Partial Public Class FrmANA4
                             If CardG_Type = DataSet.Tables("Stock_A").Rows(0).Item("Type1").ToString Then
                                 YF = Math.Abs(CardG_Qty) * Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString)
                                 If Val(DataTable.Rows(j + 1).Item("QtyNow").ToString) >= YF Then
-                                    CardG_Qty = Math.Round(Math.Abs(CardG_Qty), CInt(Users_Digits))
+                                    YF = Math.Abs(CardG_Qty)
+                                    CardG_Qty = 0
                                 Else
                                     YF = Math.Round(Val(DataTable.Rows(j + 1).Item("QtyNow").ToString) \ Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), CInt(Users_Digits))
                                     CardG_Qty += YF
@@ -2304,5 +2306,17 @@ Partial Public Class FrmANA4
         End If
     End Sub
 
+    ''' <summary>
+    ''' Doubles single quotes in every text field of T, so that the copied rows fit inside the SQL
+    ''' string literals that the copy builds. For example, O'Neil becomes O''Neil.
+    ''' </summary>
+    Private Sub Quote_Text(ByVal T As DataTable)
+        If T Is Nothing Then Exit Sub
+        For Each R As DataRow In T.Rows
+            For Each C As DataColumn In T.Columns
+                If TypeOf R(C) Is String Then R(C) = CStr(R(C)).Replace("'", "''")
+            Next
+        Next
+    End Sub
 
 End Class
