@@ -123,8 +123,8 @@ Public Class FrmANA5
 
     ''' <summary>
     ''' Ok is True when the code is unused or belongs to this record. For a new card NumRec is 0, so
-    ''' any existing row makes Ok False. Only the first matching row is read. A DatabaseType other
-    ''' than 0 to 2 leaves Ok unchanged.
+    ''' any existing row makes Ok False. Only the first matching row is read. A failed lookup makes
+    ''' Ok False. A DatabaseType other than 0 to 2 leaves Ok unchanged.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
@@ -171,6 +171,7 @@ Public Class FrmANA5
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -230,7 +231,8 @@ Public Class FrmANA5
             SName.Focus()
             Ok = False
         Else
-            ' Ok is set only by Is_Older from here on.
+            ' Ok is set by Is_Older from here on, and cleared again if the update below fails.
+            Err.Clear()
             Call Is_Older()
             If Ok Then
                 If NumRec = 0 Then
@@ -251,7 +253,11 @@ Public Class FrmANA5
                     SNoName = "فرعي"
                 End If
                 Data_UpDate("ACC_B", "[Code] = '" & SqlText(SCode.Text) & "', [Name] = '" & SqlText(SName.Text) & "', [CodeR] = '" & SqlText(CodeR.Text) & "', [NameR] = '" & SqlText(NameR.Text) & "', [Mos] = " & Mos & ", [NoName] = " & Change_To_String(Option1.Checked) & ", [SNoName] = '" & SNoName & "', [SNoNameE] = '" & SqlText(To_English(SNoName)) & "', [Rased] = " & Val(Rased.Text) & ", [SRased] = '" & SqlText(SRased.Text) & "', [SRasedE] = '" & SqlText(To_English(SRased.Text)) & "', [FRased] = " & Val(FRased.Text) & ", [Money] = '" & SqlText(SMoney.Text) & "', [RMoney] = '" & SqlText(RMoney.Text) & "', [Note] = '" & SqlText(Note.Text) & "', [Nationality] = '" & SqlText(Nationality.Text) & "', [Phone1] = '" & SqlText(Phone1.Text) & "', [Phone2] = '" & SqlText(Phone2.Text) & "', [Phone3] = '" & SqlText(Phone3.Text) & "', [Fax] = '" & SqlText(Fax.Text) & "', [KindR] = '" & Val(KindR.Text) & "', [Identity] = '" & SqlText(Identity.Text) & "', [Addr1] = '" & SqlText(Addr1.Text) & "', [Addr2] = '" & SqlText(Addr2.Text) & "', [Addr3] = '" & SqlText(Addr3.Text) & "', [Addr4] = '" & SqlText(Addr4.Text) & "', [Addr5] = '" & SqlText(Addr5.Text) & "', [Addr6] = '" & SqlText(Addr6.Text) & "', [SP] = " & Change_To_String(False) & ", [UserName] = '" & SqlText(Users_UserName) & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
-                Is_Save(1) = True
+                If Err.Number = 0 Then
+                    Is_Save(1) = True
+                Else
+                    Ok = False
+                End If
                 ' LCode is empty only for a record never saved. Otherwise the new code and name
                 ' are copied into every table that refers to this customer by NCustomer.
                 If LCode <> "" Then
@@ -271,7 +277,7 @@ Public Class FrmANA5
                 ' The entered code belongs to another record. A fresh code is generated, and the
                 ' user must save again.
                 MsgBox("رمز الزبون المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", 48, STitle)
-                SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_B")
+                SCode.Text = Read_SCode(If(CodeR.Text = "", tCodeR, CodeR.Text), "", "", "", True, "ACC_B")
                 SCode.Focus()
                 Ok = False
             End If
