@@ -450,7 +450,7 @@ Public Class FrmANA7
         New_Edit(0) = P10.Enabled
         DataRc = New OleDbDataAdapter("Select * FROM [" & TableName & "] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value), TempCon)
         DataRc.Fill(DataSet2, TableName)
-        dbTemp.Close()
+        TempCon.Close()
         T_NumRec = DataSet2.Tables(TableName).Rows(0).Item("NumCodeA").ToString
         DataSet2.Clear()
         tCodeR = ""
@@ -548,7 +548,7 @@ Public Class FrmANA7
 
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) Then
+        If Checks(2) And Checks(3) Then
             tNumInv = DG.Item(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG.Item(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
