@@ -142,7 +142,8 @@ Partial Public Class FrmANE1
     '-------------- Is Older ???
     Private Sub Is_Older()
         ' Ok ends True when no row has this code or the row found is NumRec, and False when
-        ' another account holds it. For any other DatabaseType, Ok is left unchanged.
+        ' another account holds it or the lookup fails. For any other DatabaseType, Ok is left
+        ' unchanged.
         On Error Resume Next
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = @Code"
@@ -190,5 +191,6 @@ Partial Public Class FrmANE1
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class
