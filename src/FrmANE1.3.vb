@@ -12,7 +12,7 @@ Partial Public Class FrmANE1
         Return Value
     End Function
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo SaveErr
         Open_Net()
         Dim Tad As Boolean
         ' An empty code is filled from Read_SCode. It is keyed on tCodeR when no main-account code
@@ -120,7 +120,13 @@ Partial Public Class FrmANE1
                 Ok = False
             End If
         End If
-LLine:  Close_Net()
+LLine:  On Error Resume Next
+        Close_Net()
+        Exit Sub
+SaveErr:
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        Resume LLine
     End Sub
     Private Sub CmdNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdNew.Click
         ' Ok starts True, so answering No (skip saving) still clears the form. A failed save
