@@ -5,16 +5,20 @@ Partial Public Class FrmANE1
         On Error Resume Next
         Dim RS As New DataSet
         Dim T As String
+        Dim Found As Boolean = False
+        Dim Match As Boolean = False
         If SCode.Text <> "" And CodeR.Text <> "" Then
             ' Single quotes are doubled so the code stays inside the SQL string literal.
             Read_To_DataSet("Select * From [ACC_A] Where [Code] = '" & Replace(CodeR.Text, "'", "''") & "'", "ACC_A", RS)
             ' T is the start of SCode, as long as CodeR. For example, CodeR "12" and SCode "1205"
             ' give T "12".
             T = Mid(SCode.Text, 1, Len(CodeR.Text))
-            If RS.Tables("ACC_A").Rows.Count > 0 Then
+            Found = RS.Tables("ACC_A").Rows.Count > 0
+            If Found Then
                 ' A parent is accepted only when the typed code is longer than the parent code and
                 ' starts with it. NoName must also convert to True.
-                If RS.Tables("ACC_A").Rows(0)("Code").ToString = CodeR.Text And RS.Tables("ACC_A").Rows(0)("NoName").ToString And Len(SCode.Text) > Len(CodeR.Text) And T = CodeR.Text Then
+                Match = RS.Tables("ACC_A").Rows(0)("Code").ToString = CodeR.Text And RS.Tables("ACC_A").Rows(0)("NoName").ToString And Len(SCode.Text) > Len(CodeR.Text) And T = CodeR.Text
+                If Match Then
                     NameR.Text = RS.Tables("ACC_A").Rows(0)("Name").ToString
                     ' The new level is one below the parent, so a parent with Mos 2 gives level 3.
                     Mos = Val(RS.Tables("ACC_A").Rows(0)("Mos").ToString) + 1
