@@ -624,7 +624,7 @@ Public Class FrmANE2
     Private Sub Open_Form()
         On Error Resume Next
 
-        If MdlConnection.Checks(3) Then
+        If MdlConnection.Checks(2) And MdlConnection.Checks(3) Then
             MdlConnection.tNumInv = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             MdlConnection.T_NumRec = DG(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
