@@ -71,7 +71,7 @@ Public Class FrmANE3
         Me.P08.Enabled = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         Me.Cursor = Cursors.WaitCursor
         DataSet1.Clear()
 
@@ -109,6 +109,12 @@ Public Class FrmANE3
         End If
         TempCon.Close()
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        DataSet2.Clear()
+        TempCon.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub FrmANE3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
