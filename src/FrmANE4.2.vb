@@ -133,18 +133,22 @@ Partial Public Class FrmANE4
                     ' Users_Digits places.
                     Betwen.Text = "Cost Of Manufacture : " & Math.Round(Math.Abs(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) - Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString)), Users_Digits)
                 Case "Trading Account"
-                    ' Credits above debits count as a gain. When the sums are equal, neither
-                    ' branch runs and the label keeps its previous text.
+                    ' Credits above debits count as a gain. When the sums are equal, the label
+                    ' shows a difference of 0.
                     If Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) < Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString) Then
                         Betwen.Text = "Gross Gains : " & Math.Round(Math.Abs(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) - Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString)), Users_Digits)
                     ElseIf Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) > Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString) Then
                         Betwen.Text = "Gross Losses : " & Math.Round(Math.Abs(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) - Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString)), Users_Digits)
+                    Else
+                        Betwen.Text = "Difference = 0"
                     End If
                 Case "Gains & Losses", "Income Statement"
                     If Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) < Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString) Then
                         Betwen.Text = "Net Gains : " & Math.Round(Math.Abs(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) - Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString)), Users_Digits)
                     ElseIf Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) > Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString) Then
                         Betwen.Text = "Net Losses : " & Math.Round(Math.Abs(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString) - Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString)), Users_Digits)
+                    Else
+                        Betwen.Text = "Difference = 0"
                     End If
                 Case "Balance Sheet"
                     Betwen.Text = "Difference"
