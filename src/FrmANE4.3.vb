@@ -158,6 +158,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "ACC_A")
                 Bar1.Maximum = DS.Tables("ACC_A").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("ACC_A"))
             For Lc1 = 0 To DS.Tables("ACC_A").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(10, "ACC_A")
                 Call Data_UpDate("ACC_A", "[Code] = '" & DS.Tables("ACC_A").Rows(Lc1)("Code").ToString & _
@@ -220,6 +221,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "ACC_B")
                 Bar1.Maximum = DS.Tables("ACC_B").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("ACC_B"))
             For Lc2 = 0 To DS.Tables("ACC_B").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(19, "ACC_B")
                 Call Data_UpDate("ACC_B", "[Code] = '" & DS.Tables("ACC_B").Rows(Lc2)("Code").ToString & _
@@ -812,6 +814,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Stock_A")
                 Bar1.Maximum = DS.Tables("Stock_A").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Stock_A"))
             For Lc13 = 0 To DS.Tables("Stock_A").Rows.Count - 1
                 If DatabaseType = 0 Then
                     DA = New SqlDataAdapter("SELECT * FROM Stock_W Where [Code] = '" & DS.Tables("Stock_A").Rows(Lc13)("GCode").ToString & "'", GSQLConnection)
@@ -1551,5 +1554,14 @@ Partial Public Class FrmANE4
         End If
         Me.Cursor = Cursors.Default : ToolText.Text = "" : Bar1.Visible = False
         MessageBox.Show(LMessage(29), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    Private Sub Quote_Text(ByVal T As DataTable)
+        If T Is Nothing Then Exit Sub
+        For Each R As DataRow In T.Rows
+            For Each C As DataColumn In T.Columns
+                If TypeOf R(C) Is String Then R(C) = CStr(R(C)).Replace("'", "''")
+            Next
+        Next
     End Sub
 End Class
