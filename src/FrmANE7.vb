@@ -399,7 +399,7 @@ Public Class FrmANE7
         '/////////////////////////////////////////////////////////////
         DataRc = New OleDbDataAdapter("Select * FROM [" & TableName & "] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value), TempCon)
         DataRc.Fill(DataSet2, TableName)
-        dbTemp.Close()
+        TempCon.Close()
         '/////////////////////////////////////////////////////////////
         T_NumRec = DataSet2.Tables(TableName).Rows.Item(0)("NumCodeA").ToString
         DataSet2.Clear()
@@ -501,7 +501,7 @@ Public Class FrmANE7
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) Then
+        If Checks(2) And Checks(3) Then
             tNumInv = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
@@ -612,7 +612,7 @@ Public Class FrmANE7
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0
         NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim ColHeaderBounds As Rectangle = DG.GetCellDisplayRectangle(DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex, True)
                 '/////////////////////////////////
@@ -630,7 +630,7 @@ Public Class FrmANE7
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1
         NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim ColHeaderBounds As Rectangle = OldDG.GetCellDisplayRectangle(OldDG.CurrentCell.ColumnIndex, OldDG.CurrentCell.RowIndex, True)
                 '/////////////////////////////////
