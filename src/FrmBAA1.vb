@@ -245,6 +245,7 @@ Public Class FrmBAA1
         ' يقوم هذا الاجراء بملئ الجدول بالبيانات
         ' ==================================================
         On Error Resume Next
+        Dim ErrText As String = ""
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         '=======================
@@ -256,13 +257,15 @@ Public Class FrmBAA1
         DG.ClearSelection()
         DG.DataSource = Nothing
 
-        DT.Clear()
+        DT = New DataTable
+        Err.Clear()
         '  ============================================
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -275,6 +278,7 @@ Public Class FrmBAA1
                 GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT.Load(AccessDR)
                 DG.DataSource = DT
                 AccessDR.Close()
@@ -287,6 +291,7 @@ Public Class FrmBAA1
                     GSearch(1) = "SELECT Number FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code"
 
                     MyDR = MySQLCmd.ExecuteReader
+                    If Err.Number <> 0 Then ErrText = Err.Description
                     DT.Load(MyDR)
                     DG.DataSource = DT
                     MyDR.Close()
@@ -296,6 +301,7 @@ Public Class FrmBAA1
             End If
         End If
         '  ============================================
+        If ErrText <> "" Then MsgBox(ErrText, MsgBoxStyle.Critical, STitle)
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         '  ============================================
         If DG.RowCount > 0 Then
