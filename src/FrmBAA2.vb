@@ -243,8 +243,8 @@ Public Class FrmBAA2
         P08.Enabled = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
-        Dim SCmd As String = ""
+        On Error GoTo Flex_Err
+        Dim SCmd As String = "", ErrText As String = ""
         ' Is_SP stays False while Load fills the combo boxes, so their change events do not query
         ' with partial filters.
         If Is_SP = False Then Exit Sub
@@ -353,6 +353,25 @@ Public Class FrmBAA2
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        ' The reader is closed before the message, whose wait lets other refreshes run.
+        ErrText = Err.Description
+        Resume Flex_Close
+Flex_Close:
+        On Error Resume Next
+        If DatabaseType = 0 Then
+            GDR.Close()
+            GSQLCmd.Parameters.Clear()
+        ElseIf DatabaseType = 1 Then
+            AccessDR.Close()
+            AccessCmd.Parameters.Clear()
+        ElseIf DatabaseType = 2 Then
+            MyDR.Close()
+            MySQLCmd.Parameters.Clear()
+        End If
+        Me.Cursor = Cursors.Default
+        MsgBox(ErrText, MsgBoxStyle.Critical)
     End Sub
     Private Sub DG_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Pink
