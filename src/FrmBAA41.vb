@@ -177,7 +177,7 @@ Public Class FrmBAA41
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Err
         Me.Cursor = Cursors.WaitCursor
 
         Call Reading_Record(SWhere)
@@ -276,6 +276,8 @@ Public Class FrmBAA41
 
         End If
 
+        ' A sum that is null (only correction rows match) leaves its zero text below.
+        On Error Resume Next
         TQtyIn.Text = "مجموع الإدخال : 0"
         SumIn.Text = "قيمة الإدخال : 0"
         TQtyOut.Text = "مجموع الإخراج : 0"
@@ -373,6 +375,14 @@ Public Class FrmBAA41
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Ref_Err:
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
