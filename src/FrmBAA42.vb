@@ -235,6 +235,8 @@ Public Class FrmBAA42
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
 
