@@ -147,6 +147,7 @@ Public Class FrmBAA43
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
+        Dim ErrText As String = ""
         Me.Cursor = Cursors.WaitCursor
 
         Call Reading_Record(SWhere)
@@ -156,11 +157,13 @@ Public Class FrmBAA43
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -168,6 +171,7 @@ Public Class FrmBAA43
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -175,10 +179,16 @@ Public Class FrmBAA43
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By Number, Rmoney, Stock, NoInv , NumInv, Date, Code, Name, Ccode, Customer, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
             Call S_Enabled()
+        End If
+        If ErrText <> "" Then
+            MsgBox(ErrText, MsgBoxStyle.Critical)
+            Me.Cursor = Cursors.Default
+            Exit Sub
         End If
 
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -503,6 +513,8 @@ Public Class FrmBAA43
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
 
 
         If DatabaseType = 0 Then
@@ -510,6 +522,7 @@ Public Class FrmBAA43
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
 
             If GDR.HasRows Then
+                Found = True
                 tNumInv = GDR.Item("CodeInv")
                 T_NumRec = GDR.Item("Number")
             End If
@@ -521,6 +534,7 @@ Public Class FrmBAA43
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
 
             If AccessDR.HasRows Then
+                Found = True
                 tNumInv = AccessDR.Item("CodeInv")
                 T_NumRec = AccessDR.Item("Number")
             End If
@@ -532,6 +546,7 @@ Public Class FrmBAA43
             MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
 
             If MyDR.HasRows Then
+                Found = True
                 tNumInv = MyDR.Item("CodeInv")
                 T_NumRec = MyDR.Item("Number")
             End If
@@ -539,6 +554,11 @@ Public Class FrmBAA43
 
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         Select Case tNumInv
             Case 0, 1, 2
