@@ -238,6 +238,7 @@ Public Class FrmBAA45
                     DT1.Clear()
                     TDataRc.Close()
                     X = X + 1
+                    D = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -404,7 +405,9 @@ Public Class FrmBAA45
         Dim FrmRep As New FrmBNA45
 
         ' MoveAC must fill the temp tables before the report form is created and shown.
+        Me.CmdOk.Enabled = False
         Call MoveAC()
+        Me.CmdOk.Enabled = (Me.SGroup.Text <> "")
 
         Me.Text = "حركة مجموعة محددة ..."
 
