@@ -10,6 +10,7 @@ Public Class FrmBAA46
     Dim TDataRc As New ADODB.Recordset
     Dim LRMoney As New ListBox
     Dim LSolM As New ListBox
+    Dim Building As Boolean
 
     ''' <summary>
     ''' This appends one grouped movement, DT1.Rows(X), to TDataRc and advances the running number
@@ -196,6 +197,7 @@ Public Class FrmBAA46
                     DT1.Clear()
                     TDataRc.Close()
                     I = I + 1
+                    SData = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader : OldGDR.Read() : SData = OldGDR("SDataBase") : OldGDR.Close()
@@ -345,7 +347,10 @@ Public Class FrmBAA46
         Dim FrmNew As New FrmBNA46
         ' The temp tables must be filled before the report form opens. The selections are then
         ' handed over through shared fields.
+        If Building Then Exit Sub
+        Building = True
         MoveAC()
+        Building = False
         Me.Text = "حركة مستودع محدد ..."
         tColor = SCode.Text & " - " & SName.Text
         tCodeR = SMoney.Text
