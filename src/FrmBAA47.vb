@@ -248,6 +248,7 @@ Public Class FrmBAA47
 
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             ' STable is the select list, not a table name. TSFilter holds an optional HAVING
@@ -261,6 +262,7 @@ Public Class FrmBAA47
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             SSource1 = "SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere
@@ -271,6 +273,7 @@ Public Class FrmBAA47
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             SSource1 = "SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere
@@ -281,6 +284,7 @@ Public Class FrmBAA47
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         End If
 
