@@ -233,7 +233,7 @@ Public Class FrmBAA48
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Err
         Me.Cursor = Cursors.WaitCursor
         '-----------------------
         Call Reading_Record(SWhere)
@@ -342,6 +342,17 @@ Public Class FrmBAA48
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Ref_Err:
+        Dim Ref_Msg As String = Err.Description
+        On Error GoTo -1
+        On Error Resume Next
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
+        Call S_Enabled()
+        Me.Cursor = Cursors.Default
+        MsgBox(Ref_Msg, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As System.Object, _
