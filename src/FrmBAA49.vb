@@ -3,6 +3,7 @@ Public Class FrmBAA49
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -164,12 +165,14 @@ Public Class FrmBAA49
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", AccessConnection)
@@ -177,6 +180,7 @@ Public Class FrmBAA49
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & " Order By Stock", MySQLConnection)
@@ -184,6 +188,7 @@ Public Class FrmBAA49
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
 
@@ -392,8 +397,15 @@ Public Class FrmBAA49
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(sender As Object, e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(sender As Object, e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
     Private Sub SMoney_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles SMoney.SelectedIndexChanged, Mensure.SelectedIndexChanged, SGroup.SelectedIndexChanged, SStock.SelectedIndexChanged
@@ -416,6 +428,7 @@ Public Class FrmBAA49
             If X = 1 Or X = 6 Then
                 SCode.Text = FrmALA1.DG.Item(2, FrmALA1.DG.CurrentRow.Index).Value
             End If
+            FrmALA1.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
