@@ -143,7 +143,7 @@ Public Class FrmBAA52
         SumRet.Visible = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Err_Ref
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear()
@@ -214,6 +214,14 @@ Public Class FrmBAA52
             End If
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Err_Ref:
+        Dim ErrText As String = Err.Description
+        If Not GDR Is Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If Not AccessDR Is Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If Not MyDR Is Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(ErrText, MsgBoxStyle.Critical)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
@@ -347,6 +355,7 @@ Public Class FrmBAA52
         If DG.RowCount = 0 Then Exit Sub
         Dim S_Form As New FrmAAA2
         DG.Focus()
+        tCode = ""
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
