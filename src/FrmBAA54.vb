@@ -197,7 +197,7 @@ Public Class FrmBAA54
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Err
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
 
@@ -287,7 +287,11 @@ Public Class FrmBAA54
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
 
+Flex_Ref_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -351,7 +355,7 @@ Public Class FrmBAA54
     End Sub
 
     Private Sub P04_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
-        On Error Resume Next
+        On Error GoTo P04_Err
         If DG.RowCount = 0 Then Exit Sub
         tNoInv = NoInv.Text : DG.Focus()
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
@@ -393,7 +397,10 @@ Public Class FrmBAA54
             End If
             If Is_Save.Item(9) Then Flex_Ref()
         End If
+        Exit Sub
 
+P04_Err:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub P06_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P06.Click
