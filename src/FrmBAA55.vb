@@ -185,7 +185,7 @@ Public Class FrmBAA55
         P08.Enabled = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         If Is_SP = False Then Exit Sub
         Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
@@ -265,6 +265,13 @@ Public Class FrmBAA55
             MVAT.Text = "إجمالي الضريبة : 0"
         End If
         Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -357,23 +364,28 @@ Public Class FrmBAA55
             Is_Save(18) = False
             GSearch(5) = ""
             If Users_Check(10) Then
+                AddHandler DSH.FormClosed, AddressOf Edit_Closed
                 DSH.Show(Me)
             Else
                 DSH.ShowDialog(Me)
+                If Is_Save(18) Then Flex_Ref()
             End If
-            If Is_Save(18) Then Flex_Ref()
         Else
             Dim DSH1 As New FrmQUABELIX1
             Is_Save(9) = False
             GSearch(3) = ""
             New_Edit(9) = P04.Enabled
             If Users_Check(10) Then
+                AddHandler DSH1.FormClosed, AddressOf Edit_Closed
                 DSH1.Show(Me)
             Else
                 DSH1.ShowDialog(Me)
+                If Is_Save(9) Then Flex_Ref()
             End If
-            If Is_Save(9) Then Flex_Ref()
         End If
+    End Sub
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(If(TypeOf sender Is FrmQUABELIX2, 18, 9)) Then Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* ضريبة القيمة المضافة *"
