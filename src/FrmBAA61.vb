@@ -174,8 +174,9 @@ Public Class FrmBAA61
         '---------------------------------------------------------------------------------------------
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         Dim I As Integer
+        Dim Err_Shown As Boolean = False
         Cursor = Cursors.WaitCursor
         Call Reading_Record(SWhere)
         '--------------------------------------------------------------------------
@@ -252,6 +253,10 @@ Public Class FrmBAA61
         '--------------------------------------------------------------------------
         Cursor = Cursors.Default
         '--------------------------------------------------------------------------
+        Exit Sub
+Flex_Err:
+        If Not Err_Shown Then Err_Shown = True : MsgBox(Err.Description)
+        Resume Next
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Violet
@@ -432,6 +437,7 @@ Public Class FrmBAA61
                 ' The lookup form's column 2 is copied back into the search box.
                 SCode.Text = SGR.DG.Item(2, SGR.DG.CurrentRow.Index).Value
             End If
+            SGR.Dispose()
         ElseIf e.KeyCode = Keys.Return Then
             Call Flex_Ref()
         End If
