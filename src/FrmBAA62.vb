@@ -227,6 +227,8 @@ Public Class FrmBAA62
 
         DT.Clear()
 
+        Err.Clear()
+
         If DatabaseType = 0 Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
@@ -238,6 +240,7 @@ Public Class FrmBAA62
             DG.DataSource = DT
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
 
@@ -250,6 +253,7 @@ Public Class FrmBAA62
             DG.DataSource = DT
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -263,6 +267,7 @@ Public Class FrmBAA62
             DG.DataSource = DT
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         End If
