@@ -491,7 +491,9 @@ Public Class FrmBAA71
         Dim Y As Integer
 
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             Y = 110
         Else
             Y = 10
@@ -639,6 +641,10 @@ Public Class FrmBAA71
         End If
 
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, Y, 265, 1))
+
+        TFont.Dispose()
+        TFont_Bold.Dispose()
+        TFont_Bold_14.Dispose()
 
         e.HasMorePages = False
     End Sub
