@@ -60,11 +60,12 @@ Public Class FrmBAA72
             SS &= " And [Send] = False"
         End If
 
-        ' An empty TPay matches every non-null TPay. Single quotes are doubled inside the literal.
-        SS &= " And [TPay] Like '%" & Replace(TPay.Text, "'", "''") & "%'" & " And [CodeInv] >= 8"
+        ' An empty TPay matches every non-null TPay. Single quotes, and for MySQL backslashes, are
+        ' doubled inside the literal.
+        SS &= " And [TPay] Like '%" & Replace(If(DatabaseType = 2, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%'" & " And [CodeInv] >= 8"
         ' An empty cashier entry means all cashiers.
         If UserName.Text <> "" Then
-            SS &= " And [UserName] = " & "'" & Replace(UserName.Text, "'", "''") & "'"
+            SS &= " And [UserName] = " & "'" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
 
         If Is_SP = False Then
@@ -485,7 +486,9 @@ Public Class FrmBAA72
 
         ' The logo covers y 5 to 105, so text starts at 110 with it and at 10 without it.
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             Xx = 110
         Else
             Xx = 10
