@@ -206,6 +206,7 @@ Partial Public Class FrmBAA73
                         Chk = False
                     End If
                     If Chk Then
+                        On Error GoTo Ref_Err
                         Tot_Hsm = 0 : Tot_VAT = 0 : Tot_ExVAT = 0
                         ' One totals query per run. SolH is the discount, MVAT the tax, SolOther
                         ' the extras. SolD is the part paid in cash, SolPay - SolD the part paid
@@ -602,6 +603,7 @@ Partial Public Class FrmBAA73
                             End If
                             MyDR.Close()
                         End If
+                        On Error Resume Next
                     End If
                 End With
             Next
@@ -610,6 +612,14 @@ Partial Public Class FrmBAA73
         ' Is_SP stays False while the grid is rebuilt and is set True only after the data set is
         ' cleared.
         DS.Clear() : Is_SP = True
+        Call S_Enabled() : SumNumbers()
+        Exit Sub
+Ref_Err:
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        MsgBox(Err.Description)
+        DG.Rows.Clear() : DT.Clear() : DS.Clear() : Is_SP = True
         Call S_Enabled() : SumNumbers()
     End Sub
 End Class
