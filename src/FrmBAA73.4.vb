@@ -1,6 +1,14 @@
 Partial Public Class FrmBAA73
     Inherits System.Windows.Forms.Form
 
+    Private bF2Edit As Boolean
+
+    ' SendKeys reads + ^ % ~ ( ) { } as commands, so these characters are sent in braces.
+    Private Function SendKeysText(ByVal C As Char) As String
+        If "+^%~(){}".IndexOf(C) >= 0 Then Return "{" & C & "}"
+        Return CStr(C)
+    End Function
+
     Private Sub PSetCellValue(ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         Dim n As Integer
@@ -8,7 +16,8 @@ Partial Public Class FrmBAA73
             If Text1.Visible Then
                 ' The amount (2) and rate (3) columns are stored through Val, so non-numeric input
                 ' becomes 0. Other columns keep the raw text.
-                If Col = 2 Or Col = 3 Then .Item(Col, Row).Value = Val(Text1.Text) : SumNumbers() Else .Item(Col, Row).Value = Text1.Text
+                If Col = 2 Or Col = 3 Then .Item(Col, Row).Value = Val(Text1.Text) Else .Item(Col, Row).Value = Text1.Text
+                SumNumbers()
                 Text1.Visible = False
             Else
                 If ACombo1.Visible Then
@@ -105,7 +114,7 @@ Partial Public Class FrmBAA73
             ' 113 is the F2 key code that DG_KeyDown passes in as Chr. F2 opens the editor with
             ' the cell's current value. Any other key opens it empty and replays that key into it,
             ' so the first typed character is kept.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 '--1-----------------------------------------------------
                 If Col = 0 Then
                     ACombo1.Items.Clear()
@@ -145,7 +154,7 @@ Partial Public Class FrmBAA73
                     '----------------------------------------------------
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeysText(KeyCode))
                     '------------F2-----------------------------------------
                 ElseIf Col = 4 Then
                     ACombo1.Items.Clear()
@@ -156,12 +165,12 @@ Partial Public Class FrmBAA73
                     '----------------------------------------------------
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeysText(KeyCode))
                     '----------------------------------------------------
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeysText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
@@ -350,7 +359,9 @@ Partial Public Class FrmBAA73
         If DG.RowCount > 0 Then
             '--------------------------------------------------------
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F8 And Users_Check(22) Then
                 ' Totals are recomputed right after removal so the boxes never show the deleted
                 ' row.
