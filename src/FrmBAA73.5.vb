@@ -2,7 +2,7 @@ Partial Public Class FrmBAA73
     Inherits System.Windows.Forms.Form
 
     Private Sub P02_Click(sender As Object, e As EventArgs) Handles P02.Click
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim X, Y, Z As Integer
         With DG
             For X = .RowCount - 1 To 0 Step -1
@@ -29,15 +29,16 @@ Partial Public Class FrmBAA73
             ' Zeroed rows are removed only after merging, so row indexes stay fixed while the
             ' merge loop runs.
             .CurrentCell = .Rows(0).Cells(0)
-            For Z = 0 To .RowCount - 1
-                If .Item(2, .CurrentRow.Index).Value = 0 Then .Rows.RemoveAt(.CurrentRow.Index)
-
-                .CurrentCell = .Rows(.CurrentRow.Index + 1).Cells(0)
+            For Z = .RowCount - 1 To 0 Step -1
+                If Not .Rows(Z).IsNewRow AndAlso .Item(2, Z).Value = 0 Then .Rows.RemoveAt(Z)
             Next Z
             DG.CurrentCell = DG.Rows(0).Cells(0)
             ' Totals are recomputed because rows were merged or removed.
             SumNumbers()
         End With
+        Exit Sub
+ErrHandler:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub P06_Click(sender As Object, e As EventArgs) Handles P06.Click
