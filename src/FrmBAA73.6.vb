@@ -10,12 +10,15 @@ Partial Public Class FrmBAA73
     Inherits System.Windows.Forms.Form
 
     Private Sub PrintPageHandler(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+        ' A statement that throws is skipped, so the page prints what could be drawn; only a failed
+        ' query of the report's lines cancels the page and is shown.
         On Error Resume Next
         Dim Note As String
         Dim Price As Double
         Dim Ft7 As New Font("Tahoma", 8)
         Dim Font8 As New Font("Tahoma", 8, FontStyle.Bold)
         Dim Font14 As New Font("Tahoma", 14, FontStyle.Bold)
+        Dim Logo As Image = Nothing
         Dim Ft2CacType As Integer
         Dim Hasm, Tarib, Edafi As Double
         Dim Line As Boolean
@@ -26,7 +29,8 @@ Partial Public Class FrmBAA73
         strFormat.FormatFlags = StringFormatFlags.DirectionRightToLeft
         ' The logo fills y 5 to 105, so text starts at 110. Without a logo it starts at 10.
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Bitmap.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Logo = Bitmap.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
             i = 110
         Else
             i = 10
@@ -70,6 +74,7 @@ Partial Public Class FrmBAA73
         e.Graphics.DrawString("تقرير المبيعات اليومي : " & NumInv.Text, Font8, System.Drawing.Brushes.Black, New RectangleF(5, i + 40, 265, 20), strFormat)
         ' DatabaseType picks the provider: 0 SqlClient, 1 OleDb, 2 MySQL. All three run the same
         ' query text.
+        On Error GoTo PrintFailed
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = " & T_NumRec & " Group By Note, CCode Order By CCode, Note", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -86,6 +91,7 @@ Partial Public Class FrmBAA73
             DT.Load(MyDR)
             MyDR.Close()
         End If
+        On Error Resume Next
         ' Skips the two cashier rows and the 20-high title box drawn at i + 40.
         i = i + 60
         ' Starting at 0 makes the first row open a section. A row whose CCode reads as 0 never
@@ -228,6 +234,21 @@ Partial Public Class FrmBAA73
         e.Graphics.DrawRectangle(System.Drawing.Pens.Black, New Rectangle(5, i, 265, 1))
         ' The report is always drawn as one page.
         e.HasMorePages = False
+PrintDone:
+        On Error GoTo 0
         DT.Clear()
+        Ft7.Dispose()
+        Font8.Dispose()
+        Font14.Dispose()
+        If Not Logo Is Nothing Then Logo.Dispose()
+        Exit Sub
+PrintFailed:
+        e.Cancel = True
+        e.HasMorePages = False
+        If Not GDR Is Nothing Then GDR.Close()
+        If Not AccessDR Is Nothing Then AccessDR.Close()
+        If Not MyDR Is Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Resume PrintDone
     End Sub
 End Class
