@@ -54,8 +54,8 @@ Public Class FrmBAA74
     End Sub
 
     Private Sub Flex_Ref()
-        ' Any failed query, missing column or DBNull sum is skipped, so labels can keep their
-        ' previous text.
+        ' Any failed query, missing column or DBNull sum is skipped, so the affected total labels
+        ' show 0.
         On Error Resume Next
 
         Me.Cursor = Cursors.WaitCursor
@@ -194,6 +194,15 @@ Public Class FrmBAA74
         ' RowCount counts only data rows here because AllowUserToAddRows is False.
         If DG.RowCount > 0 Then
             TQty.Text = "التقارير : " & DG.Rows.Count
+            Cash.Text = "0"
+            Card.Text = "0"
+            Credit.Text = "0"
+            Total.Text = "0"
+            VAT.Text = "0"
+            Eatin.Text = "0"
+            Takeaway.Text = "0"
+            Delivery.Text = "0"
+            NoVAT.Text = "0"
             ' The totals run only when the grid has rows, so each Sum has input. An empty result
             ' falls to the zeros below.
             If DatabaseType = 0 Then
