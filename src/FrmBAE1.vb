@@ -237,6 +237,7 @@ Public Class FrmBAE1
 
     Private Sub Flex_Ref()
         On Error Resume Next
+        Dim ErrText As String = ""
         If Is_SP = False Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
 
@@ -247,12 +248,14 @@ Public Class FrmBAE1
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
             GDR = GSQLCmd.ExecuteReader()
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
 
@@ -263,6 +266,7 @@ Public Class FrmBAE1
             GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
             AccessDR = AccessCmd.ExecuteReader()
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(AccessDR)
             DG.DataSource = DT
 
@@ -273,11 +277,18 @@ Public Class FrmBAE1
             GSearch(1) = "SELECT Number FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code"
 
             MyDR = MySQLCmd.ExecuteReader()
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(MyDR)
             DG.DataSource = DT
 
             MyDR.Close()
             S_Enabled()
+        End If
+
+        If ErrText <> "" Then
+            Me.Cursor = Cursors.Default
+            MsgBox(ErrText, MsgBoxStyle.Critical, STitle)
+            Exit Sub
         End If
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -364,6 +375,7 @@ Public Class FrmBAE1
                 PassGo = True
 
                 If PassGo = True Then
+                    Err.Clear()
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [Code] = '" & Sql_Text(DG.Item(1, Rw.Index).Value) & "'"
                         GDR = GSQLCmd.ExecuteReader()
@@ -383,6 +395,7 @@ Public Class FrmBAE1
                         If MyDR.HasRows = True Then PassGo = False
                         MyDR.Close()
                     End If
+                    If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 End If
 
                 If PassGo = True Then
