@@ -222,8 +222,8 @@ Public Class FrmBAE2
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
-        Dim Sqls As String = ""
+        On Error GoTo Flex_Err
+        Dim Sqls As String = "", ErrText As String = ""
 
         If Is_SP = False Then Exit Sub
 
@@ -236,6 +236,7 @@ Public Class FrmBAE2
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         If DatabaseType = 0 Then
             If Option5.Checked = True Then
@@ -334,6 +335,25 @@ Public Class FrmBAE2
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Err:
+        ' The reader is closed before the message, whose wait lets other refreshes run.
+        ErrText = Err.Description
+        Resume Flex_Close
+Flex_Close:
+        On Error Resume Next
+        If DatabaseType = 0 Then
+            GDR.Close()
+        ElseIf DatabaseType = 1 Then
+            AccessDR.Close()
+        ElseIf DatabaseType = 2 Then
+            MyDR.Close()
+        End If
+        Me.Cursor = Cursors.Default
+        TQty.Text = "Products Total : 0"
+        STotal.Text = "Total Amount : 0"
+        MsgBox(ErrText, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
