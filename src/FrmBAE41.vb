@@ -181,6 +181,7 @@ Public Class FrmBAE41
     ''' </summary>
     Private Sub Flex_Ref()
         On Error Resume Next
+        Dim ErrText As String = ""
         Me.Cursor = Cursors.WaitCursor
 
         Call Reading_Record(SWhere)
@@ -194,12 +195,14 @@ Public Class FrmBAE41
         DG.DataSource = Nothing
         DT.Clear()
         '--
+        Err.Clear()
         If IsSerial Then
             If DatabaseType = 0 Then
                 ' Dividing by 2 keeps the sign, so the Having keeps groups with a positive net
                 ' quantity.
                 GSQLCmd = New SqlCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , [G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT1.Load(GDR)
                 DG.DataSource = DT1
                 GDR.Close()
@@ -207,6 +210,7 @@ Public Class FrmBAE41
             ElseIf DatabaseType = 1 Then
                 AccessCmd = New OleDbCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , [G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT1.Load(AccessDR)
                 DG.DataSource = DT1
                 AccessDR.Close()
@@ -214,6 +218,7 @@ Public Class FrmBAE41
             ElseIf DatabaseType = 2 Then
                 MySQLCmd = New MySqlCommand("SELECT Stock, SGroup, G_Code, G_Name, Type, Color, Mensure, Serial, Sum(QtyIn - QtyOut) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And Serial <> '' Group By Type, Stock, SGroup, G_Code, G_Name, Color, Mensure, Serial Having (Sum(QtyIn - QtyOut) / 2) > 0 Order By G_Code", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT1.Load(MyDR)
                 DG.DataSource = DT1
                 MyDR.Close()
@@ -232,6 +237,7 @@ Public Class FrmBAE41
             If DatabaseType = 0 Then
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT.Load(GDR)
                 DG.DataSource = DT
                 GDR.Close()
@@ -239,6 +245,7 @@ Public Class FrmBAE41
             ElseIf DatabaseType = 1 Then
                 AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT.Load(AccessDR)
                 DG.DataSource = DT
                 AccessDR.Close()
@@ -246,6 +253,7 @@ Public Class FrmBAE41
             ElseIf DatabaseType = 2 Then
                 MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM Stock_F_G" & SWhere & TSFilter & " Order By Date, Number, Num, TypeE", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
+                If Err.Number <> 0 Then ErrText = Err.Description
                 DT.Load(MyDR)
                 DG.DataSource = DT
                 MyDR.Close()
@@ -259,6 +267,7 @@ Public Class FrmBAE41
         TQtyIn.Text = "Total In : 0" : SumIn.Text = "Input Value : 0"
         TQtyOut.Text = "Total Out : 0" : SumOut.Text = "Output Value : 0"
         SumRet.Text = "Profit Value : 0" : NH.Text = "Profit Ratio : 0"
+        If ErrText <> "" Then Me.Cursor = Cursors.Default : MsgBox(ErrText, MsgBoxStyle.Critical) : Exit Sub
         If DG.RowCount > 0 Then
             If DatabaseType = 0 Then
                 If Users_Check(33) = True Then
