@@ -163,7 +163,7 @@ Public Class FrmBAE42
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         Me.Cursor = Cursors.WaitCursor
         '1. SWhere
         Call Reading_Record(SWhere)
@@ -208,7 +208,9 @@ Public Class FrmBAE42
         End If
 
         '3-Get Captions And Grid Size
+        On Error Resume Next
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+        On Error GoTo Flex_Err
 
 
         '4. SubTotal
@@ -250,6 +252,7 @@ Public Class FrmBAE42
                         TSFilter & ") AS STable"
                 End If
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
+                If Not IsDBNull(GDR("STotalOut")) Then
                 TQtyIn.Text = _
                     "Total In : " & Math.Round(GDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = _
@@ -266,6 +269,7 @@ Public Class FrmBAE42
                         Math.Round((GDR("STotalOut") / (GDR("STotalOut") - GDR("SumRet")) - 1) * 100, Users_Digits) & " %"
                 Else
                     NH.Text = "Profit Ratio : 0"
+                End If
                 End If
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
@@ -297,6 +301,7 @@ Public Class FrmBAE42
                         TSFilter & ")"
                 End If
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+                If Not IsDBNull(AccessDR("STotalOut")) Then
                 TQtyIn.Text = _
                     "Total In : " & Math.Round(AccessDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = _
@@ -313,6 +318,7 @@ Public Class FrmBAE42
                         Math.Round((AccessDR("STotalOut") / (AccessDR("STotalOut") - AccessDR("SumRet")) - 1) * 100, Users_Digits) & " %"
                 Else
                     NH.Text = "Profit Ratio : 0"
+                End If
                 End If
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
@@ -346,6 +352,7 @@ Public Class FrmBAE42
                         TSFilter & ") AS STable"
                 End If
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+                If Not IsDBNull(MyDR("STotalOut")) Then
                 TQtyIn.Text = _
                     "Total In : " & Math.Round(MyDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = _
@@ -363,10 +370,18 @@ Public Class FrmBAE42
                 Else
                     NH.Text = "Profit Ratio : 0"
                 End If
+                End If
                 MyDR.Close()
             End If
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        Me.Cursor = Cursors.Default
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
