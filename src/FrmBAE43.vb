@@ -212,8 +212,10 @@ Public Class FrmBAE43
     ''' </summary>
     Private Sub Flex_Ref()
         On Error Resume Next
+        Dim Query_Err As String = ""
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
+        Err.Clear()
         ' The grid is detached before DT is cleared and reloaded, then rebound once the new rows
         ' are loaded.
         DG.DataBindings.Clear()
@@ -227,6 +229,7 @@ Public Class FrmBAE43
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInvE], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [SsendE], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             Set_Params(GSQLCmd)
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then Query_Err = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -235,6 +238,7 @@ Public Class FrmBAE43
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInvE], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [SsendE], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             Set_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then Query_Err = Err.Description
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -243,6 +247,7 @@ Public Class FrmBAE43
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By Number, Rmoney, Stock, NoInvE, NumInv, Date, Code, Name, Ccode, Customer, SsendE, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             Set_Params(MySQLCmd)
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then Query_Err = Err.Description
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
@@ -270,6 +275,7 @@ Public Class FrmBAE43
                     GSQLCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] / [SolM]) AS SG_SolRet, Sum(CASE WHEN [QtyOut] = 0 And [NoInv] <> 'مناقلة' THEN [GG_Total] / [SolM] ELSE 0 END) AS TotalIn, Sum(CASE WHEN [QtyIn] = 0 And [NoInv] <> 'مناقلة' THEN [GG_Total] / [SolM] ELSE 0 END) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & ") AS STable"
                 End If
                 GDR = GSQLCmd.ExecuteReader
+                If Err.Number <> 0 Then Query_Err = Err.Description
                 GDR.Read()
                 TQtyIn.Text = "Total In : " & Math.Round(GDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = "Input Value : " & Math.Round(GDR("STotalIn"), Users_Digits)
@@ -292,6 +298,7 @@ Public Class FrmBAE43
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] / [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And [NoInv] <> 'مناقلة', [GG_Total] / [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And [NoInv] <> 'مناقلة', [GG_Total] / [SolM], 0)) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & ")"
                 End If
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then Query_Err = Err.Description
                 AccessDR.Read()
                 TQtyIn.Text = "Total In : " & Math.Round(AccessDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = "Input Value : " & Math.Round(AccessDR("STotalIn"), Users_Digits)
@@ -311,6 +318,7 @@ Public Class FrmBAE43
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet / SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And NoInv <> 'مناقلة' THEN GG_Total / SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And NoInv <> 'مناقلة' THEN GG_Total / SolM ELSE 0 END) AS TotalOut, Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And NoInv <> 'تصحيح' Group By Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & ") AS STable"
                 End If
                 MyDR = MySQLCmd.ExecuteReader
+                If Err.Number <> 0 Then Query_Err = Err.Description
                 MyDR.Read()
                 TQtyIn.Text = "Total In : " & Math.Round(MyDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = "Input Value : " & Math.Round(MyDR("STotalIn"), Users_Digits)
@@ -334,6 +342,7 @@ Public Class FrmBAE43
             MySQLCmd.Parameters.Clear()
         End If
         Me.Cursor = Cursors.Default
+        If Query_Err <> "" Then MsgBox(Query_Err, MsgBoxStyle.Critical)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Aquamarine
