@@ -14,6 +14,7 @@ Public Class FrmBAE45
     Dim TDataRc As New ADODB.Recordset
     Dim LRMoney As New ListBox
     Dim LSolM As New ListBox
+    Dim Busy As Boolean
 
     ''' <summary>
     ''' Appends row X of DT1 to TDataRc. CN keeps counting until MoveAC resets it, so Number
@@ -258,6 +259,7 @@ Public Class FrmBAE45
 
                     ' Reads the name of the next database in the chain from this database's
                     ' Constants table.
+                    PCName = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -435,8 +437,11 @@ Public Class FrmBAE45
     ''' shared variables.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+        If Busy Then Exit Sub
         Dim NewForm = New FrmBNE45()
+        Busy = True
         MoveAC()
+        Busy = False
 
         Me.Text = "Category Statement ..."
         tColor = SCode.Text & " - " & SName.Text
