@@ -249,6 +249,7 @@ Public Class FrmBAE46
                     TDataRc.Close()
                     ConNum += 1
                     'تخزين اسم قاعدة البيانات التى قبلها
+                    GetOldDatabase = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -419,6 +420,7 @@ Public Class FrmBAE46
         Dim Form As New FrmBNE46
         ' The temp table is filled before the report form opens. The form gets its values through
         ' these shared variables.
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         Me.Text = "Warehouse Statement ..."
         tColor = SCode.Text & " - " & SName.Text
@@ -519,9 +521,9 @@ Public Class FrmBAE46
         SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' This keeps SolM from being zero, empty or non-numeric, so dividing by Val(SolM.Text)
-        ' never uses 0.
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' This keeps SolM from being zero, empty or non-numeric once the box is left, and CmdOk
+        ' checks it again, so dividing by Val(SolM.Text) never uses 0.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
