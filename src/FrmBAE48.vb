@@ -239,6 +239,7 @@ Public Class FrmBAE48
         DG.DataSource = Nothing
 
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G" _
                                 & SWhere & " Group By [Stock], [SGroup]" & TSFilter _
@@ -247,6 +248,7 @@ Public Class FrmBAE48
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" _
@@ -256,6 +258,7 @@ Public Class FrmBAE48
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" _
@@ -265,6 +268,7 @@ Public Class FrmBAE48
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
         End If
 
