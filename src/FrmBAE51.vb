@@ -158,12 +158,14 @@ Public Class FrmBAE51
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If (DatabaseType = 0) Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf (DatabaseType = 1) Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
@@ -171,6 +173,7 @@ Public Class FrmBAE51
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf (DatabaseType = 2) Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
@@ -178,6 +181,7 @@ Public Class FrmBAE51
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
         ' Widths and captions are reapplied after every rebind so hidden columns stay hidden.
