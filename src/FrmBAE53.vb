@@ -164,7 +164,7 @@ Public Class FrmBAE53
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Err_Flex
         Me.Cursor = Cursors.WaitCursor
         Call Reading_Record(SWhere)
 
@@ -243,6 +243,10 @@ Public Class FrmBAE53
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Err_Flex:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
