@@ -204,6 +204,7 @@ Public Class FrmBAE62
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere _
                                    & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) > " & Val(Text1.Text) & TSFilter & " Order By SGroup, [G_Code], [Stock], [Type]", GSQLConnection)
@@ -213,6 +214,7 @@ Public Class FrmBAE62
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -224,6 +226,7 @@ Public Class FrmBAE62
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -235,6 +238,7 @@ Public Class FrmBAE62
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
