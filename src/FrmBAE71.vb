@@ -135,14 +135,17 @@ Public Class FrmBAE71
             ' The totals query below reuses GSQLCmd with new CommandText.
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup], [G_Name], [Type]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup], [G_Name], [Type]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, SGroup, G_Name, Type", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
 
@@ -199,6 +202,7 @@ Public Class FrmBAE71
                 Me.Other = Math.Round(MyDR("SSolOther"), Users_Digits)
                 Me.Total = Math.Round(MyDR("STotal"), Users_Digits) : MyDR.Close()
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             ' The grand total is reduced by the payment kinds that are not checked, and those
             ' kinds are zeroed so their labels hide. Example with only cash checked: Total 500,
             ' Credit 120 and Debit 80 give Total 300.
@@ -333,7 +337,8 @@ Public Class FrmBAE71
         SF.LineAlignment = StringAlignment.Center
         SF.Trimming = StringTrimming.EllipsisCharacter
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100) : Yaxis1 = 110
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100) : Logo.Dispose() : Yaxis1 = 110
         Else
             Yaxis1 = 10
         End If
@@ -535,5 +540,6 @@ Public Class FrmBAE71
         End If
         ' HasMorePages False ends the job after this page.
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, Yaxis1, 265, 1)) : e.HasMorePages = False
+        Font.Dispose() : Font1.Dispose() : newfont.Dispose() : SF.Dispose()
     End Sub
 End Class
