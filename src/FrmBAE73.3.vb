@@ -190,10 +190,10 @@ Partial Public Class FrmBAE73
                     '
                     '======= Next inv =========
                     '
-                    If Rj <> DT.Rows(i).Item("SCodeInv").ToString Then
+                    If Rj <> DT.Rows(i).Item("SCodeInv").ToString Or I_NCode <> Val(DT.Rows(i).Item("CodeInv").ToString) Then
                         Rj = DT.Rows(i).Item("SCodeInv").ToString
-                        ' I_NCode keeps the CodeInv of the first row of each service-label block,
-                        ' and the Stock_F totals query filters on that single value.
+                        ' I_NCode keeps the CodeInv of the current block, and the Stock_F totals
+                        ' query filters on that single value.
                         I_NCode = DT.Rows(i).Item("CodeInv").ToString
                     End If
                     If RNote <> DT.Rows(i).Item("PayE").ToString Then
@@ -285,15 +285,15 @@ Partial Public Class FrmBAE73
                         End If
                     End If
                     ' This decides whether the current row closes a block. A block is one run of
-                    ' rows with the same service label and the same PayE. It closes on the last
-                    ' row, or when the next row changes either value. The per-block Discount, VAT,
+                    ' rows with the same service label, CodeInv and PayE. It closes on the last
+                    ' row, or when the next row changes any of them. The per-block Discount, VAT,
                     ' Extra and settlement lines are then appended after that block's item rows.
                     ' Example: with rows (Eat in, Cash, A), (Eat in, Cash, B), (Eat in, Credit,
                     ' A), Is_Find is False at index 0 and True at indexes 1 and 2.
                     If i + 1 = DT.Rows.Count Then
                         Is_Find = True
                     Else
-                        If Rj <> DT.Rows(i + 1).Item("SCodeInv").ToString Then
+                        If Rj <> DT.Rows(i + 1).Item("SCodeInv").ToString Or I_NCode <> Val(DT.Rows(i + 1).Item("CodeInv").ToString) Then
                             Is_Find = True
                         Else
                             If RNote <> DT.Rows(i + 1).Item("PayE").ToString Then
