@@ -87,13 +87,18 @@ Partial Public Class FrmBAE73
             Text1.Focus()
         End If
     End Sub
+    ' SendKeys reads + ^ % ~ ( ) { } as commands, so these characters are sent in braces.
+    Private Function SendKeysText(ByVal C As Char) As String
+        If "+^%~(){}".IndexOf(C) >= 0 Then Return "{" & C & "}"
+        Return CStr(C)
+    End Function
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Editing, inserting and deleting lines all require Users_Check(22).
         If Users_Check(22) = False Then Exit Sub
         If Asc(KeyCode) = 13 Or Asc(KeyCode) = 27 Then
             Exit Sub
-        ElseIf Asc(KeyCode) = 113 Then
+        ElseIf Asc(KeyCode) = 0 Then
             If Col = 0 Then
                 ACombo1.Items.Clear()
                 ACombo1.Items.Add("Eat in")
@@ -123,7 +128,7 @@ Partial Public Class FrmBAE73
                 ACombo1.Text = ""
                 ' The key that opened the editor is replayed into it, so the first typed character
                 ' is not lost.
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(SendKeysText(KeyCode))
             ElseIf Col = 4 Then
                 ACombo1.Items.Clear()
                 ACombo1.Items.Add("Cash")
@@ -131,11 +136,11 @@ Partial Public Class FrmBAE73
                 ACombo1.Items.Add("Credit")
                 Call Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(SendKeysText(KeyCode))
             Else
                 Call Activation_Item(2)
                 Text1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(SendKeysText(KeyCode))
                 SendKeys.Send("{End}")
             End If
         End If
@@ -304,7 +309,7 @@ Partial Public Class FrmBAE73
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
-                Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                Call pEditGrid(Chr(0), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
             ElseIf e.KeyCode = Keys.F8 And Users_Check(22) = True Then
                 ' Deleting a row recounts at once, so the totals never include a removed line.
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)
@@ -372,7 +377,7 @@ Partial Public Class FrmBAE73
     End Sub
 
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
-        On Error Resume Next
+        On Error GoTo SaveError
         If MsgBox(LMessage(31), CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
@@ -430,6 +435,15 @@ Partial Public Class FrmBAE73
             Close_Net()
             Call S_Enabled()
         End If
+        Exit Sub
+SaveError:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        ' Close_Net may fail too when the connection is lost, so it runs after the handler.
+        Resume SaveFailed
+SaveFailed:
+        On Error Resume Next
+        Close_Net()
     End Sub
 
     Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
