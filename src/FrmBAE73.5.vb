@@ -5,7 +5,7 @@ Partial Public Class FrmBAE73
         ' Any error is passed over and the next statement runs, so a failed step does not stop the
         ' merge.
         On Error Resume Next
-        Dim I As Integer, R As Integer, G As Integer
+        Dim I As Integer, R As Integer, G As Integer, M As Boolean
         With DG
             For I = .RowCount - 1 To 0 Step -1
                 ' Return lines (code "10") are read from the bottom up. The loop stops at the
@@ -15,11 +15,14 @@ Partial Public Class FrmBAE73
                     For R = I - 1 To 0 Step -1
                         ' A sale line matches when columns 1, 3, 4 and 6 are equal and its code is
                         ' not "08".
-                        If .Item(5, R).Value <> "08" And .Item(6, I).Value = .Item(6, R).Value And .Item(4, I).Value = .Item(4, R).Value And .Item(3, I).Value = .Item(3, R).Value And .Item(1, I).Value = .Item(1, R).Value Then
+                        M = False
+                        M = .Item(5, R).Value <> "08" And .Item(6, I).Value = .Item(6, R).Value And .Item(4, I).Value = .Item(4, R).Value And .Item(3, I).Value = .Item(3, R).Value And .Item(1, I).Value = .Item(1, R).Value
+                        If M Then
+                            Err.Clear()
                             ' The result is rounded to Users_Digits places.
                             .Item(2, R).Value = Math.Round(Val(.Item(2, R).Value) + Val(.Item(2, I).Value), Users_Digits)
                             ' A zero quantity marks the return row for removal below.
-                            .Item(2, I).Value = 0
+                            If Err.Number = 0 Then .Item(2, I).Value = 0
                         End If
                     Next
                 Else
@@ -29,8 +32,11 @@ Partial Public Class FrmBAE73
             .CurrentCell = .Rows(0).Cells(0)
             For G = 0 To .RowCount - 1
                 ' This removes every row whose quantity became zero, not only merged returns.
-                If .Item(2, .CurrentRow.Index).Value = 0 Then .Rows.RemoveAt(.CurrentRow.Index)
-                .CurrentCell = .Rows(.CurrentRow.Index + 1).Cells(0)
+                If .Item(2, .CurrentRow.Index).Value = 0 Then
+                    .Rows.RemoveAt(.CurrentRow.Index)
+                Else
+                    .CurrentCell = .Rows(.CurrentRow.Index + 1).Cells(0)
+                End If
             Next
             DG.CurrentCell = DG.Rows(0).Cells(0)
             SumNumbers()
