@@ -22,7 +22,9 @@ Partial Public Class FrmBAE73
         ' The logo is drawn 135x100 at y=5. Text then starts at y=110, just below it, or at y=10
         ' when there is no logo.
         If IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(logo, 70, 5, 135, 100)
+            logo.Dispose()
             i = 110
         Else
             i = 10
@@ -246,6 +248,10 @@ Partial Public Class FrmBAE73
         ' another page.
         e.HasMorePages = False
         DT.Clear()
+        n.Dispose()
+        npb.Dispose()
+        namefont.Dispose()
+        strF.Dispose()
     End Sub
 
 
