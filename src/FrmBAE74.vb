@@ -195,6 +195,17 @@ Public Class FrmBAE74
         If DG.RowCount > 0 Then
             ' In the daily view this counts days, since there is one row per Date.
             TQty.Text = "Reports : " & DG.Rows.Count
+            ' The labels start at zero, so a null sum or a failed query leaves 0 on screen.
+            Err.Clear()
+            Cash.Text = "0"
+            Card.Text = "0"
+            Credit.Text = "0"
+            Total.Text = "0"
+            VAT.Text = "0"
+            Eatin.Text = "0"
+            Takeaway.Text = "0"
+            Delivery.Text = "0"
+            NoVAT.Text = "0"
             If DatabaseType = 0 Then
                 ' MSSQLSERVER
                 If Option1.Checked = True Then
@@ -208,6 +219,7 @@ Public Class FrmBAE74
                 End If
 
                 GDR = GSQLCmd.ExecuteReader()
+                If Err.Number <> 0 Then MessageBox.Show(Err.Description, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 ' An aggregate without Group By always returns exactly one row, so Read is not
                 ' checked.
                 GDR.Read()
@@ -232,6 +244,7 @@ Public Class FrmBAE74
                 End If
 
                 AccessDR = AccessCmd.ExecuteReader()
+                If Err.Number <> 0 Then MessageBox.Show(Err.Description, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 AccessDR.Read()
 
                 NoVAT.Text = Math.Round(AccessDR("NoVAT"), Users_Digits)
@@ -255,6 +268,7 @@ Public Class FrmBAE74
                 End If
 
                 MyDR = MySQLCmd.ExecuteReader()
+                If Err.Number <> 0 Then MessageBox.Show(Err.Description, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 MyDR.Read()
 
                 NoVAT.Text = Math.Round(MyDR("NoVAT"), Users_Digits)
