@@ -14,7 +14,7 @@ Public Class FrmBLE1
     End Function
 
     Private Sub Write_DG()
-        On Error Resume Next
+        On Error GoTo Write_Err
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
@@ -49,6 +49,15 @@ Public Class FrmBLE1
             DG(8, DG.CurrentRow.Index).Value = MyDR("SSelect")
             MyDR.Close()
         End If
+        Exit Sub
+Write_Err:
+        Resume Write_Ref
+Write_Ref:
+        On Error Resume Next
+        If DatabaseType = 0 Then GDR.Close()
+        If DatabaseType = 1 Then AccessDR.Close()
+        If DatabaseType = 2 Then MyDR.Close()
+        Flex_Ref()
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
@@ -62,7 +71,7 @@ Public Class FrmBLE1
         End If
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         If Not Is_SP Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         DG.DataBindings.Clear()
@@ -132,6 +141,10 @@ Public Class FrmBLE1
             TQty.Text = "Products Total : 0"
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -265,6 +278,7 @@ Public Class FrmBLE1
     Private Sub DG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
         If DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "" Then
             Call Data_UpDate("Stock_A", "[SSelect] = 'X'", " Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value))
             DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "X"
