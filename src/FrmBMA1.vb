@@ -2,6 +2,7 @@ Public Class FrmBMA1
     Dim Ok As Boolean
     Dim DS As New DataSet
     Dim bDoNotEdit As Boolean = False
+    Dim bF2Key As Boolean = False
     Dim LastCol, LastRow As Integer
     Dim i As Integer
     Private Sub DG_Size()
@@ -65,7 +66,7 @@ Public Class FrmBMA1
         ' and edits the existing value. 22 is Ctrl+V, which clears the box and replays the paste.
         ' Any other character starts the edit with that character.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Key Then
                 Call Activation_Item()
                 Text1.Text = DG.Item(Col, Row).Value()
                 SendKeys.Send("{End}")
@@ -84,10 +85,14 @@ Public Class FrmBMA1
     Private Sub S_Save()
         On Error Resume Next
         Cursor = Cursors.WaitCursor
+        Dim bFail As Boolean = False
+        Dim sErr As String = ""
+        Err.Clear()
         Open_Net()
         ' Deletes the whole set with the same filter Ref reads, then re-inserts every non-empty
         ' row. This filter and the one in Ref must stay identical, or rows are lost or duplicated.
         Data_Delete("Stock_C", " Where [Number] = " & T_NumRec & " And NumCode = 0 And [Type] = '" & Replace(Tag, "'", "''") & "' And Mensure = ''")
+        If Err.Number <> 0 Then bFail = True : sErr = Err.Description
         With DG
             Dim I As Integer
             For I = 0 To .RowCount - 1
@@ -96,11 +101,16 @@ Public Class FrmBMA1
                 If .Item(0, I).Value <> "" Then
                     ' The barcode is stored in [Color]. The other columns get fixed values.
                     Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", T_NumRec & ", 0, '" & Replace(tCode, "'", "''") & "', '" & Replace(tName, "'", "''") & "', '', '" & Replace(.Item(0, I).Value, "'", "''") & "', '" & Replace(Tag, "'", "''") & "', 0, '', 0, 0")
+                    If Err.Number <> 0 Then bFail = True : sErr = Err.Description
                 End If
             Next
         End With
         Close_Net()
         Cursor = Cursors.Default
+        If bFail Then
+            Ok = False
+            MsgBox(sErr, MsgBoxStyle.Critical, STitle)
+        End If
     End Sub
     Private Sub Majed()
         CmdSave.Enabled = New_Edit(3)
@@ -172,7 +182,9 @@ Public Class FrmBMA1
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Key = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Key = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F8 Then
