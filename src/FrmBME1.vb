@@ -2,6 +2,7 @@ Public Class FrmBME1
     Private Ok As Boolean
     Private DS As New DataSet
     Private bDoNotEdit As Boolean = False
+    Private bF2Edit As Boolean = False
     Dim LastCol As Integer
     Dim LastRow As Integer
     Dim i As Integer
@@ -67,7 +68,7 @@ Public Class FrmBME1
         On Error Resume Next
 
         If Not Asc(KeyCode) = Keys.Enter And Not Asc(KeyCode) = Keys.Escape Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If bF2Edit And Asc(KeyCode) = Keys.F2 Then
                 Call Activation_Item()
                 Text1.Text = DG(Col, Row).Value
                 SendKeys.Send("{End}")
@@ -178,7 +179,9 @@ Public Class FrmBME1
 
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
 
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then 'F3
                 DG(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
@@ -201,6 +204,7 @@ Public Class FrmBME1
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         Call pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
