@@ -22,12 +22,16 @@ Partial Public Class FrmBNA1
                 If Val(NumType.Text) <> 1 Then
                     .Columns(1).Width = 80
                     .Columns(2).Width = 80
+                    .Columns(2).Visible = True
                     .Columns(3).Width = 80
                     .Columns(4).Width = 80
+                    .Columns(4).Visible = True
                     .Columns(5).Width = 80
                     .Columns(6).Width = 80
+                    .Columns(6).Visible = True
                     .Columns(7).Width = 80
                     .Columns(8).Width = 80
+                    .Columns(8).Visible = True
                 Else
                     ' In the NumType 1 layout, columns 1, 3, 5 and 7 double to 160 pixels and the
                     ' column after each is hidden.
