@@ -118,6 +118,7 @@ Partial Public Class FrmBNA1
             '----------------------------------------------------------
             Call SumNumbers()
         End If
+        Frm.Dispose()
     End Sub
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
@@ -151,16 +152,16 @@ Partial Public Class FrmBNA1
                     ACombo2.Text = ""
                     ' SendKeys replays the key that started the edit into the new editor so the
                     ' first keystroke is not lost.
-                    System.Windows.Forms.SendKeys.Send(KeyCode)
+                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 6 Then
                     Call Read_Type(ACombo2, DG2.Item(0, Row).Value)
                     Call Activation_Item(1)
                     ACombo2.Text = ""
-                    System.Windows.Forms.SendKeys.Send(KeyCode)
+                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
                     Call Activation_Item(2)
                     Text2.Text = ""
-                    System.Windows.Forms.SendKeys.Send(KeyCode)
+                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     System.Windows.Forms.SendKeys.Send("{End}")
                 End If
             End If
