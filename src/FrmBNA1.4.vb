@@ -155,9 +155,8 @@ Partial Public Class FrmBNA1
 
 
     Private Sub Is_Older()
-        ' A failing query or read jumps to the next line, so any flag not yet set to False stays
-        ' True.
-        On Error Resume Next
+        ' A failing query or read jumps to Failed, which sets every flag to False.
+        On Error GoTo Failed
 
         ' True means no conflict, and a flag turns False only when a row with another Number holds
         ' the value.
@@ -350,6 +349,15 @@ Partial Public Class FrmBNA1
 
             End If
         End If
+
+        Exit Sub
+Failed:
+        Ok = False
+        Oky1 = False
+        Oky2 = False
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
 
     End Sub
 
