@@ -2,9 +2,9 @@ Partial Public Class FrmBNA1
     Inherits System.Windows.Forms.Form
 
     Private Sub S_Save()
-        ' With On Error Resume Next, a failing statement is skipped and the next one runs, so
-        ' Close_Net at the end is still reached after a failed query.
-        On Error Resume Next
+        ' A failing statement sends control to SaveError, which reports it and resumes at
+        ' SaveEnd, so Close_Net at the end is still reached after a failed query.
+        On Error GoTo SaveError
 
         Dim DefType As Integer = 0
         Dim GType As String = ""
@@ -96,9 +96,8 @@ Partial Public Class FrmBNA1
                 'Start Update Code
                 Dim Lid As String = ""
                 Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlText(SGroup.Text) & "'", "Stock_W", DS)
-                ' If no Stock_W row matches the group, Rows(0) raises, the error is skipped, and
-                ' Place is saved with whatever Lid holds.
-                Lid = DS.Tables("Stock_W").Rows(0).Item("UserName").ToString
+                ' If no Stock_W row matches the group, Place is saved with whatever Lid holds.
+                If DS.Tables("Stock_W").Rows.Count > 0 Then Lid = DS.Tables("Stock_W").Rows(0).Item("UserName").ToString
                 DS.Tables("Stock_W").Clear()
 
                 Data_UpDate("Stock_A", "[GNum] = " & DefType _
@@ -282,7 +281,14 @@ Partial Public Class FrmBNA1
 
             End If
         End If
+SaveEnd:
+        On Error Resume Next
         Close_Net()
+        Exit Sub
+SaveError:
+        MsgBox(Err.Description, vbCritical, STitle)
+        Ok = False
+        Resume SaveEnd
     End Sub
 
     Private Sub CmdBar1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
