@@ -3,9 +3,9 @@ Partial Public Class FrmBNA1
 
     '--------------------------------------------------------------------------------------------------------------Print
     Private Sub CmdPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdPrint.Click
-        ' Any failing statement is skipped and the next one runs, so the report is still sent with
-        ' whatever rows were written.
-        On Error Resume Next
+        ' Any failing statement stops the print and its message is shown, so no report is sent
+        ' with partial rows.
+        On Error GoTo ErrPrint
         Dim ADOR As New ADODB.Recordset
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
         ' Movement rows with NumCode 0 are left out of the card.
@@ -123,10 +123,16 @@ Partial Public Class FrmBNA1
         ClassReportA.Print_Crystal(DataReportSet, 52, False)
         ' DataReportSet is emptied after printing so the next report starts without these rows.
         DataReportSet.Clear()
+        Exit Sub
+ErrPrint:
+        DS.Clear()
+        DataReportSet.Clear()
+        ReportCon.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '--------------------------------------------------------------------------------------------------------------BarCode
     Private Sub CmdBarCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdBarCode.Click
-        On Error Resume Next
+        On Error GoTo ErrBarCode
         ' Val gives 0 for Cancel, empty or non-numeric input, so nothing prints. Assigning to the
         ' Integer i rounds a fractional entry, so 2.7 becomes 3 labels.
         i = Val(InputBox(LMessage(30), STitle, "1"))
@@ -197,6 +203,12 @@ Partial Public Class FrmBNA1
             ClassReportA.Print_Crystal(DataReportSet, 50, False)
             DataReportSet.Clear()
         End If
+        Exit Sub
+ErrBarCode:
+        DS.Clear()
+        DataReportSet.Clear()
+        ReportCon.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '--------------------------------------------------------------------------------New
     Private Sub CmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNew.Click
