@@ -178,6 +178,7 @@ Partial Public Class FrmBNA3
                 Next
                 Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & NumQ & " Order By [Num]", "ACC_E", DS)
                 DG_Size(2)
+                Me.Enabled = False
                 For i = 1 To DS.Tables("ACC_E").Rows.Count
                     .RowCount += 1
                     R += 1
@@ -198,10 +199,11 @@ Partial Public Class FrmBNA3
                     End If
                     .Item(8, R).Value = DS.Tables("ACC_E").Rows(R)("RMoney").ToString
                     .Item(9, R).Value = DS.Tables("ACC_E").Rows(R)("NumDoc").ToString
-                    ' Each record lets pending window messages run, so the UI can react while the
-                    ' entries load.
+                    ' Each record lets pending window messages run, so the UI can repaint while the
+                    ' entries load; the form stays disabled until loading ends.
                     System.Windows.Forms.Application.DoEvents()
                 Next
+                Me.Enabled = True
                 .RowCount += 50
                 DS.Tables("ACC_E").Clear()
             End With
