@@ -500,6 +500,7 @@ Partial Public Class FrmBNA3
                 ' This runs after any accepted dialog, even when no account was written.
                 Call SumNumbers(2, False)
             End If
+            ALA1.Dispose()
         End If
 
     End Sub
