@@ -2,9 +2,9 @@ Partial Public Class FrmBNA3
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        ' With On Error Resume Next, a failing statement is skipped and every later one still
-        ' runs, so a failed lookup or insert does not stop the headers being updated.
-        On Error Resume Next
+        ' A failing statement stops the save, reports the error and clears Ok, so the headers
+        ' are not updated after a failed lookup or insert.
+        On Error GoTo SaveFailed
         Cursor = Cursors.WaitCursor
         Dim SCODEN As String = "", MSBNO As String = "", S1 As String = "", S2 As String = ""
         Dim M, MBal As Double
@@ -131,6 +131,12 @@ Partial Public Class FrmBNA3
         Majed()
         Cursor = Cursors.Default
         Text = "جرد كمية أول المدة / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveFailed:
+        Ok = False
+        DS.Clear()
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     ''' <summary>
@@ -177,8 +183,8 @@ Partial Public Class FrmBNA3
                 Else
                     Send = True
                 End If
+                If Ok Then SS_Save()
                 If Ok Then
-                    SS_Save()
                     Majed()
                     MSolM = Val(SolM.Text)
                     Is_Save(2) = True
