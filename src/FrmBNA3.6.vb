@@ -43,8 +43,8 @@ Partial Public Class FrmBNA3
                 ' Editing column 11 derives column 10 as column 11 / column 8, skipped when column
                 ' 8 is zero. Any other column rebuilds column 11 = column 8 * column 10. Example:
                 ' 4 and 10 give 2.5.
-                If Col = 11 And Val(.Item(8, Row).Value) <> 0 Then
-                    .Item(10, Row).Value = Math.Round(Val(.Item(11, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                If Col = 11 Then
+                    If Val(.Item(8, Row).Value) <> 0 Then .Item(10, Row).Value = Math.Round(Val(.Item(11, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
                 Else
                     .Item(11, Row).Value = Math.Round(Val(.Item(8, Row).Value) * Val(.Item(10, Row).Value), Users_Digits)
                 End If
@@ -103,7 +103,7 @@ Partial Public Class FrmBNA3
                         If Users_Check(33) Then
                             Maden.Text = Val(Maden.Text) + Val(DG2.Item(0, KK).Value) * MoneyL
                             Daen.Text = Val(Daen.Text) + Val(DG2.Item(1, KK).Value) * MoneyL
-                        Else
+                        ElseIf MoneyL <> 0 Then
                             Maden.Text = Val(Maden.Text) + Val(DG2.Item(0, KK).Value) / MoneyL
                             Daen.Text = Val(Daen.Text) + Val(DG2.Item(1, KK).Value) / MoneyL
                         End If
@@ -270,7 +270,7 @@ Next_:
                 i = DG1.CurrentRow.Index
             End If
             Dim NC As Integer
-            For r As Integer = 0 To IXls.DG.RowCount
+            For r As Integer = 0 To IXls.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
@@ -377,7 +377,7 @@ Next_:
         If e.KeyCode = Keys.F10 And CmdSave.Enabled Then
             CmdSave.Focus()
             SendKeys.Send("{Enter}")
-        ElseIf e.KeyCode = Keys.F11 And SFind <> "" Then
+        ElseIf e.KeyCode = Keys.F11 And SFind <> "" And DG1.CurrentCell IsNot Nothing Then
             Dim StartC, MaxC, StartR, MaxR As Integer
             StartC = DG1.CurrentCell.ColumnIndex + 1
             With DG1
