@@ -216,13 +216,14 @@ Partial Public Class FrmBNA3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             ' DatabaseType picks one of three command and reader pairs; each path runs the same
             ' query on the Stock_A table.
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no row matches, T_NumRec keeps whatever value it held before.
+                ' When no row matches, T_NumRec stays 0.
                 If GDR.HasRows = True Then T_NumRec = CInt(GDR.Item("Number"))
                 GDR.Close()
                 ' Parameters are cleared again so the shared command starts clean for its next
