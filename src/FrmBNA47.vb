@@ -22,7 +22,7 @@ Public Class FrmBNA47
     End Sub
 
     Private Sub Ref()
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim I As Integer = 0
         Dim W As String = ""
         Dim D As Date = F_Date
@@ -144,6 +144,11 @@ Public Class FrmBNA47
             DT.Clear()
         End With
         Me.Cursor = Cursors.Default
+        Exit Sub
+ErrHandler:
+        DG.Rows.Clear()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub CmdXls_Click(ByVal sender As System.Object, _
