@@ -9,6 +9,7 @@ Partial Public Class FrmBNE1
 
         Dim tRow As DataGridViewRow
         Dim J As Integer
+        Dim Filled As Boolean
         Dim FrmBL1 As New FrmBLE1
         tCode = ttCode
         tName = ttName
@@ -25,6 +26,16 @@ Partial Public Class FrmBNE1
             For J = 1 To DS.Tables("Stock_A").Rows.Count
                 ' Rows with Gather set are skipped; they neither fill a grid row nor insert one.
                 If DS.Tables("Stock_A").Rows(J - 1).Item("Gather").ToString = False Then
+                    ' A new row is inserted below only before a later item is filled, so the last
+                    ' item does not leave a trailing insert.
+                    If Filled Then
+                        Row += 1
+                        DG2.Rows.Insert(Row)
+                        ' The current cell moves to the new row in the same column, so this
+                        ' pass and later edits follow the inserted row.
+                        DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                    End If
+                    Filled = True
                     DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(J - 1).Item("Code").ToString
                     DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(J - 1).Item("NameA").ToString
                     DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(J - 1).Item("Mensure").ToString
@@ -41,16 +52,6 @@ Partial Public Class FrmBNE1
                     ' × 1.375 with one digit gives 2.75, which rounds to 2.8. An empty quantity
                     ' goes through Val as 0, so the total is 0.
                     DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-
-                    ' A new row is inserted below only while more table rows remain, so the last
-                    ' item does not leave a trailing insert.
-                    If J < DS.Tables("Stock_A").Rows.Count Then
-                        Row += 1
-                        DG2.Rows.Insert(Row)
-                        ' The current cell moves to the new row in the same column, so the next
-                        ' pass and later edits follow the inserted row.
-                        DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                    End If
                 End If
                 ' Lets the grid repaint between items.
                 Application.DoEvents()
@@ -126,24 +127,28 @@ Partial Public Class FrmBNE1
                     ACombo2.Text = ""
                     ' SendKeys goes to whichever control has focus at this point, so the key lands
                     ' in the editor only if Activation_Item has moved focus there.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 ElseIf Col = 6 Then
                     Read_Type(ACombo2, DG2.Item(0, Row).Value)
                     Activation_Item(1)
                     ACombo2.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
 
                 Else
                     Activation_Item(2)
                     Text2.Text = ""
 
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(SendKeyText(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
         End If
     End Sub
+    Private Function SendKeyText(ByVal KeyCode As Char) As String
+        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
+        Return KeyCode
+    End Function
     ''' <summary>
     ''' This needs DS1's Stock_A table to hold at least one row. It has no error handler, so an
     ''' empty table raises an exception. DefType picks which of the two types is shown.
