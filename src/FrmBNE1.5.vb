@@ -5,10 +5,10 @@ Partial Public Class FrmBNE1
     Inherits System.Windows.Forms.Form
 
     Private Sub S_Save()
-        ' On Error Resume Next makes every failing statement fall through to the next one. For
-        ' example, a group with no Stock_W row makes Rows(0) fail, so STab stays "" and Place is
-        ' saved blank.
-        On Error Resume Next
+        ' On Error GoTo sends any failing statement to S_Save_Err, which stops the save. For
+        ' example, a group with no Stock_W row makes Rows(0) fail, so the record is not saved
+        ' with a blank Place.
+        On Error GoTo S_Save_Err
 
         Dim DA_S As Boolean
         Dim NumS As Integer = 0
@@ -282,7 +282,14 @@ Partial Public Class FrmBNE1
                 Ok = False
             End If
         End If
+S_Save_End:
+        On Error Resume Next
         Call Close_Net()
+        Exit Sub
+S_Save_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+        Ok = False
+        Resume S_Save_End
     End Sub
 
     Private Sub CmdBar1_Click(sender As Object, e As EventArgs) Handles CmdBar1.Click
