@@ -3,7 +3,7 @@ Partial Public Class FrmBNE1
 
     Private Sub CmdPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdPrint.Click
         ' Every failing step is skipped and the next one runs. If no Stock_A row matches NumRec,
-        ' each Rows(0) read fails, so the card row is written with only Number set.
+        ' a message is shown and nothing is written or printed.
         On Error Resume Next
         Dim RsTemp As New ADODB.Recordset
         Dim X, Y As Integer
@@ -12,6 +12,11 @@ Partial Public Class FrmBNE1
         ' out of the card.
         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
         Call Read_To_DataSet("SELECT * FROM [Stock_C] Where [Number] = " & NumRec & " And [NumCode] <> 0", "Stock_C", DS)
+        If DS.Tables("Stock_A").Rows.Count = 0 Then
+            DS.Clear()
+            MsgBox("No stored item is loaded.", MsgBoxStyle.Exclamation, STitle)
+            Exit Sub
+        End If
 
         ' State 1 means the connection is open. Closing it first lets Open run against Report.mdb
         ' without failing on an open connection.
@@ -148,6 +153,11 @@ Partial Public Class FrmBNE1
         Dim X As Integer
 
         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Number] = " & NumRec, "Stock_A", DS)
+        If DS.Tables("Stock_A").Rows.Count = 0 Then
+            DS.Clear()
+            MsgBox("No stored item is loaded.", MsgBoxStyle.Exclamation, STitle)
+            Exit Sub
+        End If
         If dbTemp.State = 1 Then dbTemp.Close()
         dbTemp.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Report\Report.mdb")
 
