@@ -21,10 +21,14 @@ Partial Public Class FrmBNE1
         End With
 
         If FrmMain.OpenFileDialog1.FileName <> "" Then
+            ' A photo picked from another folder is copied into Users_Text04 under the same name.
+            Err.Clear()
+            If Not String.Equals(System.IO.Path.GetFullPath(FrmMain.OpenFileDialog1.FileName), System.IO.Path.GetFullPath(Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName), StringComparison.OrdinalIgnoreCase) Then System.IO.File.Copy(FrmMain.OpenFileDialog1.FileName, Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName, True)
+            If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Sub
             FileName = FrmMain.OpenFileDialog1.SafeFileName
             Cmd_Del.Enabled = True
-            ' Only the file name is kept. The picture is loaded from Users_Text04, so it is
-            ' whatever file with that name sits in that folder.
+            ' Only the file name is kept. The picture is loaded from Users_Text04, where the
+            ' chosen file now sits under that name.
             Picx1.Load(Users_Text04 & FileName)
         End If
     End Sub
@@ -152,7 +156,7 @@ Partial Public Class FrmBNE1
         End If
     End Sub
 
-    Private Sub Pur06_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PurF11.TextChanged, NumType.TextChanged, PurF12.TextChanged, Sale06.TextChanged, Sale05.TextChanged, Sale04.TextChanged, Sale03.TextChanged, Sale01.TextChanged, Sale02.TextChanged, Pur06.TextChanged
+    Private Sub Pur06_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PurF11.TextChanged, NumType.TextChanged, PurF12.TextChanged, Sale06.TextChanged, Sale05.TextChanged, Sale04.TextChanged, Sale03.TextChanged, Sale01.TextChanged, Sale02.TextChanged, Pur06.TextChanged, Pur01.TextChanged
         On Error Resume Next
         ' An empty or zero pack size becomes 1 so the divisions below never divide by zero.
         ' Writing NumType raises this handler again, and that second pass sees 1.
@@ -200,6 +204,7 @@ Partial Public Class FrmBNE1
             ' Results 1 and 6 are DialogResult OK and Yes. The code from column 1 of the chosen
             ' row is written to CodeG, which runs the code lookup.
             If i = 1 Or i = 6 Then CodeG.Text = FrmBL1.DG(1, FrmBL1.DG.CurrentRow.Index).Value
+            FrmBL1.Dispose()
         End If
     End Sub
 
@@ -359,7 +364,7 @@ Partial Public Class FrmBNE1
     End Sub
 
     Private Sub DG2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG2.KeyPress
-        Call pEditGrid(e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+        If DG2.CurrentCell IsNot Nothing Then Call pEditGrid(e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
     End Sub
 
     Private Sub DG2_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG2.CellFormatting
