@@ -4,6 +4,7 @@ Partial Public Class FrmBNE1
     Inherits System.Windows.Forms.Form
 
     Private Sub MoveFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveFirst.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text follows the new selection, so NumRec must be read after SelectedIndex changes; each
@@ -33,6 +34,7 @@ Partial Public Class FrmBNE1
     End Sub
 
     Private Sub MoveLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveLast.Click
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = CInt(Id_Number.Text)
