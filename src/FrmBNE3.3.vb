@@ -416,6 +416,7 @@ Partial Public Class FrmBNE3
                 ' The totals are recalculated even when no account was taken.
                 SumNumbers(2, False)
             End If
+            FrmALE1.Dispose()
         End If
     End Sub
 End Class
