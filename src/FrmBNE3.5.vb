@@ -2,9 +2,9 @@ Partial Public Class FrmBNE3
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        ' Errors do not stop the save: a failing statement is skipped and the next one runs, so
-        ' later rows and both header updates are still attempted.
-        On Error Resume Next
+        ' A failing statement stops the save and reports the error, and Ok is cleared so the
+        ' caller does not mark the entry saved.
+        On Error GoTo SaveFailed
         Cursor = Cursors.WaitCursor
         Dim SS1 As String = ""
         Dim MReason As String = ""
@@ -142,7 +142,7 @@ Partial Public Class FrmBNE3
                             s1 = .Item(6, I2).Value
                             s2 = .Item(8, I2).Value
                         End If
-                        ' If ACC_Y has no row for the currency, Rows(0) fails and s2 stays empty.
+                        ' If ACC_Y has no row for the currency, Rows(0) fails and the save stops.
                         If s2 = "" Then
                             Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlLiteral(s1) & "'", _
                 "ACC_Y", DS)
@@ -220,6 +220,12 @@ Partial Public Class FrmBNE3
         Majed()
         Cursor = Cursors.Default
         Me.Text = "First Period Inventory / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveFailed:
+        Cursor = Cursors.Default
+        Ok = False
+        DS.Clear()
+        MsgBox("The entry was not saved: " & Err.Description, vbExclamation, STitle)
     End Sub
     Private Sub S_Save(ByVal IsRef As Boolean)
         On Error Resume Next
@@ -268,6 +274,8 @@ Partial Public Class FrmBNE3
                     End If
                     If Ok Then
                         SS_Save()
+                    End If
+                    If Ok Then
                         Majed()
                         ' Records the rate that was just saved.
                         MSolM = Val(SolM.Text)
