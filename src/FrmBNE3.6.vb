@@ -233,7 +233,7 @@ Partial Public Class FrmBNE3
             End If
             ' Imported rows go in one after another below the current row. When the grid is empty
             ' the first row goes at index 0.
-            For R = 0 To ExcelE1.DG.RowCount
+            For R = 0 To ExcelE1.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
@@ -334,6 +334,7 @@ Partial Public Class FrmBNE3
                         If Not .Columns(n).Visible Then Continue For
                         Ok = InStr(.Item(n, y).FormattedValue, SFind)
                         If Ok Then
+                            .CurrentCell = .Item(n, y)
                             .Item(n, y).Selected = True
                             .Focus()
                             Exit Sub
@@ -411,8 +412,8 @@ Partial Public Class FrmBNE3
         ' LRMoney and LSolM are parallel to SMoney, so they share its index.
         LRMoney.SelectedIndex = SMoney.SelectedIndex
         LSolM.SelectedIndex = SMoney.SelectedIndex
-        SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
+        SolM.Text = LSolM.Text
     End Sub
 
     Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
