@@ -151,6 +151,7 @@ Public Class FrmCAA3
             ' Each selected group passes two checks before it is deleted: no item in Stock_A has
             ' its Code as GCode, and no subgroup in Stock_G has its Name as SGroup.
             For Each ROW As DataGridViewRow In DG.SelectedRows
+                Err.Clear()
                 PassGo = True
                 If PassGo = True Then
                     If DatabaseType = 0 Then
@@ -229,6 +230,7 @@ Public Class FrmCAA3
                     End If
                 End If
 
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo = True Then
                     Data_Delete("Stock_W", " Where [Number] = " & DG.Item(0, ROW.Index).Value)
                     DG.Rows.RemoveAt(ROW.Index)
