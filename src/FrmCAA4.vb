@@ -112,10 +112,11 @@ Public Class FrmCAA4
                 ' Rows whose Number is 1 or less are the base currency and are never deleted; each
                 ' such selected row shows its own warning.
                 If DG.Item(0, MySelectedRow.Index).Value > 1 Then
+                    Err.Clear()
                     Data_Delete("ACC_Y", " Where [Number] = " & DG.Item(0, MySelectedRow.Index).Value)
-                    ' Removes the row from the grid directly, so no reload is needed after
-                    ' deleting.
-                    DG.Rows.RemoveAt(MySelectedRow.Index)
+                    ' Removes the row from the grid directly when the delete succeeded, so no
+                    ' reload is needed after deleting.
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(MySelectedRow.Index)
                 Else
                     MsgBox("لا تستطيع حذف هذه العملة !", vbExclamation, STitle)
                 End If
