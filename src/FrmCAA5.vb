@@ -177,8 +177,9 @@ Public Class FrmCAA5
                 ' row is removed from the grid, because the read needs the row still in place.
                 For Each R In DG.SelectedRows
 
+                    Err.Clear()
                     Data_Delete("ACC_X", " Where [Number] = " & DG.Item(0, R.Index).Value)
-                    DG.Rows.RemoveAt(R.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(R.Index)
 
                 Next
 
