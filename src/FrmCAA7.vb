@@ -107,6 +107,7 @@ Public Class FrmCAA7
                 Dim MensureSql As String = Replace(Convert.ToString(DG(1, DGR.Index).Value), "'", "''")
                 Dim MensureMy As String = MySql.Data.MySqlClient.MySqlHelper.EscapeString(Convert.ToString(DG(1, DGR.Index).Value))
                 PassGo = True
+                Err.Clear()
                 ' A department can be deleted only if no row in Stock_A or Stock_G has a Mensure
                 ' equal to its name. Stock_G is not queried once Stock_A has already matched.
                 If PassGo Then
@@ -153,6 +154,7 @@ Public Class FrmCAA7
                     End If
                 End If
                 
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo Then
                     Call Data_Delete("ACC_Z", " Where [Number] = " & DG(0, DGR.Index).Value & "")
                     DG.Rows.RemoveAt(DGR.Index)
