@@ -100,10 +100,11 @@ Public Class FrmCAE4
                 ' Only rows whose Number is greater than 1 can be deleted, so the row with Number
                 ' 1 (or lower) always stays.
                 If DG.Item(0, DGR.Index).Value > 1 Then
+                    Err.Clear()
                     Data_Delete("ACC_Y", " Where [Number] = " & DG.Item(0, DGR.Index).Value)
                     ' The row is taken out of the grid directly, so the list stays in step without
                     ' querying again.
-                    DG.Rows.RemoveAt(DGR.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(DGR.Index)
                 Else
                     MsgBox("You can't delete this currency !", MsgBoxStyle.Exclamation, STitle)
                 End If
