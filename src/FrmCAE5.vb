@@ -96,8 +96,9 @@ Public Class FrmCAE5
             Dim Row As DataGridViewRow
             For Each Row In DG.SelectedRows
                 ' The key is read from hidden column 0 before the row is removed from the grid.
+                Err.Clear()
                 Data_Delete("ACC_X", " Where [Number] = " & DG.Item(0, Row.Index).Value)
-                DG.Rows.RemoveAt(Row.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(Row.Index)
             Next
             Me.Cursor = Cursors.Default
             S_Enabled()
