@@ -118,6 +118,7 @@ Public Class FrmCAE7
 
             ' PassGo is reset for each selected row, so one blocked section does not stop the
             ' others from being deleted.
+            Err.Clear()
             PassGo = True
 
             If PassGo = True Then
@@ -212,12 +213,13 @@ Public Class FrmCAE7
                 End If
             End If
 
+            If Err.Number <> 0 Then PassGo = False
             If PassGo = True Then
 
                 ' The hidden Number column is the key for deletion. The grid row is then removed
                 ' directly instead of reloading the list.
                 Data_Delete("ACC_Z", " Where [Number] = " & DG(0, dr.Index).Value)
-                DG.Rows.RemoveAt(dr.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(dr.Index)
 
             Else
                 MsgBox("You can't delete section of related substances", MsgBoxStyle.Exclamation, STitle)
