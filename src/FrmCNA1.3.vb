@@ -7,12 +7,11 @@ Partial Public Class FrmCNA1
 
     Private Sub Read_Card()
         ' Any failing statement below is skipped and the method carries on. If no row matches
-        ' NumRec, every field read raises an error and is passed over, so controls keep whatever
-        ' they held before.
+        ' NumRec, every field read raises an error and is passed over, so the controls filled
+        ' from the tables stay blank.
         On Error Resume Next
-        ' Only Code1 to Code14 are blanked first. A failed read therefore leaves these empty
-        ' rather than showing values from an earlier call. Every other control keeps its previous
-        ' content.
+        ' The controls and arrays filled from the tables are blanked first. A failed read
+        ' therefore leaves these empty rather than showing values from an earlier call.
         Code1.Text = ""
         Code2.Text = ""
         Code3.Text = ""
@@ -27,6 +26,15 @@ Partial Public Class FrmCNA1
         Code12.Text = ""
         Code13.Text = ""
         Code14.Text = ""
+        Dim Ctl As Control
+        For Each Ctl In New Control() {Kind, SGroup, Stock, Digits, Money, Money1, SalePrice, PurPrice, WeekEnd,
+                Name1, Name2, Name3, Name4, Name5, Name6, Name7, Name8, Name9, Name10, Name11, Name12, Name13, Name14,
+                Title1, Title2, Title3, SDataBase, Text01, Text04, Text05, Text06, Text07, Text08, Text09, Text10,
+                Text11, Text12, Text13, Text14, Text15, Text16, Text17, Text18, Text19, Text20}
+            Ctl.Text = ""
+        Next
+        For J As Integer = 0 To Users_Check.Count - 1 : Users_Check(J) = False : Next
+        Array.Clear(Users_EmpChk, 0, Users_EmpChk.Length)
         Dim I As Integer
         ' The three branches run the same three queries and fill the same controls. A change to
         ' one branch has to be repeated in the other two. Any other DatabaseType skips the table
