@@ -46,7 +46,7 @@ Partial Public Class FrmCNA1
         On Error Resume Next
 
         With FrmMain.FolderBrowserDialog1
-            .ShowDialog()
+            If .ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
             ' An empty SelectedPath leaves Text04 unchanged.
             If .SelectedPath <> "" Then
                 ' The backup folder always ends with a backslash. "C:\Backup" becomes
