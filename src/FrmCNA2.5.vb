@@ -4,6 +4,17 @@ Partial Public Class FrmCNA2
     Private Sub Read_Card(ByVal Change As Boolean)
         Dim I As Integer
         On Error Resume Next
+        If Change Then
+            PassW = ""
+            UserName.Clear()
+            Check0.Checked = False
+            For I = 1 To 169
+                CheckList(I) = False
+            Next I
+            For I = 1 To 100
+                ChkEmpList(I) = False
+            Next I
+        End If
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
