@@ -71,6 +71,7 @@ Public Class FrmCNA3
 
         ' An existing file wins, so the colour text is read only when Note names no file in
         ' Users_Text04.
+        LColor.BackColor = Color.White
         If IO.File.Exists(Users_Text04 & FileName) And FileName <> "" Then
             Cmd_Del.Enabled = True
         Else
@@ -104,12 +105,15 @@ Public Class FrmCNA3
                 Ok = True
             Else
                 ' A row found by code or by name blocks the save unless it is the record being
-                ' edited. Only the first returned row is compared.
+                ' edited. Every returned row is compared.
                 If GDR("Number") = NumRec Then
                     Ok = True
                 ElseIf GDR("Number") <> NumRec Then
                     Ok = False
                 End If
+                While Ok AndAlso GDR.Read()
+                    If GDR("Number") <> NumRec Then Ok = False
+                End While
             End If : GDR.Close()
 
         ElseIf DatabaseType = 1 Then
@@ -124,6 +128,9 @@ Public Class FrmCNA3
                 ElseIf AccessDR("Number") <> NumRec Then
                     Ok = False
                 End If
+                While Ok AndAlso AccessDR.Read()
+                    If AccessDR("Number") <> NumRec Then Ok = False
+                End While
             End If : AccessDR.Close()
 
         ElseIf DatabaseType = 2 Then
@@ -138,6 +145,9 @@ Public Class FrmCNA3
                 ElseIf MyDR("Number") <> NumRec Then
                     Ok = False
                 End If
+                While Ok AndAlso MyDR.Read()
+                    If MyDR("Number") <> NumRec Then Ok = False
+                End While
             End If : MyDR.Close()
         End If
     End Sub
@@ -266,7 +276,7 @@ Public Class FrmCNA3
     Private Sub FrmCNA3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Read_Text(UserName, "Stock_W", "UserName")
 
-        ' Fill_Card sets a colour only when one is stored, so the label starts white.
+        ' White is the default colour; Fill_Card also resets it before reading a stored one.
         LColor.BackColor = Color.White
 
         NumRec = T_NumRec
