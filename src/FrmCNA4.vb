@@ -55,7 +55,7 @@ Public Class FrmCNA4
         CmdNew.Enabled = Users_CheckL(141)
     End Sub
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo SaveFailed
         Open_Net()
         If Money.Text.Trim = "" Then
             MsgBox("! أدخل إسم العملة أولاً", MsgBoxStyle.Exclamation, STitle) : Money.Focus() : Money.SelectAll() : Ok = False
@@ -100,7 +100,14 @@ Public Class FrmCNA4
             LMoney = Money.Text
         End If
         '------------------------------
+SaveDone:
+        On Error Resume Next
         Close_Net()
+        Exit Sub
+SaveFailed:
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        Resume SaveDone
     End Sub
     Private Sub CmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNew.Click
         ' S_Save clears Ok when the name is empty, so a rejected save keeps the card from being
