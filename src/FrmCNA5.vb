@@ -12,6 +12,7 @@ Public Class FrmCNA5
             GSQLCmd.CommandText = "SELECT * FROM ACC_X Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
+            If Err.Number <> 0 Then GoTo LoadFailed
             If GDR.HasRows Then
                 Note.Text = GDR("Note")
                 UserName.Text = GDR("UserName")
@@ -23,6 +24,7 @@ Public Class FrmCNA5
             AccessCmd.CommandText = "SELECT * FROM ACC_X Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
+            If Err.Number <> 0 Then GoTo LoadFailed
             If AccessDR.HasRows Then
                 Note.Text = AccessDR("Note")
                 UserName.Text = AccessDR("UserName")
@@ -34,6 +36,7 @@ Public Class FrmCNA5
             MySQLCmd.CommandText = "SELECT * FROM ACC_X Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
+            If Err.Number <> 0 Then GoTo LoadFailed
             If MyDR.HasRows Then
                 Note.Text = MyDR("Note")
                 UserName.Text = MyDR("UserName")
@@ -43,6 +46,11 @@ Public Class FrmCNA5
             '============================================================================================
         End If
         Majed()
+        Exit Sub
+LoadFailed:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CmdSave.Enabled = False
+        CmdNew.Enabled = Users_CheckL(149)
     End Sub
     Private Sub Majed()
         CmdSave.Enabled = New_Edit(6)
@@ -67,6 +75,12 @@ Public Class FrmCNA5
         Data_UpDate("ACC_X", "[Note] = '" & Note.Text.Replace("'", "''") & _
                     "', [UserName] = '" & UserName.Text.Replace("'", "''") & _
                     "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Ok = False
+            Close_Net()
+            Exit Sub
+        End If
         Is_Save(6) = True
         UserName.Focus()
         Close_Net()
