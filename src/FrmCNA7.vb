@@ -9,7 +9,7 @@ Public Class FrmCNA7
     Private LRas As String = ""
     Private Sub Fill_Card()
         On Error Resume Next
-        Ras.Text = ""
+        Ras.Text = "" : LRas = ""
         Me.Text = "بطاقة القسم / جديد"
 
         If DatabaseType = 0 Then
@@ -63,6 +63,7 @@ Public Class FrmCNA7
         On Error Resume Next
 
         Call Open_Net()
+        Err.Clear()
         If Ras.Text.Trim = "" Then
             MsgBox("! أدخل إسم القسم أولاً", MsgBoxStyle.Exclamation, STitle)
             Ras.Focus()
@@ -71,9 +72,11 @@ Public Class FrmCNA7
             ' A zero record number means a new department. An empty row is created first, and the
             ' update below fills it.
             If NumRec = 0 Then NumRec = Add_Rec_Empty(9, "ACC_Z")
+            If Err.Number <> 0 Then GoTo SaveFailed
             ' Quotes are doubled so a name pasted with an apostrophe cannot end the SQL string
             ' early.
             Data_UpDate("ACC_Z", "[Ras] = '" & Replace(Ras.Text, "'", "''") & "', [UserName] = '" & Replace(UserName.Text, "'", "''") & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then GoTo SaveFailed
 
             ' A rename is copied to stock rows whose Mensure still holds the old name. A first
             ' save skips this.
@@ -82,11 +85,14 @@ Public Class FrmCNA7
                 Data_UpDate("Stock_G", "[Mensure] = '" & Replace(Ras.Text, "'", "''") & "'", " Where [Mensure] = '" & Replace(LRas, "'", "''") & "'")
             End If
 
+            If Err.Number <> 0 Then GoTo SaveFailed
             Is_Save(4) = True
 
             ' The saved name becomes the new baseline, so saving again does not repeat the rename.
             Ras.Focus() : LRas = Ras.Text
         End If
+SaveFailed:
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
         Call Close_Net()
     End Sub
     Private Sub CmdNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdNew.Click
