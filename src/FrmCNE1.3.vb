@@ -8,14 +8,22 @@ Partial Public Class FrmCNE1
     ''' </summary>
     Private Sub Read_Card()
         ' A failing statement is skipped and the next one runs. A missing row, a missing column or
-        ' a DBNull value therefore leaves that control holding its earlier value, and the load
-        ' does not stop. Statements joined by ":" fail one at a time, so one null code does not
+        ' a DBNull value therefore leaves that control as cleared below, and the load does not
+        ' stop. Statements joined by ":" fail one at a time, so one null code does not
         ' block the others on its line.
         On Error Resume Next
-        ' Only the code fields are cleared first. After a failed read they show empty rather than
-        ' the codes of the record loaded before.
+        ' The fields read from the three tables and the permission flags are cleared first. After a
+        ' failed read they show empty rather than the values of the record loaded before.
         Code1.Text = "" : Code2.Text = "" : Code3.Text = "" : Code4.Text = "" : Code5.Text = "" : Code6.Text = "" : Code7.Text = ""
         Code8.Text = "" : Code9.Text = "" : Code10.Text = "" : Code11.Text = "" : Code12.Text = "" : Code13.Text = "" : Code14.Text = ""
+        Kind.Text = "" : SGroup.Text = "" : Stock.Text = "" : Digits.Text = "" : Money.Text = "" : Money1.Text = "" : SalePriceE.Text = "" : PurPriceE.Text = "" : WeekEnd.Text = ""
+        Name1.Text = "" : Name2.Text = "" : Name3.Text = "" : Name4.Text = "" : Name5.Text = "" : Name6.Text = "" : Name7.Text = ""
+        Name8.Text = "" : Name9.Text = "" : Name10.Text = "" : Name11.Text = "" : Name12.Text = "" : Name13.Text = "" : Name14.Text = ""
+        Title1.Text = "" : Title2.Text = "" : Title3.Text = "" : SDataBase.Text = ""
+        Text01.Text = "" : Text04.Text = "" : Text05.Text = "" : Text06.Text = "" : Text07.Text = "" : Text08.Text = "" : Text09.Text = "" : Text10.Text = ""
+        Text11.Text = "" : Text12.Text = "" : Text13.Text = "" : Text14.Text = "" : Text15.Text = "" : Text16.Text = "" : Text17.Text = ""
+        Text18.Text = "" : Text19.Text = "" : Text20.Text = ""
+        For J As Integer = 0 To Users_Check.Count - 1 : Users_Check(J) = False : Next : Array.Clear(Users_EmpChk, 0, Users_EmpChk.Length)
         Dim I As Integer
         ' 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value skips all three tables, but
         ' the Read_ACC_T calls below still run.
