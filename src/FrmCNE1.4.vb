@@ -61,18 +61,19 @@ Partial Public Class FrmCNE1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim LForm As New FrmUserE
-        If LForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-            ' NumRec is switched only for this Read_Card call and then put back. The form shows
-            ' the other user's values but keeps NumRec on the user chosen in Users_List.
-            T_NumRec = NumRec
-            ' The record number comes from FrmUserE's own parallel List_Id, indexed by the row
-            ' picked in its List1.
-            LForm.List_Id.SelectedIndex = LForm.List1.SelectedIndex
-            NumRec = LForm.List_Id.Items(LForm.List_Id.SelectedIndex)
-            Call Read_Card()
-            NumRec = T_NumRec
-        End If
+        Using LForm As New FrmUserE
+            If LForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+                ' NumRec is switched only for this Read_Card call and then put back. The form
+                ' shows the other user's values but keeps NumRec on the user chosen in Users_List.
+                T_NumRec = NumRec
+                ' The record number comes from FrmUserE's own parallel List_Id, indexed by the row
+                ' picked in its List1.
+                LForm.List_Id.SelectedIndex = LForm.List1.SelectedIndex
+                NumRec = LForm.List_Id.Items(LForm.List_Id.SelectedIndex)
+                Call Read_Card()
+                NumRec = T_NumRec
+            End If
+        End Using
     End Sub
 
     Private Sub CmdSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdSave.Click
