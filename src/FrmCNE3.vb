@@ -25,6 +25,7 @@ Public Class FrmCNE3
         SCode.Text = Read_SCode_Stock("Stock_W")
 
         Picx1.ImageLocation = "" : Picx1.Refresh()
+        LColor.BackColor = System.Drawing.Color.White
 
         Me.Text = "Category Card / " & "New"
 
@@ -108,18 +109,20 @@ Public Class FrmCNE3
         CmdNew.Enabled = Users_CheckL(137)
     End Sub
     ''' <summary>
-    ''' Sets Ok to True when no row has this code or name, or when the first matching row read is
-    ''' the record being edited; otherwise sets it to False.
+    ''' Sets Ok to True when no row other than the record being edited has this code or name;
+    ''' otherwise sets it to False.
     ''' </summary>
     Private Sub Is_Older()
         ' >>>> Error
         On Error Resume Next
+        Ok = False
         '==== Sql Server 
         If DatabaseType = 0 Then
-            GSQLCmd.CommandText = "Select [Number] From [Stock_W] Where [Code] = @Code Or [Name] = @Name"
+            GSQLCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = @Code Or [Name] = @Name) And [Number] <> @Num"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
             GSQLCmd.Parameters.AddWithValue("@Name", SName.Text)
+            GSQLCmd.Parameters.AddWithValue("@Num", NumRec)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows = False Then
@@ -135,10 +138,11 @@ Public Class FrmCNE3
         ElseIf DatabaseType = 1 Then
             ' OleDb ignores parameter names and binds "?" by order, so Code must be added before
             ' Name.
-            AccessCmd.CommandText = "Select [Number] From [Stock_W] Where [Code] = ? Or [Name] = ?"
+            AccessCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = ? Or [Name] = ?) And [Number] <> ?"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text)
             AccessCmd.Parameters.AddWithValue("@Name", SName.Text)
+            AccessCmd.Parameters.AddWithValue("@Num", NumRec)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows = False Then
@@ -152,10 +156,11 @@ Public Class FrmCNE3
             AccessCmd.Parameters.Clear()
             '==== MySql 
         ElseIf DatabaseType = 2 Then
-            MySQLCmd.CommandText = "Select Number From Stock_W Where Code = @Code Or Name = @Name"
+            MySQLCmd.CommandText = "Select Number From Stock_W Where (Code = @Code Or Name = @Name) And Number <> @Num"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
             MySQLCmd.Parameters.AddWithValue("@Name", SName.Text)
+            MySQLCmd.Parameters.AddWithValue("@Num", NumRec)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows = False Then
@@ -169,6 +174,8 @@ Public Class FrmCNE3
             MySQLCmd.Parameters.Clear()
 
         End If
+        ' A failed lookup can still pass through the If above under Resume Next, so it blocks here.
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -192,9 +199,16 @@ Public Class FrmCNE3
             If Ok = True Then
                 '==== Check if Add new or edit ********************************************
                 ' >>>> New Save 
+                Err.Clear()
                 If NumRec = 0 Then NumRec = Add_Rec_Empty(17, "Stock_W")
                 ' For a new card NumRec was just allocated, so this update fills the empty row.
                 Update_Rows("Stock_W", New String() {"Code", "Name", "Note", "UserName", "LastDate"}, New Object() {SCode.Text, SName.Text, FileName, UserName.Text, Format(Now.Date, S_Date)}, "Number", NumRec)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                    Ok = False
+                    Close_Net()
+                    Exit Sub
+                End If
 
                 ' Stock_A, Stock_G and Constants refer to the category by name, so they are
                 ' matched on the old name LName. This must run before LName is refreshed below. An
@@ -340,7 +354,7 @@ Public Class FrmCNE3
     Private Sub FrmCNE3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '==== Fir Users Name ..
         Call Read_Text(UserName, "Stock_W", "UserName")
-        ' Fill_Card only sets this colour when one is stored, so white is set here as the default.
+        ' White is the default colour; Fill_Card also resets it before reading a stored one.
         LColor.BackColor = System.Drawing.Color.White
         '==== Start Shows Row .
         NumRec = T_NumRec : Fill_Card()
