@@ -90,6 +90,7 @@ Public Class FrmCNE4
         Else
             ' A NumRec of 0 means a new card. A row is created first and the update below fills
             ' it, so later saves update that same row.
+            Err.Clear()
             If NumRec = 0 Then NumRec = Add_Rec_Empty(16, "ACC_Y")
             ' Val gives 0 for blank or non-numeric text, so such a rate is saved as 1.
             If Val(SolM.Text) = 0 Then SolM.Text = 1
@@ -100,6 +101,12 @@ Public Class FrmCNE4
             "', [SolM] = '" & Val(SolM.Text) & "', [SolN] = '" & Val(SolN.Text) & _
             "', [SolO] = '" & Val(SolO.Text) & "', [UserName] = '" & SqlText(Users_UserName) & _
             "', [LastDate] = '" & Format(LastDate.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Ok = False
+                Call Close_Net()
+                Exit Sub
+            End If
             Is_Save(5) = True
             ' LMoney holds the name as loaded or last saved, and is empty for a new card, so
             ' linked records are renamed only when an existing currency's name changes.
@@ -121,6 +128,12 @@ Public Class FrmCNE4
                 Call Data_UpDate("Stock_D", "[Money] = '" & SqlText(Money.Text) & "'", " Where [Money] = '" & SqlText(LMoney) & "' And [CodeB] <> ''")
                 Call Data_UpDate("Stock_F", "[Money] = '" & SqlText(Money.Text) & "', [RMoney] = '" & SqlText(RMoney.Text) & "'", " Where [Money] = '" & SqlText(LMoney) & "'")
                 Call Data_UpDate("Stock_L", "[Money] = '" & SqlText(Money.Text) & "', [RMoney] = '" & SqlText(RMoney.Text) & "'", " Where [Money] = '" & SqlText(LMoney) & "'")
+            End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Ok = False
+                Call Close_Net()
+                Exit Sub
             End If
             ' This must run before LMoney is reset to the new name, so the user's currencies
             ' follow a rename.
