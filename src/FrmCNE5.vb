@@ -20,8 +20,8 @@ Public Class FrmCNE5
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows = True Then
-                Note.Text = GDR("Note")
-                UserName.Text = GDR("UserName")
+                Note.Text = GDR("Note") & ""
+                UserName.Text = GDR("UserName") & ""
 
 
                 Me.Text = "Table Card / " & GDR("LastDate")
@@ -32,8 +32,8 @@ Public Class FrmCNE5
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows = True Then
-                Note.Text = AccessDR("Note")
-                UserName.Text = AccessDR("UserName")
+                Note.Text = AccessDR("Note") & ""
+                UserName.Text = AccessDR("UserName") & ""
 
 
                 Me.Text = "Table Card / " & AccessDR("LastDate")
@@ -44,11 +44,17 @@ Public Class FrmCNE5
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows = True Then
-                Note.Text = MyDR("Note")
-                UserName.Text = MyDR("UserName")
+                Note.Text = MyDR("Note") & ""
+                UserName.Text = MyDR("UserName") & ""
                 Me.Text = "Table Card / " & MyDR("LastDate")
             End If
             MyDR.Close()
+        End If
+        If Err.Number <> 0 Then
+            Call MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Majed()
+            CmdSave.Enabled = False
+            Exit Sub
         End If
         Majed()
     End Sub
@@ -75,10 +81,17 @@ Public Class FrmCNE5
 
         ' NumRec 0 means the card has no row yet. The empty row is created first and then filled
         ' by the update. NumRec then holds its number, so saving again updates the same row.
+        Err.Clear()
         If NumRec = 0 Then NumRec = Module1.Add_Rec_Empty(18, "ACC_X")
         ' Quotes are doubled, for example O'Neil becomes O''Neil. The KeyPress filter does not
         ' stop pasted text.
         Call Module1.Data_UpDate("ACC_X", "[Note] = '" & Replace(Note.Text, "'", "''") & "', [UserName] = '" & Replace(UserName.Text, "'", "''") & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+        If Err.Number <> 0 Then
+            Call MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Ok = False
+            Call Close_Net()
+            Exit Sub
+        End If
         Is_Save(6) = True
         UserName.Focus()
 
