@@ -86,52 +86,37 @@ Public Class FrmCNE6
     End Function
 
     Private Sub Is_Older()
-        On Error Resume Next
+        On Error GoTo Failed
         If DatabaseType = 0 Then
-            ' Only the first matching row is read: Ok is True when no row has this code or name,
-            ' or when that first row is the record being edited.
+            ' Every matching row is read: Ok is True when no row other than the record being
+            ' edited has this code or name.
             GSQLCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & Sql_Text(SCode.Text) & "' Or [Name] = '" & Sql_Text(SName.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
-            GDR.Read()
-            If Not GDR.HasRows Then
-                Ok = True
-            Else
-                If GDR.Item("Number") = NumRec Then
-                    Ok = True
-                ElseIf GDR.Item("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = True
+            Do While GDR.Read()
+                If GDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & Sql_Text(SCode.Text) & "' Or [Name] = '" & Sql_Text(SName.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
-            AccessDR.Read()
-            If Not AccessDR.HasRows Then
-                Ok = True
-            Else
-                If AccessDR.Item("Number") = NumRec Then
-                    Ok = True
-                ElseIf AccessDR.Item("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = True
+            Do While AccessDR.Read()
+                If AccessDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number From Stock_V Where Code = '" & Sql_Text(SCode.Text) & "' Or Name = '" & Sql_Text(SName.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
-            MyDR.Read()
-            If Not MyDR.HasRows Then
-                Ok = True
-            Else
-                If MyDR.Item("Number") = NumRec Then
-                    Ok = True
-                ElseIf MyDR.Item("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = True
+            Do While MyDR.Read()
+                If MyDR.Item("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
         End If
+        Exit Sub
+Failed:
+        Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -153,10 +138,17 @@ Public Class FrmCNE6
                 If Ok = True Then
                     ' NumRec 0 marks a card not yet stored; an empty row is created first so the
                     ' update below always has a row to fill.
+                    Err.Clear()
                     If NumRec = 0 Then
                         NumRec = Add_Rec_Empty(17, "Stock_V")
                     End If
-                    Data_UpDate("Stock_V", "[Code] = '" & Sql_Text(SCode.Text) & "', [Name] = '" & Sql_Text(SName.Text) & "', [Note] = '" & Sql_Text(Note.Text) & "', [UserName] = '" & Sql_Text(Users_UserName) & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                    If Err.Number = 0 Then Data_UpDate("Stock_V", "[Code] = '" & Sql_Text(SCode.Text) & "', [Name] = '" & Sql_Text(SName.Text) & "', [Note] = '" & Sql_Text(Note.Text) & "', [UserName] = '" & Sql_Text(Users_UserName) & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, vbExclamation, STitle)
+                        Ok = False
+                        Close_Net()
+                        Exit Sub
+                    End If
                     ' تعديل أسماء المواد + أسماء المحضر + لوائح الجرد  --------------------------------
                     If LCode <> "" And (LCode <> SCode.Text Or LName <> SName.Text) Then
                         Call Data_UpDate("Stock_B", "[Stock] = '" & Sql_Text(SName.Text) & "'", " Where [Stock] = '" & Sql_Text(LName) & "'")
