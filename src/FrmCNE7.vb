@@ -6,6 +6,7 @@ Public Class FrmCNE7
         ' were.
         On Error Resume Next
         Ras.Text = ""
+        LRas = ""
         Me.Text = "Section Card / New"
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_Z Where [Number] = " & NumRec
