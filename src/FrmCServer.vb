@@ -151,7 +151,9 @@ Public Class FrmCServer
             Cmd.Parameters.Clear()
             ' OleDb parameters are bound by position, not by name. These four Adds must stay in
             ' the same order as the ? placeholders in Sql.
-            Cmd.Parameters.AddWithValue("@ServerIPAddress", TxtServerIPAddess.Text)
+            ' In server-name mode ServerIPAddress holds the server name; the load routine reads it
+            ' back into TxtServerName.
+            Cmd.Parameters.AddWithValue("@ServerIPAddress", IIf(RdoServerName.Checked = True, TxtServerName.Text, TxtServerIPAddess.Text))
             ' ServerName holds the chosen database name or Access file path from FileName, not the
             ' server name. The load routine reads it back into FileName.
             Cmd.Parameters.AddWithValue("@ServerName", FileName.Text)
