@@ -416,9 +416,9 @@ Public Class FrmChangeA
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Any failing statement below is skipped. The remaining updates still run, and the dialog
-        ' still closes with DialogResult.Yes.
-        On Error Resume Next
+        ' Any failing statement below stops the remaining updates, shows the error and leaves the
+        ' dialog open without DialogResult.Yes.
+        On Error GoTo ErrHandler
         ' Only an explicit Yes goes ahead. No and Cancel both leave the dialog open with nothing
         ' written.
         If MsgBox("إنتبه ! أنت على وشك تغيير لا يمكنك الرجوع عنه  ، فهل أنت متأكد من التغيير ؟", vbYesNoCancel + vbQuestion, STitle) <> MsgBoxResult.Yes Then Exit Sub
@@ -451,6 +451,14 @@ Public Class FrmChangeA
         ' Yes, not OK, is the result that tells the caller the table was written. Cancel_Button
         ' returns Cancel.
         Me.DialogResult = DialogResult.Yes : Me.Close()
+        Exit Sub
+ErrHandler:
+        If Field_List.Text = "[Money]" Then
+            If GDR IsNot Nothing Then GDR.Close()
+            If AccessDR IsNot Nothing Then AccessDR.Close()
+            If MyDR IsNot Nothing Then MyDR.Close()
+        End If
+        MsgBox(Err.Description, vbCritical, STitle)
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
