@@ -556,6 +556,8 @@ Public Class FrmChangeE
 
         If MsgBox("Attention ! You will changing, you can't go back, are you sure of change ?", vbOKCancel + vbQuestion + vbAbortRetryIgnore, STitle) = vbYes Then
 
+            Err.Clear()
+
             SSet = SSet & ", [LastDate] = '" & Format(Now.Date, S_Date) & "', [SP] = " & Change_To_String(False)
 
             Data_UpDate("Stock_A", SSet, SFilter)
@@ -601,13 +603,20 @@ Public Class FrmChangeE
                         End If
                     End If
 
-                    Data_UpDate("Stock_A", "[RMoney] = '" & Escape_Text(SMoney) & "', [SP] = " & Change_To_String(False), SFilter)
+                    If Err.Number = 0 Then
+                        Data_UpDate("Stock_A", "[RMoney] = '" & Escape_Text(SMoney) & "', [SP] = " & Change_To_String(False), SFilter)
+                    End If
 
                 Case "[NoTKE]"
 
                     Data_UpDate("Stock_A", "[NoTK] = '" & Escape_Text(To_Arabic(List2.Text)) & "', [SP] = " & Change_To_String(False), SFilter)
 
             End Select
+
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, vbCritical, STitle)
+                Exit Sub
+            End If
 
             DialogResult = System.Windows.Forms.DialogResult.Yes
 
