@@ -120,9 +120,14 @@ Public Class ClassReportA
                 FrmReport.Show()
 
             End If
+            If Not FrmReport.Visible Then
+                FrmReport.Dispose()
+                rptob.Close()
+                rptob.Dispose()
+            End If
 
         Catch ex As Exception
-            MsgBox("ملف التقرير غير موجود", MsgBoxStyle.Exclamation, STitle)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
 
         End Try
     End Sub
