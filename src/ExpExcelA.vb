@@ -16,8 +16,9 @@ Public Class ExpExcelA
     End Sub
 
     Private Sub cmdExport()
-        ' Any failing Excel or grid call is skipped silently and the export carries on.
-        On Error Resume Next
+        ' Any failing statement stops the export and reports the error, so a missing
+        ' spreadsheet application or a bad cell value does not pass unnoticed.
+        On Error GoTo ExportError
 
         Dim ExApp As New Microsoft.Office.Interop.Excel.Application
         Dim ExSheet As Microsoft.Office.Interop.Excel.Worksheet
@@ -90,6 +91,11 @@ Public Class ExpExcelA
         ExApp = Nothing
         ExSheet = Nothing
         Me.Close()
+        Exit Sub
+ExportError:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        If ExApp IsNot Nothing Then ExApp.Quit()
     End Sub
 
     Private Sub cmdObjectPasting()
