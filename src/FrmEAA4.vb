@@ -181,6 +181,7 @@ Public Class FrmEAA4
                 ' T_NumRec held the dialog result above and from here holds the record number.
                 T_NumRec = DG.Item(0, RowsCollection.Index).Value
                 Call Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & T_NumRec, "Emp_B", DS)
+                If DS.Tables("Emp_B") Is Nothing OrElse DS.Tables("Emp_B").Rows.Count = 0 Then Continue For
                 ' Each run links two entries, NumRec1 and NumRec2. RemoveMasterVouchersBalance
                 ' runs while that entry's ACC_D rows still exist.
                 For I As Integer = 1 To 2

@@ -174,6 +174,7 @@ Public Class FrmEAA5
             For Each row In DG.SelectedRows
                 T_NumRec = DG.Item(0, row.Index).Value
                 Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & T_NumRec, "Emp_B", DS)
+                If DS.Tables("Emp_B") Is Nothing OrElse DS.Tables("Emp_B").Rows.Count = 0 Then Continue For
                 ' NumRec2 is read before the Emp_B update below sets it to 0. It is the key to the
                 ' accounting and stock entries removed next.
                 tNumInv = DS.Tables("Emp_B").Rows(0)("NumRec2").ToString()

@@ -139,6 +139,7 @@ Public Class FrmEAA6
             For Each r As DataGridViewRow In DG.SelectedRows
                 T_NumRec = DG.Item(0, r.Index).Value
                 Call Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & T_NumRec, "Emp_B", DS)
+                If DS.Tables("Emp_B") Is Nothing OrElse DS.Tables("Emp_B").Rows.Count = 0 Then Continue For
                 tNumInv = DS.Tables("Emp_B").Rows(0).Item("NumRec2").ToString
                 Call RemoveMasterVouchersBalance(tNumInv)
                 Call Data_Delete("ACC_D", " Where [Number] = " & tNumInv)

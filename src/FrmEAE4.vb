@@ -198,6 +198,7 @@ Public Class FrmEAE4
             For Each R As DataGridViewRow In DG.SelectedRows
                 T_NumRec = DG.Item(0, R.Index).Value
                 Call Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & T_NumRec, "Emp_B", DS)
+                If DS.Tables("Emp_B") Is Nothing OrElse DS.Tables("Emp_B").Rows.Count = 0 Then Continue For
                 ' Each entry links two records, NumRec1 and NumRec2. Their voucher balances, ACC_D
                 ' rows and Stock_D rows go first, then the Emp_B row they were read from.
                 For j As Integer = 1 To 2

@@ -233,6 +233,7 @@ Public Class FrmEAE6
                 ' Column 0 holds Emp_B.Number for the selected row.
                 T_NumRec = DG.Item(0, R.Index).Value
                 Read_To_DataSet("SELECT * FROM [Emp_B] Where [Number] = " & T_NumRec, "Emp_B", DS)
+                If DS.Tables("Emp_B") Is Nothing OrElse DS.Tables("Emp_B").Rows.Count = 0 Then Continue For
                 '******************************************************************************************************************************
                 tNumInv = DS.Tables("Emp_B").Rows(0)("NumRec2").ToString
                 '*********************************************************************
