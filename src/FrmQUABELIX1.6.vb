@@ -232,8 +232,12 @@ Partial Public Class FrmQUABELIX1
                     .Item(3, 1).Value = SName.Text
                     .Item(4, 1).Value = "مذكرة مرتجع إخراج"
                 Case "إخراج"
-                    ' This branch ignores Audit and Users_EmpChk(99); SolOther is always included.
-                    .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                    ' As for sales, with Audit unchecked the VAT in Total is netted out here.
+                    If Audit.Checked = False Then
+                        .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - MVAT, Users_Digits)
+                    Else
+                        .Item(1, 1).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                    End If
                     If .Item(2, 1).Value = "" Or CH = True Then
                         .Item(2, 1).Value = Users_Code10
                         .Item(3, 1).Value = Users_Name10
