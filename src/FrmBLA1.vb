@@ -18,10 +18,10 @@ Public Class FrmBLA1
 
     ''' <summary>
     ''' Refreshes only the current grid row from record Ni after an edit, without reloading the
-    ''' whole grid. Quantity columns 5 and 6 are not refreshed here.
+    ''' whole grid, unless the record cannot be read. Quantity columns 5 and 6 are not refreshed here.
     ''' </summary>
     Private Sub Write_DG()
-        On Error Resume Next
+        On Error GoTo Write_Err
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
@@ -60,6 +60,15 @@ Public Class FrmBLA1
 
             MyDR.Close()
         End If
+        Exit Sub
+Write_Err:
+        Resume Write_Ref
+Write_Ref:
+        On Error Resume Next
+        If DatabaseType = 0 Then GDR.Close()
+        If DatabaseType = 1 Then AccessDR.Close()
+        If DatabaseType = 2 Then MyDR.Close()
+        Flex_Ref()
     End Sub
 
     ''' <summary>
@@ -79,7 +88,7 @@ Public Class FrmBLA1
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         ' TextChanged and CheckedChanged handlers call this while Load is still filling the search
         ' boxes. Is_SP stays False until Load has finished, so the grid loads once at the end
         ' instead of once per field.
@@ -170,7 +179,10 @@ Public Class FrmBLA1
         End If
 
         Cursor = Cursors.Default
-
+        Exit Sub
+Flex_Err:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -346,6 +358,7 @@ Public Class FrmBLA1
     Private Sub DG_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
 
         ' The last column is SSelect. A click toggles it between "X" and "", writes the new value
         ' to Stock_A first, and then updates the cell.
