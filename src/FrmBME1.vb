@@ -89,22 +89,31 @@ Public Class FrmBME1
         On Error Resume Next
 
         Me.Cursor = Cursors.WaitCursor
+        Dim bFail As Boolean = False
+        Dim sErr As String = ""
+        Err.Clear()
         Call Open_Net()
 
 
         Call Data_Delete("Stock_C", " Where [Number] = " & T_NumRec & " And NumCode = 0 And [Type] = '" & SqlText(Tag) & "'" & " And Mensure = ''")
+        If Err.Number <> 0 Then bFail = True : sErr = Err.Description
 
         With DG
             For i = 0 To .RowCount - 1
                 If .Item(0, i).Value <> "" Then
                     Call Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
                                      "" & T_NumRec & ", 0, '" & SqlText(tCode) & "', '" & SqlText(tName) & "', '', '" & SqlText(.Item(0, i).Value) & "', '" & SqlText(Tag) & "', 0, '', 0, 0")
+                    If Err.Number <> 0 Then bFail = True : sErr = Err.Description
                 End If
             Next
         End With
 
         Call Close_Net()
         Me.Cursor = Cursors.Default
+        If bFail Then
+            Ok = False
+            MsgBox(sErr, MsgBoxStyle.Critical, STitle)
+        End If
     End Sub
 
     Sub Majed()
