@@ -321,6 +321,58 @@ Public Class InvoicesTests
         Assert.Equal(Out, Stock("NumOut1"))
     End Sub
 
+    ''' <summary>A Products Out note with 10% VAT inside its prices (Audit unchecked), notes not exempt from VAT (87): its journal balances.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I13_Products_Out_With_VAT_Journal_Balances(ByVal Lang As Byte)
+        Login()
+        Ui.Messages.Clear()
+        FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
+        Dim Exempt = Users_EmpChk(87)
+        Ui.Checks(True, 17)
+        Ui.Checks(False, 87)
+        Dim Card = Sub(F As Form, Audit As CheckBox, SCode As TextBox, Save As Button)
+                       Try
+                           Audit.Checked = False
+                           Type(F, 2, 0, "602")
+                           Type(F, 8, 0, "4")
+                           Type(F, 12, 0, "11")
+                           SCode.Text = "101"
+                           Save.PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA1)(Sub(F)
+                                        F.NoInv.Text = "إخراج"
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmQUABELIX1)(Sub(F) Card(F, F.Audit, F.SCode, F.CmdSave))
+            Else
+                Ui.When(Of FrmSAE1)(Sub(F)
+                                        F.NoInv.Text = "Products Out"
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmSNE1)(Sub(F) Card(F, F.Audit, F.SCode, F.CmdSave))
+            End If
+            Ui.Click(Ui.Start().MenuI13)
+        Finally
+            xLang = 1
+            Ui.Checks(False, 17)
+            Ui.Checks(Exempt, 87)
+            FilesTests.Scalar("UPDATE Stock_A SET VAT = 0 WHERE Code = '602'")
+        End Try
+        Assert.Empty(Ui.Messages)
+        Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
+        Assert.Equal("Products Out 44 4", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, MVAT + 0) FROM Stock_F WHERE Number = " & Inv))
+        ' 44 debited; 40 out of stock and the 4 of VAT credited.
+        Assert.Equal("44 44", Sql("SELECT CONCAT_WS(' ', SUM(Maden) + 0, SUM(Daen) + 0) FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
+    End Sub
+
     <Fact>
     Public Sub I13_Products_In_With_Price_List_Expenses_And_Images_Then_I14_All_Invoices()
         Login()
