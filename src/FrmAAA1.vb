@@ -211,7 +211,7 @@ Public Class FrmAAA1
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT.Reset()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
@@ -429,42 +429,42 @@ Public Class FrmAAA1
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
 
-                    Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits)
+                    Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
                     GDR.Close()
 
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
 
-                    Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits)
+                    Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                     GDR.Close()
                 ElseIf DatabaseType = 1 Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
 
-                    Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits)
+                    Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
                     AccessDR.Close()
 
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SDaen From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'دائن' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
 
-                    Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits)
+                    Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
                 ElseIf DatabaseType = 2 Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
 
-                    Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits)
+                    Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
                     MyDR.Close()
 
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SDaen From ACC_A" & SWhere & TSFilter & " And SRased = 'دائن' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
 
-                    Daen.Text = "الأرصدة الدائنة : " & Math.Round(MyDR("SDaen"), Users_Digits)
+                    Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits)
                     MyDR.Close()
                 End If
             Else
@@ -539,6 +539,7 @@ Public Class FrmAAA1
         New_Edit(0) = True
 
         If Users_Check(10) Then
+            AddHandler FrmANA1.FormClosed, AddressOf ANA1_Closed
             FrmANA1.Show(Me)
         Else
             FrmANA1.ShowDialog(Me)
@@ -654,6 +655,7 @@ Public Class FrmAAA1
             Is_Save(0) = False
 
             If Users_Check(10) Then
+                AddHandler FrmANA1.FormClosed, AddressOf ANA1_Closed
                 FrmANA1.Show(Me)
             Else
                 FrmANA1.ShowDialog(Me)
@@ -718,6 +720,7 @@ Public Class FrmAAA1
         End If
 
         If Users_Check(10) Then
+            AddHandler FrmANA1.FormClosed, AddressOf ANA1_Closed
             FrmANA1.Show(Me)
         Else
             FrmANA1.ShowDialog(Me)
@@ -761,6 +764,7 @@ Public Class FrmAAA1
         End If
 
         If Users_Check(10) Then
+            AddHandler FrmANA1.FormClosed, AddressOf ANA1_Closed
             FrmANA1.Show(Me)
         Else
             FrmANA1.ShowDialog(Me)
@@ -845,6 +849,7 @@ Public Class FrmAAA1
     End Sub
 
     Private Sub MoveAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveAC.Click
+        If Tree1.SelectedNode Is Nothing Then Exit Sub
         Dim FrmAAA2 As New FrmAAA2
 
         If DatabaseType = 0 Then
