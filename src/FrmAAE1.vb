@@ -444,13 +444,17 @@ Public Class FrmAAE1
         New_Edit(0) = P04.Enabled : Is_Save(0) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler FrmAAE1.FormClosed, AddressOf ANE1_Closed
             FrmAAE1.Show(Me)
         Else
             FrmAAE1.ShowDialog(Me)
         End If
         ' Show returns at once when Users_Check(10) is on, so this refresh only follows a save
-        ' when the editor was opened as a modal dialog. The same applies to the other editor
-        ' launches below.
+        ' when the editor was opened as a modal dialog; a modeless editor refreshes when it
+        ' closes (ANE1_Closed). The same applies to the other editor launches below.
+        If Is_Save(0) = True Then Call Flex_Ref()
+    End Sub
+    Private Sub ANE1_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(0) = True Then Call Flex_Ref()
     End Sub
     ' P05 Bouton Nouveau ******************************************************************************************************
@@ -480,7 +484,7 @@ Public Class FrmAAE1
             End If
         End If
         Is_Save(0) = False : New_Edit(0) = True
-        If Users_Check(10) = True Then FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
+        If Users_Check(10) = True Then AddHandler FrmAAE1.FormClosed, AddressOf ANE1_Closed : FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
         If Is_Save(0) = True Then Call Flex_Ref()
     End Sub
     ' P06 Bouton Imprimer ****************************************************************************************************
@@ -566,7 +570,7 @@ Public Class FrmAAE1
             Dim FrmAAE1 As FrmANE1 = New FrmANE1
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             tCodeR = "" : New_Edit(0) = P04.Enabled : Is_Save(0) = False
-            If Users_Check(10) = True Then FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
+            If Users_Check(10) = True Then AddHandler FrmAAE1.FormClosed, AddressOf ANE1_Closed : FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
             If Is_Save(0) = True Then Call Flex_Ref()
         End If
     End Sub
@@ -584,9 +588,12 @@ Public Class FrmAAE1
         End If
     End Sub
     Private Sub Tree1_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Tree1.MouseDown
-        ' A right-click does not change SelectedNode, so the menu acts on the node that was
-        ' selected before, not the one under the cursor.
-        If e.Button = MouseButtons.Right Then PopMnu.Show(MousePosition.X, MousePosition.Y)
+        ' A right-click selects the node under the cursor first, so the menu acts on that node.
+        If e.Button = MouseButtons.Right Then
+            Dim N As TreeNode = Tree1.GetNodeAt(e.X, e.Y)
+            If N IsNot Nothing Then Tree1.SelectedNode = N
+            PopMnu.Show(MousePosition.X, MousePosition.Y)
+        End If
     End Sub
     Private Sub NewAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewAC.Click
         On Error Resume Next
@@ -617,7 +624,7 @@ Public Class FrmAAE1
             End If
             MyDR.Close() : Is_Save(0) = False
         End If
-        If Users_Check(10) = True Then FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
+        If Users_Check(10) = True Then AddHandler FrmAAE1.FormClosed, AddressOf ANE1_Closed : FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
         If Is_Save(0) = True Then Call Flex_Ref()
     End Sub
     Private Sub EditAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditAC.Click
@@ -643,7 +650,7 @@ Public Class FrmAAE1
             If MyDR.HasRows Then T_NumRec = MyDR("Number")
             MyDR.Close() : Is_Save(0) = False
         End If
-        If Users_Check(10) = True Then FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
+        If Users_Check(10) = True Then AddHandler FrmAAE1.FormClosed, AddressOf ANE1_Closed : FrmAAE1.Show(Me) Else FrmAAE1.ShowDialog(Me)
         If Is_Save(0) = True Then Call Flex_Ref()
     End Sub
     Private Sub DeleteAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteAC.Click
