@@ -742,6 +742,7 @@ Public Class FrmAAE2
 
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         For I As Integer = 0 To DT2.Rows.Count - 1
+            IsView = False : IsInvoice = False
             If DT2.Rows(I)("E_Code").ToString = SCode.Text And Not DT2.Rows(I)("CodeD").ToString = SCode.Text Then
                 If CDbl(DT2.Rows(I)("Code").ToString) <= 3 Then
                     IsInvoice = False
@@ -826,6 +827,7 @@ Public Class FrmAAE2
                     End If
 
                     For I As Integer = 0 To DT2.Rows.Count - 1
+                        IsView = False : IsInvoice = False
                         If DT2.Rows(I)("E_Code").ToString = SCode.Text And Not DT2.Rows(I)("CodeD").ToString = SCode.Text Then
                             If CDbl(DT2.Rows(I)("Code").ToString) <= 3 Then
                                 IsInvoice = False
@@ -874,7 +876,7 @@ Public Class FrmAAE2
                     Next
                     DT2.Clear()
                     TDataRc.Close()
-                    CT = CT + 1
+                    CT = CT + 1 : DBName = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
