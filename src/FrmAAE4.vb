@@ -826,6 +826,7 @@ Public Class FrmAAE4
         End If
 
         Dim Frm As New FrmANE4
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         ' Khetam must finish before Frm is shown, since it fills the table named by TTi.
         Khetam()
 
@@ -859,9 +860,9 @@ Public Class FrmAAE4
         RMoney.Text = LRMoney.Text
     End Sub
     '==================================================================================================
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
         ' Val(SolM.Text) is used as a divisor in Khetam and Jared, so 0, empty or non-numeric text
-        ' becomes 1. The assignment fires this handler once more, then stops at 1.
+        ' becomes 1 when the box is left, and again in CmdOk_Click (Enter runs it from the box).
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     '==================================================================================================
