@@ -150,7 +150,7 @@ Public Class FrmAAE4
                         TDataRc.Update()
                         ' tCode is taken from the ancestor just updated, so the next pass moves
                         ' one level up.
-                        tCode = TDataRc.Fields("CodeR").Value
+                        tCode = Convert.ToString(TDataRc.Fields("CodeR").Value)
 
                     Else
                         tCode = ""
