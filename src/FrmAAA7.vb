@@ -543,6 +543,7 @@ Public Class FrmAAA7
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         Dim M1 As Integer
         For M1 = 0 To DT2.Rows.Count - 1
+            IsView = False
             ' Codes up to 3 and from 11 up are always listed as single rows. Only codes in between
             ' can expand into invoice lines.
             If DT2.Rows(M1)("Code").ToString <= 3 Then
@@ -634,6 +635,7 @@ Public Class FrmAAA7
                         OldMyDR.Close()
                     End If
                     For I = 0 To DT2.Rows.Count - 1
+                        IsView = False
                         If DT2.Rows(I)("Code").ToString <= 3 Then
                             IsInvoice = False : Add_To_Ti(1, I, True)
                         ElseIf DT2.Rows(I)("Code").ToString >= 11 Then
@@ -831,6 +833,7 @@ Public Class FrmAAA7
             F.Show(Me)
         Else
             F.ShowDialog(Me)
+            F.Dispose()
         End If
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdCancel.Click
@@ -848,6 +851,7 @@ Public Class FrmAAA7
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [NoName] = False" & SSP(0), "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
+                FRased = 0
                 FRased = DS.Tables("ACC_B").Rows(0)("FRased").ToString
                 SName.Text = DS.Tables("ACC_B").Rows(0)("Name").ToString
                 NumCode = Val(DS.Tables("ACC_B").Rows(0)("Number").ToString)
