@@ -225,11 +225,13 @@ Public Class FrmAAE7
                     S7 = ""
                 End If
                 '------------------------------------
+                Dim NInv As String = DT2.Rows(X).Item("NumInv").ToString
+                If DT2.Rows(X).Item("NumInv").ToString = 0 Then NInv = DT2.Rows(X).Item("Number").ToString
                 If Old Then
-                    Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("NumInv").ToString _
+                    Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv _
                            & S7 & " Order By [Num]", S6, DS)
                 Else
-                    Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("NumInv").ToString _
+                    Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv _
                            & S7 & " Order By [Num]", S6, DS)
                 End If
                 S4 = "Total"
@@ -667,6 +669,7 @@ Public Class FrmAAE7
                     End If
                     '----------------------------------------------------------------- «·—’Ìœ «·„—Õ·
                     For J = 0 To DT2.Rows.Count - 1
+                        IsView = False
                         If DT2.Rows(J).Item("Code").ToString <= 3 Then
                             IsInvoice = False
                             Add_To_Ti(1, J, True)
