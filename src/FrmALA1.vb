@@ -91,11 +91,13 @@ Public Class FrmALA1
         If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And SP = 'True'"
         If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And SP = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And Rased <> 0"
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Me.Cursor = Cursors.Default : Exit Sub
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -104,6 +106,7 @@ Public Class FrmALA1
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Me.Cursor = Cursors.Default : Exit Sub
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -112,6 +115,7 @@ Public Class FrmALA1
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone3, SSelect FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & SqlText(Kind.Text) & "%' And NameKh Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By Code", MySQLConnection)
             GSearch(0) = "SELECT Number FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & SqlText(Kind.Text) & "%' And NameKh Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical) : Me.Cursor = Cursors.Default : Exit Sub
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
