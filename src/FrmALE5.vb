@@ -260,6 +260,7 @@ Public Class FrmALE5
 
             Ni = T_NumRec
             SF.ShowDialog(Me)
+            SF.Dispose()
 
             If Is_Save(1) Then
                 Call Write_DG()
@@ -274,6 +275,7 @@ Public Class FrmALE5
 
             Ni = T_NumRec
             SF.ShowDialog(Me)
+            SF.Dispose()
 
             If Is_Save(23) Then
                 Call Write_DG()
@@ -326,6 +328,7 @@ Public Class FrmALE5
         GSearch(2) = ""
 
         SF.ShowDialog(Me)
+        SF.Dispose()
         If Is_Save(1) Then
             Call Flex_Ref()
         End If
