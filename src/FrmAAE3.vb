@@ -10,6 +10,7 @@ Imports MySql.Data.MySqlClient
 Public Class FrmAAE3
     Dim CN As Integer
     Dim Ok As Boolean
+    Dim Built As Boolean
     Dim S1 As String
     Dim S2 As String
     ''' <summary>
@@ -37,9 +38,8 @@ Public Class FrmAAE3
     ''' SMoney, SRMoney and SSolM in "Different" mode.
     ''' </summary>
     Private Sub Add_to_Mezan()
-        ' A failing field write or lookup is skipped and execution continues with the next
-        ' statement, so one bad row does not stop the report.
-        On Error Resume Next
+        ' A failing field write or lookup is passed to Mezan, which stops the build and shows it.
+        On Error GoTo 0
         Dim S_Count As Integer
 
         For S_Count = 0 To DT1.Rows.Count - 1
@@ -182,7 +182,10 @@ Add:
     ''' report.
     ''' </summary>
     Private Sub Mezan()
-        On Error Resume Next
+        ' A failing statement stops the build and shows the error; the cursor and title are
+        ' reset and Built stays False.
+        On Error GoTo Mezan_Error
+        Built = False
         Dim Idx As Integer
 
         S1 = "" : S2 = "" : CN = 0
@@ -399,6 +402,16 @@ Add:
         If Check1.Checked = False Then dbTemp.Execute("Delete * From [" & TTi & "] Where [Maden] = 0 And [Daen] = 0 And [RMaden] = 0 And [RDaen] = 0")
         Cursor = Cursors.Default : dbTemp.Close() : Me.Text = "Trial Balance ..."
         '=======================
+        Built = True
+        Exit Sub
+Mezan_Error:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Resume Mezan_Fail
+Mezan_Fail:
+        On Error Resume Next
+        GDR.Close() : AccessDR.Close() : MyDR.Close()
+        DT1.Clear() : TDataRc.Close() : dbTemp.Close()
+        Cursor = Cursors.Default : Me.Text = "Trial Balance ..."
     End Sub
 
     ''' <summary>
@@ -525,7 +538,9 @@ Add:
         ' Mezan fills the temp table before the report opens. The shared values are set before
         ' Show, so the report form loads with this run's choices. Users_Check(10) chooses modeless
         ' over modal.
-        Mezan() : tCodeR = SMoney.Text : F_Date = FDate.Value : T_Date = TDate.Value
+        CmdOk.Enabled = False : Mezan() : CmdOk.Enabled = True
+        If Built = False Then Exit Sub
+        tCodeR = SMoney.Text : F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check1.Checked : Checks(2) = Check2.Checked
         If Users_Check(10) = True Then F_Trial.Show(Me) Else F_Trial.ShowDialog(Me)
     End Sub
