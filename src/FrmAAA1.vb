@@ -211,7 +211,7 @@ Public Class FrmAAA1
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Reset()
+        DT.Clear() : DT.Columns.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
