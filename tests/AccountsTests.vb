@@ -58,6 +58,27 @@ Public Class AccountsTests
         Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A WHERE Name = 'Rent' OR Code = '602'")))
     End Sub
 
+    ''' <summary>A1's debits balance follows a search that finds no debit account: it reads 0, not the total shown before.</summary>
+    <Fact>
+    Public Sub A1_Debits_Balance_Of_A_Search_Without_Debit_Accounts_Is_Zero()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(0, "101", "404", 35)
+        Dim Shown As New List(Of String)
+        Ui.When(Of FrmAAE1)(Sub(F)
+                                Try
+                                    Shown.Add(F.Maden.Text)
+                                    F.SCode.Text = "40"
+                                    Raise(F, "SCode_KeyDown", F.SCode, New KeyEventArgs(Keys.Enter))
+                                    Shown.Add(F.Maden.Text)
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA1)
+        Assert.NotEqual("Debits Balance : 0", Shown(0))
+        Assert.Equal("Debits Balance : 0", Shown(1))
+    End Sub
+
     <Fact>
     Public Sub Q1_Voucher_Refused_Unbalanced_Posts_Balances_Trial_Balance_And_Arrangement()
         FilesTests.Open_Company("admin", "secret")
