@@ -79,6 +79,30 @@ Public Class AccountsTests
         Assert.Equal("Debits Balance : 0", Shown(1))
     End Sub
 
+    ''' <summary>A1's tree menu acts on the node right-clicked: Edit opens that account, not the one selected before.</summary>
+    <Fact>
+    Public Sub A1_Tree_Menu_Edits_The_Account_Right_Clicked()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Opened As String = ""
+        Ui.When(Of FrmAAE1)(Sub(F)
+                                Try
+                                    F.Tree1.SelectedNode = F.Tree1.Nodes(0)
+                                    Dim N = F.Tree1.Nodes(F.Tree1.Nodes.Count - 1)
+                                    Raise(F, "Tree1_MouseDown", F.Tree1, New MouseEventArgs(MouseButtons.Right, 1, N.Bounds.X + 5, N.Bounds.Y + 3, 0))
+                                    F.PopMnu.Close()
+                                    F.EditAC.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmANE1)(Sub(F)
+                                Opened = F.SCode.Text
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA1)
+        Assert.Equal("6", Opened)
+    End Sub
+
     <Fact>
     Public Sub Q1_Voucher_Refused_Unbalanced_Posts_Balances_Trial_Balance_And_Arrangement()
         FilesTests.Open_Company("admin", "secret")
