@@ -1204,6 +1204,7 @@ Public Class FrmAAA2
         Dim ShowR As New FrmANA2
 
         ' MoveAC fills the temp tables before the shared values are set and the report opens.
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
 
         Me.Text = "حركة حساب محدد ..."
@@ -1339,9 +1340,9 @@ Public Class FrmAAA2
         RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
         ' SolM is a divisor in the Users_Check(33) ratio, so a zero or non-numeric rate is
-        ' replaced by 1.
+        ' replaced by 1 when the box is left, and again in CmdOk_Click (Enter runs it from the box).
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 

@@ -821,6 +821,7 @@ Public Class FrmAAA7
         ' through the shared variables and the Checks array.
         If IsBuilding Then Exit Sub
         IsBuilding = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC() : Me.Text = "حركة زبون محدد ..."
         IsBuilding = False
         tCode = SCode.Text : tName = SName.Text : tCodeR = SMoney.Text : T_NumRec = NumCode
@@ -884,9 +885,9 @@ Public Class FrmAAA7
         LSolM.SelectedIndex = SMoney.SelectedIndex
         SolM.Text = LSolM.Text : RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
         ' This keeps SolM nonzero, because R1 divides by it; a zero or non-numeric entry becomes
-        ' 1.
+        ' 1 when the box is left, and again in CmdOk_Click (Enter runs it from the box).
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     Private Sub Check02_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check02.CheckedChanged

@@ -1069,6 +1069,7 @@ Public Class FrmAAE2
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         Dim frm As New FrmANE2
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         Me.Text = "Account Statement ..."
         tCode = SCode.Text : tName = SName.Text
@@ -1157,7 +1158,7 @@ Public Class FrmAAE2
         SolM.Text = LSolM.Text : RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 

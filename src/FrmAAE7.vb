@@ -931,6 +931,7 @@ Public Class FrmAAE7
         Dim FrmASE8 As New FrmANE7
         '-----------------------------------------------
         InMoveAC = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         InMoveAC = False
         Me.Text = "Customer Statement ..."
@@ -1020,8 +1021,9 @@ Public Class FrmAAE7
         SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Val of empty or non-numeric text is 0. Forcing 1 keeps SolM usable as the divisor in R1.
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Val of empty or non-numeric text is 0. Forcing 1 when the box is left, and again in
+        ' CmdOk_Click (Enter runs it from the box), keeps SolM usable as the divisor in R1.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     Private Sub Check02_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check02.CheckedChanged
