@@ -17,10 +17,10 @@ Partial Public Class FrmBNE1
                 ' Val gives 0 for empty or non-numeric text, so anything but type 1 gets eight
                 ' 80-pixel columns.
                 If Val(NumType.Text) <> 1 Then
-                    .Columns(1).Width = 80 : .Columns(2).Width = 80
-                    .Columns(3).Width = 80 : .Columns(4).Width = 80
-                    .Columns(5).Width = 80 : .Columns(6).Width = 80
-                    .Columns(7).Width = 80 : .Columns(8).Width = 80
+                    .Columns(1).Width = 80 : .Columns(2).Width = 80 : .Columns(2).Visible = True
+                    .Columns(3).Width = 80 : .Columns(4).Width = 80 : .Columns(4).Visible = True
+                    .Columns(5).Width = 80 : .Columns(6).Width = 80 : .Columns(6).Visible = True
+                    .Columns(7).Width = 80 : .Columns(8).Width = 80 : .Columns(8).Visible = True
                 Else
                     ' Type 1 hides the even columns and doubles the odd ones, so four 160-pixel
                     ' columns span the same 640 pixels as eight at 80.
