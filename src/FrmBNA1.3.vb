@@ -5,6 +5,7 @@ Partial Public Class FrmBNA1
     Private Sub Activation_FrmBL1(ByVal ttCode As String, ByVal ttName As String, ByVal Row As Integer)
         On Error Resume Next
         Dim n As Integer
+        Dim Filled As Boolean
 
         If Users_CheckL(11) = False Then
             Exit Sub
@@ -30,6 +31,15 @@ Partial Public Class FrmBNA1
 
                 ' Items with Gather set are skipped and take no grid row.
                 If DS.Tables("Stock_A").Rows(n - 1).Item("Gather").ToString = False Then
+                    ' A new row is inserted below only before a later item is filled, so the last
+                    ' item fills the current row and no blank row is left.
+                    If Filled Then
+                        Row = Row + 1
+                        DG2.Rows.Insert(Row)
+
+                        DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                    End If
+                    Filled = True
                     DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("Code").ToString
                     DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("NameA").ToString
                     DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("Mensure").ToString
@@ -50,15 +60,6 @@ Partial Public Class FrmBNA1
                     ' Users_Digits places; e.g. 3 × 2.125 at 2 digits gives 6.38. An empty
                     ' quantity reads as 0, so the total is 0.
                     DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-
-                    ' A new row is inserted below only while more items follow, so the last item
-                    ' fills the current row and no blank row is left.
-                    If n < DS.Tables("Stock_A").Rows.Count Then
-                        Row = Row + 1
-                        DG2.Rows.Insert(Row)
-
-                        DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                    End If
                 End If
 
                 ' Keeps the form responsive while many rows are added.
