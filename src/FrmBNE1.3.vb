@@ -94,6 +94,7 @@ Partial Public Class FrmBNE1
             Next
             SumNumbers()
         End If
+        FrmBL1.Dispose()
     End Sub
 
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
