@@ -121,14 +121,16 @@ Partial Public Class FrmBNA1
         End If
         Frm.Dispose()
     End Sub
+    ' True only while DG2_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
 
-        ' Enter (13) and Escape (27) never open an editor. Character code 113 opens the editor
-        ' with the cell's current value; any other character opens it empty and types that
-        ' character in.
+        ' Enter (13) and Escape (27) never open an editor. F2 (code 113 with bF2Edit set) opens
+        ' the editor with the cell's current value; any other character, a typed q too, opens it
+        ' empty and types that character in.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
 
                 ' Column 4 edits from the sale-type list, column 6 from the units of the item
                 ' whose code is in column 0, other columns from a plain text box.

@@ -340,7 +340,9 @@ Partial Public Class FrmBNA1
         If DG2.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
                 ' F2 opens the cell editor just as typing a key does.
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
                 DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 0 Then

@@ -97,14 +97,17 @@ Partial Public Class FrmBNE1
         FrmBL1.Dispose()
     End Sub
 
+    ' True only while DG2_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
 
         ' Enter (13) and Escape (27) never open an editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' Code 113 opens the editor with the cell's current value and puts the caret at the
-            ' end. Any other key opens it empty and replays that key into it.
-            If Asc(KeyCode) = 113 Then
+            ' F2 (code 113 with bF2Edit set) opens the editor with the cell's current value and
+            ' puts the caret at the end. Any other key, a typed q too, opens it empty and replays
+            ' that key into it.
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 ' Column 4 uses the combo filled by Read_TSale. Column 6 uses the combo filled by
                 ' Read_Type for the row's item code in column 0. Every other column uses Text2.
                 If Col = 4 Then
