@@ -8,8 +8,7 @@ Partial Public Class FrmBNA1
 
     ''' <summary>
     ''' Only the file name is kept, and the picture is always loaded from the Users_Text04 folder. A
-    ''' file picked from another folder therefore shows only if a file with the same name exists
-    ''' there.
+    ''' file picked from another folder is therefore copied there under the same name.
     ''' </summary>
     Private Sub Cmd_Photo_Click(sender As System.Object, e As System.EventArgs) Handles Cmd_Photo.Click
         On Error Resume Next
@@ -23,6 +22,9 @@ Partial Public Class FrmBNA1
         ' A cancelled dialog leaves FileName empty, so nothing changes. Errors from a bad image
         ' are skipped by On Error Resume Next.
         If FrmMain.OpenFileDialog1.FileName <> "" Then
+            Err.Clear()
+            If Not String.Equals(System.IO.Path.GetFullPath(FrmMain.OpenFileDialog1.FileName), System.IO.Path.GetFullPath(Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName), StringComparison.OrdinalIgnoreCase) Then System.IO.File.Copy(FrmMain.OpenFileDialog1.FileName, Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName, True)
+            If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Sub
             FileName = FrmMain.OpenFileDialog1.SafeFileName
             Cmd_Del.Enabled = True
             Picx1.Load(Users_Text04 & FileName)
@@ -171,7 +173,7 @@ Partial Public Class FrmBNA1
         End If
     End Sub
 
-    Private Sub Pur06_TextChanged(sender As Object, e As System.EventArgs) Handles PurF11.TextChanged, NumType.TextChanged, PurF12.TextChanged, Sale06.TextChanged, Sale05.TextChanged, Sale04.TextChanged, Sale03.TextChanged, Sale01.TextChanged, Sale02.TextChanged, Pur06.TextChanged
+    Private Sub Pur06_TextChanged(sender As Object, e As System.EventArgs) Handles PurF11.TextChanged, NumType.TextChanged, PurF12.TextChanged, Sale06.TextChanged, Sale05.TextChanged, Sale04.TextChanged, Sale03.TextChanged, Sale01.TextChanged, Sale02.TextChanged, Pur06.TextChanged, Pur01.TextChanged
         On Error Resume Next
         ' A zero or blank unit count is forced to 1 so the divisions below never divide by zero.
         ' Setting NumType raises this handler again, which then finds 1 and continues.
@@ -239,6 +241,7 @@ Partial Public Class FrmBNA1
                 ' lookup.
                 CodeG.Text = FrmBL1.DG.Item(1, FrmBL1.DG.CurrentRow.Index).Value
             End If
+            FrmBL1.Dispose()
         End If
     End Sub
 
@@ -459,7 +462,7 @@ Partial Public Class FrmBNA1
 
     Private Sub DG2_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles DG2.KeyPress
         ' Any typed character opens the matching editor for the current cell.
-        Call pEditGrid(e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+        If DG2.CurrentCell IsNot Nothing Then Call pEditGrid(e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
     End Sub
 
     Private Sub DG2_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG2.CellFormatting
