@@ -158,7 +158,8 @@ Partial Public Class FrmBNE1
     ''' </summary>
     Private Sub Is_Older()
 
-        On Error Resume Next
+        ' A failing query or read jumps to Failed, which sets every flag to False.
+        On Error GoTo Failed
 
         ' Start every flag as passed, so a check that is skipped still counts as passed.
         Ok = True
@@ -341,6 +342,15 @@ Partial Public Class FrmBNE1
                 MySQLCmd.Parameters.Clear()
             End If
         End If
+
+        Exit Sub
+Failed:
+        Ok = False
+        Oky1 = False
+        Oky2 = False
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
 
     End Sub
 
