@@ -5,6 +5,7 @@ Partial Public Class FrmBNA1
     Private Sub MoveFirst_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles MoveFirst.Click
         ' Position on first item.
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = 0
         ShowPosition()
         ' Text follows the selection, so read it only after the index changes; CInt throws unless
@@ -39,6 +40,7 @@ Partial Public Class FrmBNA1
     Private Sub MoveLast_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles MoveLast.Click
         ' Position on last item.
+        If Id_Number.Items.Count = 0 Then Exit Sub
         Id_Number.SelectedIndex = Id_Number.Items.Count - 1
         ShowPosition()
         NumRec = CInt(Id_Number.Text)
