@@ -71,6 +71,7 @@ Public Class StockTests
                             End Sub)
         Ui.When(Of FrmBNE1)(Sub(F)
                                 F.Sale01.Text = "6"
+                                F.Pur01.Text = "20"
                                 F.CmdSave.PerformClick()
                                 F.Close()
                             End Sub)
@@ -79,6 +80,8 @@ Public Class StockTests
         Assert.Equal(2 + CInt(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_A WHERE Code NOT IN ('101', '102')")), Rows)
         Assert.Equal("Tea", Product("101", "NameA"))
         Assert.Equal(6.0, CDbl(Product("101", "Sale01")))
+        ' The first purchase price of a box of 10 gives the price of one piece.
+        Assert.Equal(2.0, CDbl(Product("101", "Pur11")))
         Assert.Equal("-", Product("102", "NameA"))
         Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT CAST(Net AS SIGNED) FROM Users WHERE UserName = 'admin'")))
     End Sub
