@@ -233,7 +233,7 @@ Public Class FrmCAA3
                 If Err.Number <> 0 Then PassGo = False
                 If PassGo = True Then
                     Data_Delete("Stock_W", " Where [Number] = " & DG.Item(0, ROW.Index).Value)
-                    DG.Rows.RemoveAt(ROW.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(ROW.Index)
                 Else
                     MsgBox("لا تستطيع حذف المجموعة لوجود مواد مرتبطة بها", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, STitle)
                 End If

@@ -151,6 +151,7 @@ Public Class FrmCAA6
             Call Open_Net()
 
             For Each ClSel In DG.SelectedRows
+                Err.Clear()
                 PassGo = True
 
                 'Check Stock in Bills
@@ -247,9 +248,10 @@ Public Class FrmCAA6
                     End If
                 End If
 
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo = True Then
                     Data_Delete("Stock_V", " Where [Number] = " & DG.Item(0, ClSel.Index).Value)
-                    DG.Rows.RemoveAt(ClSel.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(ClSel.Index)
                 Else
                     ' The message is shown once for each blocked row. The other selected rows are
                     ' still processed.

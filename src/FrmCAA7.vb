@@ -157,7 +157,7 @@ Public Class FrmCAA7
                 If Err.Number <> 0 Then PassGo = False
                 If PassGo Then
                     Call Data_Delete("ACC_Z", " Where [Number] = " & DG(0, DGR.Index).Value & "")
-                    DG.Rows.RemoveAt(DGR.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(DGR.Index)
                 Else
                     MsgBox("لا تستطيع حذف القسم لوجود مواد مرتبطة به", MsgBoxStyle.Exclamation, STitle)
                 End If

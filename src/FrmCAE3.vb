@@ -136,6 +136,7 @@ Public Class FrmCAE3
             ' Each selected row is checked on its own. Refused rows stay in the grid, and a
             ' message is shown for each one.
             For Each TargetRow In DG.SelectedRows
+                Err.Clear()
                 PassGo = True
                 '==================================================================================
                 If PassGo = True Then
@@ -189,11 +190,12 @@ Public Class FrmCAE3
                     End If
                 End If
                 '==================================================================================
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo = True Then
                     ' Deletes by the hidden Number, then drops the grid row instead of reloading
                     ' the list.
                     Call Data_Delete("Stock_W", " Where [Number] = " & DG.Item(0, TargetRow.Index).Value)
-                    DG.Rows.RemoveAt(TargetRow.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(TargetRow.Index)
                 Else
                     MsgBox("You can't delete category of related substances", MsgBoxStyle.Exclamation, STitle)
                 End If

@@ -122,6 +122,7 @@ Public Class FrmCAE6
             For Each DgvRow As DataGridViewRow In DG.SelectedRows
                 ' PassGo is reset for each selected row, so one blocked warehouse does not stop
                 ' the others from being deleted.
+                Err.Clear()
                 PassGo = True
                 If PassGo = True Then
                     If DatabaseType = 0 Then
@@ -202,9 +203,10 @@ Public Class FrmCAE6
                         MySQLCmd.Parameters.Clear()
                     End If
                 End If
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo = True Then
                     Data_Delete("Stock_V", " Where [Number] = " & DG(0, DgvRow.Index).Value)
-                    DG.Rows.RemoveAt(DgvRow.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(DgvRow.Index)
                 Else
                     MsgBox("You can't delete warehouse of related substances", MsgBoxStyle.Exclamation, STitle)
                 End If
