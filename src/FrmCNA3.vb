@@ -150,6 +150,8 @@ Public Class FrmCNA3
                 End While
             End If : MyDR.Close()
         End If
+        ' A failed lookup can still pass through the If above under Resume Next, so it blocks here.
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -169,10 +171,17 @@ Public Class FrmCNA3
             If Ok Then
                 ' NumRec 0 marks a new group. A blank row is created first, and the update below
                 ' fills it by number.
+                Err.Clear()
                 If NumRec = 0 Then NumRec = Add_Rec_Empty(17, "Stock_W")
 
                 Data_UpDate("Stock_W", "[Code] = '" & Replace(SCode.Text, "'", "''") & "', [Name] = '" & Replace(SName.Text, "'", "''") & "', [Note] = '" & Replace(FileName, "'", "''") _
                     & "', [UserName] = '" & Replace(UserName.Text, "'", "''") & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                    Ok = False
+                    Close_Net()
+                    Exit Sub
+                End If
 
                 ' LCode is non-empty only for a loaded or already saved group. Dependent rows are
                 ' matched on the old name, so this must run before LName is overwritten below.
