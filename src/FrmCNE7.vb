@@ -60,8 +60,10 @@ Public Class FrmCNE7
         Else
             ' NumRec 0 means a new card. Add_Rec_Empty creates the row and returns its number, so
             ' the update below targets it.
+            Err.Clear()
             If NumRec = 0 Then NumRec = Add_Rec_Empty(9, "ACC_Z")
             Data_UpDate("ACC_Z", "[Ras] = '" & Replace(Ras.Text, "'", "''") & "', [UserName] = '" & Replace(UserName.Text, "'", "''") & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then GoTo SaveFailed
             ' LRas is the name as last loaded or saved. Stock rows whose Mensure matches it are
             ' renamed along with the section. An empty LRas means a new section, so nothing is
             ' renamed.
@@ -69,12 +71,15 @@ Public Class FrmCNE7
                 Data_UpDate("Stock_A", "[Mensure] = '" & Replace(Ras.Text, "'", "''") & "'", " Where [Mensure] = '" & Replace(LRas, "'", "''") & "'")
                 Data_UpDate("Stock_G", "[Mensure] = '" & Replace(Ras.Text, "'", "''") & "'", " Where [Mensure] = '" & Replace(LRas, "'", "''") & "'")
             End If
+            If Err.Number <> 0 Then GoTo SaveFailed
             Is_Save(4) = True
             Ras.Focus()
             ' This must follow the stock updates. A later rename in this session then matches the
             ' name just written.
             LRas = Ras.Text
         End If
+SaveFailed:
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False
         Call Close_Net()
     End Sub
     '------------------------------------------------------------------------------------------------------------------
