@@ -80,55 +80,40 @@ Public Class FrmCNA6
     End Function
     '=========================================================================================[ Is_Older    ]=====================================================================================
     Private Sub Is_Older()
-        On Error Resume Next
+        On Error GoTo Failed
 
         ' Sets Ok to True when no other location already uses this code or name. S_Save and the
         ' New and Exit handlers all read the same Ok flag.
         If DatabaseType = 0 Then                                'Sql
             GSQLCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & SqlText(SCode.Text) & "' Or [Name] = '" & SqlText(SName.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
-            GDR.Read()
-            If Not GDR.HasRows Then
-                Ok = True
-            Else
-                ' Only the first matching row is read. A match on this record's own Number passes,
-                ' so saving an unchanged code or name on an edit is allowed.
-                If GDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf GDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            ' Every matching row is read. A match on this record's own Number passes, so saving
+            ' an unchanged code or name on an edit is allowed.
+            Ok = True
+            Do While GDR.Read()
+                If GDR("Number") <> NumRec Then Ok = False
+            Loop
             GDR.Close()
         ElseIf DatabaseType = 1 Then                            'Access
             AccessCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & SqlText(SCode.Text) & "' Or [Name] = '" & SqlText(SName.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
-            AccessDR.Read()
-            If Not AccessDR.HasRows Then
-                Ok = True
-            Else
-                If AccessDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf AccessDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = True
+            Do While AccessDR.Read()
+                If AccessDR("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
         ElseIf DatabaseType = 2 Then                            'MySql
             MySQLCmd.CommandText = "Select Number From Stock_V Where Code = '" & SqlText(SCode.Text) & "' Or Name = '" & SqlText(SName.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
-            MyDR.Read()
-            If Not MyDR.HasRows Then
-                Ok = True
-            Else
-                If MyDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf MyDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = True
+            Do While MyDR.Read()
+                If MyDR("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
         End If
+        Exit Sub
+Failed:
+        Ok = False
     End Sub
     '=========================================================================================[ Save Sub    ]=====================================================================================
     Private Sub S_Save()
@@ -148,9 +133,16 @@ Public Class FrmCNA6
             If Ok = True Then
                 ' A new card has NumRec 0. An empty row is added first, and its Number is kept so
                 ' the update below and later saves use that row.
+                Err.Clear()
                 If NumRec = 0 Then NumRec = Add_Rec_Empty(17, "Stock_V")
 
                 Call Data_UpDate("Stock_V", "[Code] = '" & SqlText(SCode.Text) & "', [Name] = '" & SqlText(SName.Text) & "', [Note] = '" & SqlText(Note.Text) & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                    Ok = False
+                    Close_Net()
+                    Exit Sub
+                End If
                 ' Other tables refer to a location by its name, so their rows are renamed from the
                 ' loaded name to the new one. A blank LCode means the card was never saved or
                 ' loaded, so a new card skips this step.
