@@ -6,6 +6,17 @@ Partial Public Class FrmCNE2
     Private Sub Read_Card(ByVal Change As Boolean)
         On Error Resume Next
         Dim X As Integer
+        If Change = True Then
+            PassW = ""
+            UserName.Clear()
+            Check0.Checked = False
+            For X = 1 To 169
+                CheckList(X) = False
+            Next
+            For X = 1 To 100
+                ChkEmpList(X) = False
+            Next
+        End If
         If DatabaseType = 0 Then
 
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
