@@ -64,19 +64,20 @@ Partial Public Class FrmCNA1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim FrmV As New FrmUserA
+        Using FrmV As New FrmUserA
 
-        If FrmV.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' NumRec is saved and restored around Read_Card, so the form shows the other user's
-            ' values but still points at the user selected in Users_List.
-            T_NumRec = NumRec
-            ' FrmUserA keeps the same pairing. List1 shows the rows and List_Id holds their record
-            ' numbers at the same index.
-            FrmV.List_Id.SelectedIndex = FrmV.List1.SelectedIndex
-            NumRec = FrmV.List_Id.Items(FrmV.List_Id.SelectedIndex)
-            Call Read_Card()
-            NumRec = T_NumRec
-        End If
+            If FrmV.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                ' NumRec is saved and restored around Read_Card, so the form shows the other
+                ' user's values but still points at the user selected in Users_List.
+                T_NumRec = NumRec
+                ' FrmUserA keeps the same pairing. List1 shows the rows and List_Id holds their
+                ' record numbers at the same index.
+                FrmV.List_Id.SelectedIndex = FrmV.List1.SelectedIndex
+                NumRec = FrmV.List_Id.Items(FrmV.List_Id.SelectedIndex)
+                Call Read_Card()
+                NumRec = T_NumRec
+            End If
+        End Using
 
     End Sub
 

@@ -157,14 +157,15 @@ Partial Public Class FrmCNA2
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim FrmFind As New FrmUserA
-        If FrmFind.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            T_NumRec = NumRec
-            FrmFind.List_Id.SelectedIndex = FrmFind.List1.SelectedIndex
-            NumRec = FrmFind.List_Id.Items(FrmFind.List_Id.SelectedIndex)
-            Call Read_Card(False)
-            NumRec = T_NumRec
-        End If
+        Using FrmFind As New FrmUserA
+            If FrmFind.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                T_NumRec = NumRec
+                FrmFind.List_Id.SelectedIndex = FrmFind.List1.SelectedIndex
+                NumRec = FrmFind.List_Id.Items(FrmFind.List_Id.SelectedIndex)
+                Call Read_Card(False)
+                NumRec = T_NumRec
+            End If
+        End Using
     End Sub
 
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click

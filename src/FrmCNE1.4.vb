@@ -44,7 +44,7 @@ Partial Public Class FrmCNE1
     Private Sub CmdEdit1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdEdit1.Click
         On Error Resume Next
 
-        FrmMain.FolderBrowserDialog1.ShowDialog()
+        If FrmMain.FolderBrowserDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         ' An empty SelectedPath leaves Text04 unchanged.
         If FrmMain.FolderBrowserDialog1.SelectedPath <> "" Then
 

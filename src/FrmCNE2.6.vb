@@ -172,14 +172,15 @@ Partial Public Class FrmCNE2
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim FrmUsrE = New FrmUserE
-        If FrmUsrE.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            T_NumRec = NumRec
-            FrmUsrE.List_Id.SelectedIndex = FrmUsrE.List1.SelectedIndex
-            NumRec = FrmUsrE.List_Id.Items(FrmUsrE.List_Id.SelectedIndex)
-            Read_Card(False)
-            NumRec = T_NumRec
-        End If
+        Using FrmUsrE As New FrmUserE
+            If FrmUsrE.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                T_NumRec = NumRec
+                FrmUsrE.List_Id.SelectedIndex = FrmUsrE.List1.SelectedIndex
+                NumRec = FrmUsrE.List_Id.Items(FrmUsrE.List_Id.SelectedIndex)
+                Read_Card(False)
+                NumRec = T_NumRec
+            End If
+        End Using
     End Sub
 
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click
