@@ -261,6 +261,35 @@ Public Class ConstantsTests
         Assert.Equal(0L, Count("SELECT COUNT(*) FROM ACC_Z WHERE Ras IN ('Bar" & Lang & "', 'Hall" & Lang & "', '')"))
     End Sub
 
+    ''' <summary>New on an opened section's card, then a new name saved: the opened section's items keep it.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C7_New_Section_After_An_Opened_One_Leaves_Its_Items(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Old = "Grill" & Lang
+        FilesTests.Scalar("INSERT INTO ACC_Z (Ras, UserName, LastDate) VALUES ('" & Old & "', 'admin', CURDATE())")
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, Mensure) VALUES ('G7" & Lang & "', 'Steak', 'Steak', '" & Old & "')")
+        Dim Edit As Action(Of Form) = Sub(L)
+                                          Pick(M(L, "DG"), 1, Old)
+                                          M(L, "P03").PerformClick()
+                                          L.Close()
+                                      End Sub
+        Dim Card As Action(Of Form) = Sub(C)
+                                          M(C, "CmdNew").PerformClick()
+                                          M(C, "Ras").Text = "Patio" & Lang
+                                          M(C, "CmdSave").PerformClick()
+                                          M(C, "CmdExit").PerformClick()
+                                      End Sub
+        If Lang = 0 Then Ui.When(Of FrmCAA7)(Edit) : Ui.When(Of FrmCNA7)(Card) Else Ui.When(Of FrmCAE7)(Edit) : Ui.When(Of FrmCNE7)(Card)
+        xLang = Lang
+        Try
+            Ui.Click(Ui.Start().MenuC7)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM ACC_Z WHERE Ras = 'Patio" & Lang & "'"))
+        Assert.Equal(Old, CStr(FilesTests.Scalar("SELECT Mensure FROM Stock_A WHERE Code = 'G7" & Lang & "'")))
+    End Sub
+
     ''' <summary>The accounts table (MenuA1), a list screen, in language Lang: Act runs on it, which then closes.</summary>
     Private Shared Sub Accounts(ByVal Lang As Byte, ByVal Act As Action(Of Object))
         If Lang = 0 Then Users(Of FrmAAA1)(Lang, Act, Ui.Start().MenuA1) Else Users(Of FrmAAE1)(Lang, Act, Ui.Start().MenuA1)
