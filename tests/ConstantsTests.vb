@@ -215,6 +215,32 @@ Public Class ConstantsTests
         Assert.Equal(1, Previews)
     End Sub
 
+    ''' <summary>An opened category given the name of a later one is refused: the name stays once.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub C3_Category_Renamed_To_Anothers_Name_Is_Refused(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, UserName, LastDate) VALUES ('K1" & Lang & "', 'Soups" & Lang & "', 'admin', CURDATE())")
+        FilesTests.Scalar("INSERT INTO Stock_W (Code, Name, UserName, LastDate) VALUES ('K2" & Lang & "', 'Salads" & Lang & "', 'admin', CURDATE())")
+        Dim Edit As Action(Of Form) = Sub(L)
+                                          Pick(M(L, "DG"), 2, "Soups" & Lang)
+                                          M(L, "P04").PerformClick()
+                                          L.Close()
+                                      End Sub
+        Dim Card As Action(Of Form) = Sub(C)
+                                          M(C, "SName").Text = "Salads" & Lang
+                                          M(C, "CmdSave").PerformClick()
+                                          C.Close()
+                                      End Sub
+        If Lang = 0 Then Ui.When(Of FrmCAA3)(Edit) : Ui.When(Of FrmCNA3)(Card) Else Ui.When(Of FrmCAE3)(Edit) : Ui.When(Of FrmCNE3)(Card)
+        xLang = Lang
+        Try
+            Ui.Click(Ui.Start().MenuC3)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM Stock_W WHERE Name = 'Salads" & Lang & "'"))
+    End Sub
+
     <Theory, InlineData(1), InlineData(0)>
     Public Sub C4_Currencies(ByVal Lang As Byte)
         FilesTests.Open_Company("admin", "secret")
