@@ -234,6 +234,7 @@ Public Class FrmBAA53
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NCustomer], " & STable & _
@@ -245,6 +246,7 @@ Public Class FrmBAA53
             DG.DataSource = DT
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -258,6 +260,7 @@ Public Class FrmBAA53
             DG.DataSource = DT
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -271,6 +274,7 @@ Public Class FrmBAA53
             DG.DataSource = DT
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         End If

@@ -193,6 +193,7 @@ Public Class FrmBAE49
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             ' TSFilter is a HAVING clause, so it must come after Group By and before Order By.
             ' STable is the select list for both this query and the totals.
@@ -203,6 +204,7 @@ Public Class FrmBAE49
             DG.DataSource = DT
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", AccessConnection)
@@ -212,6 +214,7 @@ Public Class FrmBAE49
             DG.DataSource = DT
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & " Order By Stock", MySQLConnection)
@@ -221,6 +224,7 @@ Public Class FrmBAE49
             DG.DataSource = DT
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)

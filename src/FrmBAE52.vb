@@ -151,12 +151,14 @@ Public Class FrmBAE52
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NumCode], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & " Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [NumCode], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & " Order By [Code]", AccessConnection)
@@ -164,6 +166,7 @@ Public Class FrmBAE52
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NumCode, " & STable & " FROM Stock_F_G" & SWhere & " Group By NumCode, Code, Name" & TSFilter & " Order By Code", MySQLConnection)
@@ -171,6 +174,7 @@ Public Class FrmBAE52
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 

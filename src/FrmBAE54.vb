@@ -172,6 +172,7 @@ Public Class FrmBAE54
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -179,6 +180,7 @@ Public Class FrmBAE54
             DG.DataSource = DT
 
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
@@ -187,6 +189,7 @@ Public Class FrmBAE54
             DG.DataSource = DT
 
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
@@ -196,6 +199,7 @@ Public Class FrmBAE54
 
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
 
