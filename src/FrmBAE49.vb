@@ -479,9 +479,9 @@ Public Class FrmBAE49
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
         If Is_SP = False Then Exit Sub
-        Flex_Ref()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Flex_Ref))
     End Sub
 
     Private Sub SMoney_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SGroup.SelectedIndexChanged, Mensure.SelectedIndexChanged, SMoney.SelectedIndexChanged, SStock.SelectedIndexChanged
@@ -506,6 +506,7 @@ Public Class FrmBAE49
             If Iv = 1 Or Iv = 6 Then
                 SCode.Text = Ffrm.DG.Item(2, Ffrm.DG.CurrentRow.Index).Value
             End If
+            Ffrm.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Flex_Ref()
         End If

@@ -438,6 +438,7 @@ Public Class FrmBAE61
             tName = SCode.Text : tCode = ""
             Dim StrS As Integer = Frm.ShowDialog(Me)
             If StrS = 1 Or StrS = 6 Then SCode.Text = Frm.DG(2, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If
