@@ -382,25 +382,31 @@ Flex_Ref_Err:
             New_Edit.Item(18) = Users_CheckL.Item(102) : Is_Save.Item(18) = False
             GSearch.Item(5) = ""
             If Users_Check.Item(10) Then
+                AddHandler FrmPOS1.FormClosed, AddressOf Edit_Closed
                 FrmPOS1.Show(Me)
             Else
                 FrmPOS1.ShowDialog(Me)
+                If Is_Save.Item(18) Then Flex_Ref()
             End If
-            If Is_Save.Item(18) Then Flex_Ref()
         Else
             Dim FrmPOS1 As New FrmQUABELIX1
             Is_Save.Item(9) = False : GSearch.Item(3) = "" : New_Edit.Item(9) = P04.Enabled
             If Users_Check.Item(10) Then
+                AddHandler FrmPOS1.FormClosed, AddressOf Edit_Closed
                 FrmPOS1.Show(Me)
             Else
                 FrmPOS1.ShowDialog(Me)
+                If Is_Save.Item(9) Then Flex_Ref()
             End If
-            If Is_Save.Item(9) Then Flex_Ref()
         End If
         Exit Sub
 
 P04_Err:
         MsgBox(Err.Description)
+    End Sub
+
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save.Item(If(TypeOf sender Is FrmQUABELIX2, 18, 9)) Then Flex_Ref()
     End Sub
 
     Private Sub P06_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P06.Click

@@ -347,12 +347,12 @@ Public Class FrmBAE54
             Is_Save(18) = False
             GSearch(5) = ""
             If Users_Check(10) Then
+                AddHandler FormC.FormClosed, AddressOf Edit_Closed
                 FormC.Show(Me)
             Else
                 FormC.ShowDialog(Me)
+                If Is_Save(18) = True Then Flex_Ref()
             End If
-
-            If Is_Save(18) = True Then Flex_Ref()
         Else
             Dim FormC As New FrmSNE1
 
@@ -361,14 +361,18 @@ Public Class FrmBAE54
 
             New_Edit(9) = P04.Enabled
             If Users_Check(10) Then
+                AddHandler FormC.FormClosed, AddressOf Edit_Closed
                 FormC.Show(Me)
             Else
                 FormC.ShowDialog(Me)
+                If Is_Save(9) = True Then Flex_Ref()
             End If
-
-            If Is_Save(9) = True Then Flex_Ref()
         End If
 
+    End Sub
+
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(If(TypeOf sender Is FrmSNE2, 18, 9)) = True Then Flex_Ref()
     End Sub
 
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click

@@ -299,23 +299,29 @@ Public Class FrmBAE55
             Is_Save(18) = False
             GSearch(5) = ""
             If Users_Check(10) = True Then
+                AddHandler FrmSNE2.FormClosed, AddressOf Edit_Closed
                 FrmSNE2.Show(Me)
             Else
                 FrmSNE2.ShowDialog(Me)
+                If Is_Save(18) Then Call Flex_Ref()
             End If
-            If Is_Save(18) Then Call Flex_Ref()
         Else
             Dim FrmSNE1 As New FrmSNE1
             Is_Save(9) = False
             GSearch(3) = ""
             New_Edit(9) = P04.Enabled
             If Users_Check(10) = True Then
+                AddHandler FrmSNE1.FormClosed, AddressOf Edit_Closed
                 FrmSNE1.Show(Me)
             Else
                 FrmSNE1.ShowDialog(Me)
+                If Is_Save(9) Then Call Flex_Ref()
             End If
-            If Is_Save(9) Then Call Flex_Ref()
         End If
+    End Sub
+
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(If(TypeOf sender Is FrmSNE2, 18, 9)) Then Call Flex_Ref()
     End Sub
 
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
