@@ -350,6 +350,7 @@ Public Class FrmBAE52
         If DG.RowCount > 0 Then
             Dim FO As New FrmAAE2
             DG.Focus()
+            MdlConnection.tCode = ""
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
