@@ -313,7 +313,7 @@ Public Class FrmBAE54
     End Sub
 
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
-        On Error Resume Next
+        On Error GoTo P04_Err
         If DG.RowCount = 0 Then Exit Sub
         tNoInv = NoInv.Text
         DG.Focus()
@@ -368,7 +368,10 @@ Public Class FrmBAE54
                 If Is_Save(9) = True Then Flex_Ref()
             End If
         End If
+        Exit Sub
 
+P04_Err:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
