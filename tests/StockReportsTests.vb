@@ -106,6 +106,27 @@ Public Class StockReportsTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub B49_Unticking_A_Document_Type_Refreshes_The_Totals()
+        Opening_Stock()
+        Dim T(1) As String
+        Ui.When(Of FrmBAE49)(Sub(F)
+                                 Try
+                                     F.BName.Text = "Cola"
+                                     F.P07.PerformClick()
+                                     T(0) = Texts(F.SubTotal)
+                                     F.List1.SetItemChecked(F.List1.Items.IndexOf("Opening Inventory"), False)
+                                     Application.DoEvents()
+                                     T(1) = Texts(F.SubTotal)
+                                 Finally
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB49)
+        Assert.StartsWith("Opening Cost : 80 ;", T(0))
+        Assert.StartsWith("Opening Cost : 0 ;", T(1))
+    End Sub
+
     ''' <summary>The statement grid's visible headers, its rows and its status line.</summary>
     Private Shared Function Statement(ByVal DG As DataGridView, ByVal Totals As StatusStrip) As String
         Dim Heads = DG.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).Select(Function(C) C.HeaderText)
