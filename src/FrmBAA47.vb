@@ -6,6 +6,7 @@ Public Class FrmBAA47
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
 
     ''' <summary>
     ''' These lists are never shown; they serve as parallel string arrays, where index i in each
@@ -445,8 +446,7 @@ Public Class FrmBAA47
             List2.Items.Add("مناقلة", False)
         End If
         ' If the user has no rights, List1 is empty and this line raises an error, which On Error
-        ' Resume Next skips. Setting the index also raises SelectedValueChanged, which does
-        ' nothing while Is_SP is False.
+        ' Resume Next skips.
         List1.SelectedIndex = 0
         List2.SelectedIndex = 0
     End Sub
@@ -589,8 +589,15 @@ Public Class FrmBAA47
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
     ''' <summary>

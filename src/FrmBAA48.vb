@@ -9,6 +9,7 @@ Public Class FrmBAA48
     Dim Ok As Boolean = False
 
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -558,10 +559,17 @@ Flex_Ref_Err:
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(sender As Object, e As System.EventArgs) Handles List1.SelectedValueChanged
-        ' During Load, Add_List1 sets SelectedIndex, and this guard keeps that change from
+    Private Sub List1_SelectedValueChanged(sender As Object, e As System.EventArgs) Handles List1.ItemCheck
+        ' During Load, Add_List1 checks the items, and this guard keeps those changes from
         ' starting a refresh.
-        If Is_SP = False Then Exit Sub
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
     

@@ -3,6 +3,7 @@ Public Class FrmBAA53
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -544,9 +545,16 @@ Public Class FrmBAA53
         End If
 
     End Sub
-    Private Sub List1_SelectedValueChanged(sender As Object, e As EventArgs) Handles List1.SelectedValueChanged
+    Private Sub List1_SelectedValueChanged(sender As Object, e As EventArgs) Handles List1.ItemCheck
         ' Skips the refresh while the form is still loading (see Is_SP in Load).
-        If Is_SP = False Then Return
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
     Private Sub SMoney_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SMoney.SelectedIndexChanged, SStock.SelectedIndexChanged, SGroup.SelectedIndexChanged, Mensure.SelectedIndexChanged

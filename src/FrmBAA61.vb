@@ -5,6 +5,7 @@ Public Class FrmBAA61
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     '-------------------------------------------------------------------
     Dim Width_List As New ListBox       ' List For Width Columns
     Dim Field_List As New ListBox       ' List For Fields DB
@@ -322,8 +323,7 @@ Flex_Err:
         Else
             List2.Items.Add("مناقلة", False)
         End If
-        ' This fires List1_SelectedValueChanged, but Is_SP is still False during Load, so no
-        ' refresh runs. If List1 is empty, the error is skipped.
+        ' If List1 is empty, the error is skipped.
         List1.SelectedIndex = 0 : List2.SelectedIndex = 0
     End Sub
     Private Sub FrmBAA61_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
@@ -413,9 +413,17 @@ Flex_Err:
             SAEdit.ShowDialog(Me)
         End If
     End Sub
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
         ' This is guarded by Is_SP, so checking a type during Load does not trigger a query.
-        If Not Is_SP Then Exit Sub Else Call Flex_Ref()
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
+        Call Flex_Ref()
     End Sub
     ''' <summary>
     ''' One handler serves all four combo boxes.

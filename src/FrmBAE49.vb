@@ -384,8 +384,7 @@ Public Class FrmBAE49
             List2.Items.Add("Transfers Of Items", False)
         End If
 
-        ' With List1 empty this line fails and is skipped by On Error Resume Next. Selecting
-        ' raises SelectedValueChanged, which Is_SP keeps from querying during Load.
+        ' With List1 empty this line fails and is skipped by On Error Resume Next.
         List1.SelectedIndex = 0
         List2.SelectedIndex = 0
     End Sub

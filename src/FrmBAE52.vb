@@ -1,5 +1,6 @@
 Public Class FrmBAE52
     Dim Xi As Integer, DT As New DataTable, Ok As Boolean = False, Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox, Field_List As New ListBox, Caption1_List As New ListBox, Caption2_List As New ListBox
     Dim TSFilter As String, SWhere As String, STable As String
 
@@ -384,8 +385,15 @@ Public Class FrmBAE52
             End If
         End If
     End Sub
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
     Private Sub SMoney_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SGroup.SelectedIndexChanged, SMoney.SelectedIndexChanged, Mensure.SelectedIndexChanged, SStock.SelectedIndexChanged

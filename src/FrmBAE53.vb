@@ -6,6 +6,7 @@ Public Class FrmBAE53
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -455,9 +456,15 @@ Err_Flex:
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
-
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
 

@@ -345,6 +345,7 @@ Public Class FrmBAE61
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -417,8 +418,15 @@ Public Class FrmBAE61
         If Users_Check(10) = True Then Frm.Show(Me) Else Frm.ShowDialog(Me)
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
 

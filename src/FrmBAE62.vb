@@ -8,6 +8,7 @@ Public Class FrmBAE62
     Dim DT As New DataTable
     Dim Ok As Boolean
     Dim Is_SP As Boolean
+    Dim List1_Posted As Boolean = False
 
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
@@ -501,8 +502,15 @@ Public Class FrmBAE62
 
 #Region "Sub: KeyPress Text Box"
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
 
