@@ -145,7 +145,8 @@ Partial Public Class FrmANA1
     ''' another account holds it. Only the first matching row is read.
     ''' </summary>
     Private Sub Is_Older()
-        ' On an error, or a DatabaseType other than 0, 1 or 2, Ok keeps its previous value.
+        ' On an error Ok is False. A DatabaseType other than 0, 1 or 2 leaves Ok at its previous
+        ' value.
         On Error Resume Next
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = @Code"
@@ -199,6 +200,7 @@ Partial Public Class FrmANA1
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
