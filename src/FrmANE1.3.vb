@@ -113,9 +113,9 @@ Partial Public Class FrmANE1
                 Majed()
             Else
                 MsgBox("Account code entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
-                ' The replacement code is keyed on tCodeR. The user must save again, and Ok stays
-                ' False so the caller does not go on.
-                SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_A")
+                ' The replacement code is keyed on CodeR, or on tCodeR when no main account is
+                ' entered. The user must save again, and Ok stays False so the caller does not go on.
+                SCode.Text = Read_SCode(If(CodeR.Text = "", tCodeR, CodeR.Text), "", "", "", True, "ACC_A")
                 SCode.Focus()
                 Ok = False
             End If
