@@ -8,6 +8,8 @@ Partial Public Class FrmANA1
 
         Dim RSearch As New DataSet
         Dim SParCode As String
+        Dim Found As Boolean = False
+        Dim Match As Boolean = False
 
         If SCode.Text <> "" And CodeR.Text <> "" Then
             ' Quotes are doubled so the typed code stays inside the SQL string literal.
@@ -16,13 +18,15 @@ Partial Public Class FrmANA1
             ' This is the leading part of SCode, as long as CodeR, used to test the prefix.
             SParCode = Mid(SCode.Text, 1, Len(CodeR.Text))
 
-            If RSearch.Tables("ACC_A").Rows.Count > 0 Then
+            Found = RSearch.Tables("ACC_A").Rows.Count > 0
+            If Found Then
 
                 ' Treat CodeR as the parent only if it exists, is flagged NoName, and SCode is
                 ' longer than it and begins with it. The level is then the parent's Mos plus one,
                 ' e.g. parent "12" at level 2 with code "1205" gives level 3. Otherwise the level
                 ' falls back to 1.
-                If RSearch.Tables("ACC_A").Rows(0)("Code").ToString = CodeR.Text And CBool(RSearch.Tables("ACC_A").Rows(0)("NoName").ToString) = True And Len(SCode.Text) > Len(CodeR.Text) And SParCode = CodeR.Text Then
+                Match = RSearch.Tables("ACC_A").Rows(0)("Code").ToString = CodeR.Text And CBool(RSearch.Tables("ACC_A").Rows(0)("NoName").ToString) = True And Len(SCode.Text) > Len(CodeR.Text) And SParCode = CodeR.Text
+                If Match Then
                     NameR.Text = RSearch.Tables("ACC_A").Rows(0)("Name").ToString
                     Mos = Val(RSearch.Tables("ACC_A").Rows(0)("Mos").ToString) + 1
                     Me.Text = "بطاقة حساب - المستوى " & Mos & " / " & Users_UserName & " - " & Format(Now.Date, R_Date)
