@@ -640,7 +640,7 @@ Public Class FrmANA2
 
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0 : NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) = True And e.RowIndex >= 0 Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) = True And Checks(3) = True And e.RowIndex >= 0 Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value = True Then
                 Dim oneCell As DataGridViewCell = DG.CurrentCell
                 Dim oneCellRect As Rectangle = DG.GetCellDisplayRectangle(oneCell.ColumnIndex, oneCell.RowIndex, True)
@@ -654,7 +654,7 @@ Public Class FrmANA2
     End Sub
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1 : NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) = True And e.RowIndex >= 0 Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) = True And Checks(3) = True And e.RowIndex >= 0 Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value = True Then
                 Dim oneCell As DataGridViewCell = OldDG.CurrentCell
                 Dim oneCellRect As Rectangle = OldDG.GetCellDisplayRectangle(oneCell.ColumnIndex, oneCell.RowIndex, True)
