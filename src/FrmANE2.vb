@@ -462,6 +462,7 @@ Public Class FrmANE2
 
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         NewDG.Visible = False
+        If Index = 2 Then Index = 0
         Flex_Ref()
     End Sub
 
@@ -797,7 +798,7 @@ Public Class FrmANE2
         Index = 0
         NewDG.Visible = False
 
-        If e.RowIndex >= 0 And e.ColumnIndex = DG.ColumnCount - 1 And MdlConnection.Checks(3) Then
+        If e.RowIndex >= 0 And e.ColumnIndex = DG.ColumnCount - 1 And MdlConnection.Checks(2) And MdlConnection.Checks(3) Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim cell As DataGridViewCell = DG.CurrentCell
                 Dim r As Rectangle = Me.DG.GetCellDisplayRectangle(cell.ColumnIndex, cell.RowIndex, True)
@@ -823,7 +824,7 @@ Public Class FrmANE2
         Index = 1
         NewDG.Visible = False
 
-        If e.RowIndex >= 0 And e.ColumnIndex = OldDG.ColumnCount - 1 And MdlConnection.Checks(3) Then
+        If e.RowIndex >= 0 And e.ColumnIndex = OldDG.ColumnCount - 1 And MdlConnection.Checks(2) And MdlConnection.Checks(3) Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim cell As DataGridViewCell = OldDG.CurrentCell
                 Dim r As Rectangle = Me.OldDG.GetCellDisplayRectangle(cell.ColumnIndex, cell.RowIndex, True)
