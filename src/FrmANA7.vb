@@ -417,6 +417,7 @@ Public Class FrmANA7
 
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         NewDG.Visible = False
+        If Index = 2 Then Index = 0
         Flex_Ref()
     End Sub
 
@@ -664,7 +665,7 @@ Public Class FrmANA7
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0
         NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) And e.RowIndex >= 0 Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If DG.Item(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim dataCell As DataGridViewCell = DG.CurrentCell
                 Dim cellDisplayRectangle As Rectangle = DG.GetCellDisplayRectangle(dataCell.ColumnIndex, dataCell.RowIndex, True)
@@ -684,7 +685,7 @@ Public Class FrmANA7
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1
         NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) And e.RowIndex >= 0 Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If OldDG.Item(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim dataCell As DataGridViewCell = OldDG.CurrentCell
                 Dim cellDisplayRectangle As Rectangle = OldDG.GetCellDisplayRectangle(dataCell.ColumnIndex, dataCell.RowIndex, True)
