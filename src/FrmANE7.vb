@@ -367,6 +367,7 @@ Public Class FrmANE7
     End Sub
     Private Sub P07_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P07.Click
         NewDG.Visible = False
+        If Index = 2 Then Index = 0
         Flex_Ref()
     End Sub
     Private Sub P08_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P08.Click
@@ -612,7 +613,7 @@ Public Class FrmANE7
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0
         NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If DG(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim ColHeaderBounds As Rectangle = DG.GetCellDisplayRectangle(DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex, True)
                 '/////////////////////////////////
@@ -630,7 +631,7 @@ Public Class FrmANE7
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1
         NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If OldDG(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim ColHeaderBounds As Rectangle = OldDG.GetCellDisplayRectangle(OldDG.CurrentCell.ColumnIndex, OldDG.CurrentCell.RowIndex, True)
                 '/////////////////////////////////
