@@ -188,6 +188,9 @@ Partial Public Class FrmANA4
                         Betwen.Text = "صافي الخسارة : " & _
     Math.Round(Math.Abs(Val(DataSet2.Tables(TableName).Rows(0)("SMaden").ToString) - _
         Val(DataSet2.Tables(TableName).Rows(0)("SDaen").ToString)), Users_Digits)
+                    Else
+
+                        Betwen.Text = "الفرق = " & 0
                     End If
 
                 Case "الميزانية"
