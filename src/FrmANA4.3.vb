@@ -327,6 +327,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_B").Rows.Count
                 End If
 
+                Quote_Text(DataSet.Tables("ACC_B"))
                 For J = 0 To DataSet.Tables("ACC_B").Rows.Count - 1
                     T_NumRec = Add_Rec_Empty(19, "ACC_B")
                     Data_UpDate("ACC_B", "[Code] = '" & DataSet.Tables("ACC_B").Rows(J).Item("Code").ToString & _
@@ -1055,6 +1056,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Stock_A").Rows.Count
                 End If
 
+                Quote_Text(DataSet.Tables("Stock_A"))
                 For J = 0 To DataSet.Tables("Stock_A").Rows.Count - 1
 
                     '------------
