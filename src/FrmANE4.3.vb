@@ -1393,7 +1393,8 @@ Partial Public Class FrmANE4
                         If CardG_Type = DS.Tables("Stock_A").Rows(0)("Type1").ToString Then
                             Qty3 = Math.Abs(CardG_Qty) * Val(DS.Tables("Stock_A").Rows(0)("NumType").ToString)
                             If Val(TS.Rows(Lc2 + 1)("QtyNow").ToString) >= Qty3 Then
-                                CardG_Qty = Math.Round(Math.Abs(CardG_Qty), Users_Digits)
+                                Qty3 = Math.Abs(CardG_Qty)
+                                CardG_Qty = 0
                             Else
                                 Qty3 = Math.Round(Val(TS.Rows(Lc2 + 1)("QtyNow").ToString) \ Val(DS.Tables("Stock_A").Rows(0)("NumType").ToString), Users_Digits)
                                 CardG_Qty = Math.Round(CardG_Qty + Qty3, Users_Digits)
