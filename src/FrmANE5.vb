@@ -122,7 +122,7 @@ Public Class FrmANE5
         SRasedE.Visible = Users_CheckL(6)
     End Sub
     Private Sub Is_Older()
-        ' Any failing line is skipped. Ok then keeps whatever value it held before the call.
+        ' Any failing line is skipped, and Ok is then False.
         On Error Resume Next
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & Sql_Text(SCode.Text) & "'"
@@ -169,6 +169,7 @@ Public Class FrmANE5
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     Private Sub S_Save()
         On Error Resume Next
@@ -223,6 +224,7 @@ Public Class FrmANE5
             SName.Focus()
             Ok = False
         Else
+            Err.Clear()
             Is_Older()
             If Ok = True Then
                 ' A new card gets an empty row first, so the update below, keyed on Number, has a
@@ -239,7 +241,11 @@ Public Class FrmANE5
                 If Option1.Checked = True Then SNoName = "رئيسي"
                 If Option2.Checked = True Then SNoName = "فرعي"
                 Data_UpDate("ACC_B", "[Code] = '" & Sql_Text(SCode.Text) & "', [Name] = '" & Sql_Text(SName.Text) & "', [CodeR] = '" & Sql_Text(CodeR.Text) & "', [NameR] = '" & Sql_Text(NameR.Text) & "', [Mos] = " & Mos & ", [NoName] = " & Change_To_String(Option1.Checked) & ", [SNoName] = '" & Sql_Text(SNoName) & "', [SNoNameE] = '" & Sql_Text(To_English(SNoName)) & "', [Rased] = " & Val(Rased.Text) & ", [SRasedE] = '" & Sql_Text(SRasedE.Text) & "', [SRased] = '" & Sql_Text(To_Arabic(SRasedE.Text)) & "', [FRased] = " & Val(FRased.Text) & ", [Money] = '" & Sql_Text(SMoney.Text) & "', [RMoney] = '" & Sql_Text(RMoney.Text) & "', [Note] = '" & Sql_Text(Note.Text) & "', [Nationality] = '" & Sql_Text(Nationality.Text) & "', [Phone1] = '" & Sql_Text(Phone1.Text) & "', [Phone2] = '" & Sql_Text(Phone2.Text) & "', [Phone3] = '" & Sql_Text(Phone3.Text) & "', [Fax] = '" & Sql_Text(Fax.Text) & "', [KindR] = '" & Val(KindR.Text) & "', [Identity] = '" & Sql_Text(Identity.Text) & "', [Addr1] = '" & Sql_Text(Addr1.Text) & "', [Addr2] = '" & Sql_Text(Addr2.Text) & "', [Addr3] = '" & Sql_Text(Addr3.Text) & "', [Addr4] = '" & Sql_Text(Addr4.Text) & "', [Addr5] = '" & Sql_Text(Addr5.Text) & "', [Addr6] = '" & Sql_Text(Addr6.Text) & "', [SP] = " & Change_To_String(False) & ", [UserName] = '" & Sql_Text(Users_UserName) & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
-                Is_Save(1) = True
+                If Err.Number = 0 Then
+                    Is_Save(1) = True
+                Else
+                    Ok = False
+                End If
                 ' Only a record that was already saved carries its new code and name into
                 ' documents that reference it by NCustomer. Rows with an empty CCode are left
                 ' alone.
@@ -257,8 +263,9 @@ Public Class FrmANE5
                 Majed()
             Else
                 MsgBox("Job number entry already exists, will be changed automatically, save again !", vbExclamation, STitle)
-                ' The replacement code is generated from tCodeR, and the user must save again.
-                SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_B")
+                ' The replacement code is generated from CodeR, or from tCodeR when no main customer
+                ' is entered, and the user must save again.
+                SCode.Text = Read_SCode(If(CodeR.Text = "", tCodeR, CodeR.Text), "", "", "", True, "ACC_B")
                 SCode.Focus()
                 Ok = False
             End If
