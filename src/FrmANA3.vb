@@ -76,7 +76,7 @@ Public Class FrmANA3
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         Me.Cursor = Cursors.WaitCursor
 
         DataSet1.Clear()
@@ -120,6 +120,12 @@ Public Class FrmANA3
         TempCon.Close()
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        DataSet2.Clear()
+        TempCon.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub FrmANA3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
