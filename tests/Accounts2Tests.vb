@@ -207,6 +207,44 @@ Public Class Accounts2Tests
     End Sub
 
     ''' <summary>
+    ''' With invoices summed up (Check03) but no invoice details (Check02), the statement's query
+    ''' has no invoice flag column; Enter on a receipt's row opens that receipt. The screens open
+    ''' beside each other (Check10).
+    ''' </summary>
+    <Fact>
+    Public Sub A2_Statement_Summing_Invoices_Opens_The_Receipt_Of_The_Row()
+        FilesTests.Open_Company("admin", "secret")
+        Post_Receipt(0, "102", "601", 70)
+        Dim Opened As New List(Of String)
+        Ui.Checks(True, 10)
+        Try
+            Ui.Click(Ui.Start().MenuA2)
+            Dim A = Application.OpenForms.OfType(Of FrmAAE2)().Single()
+            Try
+                A.SCode.Text = "102"
+                A.Check02.Checked = False
+                A.Check03.Checked = True
+                A.CmdOk.PerformClick()
+                Dim F = Application.OpenForms.OfType(Of FrmANE2)().Single()
+                Dim Col = F.DG.Columns.Cast(Of DataGridViewColumn)().First(Function(C) C.DataPropertyName = "Maden").Index
+                F.DG.Focus()
+                F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().Last(Function(R) Val(CStr(R.Cells(Col).Value)) = 70).Cells(Col)
+                AccountsTests.Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                For Each O In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Owner Is F).ToList()
+                    Opened.Add(O.Name & If(TypeOf O Is FrmQNE3, " " & DirectCast(O, FrmQNE3).Amount.Text, ""))
+                    O.Close()
+                Next
+                F.Close()
+            Finally
+                A.Close()
+            End Try
+        Finally
+            Ui.Checks(False, 10)
+        End Try
+        Assert.Equal({"FrmQNE3 70"}, Opened)
+    End Sub
+
+    ''' <summary>
     ''' This year is rotated into the next (The Final Accounts), whose Public Constants take this
     ''' year through Browse and Save as the previous database; there E2's Individual Account with
     ''' Previous Years shows this year's line above next year's, which open at this year's closing

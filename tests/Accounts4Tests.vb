@@ -19,6 +19,24 @@ Public Class Accounts4Tests
     Public Sub A4_Rotation_Makes_Next_Years_Database_Opening_With_The_Closing_Balances()
         FilesTests.Open_Company("admin", "secret")
         Accounts2Tests.Post_Receipt(0, "101", "404", 120)
+        ' An account whose name holds a quote, as a user types it, goes over too.
+        Ui.When(Of FrmAAE1)(Sub(F)
+                                Try
+                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "601").Cells(1)
+                                    F.P05.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmANE1)(Sub(F)
+                                Try
+                                    F.SName.Text = "O'Neil Supplies"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA1)
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
@@ -52,6 +70,7 @@ Public Class Accounts4Tests
             ' Next year opens with this year's closing balances, in a balanced opening voucher.
             Assert.Equal(Cash, Scalar(NextYear, "SELECT ROUND(Maden - Daen) FROM ACC_A WHERE Code = '101'"))
             Assert.Matches("^([1-9]\d*)/\1$", Scalar(NextYear, "SELECT CONCAT(ROUND(SUM(Maden)), '/', ROUND(SUM(Daen))) FROM ACC_E WHERE Note = 'Open Balance'"))
+            Assert.Equal("6:2", Scalar(NextYear, "SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'O''Neil Supplies'"))
             ' Open Database lists it.
             Dim Listed As Boolean
             Ui.When(Of FrmOpenE)(Sub(F) Listed = F.DG.Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(2).Value) = NextYear))
