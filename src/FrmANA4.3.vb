@@ -1168,6 +1168,7 @@ Partial Public Class FrmANA4
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_C")
                     End If
 
+                    Quote_Text(DataSet.Tables("Stock_C"))
                     For Q = 0 To DataSet.Tables("Stock_C").Rows.Count - 1
                         Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
                             CStr(T_NumRec) & ", " & _

@@ -913,6 +913,7 @@ Partial Public Class FrmANE4
                     daaccA = New MySQLDataAdapter("SELECT * FROM Stock_C Where Number = " & DS.Tables("Stock_A").Rows(Lc13)("Number").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "Stock_C")
                 End If
+                Call Quote_Text(DS.Tables("Stock_C"))
                 For Lc = 0 To DS.Tables("Stock_C").Rows.Count - 1
                     Call Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", T_NumRec & ", " & DS.Tables("Stock_C").Rows(Lc)("NumCode").ToString & ", '" & DS.Tables("Stock_C").Rows(Lc)("Code").ToString & "', '" & DS.Tables("Stock_C").Rows(Lc)("Name").ToString & "', '" & DS.Tables("Stock_C").Rows(Lc)("Mensure").ToString & "', '" & DS.Tables("Stock_C").Rows(Lc)("Color").ToString & "', '" & DS.Tables("Stock_C").Rows(Lc)("Type").ToString & "', " & DS.Tables("Stock_C").Rows(Lc)("Qty").ToString & ", '" & DS.Tables("Stock_C").Rows(Lc)("TPrice").ToString & "', " & DS.Tables("Stock_C").Rows(Lc)("UPrice").ToString & ", " & DS.Tables("Stock_C").Rows(Lc)("Total").ToString)
                 Next
