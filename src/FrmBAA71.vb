@@ -76,9 +76,9 @@ Public Class FrmBAA71
 
         ' An empty TPay matches every payment method through Like '%%'. CodeInv >= 8 is always
         ' applied, so codes above 10 pass no matter how boxes 1 to 3 are set.
-        SS = SS & " And [TPay] Like '%" & Replace(TPay.Text, "'", "''") & "%' And [CodeInv] >= 8"
+        SS = SS & " And [TPay] Like '%" & Replace(If(DatabaseType = 2, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%' And [CodeInv] >= 8"
         If UserName.Text <> "" Then
-            SS = SS & " And [UserName] = '" & Replace(UserName.Text, "'", "''") & "'"
+            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
         If Is_SP = False Then
             SS = SS & " And [Number] = 0" '  أول مدة

@@ -51,12 +51,12 @@ Public Class FrmBAE71
         If CheckBox5.Checked And DatabaseType = 0 Then SS = SS & " And [Send] = 'False'"
         If CheckBox5.Checked And DatabaseType <> 0 Then SS = SS & " And [Send] = False"
 
-        ' Doubling single quotes keeps the selected text inside the SQL literal. Like with % on
-        ' both sides matches the text anywhere in TPayE. CodeInv >= 8 keeps only restaurant order
-        ' types.
-        SS = SS & " And [TPayE] Like '%" & Replace(TPayE.Text, "'", "''") & "%' And [CodeInv] >= 8"
+        ' Doubling single quotes, and for MySQL backslashes, keeps the selected text inside the SQL
+        ' literal. Like with % on both sides matches the text anywhere in TPayE. CodeInv >= 8 keeps
+        ' only restaurant order types.
+        SS = SS & " And [TPayE] Like '%" & Replace(If(DatabaseType = 2, Replace(TPayE.Text, "\", "\\"), TPayE.Text), "'", "''") & "%' And [CodeInv] >= 8"
 
-        If UserName.Text <> "" Then SS = SS & " And [UserName] = '" & Replace(UserName.Text, "'", "''") & "'"
+        If UserName.Text <> "" Then SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
 
         If Is_SP = False Then SS = SS & " And [Number] = 0"
         ' The conversion runs last so it sees every condition added above.

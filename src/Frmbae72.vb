@@ -74,13 +74,13 @@ Public Class FrmBAE72
             SS = SS & " And [Send] = False"
         End If
 
-        ' Quotes are doubled to keep the text inside the literal. An empty payment selection gives
-        ' Like '%%', which matches every non-null TPayE. CodeInv >= 8 keeps type 8 and above, and
-        ' anything besides 8 and 9 is labeled Delivery.
-        SS = SS & " And [TPayE] Like '%" & Replace(TPayE.Text, "'", "''") & "%' And [CodeInv] >= 8"
+        ' Quotes, and for MySQL backslashes, are doubled to keep the text inside the literal. An
+        ' empty payment selection gives Like '%%', which matches every non-null TPayE. CodeInv >= 8
+        ' keeps type 8 and above, and anything besides 8 and 9 is labeled Delivery.
+        SS = SS & " And [TPayE] Like '%" & Replace(If(DatabaseType = 2, Replace(TPayE.Text, "\", "\\"), TPayE.Text), "'", "''") & "%' And [CodeInv] >= 8"
 
         If UserName.Text <> "" Then
-            SS = SS & " And [UserName] = '" & Replace(UserName.Text, "'", "''") & "'"
+            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
         If Is_SP = False Then
             SS = SS & " And [Number] = 0"
