@@ -494,7 +494,9 @@ Public Class FrmBAE72
         Dim TopLogo As Integer
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
             ' The logo is 135 by 100 at the top, so the text starts at 110 instead of 10.
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             TopLogo = 110
         Else
             TopLogo = 10
