@@ -111,7 +111,8 @@ Public Class FrmBAA71
 
     ''' <summary>
     ''' Reloads the grid and the status-bar totals from the current filter. Any error is skipped by
-    ''' On Error Resume Next, so the steps after it still run.
+    ''' On Error Resume Next, so the steps after it still run; a failed grid or totals query is
+    ''' reported.
     ''' </summary>
     Private Sub Flex_Ref()
 
@@ -182,6 +183,7 @@ Public Class FrmBAA71
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             Call S_Enabled()
 
@@ -192,6 +194,7 @@ Public Class FrmBAA71
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             Call S_Enabled()
 
@@ -202,6 +205,7 @@ Public Class FrmBAA71
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             Call S_Enabled()
 
@@ -301,6 +305,7 @@ Public Class FrmBAA71
                 MyDR.Close()
 
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             ' An unticked payment kind is taken out of the grand total and zeroed, so the status
             ' bar and receipt show only ticked kinds. For example, with Total 100, Cash 60, Credit
