@@ -126,9 +126,9 @@ Partial Public Class FrmBAA73
                 MyDR.Close()
             End If
             For Y = 0 To DT.Rows.Count - 1
-                ' Zero_Pay and C_NS change only when the service label changes. C_NS is the
-                ' CodeInv passed to the totals query for the run.
-                If Zero_Pay <> DT.Rows(Y).Item("SCodeInv").ToString Then
+                ' Zero_Pay and C_NS change when the service label or the CodeInv changes. C_NS is
+                ' the CodeInv passed to the totals query for the run.
+                If Zero_Pay <> DT.Rows(Y).Item("SCodeInv").ToString Or C_NS <> Val(DT.Rows(Y).Item("CodeInv").ToString) Then
                     Zero_Pay = DT.Rows(Y).Item("SCodeInv").ToString
                     C_NS = DT.Rows(Y).Item("CodeInv").ToString
                 End If
@@ -193,12 +193,12 @@ Partial Public Class FrmBAA73
                         .Item(5, NRw3).Value = "10"
                     End If
                     ' Chk is true on the last group row of a service and payment run. That is the
-                    ' last row of DT, or the next row has a different service label or a different
+                    ' last row of DT, or the next row has a different service label, CodeInv or
                     ' PayE. The totals rows for the run are added only then, so they follow that
                     ' run's group rows.
                     If Y + 1 = DT.Rows.Count Then
                         Chk = True
-                    ElseIf Zero_Pay <> DT.Rows(Y + 1).Item("SCodeInv").ToString Then
+                    ElseIf Zero_Pay <> DT.Rows(Y + 1).Item("SCodeInv").ToString Or C_NS <> Val(DT.Rows(Y + 1).Item("CodeInv").ToString) Then
                         Chk = True
                     ElseIf Check_Zero <> DT.Rows(Y + 1).Item("PayE").ToString Then
                         Chk = True
