@@ -14,7 +14,7 @@ Partial Public Class FrmBAE73
     Private Sub Ref()
         ' Any runtime error skips to the next statement and the method keeps going. A failed query
         ' or conversion therefore leaves a partly filled grid, and S_Enabled and SumNumbers still
-        ' run.
+        ' run. Only a failure in a block's totals is reported, and the grid is then emptied.
         On Error Resume Next
         Dim i As Integer
         Dim pp As String
@@ -305,6 +305,7 @@ Partial Public Class FrmBAE73
                     End If
 
                     If Is_Find = True Then
+                        On Error GoTo Ref_Err
                         Val1 = 0
                         Val2 = 0
                         Val3 = 0
@@ -840,6 +841,7 @@ Partial Public Class FrmBAE73
                                 End If
                             End If
                         End If
+                        On Error Resume Next
                     End If
                     '
                     '======= Next ===========
@@ -860,7 +862,15 @@ Partial Public Class FrmBAE73
         S_Enabled()
 
         SumNumbers()
-
+        Exit Sub
+Ref_Err:
+        If GDR IsNot Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If AccessDR IsNot Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If MyDR IsNot Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        MsgBox(Err.Description)
+        DG.Rows.Clear() : DT.Clear() : DS.Clear() : Is_SP = True
+        S_Enabled()
+        SumNumbers()
     End Sub
 
 End Class
