@@ -444,7 +444,7 @@ Partial Public Class FrmBAA73
         DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
     End Sub
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
-        On Error Resume Next
+        On Error GoTo SaveError
         If MsgBox(LMessage(31), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
@@ -502,6 +502,15 @@ Partial Public Class FrmBAA73
             '-----------------------------------------------------------
             Call S_Enabled()
         End If
+        Exit Sub
+SaveError:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        ' Close_Net may fail too when the connection is lost, so it runs after the handler.
+        Resume SaveFailed
+SaveFailed:
+        On Error Resume Next
+        Call Close_Net()
     End Sub
     Private Sub P01_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P01.Click
         Close()
