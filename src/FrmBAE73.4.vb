@@ -7,13 +7,13 @@ Partial Public Class FrmBAE73
         With DG
             If Text1.Visible = True Then
                 ' Amount and rate are stored as numbers via Val, so non-numeric input becomes 0.
-                ' Only these two columns trigger a recount when typed.
+                ' Every column triggers a recount, as the note can name a VAT or UnPaid line.
                 If Col = 2 Or Col = 3 Then
                     .Item(Col, Row).Value = Val(Text1.Text)
-                    SumNumbers()
                 Else
                     .Item(Col, Row).Value = Text1.Text
                 End If
+                SumNumbers()
                 Text1.Visible = False
             Else
                 If ACombo1.Visible = True Then
