@@ -3,8 +3,8 @@ Partial Public Class FrmBAE73
     Inherits System.Windows.Forms.Form
 
     Private Sub PrintPageHandler(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        ' Any statement that throws is skipped and the next one runs, so the page still prints
-        ' with whatever could be drawn.
+        ' A statement that throws is skipped, so the page prints what could be drawn; only a failed
+        ' query of the report's lines cancels the page and is shown.
         On Error Resume Next
         Dim R As Integer
         Dim G_Row As Integer
@@ -64,6 +64,7 @@ Partial Public Class FrmBAE73
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, i + 40, 265, 20))
         strF.Alignment = StringAlignment.Center
         e.Graphics.DrawString("Z. Report : " & NumInv.Text, npb, Brushes.Black, New RectangleF(5, i + 40, 265, 20), strF)
+        On Error GoTo PrintFailed
         If DatabaseType = DatabaseTypes.SQLServer Then
             ' Rows come ordered by CCode then Note. The loop below relies on this, because it
             ' finds group starts and ends by comparing CCode with the previous and next row.
@@ -87,6 +88,7 @@ Partial Public Class FrmBAE73
             DT.Load(MyDR)
             MyDR.Close()
         End If
+        On Error Resume Next
         i = i + 60
         ' G_Row starts at 0, so the first row with a nonzero CCode opens a group.
         G_Row = 0
@@ -247,11 +249,22 @@ Partial Public Class FrmBAE73
         ' Everything goes on one page. Content below the printable area does not carry onto
         ' another page.
         e.HasMorePages = False
+PrintDone:
+        On Error GoTo 0
         DT.Clear()
         n.Dispose()
         npb.Dispose()
         namefont.Dispose()
         strF.Dispose()
+        Exit Sub
+PrintFailed:
+        e.Cancel = True
+        e.HasMorePages = False
+        If Not GDR Is Nothing Then GDR.Close()
+        If Not AccessDR Is Nothing Then AccessDR.Close()
+        If Not MyDR Is Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        Resume PrintDone
     End Sub
 
 
