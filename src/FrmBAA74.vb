@@ -55,7 +55,7 @@ Public Class FrmBAA74
 
     Private Sub Flex_Ref()
         ' Any failed query, missing column or DBNull sum is skipped, so the affected total labels
-        ' show 0.
+        ' show 0. A failed totals query is reported.
         On Error Resume Next
 
         Me.Cursor = Cursors.WaitCursor
@@ -194,6 +194,7 @@ Public Class FrmBAA74
         ' RowCount counts only data rows here because AllowUserToAddRows is False.
         If DG.RowCount > 0 Then
             TQty.Text = "التقارير : " & DG.Rows.Count
+            Err.Clear()
             Cash.Text = "0"
             Card.Text = "0"
             Credit.Text = "0"
@@ -218,6 +219,7 @@ Public Class FrmBAA74
                     GSQLCmd.CommandText = "Select Round(Sum([SolD]), 2) AS SCash, Round(Sum([SolPay] - [SolD]), 2) AS SCard, Round(Sum([SolNet] - [SolPay]), 2) AS SCredit, Round(Sum(CASE WHEN [TSaleE] = 'Eat in Price' THEN [SolNet] ELSE 0 END), 2) AS Eatin, Round(Sum(CASE WHEN [TSaleE] = 'Takeaway Price' THEN [SolNet] ELSE 0 END), 2) AS Takeaway, Round(Sum(CASE WHEN [TSaleE] = 'Delivery Price' THEN [SolNet] ELSE 0 END), 2) AS Delivery, Round(Sum([SolNet]), 2) AS STotal, Round(Sum([MVAT]), 2) AS SVAT, Round(Sum([SolH]), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
                 GDR = GSQLCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 GDR.Read()
 
                 NoVAT.Text = Math.Round(GDR!NoVAT, Users_Digits)
@@ -241,6 +243,7 @@ Public Class FrmBAA74
                     AccessCmd.CommandText = "SELECT Round(Sum([SolD]), 2) AS SCash, Round(Sum([SolPay] - [SolD]), 2) AS SCard, Round(Sum([SolNet] - [SolPay]), 2) AS SCredit, Round(Sum(IIf([TSaleE] = 'Eat in Price', [SolNet], 0)), 2) AS Eatin, Round(Sum(IIf([TSaleE] = 'Takeaway Price', [SolNet], 0)), 2) AS Takeaway, Round(Sum(IIf([TSaleE] = 'Delivery Price', [SolNet], 0)), 2) AS Delivery, Round(Sum([SolNet]), 2) AS STotal, Round(Sum([MVAT]), 2) AS SVAT, Round(Sum([SolH]), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 AccessDR.Read()
 
                 NoVAT.Text = Math.Round(AccessDR!NoVAT, Users_Digits)
@@ -270,6 +273,7 @@ Public Class FrmBAA74
                     MySQLCmd.CommandText = "SELECT Round(Sum(SolD), 2) AS SCash, Round(Sum(SolPay - SolD), 2) AS SCard, Round(Sum(SolNet - SolPay), 2) AS SCredit, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), 2) AS Eatin, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), 2) AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), 2) AS Delivery, Round(Sum(SolNet), 2) AS STotal, Round(Sum(MVAT), 2) AS SVAT, Round(Sum(SolH), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
                 MyDR = MySQLCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 MyDR.Read()
 
                 NoVAT.Text = Math.Round(MyDR!NoVAT, Users_Digits)
