@@ -139,4 +139,49 @@ Public Class EarningsTests
         Assert.Equal("1 29", T(3))
     End Sub
 
+    ''' <summary>Edits the Z report's first note with F2, as a user does, and gives the VAT total.</summary>
+    Private Shared Function Note_VAT(ByVal F As Form, ByVal Text As String) As String
+        Dim DG = CType(F.Controls.Find("DG", True)(0), DataGridView), Text1 = F.Controls.Find("Text1", True)(0)
+        DG.CurrentCell = DG(1, 0)
+        PosTests.Fire(DG, "OnKeyDown", New KeyEventArgs(Keys.F2))
+        Text1.Text = Text
+        PosTests.Fire(Text1, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Return F.Controls.Find("NoInv", True)(0).Text
+    End Function
+
+    <Fact>
+    Public Sub B73_Z_Report_Counts_A_Line_Renamed_VAT_In_The_VAT_Total()
+        Sale()
+        ' Option 22 lets the Z report's lines be edited.
+        Ui.Checks(True, 22)
+        Dim Day = CDate(FilesTests.Scalar("SELECT MAX(Date) FROM Stock_F"))
+        Dim T(1) As String
+        Ui.When(Of FrmBAE73)(Sub(F)
+                                 Try
+                                     F.SDate.Value = Day
+                                     T(0) = Note_VAT(F, "VAT")
+                                 Finally
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB73)
+        xLang = 0
+        Try
+            Ui.When(Of FrmBAA73)(Sub(F)
+                                     Try
+                                         F.SDate.Value = Day
+                                         T(1) = Note_VAT(F, "ضريبة")
+                                     Finally
+                                         F.Close()
+                                     End Try
+                                 End Sub)
+            Ui.Click(Ui.Start().MenuB73)
+        Finally
+            xLang = 1
+        End Try
+        Ui.Checks(False, 22)
+        ' The 29 of the sale's only line is now the VAT line, in both languages.
+        Assert.Equal({"29", "29"}, T)
+    End Sub
+
 End Class

@@ -24,7 +24,7 @@ Public Class PosTests
         Fire(Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
 
-    Private Shared Sub Fire(ByVal C As Control, ByVal Name As String, ByVal E As EventArgs)
+    Friend Shared Sub Fire(ByVal C As Control, ByVal Name As String, ByVal E As EventArgs)
         C.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {E.GetType()}, Nothing).Invoke(C, {E})
     End Sub
 
