@@ -24,7 +24,9 @@ Partial Public Class FrmQUABELIX1
         Dim Y As Integer
         If IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
             ' The logo is drawn as 135 by 100 from y=5, so the text starts at 110.
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             Y = 110
         Else
             Y = 10

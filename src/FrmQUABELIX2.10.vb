@@ -41,7 +41,9 @@ Partial Public Class FrmQUABELIX2
         If test = True Then
             ' The logo takes y 5..105, so the cursor starts at 110. Without a logo it starts at
             ' 10.
-            e.Graphics.DrawImage(Image.FromFile(strFileName), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(strFileName)
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             i = 110
         Else
             i = 10

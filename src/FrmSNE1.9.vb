@@ -31,7 +31,9 @@ Partial Public Class FrmSNE1
         Dim BlnFileExists As Boolean = File.Exists(Application.StartupPath & "\Logo.Png")
         If BlnFileExists = True Then
             ' The image is stretched to 135 x 100 whatever its own proportions.
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             ' The logo spans y 5 to 105, so text starts below it at 110.
             Y1 = 110
         Else

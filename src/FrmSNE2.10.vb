@@ -29,7 +29,9 @@ Partial Public Class FrmSNE2
         ' The logo is drawn 135 by 100 at the top. Starting the text at 110 keeps it clear of the
         ' image. Without a logo the text starts at 10.
         If IO.File.Exists(Application.StartupPath & "\Logo.Png") = True Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             sH = 110
         Else
             sH = 10
