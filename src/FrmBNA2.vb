@@ -213,6 +213,8 @@ Public Class FrmBNA2
         Text1.Focus()
 
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     '-----------------------------------------------------------
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         '------------------------------------------------------------------------------------------------------
@@ -223,7 +225,7 @@ Public Class FrmBNA2
             If Asc(KeyCode) <> Keys.Enter And _
             Asc(KeyCode) <> Keys.Escape Then
                 '-------------------------------------
-                If (Asc(KeyCode) = Keys.F2) Then    'edit mode
+                If (Asc(KeyCode) = Keys.F2) And bF2Edit Then    'edit mode
                     ' F2 arrives from DG_KeyDown as Chr(Keys.F2), so Asc gives back the key code.
                     ' This branch keeps the cell's current value for editing.
                     Activation_Item()
@@ -429,7 +431,9 @@ Public Class FrmBNA2
         If DG.RowCount > 0 Then
             'edit mode
             If (e.KeyCode = Keys.F2) Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf (e.KeyCode = Keys.F8) Then
                 ' F8 removes the row only from this grid, so it is left out of the save. TempDG is
                 ' not changed.

@@ -129,6 +129,8 @@ Public Class FrmBNE2
         Text1.Left = r1.Left + DG.Left : Text1.Top = r1.Top + DG.Top : Text1.BackColor = DG.CurrentCell.Style.BackColor
         Text1.ForeColor = DG.CurrentCell.Style.ForeColor : Text1.Visible = True : Text1.Focus()
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Column 8, New Qty, is the only column that can be edited.
@@ -138,7 +140,7 @@ Public Class FrmBNE2
         ' from DG_KeyDown, and it opens the editor with the cell's current value. Any other key
         ' opens it empty and replays that key into it.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
 
                 Call Activation_Item() : Text1.Text = DG.Item(Col, Row).Value : SendKeys.Send("{End}")
             Else
@@ -255,7 +257,9 @@ Public Class FrmBNE2
         If DG.RowCount > 0 Then
 
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F8 Then
                 ' F8 drops the row from the grid only, so it is not saved.
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)

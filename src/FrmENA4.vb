@@ -531,6 +531,8 @@ Public Class FrmENA4
         End If
 
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
 
         On Error Resume Next
@@ -538,7 +540,7 @@ Public Class FrmENA4
         If Col = 2 Then Exit Sub
 
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
 
                 If Col = 7 Then
                     Read_SMoney(ACombo1)
@@ -1375,7 +1377,9 @@ Public Class FrmENA4
         If DG.RowCount = 0 Then Exit Sub
 
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
 
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value

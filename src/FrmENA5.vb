@@ -175,6 +175,8 @@ Public Class FrmENA5
             End Select
         End With
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Only the payment column (7) and the notes column (10) can be edited.
@@ -182,7 +184,7 @@ Public Class FrmENA5
         ' Enter and Escape never open the editor. 113 is the F2 key code passed on by DG_KeyDown
         ' and keeps the cell's text; any other key starts empty and replays the key typed.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 Activation_Item(2)
                 Text1.Text = DG.Item(Col, Row).Value
                 System.Windows.Forms.SendKeys.Send("{End}")
@@ -693,7 +695,9 @@ Public Class FrmENA5
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.Enter Then
                 e.SuppressKeyPress = True
                 i = CCell(DG, DG.CurrentCell.ColumnIndex)

@@ -432,6 +432,8 @@ Public Class FrmENE4
             End If
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Column 2 shows the account balance and is never editable.
@@ -439,7 +441,7 @@ Public Class FrmENE4
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
             ' DG_KeyDown passes F2 as Chr(113). It opens the editor with the current value and
             ' moves the caret to the end.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 7 Then
                     Read_SMoney(ACombo1)
                     Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
@@ -1130,7 +1132,9 @@ Public Class FrmENE4
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then

@@ -178,6 +178,8 @@ Public Class FrmENE5
         End If
 
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         With DG
@@ -187,7 +189,7 @@ Public Class FrmENE5
             Asc(KeyCode) <> System.Windows.Forms.Keys.Escape Then
                 ' F2 edits the existing value. Any other key starts with an empty box and replays
                 ' the key into it.
-                If Asc(KeyCode) = System.Windows.Forms.Keys.F2 Then
+                If Asc(KeyCode) = System.Windows.Forms.Keys.F2 And bF2Edit Then
                     Activation_Item(2)
                     Text1.Text = DG.Item(Col, Row).Value
                     SendKeys.Send("{End}")
@@ -758,7 +760,9 @@ Public Class FrmENE5
         On Error Resume Next
         If DG.RowCount = 0 = True Then Exit Sub
         If e.KeyCode = System.Windows.Forms.Keys.F2 Then
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = System.Windows.Forms.Keys.Enter Then
             e.SuppressKeyPress = True
             '==

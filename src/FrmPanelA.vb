@@ -163,6 +163,8 @@ Public Class FrmPanelA
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' F2 opens the editor with the cell's current value. Any other key except Enter and Escape
     ''' opens it empty and replays the key so typing starts the edit. The date picker does not get
@@ -172,7 +174,7 @@ Public Class FrmPanelA
         On Error Resume Next
         If Asc(KeyCode) <> Keys.Enter Then 'enter
             If (Asc(KeyCode) <> Keys.Escape) Then 'escape
-                If (Asc(KeyCode) = Keys.F2) Then
+                If (Asc(KeyCode) = Keys.F2) And bF2Edit Then
                     If Col = 1 Then 'Type
                         Read_Text(ACombo1, "Panel", "Type")
                         Activation_Item(1)
@@ -350,7 +352,9 @@ Public Class FrmPanelA
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then 'F2 = 113
+                bF2Edit = True
                 pEditGrid(Chr(CInt(e.KeyCode)), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then

@@ -327,13 +327,15 @@ Public Class FrmQAA7
             End If
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     '=========================================================
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Keys outside columns 6–10 never open the editor.
         If Col < 6 Or Col > 10 Then Exit Sub
         If (Asc(KeyCode) <> Keys.Enter) And (Asc(KeyCode) <> Keys.Escape) Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                 Activation_Item()
                 Text1.Text = Me.DG.Item(Col, Row).Value
                 ' F2 edits the existing value. Any other key opens an empty editor and replays
@@ -526,7 +528,9 @@ Public Class FrmQAA7
         '-----------------------------------------
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 7 Then
                 Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", 0)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 8 Then

@@ -295,6 +295,8 @@ Public Class FrmQAE7
             End If
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Only the adjustment, offset account, description and rate columns can be edited.
@@ -302,7 +304,7 @@ Public Class FrmQAE7
             Exit Sub
         End If
         If Asc(KeyCode) <> Keys.Enter And Asc(KeyCode) <> Keys.Escape Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                 ' F2 edits the existing value instead of starting blank.
                 Activation_Item()
                 Text1.Text = DG.Item(Col, Row).Value
@@ -490,7 +492,9 @@ Public Class FrmQAE7
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 7 Then
                 Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", 0)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 8 Then

@@ -195,6 +195,8 @@ Partial Public Class FrmQNA1
 
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Enter and Esc never open an editor.
@@ -203,9 +205,10 @@ Partial Public Class FrmQNA1
             Exit Sub
         End If
 
-        ' Code 113 opens the editor holding the cell's current value, with the caret at its end.
-        ' Any other key opens it empty and replays the key as its first character.
-        If Asc(KeyCode) = 113 Then
+        ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current value, with
+        ' the caret at its end. Any other key, a typed q too, opens it empty and replays the key
+        ' as its first character.
+        If Asc(KeyCode) = 113 And bF2Edit Then
             If Col = 5 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)

@@ -9,7 +9,9 @@ Partial Public Class FrmQNA1
         On Error Resume Next
         If DG.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the value from the cell above in the same column. The RowIndex > 0 test
             ' keeps the first row from being a target.

@@ -171,12 +171,14 @@ Partial Public Class FrmQNA2
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Enter and Escape never open an editor.
         If Asc(KeyCode) <> Keys.Enter And Asc(KeyCode) <> Keys.Escape Then
             ' This branch keeps the cell's existing value in the editor instead of clearing it.
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                 ' Column 5 is edited with the currency combo, column 14 with the date picker, and
                 ' every other column with Text1.
                 If Col = 5 Then

@@ -448,7 +448,9 @@ Partial Public Class FrmQNA2
 
         If Me.DG.RowCount = 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), Me.DG.CurrentCell.ColumnIndex, Me.DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And Me.DG.CurrentCell.RowIndex > 0 Then
             Me.DG.Item(Me.DG.CurrentCell.ColumnIndex, Me.DG.CurrentRow.Index).Value = Me.DG.Item(Me.DG.CurrentCell.ColumnIndex, Me.DG.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And Me.DG.CurrentCell.ColumnIndex = 2 Then

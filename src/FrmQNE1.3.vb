@@ -188,12 +188,15 @@ Partial Public Class FrmQNE1
             DG.Item(11, Row).Value = Frm.DG.Item(0, Frm.DG.CurrentRow.Index).Value
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Enter and Escape never open an editor.
         If Asc(KeyCode) = 13 Or Asc(KeyCode) = 27 Then Exit Sub
-        ' Code 113 opens the editor with the cell's current value and moves the caret to the end.
-        If Asc(KeyCode) = 113 Then
+        ' F2 (code 113 with bF2Edit set) opens the editor with the cell's current value and
+        ' moves the caret to the end; a typed q opens it empty like any other key.
+        If Asc(KeyCode) = 113 And bF2Edit Then
             If Col = 5 Then
                 Read_SMoney(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
             ElseIf Col = 14 Then

@@ -13,7 +13,9 @@ Partial Public Class FrmQNE1
             If e.KeyCode = Keys.F2 Then
                 ' F2 passes its key code as a character, so it goes through the same edit entry
                 ' point as typed keys.
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf (e.KeyCode = Keys.F3) And (DG.CurrentCell.RowIndex > 0) Then
                 ' F3 copies the value from the row above in the same column; the first row has
                 ' nothing above and is skipped.

@@ -286,6 +286,8 @@ Partial Public Class FrmQNE2
 
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
 
         On Error Resume Next
@@ -293,9 +295,9 @@ Partial Public Class FrmQNE2
         ' Enter (13) and Escape (27) never open an editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
 
-            ' Code 113 opens the editor holding the cell's current value. Any other key opens it
-            ' empty and replays that key into it.
-            If Asc(KeyCode) = 113 Then
+            ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current value.
+            ' Any other key, a typed q too, opens it empty and replays that key into it.
+            If Asc(KeyCode) = 113 And bF2Edit Then
 
                 ' Column 5 edits through the currency combo, column 14 through the date picker,
                 ' and all other columns through Text1.

@@ -481,7 +481,9 @@ Partial Public Class FrmQNE2
         If DG.RowCount > 0 Then
 
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 ' F3 copies only the current column's value from the row above. The RowIndex check
                 ' leaves out the first row.

@@ -11,7 +11,9 @@ Partial Public Class FrmQUABELIX1
         If DG1.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
             ' The key code is passed as a Char, so this call matches the KeyPress path.
+            bF2Edit = True
             Call pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
             ' Copies the cell above in the same column. The RowIndex > 0 test keeps row 0 out
             ' of this branch.
@@ -291,7 +293,9 @@ Partial Public Class FrmQUABELIX1
         On Error Resume Next
         If DG2.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             Call pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
             DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 2 Then

@@ -355,6 +355,8 @@ Partial Public Class FrmQUABELIX1
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Starts an overlay edit from a key typed on a grid cell. Enter (13) and Escape (27) never
     ''' open an editor.
@@ -365,9 +367,10 @@ Partial Public Class FrmQUABELIX1
             ' Columns 18 and above are filled only by code.
             If Col < 18 Then
                 If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                    ' Code 113 opens the editor on the cell's current value. Any other key opens
-                    ' it empty and replays that key into it.
-                    If Asc(KeyCode) = 113 Then
+                    ' F2 (code 113 with bF2Edit set) opens the editor on the cell's current
+                    ' value. Any other key, a typed q too, opens it empty and replays that key
+                    ' into it.
+                    If Asc(KeyCode) = 113 And bF2Edit Then
                         If Col = 0 Then
                             Read_Stock(ACombo1)
                             Activation_Item(1, 1)
@@ -425,7 +428,7 @@ Partial Public Class FrmQUABELIX1
             End If
         ElseIf Index = 2 Then 'DG2
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 6 Then
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)

@@ -15,7 +15,7 @@ Partial Public Class FrmQUABELIX2
         On Error Resume Next
         If DG1.RowCount > 0 Then
             '//////
-            If e.KeyCode = Keys.F2 Then pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+            If e.KeyCode = Keys.F2 Then bF2Edit = True : pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex) : bF2Edit = False
             '//////
             If e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
                 ' F3 copies the value from the cell directly above. Row 0 has no row above, so it
@@ -275,7 +275,7 @@ Partial Public Class FrmQUABELIX2
         On Error Resume Next
         If DG2.RowCount > 0 Then
             '//////
-            If e.KeyCode = Keys.F2 Then pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            If e.KeyCode = Keys.F2 Then bF2Edit = True : pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex) : bF2Edit = False
             '//////
             If e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
                 DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value

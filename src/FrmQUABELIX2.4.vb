@@ -398,6 +398,8 @@ Partial Public Class FrmQUABELIX2
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Turns a keystroke on a grid cell into an open editor. For DG1, columns 18 and up never open
     ''' one.
@@ -408,9 +410,10 @@ Partial Public Class FrmQUABELIX2
             If Not Col >= 18 Then
                 ' Enter (13) and Escape (27) never open an editor.
                 If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                    ' Code 113 opens the editor holding the cell's current value instead of
-                    ' starting empty. A typed lowercase "q" also has code 113.
-                    If Asc(KeyCode) = 113 Then
+                    ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current
+                    ' value instead of starting empty. A typed lowercase "q" also has code 113
+                    ' but, without bF2Edit, starts empty.
+                    If Asc(KeyCode) = 113 And bF2Edit Then
                         If Col = 0 Then
                             Call Read_Stock(ACombo1)
                             Activation_Item(1, 1)
@@ -467,7 +470,7 @@ Partial Public Class FrmQUABELIX2
             End If
         ElseIf Index = 2 Then
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 6 Then
                         Call Read_SMoney(ACombo2)
                         Activation_Item(2, 1)

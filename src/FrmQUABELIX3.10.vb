@@ -17,7 +17,9 @@ Partial Public Class FrmQUABELIX3
         If DG2.RowCount <= 0 Then Exit Sub
 
         If e.KeyCode = Keys.F2 Then 'Allow To Edit Fields
+            bF2Edit = True
             pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
             DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 0 Then
@@ -297,7 +299,9 @@ Partial Public Class FrmQUABELIX3
         If DG3.RowCount <= 0 Then Exit Sub
 
         If e.KeyCode = Keys.F2 Then 'Allow To Edit Fields
+            bF2Edit = True
             pEditGrid(3, Chr(e.KeyCode), DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG3.CurrentCell.RowIndex > 0 Then
             DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index).Value = DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG3.CurrentCell.ColumnIndex = 0 Then

@@ -5,6 +5,8 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmQUABELIX3
     Inherits System.Windows.Forms.Form
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Index picks grid 1, 2 or 3 with its own combo and text box; Activation_Item's second
     ''' argument is 1 where the combo is used and 2 where the text box is.
@@ -17,9 +19,10 @@ Partial Public Class FrmQUABELIX3
         If Index = 1 Then
             ' Enter and Escape (13 and 27) open no editor.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                ' Character code 113 opens the editor holding the cell's current value; any other
-                ' key opens it empty and then replays the key into it.
-                If Asc(KeyCode) = 113 Then
+                ' F2 (character code 113 with bF2Edit set) opens the editor holding the cell's
+                ' current value; any other key, a typed q too, opens it empty and then replays the
+                ' key into it.
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
@@ -76,7 +79,7 @@ Partial Public Class FrmQUABELIX3
             End If
         ElseIf Index = 2 Then
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo2)
                         Activation_Item(2, 1)
@@ -130,7 +133,7 @@ Partial Public Class FrmQUABELIX3
             ' Column 9 of grid 3 is never edited here.
             If Col = 9 Then Exit Sub
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo3)
                         Activation_Item(3, 1)

@@ -122,7 +122,9 @@ Partial Public Class FrmQUABELIX3
         If DG1.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
                 ' pEditGrid receives Chr(Keys.F2), which is Chr(113).
+                bF2Edit = True
                 Call pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
                 DG1.Item(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index).Value = DG1.Item(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG1.CurrentCell.ColumnIndex = 0 Then

@@ -402,11 +402,13 @@ Public Class FrmQUABELIX4
             Next
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Asc(KeyCode) = 13 Or Asc(KeyCode) = 27 Then
             Exit Sub
-        ElseIf Asc(KeyCode) = 113 Then
+        ElseIf Asc(KeyCode) = 113 And bF2Edit Then
             If Col = 0 Then
                 Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = DG(Col, Row).Value
             ElseIf Col = 1 Then
@@ -968,7 +970,9 @@ Public Class FrmQUABELIX4
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the value from the same column one row up.
             DG(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value

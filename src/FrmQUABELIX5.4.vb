@@ -120,6 +120,8 @@ Partial Public Class FrmQUABELIX5
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Columns 18 and above are never opened for editing from a key press.
@@ -128,9 +130,9 @@ Partial Public Class FrmQUABELIX5
         End If
         ' Codes 13 and 27 open no editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' Code 113 opens the editor with the cell's current value. Any other key opens it
-            ' empty and replays the key into it.
-            If Asc(KeyCode) = 113 Then
+            ' F2 (code 113 with bF2Edit set) opens the editor with the cell's current value. Any
+            ' other key, a typed q too, opens it empty and replays the key into it.
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)

@@ -75,7 +75,9 @@ Partial Public Class FrmQUABELIX5
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then

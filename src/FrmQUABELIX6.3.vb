@@ -351,13 +351,15 @@ Partial Public Class FrmQUABELIX6
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal Index As Integer, ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Index = 1 Then
             ' Enter (13) and Escape (27) never open an editor.
             If (Asc(KeyCode) <> 13) And (Asc(KeyCode) <> 27) Then
-                ' Code 113 opens the editor holding the cell's current value.
-                If Asc(KeyCode) = 113 Then
+                ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current value.
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Call Read_Text(ACombo1, "Stock_M", "Name")
                         Call Activation_Item(1, 1)
@@ -386,7 +388,7 @@ Partial Public Class FrmQUABELIX6
             End If
         ElseIf Index = 2 Then
             If (Asc(KeyCode) <> 13) And (Asc(KeyCode) <> 27) Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 4 Then
                         ' The note column offers earlier notes from ACC_X as choices.
                         Call Read_Text(ACombo2, "ACC_X", "Note")

@@ -267,7 +267,7 @@ NMJ7:             Next C1 : R2 = 0
     Private Sub DG1_KeyDown(sender As Object, e As KeyEventArgs) Handles DG1.KeyDown
         On Error Resume Next
         If DG1.RowCount <= 0 Then Exit Sub
-        If e.KeyCode = Keys.F2 Then Call pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex) : Exit Sub
+        If e.KeyCode = Keys.F2 Then bF2Edit = True : Call pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex) : bF2Edit = False : Exit Sub
         ' F3 copies the cell above, so it is skipped on the first row.
         If e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
             DG1.Item(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index).Value = DG1.Item(DG1.CurrentCell.ColumnIndex, DG1.CurrentRow.Index - 1).Value
@@ -347,7 +347,7 @@ NMJ7:             Next C1 : R2 = 0
     Private Sub DG2_KeyDown(sender As Object, e As KeyEventArgs) Handles DG2.KeyDown
         On Error Resume Next
         If DG2.RowCount <= 0 Then Exit Sub
-        If e.KeyCode = Keys.F2 Then Call pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex) : Exit Sub
+        If e.KeyCode = Keys.F2 Then bF2Edit = True : Call pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex) : bF2Edit = False : Exit Sub
         If e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
             DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
             Exit Sub
