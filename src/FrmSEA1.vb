@@ -104,13 +104,15 @@ Public Class FrmSEA1
             Text1.Focus()
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Int32, ByVal Row As Int32)
         On Error Resume Next
         ' Enter and Escape are left to the key handlers and do not open an editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
             ' DG_KeyDown passes F2 as Chr(Keys.F2), which is 113. This branch keeps the cell's
             ' current value and moves the caret to its end.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Call Read_Text(ACombo1, "Stock_I", "SDesc")
                     Call Activation_Item(1)
@@ -291,7 +293,9 @@ Public Class FrmSEA1
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then

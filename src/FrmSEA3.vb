@@ -142,6 +142,8 @@ Public Class FrmSEA3
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Enter (13) and Escape (27) never open an editor.
@@ -149,7 +151,7 @@ Public Class FrmSEA3
             ' F2 arrives from DG_KeyDown as Chr(Keys.F2), that is 113, and keeps the cell's
             ' current text; any other character starts an empty editor and replays that character
             ' into it.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 With DG
                     If Col = 0 Then
                         Read_SMoney(ACombo1)
@@ -316,7 +318,9 @@ Public Class FrmSEA3
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)

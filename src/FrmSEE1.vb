@@ -112,13 +112,15 @@ Public Class FrmSEE1
             Text1.Focus()
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     '--------------------------------------------------------------------------------
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Enter (13) and Escape (27) never open an editor. Code 113 equals Keys.F2, as DG_KeyDown
         ' passes it, and edits the existing value.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Read_Text(ACombo1, "Stock_I", "SDesc")
                     Activation_Item(1)
@@ -311,7 +313,9 @@ Public Class FrmSEE1
         On Error Resume Next
         If DG.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the value from the cell above; the first row has none above it.
             DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value

@@ -120,13 +120,15 @@ Public Class FrmSEE3
             Text1.Focus()
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         With DG
             If Asc(KeyCode) <> Keys.Enter And Asc(KeyCode) <> Keys.Escape Then
                 ' F2 keeps the current value and puts the caret at the end. Any other key opens an
                 ' empty editor and sends the typed key into it.
-                If Asc(KeyCode) = Keys.F2 Then
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 0 Then
                         Read_SMoney(ACombo1)
                         Activation_Item(1)
@@ -267,7 +269,9 @@ Public Class FrmSEE3
             If .RowCount > 0 Then
                 If E.KeyCode = Keys.F2 Then
                     ' The key code is turned into a Char so pEditGrid can test it with Asc.
+                    bF2Edit = True
                     pEditGrid(Chr(E.KeyCode), .CurrentCell.ColumnIndex, .CurrentCell.RowIndex)
+                    bF2Edit = False
                 ElseIf E.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 0 Then
                     Read_SMoney(ACombo1)
                     Activation_Item(1)

@@ -81,13 +81,15 @@ Public Class FrmSEE4
             End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     '*****************************************************************************************************
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Int32, ByVal Row As Int32)
         On Error Resume Next
         ' Enter (13) and Escape (27) never open the editor. 113 is what DG_KeyDown passes for F2,
         ' which keeps the existing text.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 Activation_Item(2)
                 Text1.Text = DG.Item(Col, Row).Value
                 System.Windows.Forms.SendKeys.Send("{End}")
@@ -273,7 +275,9 @@ Public Class FrmSEE4
 
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
                 Exit Sub
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 ' F3 copies the value from the row above in the same column.

@@ -339,10 +339,12 @@ Public Class FrmSMA7
         End With
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Asc(KeyCode) <> Keys.Enter And Asc(KeyCode) <> Keys.Escape Then
-            If Asc(KeyCode) = Keys.F2 Then
+            If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                 If Col = 0 Then
                     Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -926,7 +928,9 @@ Public Class FrmSMA7
         With DG
             If .RowCount > 0 Then
                 If e.KeyCode = Keys.F2 Then
+                    bF2Edit = True
                     pEditGrid(Chr(e.KeyCode), .CurrentCell.ColumnIndex, .CurrentCell.RowIndex)
+                    bF2Edit = False
 
                 ElseIf e.KeyCode = Keys.F3 And .CurrentCell.RowIndex > 0 Then
                     .Item(.CurrentCell.ColumnIndex, .CurrentRow.Index).Value = .Item(.CurrentCell.ColumnIndex, .CurrentRow.Index - 1).Value

@@ -323,11 +323,13 @@ Public Class FrmSME7
             End If
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         With Me.DG
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Call Activation_Item(3)
                         If .Item(Col, Row).Value = "" Then
@@ -842,7 +844,9 @@ Public Class FrmSME7
         With Me.DG
             If .RowCount > 0 Then
                 If e.KeyCode = Keys.F2 Then
+                    bF2Edit = True
                     Call pEditGrid(Chr(e.KeyCode), .CurrentCell.ColumnIndex, .CurrentCell.RowIndex)
+                    bF2Edit = False
                 ElseIf e.KeyCode = Keys.F3 And .CurrentCell.RowIndex > 0 Then
                     .Item(.CurrentCell.ColumnIndex, .CurrentRow.Index).Value = .Item(.CurrentCell.ColumnIndex, .CurrentRow.Index - 1).Value
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 0 Then

@@ -370,6 +370,8 @@ Partial Public Class FrmSNE1
             End If
         End If
     End Sub
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Opens the right editor for a key pressed on a grid cell. Enter and Escape never open one.
     ''' </summary>
@@ -379,10 +381,11 @@ Partial Public Class FrmSNE1
             ' Columns 18 and above of DG1 are never opened for editing here.
             If Not Col >= 18 Then
                 If Not Asc(KeyCode) = Keys.Enter And Not Asc(KeyCode) = Keys.Escape Then
-                    ' When the character equals Keys.F2, the editor opens showing the cell's
-                    ' current value. Any other character opens an empty editor and is forwarded
-                    ' with SendKeys, so it lands in the newly focused editor.
-                    If Asc(KeyCode) = Keys.F2 Then
+                    ' When the character equals Keys.F2 and bF2Edit is set (F2, not a typed q),
+                    ' the editor opens showing the cell's current value. Any other character opens
+                    ' an empty editor and is forwarded with SendKeys, so it lands in the newly
+                    ' focused editor.
+                    If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                         If Col = 0 Then
                             Read_Stock(ACombo1)
                             Activation_Item(1, 1)
@@ -439,7 +442,7 @@ Partial Public Class FrmSNE1
             ''''''''''''''
         ElseIf Index = 2 Then
             If Not Asc(KeyCode) = Keys.Enter And Not Asc(KeyCode) = Keys.Escape Then
-                If Asc(KeyCode) = Keys.F2 Then
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 6 Then
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)

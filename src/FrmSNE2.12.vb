@@ -8,7 +8,9 @@ Partial Public Class FrmSNE2
         If DG1.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
             ' Chr(Keys.F2) is Chr(113), the character "q", and that is the key pEditGrid receives.
+            bF2Edit = True
             pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+            bF2Edit = False
             Exit Sub
         End If
         ' Copies the value from the cell above; row 0 has nothing above, so F3 does nothing there.
@@ -290,7 +292,9 @@ Partial Public Class FrmSNE2
         On Error Resume Next
         If DG2.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            bF2Edit = False
             Exit Sub
         End If
         If (e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0) Then

@@ -113,6 +113,8 @@ Partial Public Class FrmSNE2
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal Index As Integer, ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Index = 1 Then
@@ -121,9 +123,9 @@ Partial Public Class FrmSNE2
                 Exit Sub
             End If
             If Asc(KeyCode) <> Keys.Return And Asc(KeyCode) <> Keys.Escape Then
-                ' A key whose code equals Keys.F2 opens the editor holding the cell's current
-                ' value. Any other key opens it empty.
-                If Asc(KeyCode) = Keys.F2 Then
+                ' F2 (code Keys.F2 with bF2Edit set) opens the editor holding the cell's current
+                ' value. Any other key, a typed q too, opens it empty.
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
@@ -179,7 +181,7 @@ Partial Public Class FrmSNE2
             End If
         ElseIf Index = 2 Then
             If Asc(KeyCode) <> Keys.Return And Asc(KeyCode) <> Keys.Escape Then
-                If Asc(KeyCode) = Keys.F2 Then
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 6 Then
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)

@@ -1,6 +1,8 @@
 Partial Public Class FrmSNE3
     Inherits System.Windows.Forms.Form
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(Index As Integer, KeyCode As Char, Col As Integer, Row As Integer)
         ' Errors are swallowed, so a failing step (such as an empty cell value) is skipped and the
         ' rest of the branch still runs.
@@ -8,9 +10,9 @@ Partial Public Class FrmSNE3
         If Index = 1 Then
             ' Codes 13 and 27 (Enter and Escape) never open an editor.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                ' Code 113 opens the editor filled with the cell's current value. Any other key
-                ' opens it empty and replays that key into it.
-                If Asc(KeyCode) = 113 Then
+                ' F2 (code 113 with bF2Edit set) opens the editor filled with the cell's current
+                ' value. Any other key, a typed q too, opens it empty and replays that key into it.
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Call Read_Stock(ACombo1) : Call Activation_Item(1, 1) : ACombo1.Text = DG1.Item(Col, Row).Value
                     ElseIf Col = 1 Then
@@ -47,7 +49,7 @@ Partial Public Class FrmSNE3
             End If
         ElseIf Index = 2 Then
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Call Read_Stock(ACombo2) : Call Activation_Item(2, 1) : ACombo2.Text = DG2.Item(Col, Row).Value
                     ElseIf Col = 1 Then
@@ -80,7 +82,7 @@ Partial Public Class FrmSNE3
             ' Column 9 of the third grid never opens an editor.
             If Col = 9 Then Exit Sub
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Call Read_Stock(ACombo3) : Call Activation_Item(3, 1) : ACombo3.Text = DG3.Item(Col, Row).Value
                     ElseIf Col = 1 Then

@@ -10,7 +10,9 @@ Partial Public Class FrmSNE3
         If DG2.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
             ' F2 passes the key code converted to a character, not a typed character.
+            bF2Edit = True
             pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
             DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 0 Then
@@ -256,7 +258,9 @@ Partial Public Class FrmSNE3
         On Error Resume Next
         If DG3.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(3, Chr(e.KeyCode), DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG3.CurrentCell.RowIndex > 0 Then
             DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index).Value = DG3.Item(DG3.CurrentCell.ColumnIndex, DG3.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG3.CurrentCell.ColumnIndex = 0 Then

@@ -470,6 +470,8 @@ Public Class FrmSNE4
             End If
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Enter (13) and Escape (27) never open an editor.
     ''' </summary>
@@ -478,7 +480,7 @@ Public Class FrmSNE4
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
             ' Keys.F2 arrives here as Chr(113) from DG_KeyDown. It opens the editor holding the
             ' cell's current value.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
@@ -1207,7 +1209,9 @@ Public Class FrmSNE4
         If e.KeyCode = Keys.F2 Then
             ' F2 is forwarded as a character so that pEditGrid opens the editor with the existing
             ' value.
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the value from the cell above.
             DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value

@@ -113,6 +113,8 @@ Partial Public Class FrmSNE5
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Columns 18 and up are never edited from the keyboard. Enter and Escape are ignored;
     ''' every other key opens an editor over the cell.
@@ -122,9 +124,9 @@ Partial Public Class FrmSNE5
 
         If Col >= 18 Then Exit Sub
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-            ' Code 113 opens the editor holding the cell's current value. Any other key opens
-            ' it empty and replays the key into it.
-            If Asc(KeyCode) = 113 Then
+            ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current value.
+            ' Any other key, a typed q too, opens it empty and replays the key into it.
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)

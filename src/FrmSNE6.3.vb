@@ -349,6 +349,8 @@ Partial Public Class FrmSNE6
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Opens an overlay editor for a key pressed on a cell. Enter (13) and Escape (27) never open
     ''' one.
@@ -357,8 +359,9 @@ Partial Public Class FrmSNE6
         On Error Resume Next
         If Index = 1 Then
             If (Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27) Then
-                ' Code 113 edits the cell's existing value. Any other key starts an empty value.
-                If Asc(KeyCode) = 113 Then
+                ' F2 (code 113 with bF2Edit set) edits the cell's existing value. Any other key,
+                ' a typed q too, starts an empty value.
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Text(ACombo1, "Stock_M", "Name")
                         Activation_Item(1, 1)
@@ -387,7 +390,7 @@ Partial Public Class FrmSNE6
             End If
         ElseIf Index = 2 Then
             If (Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27) Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     With DG2
                         If Col = 4 Then
                             ' Notes are offered from the Note column of ACC_X.

@@ -343,7 +343,9 @@ Partial Public Class FrmSNE6
         Dim ComboToFill As ComboBox
         If DG1.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+                bF2Edit = False
                 '================================================================================================
             ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
                 ' Copies the same column from the row above. The first row is excluded.
@@ -472,7 +474,9 @@ Partial Public Class FrmSNE6
         Dim ComboToFill As ComboBox
         If DG2.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+                bF2Edit = False
                 '================================================================================================
             ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
                 DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value

@@ -329,6 +329,8 @@ Public Class FrmSQA6
             End With
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         With DG
@@ -341,7 +343,7 @@ Public Class FrmSQA6
                 ' F2 arrives as Chr(Keys.F2), which is code 113, and opens the editor holding the
                 ' current value. Any other key opens an empty editor and replays the key through
                 ' SendKeys.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Activation_Item(3)
                         If .Item(Col, Row).Value = "" Then
@@ -902,7 +904,9 @@ Public Class FrmSQA6
         With DG
             If .RowCount > 0 Then
                 If e.KeyCode = Keys.F2 Then
+                    bF2Edit = True
                     Call pEditGrid(Chr(e.KeyCode), .CurrentCell.ColumnIndex, .CurrentCell.RowIndex)
+                    bF2Edit = False
                 ElseIf e.KeyCode = Keys.F3 And .CurrentCell.RowIndex > 0 Then
                     .Item(.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = .Item(.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 0 Then

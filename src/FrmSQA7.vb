@@ -391,6 +391,8 @@ Public Class FrmSQA7
             End With
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     '==============================================================================
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         ' Opens an editor from a key pressed in the grid. Columns 4 and 10 come from the invoice
@@ -401,7 +403,7 @@ Public Class FrmSQA7
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
             ' 113 is Keys.F2, passed as a Char by DG_KeyDown. The editor opens on the current
             ' value with the caret sent to the end. The date column gets no {End}.
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -1076,7 +1078,9 @@ Public Class FrmSQA7
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 ' F3 copies the value from the cell above; the top row has nothing to copy.
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value

@@ -275,12 +275,14 @@ Public Class FrmSQE1
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     'Module Edit_DG
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Col = 4 Or Col = 10 Then Exit Sub
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Call Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(Col, Row).Value
@@ -639,7 +641,9 @@ Public Class FrmSQE1
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 Call pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then

@@ -405,6 +405,8 @@ Public Class FrmSQE6
             End With
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Columns 4 (invoice amount) and 10 (invoice date) come from the invoice and are never
@@ -413,7 +415,7 @@ Public Class FrmSQE6
         ' Enter (13) and Escape (27) are left to the KeyDown handlers.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
             ' F2 opens the editor with the cell's current value and puts the caret at the end.
-            If Asc(KeyCode) = 113 Then 'F2
+            If Asc(KeyCode) = 113 And bF2Edit Then 'F2
                 If Col = 0 Then
                     Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then
@@ -1040,7 +1042,9 @@ Public Class FrmSQE6
         On Error Resume Next
         If DG.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the same cell from the row above.
             DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value

@@ -338,13 +338,15 @@ Public Class FrmSQE7
 
         End With
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Col = 4 Or Col = 10 Then Exit Sub
 
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
 
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
 
                 If Col = 0 Then
                     Activation_Item(3)
@@ -929,7 +931,9 @@ Public Class FrmSQE7
         With DG
             If Not .RowCount > 0 Then Exit Sub
             If e.KeyCode = Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), .CurrentCell.ColumnIndex, .CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And .CurrentCell.RowIndex > 0 Then
                 .Item(.CurrentCell.ColumnIndex, .CurrentRow.Index).Value = .Item(.CurrentCell.ColumnIndex, .CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 0 Then

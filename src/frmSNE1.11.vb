@@ -13,7 +13,9 @@ Partial Public Class FrmSNE1
         If DG1.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
             ' F2 passes Chr(113), the character "q", to pEditGrid as the key.
+            bF2Edit = True
             pEditGrid(1, Chr(e.KeyCode), DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG1.CurrentCell.RowIndex > 0 Then
             ' Copies the value from the cell above. The first row is excluded by the RowIndex > 0
             ' test.
@@ -265,7 +267,9 @@ Partial Public Class FrmSNE1
         On Error Resume Next
         If DG2.RowCount <= 0 Then Exit Sub
         If e.KeyCode = Keys.F2 Then
+            bF2Edit = True
             pEditGrid(2, Chr(e.KeyCode), DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
+            bF2Edit = False
         ElseIf e.KeyCode = Keys.F3 And DG2.CurrentCell.RowIndex > 0 Then
             DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index).Value = DG2.Item(DG2.CurrentCell.ColumnIndex, DG2.CurrentRow.Index - 1).Value
         ElseIf e.KeyCode = Keys.F4 And DG2.CurrentCell.ColumnIndex = 2 Then

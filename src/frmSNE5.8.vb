@@ -90,7 +90,9 @@ Partial Public Class FrmSNE5
 
                 ' F2 goes through the same pEditGrid entry point that typed characters use, passed
                 ' as Chr of the key code.
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
 
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
 
