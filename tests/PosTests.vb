@@ -18,7 +18,7 @@ Public Class PosTests
     ''' <summary>Types Text into a grid cell as a user does: a key on the cell opens the editor, Enter writes it.</summary>
     Friend Shared Sub Type(ByVal Grid As DataGridView, ByVal Editor As Control, ByVal Col As Integer, ByVal Row As Integer, ByVal Text As String)
         Grid.CurrentCell = Grid(Col, Row)
-        ' The key whose code is F2's opens the editor holding the cell's value, without SendKeys.
+        ' A typed key (here q, whose code is F2's) opens the editor empty; Text is what Enter writes.
         Fire(Grid, "OnKeyPress", New KeyPressEventArgs(ChrW(Keys.F2)))
         Editor.Text = Text
         Fire(Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
