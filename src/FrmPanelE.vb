@@ -166,6 +166,8 @@ Public Class FrmPanelE
             TDate.Focus()
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Return and Escape never open an editor; they are left to move or cancel. F2 opens the editor
     ''' with the cell's value. Any other key opens it empty and re-sends the key, so that key
@@ -173,9 +175,9 @@ Public Class FrmPanelE
     ''' </summary>
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
-        ' DG_KeyDown passes Chr(Keys.F2) for F2, so F2 is compared by its key code here.
+        ' DG_KeyDown passes Chr(Keys.F2) for F2 with bF2Edit set; a typed q (the same code) opens the editor empty.
         If Asc(KeyCode) <> System.Windows.Forms.Keys.Return And Asc(KeyCode) <> System.Windows.Forms.Keys.Escape Then
-            If Asc(KeyCode) = System.Windows.Forms.Keys.F2 Then
+            If Asc(KeyCode) = System.Windows.Forms.Keys.F2 And bF2Edit Then
                 If Col = 1 Then
                     Read_Text(ACombo1, "Panel", "Type")
                     Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
@@ -197,7 +199,7 @@ Public Class FrmPanelE
                 End If
             Else
                 If Col = 1 Then
-                    Read_Text(ACombo1, "Panel", "Type") : Activation_Item(1) : ACombo1.Text = "" : Send(KeyCode)
+                    Read_Text(ACombo1, "Panel", "Type") : Activation_Item(1) : ACombo1.Text = "" : Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 2 Then
                     Activation_Item(3)
                     ' A blank date cell opens the picker at today.
@@ -207,9 +209,9 @@ Public Class FrmPanelE
                         TDate.Value = DG.Item(Col, Row).Value
                     End If
                 ElseIf Col = 3 Then
-                    Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = "" : Send(KeyCode)
+                    Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = "" : Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
-                    Activation_Item(2) : Text1.Text = "" : Send(KeyCode) : Send("{End}")
+                    Activation_Item(2) : Text1.Text = "" : Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : Send("{End}")
                 End If
             End If
         End If
@@ -334,7 +336,9 @@ Public Class FrmPanelE
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Windows.Forms.Keys.F2 Then
+                bF2Edit = True
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Windows.Forms.Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Windows.Forms.Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
