@@ -94,6 +94,7 @@ Partial Public Class FrmBNA3
                 DS.Clear()
             Next
         End If
+        FrmBLA1.Dispose()
     End Sub
 
     Private Sub pEditGrid(ByVal Index As Integer, ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
