@@ -5,13 +5,14 @@ Partial Public Class FrmBNE3
         On Error Resume Next
         With DG1
             If .Item(2, Row).Value <> "" Then
-                If Col = 11 And Val(.Item(8, Row).Value) <> 0 Then
+                If Col = 11 Then
                     ' If the amount was the cell edited and the quantity is non-zero, the price is
                     ' worked back from it. For example, quantity 4 and amount 10 give price 2.5.
-                    .Item(10, Row).Value = Math.Round(Val(.Item(11, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    ' With a zero quantity the amount is kept as entered.
+                    If Val(.Item(8, Row).Value) <> 0 Then .Item(10, Row).Value = Math.Round(Val(.Item(11, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
                 Else
-                    ' In every other case, including a zero quantity, the amount is rebuilt from
-                    ' quantity times price, so the price entered is kept.
+                    ' When any other cell was edited, the amount is rebuilt from quantity times
+                    ' price, so the price entered is kept.
                     .Item(11, Row).Value = Math.Round(Val(.Item(8, Row).Value) * Val(.Item(10, Row).Value), Users_Digits)
                 End If
                 ' Index 1 must run before index 2, because it ends with Ins_To_Flex2 and that
@@ -73,7 +74,7 @@ Partial Public Class FrmBNE3
                             If Users_Check(33) Then
                                 Maden.Text = Val(Maden.Text) + Val(.Item(0, y).Value) * fSolM
                                 Daen.Text = Val(Daen.Text) + Val(.Item(1, y).Value) * fSolM
-                            Else
+                            ElseIf fSolM <> 0 Then
                                 Maden.Text = Val(Maden.Text) + Val(.Item(0, y).Value) / fSolM
                                 Daen.Text = Val(Daen.Text) + Val(.Item(1, y).Value) / fSolM
                             End If
@@ -326,7 +327,7 @@ Partial Public Class FrmBNE3
         If e.KeyCode = Keys.F10 And CmdSave.Enabled Then
             CmdSave.Focus()
             SendKeys.Send("{Enter}")
-        ElseIf e.KeyCode = Keys.F11 And SFind <> "" Then
+        ElseIf e.KeyCode = Keys.F11 And SFind <> "" And DG1.CurrentCell IsNot Nothing Then
             With DG1
                 n = .CurrentCell.ColumnIndex + 1
                 For y = .CurrentRow.Index To .RowCount - 1
