@@ -385,7 +385,7 @@ Next_:
                     For StartC = StartC To .ColumnCount - 1
                         If .Columns(StartC).Visible = False Then GoTo Next_
                         Ok = InStr(.Rows(StartR).Cells(StartC).FormattedValue, SFind)
-                        If Ok Then .Rows(StartR).Cells(StartC).Selected = True : .Focus() : Exit Sub
+                        If Ok Then .CurrentCell = .Rows(StartR).Cells(StartC) : .Rows(StartR).Cells(StartC).Selected = True : .Focus() : Exit Sub
 Next_:
                     Next
                     StartC = 0
@@ -469,8 +469,8 @@ Next_:
         ' as SMoney.
         LRMoney.SelectedIndex = SMoney.SelectedIndex
         LSolM.SelectedIndex = SMoney.SelectedIndex
-        SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
+        SolM.Text = LSolM.Text
     End Sub
 #End Region
 
