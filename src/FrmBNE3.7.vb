@@ -160,14 +160,15 @@ Partial Public Class FrmBNE3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             ' PopMnu.Show does not block, so this lookup runs while the menu is already open.
             ' T_NumRec and tCode are set before the user picks an entry.
+            T_NumRec = 0
             If DatabaseType = 0 Then ' SQL 
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' Only the first matching row is read. When the code has no match, T_NumRec keeps
-                ' whatever value it held before.
+                ' Only the first matching row is read. When the code has no match, T_NumRec stays
+                ' 0.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
