@@ -138,6 +138,73 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub B3_F11_Finds_The_Next_Match()
+        Login()
+        Products("Drinks", "231", "Cocoa", "")
+        Dim First As Integer, Found As New List(Of Integer)
+        Ui.When(Of FrmBNE3)(Sub(F)
+                                Try
+                                    First = Enumerable.Range(0, F.DG1.RowCount).First(Function(R) CStr(F.DG1.Item(2, R).Value) = "")
+                                    Dim Line = New Object() {"Warehouse", "Drinks", "231", "Cocoa", "", "", "", "", "1", "Piece", "2", "2"}
+                                    For R = 0 To 1
+                                        For C = 0 To 11
+                                            F.DG1.Item(C, First + R).Value = Line(C)
+                                        Next
+                                    Next
+                                    F.DG1.CurrentCell = F.DG1.Item(0, 0)
+                                    ' Find asks for the text in an InputBox, a plain form; F11 then finds the next match each time.
+                                    Ui.When(Of Form)(Sub(B)
+                                                         B.Controls.OfType(Of TextBox)().First().Text = "Cocoa"
+                                                         B.AcceptButton.PerformClick()
+                                                     End Sub)
+                                    F.CmdFind.PerformClick()
+                                    For K = 1 To 2
+                                        GetType(FrmBNE3).GetMethod("FrmBNE3_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(F, {F, New KeyEventArgs(Keys.F11)})
+                                        Found.Add(F.DG1.CurrentCell.RowIndex)
+                                    Next
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB3)
+        Assert.Equal({First, First + 1}, Found)
+    End Sub
+
+    <Fact>
+    Public Sub B3_Edit_Of_A_New_Code_Opens_No_Other_Product()
+        Login()
+        Products("Drinks", "241", "Mocha", "")
+        Dim Shown As String = Nothing
+        Ui.When(Of FrmBNE1)(Sub(C)
+                                Shown = C.NameA.Text
+                                C.Close()
+                            End Sub)
+        Ui.When(Of FrmBNE3)(Sub(F)
+                                Try
+                                    Dim First = Enumerable.Range(0, F.DG1.RowCount).First(Function(R) CStr(F.DG1.Item(2, R).Value) = "")
+                                    ' A known product, then a code that the save would make a new product of.
+                                    Dim Lines = {New Object() {"Warehouse", "Drinks", "241", "Mocha"}, New Object() {"Warehouse", "Drinks", "242", "Latte"}}
+                                    For R = 0 To 1
+                                        For C = 0 To 3
+                                            F.DG1.Item(C, First + R).Value = Lines(R)(C)
+                                        Next
+                                    Next
+                                    ' The row menu's Edit opens the card of the right-clicked row's product.
+                                    For R = 0 To 1
+                                        F.DG1.CurrentCell = F.DG1.Item(2, First + R)
+                                        GetType(FrmBNE3).GetMethod("DG1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(F, {F.DG1, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+                                        F.PopMnu.Close()
+                                    Next
+                                    F.Edit_E.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuB3)
+        Assert.Equal("", Shown)
+    End Sub
+
+    <Fact>
     Public Sub B1_Change_Prices_Of_The_Listed_Category()
         Login()
         Ui.Add(Of FrmCAE3, FrmCNE3)(Ui.Start().MenuC3, "Stock_W", "Sweets")
