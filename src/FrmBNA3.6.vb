@@ -498,6 +498,7 @@ Next_:
             ' DialogResult 1 is OK and 6 is Yes. Both accept the code in column 1 of the chosen
             ' row, and writing it into SCode runs the lookup.
             If i = 1 Or i = 6 Then SCode.Text = ACEDIT.DG.Item(1, ACEDIT.DG.CurrentRow.Index).Value
+            ACEDIT.Dispose()
         End If
     End Sub
 #End Region
@@ -516,6 +517,7 @@ Next_:
             tCode = SCode.Text : tName = SName.Text
             i = ACEDIT.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = ACEDIT.DG.Item(1, ACEDIT.DG.CurrentRow.Index).Value
+            ACEDIT.Dispose()
         End If
     End Sub
 #End Region

@@ -439,6 +439,7 @@ Partial Public Class FrmBNE3
                 ' that fills the name and NumCode.
                 SCode.Text = T_Acc.DG.Item(1, T_Acc.DG.CurrentRow.Index).Value
             End If
+            T_Acc.Dispose()
         End If
     End Sub
 
@@ -458,6 +459,7 @@ Partial Public Class FrmBNE3
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 SCode.Text = T_Acc.DG.Item(1, T_Acc.DG.CurrentRow.Index).Value
             End If
+            T_Acc.Dispose()
         End If
     End Sub
 
