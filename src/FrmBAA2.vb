@@ -257,6 +257,7 @@ Public Class FrmBAA2
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         If DatabaseType = 0 Then
             If Option5.Checked = True Then
