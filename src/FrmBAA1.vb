@@ -379,6 +379,7 @@ Public Class FrmBAA1
                 ' ============================
                 PassGo = True
                 If PassGo Then
+                    Err.Clear()
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G" & " Where [Code] = '" & Replace(DG.Item(1, dr.Index).Value & "", "'", "''") & "'"
                         GDR = GSQLCmd.ExecuteReader
@@ -402,6 +403,7 @@ Public Class FrmBAA1
                             End If
                         End If
                     End If
+                    If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 End If
                 ' ============================
                 If PassGo Then

@@ -247,7 +247,7 @@ Public Class FrmBAE1
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT = New DataTable
         Err.Clear()
 
         If DatabaseType = 0 Then
