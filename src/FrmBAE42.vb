@@ -170,6 +170,7 @@ Public Class FrmBAE42
         DG.DataBindings.Clear() : DG.DataMember = ""
         DG.ClearSelection() : DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         '2. Reading
         If DatabaseType = 0 Then
