@@ -701,6 +701,7 @@ Public Class FrmBAA44
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         Dim RPT As FrmBNA44 = New FrmBNA44
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         Text = "حركة مادة محددة ..."
         ' tColor and tMensure carry the account and customer captions here, not a colour or a
@@ -836,8 +837,9 @@ Public Class FrmBAA44
         SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Keeps the rate from being 0, since Add_To_Ti divides by it.
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Keeps the rate from being 0 once the box is left, and CmdOk checks it again, since
+        ' Add_To_Ti divides by it.
         If Val(SolM.Text) = 0 Then
             SolM.Text = 1
         End If

@@ -406,6 +406,7 @@ Public Class FrmBAA45
 
         ' MoveAC must fill the temp tables before the report form is created and shown.
         Me.CmdOk.Enabled = False
+        If Val(Me.SolM.Text) = 0 Then Me.SolM.Text = 1
         Call MoveAC()
         Me.CmdOk.Enabled = (Me.SGroup.Text <> "")
 
@@ -518,9 +519,9 @@ Public Class FrmBAA45
         Me.RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Val returns 0 for empty or non-numeric text, so any such input becomes 1. Setting the
-        ' text raises the event again, and a value of 1 ends the repeat.
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Val returns 0 for empty or non-numeric text, so any such input becomes 1 once the box
+        ' is left; CmdOk checks it again.
         If Val(Me.SolM.Text) = 0 Then Me.SolM.Text = 1
     End Sub
 

@@ -349,6 +349,7 @@ Public Class FrmBAA46
         ' handed over through shared fields.
         If Building Then Exit Sub
         Building = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         Building = False
         Me.Text = "حركة مستودع محدد ..."
@@ -461,9 +462,8 @@ Public Class FrmBAA46
         RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' A zero or non-numeric rate becomes 1. Setting "1" raises the event again, but Val is
-        ' then nonzero, so it stops.
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' A zero or non-numeric rate becomes 1 once the box is left; CmdOk checks it again.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 

@@ -691,6 +691,7 @@ Public Class FrmBAE44
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         Dim RPT As FrmBNE44 = New FrmBNE44
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         Text = "Item Statement ..."
         ' tColor and tMensure carry the account and customer captions here, not a colour or a
@@ -826,8 +827,9 @@ Public Class FrmBAE44
         SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Keeps the rate from being 0, since Add_To_Ti divides by it.
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Keeps the rate from being 0 once the box is left, and CmdOk checks it again, since
+        ' Add_To_Ti divides by it.
         If Val(SolM.Text) = 0 Then
             SolM.Text = 1
         End If

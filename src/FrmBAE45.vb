@@ -440,6 +440,7 @@ Public Class FrmBAE45
         If Busy Then Exit Sub
         Dim NewForm = New FrmBNE45()
         Busy = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
         Busy = False
 
@@ -562,9 +563,9 @@ Public Class FrmBAE45
         RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Keeps the form rate nonzero, so it never divides by zero in Add_To_Ti. The assignment
-        ' fires this handler once more, and Val("1") stops it.
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Keeps the form rate nonzero once the box is left, and CmdOk checks it again, so it never
+        ' divides by zero in Add_To_Ti.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 
