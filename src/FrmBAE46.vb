@@ -13,6 +13,7 @@ Public Class FrmBAE46
     Dim TDataRc As New Recordset
     Dim LRMoney As New ListBox
     Dim LSolM As New ListBox
+    Dim Building As Boolean
 
     Private Function SqlText(ByVal Value As String) As String
         Value = Replace(Value, "'", "''")
@@ -420,8 +421,11 @@ Public Class FrmBAE46
         Dim Form As New FrmBNE46
         ' The temp table is filled before the report form opens. The form gets its values through
         ' these shared variables.
+        If Building Then Exit Sub
+        Building = True
         If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
+        Building = False
         Me.Text = "Warehouse Statement ..."
         tColor = SCode.Text & " - " & SName.Text
         tCodeR = SMoney.Text
