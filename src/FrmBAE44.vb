@@ -201,6 +201,7 @@ Public Class FrmBAE44
     Private Sub MoveAC()
         On Error Resume Next
         Dim I, XX As Integer, TTt As String
+        Dim QFail As Boolean = False
         Cursor = Cursors.WaitCursor
         ' State 1 means the ADODB connection is open. It is closed so that Open can be called
         ' again on the temp database.
@@ -264,6 +265,7 @@ Public Class FrmBAE44
             S1 = Replace_MySql(S1)
         End If
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
+        Err.Clear()
         ' Opening balances come from six sums over rows dated before FDate, all under the same S1
         ' filters. The first is the net of non-correction rows per type; the rest are the
         ' correction rows split by NNoInv exactly as in Add_To_Ti. Keep this add and subtract
@@ -297,10 +299,9 @@ Public Class FrmBAE44
             DT1.Load(MyDR)
             MyDR.Close()
         End If
-        If DT1.Rows.Count > 0 Then
-            ' Sum returns NULL when no earlier row matches. The empty string then fails to
-            ' convert, On Error Resume Next skips the line, and the balance keeps its previous
-            ' value. The same holds for the five sums below.
+        If DT1.Rows.Count > 0 AndAlso Not IsDBNull(DT1.Rows(0)("Rased1")) Then
+            ' Sum returns NULL when no earlier row matches. That row is skipped, and the balance
+            ' keeps its previous value. The same holds for the five sums below.
             Rased1 = Math.Round(Rased1 + DT1.Rows(0)("Rased1").ToString, Users_Digits)
         End If
         DT1.Clear()
@@ -329,7 +330,7 @@ Public Class FrmBAE44
             DT1.Load(MyDR)
             MyDR.Close()
         End If
-        If DT1.Rows.Count > 0 Then
+        If DT1.Rows.Count > 0 AndAlso Not IsDBNull(DT1.Rows(0)("Rased1")) Then
             Rased1 = Math.Round(Rased1 - DT1.Rows(0)("Rased1").ToString, Users_Digits)
         End If
         DT1.Clear()
@@ -358,7 +359,7 @@ Public Class FrmBAE44
             DT1.Load(MyDR)
             MyDR.Close()
         End If
-        If DT1.Rows.Count > 0 Then
+        If DT1.Rows.Count > 0 AndAlso Not IsDBNull(DT1.Rows(0)("Rased1")) Then
             Rased1 = Math.Round(Rased1 + DT1.Rows(0)("Rased1").ToString, Users_Digits)
         End If
         DT1.Clear()
@@ -387,7 +388,7 @@ Public Class FrmBAE44
             DT1.Load(MyDR)
             MyDR.Close()
         End If
-        If DT1.Rows.Count > 0 Then
+        If DT1.Rows.Count > 0 AndAlso Not IsDBNull(DT1.Rows(0)("Rased2")) Then
             Rased2 = Math.Round(Rased2 + DT1.Rows(0)("Rased2").ToString, Users_Digits)
         End If
         DT1.Clear()
@@ -416,7 +417,7 @@ Public Class FrmBAE44
             DT1.Load(MyDR)
             MyDR.Close()
         End If
-        If DT1.Rows.Count > 0 Then
+        If DT1.Rows.Count > 0 AndAlso Not IsDBNull(DT1.Rows(0)("Rased2")) Then
             Rased2 = Math.Round(Rased2 - DT1.Rows(0)("Rased2").ToString, Users_Digits)
         End If
         DT1.Clear()
@@ -445,15 +446,17 @@ Public Class FrmBAE44
             DT1.Load(MyDR)
             MyDR.Close()
         End If
-        If DT1.Rows.Count > 0 Then
+        If DT1.Rows.Count > 0 AndAlso Not IsDBNull(DT1.Rows(0)("Rased2")) Then
             Rased2 = Math.Round(Rased2 + DT1.Rows(0)("Rased2").ToString, Users_Digits)
         End If
         DT1.Clear()
+        If Err.Number <> 0 Then QFail = True
         ' The carried-forward row is written only when a balance is non-zero, so a range with no
         ' earlier stock starts directly with its first movement.
         If Rased1 <> 0 Or Rased2 <> 0 Then
             Add_To_Ti(0, 0)
         End If
+        Err.Clear()
         ' Rows are read in Date, NumB, Number, Num order, and Add_To_Ti keeps running totals, so
         ' this order decides the balance printed on each row.
         If DatabaseType = 0 Then ' SQL
@@ -481,6 +484,7 @@ Public Class FrmBAE44
             DT2.Load(MyDR)
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then QFail = True
         For I = 0 To DT2.Rows.Count - 1
             Add_To_Ti(1, I)
             Application.DoEvents()
@@ -507,6 +511,7 @@ Public Class FrmBAE44
                         Create_Tables(TTi1, 1)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
+                    Err.Clear()
                     If DatabaseType = 0 Then ' SQL
                         ' No date range is applied here. Every movement of the item that passes S1
                         ' is copied.
@@ -528,6 +533,7 @@ Public Class FrmBAE44
                         DT2.Load(OldMyDR)
                         OldMyDR.Close()
                     End If
+                    If Err.Number <> 0 Then QFail = True
                     For I = 0 To DT2.Rows.Count - 1
                         Add_To_Ti(1, I)
                         Application.DoEvents()
@@ -537,6 +543,7 @@ Public Class FrmBAE44
                     XX = XX + 1
                     ' The next database name is read through the command just used, before the
                     ' connections below are closed.
+                    TTt = ""
                     If DatabaseType = 0 Then ' SQL
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -581,6 +588,9 @@ Public Class FrmBAE44
         End If
         dbTemp.Close()
         Cursor = Cursors.Default
+        If QFail = True Then
+            MsgBox("Some movements could not be read, the report may be incomplete", MsgBoxStyle.Exclamation)
+        End If
     End Sub
     ''' <summary>
     ''' List1 gets only the kinds the user may see, all checked. List2 always gets every kind,
