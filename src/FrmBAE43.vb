@@ -619,11 +619,14 @@ Public Class FrmBAE43
     ''' </summary>
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then
+                Found = True
                 tNumInv = GDR("CodeInv")
                 T_NumRec = GDR("Number")
             End If
@@ -634,6 +637,7 @@ Public Class FrmBAE43
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then
+                Found = True
                 tNumInv = AccessDR("CodeInv")
                 T_NumRec = AccessDR("Number")
             End If
@@ -644,12 +648,18 @@ Public Class FrmBAE43
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
             If MyDR.HasRows Then
+                Found = True
                 tNumInv = MyDR("CodeInv")
                 T_NumRec = MyDR("Number")
             End If
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
         ' Each document type sets its own New_Edit slot from its edit right before the form opens.
         ' Types 0 to 2 choose the right by type.
         Select Case tNumInv
