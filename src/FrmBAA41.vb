@@ -771,12 +771,15 @@ Flex_Ref_Err:
 
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then
+                Found = True
                 tNumInv = GDR("CodeInv")
                 T_NumRec = GDR("Number")
             End If
@@ -788,6 +791,7 @@ Flex_Ref_Err:
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then
+                Found = True
                 tNumInv = AccessDR("CodeInv")
                 T_NumRec = AccessDR("Number")
             End If
@@ -799,12 +803,18 @@ Flex_Ref_Err:
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows Then
+                Found = True
                 tNumInv = MyDR("CodeInv")
                 T_NumRec = MyDR("Number")
             End If
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         Select Case tNumInv
             Case 0, 1, 2

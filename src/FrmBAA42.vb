@@ -680,6 +680,8 @@ Public Class FrmBAA42
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
 
         If DatabaseType = 0 Then
             ' Column 0 is always Number, because Get_Fields adds it first. Val of an empty cell
@@ -687,8 +689,9 @@ Public Class FrmBAA42
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
-            ' When no row matches, tNumInv and T_NumRec keep whatever they held before.
+            ' When no row matches, no form opens.
             If GDR.HasRows Then
+                Found = True
                 tNumInv = GDR("CodeInv")
                 T_NumRec = GDR("Number")
             End If
@@ -699,6 +702,7 @@ Public Class FrmBAA42
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then
+                Found = True
                 tNumInv = AccessDR("CodeInv")
                 T_NumRec = AccessDR("Number")
             End If
@@ -709,12 +713,18 @@ Public Class FrmBAA42
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows Then
+                Found = True
                 tNumInv = MyDR("CodeInv")
                 T_NumRec = MyDR("Number")
             End If
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         ' CodeInv values with no Case below open nothing.
         Select Case tNumInv

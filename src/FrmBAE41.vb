@@ -615,24 +615,31 @@ Public Class FrmBAE41
 
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
         If DatabaseType = 0 Then
             ' Only Number is used here. CodeInv picks which document form opens and T_NumRec tells
-            ' it which record; if nothing is found, both keep their earlier values.
+            ' it which record; if nothing is found, no form opens.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
-            If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number")
+            If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number") : Found = True
             GDR.Close() : Is_Save(3) = False
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
-            If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number")
+            If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number") : Found = True
             AccessDR.Close() : Is_Save(3) = False
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-            If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number")
+            If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number") : Found = True
             MyDR.Close() : Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
         ' 0, 1 and 2 open the same form, each with its own Users_CheckL flag for the edit right.
         Select Case tNumInv
             Case 0, 1, 2

@@ -586,22 +586,29 @@ Flex_Err:
 
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
-            GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number")
+            GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number") : Found = True
             GDR.Close()
             Is_Save(3) = False
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
-            AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number")
+            AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number") : Found = True
             AccessDR.Close()
             Is_Save(3) = False
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
-            MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number")
+            MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number") : Found = True
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         Select Case tNumInv
             Case 0, 1, 2
