@@ -223,6 +223,7 @@ Public Class FrmBAA42
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
+        Dim ErrText As String = ""
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -247,6 +248,7 @@ Public Class FrmBAA42
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -258,6 +260,7 @@ Public Class FrmBAA42
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -269,6 +272,7 @@ Public Class FrmBAA42
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By Number, Rmoney, Stock, SGroup, NoInv , NumInv, Date, Code, Name, Ccode, Customer, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
@@ -288,6 +292,11 @@ Public Class FrmBAA42
         SumRet.Text = "قيمة الربح : 0"
         NH.Text = "نسبة الربح : 0"
 
+        If ErrText <> "" Then
+            Me.Cursor = Cursors.Default
+            MsgBox(ErrText, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
         If DG.RowCount > 0 Then
 
             If DatabaseType = 0 Then
