@@ -194,6 +194,26 @@ Public Class StockReportsTests
     End Sub
 
     <Fact>
+    Public Sub B46_Rate_Below_One_Is_Taken_As_Typed()
+        Opening_Stock()
+        Dim Rate As String = ""
+        Ui.When(Of FrmBAE46)(Sub(F)
+                                 F.SStock.Text = "Warehouse"
+                                 ' Typed key by key over the shown rate, as a user types it.
+                                 F.SolM.SelectAll()
+                                 For Each K In "0.5"
+                                     F.SolM.SelectedText = K
+                                 Next
+                                 F.CmdOk.PerformClick()
+                                 Rate = F.SolM.Text
+                                 F.Close()
+                             End Sub)
+        Ui.When(Of FrmBNE46)(Sub(F) F.Close())
+        Ui.Click(Ui.Start().MenuB46)
+        Assert.Equal("0.5", Rate)
+    End Sub
+
+    <Fact>
     Public Sub B3_And_Q1_Headings_Name_Their_Columns()
         Opening_Stock()
         Dim B3 As String = "", Q1 As String = ""
