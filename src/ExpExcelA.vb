@@ -16,8 +16,9 @@ Public Class ExpExcelA
     End Sub
 
     Private Sub cmdExport()
-        ' Any failing Excel or grid call is skipped silently and the export carries on.
-        On Error Resume Next
+        ' Any failing statement stops the export and reports the error, so a missing
+        ' spreadsheet application or a bad cell value does not pass unnoticed.
+        On Error GoTo ExportError
 
         Dim ExApp As New Microsoft.Office.Interop.Excel.Application
         Dim ExSheet As Microsoft.Office.Interop.Excel.Worksheet
@@ -62,7 +63,7 @@ Public Class ExpExcelA
                     ' Only non-empty values in columns whose header contains "Date" or the Arabic
                     ' pattern are reformatted as dates.
                     If DG.Item(j, i).Value.ToString <> "" And ((DG.Columns(j).HeaderText Like "*Date*") Or (DG.Columns(j).HeaderText Like "*تاريخ*")) Then
-                        ExSheet.Cells(rowIndex, colIndex).value = Convert.ToDateTime(Format(CDate(DG.Item(j, i).Value.ToString), "dd/MM/yyyy")).GetDateTimeFormats(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat)
+                        ExSheet.Cells(rowIndex, colIndex).value = CDate(DG.Item(j, i).Value)
 
                     Else
                         ExSheet.Cells(rowIndex, colIndex).value = DG.Item(j, i).Value.ToString
@@ -71,13 +72,13 @@ Public Class ExpExcelA
                 colIndex = colIndex + 1
 
             Next j
-            ' After every 65500th sheet row, writing moves to row 1 of the next worksheet. NSheet
+            ' After every 65500th sheet row, writing moves to row 1 of a new worksheet added after the current one. NSheet
             ' is a field and keeps its value between runs.
             If (rowIndex Mod 65500 = 0) Then
                 'this is page break the next data will be reseted to 1
                 rowIndex = 0
                 NSheet = NSheet + 1
-                ExSheet = ExApp.Worksheets(NSheet)
+                ExSheet = ExApp.ActiveWorkbook.Worksheets.Add(After:=ExSheet)
             End If
             colIndex = 1
             rowIndex = rowIndex + 1
@@ -87,15 +88,19 @@ Public Class ExpExcelA
 
         ' Show the new document
         ExApp.Visible = True
-        ExApp.Quit()
         ExApp = Nothing
         ExSheet = Nothing
         Me.Close()
+        Exit Sub
+ExportError:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        If ExApp IsNot Nothing Then ExApp.Quit()
     End Sub
 
     Private Sub cmdObjectPasting()
-        ' Any failing call is skipped silently, including SaveAs, so the success message still
-        ' shows.
+        ' Any failing call is skipped silently; a SaveAs failure is reported instead of the
+        ' success message.
         On Error Resume Next
 
         FrmMain.SaveFileDialog1.Filter = "Excel 2010 Workbook (*.xlsx) | *.xlsx|Excel 97-2003 Workbook (*.xls) | *.xls"
@@ -172,18 +177,26 @@ Public Class ExpExcelA
             Me.Refresh()
 
             ' Index 1 is the .xlsx entry of the filter, saved in the default format.
+            Err.Clear()
             If FrmMain.SaveFileDialog1.FilterIndex = 1 Then
                 xlBook.SaveAs(FrmMain.SaveFileDialog1.FileName)
 
             Else
-                xlBook.SaveAs(FrmMain.SaveFileDialog1.FileName, Microsoft.Office.Interop.Excel.XlFileFormat.xlExcel5)
+                xlBook.SaveAs(FrmMain.SaveFileDialog1.FileName, Microsoft.Office.Interop.Excel.XlFileFormat.xlExcel8)
 
             End If
 
-            xlBook.Close(True)
+            Dim saveError As String = ""
+            If Err.Number <> 0 Then saveError = Err.Description
+
+            xlBook.Close(saveError = "")
             xlBook = Nothing
             xlApp.Quit()
-            MsgBox("تمت عملية التصدير بنجاح", , STitle)
+            If saveError = "" Then
+                MsgBox("تمت عملية التصدير بنجاح", , STitle)
+            Else
+                MsgBox(saveError, MsgBoxStyle.Critical, STitle)
+            End If
             xlApp = Nothing
             GC.Collect()
             Me.Close()

@@ -13,6 +13,7 @@ Public Class FrmAAA7
     Dim NumCode As Integer
     Dim CN, LastInv As Integer
     Dim IsView, IsLast, IsInvoice As Boolean
+    Dim IsBuilding As Boolean
     ''' <summary>
     ''' Writes rows into the temp table through TDataRc. Sam 0 writes the carried-in balance row.
     ''' Sam 1 writes one movement from DT2 row X. Sam 2 writes that invoice's lines without amounts.
@@ -210,10 +211,12 @@ Public Class FrmAAA7
                                 S7 = ""
                             End If
                         End If
+                        Dim NInv As String = DT2.Rows(X)("NumInv").ToString
+                        If DT2.Rows(X)("NumInv").ToString = 0 Then NInv = DT2.Rows(X)("Number").ToString
                         If Old = True Then
-                            Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("NumInv").ToString & S7 & " Order By [Num]", S6, DS)
+                            Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv & S7 & " Order By [Num]", S6, DS)
                         Else
-                            Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X)("NumInv").ToString & S7 & " Order By [Num]", S6, DS)
+                            Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv & S7 & " Order By [Num]", S6, DS)
                         End If
                         S4 = "Total" : S5 = "UPrice"
                         Dim K As Integer
@@ -540,6 +543,7 @@ Public Class FrmAAA7
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         Dim M1 As Integer
         For M1 = 0 To DT2.Rows.Count - 1
+            IsView = False
             ' Codes up to 3 and from 11 up are always listed as single rows. Only codes in between
             ' can expand into invoice lines.
             If DT2.Rows(M1)("Code").ToString <= 3 Then
@@ -631,6 +635,7 @@ Public Class FrmAAA7
                         OldMyDR.Close()
                     End If
                     For I = 0 To DT2.Rows.Count - 1
+                        IsView = False
                         If DT2.Rows(I)("Code").ToString <= 3 Then
                             IsInvoice = False : Add_To_Ti(1, I, True)
                         ElseIf DT2.Rows(I)("Code").ToString >= 11 Then
@@ -814,7 +819,11 @@ Public Class FrmAAA7
         Dim F As FrmANA7 = New FrmANA7
         ' MoveAC fills the temp tables before FrmANA7 opens. The dialog's choices are handed over
         ' through the shared variables and the Checks array.
+        If IsBuilding Then Exit Sub
+        IsBuilding = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC() : Me.Text = "حركة زبون محدد ..."
+        IsBuilding = False
         tCode = SCode.Text : tName = SName.Text : tCodeR = SMoney.Text : T_NumRec = NumCode
         F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check01.Checked : Checks(2) = Check02.Checked
@@ -825,6 +834,7 @@ Public Class FrmAAA7
             F.Show(Me)
         Else
             F.ShowDialog(Me)
+            F.Dispose()
         End If
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdCancel.Click
@@ -842,6 +852,7 @@ Public Class FrmAAA7
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [NoName] = False" & SSP(0), "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
+                FRased = 0
                 FRased = DS.Tables("ACC_B").Rows(0)("FRased").ToString
                 SName.Text = DS.Tables("ACC_B").Rows(0)("Name").ToString
                 NumCode = Val(DS.Tables("ACC_B").Rows(0)("Number").ToString)
@@ -874,9 +885,9 @@ Public Class FrmAAA7
         LSolM.SelectedIndex = SMoney.SelectedIndex
         SolM.Text = LSolM.Text : RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
         ' This keeps SolM nonzero, because R1 divides by it; a zero or non-numeric entry becomes
-        ' 1.
+        ' 1 when the box is left, and again in CmdOk_Click (Enter runs it from the box).
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     Private Sub Check02_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check02.CheckedChanged

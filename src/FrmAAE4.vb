@@ -150,8 +150,10 @@ Public Class FrmAAE4
                         TDataRc.Update()
                         ' tCode is taken from the ancestor just updated, so the next pass moves
                         ' one level up.
-                        tCode = TDataRc.Fields("CodeR").Value
+                        tCode = Convert.ToString(TDataRc.Fields("CodeR").Value)
 
+                    Else
+                        tCode = ""
                     End If
                     Application.DoEvents()
                     CN = CN + 1
@@ -315,16 +317,16 @@ Public Class FrmAAE4
         If CheckBox6.Checked = False Then S = " And SSend = 'مرحل'"
 
         If DatabaseType = 0 Then
-            ' The first window covers dates strictly after F_Date1 and strictly before FDate.
-            ' Example: F_Date1 on day 1 and FDate on day 10 gives days 2 to 9. When FDate equals
+            ' The first window covers dates from F_Date1 onwards and strictly before FDate.
+            ' Example: F_Date1 on day 1 and FDate on day 10 gives days 1 to 9. When FDate equals
             ' F_Date1, the window is empty.
-            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] > '" & Format(F_Date1, R_Date) & "' And [Date] < '" & Format(FDate.Value, R_Date) & "'" & S
+            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= '" & Format(F_Date1, R_Date) & "' And [Date] < '" & Format(FDate.Value, R_Date) & "'" & S
 
         ElseIf DatabaseType = 1 Then
-            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] > #" & Format(F_Date1, R_Date) & "# And [Date] < #" & Format(FDate.Value, R_Date) & "#" & S
+            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= #" & Format(F_Date1, R_Date) & "# And [Date] < #" & Format(FDate.Value, R_Date) & "#" & S
 
         ElseIf DatabaseType = 2 Then
-            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية' And CodeInv <> 4 And Date > '" & Format(F_Date1, R_Date) & "' And Date < '" & Format(FDate.Value, R_Date) & "'" & S
+            gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية' And CodeInv <> 4 And Date >= '" & Format(F_Date1, R_Date) & "' And Date < '" & Format(FDate.Value, R_Date) & "'" & S
         End If
 
         ' Jared only sets CommandText. It relies on gStr being set just above and on the command
@@ -824,6 +826,7 @@ Public Class FrmAAE4
         End If
 
         Dim Frm As New FrmANE4
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         ' Khetam must finish before Frm is shown, since it fills the table named by TTi.
         Khetam()
 
@@ -857,9 +860,9 @@ Public Class FrmAAE4
         RMoney.Text = LRMoney.Text
     End Sub
     '==================================================================================================
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
         ' Val(SolM.Text) is used as a divisor in Khetam and Jared, so 0, empty or non-numeric text
-        ' becomes 1. The assignment fires this handler once more, then stops at 1.
+        ' becomes 1 when the box is left, and again in CmdOk_Click (Enter runs it from the box).
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     '==================================================================================================

@@ -17,6 +17,7 @@ Public Class FrmAAE7
     ''' and IsInvoice are set before each Add_To_Ti call and copied into the row.
     ''' </summary>
     Dim NumCode, CN, LastInv As Integer, IsView, IsLast, IsInvoice As Boolean
+    Dim InMoveAC As Boolean
 
     ''' <summary>
     ''' Writes statement rows into TDataRc. Sam 0 writes the opening balance, Sam 1 the ledger entry
@@ -224,11 +225,13 @@ Public Class FrmAAE7
                     S7 = ""
                 End If
                 '------------------------------------
+                Dim NInv As String = DT2.Rows(X).Item("NumInv").ToString
+                If DT2.Rows(X).Item("NumInv").ToString = 0 Then NInv = DT2.Rows(X).Item("Number").ToString
                 If Old Then
-                    Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("NumInv").ToString _
+                    Read_To_Old_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv _
                            & S7 & " Order By [Num]", S6, DS)
                 Else
-                    Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & DT2.Rows(X).Item("NumInv").ToString _
+                    Read_To_DataSet("SELECT * FROM " & S6 & " Where [Number] = " & NInv _
                            & S7 & " Order By [Num]", S6, DS)
                 End If
                 S4 = "Total"
@@ -561,6 +564,7 @@ Public Class FrmAAE7
         If Rased <> 0 Then Add_To_Ti(0, 0, False)
         '---------------------------------------------------------------------
         For J = 0 To DT2.Rows.Count - 1
+            IsView = False
             ' Dispatch per entry. Codes up to 3 and from 11 up, and every code while Check02 is
             ' off, give one statement row (Sam 1). Codes 4 to 10 with Check02 on are invoices.
             ' With Check03 on, the entry row is kept and its lines follow with zero amounts (Sam
@@ -665,6 +669,7 @@ Public Class FrmAAE7
                     End If
                     '----------------------------------------------------------------- «·—’Ìœ «·„—Õ·
                     For J = 0 To DT2.Rows.Count - 1
+                        IsView = False
                         If DT2.Rows(J).Item("Code").ToString <= 3 Then
                             IsInvoice = False
                             Add_To_Ti(1, J, True)
@@ -922,9 +927,13 @@ Public Class FrmAAE7
     ''' instead of modal.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+        If InMoveAC Then Exit Sub
         Dim FrmASE8 As New FrmANE7
         '-----------------------------------------------
+        InMoveAC = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
+        InMoveAC = False
         Me.Text = "Customer Statement ..."
         ' tCode is also the code this form starts with on its next load.
         tCode = SCode.Text
@@ -949,6 +958,7 @@ Public Class FrmAAE7
             FrmASE8.Show(Me)
         Else
             FrmASE8.ShowDialog(Me)
+            FrmASE8.Dispose()
         End If
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
@@ -969,6 +979,7 @@ Public Class FrmAAE7
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [NoName] = False" & SSP(0), "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
+                FRased = 0
                 FRased = DS.Tables("ACC_B").Rows(0).Item("FRased").ToString
                 SName.Text = DS.Tables("ACC_B").Rows(0).Item("Name").ToString
                 NumCode = Val(DS.Tables("ACC_B").Rows(0).Item("Number").ToString)
@@ -1010,8 +1021,9 @@ Public Class FrmAAE7
         SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Val of empty or non-numeric text is 0. Forcing 1 keeps SolM usable as the divisor in R1.
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Val of empty or non-numeric text is 0. Forcing 1 when the box is left, and again in
+        ' CmdOk_Click (Enter runs it from the box), keeps SolM usable as the divisor in R1.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
     Private Sub Check02_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check02.CheckedChanged

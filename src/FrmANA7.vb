@@ -417,6 +417,7 @@ Public Class FrmANA7
 
     Private Sub P07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P07.Click
         NewDG.Visible = False
+        If Index = 2 Then Index = 0
         Flex_Ref()
     End Sub
 
@@ -450,7 +451,7 @@ Public Class FrmANA7
         New_Edit(0) = P10.Enabled
         DataRc = New OleDbDataAdapter("Select * FROM [" & TableName & "] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value), TempCon)
         DataRc.Fill(DataSet2, TableName)
-        dbTemp.Close()
+        TempCon.Close()
         T_NumRec = DataSet2.Tables(TableName).Rows(0).Item("NumCodeA").ToString
         DataSet2.Clear()
         tCodeR = ""
@@ -548,7 +549,7 @@ Public Class FrmANA7
 
     Private Sub Open_Form()
         On Error Resume Next
-        If Checks(3) Then
+        If Checks(2) And Checks(3) Then
             tNumInv = DG.Item(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
             T_NumRec = DG.Item(DG.ColumnCount - 3, DG.CurrentRow.Index).Value
         Else
@@ -664,7 +665,7 @@ Public Class FrmANA7
     Private Sub DG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellClick
         Index = 0
         NewDG.Visible = False
-        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(3) And e.RowIndex >= 0 Then
+        If e.ColumnIndex = DG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If DG.Item(DG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim dataCell As DataGridViewCell = DG.CurrentCell
                 Dim cellDisplayRectangle As Rectangle = DG.GetCellDisplayRectangle(dataCell.ColumnIndex, dataCell.RowIndex, True)
@@ -684,7 +685,7 @@ Public Class FrmANA7
     Private Sub OldDG_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OldDG.CellClick
         Index = 1
         NewDG.Visible = False
-        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(3) And e.RowIndex >= 0 Then
+        If e.ColumnIndex = OldDG.ColumnCount - 1 And Checks(2) And Checks(3) And e.RowIndex >= 0 Then
             If OldDG.Item(OldDG.ColumnCount - 1, e.RowIndex).Value Then
                 Dim dataCell As DataGridViewCell = OldDG.CurrentCell
                 Dim cellDisplayRectangle As Rectangle = OldDG.GetCellDisplayRectangle(dataCell.ColumnIndex, dataCell.RowIndex, True)

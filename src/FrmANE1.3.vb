@@ -12,7 +12,7 @@ Partial Public Class FrmANE1
         Return Value
     End Function
     Private Sub S_Save()
-        On Error Resume Next
+        On Error GoTo SaveErr
         Open_Net()
         Dim Tad As Boolean
         ' An empty code is filled from Read_SCode. It is keyed on tCodeR when no main-account code
@@ -113,14 +113,20 @@ Partial Public Class FrmANE1
                 Majed()
             Else
                 MsgBox("Account code entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
-                ' The replacement code is keyed on tCodeR. The user must save again, and Ok stays
-                ' False so the caller does not go on.
-                SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_A")
+                ' The replacement code is keyed on CodeR, or on tCodeR when no main account is
+                ' entered. The user must save again, and Ok stays False so the caller does not go on.
+                SCode.Text = Read_SCode(If(CodeR.Text = "", tCodeR, CodeR.Text), "", "", "", True, "ACC_A")
                 SCode.Focus()
                 Ok = False
             End If
         End If
-LLine:  Close_Net()
+LLine:  On Error Resume Next
+        Close_Net()
+        Exit Sub
+SaveErr:
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        Resume LLine
     End Sub
     Private Sub CmdNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdNew.Click
         ' Ok starts True, so answering No (skip saving) still clears the form. A failed save

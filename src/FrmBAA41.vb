@@ -177,7 +177,7 @@ Public Class FrmBAA41
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Ref_Err
         Me.Cursor = Cursors.WaitCursor
 
         Call Reading_Record(SWhere)
@@ -276,6 +276,8 @@ Public Class FrmBAA41
 
         End If
 
+        ' A sum that is null (only correction rows match) leaves its zero text below.
+        On Error Resume Next
         TQtyIn.Text = "مجموع الإدخال : 0"
         SumIn.Text = "قيمة الإدخال : 0"
         TQtyOut.Text = "مجموع الإخراج : 0"
@@ -373,6 +375,14 @@ Public Class FrmBAA41
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+
+Flex_Ref_Err:
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -761,12 +771,15 @@ Public Class FrmBAA41
 
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then
+                Found = True
                 tNumInv = GDR("CodeInv")
                 T_NumRec = GDR("Number")
             End If
@@ -778,6 +791,7 @@ Public Class FrmBAA41
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then
+                Found = True
                 tNumInv = AccessDR("CodeInv")
                 T_NumRec = AccessDR("Number")
             End If
@@ -789,12 +803,18 @@ Public Class FrmBAA41
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows Then
+                Found = True
                 tNumInv = MyDR("CodeInv")
                 T_NumRec = MyDR("Number")
             End If
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         Select Case tNumInv
             Case 0, 1, 2

@@ -223,6 +223,7 @@ Public Class FrmBAA42
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
+        Dim ErrText As String = ""
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -235,6 +236,8 @@ Public Class FrmBAA42
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
 
@@ -245,6 +248,7 @@ Public Class FrmBAA42
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
@@ -256,6 +260,7 @@ Public Class FrmBAA42
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
@@ -267,6 +272,7 @@ Public Class FrmBAA42
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By Number, Rmoney, Stock, SGroup, NoInv , NumInv, Date, Code, Name, Ccode, Customer, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
+            If Err.Number <> 0 Then ErrText = Err.Description
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
@@ -286,6 +292,11 @@ Public Class FrmBAA42
         SumRet.Text = "قيمة الربح : 0"
         NH.Text = "نسبة الربح : 0"
 
+        If ErrText <> "" Then
+            Me.Cursor = Cursors.Default
+            MsgBox(ErrText, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
         If DG.RowCount > 0 Then
 
             If DatabaseType = 0 Then
@@ -678,6 +689,8 @@ Public Class FrmBAA42
     End Sub
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
 
         If DatabaseType = 0 Then
             ' Column 0 is always Number, because Get_Fields adds it first. Val of an empty cell
@@ -685,8 +698,9 @@ Public Class FrmBAA42
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
-            ' When no row matches, tNumInv and T_NumRec keep whatever they held before.
+            ' When no row matches, no form opens.
             If GDR.HasRows Then
+                Found = True
                 tNumInv = GDR("CodeInv")
                 T_NumRec = GDR("Number")
             End If
@@ -697,6 +711,7 @@ Public Class FrmBAA42
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then
+                Found = True
                 tNumInv = AccessDR("CodeInv")
                 T_NumRec = AccessDR("Number")
             End If
@@ -707,12 +722,18 @@ Public Class FrmBAA42
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows Then
+                Found = True
                 tNumInv = MyDR("CodeInv")
                 T_NumRec = MyDR("Number")
             End If
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         ' CodeInv values with no Case below open nothing.
         Select Case tNumInv

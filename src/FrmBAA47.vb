@@ -6,6 +6,7 @@ Public Class FrmBAA47
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
 
     ''' <summary>
     ''' These lists are never shown; they serve as parallel string arrays, where index i in each
@@ -248,6 +249,7 @@ Public Class FrmBAA47
 
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             ' STable is the select list, not a table name. TSFilter holds an optional HAVING
@@ -261,6 +263,7 @@ Public Class FrmBAA47
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             SSource1 = "SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere
@@ -271,6 +274,7 @@ Public Class FrmBAA47
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             SSource1 = "SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere
@@ -281,6 +285,7 @@ Public Class FrmBAA47
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
         End If
 
@@ -441,8 +446,7 @@ Public Class FrmBAA47
             List2.Items.Add("مناقلة", False)
         End If
         ' If the user has no rights, List1 is empty and this line raises an error, which On Error
-        ' Resume Next skips. Setting the index also raises SelectedValueChanged, which does
-        ' nothing while Is_SP is False.
+        ' Resume Next skips.
         List1.SelectedIndex = 0
         List2.SelectedIndex = 0
     End Sub
@@ -585,8 +589,15 @@ Public Class FrmBAA47
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
     ''' <summary>

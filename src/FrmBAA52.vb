@@ -6,6 +6,7 @@ Public Class FrmBAA52
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -143,7 +144,7 @@ Public Class FrmBAA52
         SumRet.Visible = Users_CheckL(0)
     End Sub
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Err_Ref
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear()
@@ -214,6 +215,14 @@ Public Class FrmBAA52
             End If
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Err_Ref:
+        Dim ErrText As String = Err.Description
+        If Not GDR Is Nothing AndAlso Not GDR.IsClosed Then GDR.Close()
+        If Not AccessDR Is Nothing AndAlso Not AccessDR.IsClosed Then AccessDR.Close()
+        If Not MyDR Is Nothing AndAlso Not MyDR.IsClosed Then MyDR.Close()
+        Me.Cursor = Cursors.Default
+        MsgBox(ErrText, MsgBoxStyle.Critical)
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
@@ -347,6 +356,7 @@ Public Class FrmBAA52
         If DG.RowCount = 0 Then Exit Sub
         Dim S_Form As New FrmAAA2
         DG.Focus()
+        tCode = ""
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
@@ -378,8 +388,15 @@ Public Class FrmBAA52
             S_Form.ShowDialog(Me)
         End If
     End Sub
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
     Private Sub SMoney_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SMoney.SelectedIndexChanged, SStock.SelectedIndexChanged, SGroup.SelectedIndexChanged, Mensure.SelectedIndexChanged

@@ -76,9 +76,9 @@ Public Class FrmBAA71
 
         ' An empty TPay matches every payment method through Like '%%'. CodeInv >= 8 is always
         ' applied, so codes above 10 pass no matter how boxes 1 to 3 are set.
-        SS = SS & " And [TPay] Like '%" & Replace(TPay.Text, "'", "''") & "%' And [CodeInv] >= 8"
+        SS = SS & " And [TPay] Like '%" & Replace(If(DatabaseType = 2, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%' And [CodeInv] >= 8"
         If UserName.Text <> "" Then
-            SS = SS & " And [UserName] = '" & Replace(UserName.Text, "'", "''") & "'"
+            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
         If Is_SP = False Then
             SS = SS & " And [Number] = 0" '  أول مدة
@@ -111,7 +111,8 @@ Public Class FrmBAA71
 
     ''' <summary>
     ''' Reloads the grid and the status-bar totals from the current filter. Any error is skipped by
-    ''' On Error Resume Next, so the steps after it still run.
+    ''' On Error Resume Next, so the steps after it still run; a failed grid or totals query is
+    ''' reported.
     ''' </summary>
     Private Sub Flex_Ref()
 
@@ -182,6 +183,7 @@ Public Class FrmBAA71
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             Call S_Enabled()
 
@@ -192,6 +194,7 @@ Public Class FrmBAA71
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             Call S_Enabled()
 
@@ -202,6 +205,7 @@ Public Class FrmBAA71
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             Call S_Enabled()
 
@@ -301,6 +305,7 @@ Public Class FrmBAA71
                 MyDR.Close()
 
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description)
 
             ' An unticked payment kind is taken out of the grand total and zeroed, so the status
             ' bar and receipt show only ticked kinds. For example, with Total 100, Cash 60, Credit
@@ -491,7 +496,9 @@ Public Class FrmBAA71
         Dim Y As Integer
 
         If System.IO.File.Exists(Application.StartupPath & "\Logo.Png") Then
-            e.Graphics.DrawImage(Image.FromFile(Application.StartupPath & "\Logo.Png"), 70, 5, 135, 100)
+            Dim Logo As Image = Image.FromFile(Application.StartupPath & "\Logo.Png")
+            e.Graphics.DrawImage(Logo, 70, 5, 135, 100)
+            Logo.Dispose()
             Y = 110
         Else
             Y = 10
@@ -639,6 +646,10 @@ Public Class FrmBAA71
         End If
 
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, Y, 265, 1))
+
+        TFont.Dispose()
+        TFont_Bold.Dispose()
+        TFont_Bold_14.Dispose()
 
         e.HasMorePages = False
     End Sub

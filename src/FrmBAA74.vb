@@ -54,8 +54,8 @@ Public Class FrmBAA74
     End Sub
 
     Private Sub Flex_Ref()
-        ' Any failed query, missing column or DBNull sum is skipped, so labels can keep their
-        ' previous text.
+        ' Any failed query, missing column or DBNull sum is skipped, so the affected total labels
+        ' show 0. A failed totals query is reported.
         On Error Resume Next
 
         Me.Cursor = Cursors.WaitCursor
@@ -194,6 +194,16 @@ Public Class FrmBAA74
         ' RowCount counts only data rows here because AllowUserToAddRows is False.
         If DG.RowCount > 0 Then
             TQty.Text = "التقارير : " & DG.Rows.Count
+            Err.Clear()
+            Cash.Text = "0"
+            Card.Text = "0"
+            Credit.Text = "0"
+            Total.Text = "0"
+            VAT.Text = "0"
+            Eatin.Text = "0"
+            Takeaway.Text = "0"
+            Delivery.Text = "0"
+            NoVAT.Text = "0"
             ' The totals run only when the grid has rows, so each Sum has input. An empty result
             ' falls to the zeros below.
             If DatabaseType = 0 Then
@@ -209,6 +219,7 @@ Public Class FrmBAA74
                     GSQLCmd.CommandText = "Select Round(Sum([SolD]), 2) AS SCash, Round(Sum([SolPay] - [SolD]), 2) AS SCard, Round(Sum([SolNet] - [SolPay]), 2) AS SCredit, Round(Sum(CASE WHEN [TSaleE] = 'Eat in Price' THEN [SolNet] ELSE 0 END), 2) AS Eatin, Round(Sum(CASE WHEN [TSaleE] = 'Takeaway Price' THEN [SolNet] ELSE 0 END), 2) AS Takeaway, Round(Sum(CASE WHEN [TSaleE] = 'Delivery Price' THEN [SolNet] ELSE 0 END), 2) AS Delivery, Round(Sum([SolNet]), 2) AS STotal, Round(Sum([MVAT]), 2) AS SVAT, Round(Sum([SolH]), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
                 GDR = GSQLCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 GDR.Read()
 
                 NoVAT.Text = Math.Round(GDR!NoVAT, Users_Digits)
@@ -232,6 +243,7 @@ Public Class FrmBAA74
                     AccessCmd.CommandText = "SELECT Round(Sum([SolD]), 2) AS SCash, Round(Sum([SolPay] - [SolD]), 2) AS SCard, Round(Sum([SolNet] - [SolPay]), 2) AS SCredit, Round(Sum(IIf([TSaleE] = 'Eat in Price', [SolNet], 0)), 2) AS Eatin, Round(Sum(IIf([TSaleE] = 'Takeaway Price', [SolNet], 0)), 2) AS Takeaway, Round(Sum(IIf([TSaleE] = 'Delivery Price', [SolNet], 0)), 2) AS Delivery, Round(Sum([SolNet]), 2) AS STotal, Round(Sum([MVAT]), 2) AS SVAT, Round(Sum([SolH]), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
                 AccessDR = AccessCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 AccessDR.Read()
 
                 NoVAT.Text = Math.Round(AccessDR!NoVAT, Users_Digits)
@@ -261,6 +273,7 @@ Public Class FrmBAA74
                     MySQLCmd.CommandText = "SELECT Round(Sum(SolD), 2) AS SCash, Round(Sum(SolPay - SolD), 2) AS SCard, Round(Sum(SolNet - SolPay), 2) AS SCredit, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), 2) AS Eatin, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), 2) AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), 2) AS Delivery, Round(Sum(SolNet), 2) AS STotal, Round(Sum(MVAT), 2) AS SVAT, Round(Sum(SolH), 2) AS NoVAT FROM Stock_F" & SWhere
                 End If
                 MyDR = MySQLCmd.ExecuteReader
+                If Err.Number <> 0 Then MsgBox(Err.Description)
                 MyDR.Read()
 
                 NoVAT.Text = Math.Round(MyDR!NoVAT, Users_Digits)

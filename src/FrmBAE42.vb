@@ -163,13 +163,14 @@ Public Class FrmBAE42
     End Sub
 
     Private Sub Flex_Ref()
-        On Error Resume Next
+        On Error GoTo Flex_Err
         Me.Cursor = Cursors.WaitCursor
         '1. SWhere
         Call Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = ""
         DG.ClearSelection() : DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
 
         '2. Reading
         If DatabaseType = 0 Then
@@ -208,7 +209,9 @@ Public Class FrmBAE42
         End If
 
         '3-Get Captions And Grid Size
+        On Error Resume Next
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
+        On Error GoTo Flex_Err
 
 
         '4. SubTotal
@@ -250,6 +253,7 @@ Public Class FrmBAE42
                         TSFilter & ") AS STable"
                 End If
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
+                If Not IsDBNull(GDR("STotalOut")) Then
                 TQtyIn.Text = _
                     "Total In : " & Math.Round(GDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = _
@@ -266,6 +270,7 @@ Public Class FrmBAE42
                         Math.Round((GDR("STotalOut") / (GDR("STotalOut") - GDR("SumRet")) - 1) * 100, Users_Digits) & " %"
                 Else
                     NH.Text = "Profit Ratio : 0"
+                End If
                 End If
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
@@ -297,6 +302,7 @@ Public Class FrmBAE42
                         TSFilter & ")"
                 End If
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+                If Not IsDBNull(AccessDR("STotalOut")) Then
                 TQtyIn.Text = _
                     "Total In : " & Math.Round(AccessDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = _
@@ -313,6 +319,7 @@ Public Class FrmBAE42
                         Math.Round((AccessDR("STotalOut") / (AccessDR("STotalOut") - AccessDR("SumRet")) - 1) * 100, Users_Digits) & " %"
                 Else
                     NH.Text = "Profit Ratio : 0"
+                End If
                 End If
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
@@ -346,6 +353,7 @@ Public Class FrmBAE42
                         TSFilter & ") AS STable"
                 End If
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+                If Not IsDBNull(MyDR("STotalOut")) Then
                 TQtyIn.Text = _
                     "Total In : " & Math.Round(MyDR("SSQtyIn"), Users_Digits)
                 SumIn.Text = _
@@ -363,10 +371,18 @@ Public Class FrmBAE42
                 Else
                     NH.Text = "Profit Ratio : 0"
                 End If
+                End If
                 MyDR.Close()
             End If
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        Me.Cursor = Cursors.Default
+        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -570,22 +586,29 @@ Public Class FrmBAE42
 
     Private Sub Open_Form()
         On Error Resume Next
+        Dim Found As Boolean = False
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
-            GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number")
+            GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number") : Found = True
             GDR.Close()
             Is_Save(3) = False
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
-            AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number")
+            AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number") : Found = True
             AccessDR.Close()
             Is_Save(3) = False
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
-            MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number")
+            MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number") : Found = True
             MyDR.Close()
             Is_Save(3) = False
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If Not Found Then Exit Sub
 
         Select Case tNumInv
             Case 0, 1, 2

@@ -14,6 +14,7 @@ Public Class FrmBAE45
     Dim TDataRc As New ADODB.Recordset
     Dim LRMoney As New ListBox
     Dim LSolM As New ListBox
+    Dim Busy As Boolean
 
     ''' <summary>
     ''' Appends row X of DT1 to TDataRc. CN keeps counting until MoveAC resets it, so Number
@@ -258,6 +259,7 @@ Public Class FrmBAE45
 
                     ' Reads the name of the next database in the chain from this database's
                     ' Constants table.
+                    PCName = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -435,8 +437,12 @@ Public Class FrmBAE45
     ''' shared variables.
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+        If Busy Then Exit Sub
         Dim NewForm = New FrmBNE45()
+        Busy = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
+        Busy = False
 
         Me.Text = "Category Statement ..."
         tColor = SCode.Text & " - " & SName.Text
@@ -557,9 +563,9 @@ Public Class FrmBAE45
         RMoney.Text = LRMoney.Text
     End Sub
 
-    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' Keeps the form rate nonzero, so it never divides by zero in Add_To_Ti. The assignment
-        ' fires this handler once more, and Val("1") stops it.
+    Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' Keeps the form rate nonzero once the box is left, and CmdOk checks it again, so it never
+        ' divides by zero in Add_To_Ti.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 

@@ -13,6 +13,7 @@ Public Class FrmBAE46
     Dim TDataRc As New Recordset
     Dim LRMoney As New ListBox
     Dim LSolM As New ListBox
+    Dim Building As Boolean
 
     Private Function SqlText(ByVal Value As String) As String
         Value = Replace(Value, "'", "''")
@@ -249,6 +250,7 @@ Public Class FrmBAE46
                     TDataRc.Close()
                     ConNum += 1
                     'تخزين اسم قاعدة البيانات التى قبلها
+                    GetOldDatabase = ""
                     If DatabaseType = 0 Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
@@ -419,7 +421,11 @@ Public Class FrmBAE46
         Dim Form As New FrmBNE46
         ' The temp table is filled before the report form opens. The form gets its values through
         ' these shared variables.
+        If Building Then Exit Sub
+        Building = True
+        If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC()
+        Building = False
         Me.Text = "Warehouse Statement ..."
         tColor = SCode.Text & " - " & SName.Text
         tCodeR = SMoney.Text
@@ -519,9 +525,9 @@ Public Class FrmBAE46
         SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
     End Sub
-    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
-        ' This keeps SolM from being zero, empty or non-numeric, so dividing by Val(SolM.Text)
-        ' never uses 0.
+    Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.Leave
+        ' This keeps SolM from being zero, empty or non-numeric once the box is left, and CmdOk
+        ' checks it again, so dividing by Val(SolM.Text) never uses 0.
         If Val(SolM.Text) = 0 Then SolM.Text = 1
     End Sub
 

@@ -1,6 +1,7 @@
 Public Class FrmBAE47
     Dim Xi As Integer, DT As New DataTable, Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox, Field_List As New ListBox, Caption1_List As New ListBox, Caption2_List As New ListBox
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
@@ -83,16 +84,22 @@ Public Class FrmBAE47
         On Error Resume Next
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
-        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New System.Data.SqlClient.SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], [SGroup], [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & " Order By [SGroup], [G_Code], [Stock], [Type]", GSQLConnection)
-            GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
+            GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], [SGroup], [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & " Order By [SGroup], [G_Code], [Stock], [Type]", AccessConnection)
-            AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
+            AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode" & TSFilter & " Order By SGroup, G_Code, Stock, Type", MySQLConnection)
-            MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
+            MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         SFQty.Text = "Opening Cost : " & 0 : SumIn1.Text = "Input Cost : " & 0 : SumIn2.Text = "Output Cost : " & 0 : SumOut.Text = "Output Value : " & 0 : SumIn3.Text = "Balance Cost : " & 0 : SG_SolRet.Text = "Profit Value : " & 0
@@ -256,8 +263,15 @@ Public Class FrmBAE47
         DG.Focus() : tColor = "" : tMensure = "" : tCode = DG(2, DG.CurrentRow.Index).Value : tGroup = DG(1, DG.CurrentRow.Index).Value
         If Users_Check(10) = True Then Fm.Show(Me) Else Fm.ShowDialog(Me)
     End Sub
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Not Me.Is_SP Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
     Private Sub SMoney_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SMoney.SelectedIndexChanged, Mensure.SelectedIndexChanged, SStock.SelectedIndexChanged, SGroup.SelectedIndexChanged

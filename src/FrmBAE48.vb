@@ -10,6 +10,7 @@ Public Class FrmBAE48
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
 
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
@@ -239,6 +240,7 @@ Public Class FrmBAE48
         DG.DataSource = Nothing
 
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G" _
                                 & SWhere & " Group By [Stock], [SGroup]" & TSFilter _
@@ -247,6 +249,7 @@ Public Class FrmBAE48
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" _
@@ -256,6 +259,7 @@ Public Class FrmBAE48
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" _
@@ -265,6 +269,7 @@ Public Class FrmBAE48
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
         End If
 
@@ -525,10 +530,17 @@ Public Class FrmBAE48
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        ' Load fills List1 and sets SelectedIndex while Is_SP is still False. This guard stops
-        ' those events from running queries halfway through.
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        ' Load fills and checks List1 while Is_SP is still False. This guard stops those events
+        ' from running queries halfway through.
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
 

@@ -6,6 +6,7 @@ Public Class FrmBAE49
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -193,6 +194,7 @@ Public Class FrmBAE49
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             ' TSFilter is a HAVING clause, so it must come after Group By and before Order By.
             ' STable is the select list for both this query and the totals.
@@ -203,6 +205,7 @@ Public Class FrmBAE49
             DG.DataSource = DT
             GDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", AccessConnection)
@@ -212,6 +215,7 @@ Public Class FrmBAE49
             DG.DataSource = DT
             AccessDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & " Order By Stock", MySQLConnection)
@@ -221,6 +225,7 @@ Public Class FrmBAE49
             DG.DataSource = DT
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -379,8 +384,7 @@ Public Class FrmBAE49
             List2.Items.Add("Transfers Of Items", False)
         End If
 
-        ' With List1 empty this line fails and is skipped by On Error Resume Next. Selecting
-        ' raises SelectedValueChanged, which Is_SP keeps from querying during Load.
+        ' With List1 empty this line fails and is skipped by On Error Resume Next.
         List1.SelectedIndex = 0
         List2.SelectedIndex = 0
     End Sub
@@ -475,8 +479,16 @@ Public Class FrmBAE49
         End If
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
 
@@ -502,6 +514,7 @@ Public Class FrmBAE49
             If Iv = 1 Or Iv = 6 Then
                 SCode.Text = Ffrm.DG.Item(2, Ffrm.DG.CurrentRow.Index).Value
             End If
+            Ffrm.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Flex_Ref()
         End If

@@ -1,5 +1,6 @@
 Public Class FrmBAE52
     Dim Xi As Integer, DT As New DataTable, Ok As Boolean = False, Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox, Field_List As New ListBox, Caption1_List As New ListBox, Caption2_List As New ListBox
     Dim TSFilter As String, SWhere As String, STable As String
 
@@ -151,12 +152,14 @@ Public Class FrmBAE52
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NumCode], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & " Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [NumCode], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & " Order By [Code]", AccessConnection)
@@ -164,6 +167,7 @@ Public Class FrmBAE52
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NumCode, " & STable & " FROM Stock_F_G" & SWhere & " Group By NumCode, Code, Name" & TSFilter & " Order By Code", MySQLConnection)
@@ -171,6 +175,7 @@ Public Class FrmBAE52
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
@@ -346,6 +351,7 @@ Public Class FrmBAE52
         If DG.RowCount > 0 Then
             Dim FO As New FrmAAE2
             DG.Focus()
+            MdlConnection.tCode = ""
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
@@ -379,8 +385,15 @@ Public Class FrmBAE52
             End If
         End If
     End Sub
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
     Private Sub SMoney_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SGroup.SelectedIndexChanged, SMoney.SelectedIndexChanged, Mensure.SelectedIndexChanged, SStock.SelectedIndexChanged

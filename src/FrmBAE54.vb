@@ -172,6 +172,7 @@ Public Class FrmBAE54
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -179,6 +180,7 @@ Public Class FrmBAE54
             DG.DataSource = DT
 
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
@@ -187,6 +189,7 @@ Public Class FrmBAE54
             DG.DataSource = DT
 
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
@@ -196,6 +199,7 @@ Public Class FrmBAE54
 
             MyDR.Close()
 
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
 
@@ -309,7 +313,7 @@ Public Class FrmBAE54
     End Sub
 
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
-        On Error Resume Next
+        On Error GoTo P04_Err
         If DG.RowCount = 0 Then Exit Sub
         tNoInv = NoInv.Text
         DG.Focus()
@@ -343,12 +347,12 @@ Public Class FrmBAE54
             Is_Save(18) = False
             GSearch(5) = ""
             If Users_Check(10) Then
+                AddHandler FormC.FormClosed, AddressOf Edit_Closed
                 FormC.Show(Me)
             Else
                 FormC.ShowDialog(Me)
+                If Is_Save(18) = True Then Flex_Ref()
             End If
-
-            If Is_Save(18) = True Then Flex_Ref()
         Else
             Dim FormC As New FrmSNE1
 
@@ -357,14 +361,21 @@ Public Class FrmBAE54
 
             New_Edit(9) = P04.Enabled
             If Users_Check(10) Then
+                AddHandler FormC.FormClosed, AddressOf Edit_Closed
                 FormC.Show(Me)
             Else
                 FormC.ShowDialog(Me)
+                If Is_Save(9) = True Then Flex_Ref()
             End If
-
-            If Is_Save(9) = True Then Flex_Ref()
         End If
+        Exit Sub
 
+P04_Err:
+        MsgBox(Err.Description)
+    End Sub
+
+    Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(If(TypeOf sender Is FrmSNE2, 18, 9)) = True Then Flex_Ref()
     End Sub
 
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click

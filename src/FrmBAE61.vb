@@ -141,6 +141,7 @@ Public Class FrmBAE61
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , " & _
                                     "[G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & Val(Text1.Text) & TSFilter & " Order By SGroup, [G_Code], [Stock], [Type]", GSQLConnection)
@@ -148,6 +149,7 @@ Public Class FrmBAE61
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             Call S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , " & _
@@ -156,6 +158,7 @@ Public Class FrmBAE61
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             Call S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, " & _
@@ -164,6 +167,7 @@ Public Class FrmBAE61
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             Call S_Enabled()
         End If
 
@@ -341,6 +345,7 @@ Public Class FrmBAE61
     Dim DT As New DataTable
     Dim Ok As Boolean = False
     Dim Is_SP As Boolean = False
+    Dim List1_Posted As Boolean = False
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
     Dim Caption1_List As New ListBox
@@ -413,8 +418,15 @@ Public Class FrmBAE61
         If Users_Check(10) = True Then Frm.Show(Me) Else Frm.ShowDialog(Me)
     End Sub
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Call Flex_Ref()
     End Sub
 
@@ -434,6 +446,7 @@ Public Class FrmBAE61
             tName = SCode.Text : tCode = ""
             Dim StrS As Integer = Frm.ShowDialog(Me)
             If StrS = 1 Or StrS = 6 Then SCode.Text = Frm.DG(2, Frm.DG.CurrentRow.Index).Value
+            Frm.Dispose()
         ElseIf e.KeyCode = Keys.Enter Then
             Call Flex_Ref()
         End If

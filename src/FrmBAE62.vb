@@ -8,6 +8,7 @@ Public Class FrmBAE62
     Dim DT As New DataTable
     Dim Ok As Boolean
     Dim Is_SP As Boolean
+    Dim List1_Posted As Boolean = False
 
     Dim Width_List As New ListBox
     Dim Field_List As New ListBox
@@ -204,6 +205,7 @@ Public Class FrmBAE62
         DG.DataSource = Nothing
         DT.Clear()
 
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere _
                                    & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) > " & Val(Text1.Text) & TSFilter & " Order By SGroup, [G_Code], [Stock], [Type]", GSQLConnection)
@@ -213,6 +215,7 @@ Public Class FrmBAE62
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -224,6 +227,7 @@ Public Class FrmBAE62
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -235,6 +239,7 @@ Public Class FrmBAE62
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
@@ -497,8 +502,15 @@ Public Class FrmBAE62
 
 #Region "Sub: KeyPress Text Box"
 
-    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.SelectedValueChanged
-        If Is_SP = False Then Exit Sub
+    Private Sub List1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.ItemCheck
+        If Is_SP = False Or List1_Posted Then Exit Sub
+        ' ItemCheck comes before the check changes, once for each item that Shift+click flips, so a
+        ' single refresh is posted to run after them all.
+        List1_Posted = True
+        Me.BeginInvoke(New MethodInvoker(AddressOf List1_Ref))
+    End Sub
+    Private Sub List1_Ref()
+        List1_Posted = False
         Flex_Ref()
     End Sub
 

@@ -5,6 +5,7 @@ Partial Public Class FrmBNA1
     Private Sub Activation_FrmBL1(ByVal ttCode As String, ByVal ttName As String, ByVal Row As Integer)
         On Error Resume Next
         Dim n As Integer
+        Dim Filled As Boolean
 
         If Users_CheckL(11) = False Then
             Exit Sub
@@ -30,6 +31,15 @@ Partial Public Class FrmBNA1
 
                 ' Items with Gather set are skipped and take no grid row.
                 If DS.Tables("Stock_A").Rows(n - 1).Item("Gather").ToString = False Then
+                    ' A new row is inserted below only before a later item is filled, so the last
+                    ' item fills the current row and no blank row is left.
+                    If Filled Then
+                        Row = Row + 1
+                        DG2.Rows.Insert(Row)
+
+                        DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
+                    End If
+                    Filled = True
                     DG2.Item(0, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("Code").ToString
                     DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("NameA").ToString
                     DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("Mensure").ToString
@@ -50,15 +60,6 @@ Partial Public Class FrmBNA1
                     ' Users_Digits places; e.g. 3 × 2.125 at 2 digits gives 6.38. An empty
                     ' quantity reads as 0, so the total is 0.
                     DG2.Item(8, Row).Value = Math.Round(Val(DG2.Item(5, Row).Value) * Val(DG2.Item(7, Row).Value), Users_Digits)
-
-                    ' A new row is inserted below only while more items follow, so the last item
-                    ' fills the current row and no blank row is left.
-                    If n < DS.Tables("Stock_A").Rows.Count Then
-                        Row = Row + 1
-                        DG2.Rows.Insert(Row)
-
-                        DG2.CurrentCell = DG2.Rows(Row).Cells(DG2.CurrentCell.ColumnIndex)
-                    End If
                 End If
 
                 ' Keeps the form responsive while many rows are added.
@@ -118,15 +119,18 @@ Partial Public Class FrmBNA1
             '----------------------------------------------------------
             Call SumNumbers()
         End If
+        Frm.Dispose()
     End Sub
+    ' True only while DG2_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
 
-        ' Enter (13) and Escape (27) never open an editor. Character code 113 opens the editor
-        ' with the cell's current value; any other character opens it empty and types that
-        ' character in.
+        ' Enter (13) and Escape (27) never open an editor. F2 (code 113 with bF2Edit set) opens
+        ' the editor with the cell's current value; any other character, a typed q too, opens it
+        ' empty and types that character in.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            If Asc(KeyCode) = 113 Then
+            If Asc(KeyCode) = 113 And bF2Edit Then
 
                 ' Column 4 edits from the sale-type list, column 6 from the units of the item
                 ' whose code is in column 0, other columns from a plain text box.
@@ -151,16 +155,16 @@ Partial Public Class FrmBNA1
                     ACombo2.Text = ""
                     ' SendKeys replays the key that started the edit into the new editor so the
                     ' first keystroke is not lost.
-                    System.Windows.Forms.SendKeys.Send(KeyCode)
+                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 6 Then
                     Call Read_Type(ACombo2, DG2.Item(0, Row).Value)
                     Call Activation_Item(1)
                     ACombo2.Text = ""
-                    System.Windows.Forms.SendKeys.Send(KeyCode)
+                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
                     Call Activation_Item(2)
                     Text2.Text = ""
-                    System.Windows.Forms.SendKeys.Send(KeyCode)
+                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     System.Windows.Forms.SendKeys.Send("{End}")
                 End If
             End If

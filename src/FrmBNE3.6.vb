@@ -5,13 +5,14 @@ Partial Public Class FrmBNE3
         On Error Resume Next
         With DG1
             If .Item(2, Row).Value <> "" Then
-                If Col = 11 And Val(.Item(8, Row).Value) <> 0 Then
+                If Col = 11 Then
                     ' If the amount was the cell edited and the quantity is non-zero, the price is
                     ' worked back from it. For example, quantity 4 and amount 10 give price 2.5.
-                    .Item(10, Row).Value = Math.Round(Val(.Item(11, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    ' With a zero quantity the amount is kept as entered.
+                    If Val(.Item(8, Row).Value) <> 0 Then .Item(10, Row).Value = Math.Round(Val(.Item(11, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
                 Else
-                    ' In every other case, including a zero quantity, the amount is rebuilt from
-                    ' quantity times price, so the price entered is kept.
+                    ' When any other cell was edited, the amount is rebuilt from quantity times
+                    ' price, so the price entered is kept.
                     .Item(11, Row).Value = Math.Round(Val(.Item(8, Row).Value) * Val(.Item(10, Row).Value), Users_Digits)
                 End If
                 ' Index 1 must run before index 2, because it ends with Ins_To_Flex2 and that
@@ -73,7 +74,7 @@ Partial Public Class FrmBNE3
                             If Users_Check(33) Then
                                 Maden.Text = Val(Maden.Text) + Val(.Item(0, y).Value) * fSolM
                                 Daen.Text = Val(Daen.Text) + Val(.Item(1, y).Value) * fSolM
-                            Else
+                            ElseIf fSolM <> 0 Then
                                 Maden.Text = Val(Maden.Text) + Val(.Item(0, y).Value) / fSolM
                                 Daen.Text = Val(Daen.Text) + Val(.Item(1, y).Value) / fSolM
                             End If
@@ -233,7 +234,7 @@ Partial Public Class FrmBNE3
             End If
             ' Imported rows go in one after another below the current row. When the grid is empty
             ' the first row goes at index 0.
-            For R = 0 To ExcelE1.DG.RowCount
+            For R = 0 To ExcelE1.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
@@ -326,7 +327,7 @@ Partial Public Class FrmBNE3
         If e.KeyCode = Keys.F10 And CmdSave.Enabled Then
             CmdSave.Focus()
             SendKeys.Send("{Enter}")
-        ElseIf e.KeyCode = Keys.F11 And SFind <> "" Then
+        ElseIf e.KeyCode = Keys.F11 And SFind <> "" And DG1.CurrentCell IsNot Nothing Then
             With DG1
                 n = .CurrentCell.ColumnIndex + 1
                 For y = .CurrentRow.Index To .RowCount - 1
@@ -334,6 +335,7 @@ Partial Public Class FrmBNE3
                         If Not .Columns(n).Visible Then Continue For
                         Ok = InStr(.Item(n, y).FormattedValue, SFind)
                         If Ok Then
+                            .CurrentCell = .Item(n, y)
                             .Item(n, y).Selected = True
                             .Focus()
                             Exit Sub
@@ -411,8 +413,8 @@ Partial Public Class FrmBNE3
         ' LRMoney and LSolM are parallel to SMoney, so they share its index.
         LRMoney.SelectedIndex = SMoney.SelectedIndex
         LSolM.SelectedIndex = SMoney.SelectedIndex
-        SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
+        SolM.Text = LSolM.Text
     End Sub
 
     Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
@@ -437,6 +439,7 @@ Partial Public Class FrmBNE3
                 ' that fills the name and NumCode.
                 SCode.Text = T_Acc.DG.Item(1, T_Acc.DG.CurrentRow.Index).Value
             End If
+            T_Acc.Dispose()
         End If
     End Sub
 
@@ -456,6 +459,7 @@ Partial Public Class FrmBNE3
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 SCode.Text = T_Acc.DG.Item(1, T_Acc.DG.CurrentRow.Index).Value
             End If
+            T_Acc.Dispose()
         End If
     End Sub
 

@@ -107,6 +107,7 @@ Public Class FrmCAA7
                 Dim MensureSql As String = Replace(Convert.ToString(DG(1, DGR.Index).Value), "'", "''")
                 Dim MensureMy As String = MySql.Data.MySqlClient.MySqlHelper.EscapeString(Convert.ToString(DG(1, DGR.Index).Value))
                 PassGo = True
+                Err.Clear()
                 ' A department can be deleted only if no row in Stock_A or Stock_G has a Mensure
                 ' equal to its name. Stock_G is not queried once Stock_A has already matched.
                 If PassGo Then
@@ -153,9 +154,10 @@ Public Class FrmCAA7
                     End If
                 End If
                 
+                If Err.Number <> 0 Then PassGo = False
                 If PassGo Then
                     Call Data_Delete("ACC_Z", " Where [Number] = " & DG(0, DGR.Index).Value & "")
-                    DG.Rows.RemoveAt(DGR.Index)
+                    If Err.Number = 0 Then DG.Rows.RemoveAt(DGR.Index)
                 Else
                     MsgBox("لا تستطيع حذف القسم لوجود مواد مرتبطة به", MsgBoxStyle.Exclamation, STitle)
                 End If

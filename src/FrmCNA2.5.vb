@@ -4,6 +4,17 @@ Partial Public Class FrmCNA2
     Private Sub Read_Card(ByVal Change As Boolean)
         Dim I As Integer
         On Error Resume Next
+        If Change Then
+            PassW = ""
+            UserName.Clear()
+            Check0.Checked = False
+            For I = 1 To 169
+                CheckList(I) = False
+            Next I
+            For I = 1 To 100
+                ChkEmpList(I) = False
+            Next I
+        End If
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
@@ -146,14 +157,15 @@ Partial Public Class FrmCNA2
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim FrmFind As New FrmUserA
-        If FrmFind.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            T_NumRec = NumRec
-            FrmFind.List_Id.SelectedIndex = FrmFind.List1.SelectedIndex
-            NumRec = FrmFind.List_Id.Items(FrmFind.List_Id.SelectedIndex)
-            Call Read_Card(False)
-            NumRec = T_NumRec
-        End If
+        Using FrmFind As New FrmUserA
+            If FrmFind.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                T_NumRec = NumRec
+                FrmFind.List_Id.SelectedIndex = FrmFind.List1.SelectedIndex
+                NumRec = FrmFind.List_Id.Items(FrmFind.List_Id.SelectedIndex)
+                Call Read_Card(False)
+                NumRec = T_NumRec
+            End If
+        End Using
     End Sub
 
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click

@@ -71,6 +71,7 @@ Public Class FrmCNA3
 
         ' An existing file wins, so the colour text is read only when Note names no file in
         ' Users_Text04.
+        LColor.BackColor = Color.White
         If IO.File.Exists(Users_Text04 & FileName) And FileName <> "" Then
             Cmd_Del.Enabled = True
         Else
@@ -104,12 +105,15 @@ Public Class FrmCNA3
                 Ok = True
             Else
                 ' A row found by code or by name blocks the save unless it is the record being
-                ' edited. Only the first returned row is compared.
+                ' edited. Every returned row is compared.
                 If GDR("Number") = NumRec Then
                     Ok = True
                 ElseIf GDR("Number") <> NumRec Then
                     Ok = False
                 End If
+                While Ok AndAlso GDR.Read()
+                    If GDR("Number") <> NumRec Then Ok = False
+                End While
             End If : GDR.Close()
 
         ElseIf DatabaseType = 1 Then
@@ -124,6 +128,9 @@ Public Class FrmCNA3
                 ElseIf AccessDR("Number") <> NumRec Then
                     Ok = False
                 End If
+                While Ok AndAlso AccessDR.Read()
+                    If AccessDR("Number") <> NumRec Then Ok = False
+                End While
             End If : AccessDR.Close()
 
         ElseIf DatabaseType = 2 Then
@@ -138,8 +145,13 @@ Public Class FrmCNA3
                 ElseIf MyDR("Number") <> NumRec Then
                     Ok = False
                 End If
+                While Ok AndAlso MyDR.Read()
+                    If MyDR("Number") <> NumRec Then Ok = False
+                End While
             End If : MyDR.Close()
         End If
+        ' A failed lookup can still pass through the If above under Resume Next, so it blocks here.
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -159,10 +171,17 @@ Public Class FrmCNA3
             If Ok Then
                 ' NumRec 0 marks a new group. A blank row is created first, and the update below
                 ' fills it by number.
+                Err.Clear()
                 If NumRec = 0 Then NumRec = Add_Rec_Empty(17, "Stock_W")
 
                 Data_UpDate("Stock_W", "[Code] = '" & Replace(SCode.Text, "'", "''") & "', [Name] = '" & Replace(SName.Text, "'", "''") & "', [Note] = '" & Replace(FileName, "'", "''") _
                     & "', [UserName] = '" & Replace(UserName.Text, "'", "''") & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                    Ok = False
+                    Close_Net()
+                    Exit Sub
+                End If
 
                 ' LCode is non-empty only for a loaded or already saved group. Dependent rows are
                 ' matched on the old name, so this must run before LName is overwritten below.
@@ -266,7 +285,7 @@ Public Class FrmCNA3
     Private Sub FrmCNA3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Read_Text(UserName, "Stock_W", "UserName")
 
-        ' Fill_Card sets a colour only when one is stored, so the label starts white.
+        ' White is the default colour; Fill_Card also resets it before reading a stored one.
         LColor.BackColor = Color.White
 
         NumRec = T_NumRec

@@ -163,6 +163,8 @@ Public Class FrmPanelA
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' F2 opens the editor with the cell's current value. Any other key except Enter and Escape
     ''' opens it empty and replays the key so typing starts the edit. The date picker does not get
@@ -172,7 +174,7 @@ Public Class FrmPanelA
         On Error Resume Next
         If Asc(KeyCode) <> Keys.Enter Then 'enter
             If (Asc(KeyCode) <> Keys.Escape) Then 'escape
-                If (Asc(KeyCode) = Keys.F2) Then
+                If (Asc(KeyCode) = Keys.F2) And bF2Edit Then
                     If Col = 1 Then 'Type
                         Read_Text(ACombo1, "Panel", "Type")
                         Activation_Item(1)
@@ -195,7 +197,7 @@ Public Class FrmPanelA
                         Read_Text(ACombo1, "Panel", "Type")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 2 Then 'Date
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then TDate.Value = Now.Date Else TDate.Value = DG.Item(Col, Row).Value
@@ -203,11 +205,11 @@ Public Class FrmPanelA
                         Read_SAlert(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -350,7 +352,9 @@ Public Class FrmPanelA
         On Error Resume Next
         If DG.RowCount > 0 Then
             If e.KeyCode = Keys.F2 Then 'F2 = 113
+                bF2Edit = True
                 pEditGrid(Chr(CInt(e.KeyCode)), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
+                bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then

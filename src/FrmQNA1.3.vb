@@ -195,6 +195,8 @@ Partial Public Class FrmQNA1
 
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Enter and Esc never open an editor.
@@ -203,9 +205,10 @@ Partial Public Class FrmQNA1
             Exit Sub
         End If
 
-        ' Code 113 opens the editor holding the cell's current value, with the caret at its end.
-        ' Any other key opens it empty and replays the key as its first character.
-        If Asc(KeyCode) = 113 Then
+        ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current value, with
+        ' the caret at its end. Any other key, a typed q too, opens it empty and replays the key
+        ' as its first character.
+        If Asc(KeyCode) = 113 And bF2Edit Then
             If Col = 5 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
@@ -229,7 +232,7 @@ Partial Public Class FrmQNA1
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
             ElseIf Col = 14 Then
                 Activation_Item(3)
                 If DG.Item(Col, Row).Value = "" Then
@@ -240,7 +243,7 @@ Partial Public Class FrmQNA1
             Else
                 Activation_Item(2)
                 Text1.Text = ""
-                SendKeys.Send(KeyCode)
+                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 SendKeys.Send("{End}")
             End If
 

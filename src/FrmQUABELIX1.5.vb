@@ -355,6 +355,8 @@ Partial Public Class FrmQUABELIX1
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Starts an overlay edit from a key typed on a grid cell. Enter (13) and Escape (27) never
     ''' open an editor.
@@ -365,9 +367,10 @@ Partial Public Class FrmQUABELIX1
             ' Columns 18 and above are filled only by code.
             If Col < 18 Then
                 If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                    ' Code 113 opens the editor on the cell's current value. Any other key opens
-                    ' it empty and replays that key into it.
-                    If Asc(KeyCode) = 113 Then
+                    ' F2 (code 113 with bF2Edit set) opens the editor on the cell's current
+                    ' value. Any other key, a typed q too, opens it empty and replays that key
+                    ' into it.
+                    If Asc(KeyCode) = 113 And bF2Edit Then
                         If Col = 0 Then
                             Read_Stock(ACombo1)
                             Activation_Item(1, 1)
@@ -392,12 +395,12 @@ Partial Public Class FrmQUABELIX1
                             ACombo1.Text = ""
                             ' The key is replayed after Focus, so it lands in the overlay and not
                             ' in the grid.
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         ElseIf Col = 1 Then
                             Read_Group(ACombo1)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                             Activation_Item(1, 2)
                             Text1.Text = ""
@@ -413,11 +416,11 @@ Partial Public Class FrmQUABELIX1
                             Read_Type(ACombo1, DG1.Item(2, Row).Value)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         Else
                             Activation_Item(1, 2)
                             Text1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                             SendKeys.Send("{End}")
                         End If
                     End If
@@ -425,7 +428,7 @@ Partial Public Class FrmQUABELIX1
             End If
         ElseIf Index = 2 Then 'DG2
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 6 Then
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
@@ -441,11 +444,11 @@ Partial Public Class FrmQUABELIX1
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If

@@ -398,6 +398,8 @@ Partial Public Class FrmQUABELIX2
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Turns a keystroke on a grid cell into an open editor. For DG1, columns 18 and up never open
     ''' one.
@@ -408,9 +410,10 @@ Partial Public Class FrmQUABELIX2
             If Not Col >= 18 Then
                 ' Enter (13) and Escape (27) never open an editor.
                 If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                    ' Code 113 opens the editor holding the cell's current value instead of
-                    ' starting empty. A typed lowercase "q" also has code 113.
-                    If Asc(KeyCode) = 113 Then
+                    ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current
+                    ' value instead of starting empty. A typed lowercase "q" also has code 113
+                    ' but, without bF2Edit, starts empty.
+                    If Asc(KeyCode) = 113 And bF2Edit Then
                         If Col = 0 Then
                             Call Read_Stock(ACombo1)
                             Activation_Item(1, 1)
@@ -434,12 +437,12 @@ Partial Public Class FrmQUABELIX2
                             ACombo1.Text = ""
                             ' The editor is cleared and the key is sent again so it lands in the
                             ' editor that now has focus.
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         ElseIf Col = 1 Then
                             Call Read_Group(ACombo1)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                             Activation_Item(1, 2)
                             Text1.Text = ""
@@ -455,11 +458,11 @@ Partial Public Class FrmQUABELIX2
                             Call Read_Type(ACombo1, DG1.Item(2, Row).Value)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         Else
                             Activation_Item(1, 2)
                             Text1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                             SendKeys.Send("{End}")
                         End If
                     End If
@@ -467,7 +470,7 @@ Partial Public Class FrmQUABELIX2
             End If
         ElseIf Index = 2 Then
             If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 6 Then
                         Call Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
@@ -482,11 +485,11 @@ Partial Public Class FrmQUABELIX2
                         Call Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If

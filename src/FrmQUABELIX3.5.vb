@@ -5,6 +5,8 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmQUABELIX3
     Inherits System.Windows.Forms.Form
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Index picks grid 1, 2 or 3 with its own combo and text box; Activation_Item's second
     ''' argument is 1 where the combo is used and 2 where the text box is.
@@ -17,9 +19,10 @@ Partial Public Class FrmQUABELIX3
         If Index = 1 Then
             ' Enter and Escape (13 and 27) open no editor.
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                ' Character code 113 opens the editor holding the cell's current value; any other
-                ' key opens it empty and then replays the key into it.
-                If Asc(KeyCode) = 113 Then
+                ' F2 (character code 113 with bF2Edit set) opens the editor holding the cell's
+                ' current value; any other key, a typed q too, opens it empty and then replays the
+                ' key into it.
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
@@ -43,12 +46,12 @@ Partial Public Class FrmQUABELIX3
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(1, 2)
                         Text1.Text = ""
@@ -65,18 +68,18 @@ Partial Public Class FrmQUABELIX3
                         Read_Type(ACombo1, DG1.Item(2, Row).Value)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If
             End If
         ElseIf Index = 2 Then
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo2)
                         Activation_Item(2, 1)
@@ -98,12 +101,12 @@ Partial Public Class FrmQUABELIX3
                         Read_Stock(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(2, 2)
                         Text2.Text = ""
@@ -117,11 +120,11 @@ Partial Public Class FrmQUABELIX3
                         Read_Type(ACombo2, DG2.Item(2, Row).Value)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -130,7 +133,7 @@ Partial Public Class FrmQUABELIX3
             ' Column 9 of grid 3 is never edited here.
             If Col = 9 Then Exit Sub
             If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo3)
                         Activation_Item(3, 1)
@@ -148,12 +151,12 @@ Partial Public Class FrmQUABELIX3
                         Read_Stock(ACombo3)
                         Activation_Item(3, 1)
                         ACombo3.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo3)
                         Activation_Item(3, 1)
                         ACombo3.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(3, 2)
                         Text3.Text = ""
@@ -166,7 +169,7 @@ Partial Public Class FrmQUABELIX3
                     Else
                         Activation_Item(3, 2)
                         Text3.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If

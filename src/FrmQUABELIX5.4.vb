@@ -120,6 +120,8 @@ Partial Public Class FrmQUABELIX5
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         ' Columns 18 and above are never opened for editing from a key press.
@@ -128,9 +130,9 @@ Partial Public Class FrmQUABELIX5
         End If
         ' Codes 13 and 27 open no editor.
         If Asc(KeyCode) <> 13 And Asc(KeyCode) <> 27 Then
-            ' Code 113 opens the editor with the cell's current value. Any other key opens it
-            ' empty and replays the key into it.
-            If Asc(KeyCode) = 113 Then
+            ' F2 (code 113 with bF2Edit set) opens the editor with the cell's current value. Any
+            ' other key, a typed q too, opens it empty and replays the key into it.
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
@@ -154,12 +156,12 @@ Partial Public Class FrmQUABELIX5
                     Read_Stock(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 1 Then
                     Read_Group(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then '////CTRL + V
                     Activation_Item(2)
                     Text1.Text = ""
@@ -175,11 +177,11 @@ Partial Public Class FrmQUABELIX5
                     Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ' Moves the caret after the replayed key so further typing appends.
                     SendKeys.Send("{End}")
                 End If

@@ -370,6 +370,8 @@ Partial Public Class FrmSNE1
             End If
         End If
     End Sub
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Opens the right editor for a key pressed on a grid cell. Enter and Escape never open one.
     ''' </summary>
@@ -379,10 +381,11 @@ Partial Public Class FrmSNE1
             ' Columns 18 and above of DG1 are never opened for editing here.
             If Not Col >= 18 Then
                 If Not Asc(KeyCode) = Keys.Enter And Not Asc(KeyCode) = Keys.Escape Then
-                    ' When the character equals Keys.F2, the editor opens showing the cell's
-                    ' current value. Any other character opens an empty editor and is forwarded
-                    ' with SendKeys, so it lands in the newly focused editor.
-                    If Asc(KeyCode) = Keys.F2 Then
+                    ' When the character equals Keys.F2 and bF2Edit is set (F2, not a typed q),
+                    ' the editor opens showing the cell's current value. Any other character opens
+                    ' an empty editor and is forwarded with SendKeys, so it lands in the newly
+                    ' focused editor.
+                    If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                         If Col = 0 Then
                             Read_Stock(ACombo1)
                             Activation_Item(1, 1)
@@ -405,12 +408,12 @@ Partial Public Class FrmSNE1
                             Read_Stock(ACombo1)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         ElseIf Col = 1 Then
                             Read_Group(ACombo1)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                             Activation_Item(1, 2)
                             Text1.Text = ""
@@ -426,11 +429,11 @@ Partial Public Class FrmSNE1
                             Read_Type(ACombo1, DG1.Item(2, Row).Value)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         Else
                             Activation_Item(1, 2)
                             Text1.Text = ""
-                            SendKeys.Send(KeyCode)
+                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                             SendKeys.Send("{End}")
                         End If
                     End If
@@ -439,7 +442,7 @@ Partial Public Class FrmSNE1
             ''''''''''''''
         ElseIf Index = 2 Then
             If Not Asc(KeyCode) = Keys.Enter And Not Asc(KeyCode) = Keys.Escape Then
-                If Asc(KeyCode) = Keys.F2 Then
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 6 Then
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
@@ -455,11 +458,11 @@ Partial Public Class FrmSNE1
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(KeyCode)
+                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                         SendKeys.Send("{End}")
                     End If
                 End If

@@ -113,6 +113,8 @@ Partial Public Class FrmSNE2
         End If
     End Sub
 
+    ' True only while a grid's KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal Index As Integer, ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         If Index = 1 Then
@@ -121,9 +123,9 @@ Partial Public Class FrmSNE2
                 Exit Sub
             End If
             If Asc(KeyCode) <> Keys.Return And Asc(KeyCode) <> Keys.Escape Then
-                ' A key whose code equals Keys.F2 opens the editor holding the cell's current
-                ' value. Any other key opens it empty.
-                If Asc(KeyCode) = Keys.F2 Then
+                ' F2 (code Keys.F2 with bF2Edit set) opens the editor holding the cell's current
+                ' value. Any other key, a typed q too, opens it empty.
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 0 Then
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
@@ -146,12 +148,12 @@ Partial Public Class FrmSNE2
                     ACombo1.Text = ""
                     ' The typed character is replayed into the newly focused editor so the first
                     ' keystroke is not lost.
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 1 Then
                     Read_Group(ACombo1)
                     Activation_Item(1, 1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Activation_Item(1, 2)
                     Text1.Text = ""
@@ -169,17 +171,17 @@ Partial Public Class FrmSNE2
                     Read_Type(ACombo1, DG1.Item(2, Row).Value)
                     Activation_Item(1, 1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
                     Activation_Item(1, 2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     SendKeys.Send("{End}")
                 End If
             End If
         ElseIf Index = 2 Then
             If Asc(KeyCode) <> Keys.Return And Asc(KeyCode) <> Keys.Escape Then
-                If Asc(KeyCode) = Keys.F2 Then
+                If Asc(KeyCode) = Keys.F2 And bF2Edit Then
                     If Col = 6 Then
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
@@ -193,11 +195,11 @@ Partial Public Class FrmSNE2
                     Read_SMoney(ACombo2)
                     Activation_Item(2, 1)
                     ACombo2.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
                     Activation_Item(2, 2)
                     Text2.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     SendKeys.Send("{End}")
                 End If
             End If

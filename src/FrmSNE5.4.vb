@@ -113,6 +113,8 @@ Partial Public Class FrmSNE5
         End If
     End Sub
 
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     ''' <summary>
     ''' Columns 18 and up are never edited from the keyboard. Enter and Escape are ignored;
     ''' every other key opens an editor over the cell.
@@ -122,9 +124,9 @@ Partial Public Class FrmSNE5
 
         If Col >= 18 Then Exit Sub
         If Not Asc(KeyCode) = 13 And Not Asc(KeyCode) = 27 Then
-            ' Code 113 opens the editor holding the cell's current value. Any other key opens
-            ' it empty and replays the key into it.
-            If Asc(KeyCode) = 113 Then
+            ' F2 (code 113 with bF2Edit set) opens the editor holding the cell's current value.
+            ' Any other key, a typed q too, opens it empty and replays the key into it.
+            If Asc(KeyCode) = 113 And bF2Edit Then
                 If Col = 0 Then
                     Read_Stock(ACombo1)
                     Activation_Item(1)
@@ -148,12 +150,12 @@ Partial Public Class FrmSNE5
                     Read_Stock(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 1 Then
                     Read_Group(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                     Activation_Item(2)
                     Text1.Text = ""
@@ -169,11 +171,11 @@ Partial Public Class FrmSNE5
                     Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(KeyCode)
+                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     SendKeys.Send("{End}")
                 End If
             End If

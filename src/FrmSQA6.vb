@@ -329,6 +329,8 @@ Public Class FrmSQA6
             End With
         End If
     End Sub
+    ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
+    Private bF2Edit As Boolean = False
     Private Sub pEditGrid(ByVal KeyCode As Char, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
         With DG
@@ -341,7 +343,7 @@ Public Class FrmSQA6
                 ' F2 arrives as Chr(Keys.F2), which is code 113, and opens the editor holding the
                 ' current value. Any other key opens an empty editor and replays the key through
                 ' SendKeys.
-                If Asc(KeyCode) = 113 Then
+                If Asc(KeyCode) = 113 And bF2Edit Then
                     If Col = 0 Then
                         Activation_Item(3)
                         If .Item(Col, Row).Value = "" Then
@@ -370,13 +372,13 @@ Public Class FrmSQA6
                         End If
                     ElseIf Col = 6 Then
                         Read_SMoney(ACombo1)
-                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     ElseIf Col = 8 Then
                         Read_MOfPay(ACombo1)
-                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(KeyCode)
+                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
                     Else
                         Activation_Item(2)
-                        Text1.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
+                        Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
                     End If
                 End If
             End If
@@ -902,7 +904,9 @@ Public Class FrmSQA6
         With DG
             If .RowCount > 0 Then
                 If e.KeyCode = Keys.F2 Then
+                    bF2Edit = True
                     Call pEditGrid(Chr(e.KeyCode), .CurrentCell.ColumnIndex, .CurrentCell.RowIndex)
+                    bF2Edit = False
                 ElseIf e.KeyCode = Keys.F3 And .CurrentCell.RowIndex > 0 Then
                     .Item(.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = .Item(.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 0 Then

@@ -106,6 +106,27 @@ Public Class StockReportsTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub B49_Unticking_A_Document_Type_Refreshes_The_Totals()
+        Opening_Stock()
+        Dim T(1) As String
+        Ui.When(Of FrmBAE49)(Sub(F)
+                                 Try
+                                     F.BName.Text = "Cola"
+                                     F.P07.PerformClick()
+                                     T(0) = Texts(F.SubTotal)
+                                     F.List1.SetItemChecked(F.List1.Items.IndexOf("Opening Inventory"), False)
+                                     Application.DoEvents()
+                                     T(1) = Texts(F.SubTotal)
+                                 Finally
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB49)
+        Assert.StartsWith("Opening Cost : 80 ;", T(0))
+        Assert.StartsWith("Opening Cost : 0 ;", T(1))
+    End Sub
+
     ''' <summary>The statement grid's visible headers, its rows and its status line.</summary>
     Private Shared Function Statement(ByVal DG As DataGridView, ByVal Totals As StatusStrip) As String
         Dim Heads = DG.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).Select(Function(C) C.HeaderText)
@@ -170,6 +191,26 @@ Public Class StockReportsTests
         For I = 1 To 2
             Assert.StartsWith("Date,Document,Document No,Account Code,Account,Qty In,Qty Out,Total,Note|1|Total In : 12 ; Input Value : 80.00 ;", T(I))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub B46_Rate_Below_One_Is_Taken_As_Typed()
+        Opening_Stock()
+        Dim Rate As String = ""
+        Ui.When(Of FrmBAE46)(Sub(F)
+                                 F.SStock.Text = "Warehouse"
+                                 ' Typed key by key over the shown rate, as a user types it.
+                                 F.SolM.SelectAll()
+                                 For Each K In "0.5"
+                                     F.SolM.SelectedText = K
+                                 Next
+                                 F.CmdOk.PerformClick()
+                                 Rate = F.SolM.Text
+                                 F.Close()
+                             End Sub)
+        Ui.When(Of FrmBNE46)(Sub(F) F.Close())
+        Ui.Click(Ui.Start().MenuB46)
+        Assert.Equal("0.5", Rate)
     End Sub
 
     <Fact>
