@@ -191,19 +191,20 @@ Public Class FrmBAA74
         DG.Columns(11).Width = 80
         DG.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
 
+        ' The labels start at zero, so a null sum, a failed query or no rows leaves 0 on screen.
+        Cash.Text = "0"
+        Card.Text = "0"
+        Credit.Text = "0"
+        Total.Text = "0"
+        VAT.Text = "0"
+        Eatin.Text = "0"
+        Takeaway.Text = "0"
+        Delivery.Text = "0"
+        NoVAT.Text = "0"
         ' RowCount counts only data rows here because AllowUserToAddRows is False.
         If DG.RowCount > 0 Then
             TQty.Text = "التقارير : " & DG.Rows.Count
             Err.Clear()
-            Cash.Text = "0"
-            Card.Text = "0"
-            Credit.Text = "0"
-            Total.Text = "0"
-            VAT.Text = "0"
-            Eatin.Text = "0"
-            Takeaway.Text = "0"
-            Delivery.Text = "0"
-            NoVAT.Text = "0"
             ' The totals run only when the grid has rows, so each Sum has input. An empty result
             ' falls to the zeros below.
             If DatabaseType = 0 Then
@@ -292,15 +293,6 @@ Public Class FrmBAA74
 
         Else
             TQty.Text = "التقارير : 0"
-            Cash.Text = "0"
-            Card.Text = "0"
-            Credit.Text = "0"
-            Total.Text = "0"
-            VAT.Text = "0"
-            Eatin.Text = "0"
-            Takeaway.Text = "0"
-            Delivery.Text = "0"
-            NoVAT.Text = "0"
         End If
 
         ' Ten labels share the strip evenly. The Double result is rounded to even on conversion,

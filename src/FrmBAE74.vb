@@ -192,20 +192,20 @@ Public Class FrmBAE74
 
 
         ' Total
+        ' The labels start at zero, so a null sum, a failed query or no rows leaves 0 on screen.
+        Cash.Text = "0"
+        Card.Text = "0"
+        Credit.Text = "0"
+        Total.Text = "0"
+        VAT.Text = "0"
+        Eatin.Text = "0"
+        Takeaway.Text = "0"
+        Delivery.Text = "0"
+        NoVAT.Text = "0"
         If DG.RowCount > 0 Then
             ' In the daily view this counts days, since there is one row per Date.
             TQty.Text = "Reports : " & DG.Rows.Count
-            ' The labels start at zero, so a null sum or a failed query leaves 0 on screen.
             Err.Clear()
-            Cash.Text = "0"
-            Card.Text = "0"
-            Credit.Text = "0"
-            Total.Text = "0"
-            VAT.Text = "0"
-            Eatin.Text = "0"
-            Takeaway.Text = "0"
-            Delivery.Text = "0"
-            NoVAT.Text = "0"
             If DatabaseType = 0 Then
                 ' MSSQLSERVER
                 If Option1.Checked = True Then
@@ -284,17 +284,8 @@ Public Class FrmBAE74
             End If
 
         Else
-            ' With no rows, the labels are set to zero without running the totals query.
+            ' With no rows the totals query is not run.
             TQty.Text = "Reports : 0"
-            Cash.Text = "0"
-            Card.Text = "0"
-            Credit.Text = "0"
-            Total.Text = "0"
-            VAT.Text = "0"
-            Eatin.Text = "0"
-            Takeaway.Text = "0"
-            Delivery.Text = "0"
-            NoVAT.Text = "0"
         End If
 
         ' The ten labels share the strip equally, so a 1000-pixel strip gives 100 pixels each.
