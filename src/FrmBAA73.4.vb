@@ -3,7 +3,8 @@ Partial Public Class FrmBAA73
 
     Private bF2Edit As Boolean
 
-    ' SendKeys reads + ^ % ~ ( ) { } as commands, so these characters are sent in braces.
+    ' SendKeys reads + ^ % ~ ( ) { } as commands, so these characters are sent in braces. Unlike
+    ' SendKeys_Text, brackets go bare, which Mono's SendKeys takes and refuses in braces.
     Private Function SendKeysText(ByVal C As Char) As String
         If "+^%~(){}".IndexOf(C) >= 0 Then Return "{" & C & "}"
         Return CStr(C)

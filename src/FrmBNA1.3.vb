@@ -155,16 +155,16 @@ Partial Public Class FrmBNA1
                     ACombo2.Text = ""
                     ' SendKeys replays the key that started the edit into the new editor so the
                     ' first keystroke is not lost.
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 6 Then
                     Call Read_Type(ACombo2, DG2.Item(0, Row).Value)
                     Call Activation_Item(1)
                     ACombo2.Text = ""
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Call Activation_Item(2)
                     Text2.Text = ""
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                     System.Windows.Forms.SendKeys.Send("{End}")
                 End If
             End If

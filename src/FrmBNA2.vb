@@ -237,7 +237,7 @@ Public Class FrmBNA2
                     ' The key that started the edit is replayed into the text box, so the first
                     ' typed character is not lost. The box was cleared first, so a new entry
                     ' replaces the old value.
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

@@ -131,12 +131,12 @@ Partial Public Class FrmBNA3
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(Escape_SendKey(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then ' المجموعات
                         Read_Group(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(Escape_SendKey(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then ' رقم تسلسلي
                         Activation_Item(1, 2)
                         Text1.Text = ""
@@ -150,11 +150,11 @@ Partial Public Class FrmBNA3
                         Read_Type(ACombo1, DG1.Item(2, Row).Value)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(Escape_SendKey(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(Escape_SendKey(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -176,22 +176,17 @@ Partial Public Class FrmBNA3
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(Escape_SendKey(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(Escape_SendKey(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
             End If
         End If
     End Sub
-
-    Private Function Escape_SendKey(ByVal KeyCode As Char) As String
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
 
     ''' <summary>
     ''' Fills the two accounting lines of the count: row 0 carries Total in column 0 against the

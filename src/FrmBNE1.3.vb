@@ -131,28 +131,24 @@ Partial Public Class FrmBNE1
                     ACombo2.Text = ""
                     ' SendKeys goes to whichever control has focus at this point, so the key lands
                     ' in the editor only if Activation_Item has moved focus there.
-                    SendKeys.Send(SendKeyText(KeyCode))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
 
                 ElseIf Col = 6 Then
                     Read_Type(ACombo2, DG2.Item(0, Row).Value)
                     Activation_Item(1)
                     ACombo2.Text = ""
-                    SendKeys.Send(SendKeyText(KeyCode))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
 
                 Else
                     Activation_Item(2)
                     Text2.Text = ""
 
-                    SendKeys.Send(SendKeyText(KeyCode))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If
         End If
     End Sub
-    Private Function SendKeyText(ByVal KeyCode As Char) As String
-        If "+^%~(){}[]".IndexOf(KeyCode) >= 0 Then Return "{" & KeyCode & "}"
-        Return KeyCode
-    End Function
     ''' <summary>
     ''' This needs DS1's Stock_A table to hold at least one row. It has no error handler, so an
     ''' empty table raises an exception. DefType picks which of the two types is shown.

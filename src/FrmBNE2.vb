@@ -144,7 +144,7 @@ Public Class FrmBNE2
 
                 Call Activation_Item() : Text1.Text = DG.Item(Col, Row).Value : SendKeys.Send("{End}")
             Else
-                Call Activation_Item() : Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                Call Activation_Item() : Text1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
             End If
         End If
     End Sub

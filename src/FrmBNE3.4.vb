@@ -94,14 +94,6 @@ Partial Public Class FrmBNE3
     End Sub
 
     ''' <summary>
-    ''' Returns the key as SendKeys text, wrapping characters that SendKeys treats as syntax in braces.
-    ''' </summary>
-    Private Function SendKeysText(ByVal KeyChar As Char) As String
-        If "+^%~(){}[]".IndexOf(KeyChar) >= 0 Then Return "{" & KeyChar & "}"
-        Return CStr(KeyChar)
-    End Function
-
-    ''' <summary>
     ''' Starts editing a grid cell from a key press. Index 1 edits DG1 through ACombo1 or Text1, and
     ''' 2 edits DG2 through ACombo2 or Text2. Activation_Item's second argument picks the combo (1)
     ''' or the text box (2). Keys 13 and 27 never open an editor.
@@ -136,16 +128,16 @@ Partial Public Class FrmBNE3
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf (Col = 4) And (Asc(KeyCode) = 22) Then
                         Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     ElseIf (Col = 4) And (Asc(KeyCode) <> 22) Then
                         Activation_Item(1, 2)
@@ -157,11 +149,11 @@ Partial Public Class FrmBNE3
                         Read_Type(ACombo1, CStr(DG1.Item(2, Row).Value))
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -183,11 +175,11 @@ Partial Public Class FrmBNE3
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(SendKeysText(KeyCode))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

@@ -559,12 +559,12 @@ Public Class FrmENA4
                     Activation_Item(1)
                     ACombo1.Text = ""
 
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
 
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
 

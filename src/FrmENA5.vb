@@ -191,7 +191,7 @@ Public Class FrmENA5
             Else
                 Activation_Item(2)
                 Text1.Text = ""
-                System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                 System.Windows.Forms.SendKeys.Send("{End}")
             End If
         End If

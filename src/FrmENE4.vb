@@ -455,10 +455,10 @@ Public Class FrmENE4
                     Activation_Item(1) : ACombo1.Text = ""
                     ' A typed character opens an empty editor and is sent again so it lands in the
                     ' editor.
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Activation_Item(2) : Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

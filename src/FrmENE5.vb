@@ -196,7 +196,7 @@ Public Class FrmENE5
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

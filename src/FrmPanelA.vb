@@ -197,7 +197,7 @@ Public Class FrmPanelA
                         Read_Text(ACombo1, "Panel", "Type")
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 2 Then 'Date
                         Activation_Item(3)
                         If DG.Item(Col, Row).Value = "" Then TDate.Value = Now.Date Else TDate.Value = DG.Item(Col, Row).Value
@@ -205,11 +205,11 @@ Public Class FrmPanelA
                         Read_SAlert(ACombo1)
                         Activation_Item(1)
                         ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2)
                         Text1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

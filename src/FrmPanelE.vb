@@ -199,7 +199,7 @@ Public Class FrmPanelE
                 End If
             Else
                 If Col = 1 Then
-                    Read_Text(ACombo1, "Panel", "Type") : Activation_Item(1) : ACombo1.Text = "" : Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    Read_Text(ACombo1, "Panel", "Type") : Activation_Item(1) : ACombo1.Text = "" : Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 2 Then
                     Activation_Item(3)
                     ' A blank date cell opens the picker at today.
@@ -209,9 +209,9 @@ Public Class FrmPanelE
                         TDate.Value = DG.Item(Col, Row).Value
                     End If
                 ElseIf Col = 3 Then
-                    Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = "" : Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = "" : Send(SendKeys_Text(KeyCode))
                 Else
-                    Activation_Item(2) : Text1.Text = "" : Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : Send("{End}")
+                    Activation_Item(2) : Text1.Text = "" : Send(SendKeys_Text(KeyCode)) : Send("{End}")
                 End If
             End If
         End If

@@ -344,7 +344,7 @@ Public Class FrmQAA7
             Else
                 Activation_Item()
                 Text1.Text = ""
-                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                SendKeys.Send(SendKeys_Text(KeyCode))
                 SendKeys.Send("{End}")
             End If
         End If

@@ -314,7 +314,7 @@ Public Class FrmQAE7
                 Text1.Text = ""
                 ' The key went to the grid, so it is replayed into the now focused Text1 as its
                 ' first character.
-                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                SendKeys.Send(SendKeys_Text(KeyCode))
                 SendKeys.Send("{End}")
             End If
         End If

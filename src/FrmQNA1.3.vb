@@ -232,7 +232,7 @@ Partial Public Class FrmQNA1
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
                 ACombo1.Text = ""
-                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                SendKeys.Send(SendKeys_Text(KeyCode))
             ElseIf Col = 14 Then
                 Activation_Item(3)
                 If DG.Item(Col, Row).Value = "" Then
@@ -243,7 +243,7 @@ Partial Public Class FrmQNA1
             Else
                 Activation_Item(2)
                 Text1.Text = ""
-                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                SendKeys.Send(SendKeys_Text(KeyCode))
                 SendKeys.Send("{End}")
             End If
 

@@ -213,12 +213,12 @@ Partial Public Class FrmQNE1
             ' into whichever control has focus.
             If Col = 5 Then
                 Read_SMoney(ACombo1) : Activation_Item(1) : ACombo1.Text = ""
-                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                SendKeys.Send(SendKeys_Text(KeyCode))
             ElseIf Col = 14 Then
                 Activation_Item(3) : If DG.Item(Col, Row).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(Col, Row).Value
             Else
                 Activation_Item(2) : Text1.Text = ""
-                SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
             End If
         End If
     End Sub

@@ -349,7 +349,7 @@ Partial Public Class FrmQNE2
 
                     ACombo1.Text = ""
 
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
 
                 Else
 
@@ -373,7 +373,7 @@ Partial Public Class FrmQNE2
 
                         Text1.Text = ""
 
-                        System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
 
                         System.Windows.Forms.SendKeys.Send("{End}")
 

@@ -395,12 +395,12 @@ Partial Public Class FrmQUABELIX1
                             ACombo1.Text = ""
                             ' The key is replayed after Focus, so it lands in the overlay and not
                             ' in the grid.
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         ElseIf Col = 1 Then
                             Read_Group(ACombo1)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                             Activation_Item(1, 2)
                             Text1.Text = ""
@@ -416,11 +416,11 @@ Partial Public Class FrmQUABELIX1
                             Read_Type(ACombo1, DG1.Item(2, Row).Value)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         Else
                             Activation_Item(1, 2)
                             Text1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                             SendKeys.Send("{End}")
                         End If
                     End If
@@ -444,11 +444,11 @@ Partial Public Class FrmQUABELIX1
                         Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

@@ -437,12 +437,12 @@ Partial Public Class FrmQUABELIX2
                             ACombo1.Text = ""
                             ' The editor is cleared and the key is sent again so it lands in the
                             ' editor that now has focus.
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         ElseIf Col = 1 Then
                             Call Read_Group(ACombo1)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                             Activation_Item(1, 2)
                             Text1.Text = ""
@@ -458,11 +458,11 @@ Partial Public Class FrmQUABELIX2
                             Call Read_Type(ACombo1, DG1.Item(2, Row).Value)
                             Activation_Item(1, 1)
                             ACombo1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         Else
                             Activation_Item(1, 2)
                             Text1.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                             SendKeys.Send("{End}")
                         End If
                     End If
@@ -485,11 +485,11 @@ Partial Public Class FrmQUABELIX2
                         Call Read_SMoney(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

@@ -46,12 +46,12 @@ Partial Public Class FrmQUABELIX3
                         Read_Stock(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo1)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(1, 2)
                         Text1.Text = ""
@@ -68,11 +68,11 @@ Partial Public Class FrmQUABELIX3
                         Read_Type(ACombo1, DG1.Item(2, Row).Value)
                         Activation_Item(1, 1)
                         ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -101,12 +101,12 @@ Partial Public Class FrmQUABELIX3
                         Read_Stock(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo2)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(2, 2)
                         Text2.Text = ""
@@ -120,11 +120,11 @@ Partial Public Class FrmQUABELIX3
                         Read_Type(ACombo2, DG2.Item(2, Row).Value)
                         Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -151,12 +151,12 @@ Partial Public Class FrmQUABELIX3
                         Read_Stock(ACombo3)
                         Activation_Item(3, 1)
                         ACombo3.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Read_Group(ACombo3)
                         Activation_Item(3, 1)
                         ACombo3.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Activation_Item(3, 2)
                         Text3.Text = ""
@@ -169,7 +169,7 @@ Partial Public Class FrmQUABELIX3
                     Else
                         Activation_Item(3, 2)
                         Text3.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

@@ -426,10 +426,10 @@ Public Class FrmQUABELIX4
             Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = ""
             ' The editor is opened empty, and the typed key is re-sent to it so the first
             ' keystroke becomes its first character.
-            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+            SendKeys.Send(SendKeys_Text(KeyCode))
         ElseIf Col = 1 Then
             Read_Group(ACombo1) : Activation_Item(1) : ACombo1.Text = ""
-            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+            SendKeys.Send(SendKeys_Text(KeyCode))
         ElseIf Col = 4 And Asc(KeyCode) = 22 Then
             Activation_Item(2) : Text1.Text = ""
             SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
@@ -438,13 +438,13 @@ Public Class FrmQUABELIX4
             Text1.Text = KeyCode : Text1.SelectionStart = Text1.Text.Length
         ElseIf Col = 9 Then
             Read_Type(ACombo1, DG(2, Row).Value) : Activation_Item(1) : ACombo1.Text = ""
-            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+            SendKeys.Send(SendKeys_Text(KeyCode))
         ElseIf Col = 10 Then
             Read_Stock(ACombo1) : Activation_Item(1) : ACombo1.Text = ""
-            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+            SendKeys.Send(SendKeys_Text(KeyCode))
         Else
             Activation_Item(2) : Text1.Text = ""
-            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+            SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
         End If
     End Sub
     Private Sub Fill_Card(ByVal MR As Boolean)

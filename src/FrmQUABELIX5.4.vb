@@ -156,12 +156,12 @@ Partial Public Class FrmQUABELIX5
                     Read_Stock(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 1 Then
                     Read_Group(ACombo1)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 4 And Asc(KeyCode) = 22 Then '////CTRL + V
                     Activation_Item(2)
                     Text1.Text = ""
@@ -177,11 +177,11 @@ Partial Public Class FrmQUABELIX5
                     Read_Type(ACombo1, DG.Item(2, Row).Value)
                     Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     ' Moves the caret after the replayed key so further typing appends.
                     SendKeys.Send("{End}")
                 End If

@@ -377,11 +377,11 @@ Partial Public Class FrmQUABELIX6
                         ACombo1.Text = ""
                         ' The typed key is replayed into the freshly focused editor so that the
                         ' first keystroke is not lost.
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Call Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -409,16 +409,16 @@ Partial Public Class FrmQUABELIX6
                         Call Read_Text(ACombo2, "ACC_X", "Note")
                         Call Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 6 Then
                         Call Read_SMoney(ACombo2)
                         Call Activation_Item(2, 1)
                         ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Call Activation_Item(2, 2)
                         Text2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If

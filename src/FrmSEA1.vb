@@ -133,16 +133,16 @@ Public Class FrmSEA1
                     ' The editor starts empty, and the typed key is sent again so it becomes the
                     ' first character.
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 2 Then
                     Call Read_Text(ACombo1, "Stock_I", "Note")
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

@@ -142,16 +142,16 @@ Public Class FrmSEE1
                     ' The editor starts empty and the typed key is re-sent to it, so the first
                     ' character replaces the cell value and is not lost.
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 2 Then
                     Read_Text(ACombo1, "Stock_I", "Note")
                     Activation_Item(1) ' Enable ComboBox
                     ACombo1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Activation_Item(2) ' hold first charecter
                     Text1.Text = ""
-                    SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    SendKeys.Send(SendKeys_Text(KeyCode))
                     SendKeys.Send("{End}")
                 End If
             End If

@@ -98,7 +98,7 @@ Public Class FrmSEE4
                 Text1.Text = ""
                 ' The typed character is replayed into the now-focused editor, so it replaces the
                 ' old value.
-                System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                 System.Windows.Forms.SendKeys.Send("{End}")
             End If
         End If

@@ -392,19 +392,19 @@ Public Class FrmSMA7
                 ElseIf Col = 4 Then
                     Read_Text_Where(ACombo1, "Stock_L", "Customer", " Where NoInv = '" & SNoInv & "'")
                     Activation_Item(1)
-                    ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 5 Then
                     Read_Text_Where(ACombo1, "Stock_L", "SalesMan", " Where NoInv = '" & SNoInv & "'")
                     Activation_Item(1)
-                    ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 10 Then
                     Read_SMoney(ACombo1)
                     Activation_Item(1)
-                    ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 13 Then
                     Read_MOfPay(ACombo1)
                     Activation_Item(1)
-                    ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 14 Then
                     If CBool(DG.Item(Col, Row).Value) Then
                         DG.Item(Col, Row).Value = False
@@ -412,7 +412,7 @@ Public Class FrmSMA7
                         DG.Item(Col, Row).Value = True
                     End If
                 Else
-                    Activation_Item(2) : Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                    Activation_Item(2) : Text1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
                 End If
             End If
         End If

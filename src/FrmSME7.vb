@@ -379,23 +379,23 @@ Public Class FrmSME7
                         Read_Text_Where(ACombo1, "Stock_L", "Customer", " Where NoInvE = '" & SNoInv & "'")
                         Call Activation_Item(1)
                         ACombo1.Text = ""
-                        System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 5 Then
                         Read_Text_Where(ACombo1, "Stock_L", "SalesMan", " Where NoInvE = '" & SNoInv & "'")
                         Call Activation_Item(1)
                         ACombo1.Text = ""
-                        System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 10 Then
                         Read_SMoney(ACombo1)
                         Call Activation_Item(1)
                         ACombo1.Text = ""
-                        System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 13 Then
                         'Method Of Pay
                         Read_MOfPay(ACombo1)
                         Call Activation_Item(1)
                         ACombo1.Text = ""
-                        System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 14 Then
                         If .Item(Col, Row).Value Then
                             .Item(Col, Row).Value = False
@@ -405,7 +405,7 @@ Public Class FrmSME7
                     Else
                         Call Activation_Item(2)
                         Text1.Text = ""
-                        System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                         System.Windows.Forms.SendKeys.Send("{End}")
                     End If
                 End If

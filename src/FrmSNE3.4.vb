@@ -29,10 +29,10 @@ Partial Public Class FrmSNE3
                         Call Read_Stock(ACombo1) : Call Activation_Item(1, 1) : ACombo1.Text = ""
                         ' SendKeys goes to whichever control has focus, so the editor must be
                         ' shown before the key is replayed.
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Call Read_Group(ACombo1) : Call Activation_Item(1, 1) : ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Call Activation_Item(1, 2) : Text1.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
                     ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
@@ -41,9 +41,9 @@ Partial Public Class FrmSNE3
                         Call Activation_Item(1, 2) : Text1.Text = KeyCode : Text1.SelectionStart = (Text1.Text.Length)
                     ElseIf Col = 9 Then
                         Call Read_Type(ACombo1, DG1.Item(2, Row).Value) : Call Activation_Item(1, 1) : ACombo1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
-                        Call Activation_Item(1, 2) : Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                        Call Activation_Item(1, 2) : Text1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
                     End If
                 End If
             End If
@@ -62,19 +62,19 @@ Partial Public Class FrmSNE3
                 Else
                     If Col = 0 Then
                         Call Read_Stock(ACombo2) : Call Activation_Item(2, 1) : ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Call Read_Group(ACombo2) : Call Activation_Item(2, 1) : ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Call Activation_Item(2, 2) : Text2.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
                     ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                         Call Activation_Item(2, 2) : Text2.Text = KeyCode : Text2.SelectionStart = (Text2.Text.Length)
                     ElseIf Col = 9 Then
                         Call Read_Type(ACombo2, DG2.Item(2, Row).Value) : Call Activation_Item(2, 1) : ACombo2.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
-                        Call Activation_Item(2, 2) : Text2.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                        Call Activation_Item(2, 2) : Text2.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
                     End If
                 End If
             End If
@@ -93,16 +93,16 @@ Partial Public Class FrmSNE3
                 Else
                     If Col = 0 Then
                         Call Read_Stock(ACombo3) : Call Activation_Item(3, 1) : ACombo3.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 1 Then
                         Call Read_Group(ACombo3) : Call Activation_Item(3, 1) : ACombo3.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 4 And Asc(KeyCode) = 22 Then
                         Call Activation_Item(3, 2) : Text3.Text = "" : SendKeys.Send(KeyCode) : SendKeys.Send("{End}")
                     ElseIf Col = 4 And Asc(KeyCode) <> 22 Then
                         Call Activation_Item(3, 2) : Text3.Text = KeyCode : Text3.SelectionStart = (Text3.Text.Length)
                     Else
-                        Call Activation_Item(3, 2) : Text3.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                        Call Activation_Item(3, 2) : Text3.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
                     End If
                 End If
             End If

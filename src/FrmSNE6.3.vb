@@ -379,11 +379,11 @@ Partial Public Class FrmSNE6
                         ACombo1.Text = ""
                         ' The key that triggered editing is replayed into the newly focused
                         ' editor, so the first keystroke is not lost.
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(1, 2)
                         Text1.Text = ""
-                        SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        SendKeys.Send(SendKeys_Text(KeyCode))
                         SendKeys.Send("{End}")
                     End If
                 End If
@@ -413,16 +413,16 @@ Partial Public Class FrmSNE6
                             Read_Text(ACombo2, "ACC_X", "Note")
                             Activation_Item(2, 1)
                             ACombo2.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         ElseIf Col = 6 Then
                             Read_SMoney(ACombo2)
                             Activation_Item(2, 1)
                             ACombo2.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                         Else
                             Activation_Item(2, 2)
                             Text2.Text = ""
-                            SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                            SendKeys.Send(SendKeys_Text(KeyCode))
                             SendKeys.Send("{End}")
                         End If
                     End With

@@ -345,16 +345,16 @@ Public Class FrmSQA1
                     Call Read_SMoney(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 8 Then
                     Call Read_MOfPay(ACombo1)
                     Call Activation_Item(1)
                     ACombo1.Text = ""
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
                     Call Activation_Item(2)
                     Text1.Text = ""
-                    System.Windows.Forms.SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    System.Windows.Forms.SendKeys.Send(SendKeys_Text(KeyCode))
                     System.Windows.Forms.SendKeys.Send("{End}")
                 End If
             End If

@@ -372,13 +372,13 @@ Public Class FrmSQA6
                         End If
                     ElseIf Col = 6 Then
                         Read_SMoney(ACombo1)
-                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                     ElseIf Col = 8 Then
                         Read_MOfPay(ACombo1)
-                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                        Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                     Else
                         Activation_Item(2)
-                        Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                        Text1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
                     End If
                 End If
             End If

@@ -299,11 +299,11 @@ Public Class FrmSQE1
                     Call Activation_Item(3)
                     If DG.Item(Col, Row).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(Col, Row).Value
                 ElseIf Col = 6 Then
-                    Call Read_SMoney(ACombo1) : Call Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    Call Read_SMoney(ACombo1) : Call Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                 ElseIf Col = 8 Then
-                    Call Read_MOfPay(ACombo1) : Call Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode)))
+                    Call Read_MOfPay(ACombo1) : Call Activation_Item(1) : ACombo1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode))
                 Else
-                    Call Activation_Item(2) : Text1.Text = "" : SendKeys.Send(If("+^%~(){}[]".IndexOf(KeyCode) >= 0, "{" & KeyCode & "}", CStr(KeyCode))) : SendKeys.Send("{End}")
+                    Call Activation_Item(2) : Text1.Text = "" : SendKeys.Send(SendKeys_Text(KeyCode)) : SendKeys.Send("{End}")
                 End If
             End If
         End If

@@ -195,6 +195,15 @@ Partial Module Module1
     End Function
 
     ''' <summary>
+    ''' A key typed into a grid, as the text that SendKeys replays into the cell's editor: SendKeys
+    ''' reads + ^ % ~ ( ) { } [ ] as commands, so these are sent in braces.
+    ''' </summary>
+    Public Function SendKeys_Text(ByVal C As Char) As String
+        If "+^%~(){}[]".IndexOf(C) >= 0 Then Return "{" & C & "}"
+        Return CStr(C)
+    End Function
+
+    ''' <summary>
     ''' Change_To_String for the import / export database. SQL Server and SQLite take the quoted
     ''' form, as the import screens write it for them.
     ''' </summary>
