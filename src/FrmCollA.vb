@@ -124,7 +124,7 @@ Public Class FrmCollA
                     Data_UpDate("Stock_G", "[Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString & ", [Num] = " & NumP, " Where [Number] = " & DS1.Tables("Stock_G").Rows(k)("Number").ToString & " And [Num] = " & DS1.Tables("Stock_G").Rows(k)("Num").ToString)
                     ' The Stock_D rows of a moved line are repointed as well. Otherwise the NumInv
                     ' delete of the absorbed invoice would remove them.
-                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [Number] = " & DS1.Tables("Stock_G").Rows(k)("Number").ToString & " And CodeB = '" & SqlText(DS1.Tables("Stock_G").Rows(k)("Code").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(k)("Type").ToString) & "'")
+                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [NumInv] = " & DS1.Tables("Stock_G").Rows(k)("Number").ToString & " And CodeB = '" & SqlText(DS1.Tables("Stock_G").Rows(k)("Code").ToString) & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(k)("Type").ToString) & "'")
                     NumP += 1
                 End If
                 '*************************************************
@@ -168,6 +168,7 @@ Public Class FrmCollA
             '*************************************************
             D_Daen = Math.Round(D_Daen + Val(DS1.Tables("ACC_D").Rows(0)("Daen").ToString), Users_Digits)
             D_Maden = Math.Round(D_Maden + Val(DS1.Tables("ACC_D").Rows(0)("Maden").ToString), Users_Digits)
+            DS1.Tables("ACC_D").Clear()
             ' PayTime counts invoices. A target at 1 that absorbs two invoices ends at 3.
             F_PayTime += 1
             F_SolH = Math.Round(F_SolH + Val(DS1.Tables("Stock_F").Rows(l)("SolH").ToString), Users_Digits)
@@ -255,7 +256,7 @@ Public Class FrmCollA
                 ' When LastDate matches the hidden FPay date, the stored PayTime is kept.
                 ' Otherwise PayTime restarts at 1 and the FPay date is written to row i, even if
                 ' nothing is merged.
-                If Format(CDate(DS.Tables("Stock_F").Rows(0)("LastDate").ToString), R_Date) = Format(FPay.Value, R_Date) Then
+                If Format(CDate(DS.Tables("Stock_F").Rows(i)("LastDate").ToString), R_Date) = Format(FPay.Value, R_Date) Then
                     F_PayTime = Val(DS.Tables("Stock_F").Rows(i)("PayTime").ToString)
                 Else
                     F_PayTime = 1
