@@ -30,12 +30,12 @@ Public Class FrmCollE
         Collecting = False
         Dim str As String = " Where [CodeInv] = " & CodeInv & _
                             " And [Number] <> " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
-                            " And [Money] = '" & DS.Tables("Stock_F").Rows(i)("Money").ToString & _
+                            " And [Money] = '" & DS.Tables("Stock_F").Rows(i)("Money").ToString.Replace("'", "''") & _
                             "' And [SolM] = " & DS.Tables("Stock_F").Rows(i)("SolM").ToString & _
-                            " And [Code] = '" & DS.Tables("Stock_F").Rows(i)("Code").ToString & _
-                            "' And [TPay] = '" & DS.Tables("Stock_F").Rows(i)("TPay").ToString & _
-                            "' And [SalesMan] = '" & DS.Tables("Stock_F").Rows(i)("SalesMan").ToString & _
-                            "' And [PayE] ='" & DS.Tables("Stock_F").Rows(i)("PayE").ToString & "'"
+                            " And [Code] = '" & DS.Tables("Stock_F").Rows(i)("Code").ToString.Replace("'", "''") & _
+                            "' And [TPay] = '" & DS.Tables("Stock_F").Rows(i)("TPay").ToString.Replace("'", "''") & _
+                            "' And [SalesMan] = '" & DS.Tables("Stock_F").Rows(i)("SalesMan").ToString.Replace("'", "''") & _
+                            "' And [PayE] ='" & DS.Tables("Stock_F").Rows(i)("PayE").ToString.Replace("'", "''") & "'"
         If DatabaseType = 0 Then
             Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_F]" & str & _
                                                  " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
@@ -308,7 +308,7 @@ Public Class FrmCollE
             F_SolRet = Val(DS.Tables("Stock_F").Rows(i)("SolRet").ToString)
             F_Payment = Val(DS.Tables("Stock_F").Rows(i)("Payment").ToString)
             F_SolOther = Val(DS.Tables("Stock_F").Rows(i)("SolOther").ToString)
-            If Format(CDate(DS.Tables("Stock_F").Rows(0)("LastDate").ToString), R_Date) = Format(FPay.Value, R_Date) Then
+            If Format(CDate(DS.Tables("Stock_F").Rows(i)("LastDate").ToString), R_Date) = Format(FPay.Value, R_Date) Then
                 F_PayTime = Val(DS.Tables("Stock_F").Rows(i)("PayTime").ToString)
             Else
                 F_PayTime = 1
