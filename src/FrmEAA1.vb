@@ -100,19 +100,19 @@ Public Class FrmEAA1
             TQty.Text = "عدد الموظفين : " & (DG.Rows.Count)
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
-                GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits) : GDR.Close()
+                GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits) : GDR.Close()
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
-                GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits) : GDR.Close()
+                GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits) : GDR.Close()
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
-                AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits) : AccessDR.Close()
+                AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits) : AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
-                AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits) : AccessDR.Close()
+                AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits) : AccessDR.Close()
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
-                MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits) : MyDR.Close()
+                MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits) : MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
-                MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(MyDR("SDaen"), Users_Digits) : MyDR.Close()
+                MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(MyDR("SDaen")), 0, MyDR("SDaen")), Users_Digits) : MyDR.Close()
             End If
         Else
             TQty.Text = "عدد الموظفين : 0"
