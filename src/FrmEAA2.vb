@@ -5,6 +5,7 @@ Imports MySql.Data.MySqlClient
 Public Class FrmEAA2
     Dim S3 As String
     Dim IsLast As Boolean
+    Dim IsBusy As Boolean
 
     Dim DS As New DataSet
     Dim DT1 As New DataTable
@@ -621,7 +622,10 @@ Public Class FrmEAA2
 
         ' MoveAC fills the temporary table before the report form opens. The values below pass the
         ' choices on through shared variables.
+        If IsBusy Then Exit Sub
+        IsBusy = True
         MoveAC()
+        IsBusy = False
         Me.Text = "كشف حساب الموظف ..."
 
         tCode = SCode.Text
@@ -689,6 +693,7 @@ Public Class FrmEAA2
             If DResult = 1 Or DResult = 6 Then
                 SCode.Text = FrmSearch.DG(1, FrmSearch.DG.CurrentRow.Index).Value
             End If
+            FrmSearch.Dispose()
         End If
     End Sub
 
