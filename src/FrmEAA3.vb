@@ -490,6 +490,10 @@ Public Class FrmEAA3
                 tTimes = DS.Tables("Emp_S").Rows(0).Item("Times").ToString
                 tRate1 = DS.Tables("Emp_S").Rows(0).Item("Rate1").ToString
                 tRate2 = DS.Tables("Emp_S").Rows(0).Item("Rate2").ToString
+            Else
+                tTimes = 0
+                tRate1 = 1
+                tRate2 = 1
             End If
             DS.Tables("Emp_S").Clear()
 
@@ -527,7 +531,9 @@ Public Class FrmEAA3
                         i = Val(Users_Text08)
                         CardG_Code = FrmEx.DG(i - 1, Z).Value.ToString
                         i = Val(Users_Text10)
-                        CardG_Date1 = Format(CDate(FrmEx.DG(i - 1, Z).Value.ToString), "dd/MM/yyyy")
+                        Err.Clear()
+                        CardG_Date1 = CDate(FrmEx.DG(i - 1, Z).Value.ToString).Date
+                        Dim tRowOk As Boolean = (Err.Number = 0)
 
                         If Val(Users_Text14) <> Val(Users_Text12) Then
                             i = Val(Users_Text12)
@@ -540,17 +546,19 @@ Public Class FrmEAA3
                             CardG_Mensure = ""
                             Dim TMins As DateTime
                             TMins = CDate(FrmEx.DG(i - 1, Z).Value.ToString)
+                            tRowOk = (Err.Number = 0)
                             CardG_Color = Format(TMins.Hour, "00") & ":" & Format(TMins.Minute, "00")
                         End If
 
                         Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & _
                                         Sql_Str(CardG_Code) & "' And [Allow] = 1", "ACC_B", DS)
 
-                        If DS.Tables("ACC_B").Rows.Count > 0 Then
+                        If tRowOk AndAlso DS.Tables("ACC_B").Rows.Count > 0 Then
                             tNumInv = DS.Tables("ACC_B").Rows(0).Item("Number").ToString
                             CardG_Name = DS.Tables("ACC_B").Rows(0).Item("Name").ToString
 
                             Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & Sql_Str(CardG_Code) & "'", "Employee", DS)
+                            tShift = ""
                             tRate3 = Val(DS.Tables("ACC_B").Rows(0).Item("Phone3").ToString)
                             If CardG_Date1.DayOfWeek = DayOfWeek.Saturday Then
                                 tShift = DS.Tables("Employee").Rows(0).Item("Text01").ToString
