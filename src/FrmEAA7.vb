@@ -133,9 +133,10 @@ Public Class FrmEAA7
             Call Open_Net()
             For Each row As DataGridViewRow In DG.SelectedRows
                 ' Each selected row is deleted in the database by its Number, then removed from
-                ' the grid, without reloading.
+                ' the grid only if that delete raised no error, without reloading.
+                Err.Clear()
                 Call Data_Delete("Emp_S", " Where [Number] = " & DG.Item(0, row.Index).Value)
-                DG.Rows.RemoveAt(row.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(row.Index) Else MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             Next
 
             Me.Cursor = Cursors.Default
