@@ -155,12 +155,13 @@ Public Class FrmEAE1
         '
         If DG.RowCount > 0 Then
             TQty.Text = "Employees Total : " & DG.Rows.Count
+            Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
             'Debits Balance
             If DatabaseType = 0 Then
                 ' The sums reuse SWhere and TSFilter so the totals match the listed rows. The
                 ' SRased and SNoName literals must equal the stored text exactly. When nothing
                 ' matches, Sum returns NULL, Math.Round raises, and On Error Resume Next leaves
-                ' the label's earlier text.
+                ' the label at the 0 set above.
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits) : GDR.Close()
                 'Credits balance
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(GDR.Item("SDaen"), Users_Digits) : GDR.Close()
