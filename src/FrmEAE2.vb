@@ -9,6 +9,7 @@ Imports MySql.Data.MySqlClient
 Public Class FrmEAE2
     Dim S3 As String
     Dim IsLast As Boolean
+    Dim IsBuilding As Boolean
 
     Dim DS As New DataSet
     Dim DT1 As New DataTable
@@ -629,10 +630,16 @@ Public Class FrmEAE2
     End Sub
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
+        If IsBuilding Then Exit Sub
         Dim FEAE3 As New FrmENE2
         ' The temp table must be fully built before FrmENE2 opens. The globals below are set after
         ' MoveAC and before FrmENE2 is shown.
-        MoveAC()
+        IsBuilding = True
+        Try
+            MoveAC()
+        Finally
+            IsBuilding = False
+        End Try
         Me.Text = "Individual Account ..."
 
         tCode = SCode.Text
