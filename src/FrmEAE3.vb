@@ -247,7 +247,7 @@ Public Class FrmEAE3
                     For Row = 0 To FrmN.DG.RowCount - 1
                         CardG_Code = "" : CardG_Color = "" : CardG_Mensure = ""
                         i = Val(Users_Text08) : CardG_Code = FrmN.DG.Item(i - 1, Row).Value.ToString
-                        i = Val(Users_Text10) : CardG_Date1 = Format(CDate(FrmN.DG.Item(i - 1, Row).Value.ToString), "dd/MM/yyyy")
+                        i = Val(Users_Text10) : CardG_Date1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString).Date
                         If Val(Users_Text14) <> Val(Users_Text12) Then
                             i = Val(Users_Text12) : CardG_Color = FrmN.DG.Item(i - 1, Row).Value.ToString
                             i = Val(Users_Text14) : CardG_Mensure = FrmN.DG.Item(i - 1, Row).Value.ToString
@@ -261,7 +261,9 @@ Public Class FrmEAE3
                         If DS.Tables("ACC_B").Rows.Count > 0 Then
                             tNumInv = DS.Tables("ACC_B").Rows(0)("Number").ToString() : CardG_Name = DS.Tables("ACC_B").Rows(0)("Name").ToString()
                             Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & Sql_Text(CardG_Code) & "'", "Employee", DS) : CardG_Fix = Val(DS.Tables("ACC_B").Rows(0)("Phone3").ToString())
-                            If CardG_Date1.DayOfWeek = DayOfWeek.Saturday Then
+                            If DS.Tables("Employee").Rows.Count = 0 Then
+                                MyShift = ""
+                            ElseIf CardG_Date1.DayOfWeek = DayOfWeek.Saturday Then
                                 MyShift = DS.Tables("Employee").Rows(0)("Text01").ToString()
                             ElseIf CardG_Date1.DayOfWeek = DayOfWeek.Sunday Then
                                 MyShift = DS.Tables("Employee").Rows(0)("Text02").ToString()
