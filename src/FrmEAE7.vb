@@ -41,6 +41,10 @@ Public Class FrmEAE7
             Me.DG.DataSource = DT
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Err.Clear()
+        End If
         ' Must run after the load, because Delete and Edit are enabled only when the grid has
         ' rows.
         Call S_Enabled()
@@ -108,10 +112,15 @@ Handles DG.CellFormatting
             For Each Dr As DataGridViewRow In DG.SelectedRows
                 ' Each row's key comes from the hidden column 0 (Number), so a selected row maps
                 ' to one Emp_S record.
+                Err.Clear()
                 Call Data_Delete("Emp_S", " Where [Number] = " & CLng(Val(DG(0, Dr.Index).Value)))
                 ' The row is removed from the grid here instead of reloading the list, so the
                 ' screen matches the table after the delete.
-                DG.Rows.RemoveAt(Dr.Index)
+                If Err.Number = 0 Then
+                    DG.Rows.RemoveAt(Dr.Index)
+                Else
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                End If
             Next
             Me.Cursor = Cursors.Default
             Call S_Enabled()
