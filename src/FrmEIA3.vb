@@ -30,12 +30,15 @@ Public Class FrmEIA3
         CmdOk.Enabled = False
     End Sub
     ''' <summary>
-    ''' If the shift name is given but no Emp_S row matches, the three ByRef values stay as the
-    ''' caller passed them in.
+    ''' If the shift name is given but no Emp_S row matches, the three ByRef values get the same
+    ''' values as when no shift is given.
     ''' </summary>
     Private Sub Read_Shift(ByVal tShift As String, ByRef tTimes As Integer, ByRef tRate1 As Double, ByRef tRate2 As Double)
         If tShift <> "" Then
             Read_To_DataSet("SELECT * FROM [Emp_S] Where [Shift] = '" & SqlText(tShift) & "'", "Emp_S", DS)
+            tTimes = 0
+            tRate1 = 1
+            tRate2 = 1
             If DS.Tables("Emp_S").Rows.Count > 0 Then
                 tTimes = CInt(DS.Tables("Emp_S").Rows(0)("Times").ToString)
                 tRate1 = CDbl(DS.Tables("Emp_S").Rows(0)("Rate1").ToString)
@@ -51,8 +54,8 @@ Public Class FrmEIA3
         End If
     End Sub
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' A failing line is skipped, and the variables it would have set keep their values from
-        ' the previous record.
+        ' A failing statement is skipped; a line whose date fails to convert falls outside the
+        ' date range.
         On Error Resume Next
         If MsgBox(LMessage(33), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = vbYes Then
             Dim TShift As String = ""
@@ -68,6 +71,7 @@ Public Class FrmEIA3
             While sFile.EndOfStream <> True
                 gStr = sFile.ReadLine
                 'Read Hour
+                CardG_Date1 = Nothing
                 tStr = Mid(gStr, Val(Users_Text12), Val(Users_Text13))
                 ' Users_Text08 to Users_Text13 give start and length pairs for Mid. These fixed
                 ' columns hold the card code, date and time in each line.
@@ -81,6 +85,7 @@ Public Class FrmEIA3
                         tNumInv = CInt(DS.Tables("ACC_B").Rows(0)("Number").ToString)
                         CardG_Name = DS.Tables("ACC_B").Rows(0)("Name").ToString
                         Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & CardG_Code & "'", "Employee", DS)
+                        TShift = ""
                         tRate3 = Val(DS.Tables("ACC_B").Rows(0)("Phone3").ToString)
                         ' Saturday maps to Text01 and so on through Friday, which maps to Text07.
                         If CardG_Date1.DayOfWeek = DayOfWeek.Saturday Then
