@@ -72,6 +72,10 @@ Public Class FrmEIE3
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             'Open file text
             tState = File.OpenText(FrmMain.OpenFileDialog1.FileName)
+            If tState Is Nothing Then
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
             ' The first line is read and discarded before the loop, so it is never imported.
             gStr = tState.ReadLine()
             CardG_Code = ""
@@ -81,6 +85,7 @@ Public Class FrmEIE3
                 ' settings.
                 tHour1 = Mid(gStr, Val(Users_Text12), Val(Users_Text13))
                 CardG_Code = Val(Mid(gStr, Val(Users_Text08), Val(Users_Text09)))
+                CardG_Date1 = Nothing
                 CardG_Date1 = Mid(gStr, Val(Users_Text10), Val(Users_Text11))
                 If CardG_Date1 >= FDate.Value And CardG_Date1 <= TDate.Value Then
                     ' Only card codes with Allow = 1 in ACC_B are imported.
@@ -92,6 +97,7 @@ Public Class FrmEIE3
                         ' Phone3 is the overtime rate used when the employee has no shift on that
                         ' weekday.
                         RateH = Val(DS.Tables("ACC_B").Rows(0).Item("Phone3").ToString)
+                        tSday = ""
                         ' Text01 to Text07 hold the shift names for Saturday through Friday.
                         If CardG_Date1.DayOfWeek = DayOfWeek.Saturday Then
                             tSday = DS.Tables("Employee").Rows(0).Item("Text01").ToString
@@ -108,6 +114,7 @@ Public Class FrmEIE3
                         ElseIf CardG_Date1.DayOfWeek = DayOfWeek.Friday Then
                             tSday = DS.Tables("Employee").Rows(0).Item("Text07").ToString
                         End If
+                        tRateHour = 0 : tRate1 = 1 : tRate2 = 1
                         Read_Shift(tSday, tRateHour, tRate1, tRate2)
                         If DatabaseType = 0 Then
                             ' An open record has the same code and date, an empty Hour2 and a
