@@ -313,6 +313,8 @@ Public Class FrmELA1
     Private Sub DG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Return
+        Dim ht As DataGridView.HitTestInfo = DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y)
+        If ht.Type <> DataGridViewHitTestType.Cell And ht.Type <> DataGridViewHitTestType.RowHeader Then Return
         ' The query returns 10 columns (0 to 9), so ColumnCount - 2 is column 8, SSelect. Each
         ' click toggles the mark between '' and 'X' in the table and in the grid.
         If DG.Item(DG.ColumnCount - 2, DG.CurrentRow.Index).Value = "" Then
