@@ -102,6 +102,7 @@ Public Class FrmELE1
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone1], [SSelect], [Allow] FROM ACC_B Where [Code] Like " & "'%' & ? & '%'" & " And [Name] Like " & "'%' & ? & '%'" & " And [Allow] = 1" & TSFilter & Mos & " Order By [Code]", AccessConnection)
@@ -113,6 +114,7 @@ Public Class FrmELE1
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoNameE, Rased, RMoney, SRasedE, Phone1, SSelect, Allow FROM ACC_B Where Code Like " & "CONCAT('%', @Code, '%')" & " And Name Like " & "CONCAT('%', @Name, '%')" & " And Allow = 1" & TSFilter & Mos & " Order By Code", MySQLConnection)
@@ -122,6 +124,7 @@ Public Class FrmELE1
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
         ' These column indexes follow the column order of the SELECT statements above. Index 0 is
@@ -301,6 +304,8 @@ Public Class FrmELE1
     Private Sub DG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next        '1
         If DG.RowCount = 0 Then Exit Sub        '3
+        Dim HT As DataGridViewHitTestType = DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type
+        If HT <> DataGridViewHitTestType.Cell AndAlso HT <> DataGridViewHitTestType.RowHeader Then Exit Sub
         ' ColumnCount - 2 is the SSelect column (index 8) only while the query returns exactly ten
         ' columns ending in SSelect, Allow.
         If DG.Item(DG.ColumnCount - 2, DG.CurrentRow.Index).Value = "" Then        '4
