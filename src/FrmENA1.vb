@@ -40,6 +40,7 @@ Public Class FrmENA1
         SCode.Text = ""
         SName.Text = ""
         LCode = ""
+        NumQ = 0
         Phone1.Text = ""
         Option1.Checked = False
         Option2.Checked = False
@@ -64,6 +65,8 @@ Public Class FrmENA1
         E_Text05.Text = ""
         E_Text06.Text = ""
         E_Text07.Text = ""
+        E_Text08.Text = ""
+        E_Text09.Checked = False
         E_Nationality.Text = ""
         E_NameE.Text = ""
         E_JobType.Text = ""
@@ -254,10 +257,10 @@ Public Class FrmENA1
             Else
                 Is_Older()
                 If Ok Then
-                    ' Both statements belong to the single-line If. A new card therefore gets an
-                    ' empty ACC_B row and an empty Employee row together, and the two updates
-                    ' below fill them by NumRec and NumQ.
-                    If NumRec = 0 Then NumRec = Add_Rec_Empty(19, "ACC_B") : NumQ = Add_Rec_Empty(21, "Employee")
+                    ' A new card gets an empty ACC_B row, and a card with no Employee row gets an
+                    ' empty one; the two updates below fill them by NumRec and NumQ.
+                    If NumRec = 0 Then NumRec = Add_Rec_Empty(19, "ACC_B")
+                    If NumQ = 0 Then NumQ = Add_Rec_Empty(21, "Employee")
                     ' If no option is checked, Mos keeps its last value, which starts at 2.
                     If Option1.Checked Then Mos = 0
                     If Option2.Checked Then Mos = 1
