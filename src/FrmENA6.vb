@@ -342,6 +342,7 @@ Public Class FrmENA6
             SWeek = (Now.Date.DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) Mod 7
             If SWeek > 0 Then SWeek = (Now.Date.DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7 + 1 _
             Else SWeek = (Now.Date.DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7
+            If SWeek = 0 Then SWeek = 1
         End If
         Read_Text(Note, "Emp_B", "Note")
         ' A number with no Emp_B row opens an empty card titled as new.
