@@ -101,6 +101,7 @@ Public Class FrmENA7
             Shift.Focus() : Shift.SelectAll() : Ok = False
         Else
 
+            Err.Clear()
             If NumRec = 0 Then
                 ' A zero NumRec means a new card. A row is added first so the update below has a
                 ' Number to match.
@@ -124,6 +125,10 @@ Public Class FrmENA7
                                       & "', [UserName] = '" & Replace(Users_UserName, "'", "''") _
                                       & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'" _
                                     , " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, STitle)
+                Ok = False : Call Close_Net() : Exit Sub
+            End If
             Is_Save(25) = True
 
             ' An empty LShift marks a record that has not been saved yet. Employees still filed
