@@ -27,6 +27,7 @@ Public Class FrmENE1
         SCode.Text = ""
         SName.Text = ""
         LCode = ""
+        NumQ = 0
 
         Phone1.Text = ""
         Option1.Checked = False
@@ -271,6 +272,8 @@ Public Class FrmENE1
                 ' creates no orphan ACC_B or Employee rows.
                 If NumRec = 0 Then
                     NumRec = Add_Rec_Empty(19, "ACC_B")
+                End If
+                If NumQ = 0 Then
                     NumQ = Add_Rec_Empty(21, "Employee")
                 End If
 
