@@ -347,7 +347,7 @@ Public Class FrmENE2
         New_Edit(0) = P10.Enabled
         DataRc = New OleDb.OleDbDataAdapter("Select * FROM [" & TableName & "] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value), TempCon)
         DataRc.Fill(DataSet2, TableName)
-        dbTemp.Close()
+        TempCon.Close()
         T_NumRec = DataSet2.Tables(TableName).Rows(0).Item("NumCodeA").ToString
         DataSet2.Clear()
 
