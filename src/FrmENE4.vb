@@ -820,7 +820,7 @@ Public Class FrmENE4
             End If
             ' Imported columns are laid onto the visible grid columns in order, so hidden columns
             ' 10 and 11 take no imported values.
-            For X = 0 To Newfrm.DG.RowCount
+            For X = 0 To Newfrm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0, New Object() {})
                 Else
