@@ -521,6 +521,7 @@ Public Class FrmENE5
                     End If
                     Ok = InStr(DG.Rows(RowI).Cells(ColI).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(RowI).Cells(ColI)
                         DG.Rows(RowI).Cells(ColI).Selected = True
                         DG.Focus()
                         Exit Sub
@@ -610,6 +611,7 @@ Public Class FrmENE5
                     End If
                     Ok = InStr(DG.Rows(RowI).Cells(ColI).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(RowI).Cells(ColI)
                         DG.Rows(RowI).Cells(ColI).Selected = True
                         DG.Focus()
                         Exit Sub
