@@ -122,6 +122,12 @@ Public Class FrmENE7
                      "[UserName] = '" & Replace(Users_UserName, "'", "''") & "', " & _
                "[LastDate] = '" & Format(Now.Date, S_Date) & "'", _
                      " Where [Number] = " & (NumRec))
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Ok = False
+            Call Close_Net()
+            Exit Sub
+        End If
         Is_Save(25) = True
         ' The rename is copied to employees only when an existing name was loaded and it changed.
         ' On a new card LShift is empty, so Emp_A is left alone.
