@@ -117,6 +117,12 @@ Public Class FrmExpA1
 
         If NumRec = 0 Then Exit Sub
 
+        For Each tCol As DataColumn In tDS.Tables(S).Columns
+            If tCol.DataType Is GetType(String) AndAlso Not IsDBNull(tDS.Tables(S).Rows(Y).Item(tCol)) Then
+                tDS.Tables(S).Rows(Y).Item(tCol) = tDS.Tables(S).Rows(Y).Item(tCol).ToString.Replace("'", "''")
+            End If
+        Next
+
         Select Case S
 
             Case "ACC_A"
@@ -360,7 +366,7 @@ Public Class FrmExpA1
             tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             tAccessConnection.Open()
         ElseIf tDatabaseType = 2 Then  '''''''''' MySql
-            tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+            tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
             tMySQLConnection.Open()
         End If
 
@@ -391,7 +397,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For x = 0 To tDS.Tables("ACC_A").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(x).Item("Code").ToString & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(x).Item("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(10, "ACC_A")
                 Else
@@ -502,7 +508,7 @@ Public Class FrmExpA1
 
 
             Label1.Text = "جاري تصدير جداول المواد"
-            If DatabaseType = 0 Then
+            If tDatabaseType = 0 Then
                 tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = '" & False & "' Order By [Code]", "Stock_A", tDS)
             Else
                 tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = " & False & " Order By [Code]", "Stock_A", tDS)
@@ -632,7 +638,7 @@ Public Class FrmExpA1
             AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             AccessConnection.Open()
         ElseIf DatabaseType = 2 Then  '''''''''' MySql
-            MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+            MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
             MySQLConnection.Open()
         End If
 
