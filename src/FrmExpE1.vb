@@ -16,6 +16,7 @@ Public Class FrmExpE1
     Dim tS_Date As String = S_Date
     Dim SType As Byte = 0
     Dim tSrvrConnectionString As String = ""
+    Dim ExportError As String = ""
 
     Private Sub Check_Connection()
 
@@ -104,8 +105,13 @@ Public Class FrmExpE1
     End Sub
 
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
-        On Error Resume Next
+        On Error GoTo 0
         If NumRec = 0 Then Exit Sub
+        For Each tCol As DataColumn In tDS.Tables(S).Columns
+            If tCol.DataType Is GetType(String) AndAlso Not IsDBNull(tDS.Tables(S).Rows(Y).Item(tCol)) Then
+                tDS.Tables(S).Rows(Y).Item(tCol) = tDS.Tables(S).Rows(Y).Item(tCol).ToString.Replace("'", "''")
+            End If
+        Next
         Select Case S
             Case "ACC_A"
                 Data_UpDate("ACC_A", "[Code] = '" & tDS.Tables("ACC_A").Rows(Y)("Code").ToString & _
@@ -305,6 +311,8 @@ Public Class FrmExpE1
             GSQLConnection.Close()
             AccessConnection.Close()
             MySQLConnection.Close()
+            ExportError = ""
+            On Error GoTo ExportFailed
 
             If tDatabaseType = 0 Then
                 tGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
@@ -313,7 +321,7 @@ Public Class FrmExpE1
                 tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DataName & ";")
                 tAccessConnection.Open()
             ElseIf tDatabaseType = 2 Then
-                tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+                tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 tMySQLConnection.Open()
             End If
             If DatabaseType = 0 Then
@@ -336,7 +344,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("ACC_A").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("ACC_A").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(I)("Code").ToString & "'", "ACC_A", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(I)("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(10, "ACC_A")
                     Else
@@ -525,6 +533,8 @@ Public Class FrmExpE1
                 tDS.Clear()
             End If
 
+RestoreMain:
+            On Error Resume Next
             Mos = tDatabaseType
             tDatabaseType = DatabaseType
             DatabaseType = Mos
@@ -543,18 +553,26 @@ Public Class FrmExpE1
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DataName & ";")
                 AccessConnection.Open()
             ElseIf DatabaseType = 2 Then
-                MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+                MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 MySQLConnection.Open()
             End If
 
             Me.Cursor = Cursors.Default
-            MessageBox.Show("The export process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If ExportError = "" Then
+                MessageBox.Show("The export process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                MessageBox.Show(ExportError, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
             CmdOk.Enabled = True
             CmdCancel.Enabled = True
             CmdSave.Enabled = True
             CmdServer.Enabled = True
             Me.Close()
         End If
+        Exit Sub
+ExportFailed:
+        ExportError = Err.Description
+        Resume RestoreMain
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
