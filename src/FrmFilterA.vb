@@ -61,13 +61,13 @@ Public Class FrmFilterA
                     ' runs again.
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Kind" Then
@@ -97,38 +97,38 @@ Public Class FrmFilterA
                 If Field_List.Text = "SGroup" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Mensure" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Ras")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Ras")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Z]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Ras")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Ras")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Z" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Ras")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Ras")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
 
                 ElseIf Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoPec" Then
@@ -151,13 +151,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" Then
@@ -191,13 +191,13 @@ Public Class FrmFilterA
                 ElseIf Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "LastDate" Or Field_List.Text = "Date" Then
@@ -214,13 +214,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" And T_NumRec = 10 Then
@@ -246,13 +246,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" Then
@@ -270,13 +270,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Rmoney" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Srased" Then
@@ -297,13 +297,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "E_Rmoney" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" Then
@@ -323,37 +323,37 @@ Public Class FrmFilterA
                 If Field_List.Text = "SGroup" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Stock" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoPec" Then
@@ -376,13 +376,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Rmoney" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoName" Then
@@ -424,13 +424,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" Then
@@ -455,13 +455,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Tsale" Then
@@ -481,13 +481,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Rmoney" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" Then
@@ -510,13 +510,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "NoInv" Then
@@ -540,13 +540,13 @@ Public Class FrmFilterA
                 ElseIf Field_List.Text = "ACC_B.Money" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Employee.LastDate" Or Field_List.Text = "Employee.JoiningDate" Or Field_List.Text = "Employee.LeavingDate" Or Field_List.Text = "Employee.PassportIssueDate" Or Field_List.Text = "Employee.PassportExpiryDate" Or Field_List.Text = "Employee.IDIssueDate" Or Field_List.Text = "Employee.IDExpiryDate" Or Field_List.Text = "Employee.ResidentIssueDate" Or Field_List.Text = "Employee.ResidentExpiryDate" Then
@@ -572,13 +572,13 @@ Public Class FrmFilterA
                 If Field_List.Text = "Rmoney" Then
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
+                        Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
+                        Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
+                        Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Srased" Then
@@ -1024,6 +1024,18 @@ Public Class FrmFilterA
         ' string literals by default; a\b becomes a\\b.
         If DatabaseType = 2 Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
+    End Function
+
+    ''' <summary>
+    ''' Moves a lookup reader to its next row. A reader that is unset, closed or cannot be read
+    ''' gives False, so the loop that calls it ends.
+    ''' </summary>
+    Private Function Read_Row(ByVal R As System.Data.IDataReader) As Boolean
+        Try
+            Return R.Read()
+        Catch
+            Return False
+        End Try
     End Function
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
