@@ -1526,11 +1526,11 @@ Public Class FrmFilterE
                     ' The due date is Date plus PayTime days, written in each dialect's own date
                     ' function. Date with PayTime 30 compares as the day 30 days later.
                     If DatabaseType = 0 Then
-                        SFilter = SFilter & "And DateAdd(Day, [PayTime], [Date])"
+                        SFilter = SFilter & " And DateAdd(Day, [PayTime], [Date])"
                     ElseIf DatabaseType = 1 Then
-                        SFilter = SFilter & "And DateAdd('d', [PayTime], [Date])"
+                        SFilter = SFilter & " And DateAdd('d', [PayTime], [Date])"
                     ElseIf DatabaseType = 2 Then
-                        SFilter = SFilter & "And Date_Add([Date], INTERVAL + [PayTime] DAY)"
+                        SFilter = SFilter & " And Date_Add([Date], INTERVAL + [PayTime] DAY)"
                     End If
                 ElseIf (T_NumRec = 115 And DatabaseType = 1) And Field_List.Items(I) = "Smaden" Then
                     ' For report 115, Smaden reads E_Daen and Sdaen reads E_Maden, and both take 0
