@@ -10,6 +10,7 @@ Public Class FrmFixed1
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         If MsgBox("هل أنت متأكد من تغيير ضبط الجدول ؟", MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
+            Try
             Cmd.Connection = Cn
             Dim I As Integer
             For I = 0 To List1.Items.Count - 1
@@ -27,7 +28,9 @@ Public Class FrmFixed1
                 Cmd.ExecuteNonQuery()
             Next
             Cmd.Parameters.Clear()
+            Finally
             Call CLose_DataBaseAccess(Cn)
+            End Try
             Me.Close()
         End If
     End Sub
