@@ -128,6 +128,7 @@ Public Class FrmFixedA
     Private Sub List1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles List1.SelectedIndexChanged
         ' Both hidden lists must point at the row before the text boxes change, because their
         ' TextChanged handlers write back at the List2 and List3 SelectedIndex.
+        If List1.SelectedIndex < 0 Then Exit Sub
         List2.SelectedIndex = List1.SelectedIndex
         List3.SelectedIndex = List1.SelectedIndex
         Field_Caption2.Text = List2.Items.Item(List2.SelectedIndex)
