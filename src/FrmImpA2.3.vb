@@ -7,49 +7,49 @@ Partial Public Class FrmImpA2
         Select Case S
             Case "ACC_A"
                 'ACC_A_All
-                Data_UpDate("ACC_A", "[Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString & "', " & _
-                             "[Name] = '" & tDS.Tables(S).Rows(Y)("Name").ToString & "', " & _
-                             "[CodeR] = '" & tDS.Tables(S).Rows(Y)("CodeR").ToString & "', " & _
-                             "[NameR] = '" & tDS.Tables(S).Rows(Y)("NameR").ToString & "', " & _
+                Data_UpDate("ACC_A", "[Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString.Replace("'", "''") & "', " & _
+                             "[Name] = '" & tDS.Tables(S).Rows(Y)("Name").ToString.Replace("'", "''") & "', " & _
+                             "[CodeR] = '" & tDS.Tables(S).Rows(Y)("CodeR").ToString.Replace("'", "''") & "', " & _
+                             "[NameR] = '" & tDS.Tables(S).Rows(Y)("NameR").ToString.Replace("'", "''") & "', " & _
                              "[Mos] = " & tDS.Tables(S).Rows(Y)("Mos").ToString & ", " & _
                              "[NoName] = " & Change_To_String(tDS.Tables(S).Rows(Y)("NoName").ToString) & ", " & _
-                             "[SNoName] = '" & tDS.Tables(S).Rows(Y)("SNoName").ToString & "', " & _
-                             "[SNoNameE] = '" & tDS.Tables(S).Rows(Y)("SNoNameE").ToString & "', " & _
-                             "[NameKh] = '" & tDS.Tables(S).Rows(Y)("NameKh").ToString & "', " & _
-                             "[NameKhE] = '" & tDS.Tables(S).Rows(Y)("NameKhE").ToString & "', " & _
+                             "[SNoName] = '" & tDS.Tables(S).Rows(Y)("SNoName").ToString.Replace("'", "''") & "', " & _
+                             "[SNoNameE] = '" & tDS.Tables(S).Rows(Y)("SNoNameE").ToString.Replace("'", "''") & "', " & _
+                             "[NameKh] = '" & tDS.Tables(S).Rows(Y)("NameKh").ToString.Replace("'", "''") & "', " & _
+                             "[NameKhE] = '" & tDS.Tables(S).Rows(Y)("NameKhE").ToString.Replace("'", "''") & "', " & _
                              "[Sol] = " & tDS.Tables(S).Rows(Y)("Sol").ToString & ", " & _
-                             "[Money] = '" & tDS.Tables(S).Rows(Y)("Money").ToString & "', " & _
-                             "[RMoney] = '" & tDS.Tables(S).Rows(Y)("RMoney").ToString & "', " & _
-                             "[Kind] = '" & tDS.Tables(S).Rows(Y)("Kind").ToString & "', " & _
-                             "[KindE] = '" & tDS.Tables(S).Rows(Y)("KindE").ToString & "', " & _
-                             "[KindR] = '" & tDS.Tables(S).Rows(Y)("KindR").ToString & "', " & _
+                             "[Money] = '" & tDS.Tables(S).Rows(Y)("Money").ToString.Replace("'", "''") & "', " & _
+                             "[RMoney] = '" & tDS.Tables(S).Rows(Y)("RMoney").ToString.Replace("'", "''") & "', " & _
+                             "[Kind] = '" & tDS.Tables(S).Rows(Y)("Kind").ToString.Replace("'", "''") & "', " & _
+                             "[KindE] = '" & tDS.Tables(S).Rows(Y)("KindE").ToString.Replace("'", "''") & "', " & _
+                             "[KindR] = '" & tDS.Tables(S).Rows(Y)("KindR").ToString.Replace("'", "''") & "', " & _
                              "[Date] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("Date").ToString), S_Date) & "', " & _
-                             "[Note] = '" & tDS.Tables(S).Rows(Y)("Note").ToString & "', " & _
-                             "[Nationality] = '" & tDS.Tables(S).Rows(Y)("Nationality").ToString & "', " & _
-                             "[Phone1] = '" & tDS.Tables(S).Rows(Y)("Phone1").ToString & "', " & _
-                             "[Phone2] = '" & tDS.Tables(S).Rows(Y)("Phone2").ToString & "', " & _
-                             "[Phone3] = '" & tDS.Tables(S).Rows(Y)("Phone3").ToString & "', " & _
-                             "[Fax] = '" & tDS.Tables(S).Rows(Y)("Fax").ToString & "', " & _
-                             "[Identity] = '" & tDS.Tables(S).Rows(Y)("Identity").ToString & "', " & _
-                             "[EMail] = '" & tDS.Tables(S).Rows(Y)("EMail").ToString & "', " & _
-                             "[Web] = '" & tDS.Tables(S).Rows(Y)("Web").ToString & "', " & _
-                             "[Addr1] = '" & tDS.Tables(S).Rows(Y)("Addr1").ToString & "', " & _
-                             "[Addr2] = '" & tDS.Tables(S).Rows(Y)("Addr2").ToString & "', " & _
-                             "[Addr3] = '" & tDS.Tables(S).Rows(Y)("Addr3").ToString & "', " & _
-                             "[Addr4] = '" & tDS.Tables(S).Rows(Y)("Addr4").ToString & "', " & _
-                             "[Addr5] = '" & tDS.Tables(S).Rows(Y)("Addr5").ToString & "', " & _
-                             "[Addr6] = '" & tDS.Tables(S).Rows(Y)("Addr6").ToString & "', " & _
-                             "[TSale] = '" & tDS.Tables(S).Rows(Y)("TSale").ToString & "', " & _
-                             "[TSaleE] = '" & tDS.Tables(S).Rows(Y)("TSaleE").ToString & "', " & _
+                             "[Note] = '" & tDS.Tables(S).Rows(Y)("Note").ToString.Replace("'", "''") & "', " & _
+                             "[Nationality] = '" & tDS.Tables(S).Rows(Y)("Nationality").ToString.Replace("'", "''") & "', " & _
+                             "[Phone1] = '" & tDS.Tables(S).Rows(Y)("Phone1").ToString.Replace("'", "''") & "', " & _
+                             "[Phone2] = '" & tDS.Tables(S).Rows(Y)("Phone2").ToString.Replace("'", "''") & "', " & _
+                             "[Phone3] = '" & tDS.Tables(S).Rows(Y)("Phone3").ToString.Replace("'", "''") & "', " & _
+                             "[Fax] = '" & tDS.Tables(S).Rows(Y)("Fax").ToString.Replace("'", "''") & "', " & _
+                             "[Identity] = '" & tDS.Tables(S).Rows(Y)("Identity").ToString.Replace("'", "''") & "', " & _
+                             "[EMail] = '" & tDS.Tables(S).Rows(Y)("EMail").ToString.Replace("'", "''") & "', " & _
+                             "[Web] = '" & tDS.Tables(S).Rows(Y)("Web").ToString.Replace("'", "''") & "', " & _
+                             "[Addr1] = '" & tDS.Tables(S).Rows(Y)("Addr1").ToString.Replace("'", "''") & "', " & _
+                             "[Addr2] = '" & tDS.Tables(S).Rows(Y)("Addr2").ToString.Replace("'", "''") & "', " & _
+                             "[Addr3] = '" & tDS.Tables(S).Rows(Y)("Addr3").ToString.Replace("'", "''") & "', " & _
+                             "[Addr4] = '" & tDS.Tables(S).Rows(Y)("Addr4").ToString.Replace("'", "''") & "', " & _
+                             "[Addr5] = '" & tDS.Tables(S).Rows(Y)("Addr5").ToString.Replace("'", "''") & "', " & _
+                             "[Addr6] = '" & tDS.Tables(S).Rows(Y)("Addr6").ToString.Replace("'", "''") & "', " & _
+                             "[TSale] = '" & tDS.Tables(S).Rows(Y)("TSale").ToString.Replace("'", "''") & "', " & _
+                             "[TSaleE] = '" & tDS.Tables(S).Rows(Y)("TSaleE").ToString.Replace("'", "''") & "', " & _
                              "[Discount] = " & tDS.Tables(S).Rows(Y)("Discount").ToString & ", " & _
                              "[Gift] = " & Change_To_String(tDS.Tables(S).Rows(Y)("Gift").ToString) & ", " & _
-                             "[TPay] = '" & tDS.Tables(S).Rows(Y)("TPay").ToString & "', " & _
-                             "[TPayE] = '" & tDS.Tables(S).Rows(Y)("TPayE").ToString & "', " & _
-                             "[Day] = '" & tDS.Tables(S).Rows(Y)("Day").ToString & "', " & _
+                             "[TPay] = '" & tDS.Tables(S).Rows(Y)("TPay").ToString.Replace("'", "''") & "', " & _
+                             "[TPayE] = '" & tDS.Tables(S).Rows(Y)("TPayE").ToString.Replace("'", "''") & "', " & _
+                             "[Day] = '" & tDS.Tables(S).Rows(Y)("Day").ToString.Replace("'", "''") & "', " & _
                              "[PayPer] = " & tDS.Tables(S).Rows(Y)("PayPer").ToString & ", " & _
                              "[SP] = " & Change_To_String(tDS.Tables(S).Rows(Y)("SP").ToString) & ", " & _
                              "[Tools] = " & Change_To_String(True) & ", " & _
-                             "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString & "', " & _
+                             "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                              "[LastDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("LastDate").ToString), S_Date) & "'", " Where [Number] = " & NumRec)
             Case "ACC_B"
                 'ACC_B_All
@@ -501,7 +501,7 @@ Partial Public Class FrmImpA2
             Case "Stock_G"
                 'Stock_G
                 Dim I As Integer = 0
-                Read_To_DataSet("SELECT [Number] FROM [Stock_A] Where [Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString & "'", "Stock_A", DS)
+                Read_To_DataSet("SELECT [Number] FROM [Stock_A] Where [Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                 If DS.Tables("Stock_A").Rows.Count > 0 Then I = DS.Tables("Stock_A").Rows(0)("Number").ToString
                 DS.Tables("Stock_A").Clear()
                 Data_Insert("Stock_G", "[Number], [Num], [Stock], [SGroup], [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & _
