@@ -116,7 +116,11 @@ Partial Public Class FrmImpA2
         End With
         ' Maden and Daen get the same rounded sum, e.g. 100 + 15 + 5 + 2 = 122. PCash and PCredit
         ' are not part of it.
-        Maden = Math.Round(Total + MVAT + SolOther + SolH, Users_Digits)
+        If Audit = False Then
+            Maden = Math.Round(Total + SolOther + SolH, Users_Digits)
+        Else
+            Maden = Math.Round(Total + MVAT + SolOther + SolH, Users_Digits)
+        End If
         Daen = Maden
     End Sub
 
