@@ -17,11 +17,13 @@ Partial Public Class FrmImpA2
     ''' row X of tDS "Stock_F".
     ''' </summary>
     Private Sub Add_Remove_Stock_F(ByVal Oky As Boolean, ByVal X As Integer)
-        ' Any failing statement is skipped and the loop goes on, so a bad row or missing column
-        ' leaves no error and no rollback.
+        ' When posting (Oky False), any failing statement is skipped and the loop goes on, so a bad
+        ' row or missing column leaves no error and no rollback. When reversing (Oky True), an
+        ' error is raised to the caller before the lines are deleted.
         On Error Resume Next
         Dim I As Integer
         If Oky Then
+            On Error GoTo 0
 
             Read_To_DataSet("SELECT * FROM [Stock_G] Where [Number] = " & t_NumInv & " Order By [Num]", "Stock_G", DS)
 
