@@ -51,15 +51,18 @@ Partial Public Class FrmImpA2
                         AccessConnection.Close()
                         Dim LTrans As Object = CreateObject("JRO.JetEngine")
                         If File.Exists(Application.StartupPath & "\" & "Compact_db1.mdb") Then File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
+                        Err.Clear()
                         LTrans.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\" & "Compact_db1.mdb")
-                        File.Delete(DataName)
-                        LTrans.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\" & "Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
-                        File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
+                        If Err.Number = 0 And File.Exists(Application.StartupPath & "\" & "Compact_db1.mdb") Then
+                            File.Delete(DataName)
+                            LTrans.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\" & "Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
+                            If Err.Number = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
+                        End If
                         GeneralConnection(DataName, False)
                     End If
                 Else
-                    Me.Cursor = Cursors.WaitCursor
-                    CmdEdit.Enabled = True : CmdCancel.Enabled = True
+                    Me.Cursor = Cursors.Default
+                    CmdEdit.Enabled = True : CmdCancel.Enabled = True : CmdServer.Enabled = True
                     CmdOk.Enabled = True
                     Exit Sub
                 End If
@@ -307,6 +310,7 @@ Partial Public Class FrmImpA2
                     End If
                     Add_To_Data(T_NumRec, "ACC_B", I)
                     Add_To_Data(tNumInv, "Employee", 0)
+                    tDS.Tables("Employee").Clear()
                     Application.DoEvents()
                     Bar1.Value = Bar1.Value + 1
                 Next I
@@ -359,7 +363,7 @@ Partial Public Class FrmImpA2
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Phones").Rows.Count - 1
                     If Check2.Checked = True Then
-                        Read_To_DataSet("SELECT * FROM [Phones] Where [FirstName] = '" & tDS.Tables("Phones").Rows(I).Item("FirstName").ToString & "'" & " And [LastName] = '" & tDS.Tables("Phones").Rows(I).Item("LastName").ToString & "'" & " And [Code] = '" & tDS.Tables("Phones").Rows(I).Item("Code").ToString & "'", "Phones", DS)
+                        Read_To_DataSet("SELECT * FROM [Phones] Where [FirstName] = '" & tDS.Tables("Phones").Rows(I).Item("FirstName").ToString.Replace("'", "''") & "'" & " And [LastName] = '" & tDS.Tables("Phones").Rows(I).Item("LastName").ToString.Replace("'", "''") & "'" & " And [Code] = '" & tDS.Tables("Phones").Rows(I).Item("Code").ToString.Replace("'", "''") & "'", "Phones", DS)
                         If DS.Tables("Phones").Rows.Count = 0 Then
                             T_NumRec = Add_Rec_Empty(8, "Phones")
                         Else
