@@ -5,7 +5,7 @@ Imports Microsoft.SqlServer.Management.Common
 Partial Public Class FrmImpE2
     Inherits System.Windows.Forms.Form
 
-    Private Sub Check_Connection()
+    Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
         PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
         ' Only the first row of ConnectionImport is used.
         Cmd.CommandText = "SELECT * FROM ConnectionImport" : Cmd.Connection = Cn : DR = Cmd.ExecuteReader : DR.Read()
@@ -61,7 +61,7 @@ Partial Public Class FrmImpE2
             TDate.Value = DateAdd("D", -1, TDate.Value)
             tDS.Clear() : Ext = True : CmdOk.Enabled = True
         Catch ex As Exception
-            FileName.Text = ""
+            FileName.Text = "" : If Tell Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, STitle)
         End Try
         ' This overrides the enable done inside the Try. Any failure clears FileName and leaves OK
         ' disabled.
@@ -74,7 +74,7 @@ Partial Public Class FrmImpE2
         ' State is reset before the dialog, so cancelling it leaves OK disabled.
         Bar1.Value = 0 : FileName.Text = "" : CmdOk.Enabled = False : Ext = False
         If FrmCServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Check_Connection()
+            Check_Connection(True)
         End If
     End Sub
     Private Sub CmdEdit_Click(sender As Object, e As EventArgs) Handles CmdEdit.Click
