@@ -17,49 +17,49 @@ Partial Public Class FrmImpE2
 
             Case "ACC_A"
                 Data_UpDate("ACC_A" _
-                            , "[Code] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString & "'" _
-                             & ", [Name] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString & "'" _
-                            & ", [CodeR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("CodeR").ToString & "'" _
-                            & ", [NameR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameR").ToString & "'" _
+                            , "[Code] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Code").ToString.Replace("'", "''") & "'" _
+                             & ", [Name] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Name").ToString.Replace("'", "''") & "'" _
+                            & ", [CodeR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("CodeR").ToString.Replace("'", "''") & "'" _
+                            & ", [NameR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameR").ToString.Replace("'", "''") & "'" _
                             & ", [Mos] = " & tDS.Tables("ACC_A").Rows(Y).Item("Mos").ToString & "" _
                             & ", [NoName] = " & Change_To_String(tDS.Tables("ACC_A").Rows(Y).Item("NoName").ToString) & "" _
-                            & ", [SNoName] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoName").ToString & "'" _
-                            & ", [SNoNameE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoNameE").ToString & "'" _
-                            & ", [NameKh] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKh").ToString & "'" _
-                             & ", [NameKhE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKhE").ToString & "'" _
+                            & ", [SNoName] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoName").ToString.Replace("'", "''") & "'" _
+                            & ", [SNoNameE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("SNoNameE").ToString.Replace("'", "''") & "'" _
+                            & ", [NameKh] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKh").ToString.Replace("'", "''") & "'" _
+                             & ", [NameKhE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("NameKhE").ToString.Replace("'", "''") & "'" _
                             & ", [Sol] = " & tDS.Tables("ACC_A").Rows(Y).Item("Sol").ToString & "" _
-                            & ", [Money] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Money").ToString & "'" _
-                            & ", [RMoney] = '" & tDS.Tables("ACC_A").Rows(Y).Item("RMoney").ToString & "'" _
-                            & ", [Kind] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Kind").ToString & "'" _
-                            & ", [KindE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindE").ToString & "'" _
-                            & ", [KindR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindR").ToString & "'" _
+                            & ", [Money] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Money").ToString.Replace("'", "''") & "'" _
+                            & ", [RMoney] = '" & tDS.Tables("ACC_A").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "'" _
+                            & ", [Kind] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Kind").ToString.Replace("'", "''") & "'" _
+                            & ", [KindE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindE").ToString.Replace("'", "''") & "'" _
+                            & ", [KindR] = '" & tDS.Tables("ACC_A").Rows(Y).Item("KindR").ToString.Replace("'", "''") & "'" _
                             & ", [Date] = '" & Format(CDate(tDS.Tables("ACC_A").Rows(Y).Item("Date").ToString), S_Date) & "'" _
-                            & ", [Note] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Note").ToString & "'" _
-                            & ", [Nationality] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Nationality").ToString & "'" _
-                            & ", [Phone1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone1").ToString & "'" _
-                            & ", [Phone2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone2").ToString & "'" _
-                            & ", [Phone3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone3").ToString & "'" _
-                            & ", [Fax] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Fax").ToString & "'" _
-                            & ", [Identity] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Identity").ToString & "'" _
-                            & ", [EMail] = '" & tDS.Tables("ACC_A").Rows(Y).Item("EMail").ToString & "'" _
-                            & ", [Web] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Web").ToString & "'" _
-                            & ", [Addr1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr1").ToString & "'" _
-                            & ", [Addr2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr2").ToString & "'" _
-                            & ", [Addr3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr3").ToString & "'" _
-                            & ", [Addr4] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr4").ToString & "'" _
-                            & ", [Addr5] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr5").ToString & "'" _
-                            & ", [Addr6] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr6").ToString & "'" _
-                            & ", [TSale] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSale").ToString & "'" _
-                            & ", [TSaleE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSaleE").ToString & "'" _
+                            & ", [Note] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Note").ToString.Replace("'", "''") & "'" _
+                            & ", [Nationality] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Nationality").ToString.Replace("'", "''") & "'" _
+                            & ", [Phone1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone1").ToString.Replace("'", "''") & "'" _
+                            & ", [Phone2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone2").ToString.Replace("'", "''") & "'" _
+                            & ", [Phone3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Phone3").ToString.Replace("'", "''") & "'" _
+                            & ", [Fax] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Fax").ToString.Replace("'", "''") & "'" _
+                            & ", [Identity] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Identity").ToString.Replace("'", "''") & "'" _
+                            & ", [EMail] = '" & tDS.Tables("ACC_A").Rows(Y).Item("EMail").ToString.Replace("'", "''") & "'" _
+                            & ", [Web] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Web").ToString.Replace("'", "''") & "'" _
+                            & ", [Addr1] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr1").ToString.Replace("'", "''") & "'" _
+                            & ", [Addr2] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr2").ToString.Replace("'", "''") & "'" _
+                            & ", [Addr3] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr3").ToString.Replace("'", "''") & "'" _
+                            & ", [Addr4] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr4").ToString.Replace("'", "''") & "'" _
+                            & ", [Addr5] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr5").ToString.Replace("'", "''") & "'" _
+                            & ", [Addr6] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Addr6").ToString.Replace("'", "''") & "'" _
+                            & ", [TSale] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSale").ToString.Replace("'", "''") & "'" _
+                            & ", [TSaleE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TSaleE").ToString.Replace("'", "''") & "'" _
                             & ", [Discount] = " & tDS.Tables("ACC_A").Rows(Y).Item("Discount").ToString & "" _
                             & ", [Gift] = " & Change_To_String(tDS.Tables("ACC_A").Rows(Y).Item("Gift").ToString) & "" _
-                            & ", [TPay] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPay").ToString & "'" _
-                            & ", [TPayE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPayE").ToString & "'" _
-                             & ", [Day] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Day").ToString & "'" _
+                            & ", [TPay] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPay").ToString.Replace("'", "''") & "'" _
+                            & ", [TPayE] = '" & tDS.Tables("ACC_A").Rows(Y).Item("TPayE").ToString.Replace("'", "''") & "'" _
+                             & ", [Day] = '" & tDS.Tables("ACC_A").Rows(Y).Item("Day").ToString.Replace("'", "''") & "'" _
                             & ", [PayPer] = " & tDS.Tables("ACC_A").Rows(Y).Item("PayPer").ToString & "" _
                             & ", [SP] = " & Change_To_String(tDS.Tables("ACC_A").Rows(Y).Item("SP").ToString) & "" _
                             & ", [Tools] = " & Change_To_String(True) & "" _
-                            & ", [UserName] = '" & tDS.Tables("ACC_A").Rows(Y).Item("UserName").ToString & "'" _
+                            & ", [UserName] = '" & tDS.Tables("ACC_A").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "'" _
                              & ", [LastDate] = '" & Format(CDate(tDS.Tables("ACC_A").Rows(Y).Item("LastDate").ToString), S_Date) & "'" _
                              , " Where [Number] = " & NumRec)
 
@@ -328,14 +328,14 @@ Partial Public Class FrmImpE2
                             & ", [PassportNo] = '" & tDS.Tables("Employee").Rows(Y).Item("PassportNo").ToString & "'" _
                             & ", [IDNumber] = '" & tDS.Tables("Employee").Rows(Y).Item("IDNumber").ToString & "'" _
                             & ", [ResidentFileNo] = '" & tDS.Tables("Employee").Rows(Y).Item("ResidentFileNo").ToString & "'" _
-                            & ", [JoiningDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("JoiningDate").ToString), S_Date) & "'" _
-                            & ", [LeavingDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("LeavingDate").ToString), S_Date) & "'" _
-                            & ", [PassportIssueDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("PassportIssueDate").ToString), S_Date) & "'" _
-                            & ", [PassportExpiryDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("PassportExpiryDate").ToString), S_Date) & "'" _
-                            & ", [ResidentIssueDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("ResidentIssueDate").ToString), S_Date) & "'" _
-                            & ", [ResidentExpiryDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("ResidentExpiryDate").ToString), S_Date) & "'" _
-                            & ", [IDIssueDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("IDIssueDate").ToString), S_Date) & "'" _
-                            & ", [IDExpiryDate] = '" & Format(CDate(tDS.Tables("Employee").Rows(Y).Item("IDExpiryDate").ToString), S_Date) & "'" _
+                            & ", [JoiningDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("JoiningDate").ToString) & "" _
+                            & ", [LeavingDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("LeavingDate").ToString) & "" _
+                            & ", [PassportIssueDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("PassportIssueDate").ToString) & "" _
+                            & ", [PassportExpiryDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("PassportExpiryDate").ToString) & "" _
+                            & ", [ResidentIssueDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("ResidentIssueDate").ToString) & "" _
+                            & ", [ResidentExpiryDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("ResidentExpiryDate").ToString) & "" _
+                            & ", [IDIssueDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("IDIssueDate").ToString) & "" _
+                            & ", [IDExpiryDate] = " & Date_Or_Null(tDS.Tables("Employee").Rows(Y).Item("IDExpiryDate").ToString) & "" _
                              & ", [Notes] = '" & tDS.Tables("Employee").Rows(Y).Item("Notes").ToString & "'" _
                              & ", [Text01] = '" & tDS.Tables("Employee").Rows(Y).Item("Text01").ToString & "'" _
                             & ", [Text02] = '" & tDS.Tables("Employee").Rows(Y).Item("Text02").ToString & "'" _
@@ -508,11 +508,11 @@ Partial Public Class FrmImpE2
                             , "[NumRec] = " & NumQ & "" _
                             & ", [Date] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("Date").ToString), S_Date) & "'" _
                             & ", [NumB] = " & tDS.Tables("Stock_F").Rows(Y).Item("NumB").ToString & "" _
-                             & ", [NumInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumInv").ToString & "'" _
-                             & ", [NumOrder] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumOrder").ToString & "'" _
+                             & ", [NumInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumInv").ToString.Replace("'", "''") & "'" _
+                             & ", [NumOrder] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NumOrder").ToString.Replace("'", "''") & "'" _
                              & ", [CodeInv] = " & tDS.Tables("Stock_F").Rows(Y).Item("CodeInv").ToString & "" _
-                             & ", [NoInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString & "'" _
-                             & ", [NoInvE] = '" & To_English(tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString) & "'" _
+                             & ", [NoInv] = '" & tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString.Replace("'", "''") & "'" _
+                             & ", [NoInvE] = '" & To_English(tDS.Tables("Stock_F").Rows(Y).Item("NoInv").ToString).Replace("'", "''") & "'" _
                              & ", [Total] = " & tDS.Tables("Stock_F").Rows(Y).Item("Total").ToString & "" _
                              & ", [SolNet] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolNet").ToString & "" _
                              & ", [SolH] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolH").ToString & "" _
@@ -522,33 +522,33 @@ Partial Public Class FrmImpE2
                              & ", [SolRet] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolRet").ToString & "" _
                              & ", [MVAT] = " & tDS.Tables("Stock_F").Rows(Y).Item("MVAT").ToString & "" _
                              & ", [Discount] = " & tDS.Tables("Stock_F").Rows(Y).Item("Discount").ToString & "" _
-                             & ", [Money] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Money").ToString & "'" _
-                             & ", [RMoney] = '" & tDS.Tables("Stock_F").Rows(Y).Item("RMoney").ToString & "'" _
+                             & ", [Money] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Money").ToString.Replace("'", "''") & "'" _
+                             & ", [RMoney] = '" & tDS.Tables("Stock_F").Rows(Y).Item("RMoney").ToString.Replace("'", "''") & "'" _
                              & ", [SolM] = " & tDS.Tables("Stock_F").Rows(Y).Item("SolM").ToString & "" _
                              & ", [NumCode] = " & tDS.Tables("Stock_F").Rows(Y).Item("NumCode").ToString & "" _
-                             & ", [Code] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString & "'" _
-                             & ", [Name] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Name").ToString & "'" _
+                             & ", [Code] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Code").ToString.Replace("'", "''") & "'" _
+                             & ", [Name] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Name").ToString.Replace("'", "''") & "'" _
                              & ", [NCustomer] = " & tDS.Tables("Stock_F").Rows(Y).Item("NCustomer").ToString & "" _
-                             & ", [CCode] = '" & tDS.Tables("Stock_F").Rows(Y).Item("CCode").ToString & "'" _
-                             & ", [Customer] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Customer").ToString & "'" _
-                             & ", [TSale] = '" & tDS.Tables("Stock_F").Rows(Y).Item("TSale").ToString & "'" _
-                             & ", [TSaleE] = '" & To_English(tDS.Tables("Stock_F").Rows(Y).Item("TSale").ToString) & "'" _
-                             & ", [TPay] = '" & tDS.Tables("Stock_F").Rows(Y).Item("TPay").ToString & "'" _
-                             & ", [TPayE] = '" & To_English(tDS.Tables("Stock_F").Rows(Y).Item("TPay").ToString) & "'" _
+                             & ", [CCode] = '" & tDS.Tables("Stock_F").Rows(Y).Item("CCode").ToString.Replace("'", "''") & "'" _
+                             & ", [Customer] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Customer").ToString.Replace("'", "''") & "'" _
+                             & ", [TSale] = '" & tDS.Tables("Stock_F").Rows(Y).Item("TSale").ToString.Replace("'", "''") & "'" _
+                             & ", [TSaleE] = '" & To_English(tDS.Tables("Stock_F").Rows(Y).Item("TSale").ToString).Replace("'", "''") & "'" _
+                             & ", [TPay] = '" & tDS.Tables("Stock_F").Rows(Y).Item("TPay").ToString.Replace("'", "''") & "'" _
+                             & ", [TPayE] = '" & To_English(tDS.Tables("Stock_F").Rows(Y).Item("TPay").ToString).Replace("'", "''") & "'" _
                              & ", [PayTime] = " & tDS.Tables("Stock_F").Rows(Y).Item("PayTime").ToString & "" _
-                             & ", [Note] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Note").ToString & "'" _
-                             & ", [SalesMan] = '" & tDS.Tables("Stock_F").Rows(Y).Item("SalesMan").ToString & "'" _
+                             & ", [Note] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Note").ToString.Replace("'", "''") & "'" _
+                             & ", [SalesMan] = '" & tDS.Tables("Stock_F").Rows(Y).Item("SalesMan").ToString.Replace("'", "''") & "'" _
                              & ", [Audit] = " & Change_To_String(tDS.Tables("Stock_F").Rows(Y).Item("Audit").ToString) & "" _
                              & ", [SP] = " & Change_To_String(tDS.Tables("Stock_F").Rows(Y).Item("SP").ToString) & "" _
                              & ", [Send] = " & Change_To_String(tDS.Tables("Stock_F").Rows(Y).Item("Send").ToString) & "" _
-                             & ", [SSend] = '" & tDS.Tables("Stock_F").Rows(Y).Item("SSend").ToString & "'" _
-                             & ", [SSendE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("SSendE").ToString & "'" _
-                             & ", [Pay] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Pay").ToString & "'" _
-                             & ", [PayE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("PayE").ToString & "'" _
+                             & ", [SSend] = '" & tDS.Tables("Stock_F").Rows(Y).Item("SSend").ToString.Replace("'", "''") & "'" _
+                             & ", [SSendE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("SSendE").ToString.Replace("'", "''") & "'" _
+                             & ", [Pay] = '" & tDS.Tables("Stock_F").Rows(Y).Item("Pay").ToString.Replace("'", "''") & "'" _
+                             & ", [PayE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("PayE").ToString.Replace("'", "''") & "'" _
                              & ", [Payment] = " & tDS.Tables("Stock_F").Rows(Y).Item("Payment").ToString & "" _
                              & ", [CPay] = " & tDS.Tables("Stock_F").Rows(Y).Item("CPay").ToString & "" _
                              & ", [FPay] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("FPay").ToString), S_Date) & "'" _
-                            & ", [UserName] = '" & tDS.Tables("Stock_F").Rows(Y).Item("UserName").ToString & "'" _
+                            & ", [UserName] = '" & tDS.Tables("Stock_F").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "'" _
                              & ", [LastDate] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("LastDate").ToString), S_Date) & "'" _
                              , " Where [Number] = " & NumRec)
 
@@ -561,20 +561,20 @@ Partial Public Class FrmImpE2
                 Data_Insert("Stock_G" _
                             , "[Number], [Num], [Stock], [SGroup], [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]" _
                             , "" & NumRec & ", " & tDS.Tables("Stock_G").Rows(Y).Item("Num").ToString & "" _
-                            & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Stock").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("SGroup").ToString & "'" _
+                            & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Stock").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("SGroup").ToString.Replace("'", "''") & "'" _
                              & ", " & NumStoc & "" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Name").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Serial").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("BarCode").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Note").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Mensure").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Color").ToString & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Code").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Name").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Serial").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("BarCode").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Note").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Mensure").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Color").ToString.Replace("'", "''") & "'" _
                              & ", '" & Format(CDate(tDS.Tables("Stock_G").Rows(Y).Item("Date1").ToString), S_Date) & "'" _
                              & ", '" & Format(CDate(tDS.Tables("Stock_G").Rows(Y).Item("Date2").ToString), S_Date) & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Type").ToString & "'" _
-                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("TypeE").ToString & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("Type").ToString.Replace("'", "''") & "'" _
+                             & ", '" & tDS.Tables("Stock_G").Rows(Y).Item("TypeE").ToString.Replace("'", "''") & "'" _
                              & ", " & tDS.Tables("Stock_G").Rows(Y).Item("Discount").ToString & "" _
                              & ", " & tDS.Tables("Stock_G").Rows(Y).Item("VAT").ToString & "" _
                              & ", " & tDS.Tables("Stock_G").Rows(Y).Item("Qty").ToString & "" _
@@ -698,8 +698,8 @@ Partial Public Class FrmImpE2
                     Next
                     'U85
                     Data_UpDate("Users" _
-                           , "" & gStr & "[UserName] = '" & tDS.Tables("Users").Rows(Y).Item("UserName").ToString & "'" _
-                           & ", [PassWord] = '" & tDS.Tables("Users").Rows(Y).Item("PassWord").ToString & "'" _
+                           , "" & gStr & "[UserName] = '" & tDS.Tables("Users").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "'" _
+                           & ", [PassWord] = '" & tDS.Tables("Users").Rows(Y).Item("PassWord").ToString.Replace("'", "''") & "'" _
                            , " Where [Number] = " & NumRec)
 
                     '85
@@ -713,12 +713,17 @@ Partial Public Class FrmImpE2
                 End If
 
                 Data_UpDate("Users" _
-                               , "" & gStr & "[UserName] = '" & tDS.Tables("Users").Rows(Y).Item("UserName").ToString & "'" _
-                               & ", [PassWord] = '" & tDS.Tables("Users").Rows(Y).Item("PassWord").ToString & "'" _
+                               , "" & gStr & "[UserName] = '" & tDS.Tables("Users").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "'" _
+                               & ", [PassWord] = '" & tDS.Tables("Users").Rows(Y).Item("PassWord").ToString.Replace("'", "''") & "'" _
                                , " Where [Number] = " & NumRec)
 
         End Select
     End Sub
+
+    Private Function Date_Or_Null(ByVal V As String) As String
+        If V.Trim = "" Then Return "NULL"
+        Return "'" & Format(CDate(V), S_Date) & "'"
+    End Function
 
 
 End Class
