@@ -7,11 +7,12 @@ Partial Public Class FrmImpE2
     ''' comes from t_NumInv, not from X.
     ''' </summary>
     Private Sub Add_Remove_Stock_F(ByVal Oky As Boolean, ByVal X As Integer)
-        ' Any failing statement is skipped and execution continues, so a bad row does not stop the
-        ' loop or the deletes after it.
+        ' When re-applying (Oky False), a failing statement is skipped and execution continues.
+        ' When reversing (Oky True), an error is raised to the caller before the lines are deleted.
         On Error Resume Next
         Dim I As Integer
         If Oky Then
+            On Error GoTo 0
             Read_To_DataSet("SELECT * FROM [Stock_G] Where [Number] = " & t_NumInv & " Order By [Num]", "Stock_G", DS)
             For I = 0 To DS.Tables("Stock_G").Rows.Count - 1
                 ' The header row must already be loaded in DS as "Stock_F". Codes 0, 1, 2, 5, 8, 9

@@ -831,7 +831,9 @@ Partial Public Class FrmImpE2
                         If DS.Tables("ACC_D").Rows.Count = 0 Then NumQ = Add_Rec_Empty(12, "ACC_D")
                         DS.Tables("ACC_D").Clear()
                     End If
+                    Err.Clear()
                     Add_Remove_Stock_F(True, 0)
+                    If Err.Number <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
                     Data_Delete("Stock_I", " Where [Number] = " & t_NumInv)
                 End If
                 DS.Tables("Stock_F").Clear()
