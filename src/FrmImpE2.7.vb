@@ -62,10 +62,13 @@ Partial Public Class FrmImpE2
                     Dim Jet
                     Jet = CreateObject("JRO.JetEngine")
                     If File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
+                    Err.Clear()
                     Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb")
-                    File.Delete(DataName)
-                    Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
-                    File.Delete(Application.StartupPath & "\Compact_db1.mdb")
+                    If Err.Number = 0 And File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then
+                        File.Delete(DataName)
+                        Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
+                        If Err.Number = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
+                    End If
                     GeneralConnection(DataName, False)
                 End If
             Else
@@ -320,6 +323,7 @@ Partial Public Class FrmImpE2
                 End If
                 Add_To_Data(T_NumRec, "ACC_B", i)
                 Add_To_Data(tNumInv, "Employee", 0)
+                tDS.Tables("Employee").Clear()
                 Application.DoEvents()
                 Bar1.Value += 1
             Next
@@ -661,8 +665,8 @@ Partial Public Class FrmImpE2
                 tCode = DS.Tables("Stock_A").Rows(i).Item("Code").ToString()
 
                 T_NumRec = DS.Tables("Stock_A").Rows(i).Item("Number").ToString()
-                Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
-                Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(i).Item("NameA").ToString() & "'", " Where [Code] = '" & tCode & "' And [NumCode] <> " & 0)
+                Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
+                Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(i).Item("NameA").ToString().Replace("'", "''") & "'", " Where [Code] = '" & tCode.Replace("'", "''") & "' And [NumCode] <> " & 0)
 
                 Bar1.Value = i + 1
 
