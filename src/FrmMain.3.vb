@@ -237,14 +237,18 @@ Partial Public Class FrmMain
     End Sub
     Private Sub Open_AC()
 
-        ' An error raised anywhere in UnMajeda is skipped here: the commands after the failing
-        ' line keep their previous state, and Panel_Open is still set to True.
-        On Error Resume Next
+        ' An error raised anywhere in UnMajeda returns the window to its signed-out state and is
+        ' shown to the user, and Panel_Open is not set to True.
 
         ' With no database name nothing is enabled and Panel_Open is left as it was.
         If Not DataName = "" Then
-            UnMajeda()
-            Panel_Open = True
+            Try
+                UnMajeda()
+                Panel_Open = True
+            Catch ex As Exception
+                Majeda()
+                MsgBox(ex.Message)
+            End Try
         End If
 
     End Sub
