@@ -28,6 +28,7 @@ Partial Public Class FrmMain
         Cmd.CommandText = "Select * From [Tools] Order By [Serial_Number]"
         Cmd.Connection = Cn
         DR = Cmd.ExecuteReader
+        Try
         While DR.Read
 
             ' Tool_Name must match one of these case labels. Rows naming any other button fall
@@ -136,11 +137,13 @@ Partial Public Class FrmMain
 
         End While
 
+        Finally
         ' The reader is closed before the connection because an OLE DB connection allows only one
         ' open reader. Cn and Cmd are not local to this method, so any later command on them needs
         ' both released here.
         DR.Close()
         Cn.Close()
+        End Try
         ' Runs only after every row has been applied, so it sees the final visibility of each
         ' button set above.
         ToolsSeparatorVisible()
