@@ -6,6 +6,7 @@ Partial Public Class FrmMain
         Close_Net()
         If MsgBox(LMessage(2), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = vbYes Then
             Cursor = Cursors.WaitCursor
+            Dim mainClosed As Boolean = False
             Try
                 ' ADO raises an error when Open is called on a connection that is already open, so
                 ' any earlier database is closed first.
@@ -126,6 +127,7 @@ Partial Public Class FrmMain
                 If DatabaseType = 1 Then
                     ' Closed for the same reason as dbTemp: the compact needs the file free.
                     AccessConnection.Close()
+                    mainClosed = True
                     ' CompactDatabase fails if the target file already exists, so an old copy is
                     ' removed first.
                     If System.IO.File.Exists(Application.StartupPath + "\Compact_db1.mdb") = True Then System.IO.File.Delete(Application.StartupPath + "\Compact_db1.mdb")
@@ -136,9 +138,10 @@ Partial Public Class FrmMain
                     System.IO.File.Delete(DataName)
                     dbe.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
                     System.IO.File.Delete(Application.StartupPath + "\Compact_db1.mdb")
-                    ' Reached only when both compacts succeed. An exception after the Close call
-                    ' above leaves AccessConnection closed.
+                    ' Reached only when both compacts succeed. After an exception following the
+                    ' Close call above, the catch reopens AccessConnection.
                     Call GeneralConnection(DataName, False)
+                    mainClosed = False
                 End If
                 If System.IO.File.Exists(Application.StartupPath + "\Report\Compact_db1.mdb") = True Then System.IO.File.Delete(Application.StartupPath + "\Report\Compact_db1.mdb")
                 ' Unlike the main database, this file is compacted once to a new file, and then
@@ -155,6 +158,7 @@ Partial Public Class FrmMain
             Catch ex As Exception
                 ' Errors are shown but not rethrown, so the cursor line below still runs.
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If mainClosed Then Call GeneralConnection(DataName, False)
             End Try
             ' Outside the Try, so the wait cursor is cleared whether the steps succeed or fail.
             Cursor = Cursors.Default
