@@ -116,7 +116,7 @@ Public Class FrmNDocA
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
-        On Error Resume Next
+        On Error GoTo ErrNew
 
         Dim Data1 As Object
         Dim GssName As String
@@ -329,6 +329,13 @@ Public Class FrmNDocA
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+ErrNew:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CLose_DataBaseAccess(DataC)
+        If GssName <> "" Then DataName = GssName
+        GeneralConnection(DataName)
     End Sub
 
     Private Sub SName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SName.TextChanged
