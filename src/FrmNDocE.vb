@@ -142,6 +142,11 @@ Public Class FrmNDocE
                 Dim JETN As Object
                 JETN = CreateObject("JRO.JetEngine")
                 JETN.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Folder.Text & SFile.Text & ".DAT")
+                If Dir(Folder.Text & SFile.Text & ".DAT") = "" Then
+                    GeneralConnection(DataName, False)
+                    Me.Cursor = Cursors.Default
+                    Exit Sub
+                End If
                 PassGo = False
                 Do Until PassGo
                     GeneralConnection(Folder.Text & SFile.Text & ".DAT", False)
@@ -227,6 +232,8 @@ Public Class FrmNDocE
                     Me.Close()
                 End If
             End If
+        Else
+            GeneralConnection(DataName, False)
         End If
         Me.Cursor = Cursors.Default
     End Sub
