@@ -125,7 +125,7 @@ Public Class FrmNewE
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        On Error Resume Next
+        On Error GoTo ErrHandler
 
         Dim Create As Boolean = False
         If MsgBox(LMessage(8), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = vbNo Then Exit Sub
@@ -150,8 +150,9 @@ Public Class FrmNewE
                     PassGo = False
                     Do While PassGo = False
                         GeneralConnection(SFile.Text, False)
+                        If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
-                    If Create Then Create_Tables_Data()
+                    If Create And PassGo Then Create_Tables_Data()
                 End If
             End If
             If Not PassGo Then Me.Cursor = Cursors.Default : Exit Sub
@@ -177,7 +178,9 @@ Public Class FrmNewE
                 Do While PassGo = False
                     GeneralConnection(Folder.Text & SFile.Text & ".DAT", False)
                     Create = True
+                    If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                 Loop
+                If Not PassGo Then Me.Cursor = Cursors.Default : Exit Sub
             End If
 
             PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
@@ -201,7 +204,9 @@ Public Class FrmNewE
                     PassGo = False
                     Do While PassGo = False
                         GeneralConnection(SFile.Text, False)
+                        If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then Me.Cursor = Cursors.Default : Exit Sub
 
                     DataName = SFile.Text
 
@@ -296,6 +301,7 @@ Public Class FrmNewE
             Cn.Close()
         End If
 
+        On Error Resume Next
         AccessConnection.Close()
         GSQLConnection.Close()
         MySQLConnection.Close()
@@ -303,6 +309,11 @@ Public Class FrmNewE
         Me.Cursor = Cursors.Default
         DataName = ""
         Me.Close()
+        Exit Sub
+ErrHandler:
+        CLose_DataBaseAccess(Cn)
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub SName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SName.TextChanged, SFile.TextChanged, Money.TextChanged, RMoney.TextChanged
