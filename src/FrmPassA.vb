@@ -1,7 +1,7 @@
 Public Class FrmPassA
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnect.Click
-        On Error Resume Next
+        On Error GoTo LoginFailed
         Dim I As Long, d As Byte = 0
         Dim Found As Boolean = False, Allowed As Boolean = False
         Cursor = Cursors.WaitCursor
@@ -193,6 +193,15 @@ Public Class FrmPassA
         PassGo = True
         Cursor = Cursors.Default
         Me.Close()
+        Exit Sub
+LoginFailed:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        On Error Resume Next
+        If GDR IsNot Nothing Then GDR.Close()
+        If AccessDR IsNot Nothing Then AccessDR.Close()
+        If MyDR IsNot Nothing Then MyDR.Close()
+        PassGo = False
+        Cursor = Cursors.Default
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
