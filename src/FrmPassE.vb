@@ -199,6 +199,14 @@ Public Class FrmPassE
             MyDR.Close()
         End If
 
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Information, STitle)
+            Err.Clear()
+            PassGo = False
+            Cursor = Cursors.Default
+            Exit Sub
+        End If
+
         Read_Constants()
         PassGo = True
         Cursor = Cursors.Default
