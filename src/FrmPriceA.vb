@@ -23,7 +23,7 @@ Public Class FrmPriceA
     End Sub
 
     Private Sub FrmPriceA_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        On Error Resume Next
+        On Error GoTo LoadError
         List1.Items.Clear()
         ' The fixed rate stays in force when the item's currency equals tMoney or when ACC_Y has
         ' no row for that currency.
@@ -135,9 +135,15 @@ Public Class FrmPriceA
             End If
         End If
         DS.Clear()
-        ' Selecting the first line lets OK return a choice without a click. On an empty list this
-        ' raises an error, which On Error Resume Next skips.
-        List1.SelectedIndex = 0
+        ' Selecting the first line lets OK return a choice without a click. An empty list is left
+        ' with no selection.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
+        Exit Sub
+LoadError:
+        MsgBox(Err.Description)
+        DS.Clear()
+        List1.Items.Clear()
+        OK_Button.Enabled = False
     End Sub
 
     Private Sub List1_MouseDoubleClick(sender As Object, e As Windows.Forms.MouseEventArgs) Handles List1.MouseDoubleClick
