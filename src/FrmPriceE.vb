@@ -19,7 +19,7 @@ Public Class FrmPriceE
 
         List1.Items.Clear()
         ' MSolM starts at tSolM, so if the item is already in tMoney or no ACC_Y row matches, the
-        ' ratio below rounds to 1.
+        ' ratio below is 1.
         MSolM = tSolM
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(gStr, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -33,9 +33,9 @@ Public Class FrmPriceE
             ' The ratio's direction depends on Users_Check(33): with MSolM = 2 and tSolM = 4, it
             ' gives 0.5 when set and 2 when not.
             If Users_Check(33) Then
-                MSolM = Math.Round(MSolM / tSolM, Users_Digits)
+                MSolM = MSolM / tSolM
             Else
-                MSolM = Math.Round(tSolM / MSolM, Users_Digits)
+                MSolM = tSolM / MSolM
             End If
             ' MsType picks the column set: "1" reads Sale11 to Sale16 and Pur11 to Pur16, and "0"
             ' reads Sale01 to Sale06 and Pur01 to Pur06.
