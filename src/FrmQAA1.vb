@@ -256,9 +256,11 @@ Public Class FrmQAA1
             ' rows get 1, 2, 3.
             Call Read_To_DataSet("SELECT * FROM [ACC_D] Order By [Date], [Number]", "ACC_D", DS)
             For i As Integer = 0 To DS.Tables("ACC_D").Rows.Count - 1
+                Err.Clear()
                 Call Data_UpDate("ACC_D", "[NumB] = " & i + 1, " Where [Number] = " & DS.Tables("ACC_D").Rows(i).Item("Number").ToString)
-                ' DoEvents lets the window repaint between updates. A failed update is skipped and
-                ' that row keeps its old NumB.
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
+                ' DoEvents lets the window repaint between updates. A failed update stops the
+                ' renumbering with a message.
                 System.Windows.Forms.Application.DoEvents()
             Next
             Me.Cursor = Cursors.Default
@@ -283,7 +285,9 @@ Public Class FrmQAA1
                 ' This runs for each selected row while its ACC_D row still exists, before the two
                 ' deletes that follow.
                 RemoveMasterVouchersBalance(DG.Item(0, Dr.Index).Value)
+                Err.Clear()
                 Call Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, Dr.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Stock_D rows belonging to this voucher are matched by NumInv = 0, an empty CodeA
                 ' and UPrice equal to the voucher Number.
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, Dr.Index).Value)
