@@ -300,7 +300,9 @@ Public Class FrmQAA2
 
                 ' Balances are reversed before the ACC_D row is removed.
                 RemoveMasterVouchersBalance(DG.Item(0, Row.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, Row.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Linked stock rows are found by [UPrice] equal to the voucher Number, with
                 ' [NumInv] = 0 and an empty [CodeA].
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, Row.Index).Value)
