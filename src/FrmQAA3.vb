@@ -621,7 +621,7 @@ Public Class FrmQAA3
 
             ' Renumbering covers every Code 2 voucher of the selected NoInv, ignoring the date
             ' range and all other filters. Numbers follow Date, then Number.
-            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInv = '" & NoInv.Text & "' Order By [Date], [Number]", "ACC_D", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInv = '" & SqlText(NoInv.Text) & "' Order By [Date], [Number]", "ACC_D", DS)
             For J As Integer = 0 To DS.Tables("ACC_D").Rows.Count - 1
                 ' NumRec is built as the year value followed by the 1-based position, formatted by
                 ' tUsers_ACC_T_InvDigit when set. With year 7 and format "0000" the third row gets
