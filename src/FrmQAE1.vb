@@ -335,8 +335,9 @@ Public Class FrmQAE1
         Is_Save(10) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         ' With Users_Check(10) the form opens modeless, so Show returns at once and Is_Save(10) is
-        ' tested before the user can save.
+        ' tested again when the form closes.
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf QNE1_FormClosed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
@@ -353,10 +354,14 @@ Public Class FrmQAE1
         T_NumRec = 0
         Is_Save(10) = False
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf QNE1_FormClosed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
         End If
+        If Is_Save(10) = True Then Flex_Ref()
+    End Sub
+    Private Sub QNE1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(10) = True Then Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
