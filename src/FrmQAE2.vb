@@ -216,8 +216,9 @@ Public Class FrmQAE2
     End Sub
 
     Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
-        On Error Resume Next
+        On Error GoTo Renumber_Failed
         Dim Str_Number As String = ""
+        Dim Str_Failure As String = ""
         If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
@@ -245,7 +246,18 @@ Public Class FrmQAE2
             DS.Clear()
             Flex_Ref()
         End If
+        Exit Sub
 
+Renumber_Failed:
+        Str_Failure = Err.Description
+        Resume Renumber_Stop
+Renumber_Stop:
+        On Error Resume Next
+        Me.Cursor = Cursors.Default
+        Close_Net()
+        DS.Clear()
+        MsgBox(Str_Failure, MsgBoxStyle.Critical, STitle)
+        Flex_Ref()
     End Sub
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
