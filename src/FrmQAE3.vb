@@ -471,7 +471,7 @@ Public Class FrmQAE3
         If MsgBox(LMessage(19), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = 6 Then
             Cursor = Cursors.WaitCursor
             Open_Net()
-            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInvE = '" & NoInv.Text & "' Order By [Date], [Number]", _
+            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInvE = '" & SqlText(NoInv.Text) & "' Order By [Date], [Number]", _
                             "ACC_D", DS)
             For X As Integer = 0 To DS.Tables("ACC_D").Rows.Count - 1
                 If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
