@@ -276,6 +276,9 @@ Partial Public Class FrmQNA1
                             G(6, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                             G(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                         End If
+                    Else
+                        G(5, Row).Value = ""
+                        G(6, Row).Value = ""
                     End If
 
                     SumNumbers(False)
@@ -309,6 +312,9 @@ Partial Public Class FrmQNA1
                             G(6, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                             G(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                         End If
+                    Else
+                        G(5, Row).Value = ""
+                        G(6, Row).Value = ""
                     End If
 
                     SumNumbers(False)
