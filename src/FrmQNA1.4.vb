@@ -12,7 +12,7 @@ Partial Public Class FrmQNA1
 
 #Region "  Save  "
     Private Sub SS_Save(ByVal Is_Ref As Boolean)
-        On Error Resume Next
+        On Error GoTo SS_Save_Error
         Me.Cursor = Cursors.WaitCursor
         k = 1
         Dim SSend, Var2, SDat As String, Var1 As Double
@@ -228,6 +228,10 @@ Partial Public Class FrmQNA1
         If Is_Ref Then Ref()
         Me.Cursor = Cursors.Default
         Me.Text = "سند القيد / " & Users_UserName
+        Exit Sub
+SS_Save_Error:
+        Me.Cursor = Cursors.Default
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     Private Sub S_Save(ByVal Is_Ref As Boolean)
@@ -277,9 +281,16 @@ Partial Public Class FrmQNA1
                     Send = True
                 End If
                 If Ok Then
+                    Err.Clear()
                     SS_Save(Is_Ref)
-                    Majed()
-                    Is_Save(10) = True
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        Ok = False
+                        Majed()
+                    Else
+                        Majed()
+                        Is_Save(10) = True
+                    End If
                     SNumRec.Focus()
                 End If
             Else
