@@ -115,7 +115,7 @@ Partial Public Class FrmQNA1
                     If DG.Columns(CC).Visible = False Then GoTo NxtCC4
                     Ok = (InStr(DG.Rows(RR).Cells(CC).FormattedValue, SFind) <> 0)
                     If Ok Then
-                        DG.Rows(RR).Cells(CC).Selected = True
+                        DG.CurrentCell = DG.Rows(RR).Cells(CC)
                         DG.Focus()
                         Exit Sub
                     End If
@@ -134,7 +134,7 @@ NxtCC4:         Next CC
         If frm.ShowDialog(Me) = DialogResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             If DG.RowCount = 0 Then i = 0 Else i = DG.CurrentRow.Index
-            For TR = 0 To frm.DG.RowCount
+            For TR = 0 To frm.DG.RowCount - 1
                 ' Imported rows go after the current row, each one after the previous. An empty
                 ' grid starts at row 0.
                 If DG.RowCount = 0 Then DG.Rows.Insert(0) Else i = i + 1 : DG.Rows.Insert(i)
@@ -325,13 +325,14 @@ NxtCC4:         Next CC
         ElseIf e.KeyCode = Keys.F11 And SFind <> "" Then
             ' F11 repeats the last search from just after the current cell, with the same rules as
             ' CmdFind.
+            If DG.CurrentCell Is Nothing Then Exit Sub
             CC = DG.CurrentCell.ColumnIndex + 1
             For RR = DG.CurrentRow.Index To DG.RowCount - 1
                 For CC = CC To DG.ColumnCount - 1
                     If DG.Columns(CC).Visible = False Then GoTo NxtCC5
                     Ok = (InStr(DG.Rows(RR).Cells(CC).FormattedValue, SFind) <> 0)
                     If Ok Then
-                        DG.Rows(RR).Cells(CC).Selected = True
+                        DG.CurrentCell = DG.Rows(RR).Cells(CC)
                         DG.Focus()
                         Exit Sub
                     End If
