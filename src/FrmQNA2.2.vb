@@ -94,6 +94,7 @@ Partial Public Class FrmQNA2
                 ' old text.
                 .Columns(J).HeaderText = Caption2_List.Items(J)
             Next J
+            On Error GoTo Ref_Err
 
             ' Removing row 0 once per row empties the grid, because the loop bound is fixed when
             ' the loop starts.
@@ -144,6 +145,10 @@ Partial Public Class FrmQNA2
             .RowCount = .RowCount + 50
             DS.Clear()
         End With
+        Exit Sub
+Ref_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
@@ -161,8 +166,8 @@ Partial Public Class FrmQNA2
                         .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0)("Code").ToString
                         .Item(3, Row).Value = DS.Tables("ACC_A").Rows(0)("Name").ToString
                         ' When the account's currency differs from the voucher currency, columns
-                        ' 5, 6 and 9 are filled from ACC_Y. A same-currency account leaves those
-                        ' cells as they were.
+                        ' 5, 6 and 9 are filled from ACC_Y. A same-currency account clears those
+                        ' cells.
                         If DS.Tables("ACC_A").Rows(0)("Money").ToString <> SMoney.Text Then
                             Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & DS.Tables("ACC_A").Rows(0)("Money").ToString.Replace("'", "''") & "'", "ACC_Y", DS)
                             If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -170,6 +175,8 @@ Partial Public Class FrmQNA2
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = "" : .Item(9, Row).Value = ""
                         End If
                         Call SumNumbers(False)
                     End If
@@ -196,6 +203,8 @@ Partial Public Class FrmQNA2
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = "" : .Item(9, Row).Value = ""
                         End If
                         Call SumNumbers(False)
                     End If
