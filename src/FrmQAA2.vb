@@ -268,7 +268,9 @@ Public Class FrmQAA2
                 Else
                     T_NumRec = NN + 1
                 End If
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumRec] = '" & T_NumRec & "'", " Where [Number] = " & DS.Tables("ACC_D").Rows(NN).Item("Number").ToString())
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Application.DoEvents()
             Next NN
             Me.Cursor = Cursors.Default

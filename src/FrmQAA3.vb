@@ -440,7 +440,9 @@ Public Class FrmQAA3
                 ' Called with the row's Number before the ACC_D row itself is deleted.
                 RemoveMasterVouchersBalance(CInt(DG.Item(0, R.Index).Value))
 
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, R.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Stock lines belonging to a voucher are matched by UPrice holding the voucher
                 ' Number, with NumInv 0 and an empty CodeA.
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, R.Index).Value)
@@ -639,8 +641,10 @@ Public Class FrmQAA3
                         End If
                     End If
                 End If
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumRec] = '" & Str & "'", _
                             " Where [Number] = " & DS.Tables("ACC_D").Rows(J).Item("Number").ToString)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
 
                 System.Windows.Forms.Application.DoEvents()
             Next

@@ -237,7 +237,9 @@ Public Class FrmQAE1
             ' and then Number get NumB 1, 2, 3 and so on.
             Read_To_DataSet("SELECT * FROM [ACC_D] Order By [Date], [Number]", "ACC_D", DS)
             For I = 0 To DS.Tables("ACC_D").Rows.Count - 1 Step 1
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumB] = " & I + 1, " Where [Number] = " & DS.Tables("ACC_D").Rows(I).Item("Number").ToString)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Application.DoEvents()
             Next I
 
@@ -268,7 +270,9 @@ Public Class FrmQAE1
                 ' The balance is removed while the ACC_D row still exists. The Stock_D rows
                 ' deleted after it are the ones whose UPrice equals this voucher Number.
                 RemoveMasterVouchersBalance(DG.Item(0, DR.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, DR.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, DR.Index).Value)
                 DG.Rows.RemoveAt(DR.Index)
                 Application.DoEvents()

@@ -276,7 +276,9 @@ Renumber_Stop:
             For Each Row In Me.DG.SelectedRows
                 ' The balance is removed before the voucher row is deleted.
                 RemoveMasterVouchersBalance(DG(0, Row.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG(0, Row.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Stock lines linked to a voucher carry its Number in UPrice, with NumInv 0 and an
                 ' empty CodeA.
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG(0, Row.Index).Value)

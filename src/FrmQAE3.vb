@@ -335,7 +335,9 @@ Public Class FrmQAE3
                 ' and its linked Stock_D rows go. The Stock_D rows are those whose UPrice holds
                 ' the voucher number, with NumInv 0 and an empty CodeA.
                 RemoveMasterVouchersBalance(DG.Item(0, SelRow.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, SelRow.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, SelRow.Index).Value)
                 DG.Rows.RemoveAt(SelRow.Index)
                 Application.DoEvents()
@@ -485,7 +487,9 @@ Public Class FrmQAE3
                 Else
                     IsNumber = (X + 1)
                 End If
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumRec] = '" & IsNumber & "'", " Where [Number] = " & DS.Tables("ACC_D").Rows(X).Item("Number").ToString)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Application.DoEvents()
             Next
             Cursor = Cursors.Default
