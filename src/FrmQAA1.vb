@@ -353,9 +353,9 @@ Public Class FrmQAA1
         Is_Save(10) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         ' With Users_Check(10) True the editor opens modeless and Show returns at once, so
-        ' Is_Save(10) is still False at the check below and the list is not refreshed from here.
-        ' Only the modal ShowDialog path waits for a save.
+        ' Is_Save(10) is tested again when the editor closes.
         If Users_Check(10) = True Then
+            AddHandler n.FormClosed, AddressOf QNA1_FormClosed
             n.Show(Me)
         Else
             n.ShowDialog(Me)
@@ -370,10 +370,14 @@ Public Class FrmQAA1
         T_NumRec = 0
         Is_Save(10) = False
         If Users_Check(10) = True Then
+            AddHandler n.FormClosed, AddressOf QNA1_FormClosed
             n.Show(Me)
         Else
             n.ShowDialog(Me)
         End If
+        If Is_Save(10) Then Call Flex_Ref()
+    End Sub
+    Private Sub QNA1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(10) Then Call Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
@@ -399,6 +403,7 @@ Public Class FrmQAA1
             Is_Save(10) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) = True Then
+                AddHandler n.FormClosed, AddressOf QNA1_FormClosed
                 n.Show(Me)
             Else
                 n.ShowDialog(Me)

@@ -377,9 +377,8 @@ Public Class FrmQAA2
         New_Edit(11) = P04.Enabled
         Is_Save(11) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        ' Show returns at once, so Is_Save(11) is read before the other form is used. Only the
-        ' ShowDialog path refreshes after a save.
-        If Users_Check(10) Then FFrm.Show(Me) Else FFrm.ShowDialog(Me)
+        ' Show returns at once, so Is_Save(11) is read again when the other form closes.
+        If Users_Check(10) Then AddHandler FFrm.FormClosed, AddressOf QNA2_FormClosed : FFrm.Show(Me) Else FFrm.ShowDialog(Me)
         If Is_Save(11) Then
             Flex_Ref()
         End If
@@ -394,11 +393,15 @@ Public Class FrmQAA2
         ' T_NumRec = 0 tells FrmQNA2 to start a new voucher.
         T_NumRec = 0
         Is_Save(11) = False
-        If Users_Check(10) Then FFrm.Show(Me) Else FFrm.ShowDialog(Me)
+        If Users_Check(10) Then AddHandler FFrm.FormClosed, AddressOf QNA2_FormClosed : FFrm.Show(Me) Else FFrm.ShowDialog(Me)
         If Is_Save(11) Then
             Flex_Ref()
         End If
 
+    End Sub
+
+    Private Sub QNA2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        If Is_Save(11) Then Flex_Ref()
     End Sub
 
     ''' <summary>
@@ -437,7 +440,7 @@ Public Class FrmQAA2
             New_Edit(11) = P04.Enabled
             Is_Save(11) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-            If Users_Check(10) Then FFrm.Show(Me) Else FFrm.ShowDialog(Me)
+            If Users_Check(10) Then AddHandler FFrm.FormClosed, AddressOf QNA2_FormClosed : FFrm.Show(Me) Else FFrm.ShowDialog(Me)
             If Is_Save(11) Then
                 Flex_Ref()
             End If

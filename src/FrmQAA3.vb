@@ -547,13 +547,14 @@ Public Class FrmQAA3
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
+            AddHandler FrmQNA_3.FormClosed, AddressOf QNA3_FormClosed
             FrmQNA_3.Show(Me)
         Else
             FrmQNA_3.ShowDialog(Me)
         End If
 
-        ' Is_Save(12) is read as soon as the form call returns. After a modal ShowDialog it
-        ' reflects the user's save; after modeless Show it is still False.
+        ' Is_Save(12) is read as soon as the form call returns. After a modeless Show it is read
+        ' again when the form closes.
         If Is_Save(12) Then Flex_Ref()
     End Sub
 
@@ -567,11 +568,16 @@ Public Class FrmQAA3
         Is_Save(12) = False
 
         If Users_Check(10) Then
+            AddHandler FrmQNA_3.FormClosed, AddressOf QNA3_FormClosed
             FrmQNA_3.Show(Me)
         Else
             FrmQNA_3.ShowDialog(Me)
         End If
 
+        If Is_Save(12) Then Flex_Ref()
+    End Sub
+
+    Private Sub QNA3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(12) Then Flex_Ref()
     End Sub
 
@@ -690,6 +696,7 @@ Public Class FrmQAA3
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) Then
+                AddHandler FrmQNA_3.FormClosed, AddressOf QNA3_FormClosed
                 FrmQNA_3.Show(Me)
             Else
                 FrmQNA_3.ShowDialog(Me)

@@ -394,6 +394,7 @@ Public Class FrmQAE1
             Is_Save(10) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler F.FormClosed, AddressOf QNE1_FormClosed
                 F.Show(Me)
             Else
                 F.ShowDialog(Me)

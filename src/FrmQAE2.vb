@@ -344,9 +344,9 @@ Renumber_Stop:
         ' Edit mode follows P04.Enabled, so a user without right 22 opens the voucher with
         ' New_Edit(11) False. T_NumRec passes the voucher Number to FrmQNE2.
         DG.Focus() : New_Edit(11) = P04.Enabled : Is_Save(11) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        ' With right 10 the form opens modeless. Show returns at once, so Is_Save(11) is still
-        ' False and no refresh follows.
-        If Users_Check(10) Then TF.Show(Me) Else TF.ShowDialog(Me)
+        ' With right 10 the form opens modeless. Show returns at once, so Is_Save(11) is tested
+        ' again when the form closes.
+        If Users_Check(10) Then AddHandler TF.FormClosed, AddressOf QNE2_FormClosed : TF.Show(Me) Else TF.ShowDialog(Me)
         If Is_Save(11) Then Flex_Ref()
     End Sub
 
@@ -355,7 +355,11 @@ Renumber_Stop:
         Dim TF As New FrmQNE2()
         ' T_NumRec = 0 tells FrmQNE2 to start a new voucher.
         New_Edit(11) = True : T_NumRec = 0 : Is_Save(11) = False
-        If Users_Check(10) Then TF.Show(Me) Else TF.ShowDialog(Me)
+        If Users_Check(10) Then AddHandler TF.FormClosed, AddressOf QNE2_FormClosed : TF.Show(Me) Else TF.ShowDialog(Me)
+        If Is_Save(11) Then Flex_Ref()
+    End Sub
+
+    Private Sub QNE2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(11) Then Flex_Ref()
     End Sub
 
@@ -382,7 +386,7 @@ Renumber_Stop:
             ' read.
             e.SuppressKeyPress = True : Dim TF As New FrmQNE2()
             New_Edit(11) = P04.Enabled : Is_Save(11) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            If Users_Check(10) Then TF.Show(Me) Else TF.ShowDialog(Me)
+            If Users_Check(10) Then AddHandler TF.FormClosed, AddressOf QNE2_FormClosed : TF.Show(Me) Else TF.ShowDialog(Me)
             If Is_Save(11) Then Flex_Ref()
         End If
     End Sub

@@ -406,9 +406,10 @@ Public Class FrmQAE3
         tNoInv = NoInv.Text
         ' The voucher number comes from hidden column 0.
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        ' Show returns at once, so in that mode Is_Save(12) is checked before any save and the
-        ' list is not reloaded. Only ShowDialog waits for the form to close.
+        ' Show returns at once, so in that mode Is_Save(12) is checked again when the form
+        ' closes.
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf QNE3_FormClosed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
@@ -426,6 +427,7 @@ Public Class FrmQAE3
         T_NumRec = 0
         Is_Save(12) = False
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf QNE3_FormClosed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
@@ -433,6 +435,9 @@ Public Class FrmQAE3
         If Is_Save(12) Then
             Flex_Ref()
         End If
+    End Sub
+    Private Sub QNE3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        If Is_Save(12) Then Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         ' Header and Footer are shared values used by the print call.
@@ -526,6 +531,7 @@ Public Class FrmQAE3
             tNoInv = NoInv.Text
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler F.FormClosed, AddressOf QNE3_FormClosed
                 F.Show(Me)
             Else
                 F.ShowDialog(Me)
