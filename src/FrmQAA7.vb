@@ -202,15 +202,8 @@ Public Class FrmQAA7
         With DG
             If Text1.Visible Then
                 If Col = 6 Then
-                    ' Typing "=" settles the whole balance. The balance is taken positive on the
-                    ' "مدين" side and negated otherwise.
-                    If Text1.Text = "=" Then
-                        If .Item(5, Row).Value = "مدين" Then
-                            Text1.Text = Val(.Item(3, Row).Value)
-                        Else
-                            Text1.Text = -Val(.Item(3, Row).Value)
-                        End If
-                    End If
+                    ' Typing "=" settles the whole balance, on either side, so the new balance is 0.
+                    If Text1.Text = "=" Then Text1.Text = Val(.Item(3, Row).Value)
                     '-------------------------
                     .Item(Col, Row).Value = Val(Text1.Text)
                     '-------------------------
@@ -316,15 +309,13 @@ Public Class FrmQAA7
             tName = ttName
             ' Uses the class-level i, which other handlers also reuse.
             i = CFAL_1.ShowDialog(Me)
-            ' The Row argument is replaced by the current row, so callers that pass 0 still fill
-            ' the row in focus.
-            Row = DG.CurrentRow.Index
             ' 6 and 1 are the Yes and OK dialog results. Any other result leaves the cells
             ' unchanged.
             If i = 6 Or i = 1 Then
                 DG.Item(7, Row).Value = CFAL_1.DG.Item(1, CFAL_1.DG.CurrentRow.Index).Value
                 DG.Item(8, Row).Value = CFAL_1.DG.Item(2, CFAL_1.DG.CurrentRow.Index).Value
             End If
+            CFAL_1.Dispose()
         End If
     End Sub
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
@@ -389,10 +380,6 @@ Public Class FrmQAA7
             Cursor = Cursors.WaitCursor
             Open_Net()
             '-------------------
-            Read_NumB_ACC_D("سند قيد", i, gStr1)
-            ' Creates the empty voucher header first. Its Number links every ACC_E line below.
-            NumRec = Add_Rec_Empty(12, "ACC_D")
-            '-------------------
             Maden = 0 : Daen = 0
             '--------------
             j = 0
@@ -402,6 +389,12 @@ Public Class FrmQAA7
                 For R = 0 To .RowCount - 1
                     ' Only rows with a non-zero settlement and an offset code become entries.
                     If (Val(.Item(6, R).Value) <> 0) And (.Item(7, R).Value <> "") Then
+                        ' The voucher header is made at the first entry, so a save without one
+                        ' makes none. Its Number links every ACC_E line below.
+                        If j = 0 Then
+                            Read_NumB_ACC_D("سند قيد", i, gStr1)
+                            NumRec = Add_Rec_Empty(12, "ACC_D")
+                        End If
                         '------------------------------------------------------------------------
                         SO = Val(.Item(10, R).Value)
                         ' Both entries of a row share the same line number j.
@@ -429,8 +422,8 @@ Public Class FrmQAA7
             '---------------------------------------------------
             If Users_Check(12) Then RM = "مرحل" Else RM = "غير مرحل"
             '---------------------------------------------------
-            Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & gStr1 & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & RM & "', [SSendE] = '" & To_English(RM) & "'", " Where [Number] = " & NumRec)
-            Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
+            If j > 0 Then Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & gStr1 & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & RM & "', [SSendE] = '" & To_English(RM) & "'", " Where [Number] = " & NumRec)
+            If j > 0 Then Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
             '---------------------------------------------------
             Close_Net()
             ' Reloads the list from ACC_A after saving, which drops all unsaved grid edits.
@@ -532,9 +525,9 @@ Public Class FrmQAA7
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
                 bF2Edit = False
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 7 Then
-                Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", 0)
+                Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 8 Then
-                Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F8 Then
                 ' F8 removes the row from the grid only, so it is left out of the save.
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)
@@ -554,9 +547,9 @@ Public Class FrmQAA7
     '****************************************************************************************************
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
         If DG.CurrentCell.ColumnIndex = 7 Then
-            Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 8 Then
-            Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         End If
     End Sub
     '****************************************************************************************************

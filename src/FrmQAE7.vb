@@ -165,15 +165,9 @@ Public Class FrmQAE7
         With DG
             If Text1.Visible Then
                 If Col = 6 Then
-                    ' Typing = takes the whole old balance as the adjustment, negated unless the
-                    ' row's type is Debit.
-                    If Text1.Text = "=" Then
-                        If .Item(5, Row).Value = "Debit" Then
-                            Text1.Text = Val(.Item(3, Row).Value)
-                        Else
-                            Text1.Text = -Val(.Item(3, Row).Value)
-                        End If
-                    End If
+                    ' Typing = takes the whole old balance as the adjustment, on either type, so
+                    ' the new balance is 0.
+                    If Text1.Text = "=" Then Text1.Text = Val(.Item(3, Row).Value)
                     .Item(Col, Row).Value = Val(Text1.Text)
                     ' An empty or zero rate is filled from ACC_Y for the row's currency. If no
                     ' ACC_Y row matches, the cell keeps its value.
@@ -286,13 +280,12 @@ Public Class FrmQAE7
             tName = ttName
             ''''''''''''
             i = FrmAL1.ShowDialog(Me)
-            ' The picked account is written to the grid's current row, whatever Row was passed.
-            Row = DG.CurrentRow.Index
             ' 6 and 1 are DialogResult.Yes and DialogResult.OK.
             If i = 6 Or i = 1 Then
                 DG.Item(7, Row).Value = FrmAL1.DG.Item(1, FrmAL1.DG.CurrentRow.Index).Value
                 DG.Item(8, Row).Value = FrmAL1.DG.Item(2, FrmAL1.DG.CurrentRow.Index).Value
             End If
+            FrmAL1.Dispose()
         End If
     End Sub
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
@@ -358,12 +351,6 @@ Public Class FrmQAE7
         If MsgBox(LMessage(25), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = vbYes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
-            ' i holds the voucher number from here until Data_UpDate at the end, so nothing in the
-            ' loop may reuse it.
-            Read_NumB_ACC_D("سند قيد", i, gStr1)
-            ' The empty header row is created first so its Number can tag every ACC_E line. Its
-            ' totals are filled in after the loop.
-            NumRec = Add_Rec_Empty(12, "ACC_D")
             Maden = 0
             Daen = 0
             j = 0
@@ -373,6 +360,14 @@ Public Class FrmQAE7
                     ' counts rows, so both lines of one row share a Num. A row whose type is
                     ' neither Debit nor Credit still uses up a number but writes no lines.
                     If Val(.Item(6, k).Value) <> 0 And .Item(7, k).Value <> "" Then
+                        ' The empty header row is created at the first such row, so a save with
+                        ' none makes no voucher. Its Number tags every ACC_E line, and i holds
+                        ' the voucher number until Data_UpDate at the end. Its totals are filled
+                        ' in after the loop.
+                        If j = 0 Then
+                            Read_NumB_ACC_D("سند قيد", i, gStr1)
+                            NumRec = Add_Rec_Empty(12, "ACC_D")
+                        End If
                         SO = Val(.Item(10, k).Value)
                         j = j + 1
                         SM = .Item(4, k).Value
@@ -405,8 +400,8 @@ Public Class FrmQAE7
             Else
                 RM = "غير مرحل"
             End If
-            Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & Replace(gStr1, "'", "''") & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & Replace(RM, "'", "''") & "', [SSendE] = '" & Replace(To_English(RM), "'", "''") & "'", " Where [Number] = " & NumRec)
-            Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
+            If j > 0 Then Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & Replace(gStr1, "'", "''") & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & Replace(RM, "'", "''") & "', [SSendE] = '" & Replace(To_English(RM), "'", "''") & "'", " Where [Number] = " & NumRec)
+            If j > 0 Then Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
             Close_Net()
             ' Reloading drops every entered adjustment from the grid.
             Ref()
@@ -496,9 +491,9 @@ Public Class FrmQAE7
                 pEditGrid(Chr(e.KeyCode), DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
                 bF2Edit = False
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 7 Then
-                Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", 0)
+                Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 8 Then
-                Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F8 Then
                 ' F8 removes the row from the grid only, which just leaves it out of the save.
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)
@@ -518,9 +513,9 @@ Public Class FrmQAE7
     End Sub
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
         If DG.CurrentCell.ColumnIndex = 7 Then
-            Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(7, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 8 Then
-            Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(8, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         End If
     End Sub
 
