@@ -154,4 +154,44 @@ Public Class Accounts3Tests
         Assert.Matches("^[1-9]\d* مجموع مدين : ([1-9]\d*) مجموع دائن : \1$", Totals)
     End Sub
 
+    ''' <summary>Q7's "=" settles a credit balance to zero, as it does a debit one.</summary>
+    <Fact>
+    Public Sub Q7_Settle_All_Zeroes_A_Credit_Balance()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(0, "101", "404", 10)
+        Ui.Checks(True, 12)
+        Ui.When(Of FrmQAE7)(Sub(F)
+                                Try
+                                    Dim Row = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "404").Index
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 6, Row, "=")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 7, Row, "302")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ7)
+        Ui.Checks(False, 12)
+        Assert.Equal("0", Accounts2Tests.Net("404"))
+    End Sub
+
+    ''' <summary>Q7 saved with no settlement makes no voucher.</summary>
+    <Fact>
+    Public Sub Q7_Arabic_Save_Without_Settlement_Makes_No_Voucher()
+        FilesTests.Open_Company("admin", "secret")
+        Accounts2Tests.Post_Receipt(1, "101", "601", 10)
+        Dim Before = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D"))
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA7)(Sub(F)
+                                    F.CmdSave.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ7)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(Before, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_D")))
+    End Sub
+
 End Class
