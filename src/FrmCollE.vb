@@ -154,7 +154,7 @@ Public Class FrmCollE
                     Data_UpDate("Stock_G", "[Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
                                             ", [Num] = " & NumP, " Where [Number] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
                                                                  " And [Num] = " & DS1.Tables("Stock_G").Rows(i2)("Num").ToString)
-                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [Number] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
+                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [NumInv] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
                                                                                         " And CodeB = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString & _
                                                                                         "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString & "'")
                     NumP += 1
