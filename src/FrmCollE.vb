@@ -119,10 +119,10 @@ Public Class FrmCollE
             For i2 As Integer = 0 To DS1.Tables("Stock_G").Rows.Count - 1
                 ' Check Similarly
                 str = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
-                      " And [Stock] = '" & DS1.Tables("Stock_G").Rows(i2)("Stock").ToString & _
-                      "' And [Code] = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString & _
-                      "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString & _
-                      "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(i2)("TypeE").ToString & _
+                      " And [Stock] = '" & DS1.Tables("Stock_G").Rows(i2)("Stock").ToString.Replace("'", "''") & _
+                      "' And [Code] = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString.Replace("'", "''") & _
+                      "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString.Replace("'", "''") & _
+                      "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(i2)("TypeE").ToString.Replace("'", "''") & _
                       "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(i2)("UPrice").ToString
                 If DatabaseType = 0 Then
                     str &= " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(i2)("Gather").ToString) & "'"
@@ -155,8 +155,8 @@ Public Class FrmCollE
                                             ", [Num] = " & NumP, " Where [Number] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
                                                                  " And [Num] = " & DS1.Tables("Stock_G").Rows(i2)("Num").ToString)
                     Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [NumInv] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
-                                                                                        " And CodeB = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString & _
-                                                                                        "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString & "'")
+                                                                                        " And CodeB = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString.Replace("'", "''") & _
+                                                                                        "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString.Replace("'", "''") & "'")
                     NumP += 1
                 End If
                 DS.Tables("Stock_G").Clear()
@@ -167,7 +167,7 @@ Public Class FrmCollE
             For i2 As Integer = 0 To DS1.Tables("ACC_E").Rows.Count - 1
                 ' Check Similarly
                 str = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString & _
-                    " And [Code] = '" & DS1.Tables("ACC_E").Rows(i2)("Code").ToString & _
+                    " And [Code] = '" & DS1.Tables("ACC_E").Rows(i2)("Code").ToString.Replace("'", "''") & _
                     "' And [Num] = " & DS1.Tables("ACC_E").Rows(i2)("Num").ToString
                 If DatabaseType = 0 Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_E]" & str, GSQLConnection)
