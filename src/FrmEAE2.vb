@@ -712,6 +712,7 @@ Public Class FrmEAE2
             If T = Windows.Forms.DialogResult.OK Or T = Windows.Forms.DialogResult.Yes Then
                 SCode.Text = DSearch.DG(1, DSearch.DG.CurrentRow.Index).Value
             End If
+            DSearch.Dispose()
         End If
     End Sub
 
