@@ -228,6 +228,8 @@ Public Class FrmEAE3
             Read_To_DataSet("SELECT * FROM [Emp_S] Where [Shift] = '" & Sql_Text(tShift) & "'", "Emp_S", DS)
             If DS.Tables("Emp_S").Rows.Count > 0 Then
                 tTimes = DS.Tables("Emp_S").Rows(0)("Times").ToString() : tRate1 = DS.Tables("Emp_S").Rows(0)("Rate1").ToString() : tRate2 = DS.Tables("Emp_S").Rows(0)("Rate2").ToString()
+            Else
+                tTimes = 0 : tRate1 = 1 : tRate2 = 1
             End If
             DS.Tables("Emp_S").Clear()
         Else
@@ -247,18 +249,19 @@ Public Class FrmEAE3
                     For Row = 0 To FrmN.DG.RowCount - 1
                         CardG_Code = "" : CardG_Color = "" : CardG_Mensure = ""
                         i = Val(Users_Text08) : CardG_Code = FrmN.DG.Item(i - 1, Row).Value.ToString
-                        i = Val(Users_Text10) : CardG_Date1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString).Date
+                        Err.Clear() : i = Val(Users_Text10) : CardG_Date1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString).Date
+                        Dim tRowOk As Boolean = (Err.Number = 0)
                         If Val(Users_Text14) <> Val(Users_Text12) Then
                             i = Val(Users_Text12) : CardG_Color = FrmN.DG.Item(i - 1, Row).Value.ToString
                             i = Val(Users_Text14) : CardG_Mensure = FrmN.DG.Item(i - 1, Row).Value.ToString
                         Else
                             i = Val(Users_Text12) : CardG_Mensure = ""
                             tt2 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString)
-                            tt1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString)
+                            tt1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString) : tRowOk = (Err.Number = 0)
                             CardG_Color = Format(tt2.Hour, "00") + ":" + Format(tt1.Minute, "00")
                         End If
                         Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Sql_Text(CardG_Code) & "' And [Allow] = 1", "ACC_B", DS)
-                        If DS.Tables("ACC_B").Rows.Count > 0 Then
+                        If tRowOk AndAlso DS.Tables("ACC_B").Rows.Count > 0 Then
                             tNumInv = DS.Tables("ACC_B").Rows(0)("Number").ToString() : CardG_Name = DS.Tables("ACC_B").Rows(0)("Name").ToString()
                             Read_To_DataSet("SELECT * FROM Employee Where [Code] = '" & Sql_Text(CardG_Code) & "'", "Employee", DS) : CardG_Fix = Val(DS.Tables("ACC_B").Rows(0)("Phone3").ToString())
                             If DS.Tables("Employee").Rows.Count = 0 Then
