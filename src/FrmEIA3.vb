@@ -65,6 +65,10 @@ Public Class FrmEIA3
             Dim sFile As StreamReader
             Me.Cursor = Cursors.WaitCursor
             sFile = File.OpenText(FrmMain.OpenFileDialog1.FileName)
+            If sFile Is Nothing Then
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
             ' The first line of the file is read and dropped before the loop.
             gStr = sFile.ReadLine
             CardG_Code = ""
