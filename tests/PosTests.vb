@@ -153,4 +153,47 @@ Public Class PosTests
         Assert.Equal("17", CStr(FilesTests.Scalar("SELECT SUM(Total) + 0 FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 4)")))
     End Sub
 
+    ''' <summary>
+    ''' I2 collecting (FrmCollA) of three table sales, P1 and P2, P3, and P2: the merged voucher's header
+    ''' keeps the sum of all its entries, and the price row of the moved P3 line stays on the merged invoice.
+    ''' </summary>
+    <Fact>
+    Public Sub I2_Collecting_Three_Sales_Keeps_Their_Voucher_Total_And_Price_Row()
+        Login()
+        StockTests.Products("Meals", "P3", "Soup", "7")
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 1
+                                    F.P05.PerformClick() : F.P05.PerformClick() : F.P05.PerformClick()
+                                    F.P07.PerformClick()
+                                    F.P10.PerformClick()
+                                    F.Close()
+                                End Sub)
+            For Each Sale In {"17 P1 P2", "7 P3", "5 P2"}
+                Dim S = Sale.Split(" "c)
+                Ui.When(Of FrmQUABELIX2)(Sub(F)
+                                             Try
+                                                 For R = 1 To S.Length - 1
+                                                     Type(F.DG1, F.Text1, 2, R - 1, S(R))
+                                                 Next
+                                                 F.SCode.Text = "101"
+                                                 F.PCash.Text = S(0)
+                                                 F.CmdSave.PerformClick()
+                                             Finally
+                                                 F.Close()
+                                             End Try
+                                         End Sub)
+            Next
+            Ui.When(Of FrmCollA)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            xLang = 1
+        End Try
+        Dim Inv = " FROM Stock_F WHERE CodeInv = 8"
+        Assert.Equal("1", CStr(FilesTests.Scalar("SELECT COUNT(*)" & Inv)))
+        Assert.Equal("0", CStr(FilesTests.Scalar("SELECT Maden - (SELECT SUM(Maden) FROM ACC_E WHERE Number = D.Number) + 0 FROM ACC_D D WHERE Number = (SELECT NumRec" & Inv & ")")))
+        Assert.Equal("1", CStr(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_D WHERE CodeB = 'P3' AND NumInv = (SELECT Number" & Inv & ")")))
+    End Sub
+
 End Class
