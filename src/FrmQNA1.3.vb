@@ -37,7 +37,7 @@ Partial Public Class FrmQNA1
                     DG.Item(3, Row).Value = DS.Tables("ACC_A").Rows(i - 1)("Name").ToString
 
                     ' Columns 5, 6 and 9 are filled only when the account's currency differs from
-                    ' the voucher's SMoney. Otherwise they keep what the row already held.
+                    ' the voucher's SMoney. Otherwise currency and rate are cleared.
                     If DS.Tables("ACC_A").Rows(i - 1)("Money").ToString <> SMoney.Text Then
                         Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & _
                                         DS.Tables("ACC_A").Rows(i - 1)("Money").ToString & "'", "ACC_Y", DS)
@@ -47,10 +47,12 @@ Partial Public Class FrmQNA1
                             DG.Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                         End If
                         DS.Tables("ACC_Y").Clear()
+                    Else
+                        DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                     End If
                     ' A grid row is inserted after each filled row except the last. Three marked
                     ' accounts starting at row r therefore fill r, r+1 and r+2.
-                    If i < DS.Tables("ACC_A").Rows.Count Then
+                    If Named_After(DS.Tables("ACC_A"), i) Then
                         Row = Row + 1
                         DG.Rows.Insert(Row)
                         DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
@@ -85,6 +87,8 @@ Partial Public Class FrmQNA1
                                 DG.Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                             End If
                             DS.Tables("ACC_Y").Clear()
+                        Else
+                            DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                         End If
                         If i < FrmALA.DG.SelectedRows.Count Then
                             Row = Row + 1
@@ -128,7 +132,7 @@ Partial Public Class FrmQNA1
                     DG.Item(12, Row).Value = DS.Tables("ACC_B").Rows(i - 1)("Code").ToString
                     DG.Item(13, Row).Value = DS.Tables("ACC_B").Rows(i - 1)("Name").ToString
 
-                    If i < DS.Tables("ACC_B").Rows.Count Then
+                    If Named_After(DS.Tables("ACC_B"), i) Then
                         Row = Row + 1
                         DG.Rows.Insert(Row)
                         DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)

@@ -29,7 +29,7 @@ Partial Public Class FrmQNA2
 
                         ' Currency, rate and currency symbol (columns 5, 6, 9) are filled only
                         ' when the account's currency differs from the voucher currency. Otherwise
-                        ' those cells keep their values.
+                        ' currency and rate are cleared.
                         If DS.Tables("ACC_A").Rows(c - 1).Item("Money").ToString <> SMoney.Text Then
                             Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(DS.Tables("ACC_A").Rows(c - 1).Item("Money").ToString, "'", "''") & "'", "ACC_Y", DS)
                             If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -41,11 +41,13 @@ Partial Public Class FrmQNA2
                             ' ACC_Y is emptied after each lookup so that Rows(0) is only read
                             ' right after its own query.
                             DS.Tables("ACC_Y").Clear()
+                        Else
+                            DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                         End If
                         ' The current row gets the first account and a new row is inserted below
                         ' for each later one, so n accounts fill n rows. No row is added after the
                         ' last account.
-                        If c < DS.Tables("ACC_A").Rows.Count Then
+                        If Named_After(DS.Tables("ACC_A"), c) Then
                             Row = Row + 1
                             DG.Rows.Insert(Row)
                             DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
@@ -80,6 +82,8 @@ Partial Public Class FrmQNA2
                                     DG.Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                                 End If
                                 DS.Tables("ACC_Y").Clear()
+                            Else
+                                DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                             End If
                             If i < FrmR1.DG.SelectedRows.Count Then
                                 Row = Row + 1
@@ -115,7 +119,7 @@ Partial Public Class FrmQNA2
                         DG.Item(12, Row).Value = DS.Tables("ACC_B").Rows(c - 1).Item("Code").ToString
                         DG.Item(13, Row).Value = DS.Tables("ACC_B").Rows(c - 1).Item("Name").ToString
 
-                        If c < DS.Tables("ACC_B").Rows.Count Then
+                        If Named_After(DS.Tables("ACC_B"), c) Then
                             Row = Row + 1
                             DG.Rows.Insert(Row)
                             DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)

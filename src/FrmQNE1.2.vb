@@ -228,7 +228,8 @@ Partial Public Class FrmQNE1
                         .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
                         ' When the account's currency differs from the form's, its currency, rate
-                        ' and RMoney are copied from ACC_Y into columns 5, 6 and 9.
+                        ' and RMoney are copied from ACC_Y into columns 5, 6 and 9; otherwise the
+                        ' currency and rate are cleared.
                         If DS.Tables("ACC_A").Rows(0).Item("Money").ToString <> CStr(SMoney.Text) Then
                             Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & DS.Tables("ACC_A").Rows(0).Item("Money").ToString.Replace("'", "''") & "'", "ACC_Y", DS)
                             If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -236,6 +237,8 @@ Partial Public Class FrmQNE1
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = ""
                         End If
                         SumNumbers(False)
                     End If
@@ -261,6 +264,8 @@ Partial Public Class FrmQNE1
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = ""
                         End If
                         SumNumbers(False)
                     End If

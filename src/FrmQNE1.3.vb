@@ -27,8 +27,8 @@ Partial Public Class FrmQNE1
                     DG.Item(2, Row).Value = DS.Tables("ACC_A").Rows(j - 1).Item("Code").ToString
                     DG.Item(3, Row).Value = DS.Tables("ACC_A").Rows(j - 1).Item("Name").ToString
                     ' The currency columns 5, 6 and 9 are set only when the account's currency
-                    ' differs from the voucher currency in SMoney. Otherwise they keep whatever
-                    ' they held.
+                    ' differs from the voucher currency in SMoney. Otherwise currency and rate are
+                    ' cleared.
                     If DS.Tables("ACC_A").Rows(j - 1).Item("Money").ToString <> SMoney.Text Then
                         Read_ACC_Y_To_DataSet(DS.Tables("ACC_A").Rows(j - 1).Item("Money").ToString)
                         If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -39,11 +39,13 @@ Partial Public Class FrmQNE1
                         ' Fill appends to ACC_Y, so the table is cleared here to keep Rows(0) on
                         ' the next lookup pointing at that account's currency.
                         DS.Tables("ACC_Y").Clear()
+                    Else
+                        DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                     End If
                     ' A new row is inserted only when more accounts follow, so no empty row is
                     ' left behind. For example, three accounts starting at row 4 fill rows 4, 5
                     ' and 6 with two inserts.
-                    If j < DS.Tables("ACC_A").Rows.Count Then
+                    If Named_After(DS.Tables("ACC_A"), j) Then
                         Row += 1
                         DG.Rows.Insert(Row)
                         DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)
@@ -76,6 +78,8 @@ Partial Public Class FrmQNE1
                                     DG.Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                                 End If
                                 DS.Tables("ACC_Y").Clear()
+                            Else
+                                DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                             End If
                             If i < Frm.DG.SelectedRows.Count Then
                                 Row += 1
@@ -106,7 +110,7 @@ Partial Public Class FrmQNE1
                 If DS.Tables("ACC_B").Rows(j - 1).Item("NoName").ToString = False Then
                     DG.Item(12, Row).Value = DS.Tables("ACC_B").Rows(j - 1).Item("Code").ToString
                     DG.Item(13, Row).Value = DS.Tables("ACC_B").Rows(j - 1).Item("Name").ToString
-                    If j < DS.Tables("ACC_B").Rows.Count Then
+                    If Named_After(DS.Tables("ACC_B"), j) Then
                         Row += 1
                         DG.Rows.Insert(Row)
                         DG.CurrentCell = DG.Rows(Row).Cells(DG.CurrentCell.ColumnIndex)

@@ -35,7 +35,7 @@ Partial Public Class FrmQNE2
                     DG.Item(3, Row).Value = DS.Tables("ACC_A").Rows(n - 1)("Name").ToString
 
                     ' Currency columns 5, 6 and 9 are set only when the account's currency differs
-                    ' from the voucher's. Otherwise they keep their existing values.
+                    ' from the voucher's. Otherwise currency and rate are cleared.
                     If DS.Tables("ACC_A").Rows(n - 1)("Money").ToString <> SMoney.Text Then
 
                         Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" _
@@ -55,12 +55,14 @@ Partial Public Class FrmQNE2
                         ' account.
                         DS.Tables("ACC_Y").Clear()
 
+                    Else
+                        DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                     End If
 
                     ' Inserts a row after each filled account except the last. Three accounts from
                     ' row 4 fill rows 4, 5 and 6 with two inserts. Accounts with NoName set are
                     ' skipped and add no row.
-                    If n < DS.Tables("ACC_A").Rows.Count Then
+                    If Named_After(DS.Tables("ACC_A"), n) Then
 
                         Row += 1
 
@@ -124,6 +126,8 @@ Partial Public Class FrmQNE2
 
                             DS.Tables("ACC_Y").Clear()
 
+                        Else
+                            DG.Item(5, Row).Value = "" : DG.Item(6, Row).Value = ""
                         End If
 
                         If i < FrmOpen.DG.SelectedRows.Count Then
@@ -186,7 +190,7 @@ Partial Public Class FrmQNE2
 
                     DG.Item(13, Row).Value = DS.Tables("ACC_B").Rows(n - 1)("Name").ToString
 
-                    If n < DS.Tables("ACC_B").Rows.Count Then
+                    If Named_After(DS.Tables("ACC_B"), n) Then
 
                         Row += 1
 

@@ -204,6 +204,17 @@ Partial Module Module1
     End Function
 
     ''' <summary>
+    ''' Whether a row of Tbl from index c on is not flagged NoName: the account pickers insert a
+    ''' grid row after a filled account only when one such account follows.
+    ''' </summary>
+    Public Function Named_After(ByVal Tbl As DataTable, ByVal c As Integer) As Boolean
+        For k As Integer = c To Tbl.Rows.Count - 1
+            If Tbl.Rows(k).Item("NoName").ToString = False Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Change_To_String for the import / export database. SQL Server and SQLite take the quoted
     ''' form, as the import screens write it for them.
     ''' </summary>
