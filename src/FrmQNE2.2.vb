@@ -66,6 +66,7 @@ Partial Public Class FrmQNE2
                 ' Caption2_List must hold at least 15 captions, one for each column 0 to 14.
                 .Columns(X).HeaderText = Caption2_List.Items.Item(X)
             Next
+            On Error GoTo Ref_Err
             For Y = 0 To .RowCount - 1
                 DG.Rows.RemoveAt(0)
             Next : DG_Size()
@@ -111,6 +112,10 @@ Partial Public Class FrmQNE2
             ' This empties every table in DS before the next query fills it.
             DS.Clear()
         End With
+        Exit Sub
+Ref_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     ''' <summary>
     ''' The column decides the lookup. Empty text never reaches a lookup and is stored as is by
@@ -134,7 +139,7 @@ Partial Public Class FrmQNE2
                         .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0)("Code").ToString
                         .Item(3, Row).Value = DS.Tables("ACC_A").Rows(0)("Name").ToString
                         ' Only an account in a currency other than the voucher's fills
-                        ' currency, rate and RMoney from ACC_Y.
+                        ' currency, rate and RMoney from ACC_Y; any other clears them.
                         If DS.Tables("ACC_A").Rows(0)("Money").ToString <> SMoney.Text Then
                             Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(DS.Tables("ACC_A").Rows(0)("Money").ToString, "'", "''") & "'", "ACC_Y", DS)
                             If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -142,6 +147,8 @@ Partial Public Class FrmQNE2
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = "" : .Item(9, Row).Value = ""
                         End If
                         Call SumNumbers(False)
                     End If
@@ -165,6 +172,8 @@ Partial Public Class FrmQNE2
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = "" : .Item(9, Row).Value = ""
                         End If
                         Call SumNumbers(False)
                     End If
