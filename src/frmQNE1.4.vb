@@ -12,9 +12,7 @@ Partial Public Class FrmQNE1
     End Function
 
     Private Sub SS_Save(ByVal Is_Ref As Boolean)
-        ' A failing statement is skipped and the next one runs, so an error in one line does not
-        ' stop the loop.
-        On Error Resume Next
+        On Error GoTo SS_Save_Error
         Dim FTotal As Double
         Dim To_Text, SType, C_Money, CertMoney As String
         Dim V As Boolean
@@ -189,6 +187,10 @@ Partial Public Class FrmQNE1
         If Is_Ref = True Then Call Ref()
         Cursor = Cursors.Default
         Me.Text = "Journal Voucher / " & Users_UserName
+        Exit Sub
+SS_Save_Error:
+        Cursor = Cursors.Default
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
     Private Sub S_Save(ByVal Is_Ref As Boolean)
         On Error Resume Next
@@ -222,9 +224,16 @@ Partial Public Class FrmQNE1
                     Send = True
                 End If
                 If Ok = True Then
+                    Err.Clear()
                     Call SS_Save(Is_Ref)
-                    Call Garsarex()
-                    Is_Save(10) = True
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        Ok = False
+                        Call Garsarex()
+                    Else
+                        Call Garsarex()
+                        Is_Save(10) = True
+                    End If
                     SNumRec.Focus()
                 End If
             Else
