@@ -110,7 +110,7 @@ Partial Public Class FrmQNA2
                 End If
                 Ok = InStr(Me.DG.Rows(k).Cells(m).FormattedValue, SFind) <> 0
                 If Ok = True Then
-                    Me.DG.Rows(k).Cells(m).Selected = True
+                    Me.DG.CurrentCell = Me.DG.Rows(k).Cells(m)
                     Me.DG.Focus()
                     Exit Sub
                 End If
@@ -134,7 +134,7 @@ Partial Public Class FrmQNA2
             Else
                 Me.i = Me.DG.CurrentRow.Index
             End If
-            For i = 0 To Frm_ExcelA.DG.RowCount
+            For i = 0 To Frm_ExcelA.DG.RowCount - 1
                 If Me.DG.RowCount = 0 Then
                     Me.DG.Rows.Insert(0)
                 Else
@@ -260,6 +260,7 @@ Partial Public Class FrmQNA2
         ' F11 repeats the last search from just past the current cell, with the same rules as
         ' CmdFind.
         If e.KeyCode = Keys.F11 And SFind <> "" Then
+            If Me.DG.CurrentCell Is Nothing Then Exit Sub
             j = Me.DG.CurrentCell.ColumnIndex + 1
             For k = Me.DG.CurrentRow.Index To Me.DG.RowCount - 1
                 For m = j To Me.DG.ColumnCount - 1
@@ -268,7 +269,7 @@ Partial Public Class FrmQNA2
                     End If
                     Ok = InStr(Me.DG.Rows(k).Cells(m).FormattedValue, SFind) <> 0
                     If Ok = True Then
-                        Me.DG.Rows(k).Cells(m).Selected = True
+                        Me.DG.CurrentCell = Me.DG.Rows(k).Cells(m)
                         Me.DG.Focus()
                         Exit Sub
                     End If

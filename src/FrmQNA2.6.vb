@@ -8,6 +8,7 @@ Partial Public Class FrmQNA2
     ''' cell value is passed in the argument slot that lookup expects.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 2 Then
             Activation_FrmAL1(DG(2, DG.CurrentRow.Index).Value, "", 0)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
@@ -34,6 +35,7 @@ Partial Public Class FrmQNA2
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 

@@ -103,7 +103,7 @@ Partial Public Class FrmQNE1
                 Else
                     Ok = InStr(CStr(DG.Rows(A).Cells(j).FormattedValue), SFind) <> 0
                     If Ok Then
-                        DG.Rows(A).Cells(j).Selected = True
+                        DG.CurrentCell = DG.Rows(A).Cells(j)
                         DG.Focus()
                         Exit Sub
                     End If
@@ -126,7 +126,7 @@ Partial Public Class FrmQNE1
                 i = DG.CurrentRow.Index
             End If
             With FrmExcel.DG
-                For A = 0 To .RowCount
+                For A = 0 To .RowCount - 1
                     If DG.RowCount = 0 Then
                         DG.Rows.Insert(0)
                     Else
@@ -318,6 +318,7 @@ Partial Public Class FrmQNE1
         ElseIf e.KeyCode = Keys.F11 And SFind <> "" Then
             ' F11 repeats the last search text, whether it came from CmdFind or from the F4 number
             ' lookup, since both use SFind.
+            If DG.CurrentCell Is Nothing Then Exit Sub
             j = DG.CurrentCell.ColumnIndex + 1
             For A = DG.CurrentRow.Index To DG.RowCount - 1
                 For j = j To DG.ColumnCount - 1
@@ -325,7 +326,7 @@ Partial Public Class FrmQNE1
                     Else
                         Ok = InStr(CStr(DG.Rows(A).Cells(j).FormattedValue), SFind) <> 0
                         If Ok Then
-                            DG.Rows(A).Cells(j).Selected = True
+                            DG.CurrentCell = DG.Rows(A).Cells(j)
                             DG.Focus()
                             Exit Sub
                         End If

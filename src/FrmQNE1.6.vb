@@ -87,6 +87,7 @@ Partial Public Class FrmQNE1
     ''' Same lookups as F4, keyed on the current cell rather than the event's indices.
     ''' </summary>
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 2 Then
             Activation_FrmAL1(DG.Item(2, DG.CurrentRow.Index).Value, "", 0)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
@@ -119,6 +120,7 @@ Partial Public Class FrmQNE1
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 

@@ -118,7 +118,7 @@ Partial Public Class FrmQNE2
 
                     Ok = (InStr(DG.Item(C, R).FormattedValue, SFind) <> 0)
                     If Ok Then
-                        DG.Rows(R).Cells(C).Selected = True
+                        DG.CurrentCell = DG.Rows(R).Cells(C)
                         DG.Focus()
                         Exit Sub
                     End If
@@ -146,7 +146,7 @@ Partial Public Class FrmQNE2
 
             ' Imported rows go in one after another below the current row. i is the form-level
             ' field, also used by other handlers.
-            For C = 0 To FrmExcel.DG.RowCount
+            For C = 0 To FrmExcel.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else
@@ -287,6 +287,7 @@ Partial Public Class FrmQNE2
         ElseIf e.KeyCode = Keys.F11 And SFind <> "" Then
             ' F11 repeats the last search with the same scan as CmdFind, starting just right of
             ' the current cell.
+            If DG.CurrentCell Is Nothing Then Exit Sub
             C = DG.CurrentCell.ColumnIndex + 1
             For R = DG.CurrentRow.Index To DG.RowCount - 1
                 For C = C To DG.ColumnCount - 1
@@ -294,7 +295,7 @@ Partial Public Class FrmQNE2
 
                     Ok = (InStr(DG.Item(C, R).FormattedValue, SFind) <> 0)
                     If Ok Then
-                        DG.Rows(R).Cells(C).Selected = True
+                        DG.CurrentCell = DG.Rows(R).Cells(C)
                         DG.Focus()
                         Exit Sub
                     End If

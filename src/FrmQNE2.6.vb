@@ -10,6 +10,7 @@ Partial Public Class FrmQNE2
     ''' </summary>
     Private Sub DG_CellDoubleClick(sender As Object, _
     e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 2 Then
             Activation_FrmAL1(DG.Item(2, DG.CurrentRow.Index).Value, "", 0)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
@@ -51,6 +52,7 @@ Partial Public Class FrmQNE2
     End Sub
 
     Private Sub DG_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
