@@ -273,4 +273,38 @@ Public Class AccountsTests
         Assert.Equal(0L, CLng(FilesTests.Scalar("SELECT COUNT(*) - COUNT(DISTINCT NumRec) FROM ACC_D WHERE NoInvE = 'Journal Voucher'")))
     End Sub
 
+    ''' <summary>Q1, in English and in Arabic: a row's foreign-currency account replaced by one in the voucher's currency counts at the voucher's rate.</summary>
+    <Fact>
+    Public Sub Q1_Account_Replaced_By_One_In_The_Voucher_Currency_Drops_The_Foreign_Rate()
+        FilesTests.Open_Company("admin", "secret")
+        FilesTests.Scalar("INSERT INTO ACC_Y (Money, RMoney, SolM) SELECT 'USD', 'Cent', 4 FROM DUAL WHERE NOT EXISTS (SELECT * FROM ACC_Y WHERE Money = 'USD')")
+        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, Money) SELECT '105', 'Dollar Box', 'USD' FROM DUAL WHERE NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '105')")
+        Dim Shown As New List(Of String)
+        Dim Fill = Sub(F As Form, DG As DataGridView, T As TextBox, Maden As TextBox)
+                       Type_Cell(F, DG, T, 2, 0, "105")
+                       Type_Cell(F, DG, T, 2, 0, "101")
+                       Type_Cell(F, DG, T, 0, 0, "10")
+                       Shown.Add(Maden.Text & " " & DG.Item(5, 0).Value)
+                       F.Close()
+                   End Sub
+        Ui.When(Of FrmQAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE1)(Sub(F) Fill(F, F.DG, F.Text1, F.Maden))
+        Ui.Click(Ui.Start().MenuQ1)
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA1)(Sub(F) Fill(F, F.DG, F.Text1, F.Maden))
+            Ui.Click(Ui.Start().MenuQ1)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal({"10 ", "10 "}, Shown)
+    End Sub
+
 End Class
