@@ -9,7 +9,7 @@ Public Class FrmExpA1
     Dim SType As Byte = 0
     Dim tSrvrConnectionString As String = ""
 
-    Private Sub Check_Connection()
+    Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
 
         PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
 
@@ -67,7 +67,7 @@ Public Class FrmExpA1
             CmdOk.Enabled = True
 
         Catch ex As Exception
-            FileName.Text = ""
+            FileName.Text = "" : If Tell Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, STitle)
         End Try
 
         If CheckBox1.Checked = True Or CheckBox2.Checked = True Then
@@ -106,7 +106,7 @@ Public Class FrmExpA1
 
         If FrmCServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-            Check_Connection()
+            Check_Connection(True)
 
         End If
 

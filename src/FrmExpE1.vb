@@ -18,7 +18,7 @@ Public Class FrmExpE1
     Dim tSrvrConnectionString As String = ""
     Dim ExportError As String = ""
 
-    Private Sub Check_Connection()
+    Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
 
         PassGo = Open_DatabaseAccess(Cn, System.Windows.Forms.Application.StartupPath & "\DataBase.Mdb")
         Cmd.CommandText = "SELECT * FROM ConnectionImport"
@@ -69,7 +69,7 @@ Public Class FrmExpE1
 
             CmdOk.Enabled = True
         Catch ex As Exception
-            FileName.Text = ""
+            FileName.Text = "" : If Tell Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, STitle)
         End Try
         If CheckBox1.Checked Or CheckBox2.Checked Then
             If FileName.Text = "" Then
@@ -100,7 +100,7 @@ Public Class FrmExpE1
         FileName.Text = ""
         CmdOk.Enabled = False
         If FrmCServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Check_Connection()
+            Check_Connection(True)
         End If
     End Sub
 

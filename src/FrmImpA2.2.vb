@@ -7,7 +7,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmImpA2
     Inherits System.Windows.Forms.Form
 
-    Private Sub Check_Connection()
+    Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
         PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
         Cmd.CommandText = "SELECT * FROM ConnectionImport"
         Cmd.Connection = Cn
@@ -84,8 +84,8 @@ Partial Public Class FrmImpA2
 
         Catch ex As Exception
             ' Any failure, whether opening or querying, empties FileName, and the check below then
-            ' disables CmdOk.
-            FileName.Text = ""
+            ' disables CmdOk. The cause is told when the user chose the server.
+            FileName.Text = "" : If Tell Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, STitle)
         End Try
         ' An empty FileName is the single signal that no source is valid. On success it holds
         ' ServerName.
@@ -113,7 +113,7 @@ Partial Public Class FrmImpA2
         Ext = False
 
         If FrmCServer.ShowDialog(Me) = DialogResult.OK Then
-            Call Check_Connection()
+            Call Check_Connection(True)
         End If
     End Sub
 
