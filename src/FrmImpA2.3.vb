@@ -288,14 +288,14 @@ Partial Public Class FrmImpA2
                              "[PassportNo] = '" & tDS.Tables(S).Rows(Y)("PassportNo").ToString & "', " & _
                              "[IDNumber] = '" & tDS.Tables(S).Rows(Y)("IDNumber").ToString & "', " & _
                              "[ResidentFileNo] = '" & tDS.Tables(S).Rows(Y)("ResidentFileNo").ToString & "', " & _
-                             "[JoiningDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("JoiningDate").ToString), S_Date) & "', " & _
-                             "[LeavingDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("LeavingDate").ToString), S_Date) & "', " & _
-                             "[PassportIssueDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("PassportIssueDate").ToString), S_Date) & "', " & _
-                             "[PassportExpiryDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("PassportExpiryDate").ToString), S_Date) & "', " & _
-                             "[ResidentIssueDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("ResidentIssueDate").ToString), S_Date) & "', " & _
-                             "[ResidentExpiryDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("ResidentExpiryDate").ToString), S_Date) & "', " & _
-                             "[IDIssueDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("IDIssueDate").ToString), S_Date) & "', " & _
-                             "[IDExpiryDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("IDExpiryDate").ToString), S_Date) & "', " & _
+                             "[JoiningDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("JoiningDate").ToString) & ", " & _
+                             "[LeavingDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("LeavingDate").ToString) & ", " & _
+                             "[PassportIssueDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("PassportIssueDate").ToString) & ", " & _
+                             "[PassportExpiryDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("PassportExpiryDate").ToString) & ", " & _
+                             "[ResidentIssueDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("ResidentIssueDate").ToString) & ", " & _
+                             "[ResidentExpiryDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("ResidentExpiryDate").ToString) & ", " & _
+                             "[IDIssueDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("IDIssueDate").ToString) & ", " & _
+                             "[IDExpiryDate] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("IDExpiryDate").ToString) & ", " & _
                              "[Notes] = '" & tDS.Tables(S).Rows(Y)("Notes").ToString & "', " & _
                              "[Text01] = '" & tDS.Tables(S).Rows(Y)("Text01").ToString & "', " & _
                              "[Text02] = '" & tDS.Tables(S).Rows(Y)("Text02").ToString & "', " & _
@@ -456,11 +456,11 @@ Partial Public Class FrmImpA2
                 Data_UpDate("Stock_F", "[NumRec] = " & NumQ & ", " & _
                              "[Date] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("Date").ToString), S_Date) & "', " & _
                              "[NumB] = " & tDS.Tables(S).Rows(Y)("NumB").ToString & ", " & _
-                             "[NumInv] = '" & tDS.Tables(S).Rows(Y)("NumInv").ToString & "', " & _
-                             "[NumOrder] = '" & tDS.Tables(S).Rows(Y)("NumOrder").ToString & "', " & _
+                             "[NumInv] = '" & tDS.Tables(S).Rows(Y)("NumInv").ToString.Replace("'", "''") & "', " & _
+                             "[NumOrder] = '" & tDS.Tables(S).Rows(Y)("NumOrder").ToString.Replace("'", "''") & "', " & _
                              "[CodeInv] = " & tDS.Tables(S).Rows(Y)("CodeInv").ToString & ", " & _
-                             "[NoInv] = '" & tDS.Tables(S).Rows(Y)("NoInv").ToString & "', " & _
-                             "[NoInvE] = '" & To_English(tDS.Tables(S).Rows(Y)("NoInv").ToString) & "', " & _
+                             "[NoInv] = '" & tDS.Tables(S).Rows(Y)("NoInv").ToString.Replace("'", "''") & "', " & _
+                             "[NoInvE] = '" & To_English(tDS.Tables(S).Rows(Y)("NoInv").ToString).Replace("'", "''") & "', " & _
                              "[Total] = " & tDS.Tables(S).Rows(Y)("Total").ToString & ", " & _
                              "[SolNet] = " & tDS.Tables(S).Rows(Y)("SolNet").ToString & ", " & _
                              "[SolH] = " & tDS.Tables(S).Rows(Y)("SolH").ToString & ", " & _
@@ -470,33 +470,33 @@ Partial Public Class FrmImpA2
                              "[SolRet] = " & tDS.Tables(S).Rows(Y)("SolRet").ToString & ", " & _
                              "[MVAT] = " & tDS.Tables(S).Rows(Y)("MVAT").ToString & ", " & _
                              "[Discount] = " & tDS.Tables(S).Rows(Y)("Discount").ToString & ", " & _
-                             "[Money] = '" & tDS.Tables(S).Rows(Y)("Money").ToString & "', " & _
-                             "[RMoney] = '" & tDS.Tables(S).Rows(Y)("RMoney").ToString & "', " & _
+                             "[Money] = '" & tDS.Tables(S).Rows(Y)("Money").ToString.Replace("'", "''") & "', " & _
+                             "[RMoney] = '" & tDS.Tables(S).Rows(Y)("RMoney").ToString.Replace("'", "''") & "', " & _
                              "[SolM] = " & tDS.Tables(S).Rows(Y)("SolM").ToString & ", " & _
                              "[NumCode] = " & tDS.Tables(S).Rows(Y)("NumCode").ToString & ", " & _
-                             "[Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString & "', " & _
-                             "[Name] = '" & tDS.Tables(S).Rows(Y)("Name").ToString & "', " & _
+                             "[Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString.Replace("'", "''") & "', " & _
+                             "[Name] = '" & tDS.Tables(S).Rows(Y)("Name").ToString.Replace("'", "''") & "', " & _
                              "[NCustomer] = " & tDS.Tables(S).Rows(Y)("NCustomer").ToString & ", " & _
-                             "[CCode] = '" & tDS.Tables(S).Rows(Y)("CCode").ToString & "', " & _
-                             "[Customer] = '" & tDS.Tables(S).Rows(Y)("Customer").ToString & "', " & _
-                             "[TSale] = '" & tDS.Tables(S).Rows(Y)("TSale").ToString & "', " & _
-                             "[TSaleE] = '" & To_English(tDS.Tables(S).Rows(Y)("TSale").ToString) & "', " & _
-                             "[TPay] = '" & tDS.Tables(S).Rows(Y)("TPay").ToString & "', " & _
-                             "[TPayE] = '" & To_English(tDS.Tables(S).Rows(Y)("TPay").ToString) & "', " & _
+                             "[CCode] = '" & tDS.Tables(S).Rows(Y)("CCode").ToString.Replace("'", "''") & "', " & _
+                             "[Customer] = '" & tDS.Tables(S).Rows(Y)("Customer").ToString.Replace("'", "''") & "', " & _
+                             "[TSale] = '" & tDS.Tables(S).Rows(Y)("TSale").ToString.Replace("'", "''") & "', " & _
+                             "[TSaleE] = '" & To_English(tDS.Tables(S).Rows(Y)("TSale").ToString).Replace("'", "''") & "', " & _
+                             "[TPay] = '" & tDS.Tables(S).Rows(Y)("TPay").ToString.Replace("'", "''") & "', " & _
+                             "[TPayE] = '" & To_English(tDS.Tables(S).Rows(Y)("TPay").ToString).Replace("'", "''") & "', " & _
                              "[PayTime] = " & tDS.Tables(S).Rows(Y)("PayTime").ToString & ", " & _
-                             "[Note] = '" & tDS.Tables(S).Rows(Y)("Note").ToString & "', " & _
-                             "[SalesMan] = '" & tDS.Tables(S).Rows(Y)("SalesMan").ToString & "', " & _
+                             "[Note] = '" & tDS.Tables(S).Rows(Y)("Note").ToString.Replace("'", "''") & "', " & _
+                             "[SalesMan] = '" & tDS.Tables(S).Rows(Y)("SalesMan").ToString.Replace("'", "''") & "', " & _
                              "[Audit] = " & Change_To_String(tDS.Tables(S).Rows(Y)("Audit").ToString) & ", " & _
                              "[SP] = " & Change_To_String(tDS.Tables(S).Rows(Y)("SP").ToString) & ", " & _
                              "[Send] = " & Change_To_String(tDS.Tables(S).Rows(Y)("Send").ToString) & ", " & _
-                             "[SSend] = '" & tDS.Tables(S).Rows(Y)("SSend").ToString & "', " & _
-                             "[SSendE] = '" & tDS.Tables(S).Rows(Y)("SSendE").ToString & "', " & _
-                             "[Pay] = '" & tDS.Tables(S).Rows(Y)("Pay").ToString & "', " & _
-                             "[PayE] = '" & tDS.Tables(S).Rows(Y)("PayE").ToString & "', " & _
+                             "[SSend] = '" & tDS.Tables(S).Rows(Y)("SSend").ToString.Replace("'", "''") & "', " & _
+                             "[SSendE] = '" & tDS.Tables(S).Rows(Y)("SSendE").ToString.Replace("'", "''") & "', " & _
+                             "[Pay] = '" & tDS.Tables(S).Rows(Y)("Pay").ToString.Replace("'", "''") & "', " & _
+                             "[PayE] = '" & tDS.Tables(S).Rows(Y)("PayE").ToString.Replace("'", "''") & "', " & _
                              "[Payment] = " & tDS.Tables(S).Rows(Y)("Payment").ToString & ", " & _
                              "[CPay] = " & tDS.Tables(S).Rows(Y)("CPay").ToString & ", " & _
                              "[FPay] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("FPay").ToString), S_Date) & "', " & _
-                             "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString & "', " & _
+                             "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                              "[LastDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("LastDate").ToString), S_Date) & "'", " Where [Number] = " & NumRec)
             Case "Stock_G"
                 'Stock_G
@@ -506,20 +506,20 @@ Partial Public Class FrmImpA2
                 DS.Tables("Stock_A").Clear()
                 Data_Insert("Stock_G", "[Number], [Num], [Stock], [SGroup], [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", NumRec & ", " & _
                              "" & tDS.Tables(S).Rows(Y)("Num").ToString & ", " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Stock").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("SGroup").ToString & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Stock").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("SGroup").ToString.Replace("'", "''") & "', " & _
                              "" & I & ", " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Code").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Name").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Serial").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("BarCode").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Note").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Mensure").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Color").ToString & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Code").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Name").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Serial").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("BarCode").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Note").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Mensure").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Color").ToString.Replace("'", "''") & "', " & _
                              "'" & Format(CDate(tDS.Tables(S).Rows(Y)("Date1").ToString), S_Date) & "', " & _
                              "'" & Format(CDate(tDS.Tables(S).Rows(Y)("Date2").ToString), S_Date) & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("Type").ToString & "', " & _
-                             "'" & tDS.Tables(S).Rows(Y)("TypeE").ToString & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("Type").ToString.Replace("'", "''") & "', " & _
+                             "'" & tDS.Tables(S).Rows(Y)("TypeE").ToString.Replace("'", "''") & "', " & _
                              "" & tDS.Tables(S).Rows(Y)("Discount").ToString & ", " & _
                              "" & tDS.Tables(S).Rows(Y)("VAT").ToString & ", " & _
                              "" & tDS.Tables(S).Rows(Y)("Qty").ToString & ", " & _
@@ -624,8 +624,8 @@ Partial Public Class FrmImpA2
                         B = tDS.Tables(S).Rows(Y)("U" & N).ToString
                         gStr = gStr & "[U" & N & "] = " & Change_To_String(B) & ", "
                     Next
-                    Data_UpDate("Users", gStr & "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString & "', " & _
-                                 "[PassWord] = '" & tDS.Tables(S).Rows(Y)("PassWord").ToString & "'", " Where [Number] = " & NumRec)
+                    Data_UpDate("Users", gStr & "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
+                                 "[PassWord] = '" & tDS.Tables(S).Rows(Y)("PassWord").ToString.Replace("'", "''") & "'", " Where [Number] = " & NumRec)
                     Dim B1 As Boolean = tDS.Tables(S).Rows(Y)("Code").ToString
                     gStr = "[Code] = " & Change_To_String(B1) & ", "
                     For N As Integer = 85 To 169
@@ -633,9 +633,14 @@ Partial Public Class FrmImpA2
                         gStr = gStr & "[U" & N & "] = " & Change_To_String(B1) & ", "
                     Next
                 End If
-                Data_UpDate("Users", gStr & "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString & "', " & _
-                             "[PassWord] = '" & tDS.Tables(S).Rows(Y)("PassWord").ToString & "'", " Where [Number] = " & NumRec)
+                Data_UpDate("Users", gStr & "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
+                             "[PassWord] = '" & tDS.Tables(S).Rows(Y)("PassWord").ToString.Replace("'", "''") & "'", " Where [Number] = " & NumRec)
         End Select
 
     End Sub
+
+    Private Function Date_Or_Null(ByVal V As String) As String
+        If V.Trim = "" Then Return "NULL"
+        Return "'" & Format(CDate(V), S_Date) & "'"
+    End Function
 End Class

@@ -644,8 +644,8 @@ Partial Public Class FrmImpA2
                 For I = 0 To DS.Tables("Stock_A").Rows.Count - 1
                     tCode = DS.Tables("Stock_A").Rows(I).Item("Code").ToString
                     T_NumRec = DS.Tables("Stock_A").Rows(I).Item("Number").ToString
-                    Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
-                    Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = " & ("'" & CStr(DS.Tables("Stock_A").Rows(I).Item("NameA").ToString) & "'"), " Where [Code] = '" & tCode & "'" & " And [NumCode] <> 0")
+                    Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
+                    Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = " & ("'" & CStr(DS.Tables("Stock_A").Rows(I).Item("NameA").ToString).Replace("'", "''") & "'"), " Where [Code] = '" & tCode.Replace("'", "''") & "'" & " And [NumCode] <> 0")
                     Bar1.Value = I + 1
                     Application.DoEvents()
                 Next I

@@ -375,7 +375,7 @@ Partial Public Class FrmImpE2
             Bar1.Value = 0
             For i = 0 To tDS.Tables("Phones").Rows.Count - 1
                 If Check2.Checked Then
-                    Read_To_DataSet("SELECT * FROM [Phones] Where [FirstName] = '" & tDS.Tables("Phones").Rows(i).Item("FirstName").ToString() & "' And [LastName] = '" & tDS.Tables("Phones").Rows(i).Item("LastName").ToString() & "' And [Code] = '" & tDS.Tables("Phones").Rows(i).Item("Code").ToString() & "'", "Phones")
+                    Read_To_DataSet("SELECT * FROM [Phones] Where [FirstName] = '" & tDS.Tables("Phones").Rows(i).Item("FirstName").ToString().Replace("'", "''") & "' And [LastName] = '" & tDS.Tables("Phones").Rows(i).Item("LastName").ToString().Replace("'", "''") & "' And [Code] = '" & tDS.Tables("Phones").Rows(i).Item("Code").ToString().Replace("'", "''") & "'", "Phones")
                     If DS.Tables("Phones").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(8, "Phones")
                     Else
