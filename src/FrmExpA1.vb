@@ -8,6 +8,7 @@ Public Class FrmExpA1
     Dim tS_Date As String = S_Date
     Dim SType As Byte = 0
     Dim tSrvrConnectionString As String = ""
+    Dim ExportError As String = ""
 
     Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
 
@@ -113,7 +114,7 @@ Public Class FrmExpA1
     End Sub
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
 
-        On Error Resume Next
+        On Error GoTo 0
 
         If NumRec = 0 Then Exit Sub
 
@@ -359,6 +360,8 @@ Public Class FrmExpA1
         GSQLConnection.Close()
         AccessConnection.Close()
         MySQLConnection.Close()
+        ExportError = ""
+        On Error GoTo ExportFailed
         If tDatabaseType = 0 Then '''''''''' SQL
             tGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
             tGSQLConnection.Open()
@@ -622,6 +625,8 @@ Public Class FrmExpA1
 
         End If
         '''''''''''''''''''''''''''''''''''''''''''''
+RestoreMain:
+        On Error Resume Next
         Mos = tDatabaseType
         tDatabaseType = DatabaseType
         DatabaseType = Mos
@@ -645,7 +650,11 @@ Public Class FrmExpA1
         '''''''''''''''''''''''''''''''''''''''''''''
 
         Cursor = Cursors.Default
-        MessageBox.Show("تمت عملية التصدير بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If ExportError = "" Then
+            MessageBox.Show("تمت عملية التصدير بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show(ExportError, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
 
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
@@ -653,7 +662,10 @@ Public Class FrmExpA1
         CmdServer.Enabled = True
 
         Me.Close()
-
+        Exit Sub
+ExportFailed:
+        ExportError = Err.Description
+        Resume RestoreMain
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
 
