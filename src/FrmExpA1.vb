@@ -432,7 +432,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For y = 0 To tDS.Tables("ACC_B").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(y).Item("Code").ToString & "'", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(y).Item("Code").ToString.Replace("'", "''") & "'", "ACC_B", DS)
                 If DS.Tables("ACC_B").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(19, "ACC_B")
                 Else
@@ -462,7 +462,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For Uy = 0 To tDS.Tables("ACC_X").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(Uy).Item("UserName").ToString & "'", "ACC_X", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(Uy).Item("UserName").ToString.Replace("'", "''") & "'", "ACC_X", DS)
                 If DS.Tables("ACC_X").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(18, "ACC_X")
                 Else
@@ -489,7 +489,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For Uz = 0 To tDS.Tables("ACC_Z").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(Uz).Item("Ras").ToString & "'", "ACC_Z", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(Uz).Item("Ras").ToString.Replace("'", "''") & "'", "ACC_Z", DS)
                 If DS.Tables("ACC_Z").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(9, "ACC_Z")
                 Else
@@ -520,7 +520,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For j = 0 To tDS.Tables("Stock_A").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(j).Item("Code").ToString & "'", "Stock_A", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(j).Item("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                 If DS.Tables("Stock_A").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(1, "Stock_A")
                 Else
@@ -559,8 +559,8 @@ Public Class FrmExpA1
                     tCode = DS.Tables("Stock_A").Rows(i).Item("Code").ToString
                     T_NumRec = DS.Tables("Stock_A").Rows(i).Item("Number").ToString
 
-                    Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
-                    Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(i).Item("NameA").ToString & "'", " Where [Code] = '" & tCode & "' And [NumCode] <> 0")
+                    Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
+                    Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(i).Item("NameA").ToString.Replace("'", "''") & "'", " Where [Code] = '" & tCode.Replace("'", "''") & "' And [NumCode] <> 0")
 
                     Bar1.Value = i + 1
 
@@ -577,7 +577,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For j = 0 To tDS.Tables("Stock_W").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(j).Item("Name").ToString & "'", "Stock_W", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(j).Item("Name").ToString.Replace("'", "''") & "'", "Stock_W", DS)
                 If DS.Tables("Stock_W").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(17, "Stock_W")
                 Else
@@ -603,7 +603,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For k = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(k).Item("Name").ToString & "'", "Stock_V", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(k).Item("Name").ToString.Replace("'", "''") & "'", "Stock_V", DS)
                 If DS.Tables("Stock_V").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(17, "Stock_V")
                 Else

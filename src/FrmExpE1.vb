@@ -371,7 +371,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("ACC_B").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("ACC_B").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(I)("Code").ToString & "'", "ACC_B", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(I)("Code").ToString.Replace("'", "''") & "'", "ACC_B", DS)
                     If DS.Tables("ACC_B").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(19, "ACC_B")
                     Else
@@ -397,7 +397,7 @@ Public Class FrmExpE1
                 Bar1.Value = 0
 
                 For I = 0 To tDS.Tables("ACC_X").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(I)("UserName").ToString & "'", "ACC_X", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(I)("UserName").ToString.Replace("'", "''") & "'", "ACC_X", DS)
                     If DS.Tables("ACC_X").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(18, "ACC_X")
                     Else
@@ -419,7 +419,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("ACC_Z").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("ACC_Z").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(I)("Ras").ToString & "'", "ACC_Z", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(I)("Ras").ToString.Replace("'", "''") & "'", "ACC_Z", DS)
                     If DS.Tables("ACC_Z").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(9, "ACC_Z")
                     Else
@@ -446,7 +446,7 @@ Public Class FrmExpE1
                 Bar1.Value = 0
 
                 For I = 0 To tDS.Tables("Stock_A").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(I)("Code").ToString & "'", "Stock_A", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(I)("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(1, "Stock_A")
                     Else
@@ -480,8 +480,8 @@ Public Class FrmExpE1
                     For I = 0 To DS.Tables("Stock_A").Rows.Count - 1
                         tCode = DS.Tables("Stock_A").Rows(I)("Code").ToString
                         T_NumRec = DS.Tables("Stock_A").Rows(I)("Number").ToString
-                        Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
-                        Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(I)("NameA").ToString & "'", " Where [Code] = '" & tCode & "' And [NumCode] <> 0")
+                        Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
+                        Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(I)("NameA").ToString.Replace("'", "''") & "'", " Where [Code] = '" & tCode.Replace("'", "''") & "' And [NumCode] <> 0")
                         Bar1.Value = I + 1
                         Application.DoEvents()
                     Next
@@ -493,7 +493,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("Stock_W").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Stock_W").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(I)("Name").ToString & "'", "Stock_W", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(I)("Name").ToString.Replace("'", "''") & "'", "Stock_W", DS)
                     If DS.Tables("Stock_W").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(17, "Stock_W")
                     Else
@@ -514,7 +514,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("Stock_V").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(I)("Name").ToString & "'", "Stock_V", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(I)("Name").ToString.Replace("'", "''") & "'", "Stock_V", DS)
                     If DS.Tables("Stock_V").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(17, "Stock_V")
                     Else
