@@ -398,4 +398,36 @@ Public Class FilesMenuTests
         Return CLng(Val(S))
     End Function
 
+    ''' <summary>F8 copy, then F7 import of the file's employees: the second of two, deleted since, comes back as itself.</summary>
+    <Fact>
+    Public Sub Import_Brings_Back_Each_Employee()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start()
+        Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
+        Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
+        For Each N In {"901", "902"}
+            Exec("INSERT INTO ACC_B (Code, Name, Allow, LastDate) VALUES ('E" & N & "', 'Emp " & N & "', 1, NOW())")
+            Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
+                 "VALUES (0, 'E" & N & "', 'Emp " & N & "', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
+        Next
+        Dim Db = IO.Path.Combine(Dir, "employees.db")
+        FileAnswer(Main.SaveFileDialog1, Db)
+        Ui.Click(Main.MenuF8)
+        Exec("DELETE FROM Employee WHERE Code = 'E902'")
+        Ui.When(Of FrmImpE2)(Sub(F)
+                                 F.RadioButton2.Checked = True
+                                 F.FDate.Value = Today.AddYears(-1)
+                                 F.TDate.Value = Today.AddDays(1)
+                                 FileAnswer(Main.OpenFileDialog1, Db, 3)
+                                 F.CmdEdit.PerformClick()
+                                 F.CmdOk.PerformClick()
+                                 F.CmdCancel.PerformClick()
+                             End Sub)
+        Ui.Click(Main.MenuF7)
+        Assert.Equal("Emp 902", FilesTests.Scalar("SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E902'") & "")
+        Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
+        Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
+        FilesTests.Open_Company("admin", "secret")
+    End Sub
+
 End Class
