@@ -577,6 +577,7 @@ Public Class FrmAAE1
     Private Sub DG_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
         ' The last grid column is treated as SSelect. A click toggles the 'X' mark in both the
         ' database and the grid, and CheckBox3 then filters on it.
         If DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "" Then

@@ -300,6 +300,7 @@ Public Class FrmALA1
     Private Sub DG_Click(sender As Object, e As EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
         If DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "" Then
             Data_UpDate("ACC_A", "[SSelect] = 'X'", " Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value))
             DG(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "X"

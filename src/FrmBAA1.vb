@@ -612,6 +612,7 @@ Public Class FrmBAA1
         '  ============================================
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
         '  ============================================
         If DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "" Then
             Data_UpDate("Stock_A", "[SSelect] = '" & "X" & "'", " Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value))

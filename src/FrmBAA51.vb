@@ -390,6 +390,7 @@ Public Class FrmBAA51
     Private Sub DG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
 
         ' The last grid column is taken as the SSelect mark; the database is updated first, then
         ' the cell, so the grid matches without a reload.

@@ -400,6 +400,7 @@ Public Class FrmBAE51
     Private Sub DG_Click(sender As Object, e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If (DG.RowCount = 0) Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
         ' The last grid column is treated as SSelect. The database and the cell are both toggled
         ' so the mark shows without a reload, and that depends on SSelect staying the last field
         ' in the layout.

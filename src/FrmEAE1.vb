@@ -408,6 +408,7 @@ Public Class FrmEAE1
     Private Sub DG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        If DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y).Type <> DataGridViewHitTestType.Cell Then Exit Sub
         ' The last grid column is the mark. A click toggles 'X' in ACC_B and in the grid cell
         ' without requerying. The marked-only filter reads the stored value.
         If DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value = "" Then
