@@ -60,6 +60,7 @@ Public Class FrmEAA7
             MyDR.Close()
 
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         ' Called after binding so that RowCount reflects the newly loaded rows.
         S_Enabled()

@@ -103,6 +103,7 @@ Public Class FrmELA1
             GDR.Close()
             ' Write_DG reuses this shared command object, so its parameters are cleared here.
             GSQLCmd.Parameters.Clear()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone1], " & _
@@ -117,6 +118,7 @@ Public Class FrmELA1
             DG.DataSource = DT
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone1, SSelect, Allow " & _
@@ -129,6 +131,7 @@ Public Class FrmELA1
             DG.DataSource = DT
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
         ' Columns are addressed by their position in the SELECT list. Number (0) and Allow (9) are
