@@ -497,4 +497,26 @@ Public Class EmployeesTests
         End Try
     End Sub
 
+    ''' <summary>E2's employee list (F4): a click on a column header, to sort, leaves the current row's mark (SSelect) as it was, in the grid and the table.</summary>
+    <Fact>
+    Public Sub E2_List_Header_Click_Leaves_The_Mark()
+        Staff()
+        Dim Before = "", After = ""
+        Ui.When(Of FrmEAE2)(Sub(F)
+                                AccountsTests.Raise(F, "SCode_KeyDown", F.SCode, New KeyEventArgs(Keys.F4))
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmELE1)(Sub(L)
+                                Dim Mark = Function() L.DG.Item(8, L.DG.CurrentRow.Index).Value & "|" & FilesTests.Scalar("SELECT SSelect FROM ACC_B WHERE Number = " & L.DG.Item(0, L.DG.CurrentRow.Index).Value)
+                                Before = Mark()
+                                Dim R = L.DG.GetCellDisplayRectangle(2, -1, False)
+                                Cursor.Position = L.DG.PointToScreen(New Drawing.Point(R.X + 5, R.Y + 5))
+                                AccountsTests.Raise(L, "DG_Click", L.DG, EventArgs.Empty)
+                                After = Mark()
+                                L.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE2)
+        Assert.Equal(Before, After)
+    End Sub
+
 End Class
