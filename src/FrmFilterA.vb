@@ -619,7 +619,7 @@ Public Class FrmFilterA
             ' T_NumRec picks the rows of the List table. Serial_Number fixes their order, which is
             ' the order the five lists share.
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]" : GDR = GSQLCmd.ExecuteReader
-            Do While GDR.Read
+            Do While Read_Row(GDR)
                 ' Field_Caption1 is what the user sees and Field_Name is what goes into the
                 ' filter. Field_Type decides the editor, the operators and the quoting.
                 List1.Items.Add(GDR("Field_Caption1"), False) : Field_List.Items.Add(GDR("Field_Name")) : Types_List.Items.Add(GDR("Field_Type"))
@@ -641,7 +641,7 @@ Public Class FrmFilterA
         ElseIf DatabaseType = 1 Then
             ' Same load as above on the DatabaseType 1 command, so keep the three branches alike.
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]" : AccessDR = AccessCmd.ExecuteReader
-            Do While AccessDR.Read
+            Do While Read_Row(AccessDR)
                 List1.Items.Add(AccessDR("Field_Caption1"), False) : Field_List.Items.Add(AccessDR("Field_Name")) : Types_List.Items.Add(AccessDR("Field_Type"))
                 If AccessDR("Field_Type") = "N" Then
                     Value_List.Items.Add("0")
@@ -659,7 +659,7 @@ Public Class FrmFilterA
         ElseIf DatabaseType = 2 Then
             ' Same load for DatabaseType 2, without brackets.
             MySQLCmd.CommandText = "SELECT * FROM List" & " Where Table_Number = " & T_NumRec & " Order By Serial_Number" : MyDR = MySQLCmd.ExecuteReader
-            Do While MyDR.Read
+            Do While Read_Row(MyDR)
                 List1.Items.Add(MyDR("Field_Caption1"), False) : Field_List.Items.Add(MyDR("Field_Name")) : Types_List.Items.Add(MyDR("Field_Type"))
                 If MyDR("Field_Type") = "N" Then
                     Value_List.Items.Add("0")

@@ -65,21 +65,21 @@ Public Class FrmFilterE
                         ' duplicates kept.
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -157,21 +157,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Name"))
                         Loop
                         MyDR.Close()
@@ -184,21 +184,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Ras"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Ras"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Z"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Ras"))
                         Loop
                         MyDR.Close()
@@ -211,21 +211,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -274,21 +274,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -376,21 +376,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -422,21 +422,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -498,21 +498,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -547,21 +547,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("RMoney"))
                         Loop
                         MyDR.Close()
@@ -621,21 +621,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("RMoney"))
                         Loop
                         MyDR.Close()
@@ -693,21 +693,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Name"))
                         Loop
                         MyDR.Close()
@@ -721,21 +721,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Name"))
                         Loop
                         MyDR.Close()
@@ -748,21 +748,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -811,21 +811,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("RMoney"))
                         Loop
                         MyDR.Close()
@@ -899,21 +899,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -975,21 +975,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -1044,21 +1044,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("RMoney"))
                         Loop
                         MyDR.Close()
@@ -1119,21 +1119,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -1184,21 +1184,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("Money"))
                         Loop
                         MyDR.Close()
@@ -1244,21 +1244,21 @@ Public Class FrmFilterE
                     If DatabaseType = 0 Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
-                        Do While GDR.Read
+                        Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
                     ElseIf DatabaseType = 1 Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
-                        Do While AccessDR.Read
+                        Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
                     ElseIf DatabaseType = 2 Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
-                        Do While MyDR.Read
+                        Do While Read_Row(MyDR)
                             List2.Items.Add(MyDR.Item("RMoney"))
                         Loop
                         MyDR.Close()
@@ -1359,7 +1359,7 @@ Public Class FrmFilterE
             ' order, and every list relies on that order.
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             GDR = GSQLCmd.ExecuteReader
-            Do While GDR.Read
+            Do While Read_Row(GDR)
                 ' The caption is what the user sees. Field_Name is what goes into the SQL, and
                 ' rows start unchecked.
                 List1.Items.Add(GDR.Item("Field_Caption1"), False)
@@ -1384,7 +1384,7 @@ Public Class FrmFilterE
         ElseIf DatabaseType = 1 Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
-            Do While AccessDR.Read
+            Do While Read_Row(AccessDR)
                 List1.Items.Add(AccessDR.Item("Field_Caption1"), False)
                 Field_List.Items.Add(AccessDR.Item("Field_Name"))
                 Types_List.Items.Add(AccessDR.Item("Field_Type"))
@@ -1403,7 +1403,7 @@ Public Class FrmFilterE
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
-            Do While MyDR.Read
+            Do While Read_Row(MyDR)
                 List1.Items.Add(MyDR.Item("Field_Caption1"), False)
                 Field_List.Items.Add(MyDR.Item("Field_Name"))
                 Types_List.Items.Add(MyDR.Item("Field_Type"))
@@ -1780,6 +1780,18 @@ Public Class FrmFilterE
         ' not the dialog result, tells Apply from Cancel.
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Moves a lookup reader to its next row. A reader that is unset, closed or cannot be read
+    ''' gives False, so the loop that calls it ends.
+    ''' </summary>
+    Private Function Read_Row(ByVal R As System.Data.IDataReader) As Boolean
+        Try
+            Return R.Read()
+        Catch
+            Return False
+        End Try
+    End Function
     Private Sub Cancel_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         ' PassGo is left False, so the caller can tell this close from Apply.
         Me.Close()
