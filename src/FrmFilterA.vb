@@ -753,11 +753,11 @@ Public Class FrmFilterA
                     ' The due date is [PayTime] days after [Date], so PayTime 30 tests the day 30
                     ' days after [Date]. Each database type gets its own date function.
                     If DatabaseType = 0 Then
-                        SFilter = SFilter & "And DateAdd(Day, [PayTime], [Date])"
+                        SFilter = SFilter & " And DateAdd(Day, [PayTime], [Date])"
                     ElseIf DatabaseType = 1 Then
-                        SFilter = SFilter & "And DateAdd('d', [PayTime], [Date])"
+                        SFilter = SFilter & " And DateAdd('d', [PayTime], [Date])"
                     ElseIf DatabaseType = 2 Then
-                        SFilter = SFilter & "And Date_Add([Date], INTERVAL + [PayTime] DAY)"
+                        SFilter = SFilter & " And Date_Add([Date], INTERVAL + [PayTime] DAY)"
                     End If
 
                     'Acc_D..............................
