@@ -11,6 +11,7 @@ Public Class FrmFixed2
     Private Sub OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         If MsgBox("Are You Sure To Apply ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
             PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
+            Try
             Cmd.Connection = Cn
             For I As Integer = 0 To List1.Items.Count - 1
                 ' Hiding is stored as width 0. An unchecked row saves width 0, and on the next
@@ -27,7 +28,9 @@ Public Class FrmFixed2
                 Cmd.Parameters.Clear()
             Next
 
+            Finally
             CLose_DataBaseAccess(Cn)
+            End Try
             Close()
         End If
     End Sub
