@@ -142,6 +142,7 @@ Public Class FrmFixedE
     Private Sub List1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles List1.SelectedIndexChanged
         ' These must be synced before the text boxes change. Their TextChanged handlers write to
         ' List2 and List3 at the selected index, and would otherwise overwrite the previous row.
+        If List1.SelectedIndex < 0 Then Exit Sub
         List2.SelectedIndex = List1.SelectedIndex
         List3.SelectedIndex = List1.SelectedIndex
         Field_Caption2.Text = List2.Items(List2.SelectedIndex)
