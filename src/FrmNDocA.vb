@@ -167,7 +167,9 @@ Public Class FrmNDocA
                     ' is no attempt limit.
                     Do While PassGo = False
                         GeneralConnection(SFile.Text)
+                        If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName) : Me.Cursor = Cursors.Default : Exit Sub
                     Create_Tables_Data()
                     '---------------------------------------------------------
                     PassGo = Open_DatabaseAccess(DataC, Application.StartupPath + "\DataBase.Mdb")
@@ -287,7 +289,9 @@ Public Class FrmNDocA
                     PassGo = False
                     Do While PassGo = False
                         GeneralConnection(SFile.Text)
+                        If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName) : Me.Cursor = Cursors.Default : Exit Sub
 
                     '---------------------------------------------------------
                     GssName = DataName

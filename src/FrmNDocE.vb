@@ -117,7 +117,9 @@ Public Class FrmNDocE
                     ' the new database accepts a connection.
                     Do Until PassGo
                         GeneralConnection(SFile.Text, False)
+                        If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName, False) : Me.Cursor = Cursors.Default : Exit Sub
                     Create_Tables_Data()
                     PassGo = Open_DatabaseAccess(DataC, Application.StartupPath & "\DataBase.Mdb")
                     Cmd.Connection = DataC
@@ -208,7 +210,9 @@ Public Class FrmNDocE
                     PassGo = False
                     Do Until PassGo
                         GeneralConnection(SFile.Text, False)
+                        If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName, False) : Me.Cursor = Cursors.Default : Exit Sub
                     ' DataName points at the new database while its tables are built, and it must
                     ' be restored before the reconnect below.
                     Dim DataN As String = DataName
