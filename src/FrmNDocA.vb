@@ -330,6 +330,8 @@ Public Class FrmNDocA
                 End If
                 '-----------------------------------------------------------------------------------------------------
             End If
+        Else
+            GeneralConnection(DataName)
         End If
 
         Me.Cursor = Cursors.Default
