@@ -80,9 +80,10 @@ Public Class FrmNDocE
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Errors do not stop this handler; a failing statement is skipped and the next one runs,
-        ' so later steps cannot assume earlier ones succeeded.
-        On Error Resume Next
+        ' An error stops this handler: ErrNew shows it and goes back to the open database, and
+        ' the dialog stays open.
+        On Error GoTo ErrNew
+        Dim DataN As String = DataName
         Me.Cursor = Cursors.WaitCursor
         If DatabaseType = 0 Then
             If Dir(Folder.Text & SFile.Text & ".MDF") <> "" Then
@@ -215,7 +216,6 @@ Public Class FrmNDocE
                     If Not PassGo Then GeneralConnection(DataName, False) : Me.Cursor = Cursors.Default : Exit Sub
                     ' DataName points at the new database while its tables are built, and it must
                     ' be restored before the reconnect below.
-                    Dim DataN As String = DataName
                     DataName = SFile.Text
                     Create_Tables_Data()
                     PassGo = Open_DatabaseAccess(DataC, Application.StartupPath & "\DataBase.Mdb")
@@ -240,6 +240,13 @@ Public Class FrmNDocE
             GeneralConnection(DataName, False)
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+ErrNew:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CLose_DataBaseAccess(DataC)
+        DataName = DataN
+        GeneralConnection(DataName, False)
     End Sub
 
     Private Sub SName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SName.TextChanged
