@@ -119,7 +119,7 @@ Public Class FrmNewA
         Me.Close()
     End Sub
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim UpDate As Boolean = False
 
         If MsgBox(LMessage(8), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = vbYes Then
@@ -143,9 +143,10 @@ Public Class FrmNewA
 
                         Do While PassGo = False
                             GeneralConnection(SFile.Text, False)
+                            If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                         Loop
 
-                        If UpDate = True Then Create_Tables_Data()
+                        If UpDate = True And PassGo Then Create_Tables_Data()
                     End If
                 End If
 
@@ -179,7 +180,9 @@ Public Class FrmNewA
                     Do While PassGo = False
                         GeneralConnection(Folder.Text & SFile.Text & ".DAT", False)
                         UpDate = True
+                        If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then Me.Cursor = Windows.Forms.Cursors.Default : Exit Sub
                 End If
 
                 PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
@@ -208,7 +211,9 @@ Public Class FrmNewA
 
                         Do While PassGo = False
                             GeneralConnection(SFile.Text, False)
+                            If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                         Loop
+                        If Not PassGo Then Me.Cursor = Windows.Forms.Cursors.Default : Exit Sub
 
                         DataName = SFile.Text
                         Create_Tables_Data()
@@ -302,6 +307,7 @@ Public Class FrmNewA
                 Cn.Close()
             End If
 
+            On Error Resume Next
             AccessConnection.Close()
             GSQLConnection.Close()
             MySQLConnection.Close()
@@ -311,6 +317,11 @@ Public Class FrmNewA
             DataName = ""
             Me.Close()
         End If
+        Exit Sub
+ErrHandler:
+        CLose_DataBaseAccess(Cn)
+        Me.Cursor = Windows.Forms.Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub SName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SName.TextChanged, SFile.TextChanged, RMoney.TextChanged, Money.TextChanged
         If Trim(SName.Text) = "" Or Trim(SFile.Text) = "" Or Trim(Money.Text) = "" Or Trim(RMoney.Text) = "" Then
