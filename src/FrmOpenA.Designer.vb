@@ -51,10 +51,10 @@ Partial Class FrmOpenA
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
-        Me.TableLayoutPanel1.Controls.Add(Me.CmdEdit, 0, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.CmdDel, 2, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CmdEdit, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CmdDel, 3, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.CmdCancel, 4, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.CmdNew, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.CmdNew, 2, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.CmdOk, 0, 0)
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(12, 340)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
