@@ -165,8 +165,8 @@ Public Class FrmOpenA
                 Finally
                     ' Cmd is shared, so its parameters are cleared even when the update throws.
                     Cmd.Parameters.Clear()
+                    CLose_DataBaseAccess(Cn)
                 End Try
-                CLose_DataBaseAccess(Cn)
                 DG.Item(1, DG.CurrentRow.Index).Value = SS
             End If
         ElseIf DG.RowCount > 0 AndAlso DG.CurrentCell.ColumnIndex = 3 Then
@@ -214,10 +214,11 @@ Public Class FrmOpenA
                 Cmd.CommandText = "UPDATE [Files] SET FileName = ? Where [Id] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 Cmd.Parameters.Clear()
                 Cmd.Parameters.AddWithValue("@FileName", DataName)
+                Err.Clear()
                 Cmd.ExecuteNonQuery()
                 Cmd.Parameters.Clear()
+                If PassGo AndAlso Err.Number = 0 Then DG.Item(2, DG.CurrentRow.Index).Value = DataName
                 CLose_DataBaseAccess(Cn)
-                DG.Item(2, DG.CurrentRow.Index).Value = DataName
             End If
         Else
             FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"
@@ -233,10 +234,11 @@ Public Class FrmOpenA
                 Cmd.CommandText = "UPDATE [Files] SET FileName = ? Where [Id] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 Cmd.Parameters.Clear()
                 Cmd.Parameters.AddWithValue("@FileName", DataName)
+                Err.Clear()
                 Cmd.ExecuteNonQuery()
                 Cmd.Parameters.Clear()
+                If PassGo AndAlso Err.Number = 0 Then DG.Item(2, DG.CurrentRow.Index).Value = DataName
                 CLose_DataBaseAccess(Cn)
-                DG.Item(2, DG.CurrentRow.Index).Value = DataName
             End If
         End If
         ' DataName was only borrowed to hold the new file name and must not look like an opened
