@@ -41,11 +41,12 @@ Public Class FrmOutlookA
                 '#################### Gmail  ######################
                 GMail.Subject = sSubject
                 GMail.To.Add(sTo)
+                If Not String.IsNullOrEmpty(sCC) Then GMail.CC.Add(sCC)
                 GMail.Body = sBody
                 GMail.Attachments.Add(New System.Net.Mail.Attachment(sFilename))
                 ' Users_ACC_T_FromEmail holds only the part before "@gmail.com".
                 GMail.From = New System.Net.Mail.MailAddress(Users_ACC_T_FromEmail & "@gmail.com")
-                Dim TOUser As New System.Net.Mail.SmtpClient("smtp.gmail.com")
+                Using TOUser As New System.Net.Mail.SmtpClient("smtp.gmail.com")
                 TOUser.EnableSsl = True
                 TOUser.Credentials = New System.Net.NetworkCredential(Users_ACC_T_FromEmail & "@gmail.com", Users_ACC_T_FromPassword)
                 ' The timeout is in milliseconds: 99,999,999 ms is about 27.8 hours.
@@ -54,11 +55,15 @@ Public Class FrmOutlookA
                 ' port 465 needs.
                 TOUser.Port = "587"
                 TOUser.Send(GMail)
+                End Using
                 Me.Cursor = Cursors.Default
                 Me.Close()
             Catch ex As System.Exception
                 Me.Cursor = Cursors.Default
                 MessageBox.Show(ex.Message, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                GMail.Dispose()
+                GMail = New System.Net.Mail.MailMessage
             End Try
         End If
 
