@@ -167,4 +167,28 @@ Public Class Accounts4Tests
         Assert.Equal(Receipt & "|" & Receipt, String.Join("|", Shown))
     End Sub
 
+    ''' <summary>Answering No to the rotation's question leaves the program on this year's database.</summary>
+    <Fact>
+    Public Sub A4_Rotation_Answered_No_Stays_On_This_Years_Database()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.When(Of FrmAAE4)(Sub(F)
+                                F.NameKh.Text = "Balance Sheet"
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE4)(Sub(F)
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmNDocE)(Sub(F)
+                                 F.SFile.Text = FilesTests.Company & "_next"
+                                 Ui.Answers.Enqueue(DialogResult.No)
+                                 F.OK_Button.PerformClick()
+                                 F.Cancel_Button.PerformClick()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuA4)
+        Assert.Equal(ConnectionState.Open, MySQLConnection.State)
+        Assert.Equal(FilesTests.Company, MySQLConnection.Database)
+    End Sub
+
 End Class
