@@ -55,6 +55,8 @@ Public Class FrmENE1
         E_Text05.Text = ""
         E_Text06.Text = ""
         E_Text07.Text = ""
+        E_Text08.Text = ""
+        E_Text09.Checked = False
         E_Nationality.Text = ""
 
         E_NameE.Text = ""
