@@ -201,6 +201,7 @@ Public Class FrmENA4
 
                 Else
                     DS.Clear()
+                    .CurrentCell = .Rows(Row).Cells(Col)
                     Activation_FrmEL1(TextValue, "", Row)
                 End If
 
@@ -254,7 +255,8 @@ Public Class FrmENA4
 
                 Else
                     DS.Clear()
-                    Activation_FrmEL1(TextValue, "", Row)
+                    .CurrentCell = .Rows(Row).Cells(Col)
+                    Activation_FrmEL1("", TextValue, Row)
                 End If
 
                 DS.Clear()

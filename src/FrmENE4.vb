@@ -175,6 +175,7 @@ Public Class FrmENE4
                     SumNumbers()
                 Else
                     DS.Clear()
+                    .CurrentCell = .Rows(Row).Cells(Col)
                     Activation_FrmEL1(TextValue, "", Row)
                 End If
                 DS.Clear()
@@ -218,7 +219,8 @@ Public Class FrmENE4
                     SumNumbers()
                 Else
                     DS.Clear()
-                    Activation_FrmEL1(TextValue, "", Row)
+                    .CurrentCell = .Rows(Row).Cells(Col)
+                    Activation_FrmEL1("", TextValue, Row)
                 End If
                 DS.Clear()
 
