@@ -956,7 +956,7 @@ Public Class FrmENA4
             NumRow = DG.CurrentRow.Index
         End If
 
-        For i = 0 To frm.DG.RowCount
+        For i = 0 To frm.DG.RowCount - 1
 
             If DG.RowCount = 0 Then
                 DG.Rows.Insert(0)
