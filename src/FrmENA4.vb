@@ -1195,6 +1195,7 @@ Public Class FrmENA4
             Else
                 SWeek = ((Now.Date).DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7
             End If
+            If SWeek = 0 Then SWeek = 1
 
         End If
 

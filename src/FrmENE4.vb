@@ -1022,6 +1022,7 @@ Public Class FrmENE4
             Else
                 SWeek = (Now.Date.DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7
             End If
+            If SWeek = 0 Then SWeek = 1
         End If
         Read_Text(Note, "Emp_B", "Note")
 

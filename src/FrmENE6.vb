@@ -333,6 +333,7 @@ Public Class FrmENE6
             Else
                 SWeek = ((CDate(Now.Date).DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7)
             End If
+            If SWeek = 0 Then SWeek = 1
         End If
         Read_Text(Note, "Emp_B", "Note")
         NumRec = T_NumRec
