@@ -519,4 +519,20 @@ Public Class EmployeesTests
         Assert.Equal(Before, After)
     End Sub
 
+    ''' <summary>E1: New after a saved card with an extra of 50 clears it, so the next employee is saved without it.</summary>
+    <Fact>
+    Public Sub E1_New_Card_Drops_The_Last_Employees_Extra()
+        Staff()
+        Ui.When(Of FrmEAE1)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE1)(Sub(C)
+                                C.SName.Text = "Hani" : C.E_Text08.Text = "50" : C.E_Text09.Checked = True
+                                C.CmdSave.PerformClick() : C.CmdNew.PerformClick()
+                                C.SName.Text = "Rami" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE1)
+        Assert.Equal("|", FilesTests.Scalar("SELECT CONCAT(Text08, '|', Text09) FROM Employee WHERE NameA = 'Rami'") & "")
+    End Sub
+
 End Class
