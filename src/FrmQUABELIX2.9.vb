@@ -90,7 +90,7 @@ Partial Public Class FrmQUABELIX2
             ' Each imported row is inserted just below the one before it, starting after the
             ' current row. Only visible grid columns are filled, in order, from consecutive source
             ' columns.
-            For N = 0 To D.DG.RowCount
+            For N = 0 To D.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else

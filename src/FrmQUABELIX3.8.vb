@@ -94,7 +94,7 @@ Partial Public Class FrmQUABELIX3
 
             ' Rows are inserted one after another below the current row, or at 0 in an empty grid,
             ' so imported rows keep their order.
-            For I1 = 0 To ExcelA.DG.RowCount
+            For I1 = 0 To ExcelA.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
@@ -136,7 +136,7 @@ Partial Public Class FrmQUABELIX3
                 i = DG2.CurrentRow.Index
             End If
 
-            For I1 = 0 To ExcelA.DG.RowCount
+            For I1 = 0 To ExcelA.DG.RowCount - 1
                 If DG2.RowCount = 0 Then
                     DG2.Rows.Insert(0)
                 Else
@@ -175,7 +175,7 @@ Partial Public Class FrmQUABELIX3
                 i = DG3.CurrentRow.Index
             End If
 
-            For I1 = 0 To ExcelA.DG.RowCount
+            For I1 = 0 To ExcelA.DG.RowCount - 1
                 If DG3.RowCount = 0 Then
                     DG3.Rows.Insert(0)
                 Else

@@ -765,7 +765,7 @@ Public Class FrmQUABELIX4
         If Q.ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             If DG.RowCount = 0 Then i = 0 Else i = DG.CurrentRow.Index
-            For I1 = 0 To Q.DG.RowCount
+            For I1 = 0 To Q.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else

@@ -138,7 +138,7 @@ Partial Public Class FrmQUABELIX5
             ' Imported rows go directly below the current row, or from row 0 when the grid is
             ' empty.
             If DG.RowCount = 0 Then Me.i = 0 Else Me.i = DG.CurrentRow.Index
-            For i = 0 To .DG.RowCount
+            For i = 0 To .DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else

@@ -299,7 +299,7 @@ Partial Public Class FrmQUABELIX6
             End If
             Dim xMN As Integer
             Dim R As Integer
-            For xMN = 0 To Fx.DG.RowCount
+            For xMN = 0 To Fx.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else

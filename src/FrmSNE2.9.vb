@@ -104,7 +104,7 @@ Partial Public Class FrmSNE2
                 ' Imported rows go directly after the current row, keeping their source order.
                 i = DG1.CurrentRow.Index
             End If
-            For k = 0 To FrmXls.DG.RowCount
+            For k = 0 To FrmXls.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else

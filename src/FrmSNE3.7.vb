@@ -68,7 +68,7 @@ Partial Public Class FrmSNE3
             If .ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
                 Cursor = Cursors.WaitCursor
                 If DG1.RowCount = 0 Then i = 0 Else i = DG1.CurrentRow.Index
-                For X = 0 To .DG.RowCount
+                For X = 0 To .DG.RowCount - 1
                     ' In a one-line If, everything after Else belongs to the Else. An empty grid
                     ' gets its first row at 0 with i left at 0, and later rows go after it. With
                     ' rows already present, the import starts just below the current row.
@@ -99,7 +99,7 @@ Partial Public Class FrmSNE3
             If .ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
                 Cursor = Cursors.WaitCursor
                 If DG2.RowCount = 0 Then i = 0 Else i = DG2.CurrentRow.Index
-                For X = 0 To .DG.RowCount
+                For X = 0 To .DG.RowCount - 1
                     If DG2.RowCount = 0 Then DG2.Rows.Insert(0) : Else : i += 1 : DG2.Rows.Insert(i)
                     j = 0
                     For Y = 0 To DG2.ColumnCount - 1
@@ -123,7 +123,7 @@ Partial Public Class FrmSNE3
             If .ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
                 Cursor = Cursors.WaitCursor
                 If DG3.RowCount = 0 Then i = 0 Else i = DG3.CurrentRow.Index
-                For X = 0 To .DG.RowCount
+                For X = 0 To .DG.RowCount - 1
                     If DG3.RowCount = 0 Then DG3.Rows.Insert(0) : Else : i += 1 : DG3.Rows.Insert(i)
                     j = 0
                     For Y = 0 To DG3.ColumnCount - 1

@@ -943,7 +943,7 @@ Public Class FrmSNE4
             End If
             ' Imported rows go below the current row, each one after the previous. Excel column j
             ' fills the j-th visible grid column.
-            For R = 0 To TempForm.DG.RowCount
+            For R = 0 To TempForm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else

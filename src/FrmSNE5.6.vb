@@ -118,7 +118,7 @@ Last:       Next
             Cursor = Cursors.WaitCursor
             ' Imported rows go below the current row, each one under the previous one.
             i = 0 : If DG.RowCount = 0 Then i = 0 Else i = DG.CurrentRow.Index
-            For Y1 = 0 To F.DG.RowCount
+            For Y1 = 0 To F.DG.RowCount - 1
                 If DG.RowCount = 0 Then DG.Rows.Insert(0) Else i += 1 : DG.Rows.Insert(i)
                 j = 0
                 ' Visible grid columns take the source columns in order, so the sheet's column

@@ -269,7 +269,7 @@ Partial Public Class FrmSNE6
             Me.Cursor = Cursors.WaitCursor
             ' i tracks the insert position, so imported rows land in order below the current row.
             If DG1.RowCount = 0 Then i = 0 Else i = DG1.CurrentRow.Index
-            For K As Integer = 0 To Frm.DG.RowCount
+            For K As Integer = 0 To Frm.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
