@@ -142,6 +142,7 @@ Partial Public Class FrmQNA1
         '-------------------------------------
         DG_Size()
         '-------------------------------------
+        On Error GoTo Ref_Err
         Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & NumRec, "ACC_D", DS)
         Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & NumRec & " Order By [Num]", "ACC_E", DS)
         '-------------------------------------
@@ -242,7 +243,10 @@ Partial Public Class FrmQNA1
         DS.Clear()
         '-------------------------------------
         G = Nothing
-
+        Exit Sub
+Ref_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     ''' <summary>
     ''' Checks a value typed into column Col of row Row against the books and fills in the related

@@ -122,6 +122,7 @@ Partial Public Class FrmQNE1
             DG_Size()
 
             '--------------------------------------------
+            On Error GoTo Ref_Err
             Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & NumRec, "ACC_D", DS)
             Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & NumRec & " Order By [Num]", "ACC_E", DS)
 
@@ -207,7 +208,10 @@ Partial Public Class FrmQNE1
         End With
         ' The tables are cleared so the next lookup does not see rows from this entry.
         DS.Clear()
-
+        Exit Sub
+Ref_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
