@@ -39,13 +39,11 @@ Public Class FrmPriceA
             End If
 
             If Users_Check(33) Then
-                ' Users_Check(33) sets which way the ratio runs, and the factor is rounded before
-                ' any price uses it. With tSolM 3, MSolM 1 and Users_Digits 2, option 33 gives
-                ' 0.33 and the other branch gives 3, so every price below is multiplied by that
-                ' rounded value.
-                MSolM = Math.Round(MSolM / tSolM, Users_Digits)
+                ' Users_Check(33) sets which way the ratio runs. With tSolM 3 and MSolM 1, option
+                ' 33 gives 1/3 and the other branch gives 3; only the prices below are rounded.
+                MSolM = MSolM / tSolM
             Else
-                MSolM = Math.Round(tSolM / MSolM, Users_Digits)
+                MSolM = tSolM / MSolM
             End If
 
             Dim gStr2 As String
