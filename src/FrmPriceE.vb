@@ -12,9 +12,7 @@ Public Class FrmPriceE
     End Sub
 
     Private Sub FrmPriceE_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Any failure, such as a missing column or table, skips only the failing statement, so the
-        ' list can come out partly filled or empty without an error.
-        On Error Resume Next
+        On Error GoTo LoadError
         Dim MsType As String
 
         List1.Items.Clear()
@@ -113,9 +111,14 @@ Public Class FrmPriceE
             End If
         End If
         DS.Clear()
-        ' Preselects the first entry so OK returns a choice; on an empty list this raises an error
-        ' that is skipped.
-        List1.SelectedIndex = 0
+        ' Preselects the first entry so OK returns a choice; an empty list is left with none.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
+        Exit Sub
+LoadError:
+        MsgBox(Err.Description)
+        DS.Clear()
+        List1.Items.Clear()
+        OK_Button.Enabled = False
     End Sub
 
     ''' <summary>
