@@ -489,6 +489,7 @@ Public Class FrmENA5
                     ' InStr gives the match position, so any nonzero position converts to True.
                     Ok = InStr(DG.Rows(RowI).Cells(ColumnI).FormattedValue, SFind)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(RowI).Cells(ColumnI)
                         DG.Rows(RowI).Cells(ColumnI).Selected = True
                         DG.Focus()
                         Exit Sub
@@ -553,6 +554,7 @@ Public Class FrmENA5
                     If DG.Columns(ColumnI).Visible = False Then Continue For
                     Ok = InStr(DG.Rows(RowI).Cells(ColumnI).FormattedValue, SFind)
                     If Ok = True Then
+                        DG.CurrentCell = DG.Rows(RowI).Cells(ColumnI)
                         DG.Rows(RowI).Cells(ColumnI).Selected = True
                         DG.Focus()
                         Exit Sub
