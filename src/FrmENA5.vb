@@ -224,7 +224,7 @@ Public Class FrmENA5
         Else
             ' A monthly sheet's working days are the days in the month minus the weekly days off
             ' times 4. A 30-day month with Users_Text16 = 6 gives 30 - 1 * 4 = 26.
-            Text16.Text = Days_In_Month(SDate.Value) - (7 - Val(Users_Text16)) * 4
+            Text16.Text = Days_In_Month(DateSerial(Val(SYear.Text), SMonth, 1)) - (7 - Val(Users_Text16)) * 4
             Label2.Text = "الشهر : "
             SMos = " And (Mos = 0 Or Mos = 2)"
             Month_Week.Text = DS.Tables("Emp_B").Rows(0).Item("SMonth").ToString

@@ -233,7 +233,7 @@ Public Class FrmENE5
             SMos = " And (Mos = 0 Or Mos = 1)"
             Month_Week.Text = DS.Tables("Emp_B").Rows(0)("SWeek").ToString
         Else
-            Text16.Text = Days_In_Month(SDate.Value) - ((7 - Val(Users_Text16)) * 4)
+            Text16.Text = Days_In_Month(DateSerial(Val(SYear.Text), SMonth, 1)) - ((7 - Val(Users_Text16)) * 4)
             Label2.Text = "Month : "
             SMos = " And (Mos = 0 Or Mos = 2)"
             Month_Week.Text = DS.Tables("Emp_B").Rows(0)("SMonth").ToString
