@@ -231,7 +231,7 @@ Public Class FrmPanelA
                 ' added on load.
                 If .Item(0, i).Value <> "" Then
                     ' An empty date becomes today, and it is also written back to the grid.
-                    If .Item(2, i).Value = "" Then .Item(2, i).Value = Now.Date
+                    If .Item(2, i).Value = "" Then .Item(2, i).Value = Format(Now.Date, "yyyy/MM/dd")
                     ' Without a before/after choice the day count has no meaning, so it is forced
                     ' to 0 and written back to the grid too.
                     If .Item(3, i).Value = "" Then .Item(4, i).Value = "0"
@@ -241,6 +241,7 @@ Public Class FrmPanelA
                 End If
             Next
         End With
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Close_Net()
         Me.Cursor = Cursors.Default
     End Sub

@@ -230,17 +230,18 @@ Public Class FrmPanelE
             For i = 0 To .RowCount - 1
                 If .Item(0, i).Value <> "" Then
                     ' A missing date is saved as today.
-                    If .Item(2, i).Value = "" Then .Item(2, i).Value = Now.Date
+                    If .Item(2, i).Value = "" Then .Item(2, i).Value = Format(Now.Date, "dd/MM/yyyy")
                     ' With no Before/After chosen, the day count is saved as 0.
                     If .Item(3, i).Value = "" Then .Item(4, i).Value = "0"
                     ' Single quotes are doubled to keep text inside its SQL string literals. Alert
                     ' is written unquoted as the Val of the cell.
                     Data_Insert("Panel", "[SDesc], [Type], [Alert], [SAlert], [Date]", _
                                 "'" & Replace(.Item(0, i).Value, "'", "''") & "', '" & Replace(.Item(1, i).Value, "'", "''") & "', " & Val(.Item(4, i).Value) & ", '" & Replace(.Item(3, i).Value, "'", "''") & "', '" & _
-                                Format(CDate(.Item(2, i).Value), S_Date) & "'")
+                                Format(DateTime.ParseExact(CStr(.Item(2, i).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date) & "'")
                 End If
             Next i
         End With
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Close_Net()
         Me.Cursor = Cursors.Default
     End Sub
