@@ -430,4 +430,30 @@ Public Class FilesMenuTests
         FilesTests.Open_Company("admin", "secret")
     End Sub
 
+    ''' <summary>A reminder saved with no date takes today's, and a double-click on that date opens the picker.</summary>
+    <Fact>
+    Public Sub Reminder_Saved_Without_A_Date_Takes_Today_And_Opens_It()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start(), Failed As Exception = Nothing
+        Exec("DELETE FROM Panel")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmPanelE)(Sub(F)
+                                  Try
+                                      AccountsTests.Type_Cell(F, F.DG, F.Text1, 0, 0, "Rent")
+                                      F.CmdSave.PerformClick()
+                                      F.DG.CurrentCell = F.DG.Item(2, 0)
+                                      AccountsTests.Raise(F, "DG_CellDoubleClick", F.DG, New DataGridViewCellEventArgs(2, 0))
+                                  Catch X As Exception
+                                      Failed = X
+                                  Finally
+                                      F.Close()
+                                  End Try
+                              End Sub)
+        GetType(FrmMain).GetMethod("Panel1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.Label1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+        Assert.Null(Failed)
+        Assert.Empty(Ui.Messages)
+        Assert.Equal(Today, CDate(FilesTests.Scalar("SELECT Date FROM Panel")))
+        Exec("DELETE FROM Panel")
+    End Sub
+
 End Class
