@@ -535,4 +535,35 @@ Public Class EmployeesTests
         Assert.Equal("|", FilesTests.Scalar("SELECT CONCAT(Text08, '|', Text09) FROM Employee WHERE NameA = 'Rami'") & "")
     End Sub
 
+    ''' <summary>E5: on a wages sheet, Find goes to the first employee's currency and F11 to the next one's.</summary>
+    <Fact>
+    Public Sub E5_F11_Finds_The_Next_Match()
+        Credit()
+        Dim Found As New List(Of Integer)
+        Ui.When(Of FrmEAE5)(Sub(L)
+                                For Each R As DataGridViewRow In L.DG.Rows
+                                    If CInt(R.Cells(2).Value) = Date.Today.Month Then L.DG.CurrentCell = R.Cells(1)
+                                Next
+                                L.P04.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE5)(Sub(C)
+                                Try
+                                    C.DG.CurrentCell = C.DG.Item(0, 0)
+                                    Dim Money = CStr(C.DG.Item(8, 0).Value)
+                                    Ui.When(Of Form)(Sub(B)
+                                                         B.Controls.OfType(Of TextBox)().First().Text = Money
+                                                         B.AcceptButton.PerformClick()
+                                                     End Sub)
+                                    C.CmdFind.PerformClick()
+                                    Found.Add(C.DG.CurrentCell.RowIndex)
+                                    AccountsTests.Raise(C, "FrmENE5_KeyDown", C, New KeyEventArgs(Keys.F11))
+                                    Found.Add(C.DG.CurrentCell.RowIndex)
+                                Finally
+                                    C.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE5)
+        Assert.Equal({0, 1}, Found)
+    End Sub
+
 End Class
