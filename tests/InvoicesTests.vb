@@ -562,4 +562,37 @@ Public Class InvoicesTests
         End Try
     End Sub
 
+    ''' <summary>I12: a product priced in a currency at 500 to the invoice's is offered at its converted price, not at 0.</summary>
+    <Fact>
+    Public Sub I12_Price_List_Converts_At_A_Small_Ratio()
+        Login()
+        Sql("INSERT INTO ACC_Y (Money, RMoney, PMoney, SolM, SolN, SolO) VALUES ('USD', 'USD', 'Cent', 500, 1, 100)")
+        Sql("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, Sale11) VALUES ('591', 'Steak', 'Steak', 'Drinks', 'Piece', 'Box', 10, 'USD', 1000, 1000)")
+        Dim Prices As New List(Of String)
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    Type(F, 2, 0, "591")
+                                    F.DG1.CurrentCell = F.DG1.Item(12, 0)
+                                    Raise(F, "DG1_KeyDown", F.DG1, New KeyEventArgs(Keys.F4))
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmPriceE)(Sub(F)
+                                  Prices.AddRange(F.List1.Items.Cast(Of String)())
+                                  F.Cancel_Button.PerformClick()
+                              End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI12)
+        Finally
+            Sql("DELETE FROM Stock_A WHERE Code = '591'")
+            Sql("DELETE FROM ACC_Y WHERE Money = 'USD'")
+        End Try
+        Assert.Equal("Eat in Price = 2", Prices(0))
+    End Sub
+
 End Class
