@@ -63,6 +63,7 @@ Partial Public Class FrmQUABELIX1
                     ' Ok is shared with CmdExit_Click and is overwritten by every search.
                     Ok = InStr(DG1.Rows(Ri).Cells(Ci).FormattedValue, SFind) <> 0
                     If Ok = True Then
+                        DG1.CurrentCell = DG1.Rows(Ri).Cells(Ci)
                         DG1.Rows(Ri).Cells(Ci).Selected = True
                         DG1.Focus()
                         Exit Sub

@@ -49,6 +49,7 @@ Partial Public Class FrmQUABELIX2
                         Ok = InStr(DG1.Rows(CS).Cells(Z).FormattedValue, SFind) <> 0
                     End If
                     If Ok = True Then
+                        DG1.CurrentCell = DG1.Rows(CS).Cells(Z)
                         DG1.Rows(CS).Cells(Z).Selected = True
                         DG1.Focus()
                         Exit Sub

@@ -112,6 +112,7 @@ Partial Public Class FrmQUABELIX5
                     If Not DG.Columns(Col).Visible Then Continue For
                     Ok = InStr(DG.Rows(Row).Cells(Col).FormattedValue, SFind) <> 0
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(Row).Cells(Col)
                         DG.Rows(Row).Cells(Col).Selected = True
                         DG.Focus()
                         Exit Sub

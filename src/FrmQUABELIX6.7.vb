@@ -42,7 +42,7 @@ Partial Public Class FrmQUABELIX6
                     ' the same field CmdExit_Click reads.
                     Ok = InStr(DG1.Rows(R1).Cells(C1).FormattedValue, SFind)
                     If Ok Then
-                        DG1.Rows(R1).Cells(C1).Selected = True : DG1.Focus() : Exit Sub
+                        DG1.CurrentCell = DG1.Rows(R1).Cells(C1) : DG1.Rows(R1).Cells(C1).Selected = True : DG1.Focus() : Exit Sub
                     End If
 ' R2 is reset after the first row, so every later row is scanned from column 0.
 NMJ7:             Next C1 : R2 = 0

@@ -53,6 +53,7 @@ Partial Public Class FrmSNE1
                     ' found. This reuses the Ok flag that CmdExit also relies on.
                     Ok = (InStr(DG1.Rows(Row1).Cells(Col1).FormattedValue, SFind) <> 0)
                     If Ok Then
+                        DG1.CurrentCell = DG1.Rows(Row1).Cells(Col1)
                         DG1.Rows(Row1).Cells(Col1).Selected = True
                         DG1.Focus()
                         Exit Sub

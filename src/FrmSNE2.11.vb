@@ -76,6 +76,7 @@ Partial Public Class FrmSNE2
                     ' is shared with the exit logic, so this search overwrites it.
                     Ok = InStr(CStr(DG1.Rows(R).Cells(J).FormattedValue), SFind)
                     If Ok Then
+                        DG1.CurrentCell = DG1.Rows(R).Cells(J)
                         DG1.Rows(R).Cells(J).Selected = True
                         DG1.Focus()
                         Exit Sub

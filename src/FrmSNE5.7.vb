@@ -128,6 +128,7 @@ Partial Public Class FrmSNE5
                     ' overwrites the shared Ok flag.
                     Ok = InStr(DG.Rows(Jcc).Cells(Jrr).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(Jcc).Cells(Jrr)
                         DG.Rows(Jcc).Cells(Jrr).Selected = True
                         DG.Focus()
                         Exit Sub

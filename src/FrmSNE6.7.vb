@@ -53,6 +53,7 @@ Partial Public Class FrmSNE6
                     ' checked matched.
                     Ok = InStr(CStr(DG1.Rows(Row).Cells(Col).FormattedValue), SFind) <> 0
                     If Ok Then
+                        DG1.CurrentCell = DG1.Rows(Row).Cells(Col)
                         DG1.Rows(Row).Cells(Col).Selected = True
                         DG1.Focus()
                         Exit Sub
