@@ -926,6 +926,7 @@ Public Class FrmENA4
                         If .Columns(j).Visible = True Then
                             Ok = InStr(.Rows(z).Cells(j).FormattedValue, SFind)
                             If Ok Then
+                                .CurrentCell = .Rows(z).Cells(j)
                                 .Rows(z).Cells(j).Selected = True
                                 DG.Focus()
                                 Exit Sub
@@ -1159,6 +1160,7 @@ Public Class FrmENA4
 
                         Ok = InStr(.Rows(z).Cells(j).FormattedValue, SFind)
                         If Ok Then
+                            .CurrentCell = .Rows(z).Cells(j)
                             .Rows(z).Cells(j).Selected = True
                             DG.Focus()
                             Exit Sub

@@ -801,7 +801,7 @@ Public Class FrmENE4
                     If DG.Columns(RecH).Visible = True Then
                         Ok = InStr(DG.Rows(CountR).Cells(RecH).FormattedValue, SFind) <> 0
                         If Ok = True Then
-                            DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
+                            DG.CurrentCell = DG.Rows(CountR).Cells(RecH) : DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
                         End If
                     End If
                 Next
@@ -996,7 +996,7 @@ Public Class FrmENE4
                     If DG.Columns(RecH).Visible = True Then
                         Ok = InStr(DG.Rows(CountR).Cells(RecH).FormattedValue, SFind) <> 0
                         If Ok = True Then
-                            DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
+                            DG.CurrentCell = DG.Rows(CountR).Cells(RecH) : DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
                         End If
                     End If
                 Next
