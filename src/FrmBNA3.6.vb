@@ -189,7 +189,7 @@ Partial Public Class FrmBNA3
                     For StartC = StartC To .ColumnCount - 1
                         If .Columns(StartC).Visible = False Then GoTo Next_
                         Ok = InStr(.Rows(StartR).Cells(StartC).FormattedValue, SFind)
-                        If Ok Then .Rows(StartR).Cells(StartC).Selected = True : .Focus() : Exit Sub
+                        If Ok Then .CurrentCell = .Rows(StartR).Cells(StartC) : .Rows(StartR).Cells(StartC).Selected = True : .Focus() : Exit Sub
 Next_:
                     Next
                     StartC = 0

@@ -154,6 +154,7 @@ Partial Public Class FrmBNE3
                     ' InStr returns a position. Any non-zero position becomes True in Ok.
                     Ok = InStr(DG1.Item(C2, R1).FormattedValue, SFind)
                     If Ok Then
+                        DG1.CurrentCell = DG1.Item(C2, R1)
                         DG1.Item(C2, R1).Selected = True
                         DG1.Focus()
                         Exit Sub

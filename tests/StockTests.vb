@@ -152,16 +152,15 @@ Public Class StockTests
                                         Next
                                     Next
                                     F.DG1.CurrentCell = F.DG1.Item(0, 0)
-                                    ' Find asks for the text in an InputBox, a plain form; F11 then finds the next match each time.
+                                    ' Find asks for the text in an InputBox, a plain form, and goes to the first match; F11 then finds the next.
                                     Ui.When(Of Form)(Sub(B)
                                                          B.Controls.OfType(Of TextBox)().First().Text = "Cocoa"
                                                          B.AcceptButton.PerformClick()
                                                      End Sub)
                                     F.CmdFind.PerformClick()
-                                    For K = 1 To 2
-                                        GetType(FrmBNE3).GetMethod("FrmBNE3_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(F, {F, New KeyEventArgs(Keys.F11)})
-                                        Found.Add(F.DG1.CurrentCell.RowIndex)
-                                    Next
+                                    Found.Add(F.DG1.CurrentCell.RowIndex)
+                                    GetType(FrmBNE3).GetMethod("FrmBNE3_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(F, {F, New KeyEventArgs(Keys.F11)})
+                                    Found.Add(F.DG1.CurrentCell.RowIndex)
                                 Finally
                                     F.Close()
                                 End Try
