@@ -192,7 +192,7 @@ Partial Public Class FrmQUABELIX1
                 If DG1.Columns(j).Visible = False Then Continue For
                 ' Any position InStr finds other than 0 becomes True.
                 Ok = InStr(DG1.Rows(i).Cells(j).FormattedValue, SFind)
-                If Ok = True Then DG1.Rows(i).Cells(j).Selected = True : DG1.Focus() : Exit Sub
+                If Ok = True Then DG1.CurrentCell = DG1.Rows(i).Cells(j) : DG1.Rows(i).Cells(j).Selected = True : DG1.Focus() : Exit Sub
             Next
             II = 0
             Application.DoEvents()

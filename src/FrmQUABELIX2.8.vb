@@ -318,7 +318,7 @@ Partial Public Class FrmQUABELIX2
             For No2 = No1 To DG1.ColumnCount - 1
                 If Not DG1.Columns(No2).Visible Then Continue For
                 Ok = InStr(DG1.Rows(I).Cells(No2).FormattedValue, SFind) <> 0
-                If Ok Then DG1.Rows(I).Cells(No2).Selected = True : DG1.Focus() : Exit Sub
+                If Ok Then DG1.CurrentCell = DG1.Rows(I).Cells(No2) : DG1.Rows(I).Cells(No2).Selected = True : DG1.Focus() : Exit Sub
             Next
             ' Later rows are searched from their first column.
             No1 = 0 : Application.DoEvents()

@@ -295,6 +295,7 @@ Partial Public Class FrmQUABELIX3
                 ' assignment replaces the form-level Ok.
                 Ok = InStr(DG1.Rows(I).Cells(i_min).FormattedValue, SFind)
                 If Ok Then
+                    DG1.CurrentCell = DG1.Rows(I).Cells(i_min)
                     DG1.Rows(I).Cells(i_min).Selected = True
                     DG1.Focus() : Exit Sub
                 End If
@@ -315,6 +316,7 @@ Partial Public Class FrmQUABELIX3
                 If Not DG2.Columns(i_min).Visible Then Continue For
                 Ok = InStr(DG2.Rows(I).Cells(i_min).FormattedValue, SFind)
                 If Ok Then
+                    DG2.CurrentCell = DG2.Rows(I).Cells(i_min)
                     DG2.Rows(I).Cells(i_min).Selected = True
                     DG2.Focus() : Exit Sub
                 End If
@@ -334,6 +336,7 @@ Partial Public Class FrmQUABELIX3
                 If Not DG3.Columns(i_min).Visible Then Continue For
                 Ok = InStr(DG3.Rows(I).Cells(i_min).FormattedValue, SFind)
                 If Ok Then
+                    DG3.CurrentCell = DG3.Rows(I).Cells(i_min)
                     DG3.Rows(I).Cells(i_min).Selected = True
                     DG3.Focus() : Exit Sub
                 End If

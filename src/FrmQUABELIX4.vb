@@ -733,7 +733,7 @@ Public Class FrmQUABELIX4
                         If .Columns(j).Visible = False Then Continue For
                         ' InStr gives a position, so any nonzero result counts as found.
                         Ok = InStr(CStr(.Rows(i).Cells(j).FormattedValue), SFind)
-                        If Ok Then .Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
+                        If Ok Then .CurrentCell = .Rows(i).Cells(j) : .Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
                     Next j
                     S = 0 : Application.DoEvents()
                 Next i

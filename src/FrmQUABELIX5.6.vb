@@ -35,6 +35,7 @@ Partial Public Class FrmQUABELIX5
                 ' underlying value.
                 Ok = InStr(DG.Rows(sRow).Cells(j).FormattedValue, SFind) <> 0
                 If Ok Then
+                    DG.CurrentCell = DG.Rows(sRow).Cells(j)
                     DG.Rows(sRow).Cells(j).Selected = True
                     DG.Focus()
                     Exit Sub

@@ -211,6 +211,7 @@ Partial Public Class FrmQUABELIX6
                     If DG1.Columns(j).Visible = False Then Continue For
                     Ok = CBool(InStr(DG1.Rows(i).Cells(j).FormattedValue, SFind))
                     If Ok = True Then
+                        DG1.CurrentCell = DG1.Rows(i).Cells(j)
                         DG1.Rows(i).Cells(j).Selected = True
                         DG1.Focus()
                         Exit Sub

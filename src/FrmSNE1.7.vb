@@ -435,6 +435,7 @@ Partial Public Class FrmSNE1
                 Ok = InStr(DG1.Rows(I1).Cells(I2).FormattedValue, SFind) <> 0
                 '----------------------------------------------------------------------------------------
                 If Ok Then
+                    DG1.CurrentCell = DG1.Rows(I1).Cells(I2)
                     DG1.Rows(I1).Cells(I2).Selected = True
                     DG1.Focus()
                     Exit Sub

@@ -381,6 +381,7 @@ Partial Public Class FrmSNE2
                 ' This matches a substring of the displayed text, not the underlying value.
                 Ok = InStr(DG1.Rows(CRow).Cells(CCol).FormattedValue, SFind) <> 0
                 If Ok Then
+                    DG1.CurrentCell = DG1.Rows(CRow).Cells(CCol)
                     DG1.Rows(CRow).Cells(CCol).Selected = True
                     DG1.Focus()
                     Exit Sub

@@ -347,6 +347,7 @@ Partial Public Class FrmSNE3
                 ' non-zero position counts as a hit.
                 Ok = InStr(DG1.Rows(X).Cells(j).FormattedValue, SFind)
                 If Ok Then
+                    DG1.CurrentCell = DG1.Rows(X).Cells(j)
                     DG1.Rows(X).Cells(j).Selected = True
                     DG1.Focus()
                     Exit Sub
@@ -407,6 +408,7 @@ Partial Public Class FrmSNE3
                 If Not DG2.Columns(j).Visible Then Continue For
                 Ok = InStr(DG2.Rows(X).Cells(j).FormattedValue, SFind)
                 If Ok Then
+                    DG2.CurrentCell = DG2.Rows(X).Cells(j)
                     DG2.Rows(X).Cells(j).Selected = True
                     DG2.Focus()
                     Exit Sub
@@ -467,6 +469,7 @@ Partial Public Class FrmSNE3
                 If Not DG3.Columns(j).Visible Then Continue For
                 Ok = InStr(DG3.Rows(X).Cells(j).FormattedValue, SFind)
                 If Ok Then
+                    DG3.CurrentCell = DG3.Rows(X).Cells(j)
                     DG3.Rows(X).Cells(j).Selected = True
                     DG3.Focus()
                     Exit Sub

@@ -902,6 +902,7 @@ Public Class FrmSNE4
                     If DG.Columns(Col).Visible = False Then Continue For
                     Ok = InStr(DG.Rows(K).Cells(Col).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(K).Cells(Col)
                         DG.Rows(K).Cells(Col).Selected = True
                         DG.Focus()
                         Exit Sub

@@ -27,6 +27,7 @@ Partial Public Class FrmSNE5
                 ' InStr returns 0 when there is no match, which converts to False. Any position
                 ' converts to True.
                 Ok = InStr(DG.Rows(Y1).Cells(X1).FormattedValue, SFind) : If Ok Then
+                    DG.CurrentCell = DG.Rows(Y1).Cells(X1)
                     DG.Rows(Y1).Cells(X1).Selected = True
                     DG.Focus() : Exit Sub
                 End If

@@ -189,6 +189,7 @@ Partial Public Class FrmSNE6
                 ' InStr returns a position, and any non-zero position counts as a match.
                 Ok = InStr(DG1.Rows(Ir).Cells(L).FormattedValue, SFind)
                 If Ok = True Then
+                    DG1.CurrentCell = DG1.Rows(Ir).Cells(L)
                     DG1.Rows(Ir).Cells(L).Selected = True
                     DG1.Focus()
                     Exit Sub
