@@ -709,8 +709,7 @@ Partial Public Class FrmMain
 #Region "فواتير دائنة"
     'فواتير محاسبية
     Private Sub MenuI74_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuI74.Click, ToolI74.Click
-        ' FoFo = 3, but this handler sets no tNoInv, so the form opens with the label left by the
-        ' last handler that set one.
+        ' FoFo = 3 lists every invoice type; FrmSAA7/FrmSAE7 set tNoInv from the type chosen, so none is set here.
         FoFo = 3
         If xLang = 0 Then
             Dim frm As New FrmSAA7
