@@ -181,13 +181,22 @@ Public Class FilesMenuTests
     Public Sub Copy_To_SQLite_File_Holds_The_Rows_And_Imports_Back()
         FilesTests.Open_Company("admin", "secret")
         Dim Main = Ui.Start()
+        Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
+        Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
+        For Each N In {"901", "902"}
+            Exec("INSERT INTO ACC_B (Code, Name, Allow, LastDate) VALUES ('E" & N & "', 'Emp " & N & "', 1, NOW())")
+            Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
+                 "VALUES (0, 'E" & N & "', 'Emp " & N & "', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
+        Next
         Dim Db = IO.Path.Combine(Dir, "copy.db")
         FileAnswer(Main.SaveFileDialog1, Db)
         Ui.Click(Main.MenuF8)
         Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
         Assert.Equal(Accounts, SQLiteCount(Db, "ACC_A"))
-        ' Import from the file, the rows of a date range: an account deleted since comes back.
+        ' Import from the file, the rows of a date range: an account deleted since comes back, and
+        ' the second of two employees as itself.
         Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
+        Exec("DELETE FROM Employee WHERE Code = 'E902'")
         Ui.When(Of FrmImpE2)(Sub(F)
                                  F.RadioButton2.Checked = True
                                  F.FDate.Value = Today.AddYears(-1)
@@ -199,6 +208,9 @@ Public Class FilesMenuTests
                              End Sub)
         Ui.Click(Main.MenuF7)
         Assert.Equal(Accounts, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")))
+        Assert.Equal("Emp 902", FilesTests.Scalar("SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E902'") & "")
+        Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
+        Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
         ' The company database still opens after the import.
         FilesTests.Open_Company("admin", "secret")
         Assert.Equal(FilesTests.Company, DataName)
@@ -397,38 +409,6 @@ Public Class FilesMenuTests
         P.WaitForExit()
         Return CLng(Val(S))
     End Function
-
-    ''' <summary>F8 copy, then F7 import of the file's employees: the second of two, deleted since, comes back as itself.</summary>
-    <Fact>
-    Public Sub Import_Brings_Back_Each_Employee()
-        FilesTests.Open_Company("admin", "secret")
-        Dim Main = Ui.Start()
-        Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
-        Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
-        For Each N In {"901", "902"}
-            Exec("INSERT INTO ACC_B (Code, Name, Allow, LastDate) VALUES ('E" & N & "', 'Emp " & N & "', 1, NOW())")
-            Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
-                 "VALUES (0, 'E" & N & "', 'Emp " & N & "', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
-        Next
-        Dim Db = IO.Path.Combine(Dir, "employees.db")
-        FileAnswer(Main.SaveFileDialog1, Db)
-        Ui.Click(Main.MenuF8)
-        Exec("DELETE FROM Employee WHERE Code = 'E902'")
-        Ui.When(Of FrmImpE2)(Sub(F)
-                                 F.RadioButton2.Checked = True
-                                 F.FDate.Value = Today.AddYears(-1)
-                                 F.TDate.Value = Today.AddDays(1)
-                                 FileAnswer(Main.OpenFileDialog1, Db, 3)
-                                 F.CmdEdit.PerformClick()
-                                 F.CmdOk.PerformClick()
-                                 F.CmdCancel.PerformClick()
-                             End Sub)
-        Ui.Click(Main.MenuF7)
-        Assert.Equal("Emp 902", FilesTests.Scalar("SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E902'") & "")
-        Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
-        Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
-        FilesTests.Open_Company("admin", "secret")
-    End Sub
 
     ''' <summary>A reminder saved with no date takes today's, and a double-click on that date opens the picker.</summary>
     <Fact>
