@@ -30,12 +30,12 @@ Public Class FrmCollE
         Collecting = False
         Dim str As String = " Where [CodeInv] = " & CodeInv & _
                             " And [Number] <> " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
-                            " And [Money] = '" & DS.Tables("Stock_F").Rows(i)("Money").ToString & _
+                            " And [Money] = '" & DS.Tables("Stock_F").Rows(i)("Money").ToString.Replace("'", "''") & _
                             "' And [SolM] = " & DS.Tables("Stock_F").Rows(i)("SolM").ToString & _
-                            " And [Code] = '" & DS.Tables("Stock_F").Rows(i)("Code").ToString & _
-                            "' And [TPay] = '" & DS.Tables("Stock_F").Rows(i)("TPay").ToString & _
-                            "' And [SalesMan] = '" & DS.Tables("Stock_F").Rows(i)("SalesMan").ToString & _
-                            "' And [PayE] ='" & DS.Tables("Stock_F").Rows(i)("PayE").ToString & "'"
+                            " And [Code] = '" & DS.Tables("Stock_F").Rows(i)("Code").ToString.Replace("'", "''") & _
+                            "' And [TPay] = '" & DS.Tables("Stock_F").Rows(i)("TPay").ToString.Replace("'", "''") & _
+                            "' And [SalesMan] = '" & DS.Tables("Stock_F").Rows(i)("SalesMan").ToString.Replace("'", "''") & _
+                            "' And [PayE] ='" & DS.Tables("Stock_F").Rows(i)("PayE").ToString.Replace("'", "''") & "'"
         If DatabaseType = 0 Then
             Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_F]" & str & _
                                                  " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
@@ -119,10 +119,10 @@ Public Class FrmCollE
             For i2 As Integer = 0 To DS1.Tables("Stock_G").Rows.Count - 1
                 ' Check Similarly
                 str = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
-                      " And [Stock] = '" & DS1.Tables("Stock_G").Rows(i2)("Stock").ToString & _
-                      "' And [Code] = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString & _
-                      "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString & _
-                      "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(i2)("TypeE").ToString & _
+                      " And [Stock] = '" & DS1.Tables("Stock_G").Rows(i2)("Stock").ToString.Replace("'", "''") & _
+                      "' And [Code] = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString.Replace("'", "''") & _
+                      "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString.Replace("'", "''") & _
+                      "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(i2)("TypeE").ToString.Replace("'", "''") & _
                       "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(i2)("UPrice").ToString
                 If DatabaseType = 0 Then
                     str &= " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(i2)("Gather").ToString) & "'"
@@ -154,9 +154,9 @@ Public Class FrmCollE
                     Data_UpDate("Stock_G", "[Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
                                             ", [Num] = " & NumP, " Where [Number] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
                                                                  " And [Num] = " & DS1.Tables("Stock_G").Rows(i2)("Num").ToString)
-                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [Number] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
-                                                                                        " And CodeB = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString & _
-                                                                                        "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString & "'")
+                    Data_UpDate("Stock_D", "[NumInv] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, " Where [NumInv] = " & DS1.Tables("Stock_G").Rows(i2)("Number").ToString & _
+                                                                                        " And CodeB = '" & DS1.Tables("Stock_G").Rows(i2)("Code").ToString.Replace("'", "''") & _
+                                                                                        "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString.Replace("'", "''") & "'")
                     NumP += 1
                 End If
                 DS.Tables("Stock_G").Clear()
@@ -167,7 +167,7 @@ Public Class FrmCollE
             For i2 As Integer = 0 To DS1.Tables("ACC_E").Rows.Count - 1
                 ' Check Similarly
                 str = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString & _
-                    " And [Code] = '" & DS1.Tables("ACC_E").Rows(i2)("Code").ToString & _
+                    " And [Code] = '" & DS1.Tables("ACC_E").Rows(i2)("Code").ToString.Replace("'", "''") & _
                     "' And [Num] = " & DS1.Tables("ACC_E").Rows(i2)("Num").ToString
                 If DatabaseType = 0 Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_E]" & str, GSQLConnection)
@@ -308,7 +308,7 @@ Public Class FrmCollE
             F_SolRet = Val(DS.Tables("Stock_F").Rows(i)("SolRet").ToString)
             F_Payment = Val(DS.Tables("Stock_F").Rows(i)("Payment").ToString)
             F_SolOther = Val(DS.Tables("Stock_F").Rows(i)("SolOther").ToString)
-            If Format(CDate(DS.Tables("Stock_F").Rows(0)("LastDate").ToString), R_Date) = Format(FPay.Value, R_Date) Then
+            If Format(CDate(DS.Tables("Stock_F").Rows(i)("LastDate").ToString), R_Date) = Format(FPay.Value, R_Date) Then
                 F_PayTime = Val(DS.Tables("Stock_F").Rows(i)("PayTime").ToString)
             Else
                 F_PayTime = 1

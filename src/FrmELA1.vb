@@ -103,6 +103,7 @@ Public Class FrmELA1
             GDR.Close()
             ' Write_DG reuses this shared command object, so its parameters are cleared here.
             GSQLCmd.Parameters.Clear()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone1], " & _
@@ -117,6 +118,7 @@ Public Class FrmELA1
             DG.DataSource = DT
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone1, SSelect, Allow " & _
@@ -129,6 +131,7 @@ Public Class FrmELA1
             DG.DataSource = DT
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
+            If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
         End If
         ' Columns are addressed by their position in the SELECT list. Number (0) and Allow (9) are
@@ -313,6 +316,8 @@ Public Class FrmELA1
     Private Sub DG_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DG.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Return
+        Dim ht As DataGridView.HitTestInfo = DG.HitTest(DG.PointToClient(Control.MousePosition).X, DG.PointToClient(Control.MousePosition).Y)
+        If ht.Type <> DataGridViewHitTestType.Cell And ht.Type <> DataGridViewHitTestType.RowHeader Then Return
         ' The query returns 10 columns (0 to 9), so ColumnCount - 2 is column 8, SSelect. Each
         ' click toggles the mark between '' and 'X' in the table and in the grid.
         If DG.Item(DG.ColumnCount - 2, DG.CurrentRow.Index).Value = "" Then

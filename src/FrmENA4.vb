@@ -201,6 +201,7 @@ Public Class FrmENA4
 
                 Else
                     DS.Clear()
+                    .CurrentCell = .Rows(Row).Cells(Col)
                     Activation_FrmEL1(TextValue, "", Row)
                 End If
 
@@ -254,7 +255,8 @@ Public Class FrmENA4
 
                 Else
                     DS.Clear()
-                    Activation_FrmEL1(TextValue, "", Row)
+                    .CurrentCell = .Rows(Row).Cells(Col)
+                    Activation_FrmEL1("", TextValue, Row)
                 End If
 
                 DS.Clear()
@@ -924,6 +926,7 @@ Public Class FrmENA4
                         If .Columns(j).Visible = True Then
                             Ok = InStr(.Rows(z).Cells(j).FormattedValue, SFind)
                             If Ok Then
+                                .CurrentCell = .Rows(z).Cells(j)
                                 .Rows(z).Cells(j).Selected = True
                                 DG.Focus()
                                 Exit Sub
@@ -954,7 +957,7 @@ Public Class FrmENA4
             NumRow = DG.CurrentRow.Index
         End If
 
-        For i = 0 To frm.DG.RowCount
+        For i = 0 To frm.DG.RowCount - 1
 
             If DG.RowCount = 0 Then
                 DG.Rows.Insert(0)
@@ -1157,6 +1160,7 @@ Public Class FrmENA4
 
                         Ok = InStr(.Rows(z).Cells(j).FormattedValue, SFind)
                         If Ok Then
+                            .CurrentCell = .Rows(z).Cells(j)
                             .Rows(z).Cells(j).Selected = True
                             DG.Focus()
                             Exit Sub
@@ -1193,6 +1197,7 @@ Public Class FrmENA4
             Else
                 SWeek = ((Now.Date).DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7
             End If
+            If SWeek = 0 Then SWeek = 1
 
         End If
 

@@ -175,6 +175,7 @@ Public Class FrmENE4
                     SumNumbers()
                 Else
                     DS.Clear()
+                    .CurrentCell = .Rows(Row).Cells(Col)
                     Activation_FrmEL1(TextValue, "", Row)
                 End If
                 DS.Clear()
@@ -218,7 +219,8 @@ Public Class FrmENE4
                     SumNumbers()
                 Else
                     DS.Clear()
-                    Activation_FrmEL1(TextValue, "", Row)
+                    .CurrentCell = .Rows(Row).Cells(Col)
+                    Activation_FrmEL1("", TextValue, Row)
                 End If
                 DS.Clear()
 
@@ -799,7 +801,7 @@ Public Class FrmENE4
                     If DG.Columns(RecH).Visible = True Then
                         Ok = InStr(DG.Rows(CountR).Cells(RecH).FormattedValue, SFind) <> 0
                         If Ok = True Then
-                            DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
+                            DG.CurrentCell = DG.Rows(CountR).Cells(RecH) : DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
                         End If
                     End If
                 Next
@@ -820,7 +822,7 @@ Public Class FrmENE4
             End If
             ' Imported columns are laid onto the visible grid columns in order, so hidden columns
             ' 10 and 11 take no imported values.
-            For X = 0 To Newfrm.DG.RowCount
+            For X = 0 To Newfrm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0, New Object() {})
                 Else
@@ -994,7 +996,7 @@ Public Class FrmENE4
                     If DG.Columns(RecH).Visible = True Then
                         Ok = InStr(DG.Rows(CountR).Cells(RecH).FormattedValue, SFind) <> 0
                         If Ok = True Then
-                            DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
+                            DG.CurrentCell = DG.Rows(CountR).Cells(RecH) : DG.Rows(CountR).Cells(RecH).Selected = True : DG.Focus() : Exit Sub
                         End If
                     End If
                 Next
@@ -1020,6 +1022,7 @@ Public Class FrmENE4
             Else
                 SWeek = (Now.Date.DayOfYear - CDate("01/01/" & SYear.Text).DayOfYear) \ 7
             End If
+            If SWeek = 0 Then SWeek = 1
         End If
         Read_Text(Note, "Emp_B", "Note")
 

@@ -233,7 +233,7 @@ Public Class FrmENE5
             SMos = " And (Mos = 0 Or Mos = 1)"
             Month_Week.Text = DS.Tables("Emp_B").Rows(0)("SWeek").ToString
         Else
-            Text16.Text = Days_In_Month(SDate.Value) - ((7 - Val(Users_Text16)) * 4)
+            Text16.Text = Days_In_Month(DateSerial(Val(SYear.Text), SMonth, 1)) - ((7 - Val(Users_Text16)) * 4)
             Label2.Text = "Month : "
             SMos = " And (Mos = 0 Or Mos = 2)"
             Month_Week.Text = DS.Tables("Emp_B").Rows(0)("SMonth").ToString
@@ -521,6 +521,7 @@ Public Class FrmENE5
                     End If
                     Ok = InStr(DG.Rows(RowI).Cells(ColI).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(RowI).Cells(ColI)
                         DG.Rows(RowI).Cells(ColI).Selected = True
                         DG.Focus()
                         Exit Sub
@@ -610,6 +611,7 @@ Public Class FrmENE5
                     End If
                     Ok = InStr(DG.Rows(RowI).Cells(ColI).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(RowI).Cells(ColI)
                         DG.Rows(RowI).Cells(ColI).Selected = True
                         DG.Focus()
                         Exit Sub

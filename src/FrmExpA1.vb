@@ -8,8 +8,9 @@ Public Class FrmExpA1
     Dim tS_Date As String = S_Date
     Dim SType As Byte = 0
     Dim tSrvrConnectionString As String = ""
+    Dim ExportError As String = ""
 
-    Private Sub Check_Connection()
+    Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
 
         PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
 
@@ -67,7 +68,7 @@ Public Class FrmExpA1
             CmdOk.Enabled = True
 
         Catch ex As Exception
-            FileName.Text = ""
+            FileName.Text = "" : If Tell Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, STitle)
         End Try
 
         If CheckBox1.Checked = True Or CheckBox2.Checked = True Then
@@ -106,16 +107,22 @@ Public Class FrmExpA1
 
         If FrmCServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-            Check_Connection()
+            Check_Connection(True)
 
         End If
 
     End Sub
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
 
-        On Error Resume Next
+        On Error GoTo 0
 
         If NumRec = 0 Then Exit Sub
+
+        For Each tCol As DataColumn In tDS.Tables(S).Columns
+            If tCol.DataType Is GetType(String) AndAlso Not IsDBNull(tDS.Tables(S).Rows(Y).Item(tCol)) Then
+                tDS.Tables(S).Rows(Y).Item(tCol) = tDS.Tables(S).Rows(Y).Item(tCol).ToString.Replace("'", "''")
+            End If
+        Next
 
         Select Case S
 
@@ -353,6 +360,8 @@ Public Class FrmExpA1
         GSQLConnection.Close()
         AccessConnection.Close()
         MySQLConnection.Close()
+        ExportError = ""
+        On Error GoTo ExportFailed
         If tDatabaseType = 0 Then '''''''''' SQL
             tGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
             tGSQLConnection.Open()
@@ -360,7 +369,7 @@ Public Class FrmExpA1
             tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             tAccessConnection.Open()
         ElseIf tDatabaseType = 2 Then  '''''''''' MySql
-            tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+            tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
             tMySQLConnection.Open()
         End If
 
@@ -391,7 +400,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For x = 0 To tDS.Tables("ACC_A").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(x).Item("Code").ToString & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(x).Item("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(10, "ACC_A")
                 Else
@@ -423,7 +432,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For y = 0 To tDS.Tables("ACC_B").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(y).Item("Code").ToString & "'", "ACC_B", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(y).Item("Code").ToString.Replace("'", "''") & "'", "ACC_B", DS)
                 If DS.Tables("ACC_B").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(19, "ACC_B")
                 Else
@@ -453,7 +462,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For Uy = 0 To tDS.Tables("ACC_X").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(Uy).Item("UserName").ToString & "'", "ACC_X", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(Uy).Item("UserName").ToString.Replace("'", "''") & "'", "ACC_X", DS)
                 If DS.Tables("ACC_X").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(18, "ACC_X")
                 Else
@@ -480,7 +489,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For Uz = 0 To tDS.Tables("ACC_Z").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(Uz).Item("Ras").ToString & "'", "ACC_Z", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(Uz).Item("Ras").ToString.Replace("'", "''") & "'", "ACC_Z", DS)
                 If DS.Tables("ACC_Z").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(9, "ACC_Z")
                 Else
@@ -502,7 +511,7 @@ Public Class FrmExpA1
 
 
             Label1.Text = "جاري تصدير جداول المواد"
-            If DatabaseType = 0 Then
+            If tDatabaseType = 0 Then
                 tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = '" & False & "' Order By [Code]", "Stock_A", tDS)
             Else
                 tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = " & False & " Order By [Code]", "Stock_A", tDS)
@@ -511,7 +520,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For j = 0 To tDS.Tables("Stock_A").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(j).Item("Code").ToString & "'", "Stock_A", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(j).Item("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                 If DS.Tables("Stock_A").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(1, "Stock_A")
                 Else
@@ -550,8 +559,8 @@ Public Class FrmExpA1
                     tCode = DS.Tables("Stock_A").Rows(i).Item("Code").ToString
                     T_NumRec = DS.Tables("Stock_A").Rows(i).Item("Number").ToString
 
-                    Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
-                    Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(i).Item("NameA").ToString & "'", " Where [Code] = '" & tCode & "' And [NumCode] <> 0")
+                    Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
+                    Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(i).Item("NameA").ToString.Replace("'", "''") & "'", " Where [Code] = '" & tCode.Replace("'", "''") & "' And [NumCode] <> 0")
 
                     Bar1.Value = i + 1
 
@@ -568,7 +577,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For j = 0 To tDS.Tables("Stock_W").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(j).Item("Name").ToString & "'", "Stock_W", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(j).Item("Name").ToString.Replace("'", "''") & "'", "Stock_W", DS)
                 If DS.Tables("Stock_W").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(17, "Stock_W")
                 Else
@@ -594,7 +603,7 @@ Public Class FrmExpA1
 
             Bar1.Value = 0
             For k = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-                Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(k).Item("Name").ToString & "'", "Stock_V", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(k).Item("Name").ToString.Replace("'", "''") & "'", "Stock_V", DS)
                 If DS.Tables("Stock_V").Rows.Count = 0 Then
                     T_NumRec = Add_Rec_Empty(17, "Stock_V")
                 Else
@@ -616,6 +625,8 @@ Public Class FrmExpA1
 
         End If
         '''''''''''''''''''''''''''''''''''''''''''''
+RestoreMain:
+        On Error Resume Next
         Mos = tDatabaseType
         tDatabaseType = DatabaseType
         DatabaseType = Mos
@@ -632,14 +643,18 @@ Public Class FrmExpA1
             AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             AccessConnection.Open()
         ElseIf DatabaseType = 2 Then  '''''''''' MySql
-            MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+            MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
             MySQLConnection.Open()
         End If
 
         '''''''''''''''''''''''''''''''''''''''''''''
 
         Cursor = Cursors.Default
-        MessageBox.Show("تمت عملية التصدير بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If ExportError = "" Then
+            MessageBox.Show("تمت عملية التصدير بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show(ExportError, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
 
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
@@ -647,7 +662,10 @@ Public Class FrmExpA1
         CmdServer.Enabled = True
 
         Me.Close()
-
+        Exit Sub
+ExportFailed:
+        ExportError = Err.Description
+        Resume RestoreMain
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
 

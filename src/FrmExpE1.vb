@@ -16,8 +16,9 @@ Public Class FrmExpE1
     Dim tS_Date As String = S_Date
     Dim SType As Byte = 0
     Dim tSrvrConnectionString As String = ""
+    Dim ExportError As String = ""
 
-    Private Sub Check_Connection()
+    Private Sub Check_Connection(Optional ByVal Tell As Boolean = False)
 
         PassGo = Open_DatabaseAccess(Cn, System.Windows.Forms.Application.StartupPath & "\DataBase.Mdb")
         Cmd.CommandText = "SELECT * FROM ConnectionImport"
@@ -68,7 +69,7 @@ Public Class FrmExpE1
 
             CmdOk.Enabled = True
         Catch ex As Exception
-            FileName.Text = ""
+            FileName.Text = "" : If Tell Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, STitle)
         End Try
         If CheckBox1.Checked Or CheckBox2.Checked Then
             If FileName.Text = "" Then
@@ -99,13 +100,18 @@ Public Class FrmExpE1
         FileName.Text = ""
         CmdOk.Enabled = False
         If FrmCServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Check_Connection()
+            Check_Connection(True)
         End If
     End Sub
 
     Private Sub Add_To_Data(ByVal NumRec As Integer, ByVal S As String, ByVal Y As Integer)
-        On Error Resume Next
+        On Error GoTo 0
         If NumRec = 0 Then Exit Sub
+        For Each tCol As DataColumn In tDS.Tables(S).Columns
+            If tCol.DataType Is GetType(String) AndAlso Not IsDBNull(tDS.Tables(S).Rows(Y).Item(tCol)) Then
+                tDS.Tables(S).Rows(Y).Item(tCol) = tDS.Tables(S).Rows(Y).Item(tCol).ToString.Replace("'", "''")
+            End If
+        Next
         Select Case S
             Case "ACC_A"
                 Data_UpDate("ACC_A", "[Code] = '" & tDS.Tables("ACC_A").Rows(Y)("Code").ToString & _
@@ -305,6 +311,8 @@ Public Class FrmExpE1
             GSQLConnection.Close()
             AccessConnection.Close()
             MySQLConnection.Close()
+            ExportError = ""
+            On Error GoTo ExportFailed
 
             If tDatabaseType = 0 Then
                 tGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
@@ -313,7 +321,7 @@ Public Class FrmExpE1
                 tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DataName & ";")
                 tAccessConnection.Open()
             ElseIf tDatabaseType = 2 Then
-                tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+                tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 tMySQLConnection.Open()
             End If
             If DatabaseType = 0 Then
@@ -336,7 +344,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("ACC_A").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("ACC_A").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(I)("Code").ToString & "'", "ACC_A", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & tDS.Tables("ACC_A").Rows(I)("Code").ToString.Replace("'", "''") & "'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(10, "ACC_A")
                     Else
@@ -363,7 +371,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("ACC_B").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("ACC_B").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(I)("Code").ToString & "'", "ACC_B", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & tDS.Tables("ACC_B").Rows(I)("Code").ToString.Replace("'", "''") & "'", "ACC_B", DS)
                     If DS.Tables("ACC_B").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(19, "ACC_B")
                     Else
@@ -389,7 +397,7 @@ Public Class FrmExpE1
                 Bar1.Value = 0
 
                 For I = 0 To tDS.Tables("ACC_X").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(I)("UserName").ToString & "'", "ACC_X", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_X] Where [UserName] = '" & tDS.Tables("ACC_X").Rows(I)("UserName").ToString.Replace("'", "''") & "'", "ACC_X", DS)
                     If DS.Tables("ACC_X").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(18, "ACC_X")
                     Else
@@ -411,7 +419,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("ACC_Z").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("ACC_Z").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(I)("Ras").ToString & "'", "ACC_Z", DS)
+                    Read_To_DataSet("SELECT * FROM [ACC_Z] Where [Ras] = '" & tDS.Tables("ACC_Z").Rows(I)("Ras").ToString.Replace("'", "''") & "'", "ACC_Z", DS)
                     If DS.Tables("ACC_Z").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(9, "ACC_Z")
                     Else
@@ -438,7 +446,7 @@ Public Class FrmExpE1
                 Bar1.Value = 0
 
                 For I = 0 To tDS.Tables("Stock_A").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(I)("Code").ToString & "'", "Stock_A", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_A").Rows(I)("Code").ToString.Replace("'", "''") & "'", "Stock_A", DS)
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(1, "Stock_A")
                     Else
@@ -472,8 +480,8 @@ Public Class FrmExpE1
                     For I = 0 To DS.Tables("Stock_A").Rows.Count - 1
                         tCode = DS.Tables("Stock_A").Rows(I)("Code").ToString
                         T_NumRec = DS.Tables("Stock_A").Rows(I)("Number").ToString
-                        Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
-                        Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(I)("NameA").ToString & "'", " Where [Code] = '" & tCode & "' And [NumCode] <> 0")
+                        Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode.Replace("'", "''") & "'")
+                        Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec & ", [Name] = '" & DS.Tables("Stock_A").Rows(I)("NameA").ToString.Replace("'", "''") & "'", " Where [Code] = '" & tCode.Replace("'", "''") & "' And [NumCode] <> 0")
                         Bar1.Value = I + 1
                         Application.DoEvents()
                     Next
@@ -485,7 +493,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("Stock_W").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Stock_W").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(I)("Name").ToString & "'", "Stock_W", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & tDS.Tables("Stock_W").Rows(I)("Name").ToString.Replace("'", "''") & "'", "Stock_W", DS)
                     If DS.Tables("Stock_W").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(17, "Stock_W")
                     Else
@@ -506,7 +514,7 @@ Public Class FrmExpE1
                 Bar1.Maximum = tDS.Tables("Stock_V").Rows.Count
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Stock_V").Rows.Count - 1
-                    Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(I)("Name").ToString & "'", "Stock_V", DS)
+                    Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & tDS.Tables("Stock_V").Rows(I)("Name").ToString.Replace("'", "''") & "'", "Stock_V", DS)
                     If DS.Tables("Stock_V").Rows.Count = 0 Then
                         T_NumRec = Add_Rec_Empty(17, "Stock_V")
                     Else
@@ -525,6 +533,8 @@ Public Class FrmExpE1
                 tDS.Clear()
             End If
 
+RestoreMain:
+            On Error Resume Next
             Mos = tDatabaseType
             tDatabaseType = DatabaseType
             DatabaseType = Mos
@@ -543,18 +553,26 @@ Public Class FrmExpE1
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DataName & ";")
                 AccessConnection.Open()
             ElseIf DatabaseType = 2 Then
-                MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & DataName & ";"
+                MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 MySQLConnection.Open()
             End If
 
             Me.Cursor = Cursors.Default
-            MessageBox.Show("The export process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If ExportError = "" Then
+                MessageBox.Show("The export process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                MessageBox.Show(ExportError, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
             CmdOk.Enabled = True
             CmdCancel.Enabled = True
             CmdSave.Enabled = True
             CmdServer.Enabled = True
             Me.Close()
         End If
+        Exit Sub
+ExportFailed:
+        ExportError = Err.Description
+        Resume RestoreMain
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click

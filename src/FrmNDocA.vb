@@ -116,7 +116,7 @@ Public Class FrmNDocA
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
-        On Error Resume Next
+        On Error GoTo ErrNew
 
         Dim Data1 As Object
         Dim GssName As String
@@ -167,7 +167,9 @@ Public Class FrmNDocA
                     ' is no attempt limit.
                     Do While PassGo = False
                         GeneralConnection(SFile.Text)
+                        If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName) : Me.Cursor = Cursors.Default : Exit Sub
                     Create_Tables_Data()
                     '---------------------------------------------------------
                     PassGo = Open_DatabaseAccess(DataC, Application.StartupPath + "\DataBase.Mdb")
@@ -287,7 +289,9 @@ Public Class FrmNDocA
                     PassGo = False
                     Do While PassGo = False
                         GeneralConnection(SFile.Text)
+                        If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName) : Me.Cursor = Cursors.Default : Exit Sub
 
                     '---------------------------------------------------------
                     GssName = DataName
@@ -326,9 +330,18 @@ Public Class FrmNDocA
                 End If
                 '-----------------------------------------------------------------------------------------------------
             End If
+        Else
+            GeneralConnection(DataName)
         End If
 
         Me.Cursor = Cursors.Default
+        Exit Sub
+ErrNew:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CLose_DataBaseAccess(DataC)
+        If GssName <> "" Then DataName = GssName
+        GeneralConnection(DataName)
     End Sub
 
     Private Sub SName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SName.TextChanged

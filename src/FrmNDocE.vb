@@ -80,9 +80,10 @@ Public Class FrmNDocE
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Errors do not stop this handler; a failing statement is skipped and the next one runs,
-        ' so later steps cannot assume earlier ones succeeded.
-        On Error Resume Next
+        ' An error stops this handler: ErrNew shows it and goes back to the open database, and
+        ' the dialog stays open.
+        On Error GoTo ErrNew
+        Dim DataN As String = DataName
         Me.Cursor = Cursors.WaitCursor
         If DatabaseType = 0 Then
             If Dir(Folder.Text & SFile.Text & ".MDF") <> "" Then
@@ -117,7 +118,9 @@ Public Class FrmNDocE
                     ' the new database accepts a connection.
                     Do Until PassGo
                         GeneralConnection(SFile.Text, False)
+                        If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName, False) : Me.Cursor = Cursors.Default : Exit Sub
                     Create_Tables_Data()
                     PassGo = Open_DatabaseAccess(DataC, Application.StartupPath & "\DataBase.Mdb")
                     Cmd.Connection = DataC
@@ -142,6 +145,11 @@ Public Class FrmNDocE
                 Dim JETN As Object
                 JETN = CreateObject("JRO.JetEngine")
                 JETN.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Folder.Text & SFile.Text & ".DAT")
+                If Dir(Folder.Text & SFile.Text & ".DAT") = "" Then
+                    GeneralConnection(DataName, False)
+                    Me.Cursor = Cursors.Default
+                    Exit Sub
+                End If
                 PassGo = False
                 Do Until PassGo
                     GeneralConnection(Folder.Text & SFile.Text & ".DAT", False)
@@ -203,10 +211,11 @@ Public Class FrmNDocE
                     PassGo = False
                     Do Until PassGo
                         GeneralConnection(SFile.Text, False)
+                        If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                     Loop
+                    If Not PassGo Then GeneralConnection(DataName, False) : Me.Cursor = Cursors.Default : Exit Sub
                     ' DataName points at the new database while its tables are built, and it must
                     ' be restored before the reconnect below.
-                    Dim DataN As String = DataName
                     DataName = SFile.Text
                     Create_Tables_Data()
                     PassGo = Open_DatabaseAccess(DataC, Application.StartupPath & "\DataBase.Mdb")
@@ -227,8 +236,17 @@ Public Class FrmNDocE
                     Me.Close()
                 End If
             End If
+        Else
+            GeneralConnection(DataName, False)
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+ErrNew:
+        Me.Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        CLose_DataBaseAccess(DataC)
+        DataName = DataN
+        GeneralConnection(DataName, False)
     End Sub
 
     Private Sub SName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SName.TextChanged

@@ -23,7 +23,7 @@ Public Class FrmPriceA
     End Sub
 
     Private Sub FrmPriceA_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        On Error Resume Next
+        On Error GoTo LoadError
         List1.Items.Clear()
         ' The fixed rate stays in force when the item's currency equals tMoney or when ACC_Y has
         ' no row for that currency.
@@ -39,13 +39,11 @@ Public Class FrmPriceA
             End If
 
             If Users_Check(33) Then
-                ' Users_Check(33) sets which way the ratio runs, and the factor is rounded before
-                ' any price uses it. With tSolM 3, MSolM 1 and Users_Digits 2, option 33 gives
-                ' 0.33 and the other branch gives 3, so every price below is multiplied by that
-                ' rounded value.
-                MSolM = Math.Round(MSolM / tSolM, Users_Digits)
+                ' Users_Check(33) sets which way the ratio runs. With tSolM 3 and MSolM 1, option
+                ' 33 gives 1/3 and the other branch gives 3; only the prices below are rounded.
+                MSolM = MSolM / tSolM
             Else
-                MSolM = Math.Round(tSolM / MSolM, Users_Digits)
+                MSolM = tSolM / MSolM
             End If
 
             Dim gStr2 As String
@@ -135,9 +133,15 @@ Public Class FrmPriceA
             End If
         End If
         DS.Clear()
-        ' Selecting the first line lets OK return a choice without a click. On an empty list this
-        ' raises an error, which On Error Resume Next skips.
-        List1.SelectedIndex = 0
+        ' Selecting the first line lets OK return a choice without a click. An empty list is left
+        ' with no selection.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
+        Exit Sub
+LoadError:
+        MsgBox(Err.Description)
+        DS.Clear()
+        List1.Items.Clear()
+        OK_Button.Enabled = False
     End Sub
 
     Private Sub List1_MouseDoubleClick(sender As Object, e As Windows.Forms.MouseEventArgs) Handles List1.MouseDoubleClick

@@ -12,14 +12,12 @@ Public Class FrmPriceE
     End Sub
 
     Private Sub FrmPriceE_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Any failure, such as a missing column or table, skips only the failing statement, so the
-        ' list can come out partly filled or empty without an error.
-        On Error Resume Next
+        On Error GoTo LoadError
         Dim MsType As String
 
         List1.Items.Clear()
         ' MSolM starts at tSolM, so if the item is already in tMoney or no ACC_Y row matches, the
-        ' ratio below rounds to 1.
+        ' ratio below is 1.
         MSolM = tSolM
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(gStr, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -33,9 +31,9 @@ Public Class FrmPriceE
             ' The ratio's direction depends on Users_Check(33): with MSolM = 2 and tSolM = 4, it
             ' gives 0.5 when set and 2 when not.
             If Users_Check(33) Then
-                MSolM = Math.Round(MSolM / tSolM, Users_Digits)
+                MSolM = MSolM / tSolM
             Else
-                MSolM = Math.Round(tSolM / MSolM, Users_Digits)
+                MSolM = tSolM / MSolM
             End If
             ' MsType picks the column set: "1" reads Sale11 to Sale16 and Pur11 to Pur16, and "0"
             ' reads Sale01 to Sale06 and Pur01 to Pur06.
@@ -113,9 +111,14 @@ Public Class FrmPriceE
             End If
         End If
         DS.Clear()
-        ' Preselects the first entry so OK returns a choice; on an empty list this raises an error
-        ' that is skipped.
-        List1.SelectedIndex = 0
+        ' Preselects the first entry so OK returns a choice; an empty list is left with none.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
+        Exit Sub
+LoadError:
+        MsgBox(Err.Description)
+        DS.Clear()
+        List1.Items.Clear()
+        OK_Button.Enabled = False
     End Sub
 
     ''' <summary>

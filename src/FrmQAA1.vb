@@ -256,9 +256,11 @@ Public Class FrmQAA1
             ' rows get 1, 2, 3.
             Call Read_To_DataSet("SELECT * FROM [ACC_D] Order By [Date], [Number]", "ACC_D", DS)
             For i As Integer = 0 To DS.Tables("ACC_D").Rows.Count - 1
+                Err.Clear()
                 Call Data_UpDate("ACC_D", "[NumB] = " & i + 1, " Where [Number] = " & DS.Tables("ACC_D").Rows(i).Item("Number").ToString)
-                ' DoEvents lets the window repaint between updates. A failed update is skipped and
-                ' that row keeps its old NumB.
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
+                ' DoEvents lets the window repaint between updates. A failed update stops the
+                ' renumbering with a message.
                 System.Windows.Forms.Application.DoEvents()
             Next
             Me.Cursor = Cursors.Default
@@ -283,7 +285,9 @@ Public Class FrmQAA1
                 ' This runs for each selected row while its ACC_D row still exists, before the two
                 ' deletes that follow.
                 RemoveMasterVouchersBalance(DG.Item(0, Dr.Index).Value)
+                Err.Clear()
                 Call Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, Dr.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Stock_D rows belonging to this voucher are matched by NumInv = 0, an empty CodeA
                 ' and UPrice equal to the voucher Number.
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, Dr.Index).Value)
@@ -349,9 +353,9 @@ Public Class FrmQAA1
         Is_Save(10) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         ' With Users_Check(10) True the editor opens modeless and Show returns at once, so
-        ' Is_Save(10) is still False at the check below and the list is not refreshed from here.
-        ' Only the modal ShowDialog path waits for a save.
+        ' Is_Save(10) is tested again when the editor closes.
         If Users_Check(10) = True Then
+            AddHandler n.FormClosed, AddressOf QNA1_FormClosed
             n.Show(Me)
         Else
             n.ShowDialog(Me)
@@ -366,10 +370,14 @@ Public Class FrmQAA1
         T_NumRec = 0
         Is_Save(10) = False
         If Users_Check(10) = True Then
+            AddHandler n.FormClosed, AddressOf QNA1_FormClosed
             n.Show(Me)
         Else
             n.ShowDialog(Me)
         End If
+        If Is_Save(10) Then Call Flex_Ref()
+    End Sub
+    Private Sub QNA1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(10) Then Call Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
@@ -395,6 +403,7 @@ Public Class FrmQAA1
             Is_Save(10) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) = True Then
+                AddHandler n.FormClosed, AddressOf QNA1_FormClosed
                 n.Show(Me)
             Else
                 n.ShowDialog(Me)

@@ -268,7 +268,9 @@ Public Class FrmQAA2
                 Else
                     T_NumRec = NN + 1
                 End If
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumRec] = '" & T_NumRec & "'", " Where [Number] = " & DS.Tables("ACC_D").Rows(NN).Item("Number").ToString())
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Application.DoEvents()
             Next NN
             Me.Cursor = Cursors.Default
@@ -300,7 +302,9 @@ Public Class FrmQAA2
 
                 ' Balances are reversed before the ACC_D row is removed.
                 RemoveMasterVouchersBalance(DG.Item(0, Row.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, Row.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Linked stock rows are found by [UPrice] equal to the voucher Number, with
                 ' [NumInv] = 0 and an empty [CodeA].
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, Row.Index).Value)
@@ -373,9 +377,8 @@ Public Class FrmQAA2
         New_Edit(11) = P04.Enabled
         Is_Save(11) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        ' Show returns at once, so Is_Save(11) is read before the other form is used. Only the
-        ' ShowDialog path refreshes after a save.
-        If Users_Check(10) Then FFrm.Show(Me) Else FFrm.ShowDialog(Me)
+        ' Show returns at once, so Is_Save(11) is read again when the other form closes.
+        If Users_Check(10) Then AddHandler FFrm.FormClosed, AddressOf QNA2_FormClosed : FFrm.Show(Me) Else FFrm.ShowDialog(Me)
         If Is_Save(11) Then
             Flex_Ref()
         End If
@@ -390,11 +393,15 @@ Public Class FrmQAA2
         ' T_NumRec = 0 tells FrmQNA2 to start a new voucher.
         T_NumRec = 0
         Is_Save(11) = False
-        If Users_Check(10) Then FFrm.Show(Me) Else FFrm.ShowDialog(Me)
+        If Users_Check(10) Then AddHandler FFrm.FormClosed, AddressOf QNA2_FormClosed : FFrm.Show(Me) Else FFrm.ShowDialog(Me)
         If Is_Save(11) Then
             Flex_Ref()
         End If
 
+    End Sub
+
+    Private Sub QNA2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        If Is_Save(11) Then Flex_Ref()
     End Sub
 
     ''' <summary>
@@ -433,7 +440,7 @@ Public Class FrmQAA2
             New_Edit(11) = P04.Enabled
             Is_Save(11) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-            If Users_Check(10) Then FFrm.Show(Me) Else FFrm.ShowDialog(Me)
+            If Users_Check(10) Then AddHandler FFrm.FormClosed, AddressOf QNA2_FormClosed : FFrm.Show(Me) Else FFrm.ShowDialog(Me)
             If Is_Save(11) Then
                 Flex_Ref()
             End If

@@ -440,7 +440,9 @@ Public Class FrmQAA3
                 ' Called with the row's Number before the ACC_D row itself is deleted.
                 RemoveMasterVouchersBalance(CInt(DG.Item(0, R.Index).Value))
 
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, R.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Stock lines belonging to a voucher are matched by UPrice holding the voucher
                 ' Number, with NumInv 0 and an empty CodeA.
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, R.Index).Value)
@@ -545,13 +547,14 @@ Public Class FrmQAA3
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
+            AddHandler FrmQNA_3.FormClosed, AddressOf QNA3_FormClosed
             FrmQNA_3.Show(Me)
         Else
             FrmQNA_3.ShowDialog(Me)
         End If
 
-        ' Is_Save(12) is read as soon as the form call returns. After a modal ShowDialog it
-        ' reflects the user's save; after modeless Show it is still False.
+        ' Is_Save(12) is read as soon as the form call returns. After a modeless Show it is read
+        ' again when the form closes.
         If Is_Save(12) Then Flex_Ref()
     End Sub
 
@@ -565,11 +568,16 @@ Public Class FrmQAA3
         Is_Save(12) = False
 
         If Users_Check(10) Then
+            AddHandler FrmQNA_3.FormClosed, AddressOf QNA3_FormClosed
             FrmQNA_3.Show(Me)
         Else
             FrmQNA_3.ShowDialog(Me)
         End If
 
+        If Is_Save(12) Then Flex_Ref()
+    End Sub
+
+    Private Sub QNA3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(12) Then Flex_Ref()
     End Sub
 
@@ -621,7 +629,7 @@ Public Class FrmQAA3
 
             ' Renumbering covers every Code 2 voucher of the selected NoInv, ignoring the date
             ' range and all other filters. Numbers follow Date, then Number.
-            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInv = '" & NoInv.Text & "' Order By [Date], [Number]", "ACC_D", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInv = '" & SqlText(NoInv.Text) & "' Order By [Date], [Number]", "ACC_D", DS)
             For J As Integer = 0 To DS.Tables("ACC_D").Rows.Count - 1
                 ' NumRec is built as the year value followed by the 1-based position, formatted by
                 ' tUsers_ACC_T_InvDigit when set. With year 7 and format "0000" the third row gets
@@ -639,8 +647,10 @@ Public Class FrmQAA3
                         End If
                     End If
                 End If
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumRec] = '" & Str & "'", _
                             " Where [Number] = " & DS.Tables("ACC_D").Rows(J).Item("Number").ToString)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
 
                 System.Windows.Forms.Application.DoEvents()
             Next
@@ -686,6 +696,7 @@ Public Class FrmQAA3
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) Then
+                AddHandler FrmQNA_3.FormClosed, AddressOf QNA3_FormClosed
                 FrmQNA_3.Show(Me)
             Else
                 FrmQNA_3.ShowDialog(Me)

@@ -216,8 +216,9 @@ Public Class FrmQAE2
     End Sub
 
     Private Sub P02_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P02.Click
-        On Error Resume Next
+        On Error GoTo Renumber_Failed
         Dim Str_Number As String = ""
+        Dim Str_Failure As String = ""
         If MsgBox(LMessage(19), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
@@ -245,7 +246,18 @@ Public Class FrmQAE2
             DS.Clear()
             Flex_Ref()
         End If
+        Exit Sub
 
+Renumber_Failed:
+        Str_Failure = Err.Description
+        Resume Renumber_Stop
+Renumber_Stop:
+        On Error Resume Next
+        Me.Cursor = Cursors.Default
+        Close_Net()
+        DS.Clear()
+        MsgBox(Str_Failure, MsgBoxStyle.Critical, STitle)
+        Flex_Ref()
     End Sub
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
@@ -264,7 +276,9 @@ Public Class FrmQAE2
             For Each Row In Me.DG.SelectedRows
                 ' The balance is removed before the voucher row is deleted.
                 RemoveMasterVouchersBalance(DG(0, Row.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG(0, Row.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 ' Stock lines linked to a voucher carry its Number in UPrice, with NumInv 0 and an
                 ' empty CodeA.
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG(0, Row.Index).Value)
@@ -330,9 +344,9 @@ Public Class FrmQAE2
         ' Edit mode follows P04.Enabled, so a user without right 22 opens the voucher with
         ' New_Edit(11) False. T_NumRec passes the voucher Number to FrmQNE2.
         DG.Focus() : New_Edit(11) = P04.Enabled : Is_Save(11) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        ' With right 10 the form opens modeless. Show returns at once, so Is_Save(11) is still
-        ' False and no refresh follows.
-        If Users_Check(10) Then TF.Show(Me) Else TF.ShowDialog(Me)
+        ' With right 10 the form opens modeless. Show returns at once, so Is_Save(11) is tested
+        ' again when the form closes.
+        If Users_Check(10) Then AddHandler TF.FormClosed, AddressOf QNE2_FormClosed : TF.Show(Me) Else TF.ShowDialog(Me)
         If Is_Save(11) Then Flex_Ref()
     End Sub
 
@@ -341,7 +355,11 @@ Public Class FrmQAE2
         Dim TF As New FrmQNE2()
         ' T_NumRec = 0 tells FrmQNE2 to start a new voucher.
         New_Edit(11) = True : T_NumRec = 0 : Is_Save(11) = False
-        If Users_Check(10) Then TF.Show(Me) Else TF.ShowDialog(Me)
+        If Users_Check(10) Then AddHandler TF.FormClosed, AddressOf QNE2_FormClosed : TF.Show(Me) Else TF.ShowDialog(Me)
+        If Is_Save(11) Then Flex_Ref()
+    End Sub
+
+    Private Sub QNE2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         If Is_Save(11) Then Flex_Ref()
     End Sub
 
@@ -368,7 +386,7 @@ Public Class FrmQAE2
             ' read.
             e.SuppressKeyPress = True : Dim TF As New FrmQNE2()
             New_Edit(11) = P04.Enabled : Is_Save(11) = False : T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            If Users_Check(10) Then TF.Show(Me) Else TF.ShowDialog(Me)
+            If Users_Check(10) Then AddHandler TF.FormClosed, AddressOf QNE2_FormClosed : TF.Show(Me) Else TF.ShowDialog(Me)
             If Is_Save(11) Then Flex_Ref()
         End If
     End Sub

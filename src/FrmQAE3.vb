@@ -335,7 +335,9 @@ Public Class FrmQAE3
                 ' and its linked Stock_D rows go. The Stock_D rows are those whose UPrice holds
                 ' the voucher number, with NumInv 0 and an empty CodeA.
                 RemoveMasterVouchersBalance(DG.Item(0, SelRow.Index).Value)
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, SelRow.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, SelRow.Index).Value)
                 DG.Rows.RemoveAt(SelRow.Index)
                 Application.DoEvents()
@@ -404,9 +406,10 @@ Public Class FrmQAE3
         tNoInv = NoInv.Text
         ' The voucher number comes from hidden column 0.
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        ' Show returns at once, so in that mode Is_Save(12) is checked before any save and the
-        ' list is not reloaded. Only ShowDialog waits for the form to close.
+        ' Show returns at once, so in that mode Is_Save(12) is checked again when the form
+        ' closes.
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf QNE3_FormClosed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
@@ -424,6 +427,7 @@ Public Class FrmQAE3
         T_NumRec = 0
         Is_Save(12) = False
         If Users_Check(10) Then
+            AddHandler F.FormClosed, AddressOf QNE3_FormClosed
             F.Show(Me)
         Else
             F.ShowDialog(Me)
@@ -431,6 +435,9 @@ Public Class FrmQAE3
         If Is_Save(12) Then
             Flex_Ref()
         End If
+    End Sub
+    Private Sub QNE3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        If Is_Save(12) Then Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         ' Header and Footer are shared values used by the print call.
@@ -471,7 +478,7 @@ Public Class FrmQAE3
         If MsgBox(LMessage(19), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = 6 Then
             Cursor = Cursors.WaitCursor
             Open_Net()
-            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInvE = '" & NoInv.Text & "' Order By [Date], [Number]", _
+            Read_To_DataSet("SELECT * FROM [ACC_D] Where [Code] = 2 And NoInvE = '" & SqlText(NoInv.Text) & "' Order By [Date], [Number]", _
                             "ACC_D", DS)
             For X As Integer = 0 To DS.Tables("ACC_D").Rows.Count - 1
                 If Users_ACC_T_Year <> 0 And tUsers_ACC_T_InvDigit <> "" Then
@@ -485,7 +492,9 @@ Public Class FrmQAE3
                 Else
                     IsNumber = (X + 1)
                 End If
+                Err.Clear()
                 Data_UpDate("ACC_D", "[NumRec] = '" & IsNumber & "'", " Where [Number] = " & DS.Tables("ACC_D").Rows(X).Item("Number").ToString)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Application.DoEvents()
             Next
             Cursor = Cursors.Default
@@ -522,6 +531,7 @@ Public Class FrmQAE3
             tNoInv = NoInv.Text
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler F.FormClosed, AddressOf QNE3_FormClosed
                 F.Show(Me)
             Else
                 F.ShowDialog(Me)

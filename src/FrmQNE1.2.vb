@@ -122,6 +122,7 @@ Partial Public Class FrmQNE1
             DG_Size()
 
             '--------------------------------------------
+            On Error GoTo Ref_Err
             Read_To_DataSet("SELECT * FROM [ACC_D] Where [Number] = " & NumRec, "ACC_D", DS)
             Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & NumRec & " Order By [Num]", "ACC_E", DS)
 
@@ -207,7 +208,10 @@ Partial Public Class FrmQNE1
         End With
         ' The tables are cleared so the next lookup does not see rows from this entry.
         DS.Clear()
-
+        Exit Sub
+Ref_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Check_Wafa(ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
         On Error Resume Next
@@ -228,7 +232,8 @@ Partial Public Class FrmQNE1
                         .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
                         ' When the account's currency differs from the form's, its currency, rate
-                        ' and RMoney are copied from ACC_Y into columns 5, 6 and 9.
+                        ' and RMoney are copied from ACC_Y into columns 5, 6 and 9; otherwise the
+                        ' currency and rate are cleared.
                         If DS.Tables("ACC_A").Rows(0).Item("Money").ToString <> CStr(SMoney.Text) Then
                             Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & DS.Tables("ACC_A").Rows(0).Item("Money").ToString.Replace("'", "''") & "'", "ACC_Y", DS)
                             If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -236,6 +241,8 @@ Partial Public Class FrmQNE1
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = ""
                         End If
                         SumNumbers(False)
                     End If
@@ -261,6 +268,8 @@ Partial Public Class FrmQNE1
                                 .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                                 .Item(9, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                             End If
+                        Else
+                            .Item(5, Row).Value = "" : .Item(6, Row).Value = ""
                         End If
                         SumNumbers(False)
                     End If

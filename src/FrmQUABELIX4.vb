@@ -733,7 +733,7 @@ Public Class FrmQUABELIX4
                         If .Columns(j).Visible = False Then Continue For
                         ' InStr gives a position, so any nonzero result counts as found.
                         Ok = InStr(CStr(.Rows(i).Cells(j).FormattedValue), SFind)
-                        If Ok Then .Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
+                        If Ok Then .CurrentCell = .Rows(i).Cells(j) : .Rows(i).Cells(j).Selected = True : DG.Focus() : Exit Sub
                     Next j
                     S = 0 : Application.DoEvents()
                 Next i
@@ -765,7 +765,7 @@ Public Class FrmQUABELIX4
         If Q.ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             If DG.RowCount = 0 Then i = 0 Else i = DG.CurrentRow.Index
-            For I1 = 0 To Q.DG.RowCount
+            For I1 = 0 To Q.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else

@@ -35,6 +35,7 @@ Partial Public Class FrmQUABELIX5
                 ' underlying value.
                 Ok = InStr(DG.Rows(sRow).Cells(j).FormattedValue, SFind) <> 0
                 If Ok Then
+                    DG.CurrentCell = DG.Rows(sRow).Cells(j)
                     DG.Rows(sRow).Cells(j).Selected = True
                     DG.Focus()
                     Exit Sub
@@ -138,7 +139,7 @@ Partial Public Class FrmQUABELIX5
             ' Imported rows go directly below the current row, or from row 0 when the grid is
             ' empty.
             If DG.RowCount = 0 Then Me.i = 0 Else Me.i = DG.CurrentRow.Index
-            For i = 0 To .DG.RowCount
+            For i = 0 To .DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else

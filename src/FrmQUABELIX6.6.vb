@@ -211,6 +211,7 @@ Partial Public Class FrmQUABELIX6
                     If DG1.Columns(j).Visible = False Then Continue For
                     Ok = CBool(InStr(DG1.Rows(i).Cells(j).FormattedValue, SFind))
                     If Ok = True Then
+                        DG1.CurrentCell = DG1.Rows(i).Cells(j)
                         DG1.Rows(i).Cells(j).Selected = True
                         DG1.Focus()
                         Exit Sub
@@ -299,7 +300,7 @@ Partial Public Class FrmQUABELIX6
             End If
             Dim xMN As Integer
             Dim R As Integer
-            For xMN = 0 To Fx.DG.RowCount
+            For xMN = 0 To Fx.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else

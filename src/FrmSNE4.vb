@@ -902,6 +902,7 @@ Public Class FrmSNE4
                     If DG.Columns(Col).Visible = False Then Continue For
                     Ok = InStr(DG.Rows(K).Cells(Col).FormattedValue, SFind)
                     If Ok Then
+                        DG.CurrentCell = DG.Rows(K).Cells(Col)
                         DG.Rows(K).Cells(Col).Selected = True
                         DG.Focus()
                         Exit Sub
@@ -943,7 +944,7 @@ Public Class FrmSNE4
             End If
             ' Imported rows go below the current row, each one after the previous. Excel column j
             ' fills the j-th visible grid column.
-            For R = 0 To TempForm.DG.RowCount
+            For R = 0 To TempForm.DG.RowCount - 1
                 If DG.RowCount = 0 Then
                     DG.Rows.Insert(0)
                 Else

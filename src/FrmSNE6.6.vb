@@ -189,6 +189,7 @@ Partial Public Class FrmSNE6
                 ' InStr returns a position, and any non-zero position counts as a match.
                 Ok = InStr(DG1.Rows(Ir).Cells(L).FormattedValue, SFind)
                 If Ok = True Then
+                    DG1.CurrentCell = DG1.Rows(Ir).Cells(L)
                     DG1.Rows(Ir).Cells(L).Selected = True
                     DG1.Focus()
                     Exit Sub
@@ -269,7 +270,7 @@ Partial Public Class FrmSNE6
             Me.Cursor = Cursors.WaitCursor
             ' i tracks the insert position, so imported rows land in order below the current row.
             If DG1.RowCount = 0 Then i = 0 Else i = DG1.CurrentRow.Index
-            For K As Integer = 0 To Frm.DG.RowCount
+            For K As Integer = 0 To Frm.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else

@@ -497,4 +497,73 @@ Public Class EmployeesTests
         End Try
     End Sub
 
+    ''' <summary>E2's employee list (F4): a click on a column header, to sort, leaves the current row's mark (SSelect) as it was, in the grid and the table.</summary>
+    <Fact>
+    Public Sub E2_List_Header_Click_Leaves_The_Mark()
+        Staff()
+        Dim Before = "", After = ""
+        Ui.When(Of FrmEAE2)(Sub(F)
+                                AccountsTests.Raise(F, "SCode_KeyDown", F.SCode, New KeyEventArgs(Keys.F4))
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmELE1)(Sub(L)
+                                Dim Mark = Function() L.DG.Item(8, L.DG.CurrentRow.Index).Value & "|" & FilesTests.Scalar("SELECT SSelect FROM ACC_B WHERE Number = " & L.DG.Item(0, L.DG.CurrentRow.Index).Value)
+                                Before = Mark()
+                                Dim R = L.DG.GetCellDisplayRectangle(2, -1, False)
+                                Cursor.Position = L.DG.PointToScreen(New Drawing.Point(R.X + 5, R.Y + 5))
+                                AccountsTests.Raise(L, "DG_Click", L.DG, EventArgs.Empty)
+                                After = Mark()
+                                L.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE2)
+        Assert.Equal(Before, After)
+    End Sub
+
+    ''' <summary>E1: New after a saved card with an extra of 50 clears it, so the next employee is saved without it.</summary>
+    <Fact>
+    Public Sub E1_New_Card_Drops_The_Last_Employees_Extra()
+        Staff()
+        Ui.When(Of FrmEAE1)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE1)(Sub(C)
+                                C.SName.Text = "Hani" : C.E_Text08.Text = "50" : C.E_Text09.Checked = True
+                                C.CmdSave.PerformClick() : C.CmdNew.PerformClick()
+                                C.SName.Text = "Rami" : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE1)
+        Assert.Equal("|", FilesTests.Scalar("SELECT CONCAT(Text08, '|', Text09) FROM Employee WHERE NameA = 'Rami'") & "")
+    End Sub
+
+    ''' <summary>E5: on a wages sheet, Find goes to the first employee's currency and F11 to the next one's.</summary>
+    <Fact>
+    Public Sub E5_F11_Finds_The_Next_Match()
+        Credit()
+        Dim Found As New List(Of Integer)
+        Ui.When(Of FrmEAE5)(Sub(L)
+                                For Each R As DataGridViewRow In L.DG.Rows
+                                    If CInt(R.Cells(2).Value) = Date.Today.Month Then L.DG.CurrentCell = R.Cells(1)
+                                Next
+                                L.P04.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE5)(Sub(C)
+                                Try
+                                    C.DG.CurrentCell = C.DG.Item(0, 0)
+                                    Dim Money = CStr(C.DG.Item(8, 0).Value)
+                                    Ui.When(Of Form)(Sub(B)
+                                                         B.Controls.OfType(Of TextBox)().First().Text = Money
+                                                         B.AcceptButton.PerformClick()
+                                                     End Sub)
+                                    C.CmdFind.PerformClick()
+                                    Found.Add(C.DG.CurrentCell.RowIndex)
+                                    AccountsTests.Raise(C, "FrmENE5_KeyDown", C, New KeyEventArgs(Keys.F11))
+                                    Found.Add(C.DG.CurrentCell.RowIndex)
+                                Finally
+                                    C.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE5)
+        Assert.Equal({0, 1}, Found)
+    End Sub
+
 End Class
