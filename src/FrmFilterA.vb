@@ -1026,18 +1026,6 @@ Public Class FrmFilterA
         Return Replace(S, "'", "''")
     End Function
 
-    ''' <summary>
-    ''' Moves a lookup reader to its next row. A reader that is unset, closed or cannot be read
-    ''' gives False, so the loop that calls it ends.
-    ''' </summary>
-    Private Function Read_Row(ByVal R As System.Data.IDataReader) As Boolean
-        Try
-            Return R.Read()
-        Catch
-            Return False
-        End Try
-    End Function
-
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         ' Leaves SFilter as it was and PassGo False from Load.
         Me.Close()

@@ -1780,18 +1780,6 @@ Public Class FrmFilterE
         ' not the dialog result, tells Apply from Cancel.
         Me.Close()
     End Sub
-
-    ''' <summary>
-    ''' Moves a lookup reader to its next row. A reader that is unset, closed or cannot be read
-    ''' gives False, so the loop that calls it ends.
-    ''' </summary>
-    Private Function Read_Row(ByVal R As System.Data.IDataReader) As Boolean
-        Try
-            Return R.Read()
-        Catch
-            Return False
-        End Try
-    End Function
     Private Sub Cancel_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         ' PassGo is left False, so the caller can tell this close from Apply.
         Me.Close()

@@ -215,6 +215,18 @@ Partial Module Module1
     End Function
 
     ''' <summary>
+    ''' Moves a lookup reader to its next row. A reader that is unset, closed or cannot be read
+    ''' gives False, so the loop that calls it ends (the filter dialogs' lookups).
+    ''' </summary>
+    Public Function Read_Row(ByVal R As System.Data.IDataReader) As Boolean
+        Try
+            Return R.Read()
+        Catch
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Change_To_String for the import / export database. SQL Server and SQLite take the quoted
     ''' form, as the import screens write it for them.
     ''' </summary>
