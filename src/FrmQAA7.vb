@@ -422,8 +422,10 @@ Public Class FrmQAA7
             '---------------------------------------------------
             If Users_Check(12) Then RM = "مرحل" Else RM = "غير مرحل"
             '---------------------------------------------------
-            If j > 0 Then Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & gStr1 & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & RM & "', [SSendE] = '" & To_English(RM) & "'", " Where [Number] = " & NumRec)
-            If j > 0 Then Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
+            If j > 0 Then
+                Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & gStr1 & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & RM & "', [SSendE] = '" & To_English(RM) & "'", " Where [Number] = " & NumRec)
+                Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
+            End If
             '---------------------------------------------------
             Close_Net()
             ' Reloads the list from ACC_A after saving, which drops all unsaved grid edits.

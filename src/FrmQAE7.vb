@@ -400,8 +400,10 @@ Public Class FrmQAE7
             Else
                 RM = "غير مرحل"
             End If
-            If j > 0 Then Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & Replace(gStr1, "'", "''") & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & Replace(RM, "'", "''") & "', [SSendE] = '" & Replace(To_English(RM), "'", "''") & "'", " Where [Number] = " & NumRec)
-            If j > 0 Then Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
+            If j > 0 Then
+                Data_UpDate("ACC_D", "[NumB] = " & i & ", [NumRec] = '" & Replace(gStr1, "'", "''") & "', [Maden] = " & Maden & ", [Daen] = " & Daen & ", [Send] = " & Change_To_String(Users_Check(12)) & ", [SSend] = '" & Replace(RM, "'", "''") & "', [SSendE] = '" & Replace(To_English(RM), "'", "''") & "'", " Where [Number] = " & NumRec)
+                Data_Command("UPDATE [ACC_D] SET [NoInv] = @P0, [NoInvE] = @P1, [Money] = @P2, [RMoney] = @P3, [SolM] = @P4 Where [Number] = @P5", "سند قيد", "Journal Voucher", Users_Money1, Users_RmzMoney1, Users_SolM1, NumRec).ExecuteNonQuery()
+            End If
             Close_Net()
             ' Reloading drops every entered adjustment from the grid.
             Ref()
