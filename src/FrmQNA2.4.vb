@@ -15,7 +15,7 @@ Partial Public Class FrmQNA2
       Me.Cursor = Cursors.WaitCursor
       k = 1
       Dim SD As String
-      Dim Reset As Boolean
+      Dim Reset, Save_Failed As Boolean
       Dim STrans As String = ""
       Dim SMoneys As String = ""
       SD = ""
@@ -34,15 +34,15 @@ Partial Public Class FrmQNA2
          STrans = "غير مرحل"
       End If
       Dim l, DG_Row, m As Integer
-      Data_UpDate("ACC_D", "[NoInv] = 'سند نقدي', [NoInvE] = 'Cash Voucher', [NumB] = " & Me.NumB.Text & ", " &
+      Data_UpDate("ACC_D", "[NoInv] = 'سند نقدي', [NoInvE] = 'Cash Voucher', [NumB] = " & Val(Me.NumB.Text) & ", " &
                   "[Code] = 1, [Date] = '" &
-                  Format(SDate.Value, S_Date) & "', [NumRec] = '" & SNumRec.Text & "', [Maden] = " & Val(Maden.Text) & ", " &
-                  "[Daen] = " & Val(Daen.Text) & ", [Betwen] = " & Val(Betwen.Text) & ", [Money] = '" & SMoney.Text & "', [RMoney] = '" & RMoney.Text & "', " &
-                  "[SolM] = " & Val(SolM.Text) & ", [CodeD] = '" & CodeD.Text & "', [NameD] = '" & NameD.Text & "', " &
-                  "[NumCodeD] = " & NumCodeD & ", [Note] = '" & Note.Text & "', " &
+                  Format(SDate.Value, S_Date) & "', [NumRec] = '" & SqlText(SNumRec.Text) & "', [Maden] = " & Val(Maden.Text) & ", " &
+                  "[Daen] = " & Val(Daen.Text) & ", [Betwen] = " & Val(Betwen.Text) & ", [Money] = '" & SqlText(SMoney.Text) & "', [RMoney] = '" & SqlText(RMoney.Text) & "', " &
+                  "[SolM] = " & Val(SolM.Text) & ", [CodeD] = '" & SqlText(CodeD.Text) & "', [NameD] = '" & SqlText(NameD.Text) & "', " &
+                  "[NumCodeD] = " & NumCodeD & ", [Note] = '" & SqlText(Note.Text) & "', " &
                   "[SP] = " & Change_To_String(SP.Checked) & ", [Audit] = " & Change_To_String(Audit.Checked) & ", " &
                   "[Send] = " & Change_To_String(Send) & ", [SSend] = '" & STrans & "', [SSendE] = '" & To_English(STrans) & "', " &
-                  "[UserName] = '" & Users_UserName & "', " &
+                  "[UserName] = '" & SqlText(Users_UserName) & "', " &
                   "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
       For DG_Row = 0 To DG.RowCount - 1
@@ -57,15 +57,18 @@ Partial Public Class FrmQNA2
                SMoneys = DG.Item(5, DG_Row).Value
                STrans = DG.Item(9, DG_Row).Value
             End If
-            Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SMoneys & "'", "ACC_Y", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlText(SMoneys) & "'", "ACC_Y", DS)
             STrans = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString : Numb = 0
             If Trim(DG.Item(8, DG_Row).Value) = "" Then DG.Item(11, DG_Row).Value = 0
+            Err.Clear()
             If DG.Item(14, DG_Row).Value = "" Then
                SD = Format(SDate.Value, S_Date)
             Else : SD = Format(CDate(DG.Item(14, DG_Row).Value), S_Date)
             End If
+            Dim Date_Failed As Boolean = (Err.Number <> 0)
+            If Date_Failed Then Save_Failed = True
             If DG.Item(12, DG_Row).Value <> "" Then '>>>>>>>>>>>>>>> Balance_Begin <<<<<<<<<<<<<<<<<
-               Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & DG.Item(12, DG_Row).Value & "'", "ACC_B", DS)
+               Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(12, DG_Row).Value) & "'", "ACC_B", DS)
                If DS.Tables("ACC_B").Rows.Count = 0 Then
                   DS.Clear() : Reset = False : j = 0
                   Read_To_DataSet("SELECT * FROM [ACC_B] Where [SNoName] = 'رئيسي' Order By [Code] DESC", "ACC_B", DS)
@@ -73,8 +76,8 @@ Partial Public Class FrmQNA2
                      For m = 1 To Len(DG.Item(12, DG_Row).Value)
                         If Mid(DG.Item(12, DG_Row).Value, 1, m) = DS.Tables("ACC_B").Rows(l)("Code").ToString Then
                            j = Add_Rec_Empty(19, "ACC_B")
-                           Data_UpDate("ACC_B", "[Code] = '" & DG.Item(12, DG_Row).Value & "', " &
-                                       "[Name] = '" & DG.Item(13, DG_Row).Value & "', " &
+                           Data_UpDate("ACC_B", "[Code] = '" & SqlText(DG.Item(12, DG_Row).Value) & "', " &
+                                       "[Name] = '" & SqlText(DG.Item(13, DG_Row).Value) & "', " &
                                        "[CodeR] = '" & DS.Tables("ACC_B").Rows(l)("Code").ToString & "', " &
                                        "[NameR] = '" & DS.Tables("ACC_B").Rows(l)("Name").ToString & "', " &
                                        "[Money] = '" & SMoneys & "', [RMoney] = '" & STrans & "', " &
@@ -90,7 +93,7 @@ Partial Public Class FrmQNA2
                DS.Clear()
             Else : j = 0
             End If
-            Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(2, DG_Row).Value & "'", "ACC_A", DS)
+            Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(2, DG_Row).Value) & "'", "ACC_A", DS)
             If DS.Tables("ACC_A").Rows.Count = 0 Then
                DS.Clear() : Reset = False : i = 0
                Read_To_DataSet("SELECT * FROM [ACC_A] Where [SNoName] = 'رئيسي' Order By [Code] DESC", "ACC_A", DS)
@@ -98,8 +101,8 @@ Partial Public Class FrmQNA2
                   For m = 1 To Len(DG.Item(2, DG_Row).Value)
                      If Mid(DG.Item(2, DG_Row).Value, 1, m) = DS.Tables("ACC_A").Rows(l)("Code").ToString Then
                         i = Add_Rec_Empty(10, "ACC_A")
-                        Data_UpDate("ACC_A", "[Code] = '" & DG.Item(2, DG_Row).Value & "', " &
-                                    "[Name] = '" & DG.Item(3, DG_Row).Value & "', " &
+                        Data_UpDate("ACC_A", "[Code] = '" & SqlText(DG.Item(2, DG_Row).Value) & "', " &
+                                    "[Name] = '" & SqlText(DG.Item(3, DG_Row).Value) & "', " &
                                     "[CodeR] = '" & DS.Tables("ACC_A").Rows(l)("Code").ToString & "', " &
                          "[NameR] = '" & DS.Tables("ACC_A").Rows(l)("Name").ToString & "', " &
                                     "[NameKh] = '" & DS.Tables("ACC_A").Rows(l)("NameKh").ToString & "', " &
@@ -115,19 +118,21 @@ Partial Public Class FrmQNA2
             Else : i = CInt(DS.Tables("ACC_A").Rows(0)("Number").ToString) : Reset = True
             End If
             DS.Clear()
-            If Reset Then
+            If Reset And Not Date_Failed Then
+               Err.Clear()
                Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], " &
                            "[Code], [Name], [Daen], [Maden], [Note], [Abeer], " &
                            "[SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], " &
                            "[NCustomer], [CCode], [Customer], [Date]",
-                           NumRec & ", " & k & ", '" & SMoneys & "', '" &
-                           STrans & "', " & SolMTotal & ", " &
-                           i & ", '" & DG.Item(2, DG_Row).Value & "', '" & DG.Item(3, DG_Row).Value & "', " &
-                           Val(DG.Item(0, DG_Row).Value) & ", " & Val(DG.Item(1, DG_Row).Value) & ", '" & DG.Item(4, DG_Row).Value & "', " & Change_To_String(False) & ", '" & DG.Item(7, DG_Row).Value & "', " &
-                           Val(DG.Item(10, DG_Row).Value) & ", '" & DG.Item(8, DG_Row).Value & "', " &
+                           NumRec & ", " & k & ", '" & SqlText(SMoneys) & "', '" &
+                           SqlText(STrans) & "', " & SolMTotal & ", " &
+                           i & ", '" & SqlText(DG.Item(2, DG_Row).Value) & "', '" & SqlText(DG.Item(3, DG_Row).Value) & "', " &
+                           Val(DG.Item(0, DG_Row).Value) & ", " & Val(DG.Item(1, DG_Row).Value) & ", '" & SqlText(DG.Item(4, DG_Row).Value) & "', " & Change_To_String(False) & ", '" & SqlText(DG.Item(7, DG_Row).Value) & "', " &
+                           Val(DG.Item(10, DG_Row).Value) & ", '" & SqlText(DG.Item(8, DG_Row).Value) & "', " &
                            Val(DG.Item(11, DG_Row).Value) & ", " & Numb & ", " & j & ", '" &
-                           DG.Item(12, DG_Row).Value & "', '" & DG.Item(13, DG_Row).Value & "', '" & SD & "'")
-               If Send Then
+                           SqlText(DG.Item(12, DG_Row).Value) & "', '" & SqlText(DG.Item(13, DG_Row).Value) & "', '" & SD & "'")
+               If Err.Number <> 0 Then Save_Failed = True
+               If Send And Err.Number = 0 Then
                   If j <> 0 Then '>>>>>>>>>>>>>>> Balance_Begin <<<<<<<<<<<<<<<<<
                      If Val(DG.Item(1, DG_Row).Value) <> 0 Then
                         Make_HR_A(Val(DG.Item(1, DG_Row).Value), SolMTotal, SMoneys, True, DG.Item(12, DG_Row).Value, NumRec, SDate.Value)
@@ -150,15 +155,21 @@ Partial Public Class FrmQNA2
                      Ins_To_Pay(Val(DG.Item(0, DG_Row).Value), Numb, CInt(Val(DG.Item(11, DG_Row).Value)), True, SolMTotal, NumRec, SD, DG.Item(2, DG_Row).Value, DG.Item(3, DG_Row).Value, i)
 
                   End If
-               End If : k = k + 1
+               End If
+               If Err.Number <> 0 Then Save_Failed = True
+               k = k + 1
             End If
          End If
       Next
+      If Save_Failed Then
+         Ok = False
+         MsgBox("لم يتم حفظ السند بالكامل ، قم بالحفظ من جديد", vbExclamation, STitle)
+      End If
       If Is_Ref Then Ref()
       Me.Cursor = Cursors.Default : Me.Text = "سند نقدي يومي / " & Users_UserName
    End Sub
    Private Sub S_Save(Is_Ref As Boolean)
-      On Error Resume Next
+      On Error GoTo S_Save_Err
       Open_Net() : SumNumbers(True)
       If NumCodeD = 0 Then
          MsgBox("لا تستطيع الحفظ والترحيل دون إدخال الحساب النقدي", vbExclamation, STitle)
@@ -181,7 +192,8 @@ Partial Public Class FrmQNA2
             End If
             If Ok Then
                SS_Save(Is_Ref) : Majed()
-               Is_Save(11) = True : SNumRec.Focus()
+               If Ok Then Is_Save(11) = True
+               SNumRec.Focus()
             End If
          Else
             MsgBox("رقم السند المدخل موجود مسبقاً ، سيتم تغييره أوتوماتيكياً ، قم بالحفظ من جديد", vbExclamation, STitle)
@@ -189,6 +201,11 @@ Partial Public Class FrmQNA2
             NumB.Text = i : SNumRec.Focus() : Ok = False
          End If
       End If
+      Close_Net()
+      Exit Sub
+S_Save_Err:
+      Me.Cursor = Cursors.Default : Ok = False
+      MsgBox(Err.Description, vbExclamation, STitle)
       Close_Net()
    End Sub
    Private Sub Majed()
@@ -204,4 +221,7 @@ Partial Public Class FrmQNA2
         Balance.Visible = Users_CheckL(6)
       If NumRec = 0 Then CmdPrint.Enabled = False : CmdMaster.Enabled = False
    End Sub
+   Private Function SqlText(ByVal S As Object) As String
+      Return Replace("" & S, "'", "''")
+   End Function
 End Class
