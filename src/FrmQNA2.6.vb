@@ -45,14 +45,17 @@ Partial Public Class FrmQNA2
     End Sub
 
     Private Sub DG_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
-        ' Errors are skipped, so a failed lookup leaves T_NumRec at its previous value.
+        ' Errors are skipped, so a failed lookup leaves T_NumRec at 0.
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        Dim Hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hit.RowIndex >= 0 Then DG.CurrentCell = DG(2, Hit.RowIndex)
         ' Rows without an account code in column 2 get no menu and no lookup.
         If DG(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' The menu opens before the lookup, and T_NumRec and tCode are set afterwards.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -60,7 +63,7 @@ Partial Public Class FrmQNA2
                 GDR = GSQLCmd.ExecuteReader
                 GSQLCmd.Parameters.Clear()
                 GDR.Read()
-                ' With no matching code, T_NumRec is left unchanged, but tCode is still set below.
+                ' With no matching code, T_NumRec stays 0, but tCode is still set below.
                 If GDR.HasRows Then
                     T_NumRec = GDR("Number")
                 End If
