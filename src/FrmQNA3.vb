@@ -222,6 +222,7 @@ Public Class FrmQNA3
         End If
 
         Dim SSend As String, Tp As Byte, Date_Time2 As String
+        Err.Clear()
         If Send = True Then
             SSend = "مرحل"
         Else
@@ -231,7 +232,7 @@ Public Class FrmQNA3
         ' Betwen = -amount. Example: 250 gives Maden 250, Betwen 250 for a receipt, and Daen 250,
         ' Betwen -250 for a payment.
         If NoInv.Text = "إيصال قبض" Then
-            Data_UpDate("ACC_D", "[NoInv] = 'إيصال قبض', [NoInvE] = 'Receipt Voucher', [NumB] = " & NumB.Text & ", [Code] = 2, [Date] = '" & Format$(SDate.Value, S_Date) & _
+            Data_UpDate("ACC_D", "[NoInv] = 'إيصال قبض', [NoInvE] = 'Receipt Voucher', [NumB] = " & Val(NumB.Text) & ", [Code] = 2, [Date] = '" & Format$(SDate.Value, S_Date) & _
             "', [NumRec] = '" & SqlText(SNumRec.Text) & _
             "', [Maden] = " & Val(Amount.Text) & _
             ", [Daen] = 0, [Betwen] = " & Val(Amount.Text) & _
@@ -284,7 +285,7 @@ Public Class FrmQNA3
 
         Else
             If NoInv.Text = "إيصال دفع" Then
-                Data_UpDate("ACC_D", "[NoInv] = 'إيصال دفع', [NoInvE] = 'Payment Voucher', [NumB] = " & NumB.Text & ", [Code] = 2, [Date] = '" & Format$(SDate.Value, S_Date) & _
+                Data_UpDate("ACC_D", "[NoInv] = 'إيصال دفع', [NoInvE] = 'Payment Voucher', [NumB] = " & Val(NumB.Text) & ", [Code] = 2, [Date] = '" & Format$(SDate.Value, S_Date) & _
                 "', [NumRec] = '" & SqlText(SNumRec.Text) & _
                 "', [Daen] = " & Val(Amount.Text) & _
                 ", [Maden] = 0, [Betwen] = " & -Val(Amount.Text) & _
@@ -331,6 +332,13 @@ Public Class FrmQNA3
                 "', '" & Format$(SDate.Value, S_Date) & "'")
 
             End If
+        End If
+
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Ok = False
+            Me.Cursor = Cursors.Default
+            Exit Sub
         End If
 
         ' Balances change only for a posted voucher. The customer's balance is touched only when a
@@ -423,7 +431,7 @@ Public Class FrmQNA3
                         ' Re-evaluated after saving because NumRec is now nonzero, which enables
                         ' CmdMaster.
                         Majed()
-                        Is_Save(12) = True
+                        If Ok = True Then Is_Save(12) = True
                         SNumRec.Focus()
                     End If
                 Else
