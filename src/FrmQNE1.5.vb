@@ -356,8 +356,8 @@ Partial Public Class FrmQNE1
         LRMoney.SelectedIndex = SMoney.SelectedIndex
         LSolM.SelectedIndex = SMoney.SelectedIndex
         ' Changing SolM raises SolM_TextChanged, which recalculates the totals at the new rate.
-        SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
+        SolM.Text = LSolM.Text
     End Sub
     Private Sub SolM_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SolM.TextChanged
         ' A zero or non-numeric rate is replaced with 1 so SumNumbers never divides by zero. The
