@@ -11,7 +11,7 @@ Partial Public Class FrmQNE2
         k = 1
         Dim ACount As Integer
         Dim DT, SSended As String
-        Dim Is_Finded As Boolean
+        Dim Is_Finded, Save_Failed As Boolean
         Dim Money As String = ""
         Dim MoneyName As String = ""
         DT = ""
@@ -79,11 +79,14 @@ Partial Public Class FrmQNE2
                     ' A line with no document in column 8 always gets 0 in column 11.
                     If Trim(.Item(8, ACount).Value) = "" Then .Item(11, ACount).Value = 0
                     ' A blank line date in column 14 falls back to the voucher date.
+                    Err.Clear()
                     If .Item(14, ACount).Value = "" Then
                         DT = Format(SDate.Value, S_Date)
                     Else
                         DT = Format(CDate(.Item(14, ACount).Value), S_Date)
                     End If
+                    Dim Date_Failed As Boolean = (Err.Number <> 0)
+                    If Date_Failed Then Save_Failed = True
                     ' A sub-account code in column 12 that is not in ACC_B is created under the
                     ' first parent row whose Code equals a prefix of it. Parents are tried in
                     ' descending Code order, so for "1205" with parents "12" and "1", "12" is
@@ -160,16 +163,18 @@ Partial Public Class FrmQNE2
                     DS.Clear()
                     ' A line whose account code matches no parent prefix is not inserted, and k
                     ' does not advance.
-                    If Is_Finded Then
+                    If Is_Finded And Not Date_Failed Then
                         ' Column 0 is stored as Daen and column 1 as Maden. Type is always 0
                         ' because Where_Store is never changed.
+                        Err.Clear()
                         Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
                                      NumRec & ", " & k & ", '" & SqlText(MoneyName) & "', '" & SqlText(Money) & "', " & Tax & ", " & i & ", '" & SqlText(.Item(2, ACount).Value) & "', '" & SqlText(.Item(3, ACount).Value) & "', " & _
                                      Val(.Item(0, ACount).Value) & ", " & Val(.Item(1, ACount).Value) & ", '" & SqlText(.Item(4, ACount).Value) & "', " & _
                                      Change_To_String(False) & ", '" & SqlText(.Item(7, ACount).Value) & "', " & Val(.Item(10, ACount).Value) & ", '" & _
                                      SqlText(.Item(8, ACount).Value) & "', " & Val(.Item(11, ACount).Value) & ", " & Where_Store & ", " & j & ", '" & _
                                      SqlText(.Item(12, ACount).Value) & "', '" & SqlText(.Item(13, ACount).Value) & "', '" & DT & "'")
-                        If Send Then
+                        If Err.Number <> 0 Then Save_Failed = True
+                        If Send And Err.Number = 0 Then
 
                             ' A nonzero column 1 takes precedence; otherwise the column 0 amount
                             ' is posted with the opposite flag.
@@ -197,12 +202,17 @@ Partial Public Class FrmQNE2
                                 Ins_To_Pay(Val(.Item(0, ACount).Value), Where_Store, CInt(Val(.Item(11, ACount).Value)), True, Tax, NumRec, DT, .Item(2, ACount).Value, .Item(3, ACount).Value, i)
                             End If
                         End If
+                        If Err.Number <> 0 Then Save_Failed = True
                         k = k + 1
                     End If
                 End If
             Next
         End With
 
+        If Save_Failed Then
+            Ok = False
+            MsgBox("The voucher was not saved completely, save again !", MsgBoxStyle.Exclamation, STitle)
+        End If
         If Is_Ref Then Ref()
         Me.Cursor = Cursors.Default
         Me.Text = "Cash Voucher / " & Users_UserName
@@ -258,7 +268,7 @@ Partial Public Class FrmQNE2
                 If Ok Then
                     SS_Save(Is_Ref)
                     Majed()
-                    Is_Save(11) = True
+                    If Ok Then Is_Save(11) = True
                     SNumRec.Focus()
                 End If
             Else
