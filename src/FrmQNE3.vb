@@ -270,6 +270,8 @@ Public Class FrmQNE3
 
         '-----------------------------------------------
 
+        Err.Clear()
+
         If NoInv.Text = "Receipt Voucher" Then
 
             ' Receipt side: the full amount goes to Maden and Betwen holds +Amount. For 150 that
@@ -336,6 +338,13 @@ Public Class FrmQNE3
         End If
 
         '-----------------------------------------------
+
+        If Err.Number <> 0 Then
+            MsgBox("The voucher could not be saved: " & Err.Description, 16, STitle)
+            Ok = False
+            Me.Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         If Send Then
 
@@ -468,6 +477,8 @@ Public Class FrmQNE3
 
                 If Ok Then
                     Call SS_Save()
+                End If
+                If Ok Then
                     ' This reruns after saving so CmdMaster becomes available now that NumRec is
                     ' non-zero, and the editing window is checked again.
                     Call Garsarex()
