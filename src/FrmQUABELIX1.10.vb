@@ -91,7 +91,7 @@ Partial Public Class FrmQUABELIX1
             i = DG1.CurrentRow.Index
         End If
 
-        For x As Integer = 0 To FrmExcelA.DG.RowCount
+        For x As Integer = 0 To FrmExcelA.DG.RowCount - 1
             If DG1.RowCount = 0 Then
                 DG1.Rows.Insert(0)
             Else
