@@ -247,7 +247,7 @@ Partial Public Class FrmQUABELIX1
         End If
 
         If DS.Tables("ACC_B").Rows.Count > 0 Then
-            Allow = Val(Me.DS.Tables("ACC_B").Rows(0).Item("Allow").ToString)
+            Allow = Val(DS.Tables("ACC_B").Rows(0).Item("Allow").ToString)
             NCustomer = DS.Tables("ACC_B").Rows(0).Item("Number").ToString
             Customer.Text = DS.Tables("ACC_B").Rows(0).Item("Name").ToString
         Else
