@@ -162,9 +162,11 @@ Partial Public Class FrmQUABELIX1
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
         If DG1.RowCount = 0 Then Exit Sub
-        ' Nothing happens on an empty grid or when the current row has no code. The row used
-        ' is the grid's current row; the row under the pointer is not looked up.
-        If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
+        ' Nothing happens on an empty grid or when the row used has no code. The row used
+        ' is the one under the pointer, or the current row when the pointer is not on a row.
+        Dim hitRow As Integer = DG1.HitTest(e.X, e.Y).RowIndex
+        If hitRow < 0 Then hitRow = DG1.CurrentRow.Index
+        If DG1.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' Only Edit_E, Move_E and their separator stay visible. The account and customer
             ' entries are hidden.
@@ -183,6 +185,7 @@ Partial Public Class FrmQUABELIX1
             ' appears. The menu's item clicks are handled only after this handler returns, and
             ' by then T_NumRec and tCode are set.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            Err.Clear()
             ' DatabaseType picks one of three shared command and reader pairs, and 2 is the
             ' MySQL one. Any other value skips the lookup but still sets tCode and tGroup.
             If DatabaseType = 0 Then
@@ -190,7 +193,7 @@ Partial Public Class FrmQUABELIX1
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" turns an empty cell (Nothing) into an empty string for the
                 ' parameter.
-                GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value & "")
+                GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value & "")
                 GDR = GSQLCmd.ExecuteReader
                 ' Only the first matching row is read. When no row matches, T_NumRec keeps
                 ' whatever value it held before.
@@ -205,7 +208,7 @@ Partial Public Class FrmQUABELIX1
                 ' not what matches it.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
-                AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value & "")
+                AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value & "")
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows() Then
@@ -216,7 +219,7 @@ Partial Public Class FrmQUABELIX1
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
-                MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value & "")
+                MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value & "")
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows() Then
@@ -227,9 +230,10 @@ Partial Public Class FrmQUABELIX1
                 MyDR.Close()
                 MySQLCmd.Parameters.Clear()
             End If
+            If Err.Number <> 0 Then PopMnu.Close() : Exit Sub
             ' tCode and tGroup are set even when no stock row matched.
-            tCode = DG1.Item(2, DG1.CurrentRow.Index).Value
-            tGroup = DG1.Item(1, DG1.CurrentRow.Index).Value
+            tCode = DG1.Item(2, hitRow).Value
+            tGroup = DG1.Item(1, hitRow).Value
         End If
     End Sub
 
@@ -350,7 +354,9 @@ Partial Public Class FrmQUABELIX1
     Private Sub DG2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG2.MouseDown
         On Error Resume Next
         If DG2.RowCount = 0 Then Exit Sub
-        If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim hitRow As Integer = DG2.HitTest(e.X, e.Y).RowIndex
+        If hitRow < 0 Then hitRow = DG2.CurrentRow.Index
+        If DG2.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ToolStripMenuItem2.Visible = False
             ToolStripMenuItem1.Visible = False
@@ -368,7 +374,7 @@ Partial Public Class FrmQUABELIX1
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
-                GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")
+                GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value & "")
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows() Then
@@ -379,7 +385,7 @@ Partial Public Class FrmQUABELIX1
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
-                AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")
+                AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value & "")
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows() Then
@@ -390,7 +396,7 @@ Partial Public Class FrmQUABELIX1
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
-                MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")
+                MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value & "")
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows() Then
@@ -400,7 +406,7 @@ Partial Public Class FrmQUABELIX1
                 MySQLCmd.Parameters.Clear()
             End If
             ' Only tCode is set here; tGroup keeps its earlier value.
-            tCode = DG2.Item(2, DG2.CurrentRow.Index).Value
+            tCode = DG2.Item(2, hitRow).Value
         End If
     End Sub
 
