@@ -9,7 +9,7 @@ Partial Public Class FrmQUABELIX1
     ''' accepts it.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Err
         If Index = 1 Then
             With DG1
                 If Col = 0 And TextValue <> "" Then
@@ -50,7 +50,7 @@ Partial Public Class FrmQUABELIX1
 
                         ' DefType picks which unit and barcode pair is the default: Type1 and
                         ' Serial1 when True, Type2 and Serial2 otherwise.
-                        If CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                         Else
@@ -103,7 +103,7 @@ Partial Public Class FrmQUABELIX1
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
 
-                        If CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                         Else
@@ -169,7 +169,7 @@ Partial Public Class FrmQUABELIX1
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial2").ToString
                         Else
-                            If CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                             Else
@@ -213,7 +213,7 @@ Partial Public Class FrmQUABELIX1
                         If TextValue = DS.Tables("Stock_A").Rows(0)("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString
@@ -243,7 +243,7 @@ Partial Public Class FrmQUABELIX1
 
                         ' Accounts with NoName set are refused with a message, and the row is left
                         ' unchanged.
-                        If CBool(DS.Tables("ACC_A").Rows(0)("NoName").ToString) Then
+                        If Field_Bool(DS.Tables("ACC_A").Rows(0)("NoName").ToString) Then
                             MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", MsgBoxStyle.Exclamation, STitle)
                         Else
                             .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0)("Code").ToString
@@ -272,7 +272,7 @@ Partial Public Class FrmQUABELIX1
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & Replace(TextValue, "'", "''") & "%'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count = 1 Then
 
-                        If CBool(DS.Tables("ACC_A").Rows(0)("NoName").ToString) Then
+                        If Field_Bool(DS.Tables("ACC_A").Rows(0)("NoName").ToString) Then
                             MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", MsgBoxStyle.Exclamation, STitle)
                         Else
                             .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0)("Code").ToString
@@ -308,5 +308,13 @@ Partial Public Class FrmQUABELIX1
                 End If
             End With
         End If
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
+
+    Private Function Field_Bool(ByVal Value As String) As Boolean
+        Return Value <> "" AndAlso CBool(Value)
+    End Function
 End Class
