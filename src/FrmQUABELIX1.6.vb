@@ -64,9 +64,9 @@ Partial Public Class FrmQUABELIX1
                     .Item(4, 0).Value = "فاتورة مرتجع مشتريات"
                 Case "مر.إخراج"
                     If Audit.Checked = False Then
-                        .Item(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                        .Item(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - MVAT, Users_Digits)
                     Else
-                        .Item(0, 0).Value = Math.Round(Val(Total.Text) + MVAT + Val(SolOther.Text), Users_Digits)
+                        .Item(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
                     End If
                     ' The default account fills only an empty code cell unless CH forces it.
                     If .Item(2, 0).Value = "" Or CH = True Then
