@@ -144,8 +144,8 @@ Partial Public Class FrmQUABELIX1
 
     ''' <summary>
     ''' Sets Ok to True when NumInv is free within its CodeInv group, or when it belongs to the
-    ''' record being edited (NumRec). Otherwise Ok is False. Only the first row the reader returns
-    ''' is compared.
+    ''' record being edited (NumRec). Otherwise Ok is False. Every row the reader returns is
+    ''' compared, and a failed query leaves Ok False.
     ''' </summary>
     Private Sub Is_Older()
 
@@ -161,18 +161,17 @@ Partial Public Class FrmQUABELIX1
             Else
                 GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = " & CodeInv & " And [NumInv] = @NumInv"
             End If
+            Ok = False
+            Err.Clear()
             GDR = GSQLCmd.ExecuteReader
-            GDR.Read()
-            If Not GDR.HasRows Then
+            If Err.Number = 0 Then
                 Ok = True
-            Else
                 ' A match on NumRec means the invoice keeps its own number while being edited,
                 ' which is not a clash.
-                If GDR.Item("Number") = NumRec Then
-                    Ok = True
-                ElseIf GDR.Item("Number") <> NumRec Then
-                    Ok = False
-                End If
+                Do While Err.Number = 0 AndAlso GDR.Read()
+                    If GDR.Item("Number") <> NumRec Then Ok = False
+                Loop
+                If Err.Number <> 0 Then Ok = False
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
@@ -186,16 +185,15 @@ Partial Public Class FrmQUABELIX1
             Else
                 AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = " & CodeInv & " And [NumInv] = ?"
             End If
+            Ok = False
+            Err.Clear()
             AccessDR = AccessCmd.ExecuteReader
-            AccessDR.Read()
-            If Not AccessDR.HasRows Then
+            If Err.Number = 0 Then
                 Ok = True
-            Else
-                If AccessDR.Item("Number") = NumRec Then
-                    Ok = True
-                ElseIf AccessDR.Item("Number") <> NumRec Then
-                    Ok = False
-                End If
+                Do While Err.Number = 0 AndAlso AccessDR.Read()
+                    If AccessDR.Item("Number") <> NumRec Then Ok = False
+                Loop
+                If Err.Number <> 0 Then Ok = False
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
@@ -207,16 +205,15 @@ Partial Public Class FrmQUABELIX1
             Else
                 MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = " & CodeInv & " And NumInv = @NumInv"
             End If
+            Ok = False
+            Err.Clear()
             MyDR = MySQLCmd.ExecuteReader
-            MyDR.Read()
-            If Not MyDR.HasRows Then
+            If Err.Number = 0 Then
                 Ok = True
-            Else
-                If MyDR.Item("Number") = NumRec Then
-                    Ok = True
-                ElseIf MyDR.Item("Number") <> NumRec Then
-                    Ok = False
-                End If
+                Do While Err.Number = 0 AndAlso MyDR.Read()
+                    If MyDR.Item("Number") <> NumRec Then Ok = False
+                Loop
+                If Err.Number <> 0 Then Ok = False
             End If
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
