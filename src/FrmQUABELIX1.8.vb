@@ -7,7 +7,7 @@ Partial Public Class FrmQUABELIX1
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SaveFailed
         Me.Cursor = Cursors.WaitCursor
         Dim SDateP, SDateE As String, i As Integer, SS, SI, SO As String
         SDateP = ""
@@ -305,6 +305,10 @@ Partial Public Class FrmQUABELIX1
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة المواد اليومية / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveFailed:
+        Me.Cursor = Cursors.Default
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     ''' <summary>

@@ -59,7 +59,9 @@ Partial Public Class FrmQUABELIX1
             Close_Net()
             Exit Sub
         End If
+        Err.Clear()
         SS_Save()
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False : Close_Net() : Exit Sub
         Call Majed()
         ' MSolM keeps the rate at save time. CmdCMoney converts prices from this rate.
         MSolM = Val(SolM.Text)
