@@ -148,6 +148,7 @@ Partial Public Class FrmQUABELIX2
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
         ' Every typed character goes to pEditGrid with grid number 1. Enter never gets here
         ' because KeyDown suppresses it.
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(1, e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
     Private Sub DG1_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG1.CellFormatting
@@ -157,6 +158,8 @@ Partial Public Class FrmQUABELIX2
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
         If DG1.RowCount = 0 Then Exit Sub
+        Dim ht As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
+        If e.Button = System.Windows.Forms.MouseButtons.Right And ht.RowIndex >= 0 And ht.ColumnIndex >= 0 Then DG1.CurrentCell = DG1.Item(ht.ColumnIndex, ht.RowIndex)
         ' Rows without a code in column 2 get no context menu.
         If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
