@@ -129,7 +129,7 @@ Partial Public Class FrmQUABELIX2
                         If DS.Tables("Stock_C").Rows.Count > 0 Then
                             ' Stock_A is empty at this point, so after this query it holds only
                             ' the item linked to the colour.
-                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & DS.Tables("Stock_C").Rows(0)("Code").ToString & "'", "Stock_A", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(0)("Code").ToString, "'", "''") & "'", "Stock_A", DS)
                             If DS.Tables("Stock_C").Rows(0)("Type").ToString = "1" Then bl = False
                         End If
                     End If
