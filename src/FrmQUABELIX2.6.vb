@@ -24,41 +24,41 @@ Partial Public Class FrmQUABELIX2
             For I As Integer = 0 To .RowCount - 1
                 If .Item(2, I).Value <> "" Then
 
-                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(.Item(2, I).Value) & "'", "Stock_A", DS)
 
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
-                        Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlText(.Item(0, I).Value) & "'", "Stock_V", DS)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             SCodeA = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
                             Call Data_UpDate("Stock_V", "[Code] = '" & SCodeA & "', " & _
-                                             "[Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                             "[Name] = '" & SqlText(.Item(0, I).Value) & "'", " Where [Number] = " & T_NumRec)
                         End If
                         DS.Tables("Stock_V").Clear()
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlText(.Item(1, I).Value) & "'", "Stock_W", DS)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             SCodeA = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
                             Call Data_UpDate("Stock_W", "[Code] = '" & SCodeA & "', " & _
-                                             "[Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                             "[Name] = '" & SqlText(.Item(1, I).Value) & "'", " Where [Number] = " & T_NumRec)
                         Else
                             SCodeA = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                             T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
                         End If
                         DS.Tables("Stock_W").Clear()
                         tNumInv = Add_Rec_Empty(1, "Stock_A")
-                        Call Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & _
-                                        "[NameA] = '" & .Item(3, I).Value & "', " & _
-                                        "[SGroup] = '" & .Item(1, I).Value & "', " & _
-                                        "[Mensure] = '" & .Item(6, I).Value & "', " & _
-                                        "[Color] = '" & .Item(7, I).Value & "', " & _
+                        Call Data_UpDate("Stock_A", "[Code] = '" & SqlText(.Item(2, I).Value) & "', " & _
+                                        "[NameA] = '" & SqlText(.Item(3, I).Value) & "', " & _
+                                        "[SGroup] = '" & SqlText(.Item(1, I).Value) & "', " & _
+                                        "[Mensure] = '" & SqlText(.Item(6, I).Value) & "', " & _
+                                        "[Color] = '" & SqlText(.Item(7, I).Value) & "', " & _
                                         "[Money] = '" & SMoney.Text & "', " & _
                                         "[RMoney] = '" & RMoney.Text & "', " & _
-                                        "[Type1] = '" & .Item(9, I).Value & "', " & _
-                                        "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                                        "[Type1] = '" & SqlText(.Item(9, I).Value) & "', " & _
+                                        "[Serial1] = '" & SqlText(.Item(4, I).Value) & "'", " Where [Number] = " & tNumInv)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(.Item(2, I).Value) & "'", "Stock_A", DS)
                     End If
 
                     If .Item(16, I).Value = "" Then
@@ -241,7 +241,7 @@ Partial Public Class FrmQUABELIX2
                          "[Money] = '" & SMoney.Text & "', " & _
                          "[RMoney] = '" & RMoney.Text & "', " & _
                          "[SolM] = " & Val(SolM.Text) & ", " & _
-                         "[Note] = '" & Note.Text & "', " & _
+                         "[Note] = '" & SqlText(Note.Text) & "', " & _
                          "[Send] = " & Change_To_String(Send) & ", " & _
                          "[SSend] = '" & X2 & "', " & _
                          "[SSendE] = '" & To_English(X2) & "', " & _
@@ -271,17 +271,17 @@ Partial Public Class FrmQUABELIX2
                          "[SolM] = " & Val(SolM.Text) & ", " & _
                          "[NumCode] = " & NumCode & ", " & _
                          "[Code] = '" & SCode.Text & "', " & _
-                         "[Name] = '" & SName.Text & "', " & _
+                         "[Name] = '" & SqlText(SName.Text) & "', " & _
                          "[NCustomer] = " & NCustomer & ", " & _
                          "[CCode] = '" & CCode.Text & "', " & _
-                         "[Customer] = '" & Customer.Text & "', " & _
+                         "[Customer] = '" & SqlText(Customer.Text) & "', " & _
                          "[TSale] = '" & TSale.Text & "', " & _
                          "[TSaleE] = '" & To_English(TSale.Text) & "', " & _
                          "[TPay] = '" & TPay.Text & "', " & _
                          "[TPayE] = '" & To_English(TPay.Text) & "', " & _
                          "[PayTime] = " & Val(PayTime.Text) & ", " & _
-                         "[Note] = '" & Note.Text & "', " & _
-                         "[SalesMan] = '" & SalesMan.Text & "', " & _
+                         "[Note] = '" & SqlText(Note.Text) & "', " & _
+                         "[SalesMan] = '" & SqlText(SalesMan.Text) & "', " & _
                          "[Audit] = " & Change_To_String(Audit.Checked) & ", " & _
                          "[Send] = " & Change_To_String(Send) & ", " & _
                          "[SSend] = '" & X2 & "', " & _
@@ -293,4 +293,8 @@ Partial Public Class FrmQUABELIX2
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة نقاط البيع / " & Users_UserName & " - " & NumB
     End Sub
+
+    Private Function SqlText(ByVal V As Object) As String
+        Return Replace("" & V, "'", "''")
+    End Function
 End Class
