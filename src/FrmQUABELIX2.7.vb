@@ -2,8 +2,8 @@ Partial Public Class FrmQUABELIX2
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Any error inside this routine is ignored and execution continues, so each early exit must
-    ''' close the connection itself.
+    ''' Any error inside this routine, except one from the save step, is ignored and execution
+    ''' continues, so each early exit must close the connection itself.
     ''' </summary>
     Private Sub S_Save(ByVal IsRef As Boolean)
         On Error Resume Next
@@ -54,7 +54,14 @@ Partial Public Class FrmQUABELIX2
                 Send = True
             End If
             If Ok = True Then
+                Err.Clear()
                 Call SS_Save()
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Ok = False
+                    Call Close_Net()
+                    Exit Sub
+                End If
                 Call Majed()
                 MSolM = Val(SolM.Text)
                 Is_Save(18) = True
