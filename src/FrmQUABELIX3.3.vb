@@ -8,10 +8,10 @@ Partial Public Class FrmQUABELIX3
     ''' formula.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' With On Error Resume Next, a failing statement is skipped and the next one runs. A
-        ' failed lookup or conversion therefore never stops the method, and the row can end up
+        ' If a statement fails, the method leaves through the handler at the end, which clears
+        ' DS. A failed lookup or conversion therefore stops the method, and the row can end up
         ' only partly filled.
-        On Error Resume Next
+        On Error GoTo Check_Wafa_Error
         ' Single quotes are doubled so the typed text can sit inside the quoted SQL literals
         ' below, e.g. O'Neil becomes O''Neil.
         Dim SqlValue As String = Replace(TextValue, "'", "''")
@@ -477,6 +477,9 @@ Partial Public Class FrmQUABELIX3
             End With
 
         End If
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
     End Sub
 
 End Class
