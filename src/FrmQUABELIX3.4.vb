@@ -425,6 +425,7 @@ Partial Public Class FrmQUABELIX3
                 Next
 
             End If
+            OBJ.Dispose()
         End If
     End Sub
 
