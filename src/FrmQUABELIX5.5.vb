@@ -2,7 +2,7 @@ Partial Public Class FrmQUABELIX5
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SaveError
 
         Me.Cursor = Cursors.WaitCursor
         Dim SBC As String
@@ -183,6 +183,12 @@ Partial Public Class FrmQUABELIX5
 
         Me.Text = "بطاقة طلب شراء أو عرض سعر / " & Users_UserName & " - " & NumB
 
+        Exit Sub
+SaveError:
+        Me.Cursor = Cursors.Default
+        OK = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+
     End Sub
     Private Sub S_Save(ByVal IsRef As Boolean)
         On Error Resume Next
@@ -216,7 +222,7 @@ Partial Public Class FrmQUABELIX5
 
             MSolM = Val(SolM.Text)
 
-            Is_Save(17) = True
+            Is_Save(17) = OK
 
             NumInv.Focus()
 
@@ -302,7 +308,9 @@ Partial Public Class FrmQUABELIX5
                 ' When the total is edited, the unit price is worked back from it: 90 / 3 = 30.
                 ' With a zero quantity, the total is rebuilt instead.
                 If Col = 13 And Val(.Item(8, Row).Value) <> 0 Then
-                    .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    Dim NetQty As Double = Val(.Item(8, Row).Value)
+                    If .Item(10, Row).Visible And Val(.Item(10, Row).Value) <> 100 Then NetQty = NetQty * (1 - Val(.Item(10, Row).Value) / 100)
+                    .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / NetQty, Users_Digits)
                 Else
                     ' Total is quantity times price, less the line discount percent when column 10
                     ' is shown. For example, 4 × 25 at 10% gives 90.
