@@ -119,7 +119,7 @@ Partial Public Class FrmQUABELIX5
                     .Item(12, i).Value = Val(.Item(12, i).Value) - Val(.Item(12, i).Value) * Val(Discount.Text) / 100
                     .Item(13, i).Value = Val(.Item(8, i).Value) * Val(.Item(12, i).Value)
                     .Item(13, i).Value = Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100
-                    .Item(14, i).Value = Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100)
+                    .Item(14, i).Value = Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100
                 Next
             End With
             ' Both fields are cleared so the same discount is not applied twice.
