@@ -113,6 +113,7 @@ Partial Public Class FrmQUABELIX5
                     DG.Item(12, DG.CurrentRow.Index).Value = Val(CutS(G.List1.Text))
                     Sum_Qty(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index)
                 End If
+                G.Dispose()
             ElseIf e.KeyCode = Keys.F5 Then
                 Cmd_Copy(DG, SDate)
             ElseIf e.KeyCode = Keys.F6 Then
@@ -155,6 +156,7 @@ Partial Public Class FrmQUABELIX5
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
         ' This handler mirrors the F4 branches of DG_KeyDown but has no On Error Resume Next, so
         ' errors here are not swallowed.
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1)
@@ -194,8 +196,9 @@ Partial Public Class FrmQUABELIX5
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
-        ' Every typed character goes to pEditGrid. Enter never arrives here because DG_KeyDown
-        ' suppresses it.
+        ' Every typed character goes to pEditGrid when a cell is current. Enter never arrives here
+        ' because DG_KeyDown suppresses it.
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
@@ -226,6 +229,7 @@ Partial Public Class FrmQUABELIX5
             ' ContextMenuStrip.Show does not block. The lookup below runs while the menu is open,
             ' and any item click is handled only after this handler returns.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             ' DatabaseType picks the connection: 0 uses GSQLCmd, 1 uses AccessCmd and 2 uses
             ' MySQLCmd. MySQL gets the query without square brackets.
             If DatabaseType = 0 Then
@@ -236,8 +240,8 @@ Partial Public Class FrmQUABELIX5
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' T_NumRec changes only when a matching Stock_A row exists. For an unknown code it
-                ' keeps the number from the last lookup, so the menu acts on that earlier record.
+                ' T_NumRec is reset to 0 above and set only when a matching Stock_A row exists, so
+                ' an unknown code leaves no record selected.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
