@@ -332,8 +332,8 @@ Partial Public Class FrmQUABELIX6
 
     ''' <summary>
     ''' Sets Ok to True when no Stock_L header has this NoInv and NumInv, or when the match is this
-    ''' record itself (NumRec). Ok is False only when another record already uses the pair. On an
-    ''' error, or when DatabaseType is not 0-2, Ok keeps its previous value.
+    ''' record itself (NumRec). Ok is False when another record already uses the pair or the
+    ''' query fails. When DatabaseType is not 0-2, Ok keeps its previous value.
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
@@ -347,7 +347,9 @@ Partial Public Class FrmQUABELIX6
                 GDR = GSQLCmd.ExecuteReader
                 ' Only the first matching row is compared with NumRec.
                 GDR.Read()
-                If Not GDR.HasRows Then
+                If Err.Number <> 0 Then
+                    Ok = False
+                ElseIf Not GDR.HasRows Then
                     Ok = True
                 Else
                     If GDR.Item("Number") = NumRec Then
@@ -369,7 +371,9 @@ Partial Public Class FrmQUABELIX6
                 .Parameters.AddWithValue("@NumInv", NumInv.Text)
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
-                If Not AccessDR.HasRows Then
+                If Err.Number <> 0 Then
+                    Ok = False
+                ElseIf Not AccessDR.HasRows Then
                     Ok = True
                 Else
                     If AccessDR.Item("Number") = NumRec Then
@@ -389,7 +393,9 @@ Partial Public Class FrmQUABELIX6
                 .Parameters.AddWithValue("@NumInv", NumInv.Text)
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
-                If Not MyDR.HasRows Then
+                If Err.Number <> 0 Then
+                    Ok = False
+                ElseIf Not MyDR.HasRows Then
                     Ok = True
                 Else
                     If MyDR.Item("Number") = NumRec Then
