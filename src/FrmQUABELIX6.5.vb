@@ -13,12 +13,12 @@ Partial Public Class FrmQUABELIX6
     End Function
 
     ''' <summary>
-    ''' Writes the invoice: stock lines, journal lines, then both header records. With On Error
-    ''' Resume Next, a failing statement is skipped and the following steps still run.
+    ''' Writes the invoice: stock lines, journal lines, then both header records. A failing
+    ''' statement stops the save, shows the error and sets Ok to False.
     ''' </summary>
     Private Sub SS_Save()
         '///////////////////
-        On Error Resume Next
+        On Error GoTo SaveError
         '//////////////////
         Cursor = Cursors.WaitCursor
         Dim SRMoney As String, MoneyName As String, SNumInv As String, SPay As Double
@@ -144,6 +144,11 @@ Partial Public Class FrmQUABELIX6
         Cursor = Cursors.Default
 
         Text = "فاتورة موجزة / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveError:
+        Cursor = Cursors.Default
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub S_Save(ByVal IsRef As Boolean)
@@ -202,6 +207,10 @@ Partial Public Class FrmQUABELIX6
 
                     If Ok = True Then
                         SS_Save()
+                        If Ok = False Then
+                            Close_Net()
+                            Exit Sub
+                        End If
 
                         Majed()
 
