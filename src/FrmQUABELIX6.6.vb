@@ -87,6 +87,7 @@ Partial Public Class FrmQUABELIX6
                             DG2.Item(8, k).Value = RMoney.Text
                         Else
                             MSolC = Val(DG2.Item(7, k).Value)
+                            If MSolC = 0 Then MSolC = 1
                         End If
 
                         If Users_Check(33) Then
