@@ -55,12 +55,13 @@ Partial Public Class FrmQUABELIX6
             ' ContextMenuStrip.Show returns without waiting for a choice, so the lookup below
             ' still fills T_NumRec and tCode before any menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
-                ' When no account has this code, T_NumRec keeps whatever value it held before.
+                ' When no account has this code, T_NumRec stays 0.
                 GDR.Read()
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
