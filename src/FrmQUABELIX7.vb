@@ -640,6 +640,9 @@ Public Class FrmQUABELIX7
         If Val(Discount.Text) = 0 Then
             SolNet.Text = Val(Total.Text)
         Else
+            If sender Is Total Then
+                SolH.Text = Math.Round(Val(Total.Text) * Val(Discount.Text) / 100, CInt(Users_Digits))
+            End If
             SolNet.Text = Math.Round(Val(Total.Text) + Val(SolH.Text), CInt(Users_Digits))
         End If
     End Sub
