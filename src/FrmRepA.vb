@@ -17,8 +17,8 @@ Public Class FrmRepA
         Loop
         DataRc.Close()
         ReportCon.Close()
-        ' If the category has no rows, index 0 does not exist and this throws.
-        List1.SelectedIndex = 0
+        ' If the category has no rows, index 0 does not exist, so nothing is selected.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
     End Sub
 
     Private Sub FrmRepA_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
