@@ -25,8 +25,8 @@ Public Class FrmRepE
         Loop
         DataRc.Close()
         ReportCon.Close()
-        ' With no matching rows this index is out of range and the constructor throws.
-        List1.SelectedIndex = 0
+        ' With no matching rows the list is left with no selection.
+        If List1.Items.Count > 0 Then List1.SelectedIndex = 0
     End Sub
 
     Private Sub FrmRepE_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
