@@ -57,7 +57,7 @@ Public Class FrmSAA1
             S1 = S1 & " And [CodeInv] <> 2"
         End If
 
-        If Not Users_CheckL(56) Or Not Users_CheckL(66) Or Not Users_CheckL(76) Then
+        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76)) Then
             If DatabaseType = 0 Then
                 S1 = S1 & " And [SP] = 'False'"
             Else
@@ -345,14 +345,15 @@ Public Class FrmSAA1
             Me.Cursor = Cursors.WaitCursor : Call Open_Net()
             For Each R As DataGridViewRow In DG.SelectedRows
                 T_NumRec = CInt(DG(0, R.Index).Value)
+                tNumInv = 0
                 Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & CStr(T_NumRec), "Stock_F", DS)
                 tNumInv = CInt(DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString)
 
                 Call RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
-                Call Data_Delete("ACC_D", " Where [Number] = " & CStr(tNumInv))
+                If tNumInv <> 0 Then Call Data_Delete("ACC_D", " Where [Number] = " & CStr(tNumInv))
                 Call Data_Delete("Stock_F", " Where [Number] = " & CStr(T_NumRec))
                 Call Data_Delete("Stock_I", " Where [Number] = " & CStr(T_NumRec))
-                Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & CStr(tNumInv))
+                If tNumInv <> 0 Then Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & CStr(tNumInv))
 
                 Call RemoveVouchersBalance(T_NumRec, 0)
 
