@@ -265,6 +265,7 @@ Public Class FrmSAA2
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
@@ -273,6 +274,7 @@ Public Class FrmSAA2
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
@@ -281,6 +283,7 @@ Public Class FrmSAA2
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
 
@@ -298,6 +301,7 @@ Public Class FrmSAA2
 
             S1 = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SCash, Sum(SolPay - SolD) As SCredit, Sum(SolNet - SolPay) As SDebit From Stock_F" & SWhere & TSFilter
 
+            Err.Clear()
             CreditTotal = 0
             CashTotal = 0
             TCheck = 0
@@ -331,6 +335,7 @@ Public Class FrmSAA2
                 TSolNet = Math.Round(MyDR!STotal, Users_Digits)
                 MyDR.Close()
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
             If Not CheckBox6.Checked And CheckBox7.Checked And CheckBox8.Checked Then
                 TSolNet = Math.Round(TSolNet - CashTotal, Users_Digits)
@@ -451,6 +456,7 @@ Public Class FrmSAA2
                 T_NumRec = DG(0, DRow.Index).Value
 
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & CStr(T_NumRec), "Stock_F", DS)
+                If DS.Tables("Stock_F") Is Nothing OrElse DS.Tables("Stock_F").Rows.Count = 0 Then Continue For
 
                 tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString
                 Call RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0.0)
