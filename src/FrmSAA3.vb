@@ -127,6 +127,7 @@ Public Class FrmSAA3
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -152,6 +153,7 @@ Public Class FrmSAA3
 
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البطاقات : " & DG.Rows.Count
@@ -241,6 +243,7 @@ Public Class FrmSAA3
 
         For Each oItem As DataGridViewRow In DG.SelectedRows
             T_NumRec = DG.Item(0, oItem.Index).Value
+            Err.Clear()
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
             Read_To_DataSet("SELECT * FROM [Stock_G] Where [Number] = " & T_NumRec & " Order By [Num]", "Stock_G", DS)
             If DS.Tables("Stock_F").Rows(0).Item("NoInv").ToString <> "نموذج صنع" Then
@@ -275,6 +278,11 @@ Public Class FrmSAA3
                                             DS.Tables("Stock_F").Rows(0).Item("Number").ToString)
                     End If
                 Next
+            End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                DS.Clear()
+                Exit For
             End If
             Data_Delete("Stock_D", " Where [NumInv] <> 0 And [NumInv] = " & T_NumRec)
             Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
