@@ -139,6 +139,7 @@ Public Class FrmSAA4
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
@@ -161,6 +162,7 @@ Public Class FrmSAA4
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         '=================
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         '=================
@@ -279,6 +281,7 @@ Public Class FrmSAA4
         New_Edit(16) = Me.P04.Enabled
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler FNT4.FormClosed, AddressOf FNT4_Closed
             FNT4.Show(Me)
         Else
             FNT4.ShowDialog(Me)
@@ -293,11 +296,15 @@ Public Class FrmSAA4
         New_Edit(16) = True
         T_NumRec = 0
         If Users_Check(10) = True Then
+            AddHandler FNT4.FormClosed, AddressOf FNT4_Closed
             FNT4.Show(Me)
         Else
             FNT4.ShowDialog(Me)
         End If
         '=================
+        If Is_Save(16) = True Then Call Flex_Ref()
+    End Sub
+    Private Sub FNT4_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(16) = True Then Call Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
@@ -371,6 +378,7 @@ Public Class FrmSAA4
             Is_Save(16) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) = True Then
+                AddHandler FNT4.FormClosed, AddressOf FNT4_Closed
                 FNT4.Show(Me)
             Else
                 FNT4.ShowDialog(Me)
