@@ -98,7 +98,7 @@ Public Class FrmSAA6
         DG.DataMember = ""
         DG.ClearSelection()
         DG.DataSource = Nothing
-        DT.Clear()
+        DT.Clear() : Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -121,6 +121,7 @@ Public Class FrmSAA6
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then Me.Cursor = Cursors.Default : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit Sub
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
@@ -208,8 +209,9 @@ Public Class FrmSAA6
             Open_Net()
             For Each DR In DG.SelectedRows
                 T_NumRec = DG.Item(0, DR.Index).Value
-                Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
+                Err.Clear() : Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
                 tNumInv = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
+                If Err.Number <> 0 Then DS.Clear() : Continue For
                 RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
                 Data_Delete("Stock_L", " Where [Number] = " & T_NumRec)
