@@ -293,8 +293,13 @@ Public Class FrmSAA7
             For Each D As DataGridViewRow In DG.SelectedRows
                 T_NumRec = DG.Item(0, D.Index).Value
 
+                Err.Clear()
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
                 tNumInv = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
+                If Err.Number <> 0 Then
+                    DS.Clear()
+                    Continue For
+                End If
 
                 RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
 
@@ -302,11 +307,12 @@ Public Class FrmSAA7
                 Data_Delete("Stock_L", " Where [Number] = " & T_NumRec)
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
                 Data_Delete("Stock_I", " Where [Amount] = -1 And [Number] = " & T_NumRec)
+                Dim Del_Failed As Boolean = (Err.Number <> 0)
                 DS.Clear()
 
                 Application.DoEvents()
 
-                DG.Rows.RemoveAt(D.Index)
+                If Not Del_Failed Then DG.Rows.RemoveAt(D.Index)
             Next
             Cursor = System.Windows.Forms.Cursors.Default
 
