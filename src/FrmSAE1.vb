@@ -128,9 +128,11 @@ Public Class FrmSAE1
 
     End Sub
 
-    'Doubles the single quotes of a text value placed inside a quoted SQL literal
+    'Doubles the single quotes of a text value placed inside a quoted SQL literal, and on MySQL
+    'also doubles backslashes
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
+        If DatabaseType = DatabaseTypes.MySQL Then Return S.Replace("\", "\\").Replace("'", "''")
         Return S.Replace("'", "''")
     End Function
 
