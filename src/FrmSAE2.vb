@@ -183,6 +183,7 @@ Public Class FrmSAE2
         DG.DataSource = Nothing
         DT.Clear()
 
+        On Error GoTo Flex_Err
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(5) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
@@ -213,6 +214,8 @@ Public Class FrmSAE2
             MyDR.Close()
             S_Enabled()
         End If
+Flex_Next:
+        On Error Resume Next
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -287,6 +290,17 @@ Public Class FrmSAE2
             STotal.Text = "Total Amount : " & TT
         End If
         Me.Cursor = Cursors.Default
+        Exit Sub
+Flex_Err:
+        MsgBox(Err.Description, vbCritical, STitle)
+        Resume Flex_Fail
+Flex_Fail:
+        On Error Resume Next
+        If DatabaseType = 0 Then GDR.Close()
+        If DatabaseType = 1 Then AccessDR.Close()
+        If DatabaseType = 2 Then MyDR.Close()
+        S_Enabled()
+        GoTo Flex_Next
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -347,6 +361,7 @@ Public Class FrmSAE2
 
             Open_Net()
 
+            On Error GoTo P03_Err
             Dim MyRow As DataGridViewRow
             For Each MyRow In DG.SelectedRows
                 T_NumRec = DG(0, MyRow.Index).Value
@@ -365,6 +380,7 @@ Public Class FrmSAE2
                 Application.DoEvents()
                 DG.Rows.RemoveAt(MyRow.Index)
             Next
+            On Error Resume Next
             Me.Cursor = Cursors.Default
 
             S_Enabled()
@@ -441,6 +457,16 @@ Public Class FrmSAE2
                 STotal.Text = "Total Amount : " & TT
             End If
         End If
+        Exit Sub
+P03_Err:
+        MsgBox(Err.Description, vbCritical, STitle)
+        Resume P03_Fail
+P03_Fail:
+        On Error Resume Next
+        DS.Clear()
+        Flex_Ref()
+        Close_Net()
+        Me.Cursor = Cursors.Default
     End Sub
 
     Private Sub P04_Click(ByVal sender As Object, ByVal e As EventArgs) Handles P04.Click, DG.MouseDoubleClick
@@ -537,6 +563,7 @@ Public Class FrmSAE2
             Open_Net()
 
             tNumB = 1
+            On Error GoTo P11_Err
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] >= 8 Order By [Date], [NumB]", "Stock_F", DS)
 
             For i = 0 To DS.Tables("Stock_F").Rows.Count - 1
@@ -605,12 +632,23 @@ Public Class FrmSAE2
                 Application.DoEvents()
                 tNumB = tNumB + 1
             Next
+            On Error Resume Next
             DS.Clear()
             Flex_Ref()
 
             Close_Net()
             Me.Cursor = Cursors.Default
         End If
+        Exit Sub
+P11_Err:
+        MsgBox(Err.Description, vbCritical, STitle)
+        Resume P11_Fail
+P11_Fail:
+        On Error Resume Next
+        DS.Clear()
+        Flex_Ref()
+        Close_Net()
+        Me.Cursor = Cursors.Default
     End Sub
 
     Private Sub P12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P12.Click
