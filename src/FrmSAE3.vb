@@ -221,6 +221,7 @@ Public Class FrmSAE3
 
             For Each DGR As DataGridViewRow In DG.SelectedRows
 
+                Err.Clear()
                 T_NumRec = DG.Item(0, DGR.Index).Value
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS) 'Reading...
                 Read_To_DataSet("SELECT * FROM [Stock_G] Where [Number] = " & T_NumRec & " Order By [Num]", "Stock_G", DS) 'Reading...
@@ -238,6 +239,7 @@ Public Class FrmSAE3
                     Next
                 End If
 
+                If Err.Number <> 0 Then DS.Clear() : Continue For
                 Data_Delete("Stock_D", " Where [NumInv] <> 0 And [NumInv] = " & T_NumRec)
                 Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
                 Data_Delete("Stock_G", " Where [Number] = " & T_NumRec)
