@@ -117,6 +117,7 @@ Public Class FrmSAE4
         DG.ClearSelection()
         DG.DataSource = Nothing
         Dt.Clear()
+        Err.Clear()
         Select Case DatabaseType
             Case DatabaseTypes.SQLServer
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -140,6 +141,14 @@ Public Class FrmSAE4
                 MyDR.Close()
                 S_Enabled()
         End Select
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            TQty.Text = "Cards Total : 0"
+            STotal.Text = "Total Amount : 0"
+            S_Enabled()
+            Me.Cursor = Cursors.Default
+            Exit Sub
+        End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Cards Total : " & DG.Rows.Count
