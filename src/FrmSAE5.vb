@@ -185,6 +185,7 @@ Public Class FrmSAE5
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
         Select Case DatabaseType
             Case 0
                 GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " + STable +
@@ -311,13 +312,16 @@ Public Class FrmSAE5
         Dim DR As System.Windows.Forms.DataGridViewRow
         For Each DR In DG.SelectedRows
             T_NumRec = DG.Item(0, DR.Index).Value
+            Err.Clear()
             Data_Delete("Stock_D", " Where [NumInv] <> 0 And [NumInv] = " & T_NumRec)
             Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
             Data_Delete("Stock_G", " Where [Number] = " & T_NumRec)
             Application.DoEvents()
             ' Rows are removed from the grid instead of reloading. The totals are then recomputed
             ' with the last SWhere and the commands from the last Flex_Ref.
-            DG.Rows.RemoveAt(DR.Index)
+            If Err.Number = 0 Then
+                DG.Rows.RemoveAt(DR.Index)
+            End If
         Next DR
         Me.Cursor = Cursors.Default
         S_Enabled()
