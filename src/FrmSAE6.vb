@@ -338,14 +338,19 @@ Public Class FrmSAE6
 
             Dim row As DataGridViewRow
             For Each row In DG.SelectedRows
+                Dim Found As Boolean = False
                 T_NumRec = DG(0, row.Index).Value
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
-                tNumInv = DS.Tables("Stock_L").Rows(0).Item("NumRec").ToString
+                Found = DS.Tables("Stock_L").Rows.Count > 0
 
-                RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
-                Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
-                Data_Delete("Stock_L", " Where [Number] = " & T_NumRec)
-                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                If Found Then
+                    tNumInv = DS.Tables("Stock_L").Rows(0).Item("NumRec").ToString
+
+                    RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
+                    Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
+                    Data_Delete("Stock_L", " Where [Number] = " & T_NumRec)
+                    Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                End If
 
                 DS.Clear()
                 Application.DoEvents()
