@@ -306,8 +306,14 @@ Public Class FrmSAE7
             For Each SRowS In DG.SelectedRows
                 T_NumRec = DG.Item(0, SRowS.Index).Value
                 '....
+                Dim SNumRec As String = ""
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
-                tNumInv = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
+                SNumRec = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
+                If SNumRec = "" Then
+                    DS.Clear()
+                    Continue For
+                End If
+                tNumInv = SNumRec
                 '
                 RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 '
