@@ -175,6 +175,7 @@ Public Class FrmSLA1
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSend] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -184,6 +185,7 @@ Public Class FrmSLA1
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSend] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
@@ -193,6 +195,7 @@ Public Class FrmSLA1
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, NumB, NumInv, NoInv, Name, Customer, SolNet, Round(SolNet - SolPay, " & Users_Digits & ") AS Balance, Date, SSend FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
@@ -202,6 +205,7 @@ Public Class FrmSLA1
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
 
@@ -284,7 +288,7 @@ Public Class FrmSLA1
         If Users_CheckL(51) = True Then NoInv.Items.Add("مر.مشتريات")
         Read_Text(SalesMan, "Stock_F", "SalesMan")
         Get_Dates(FDate.Value, TDate.Value, "Stock_F")
-        NoInv.Text = NoInv.Items(1)
+        If NoInv.Items.Count > 1 Then NoInv.Text = NoInv.Items(1)
 
         Ek = Users_Check(10)
         Users_Check(10) = False
