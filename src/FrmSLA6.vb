@@ -102,7 +102,7 @@ Public Class FrmSLA6
             DG.Item(6, DG.CurrentRow.Index).Value = GDR.Item("SolNet")
             ' Rounds the same way as the Balance column: SolNet 100.456 minus SolD 40 with
             ' Users_Digits 2 gives 60.46.
-            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR.Item("SolNet") - GDR.Item("SolD")), Users_Digits)
+            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR.Item("SolNet") - GDR.Item("SolD")), Users_Digits, MidpointRounding.AwayFromZero)
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR.Item("SSend")
 
@@ -178,12 +178,14 @@ Public Class FrmSLA6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & CStr(Users_Digits) & ") AS Balance, [Date], [SSend] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -192,6 +194,7 @@ Public Class FrmSLA6
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -200,6 +203,7 @@ Public Class FrmSLA6
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         End If
