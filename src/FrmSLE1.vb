@@ -134,26 +134,31 @@ Public Class FrmSLE1
         Reading_Record(SWhere)
 
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_F" & _
                     SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
-            GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
+            GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_F" & _
                     SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
-            AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
+            AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, NumB, NumInv, NoInvE, Name, Customer, SolNet, Round(SolNet - SolPay, " & Users_Digits & ") AS Balance, Date, SSendE FROM Stock_F" & _
                     SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
 
-            MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
+            MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
         End If
+        If Err.Number <> 0 Then
+            MsgBox("Unable to load invoices: " & Err.Description, MsgBoxStyle.Exclamation) : Err.Clear()
+        End If
+        S_Enabled()
 
         DG.Columns(1).HeaderText = "Serial No" : DG.Columns(2).HeaderText = "Invoice No" : DG.Columns(3).HeaderText = "Invoice Type"
         DG.Columns(4).HeaderText = "Account Name" : DG.Columns(5).HeaderText = "Customer Name" : DG.Columns(6).HeaderText = "Net Invoice"
@@ -193,7 +198,8 @@ Public Class FrmSLE1
         NoInv.Items.Clear() : NoInv.Items.Add("") : If Users_CheckL(61) Then NoInv.Items.Add("Sales") : If Users_CheckL(61) Then NoInv.Items.Add("Returned Sales")
         If Users_CheckL(51) Then NoInv.Items.Add("Purchases") : If Users_CheckL(51) Then NoInv.Items.Add("Returned Purchases")
 
-        Call Read_Text(SalesMan, "Stock_F", "SalesMan") : Call Get_Dates(FDate.Value, TDate.Value, "Stock_F") : NoInv.Text = NoInv.Items.Item(1) : Ek = Users_Check(10) : Users_Check(10) = False
+        Call Read_Text(SalesMan, "Stock_F", "SalesMan") : Call Get_Dates(FDate.Value, TDate.Value, "Stock_F") : Ek = Users_Check(10) : Users_Check(10) = False
+        If NoInv.Items.Count > 1 Then NoInv.Text = NoInv.Items.Item(1)
         TSFilter = "" : NumInv.Text = gStr : SCode.Text = tCode : SName.Text = tName
         CCode.Text = tGroup : Customer.Text = tCodeR
 
