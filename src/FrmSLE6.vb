@@ -185,6 +185,7 @@ Public Class FrmSLE6
         DG.DataSource = Nothing
         '------------------------------------------
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             'SQL Server
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " _
@@ -194,6 +195,7 @@ Public Class FrmSLE6
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -205,6 +207,7 @@ Public Class FrmSLE6
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -216,6 +219,7 @@ Public Class FrmSLE6
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
         '----------------------------------------------
