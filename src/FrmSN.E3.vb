@@ -463,6 +463,7 @@ Partial Public Class FrmSNE3
                     Next
                 End If
             End If
+            NewForm.Dispose()
         End If
     End Sub
 
