@@ -358,6 +358,7 @@ NexCol:
             ' Dialog results 1 (OK) and 6 (Yes) accept. The value in column 1 of the picker's
             ' current row becomes the code, and that change loads the account.
             If i = 1 Or i = 6 Then SCode.Text = T.DG.Item(1, T.DG.CurrentRow.Index).Value
+            T.Dispose()
         End If
     End Sub
     Private Sub SName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SName.KeyDown
