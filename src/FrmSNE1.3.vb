@@ -21,9 +21,9 @@ Partial Public Class FrmSNE1
     ''' Columns with no branch here store TextValue as typed.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any statement that fails is skipped and the rest of the branch still runs. This includes
-        ' CBool on an empty DefType and a missing column, so a row can be left partly filled.
-        On Error Resume Next
+        ' A statement that fails ends the check with a message, so a row can be left partly
+        ' filled. An empty DefType or NoName is read as False.
+        On Error GoTo Check_Wafa_Err
         If Index = 1 Then
             With DG1
                 Dim b As Boolean
@@ -70,7 +70,7 @@ Partial Public Class FrmSNE1
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("NameA").ToString
                         ' When DefType is true, the row takes Type1 and Serial1. Otherwise it
                         ' takes Type2 and Serial2.
-                        If CBool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Serial1").ToString
                         Else
@@ -120,7 +120,7 @@ Partial Public Class FrmSNE1
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("NameA").ToString
-                        If CBool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Serial1").ToString
                         Else
@@ -182,7 +182,7 @@ Partial Public Class FrmSNE1
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Serial2").ToString
                         Else
-                            If CBool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Serial1").ToString
                             Else
@@ -224,7 +224,7 @@ Partial Public Class FrmSNE1
                         If TextValue = DS.Tables("Stock_A").Rows.Item(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows.Item(0).Item("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If CBool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows.Item(0).Item("DefType").ToString) = True Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("Type2").ToString
@@ -254,7 +254,7 @@ Partial Public Class FrmSNE1
                     If DS.Tables("ACC_A").Rows.Count = 1 Then
                         ' When NoName is set, the account is refused with a message and cells 2, 3
                         ' and 6 to 8 keep their old values.
-                        If CBool(DS.Tables("ACC_A").Rows.Item(0).Item("NoName").ToString) Then
+                        If Field_Bool(DS.Tables("ACC_A").Rows.Item(0).Item("NoName").ToString) Then
                             MsgBox("The account you entered is unacceptable, because it is a main account", vbExclamation + vbOKOnly, STitle)
                         Else
                             .Item(2, Row).Value = DS.Tables("ACC_A").Rows.Item(0).Item("Code").ToString
@@ -281,7 +281,7 @@ Partial Public Class FrmSNE1
                 ElseIf Col = 3 And TextValue <> "" Then
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & Replace(TextValue, "'", "''") & "%'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count = 1 Then
-                        If CBool(DS.Tables("ACC_A").Rows.Item(0).Item("NoName").ToString) Then
+                        If Field_Bool(DS.Tables("ACC_A").Rows.Item(0).Item("NoName").ToString) Then
                             MsgBox("The account you entered is unacceptable, because it is a main account", vbExclamation + vbOKOnly, STitle)
                         Else
                             .Item(2, Row).Value = DS.Tables("ACC_A").Rows.Item(0).Item("Code").ToString
@@ -316,6 +316,14 @@ Partial Public Class FrmSNE1
                 End If
             End With
         End If
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
+        MsgBox(Err.Description, vbExclamation + vbOKOnly, STitle)
     End Sub
+
+    Private Function Field_Bool(ByVal Value As String) As Boolean
+        Return Value <> "" AndAlso CBool(Value)
+    End Function
 
 End Class
