@@ -177,6 +177,7 @@ Partial Public Class FrmSNE1
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
 
     End Sub
 #End Region
