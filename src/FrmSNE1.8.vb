@@ -55,7 +55,7 @@ Partial Public Class FrmSNE1
                     .Item(12, x).Value = Math.Round(Val(.Item(12, x).Value) - Val(.Item(12, x).Value) * Val(Discount.Text) / 100, Users_Digits)
                     .Item(13, x).Value = (Val(.Item(8, x).Value) * Val(.Item(12, x).Value))
                     .Item(13, x).Value = Math.Round(Val(.Item(13, x).Value) - Val(.Item(13, x).Value) * Val(.Item(10, x).Value) / 100, Users_Digits)
-                    .Item(14, x).Value = Math.Round(Val(.Item(13, x).Value) * Val(.Item(11, x).Value / 100), Users_Digits)
+                    .Item(14, x).Value = Math.Round(Val(.Item(13, x).Value) * Val(.Item(11, x).Value) / 100, Users_Digits)
                 Next
             End With
             ' Discount and SolH are zeroed once the percentage has been moved into the unit
@@ -78,7 +78,7 @@ Partial Public Class FrmSNE1
             ' Imported rows go directly below the current row, or start at row 0 in an empty grid.
             If DG1.RowCount = 0 Then i = 0 Else i = DG1.CurrentRow.Index
             Dim S, N As Integer
-            For S = 0 To FrmExcel1.DG.RowCount - 0
+            For S = 0 To FrmExcel1.DG.RowCount - 1
                 If DG1.RowCount = 0 Then
                     DG1.Rows.Insert(0)
                 Else
