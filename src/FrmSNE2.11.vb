@@ -301,7 +301,7 @@ Partial Public Class FrmSNE2
             SFind = InputBox("Enter invoice no. ...", STitle, SFind)
             ' SFind is the same string that F11 uses for the grid search, so the invoice number
             ' entered here becomes the next search text.
-            If SFind = 0 Then Exit Sub
+            If SFind = "" Then Exit Sub
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & SqlText(SFind) & "'"
