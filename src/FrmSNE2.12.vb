@@ -118,6 +118,7 @@ Partial Public Class FrmSNE2
     ''' suppressed.
     ''' </summary>
     Private Sub DG1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         If (DG1.CurrentCell.ColumnIndex = 0) Then
             Read_Stock(ACombo1)
             Activation_Item(1, 1)
@@ -201,14 +202,15 @@ Partial Public Class FrmSNE2
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             ' DatabaseType picks the connection. Types 0 and 1 quote names with square brackets;
             ' type 2 (MySQL) uses plain names, since MySQL does not accept bracket quoting.
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' & "" turns an empty cell (Nothing) into "", so the parameter is never Nothing.
                 GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value & "")
                 GDR = GSQLCmd.ExecuteReader
-                ' When no row matches, HasRows is False and T_NumRec keeps the value it had from
-                ' an earlier lookup.
+                ' When no row matches, HasRows is False and T_NumRec stays 0 rather than keeping
+                ' the value from an earlier lookup.
                 GDR.Read()
                 If GDR.HasRows = True Then T_NumRec = GDR("Number")
                 GDR.Close()
