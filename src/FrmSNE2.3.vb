@@ -7,9 +7,9 @@ Partial Public Class FrmSNE2
     ''' picker; the typed text is not written back.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' Any error makes execution go on with the next statement, so one failed lookup or cast
-        ' does not stop the cells that follow from being written.
-        On Error Resume Next
+        ' Any error ends the check and empties the shared DS, so no cell is written after a
+        ' failed lookup or cast.
+        On Error GoTo Check_Wafa_Err
         ' Doubling single quotes lets the text sit inside a quoted SQL literal: O'Neil becomes
         ' O''Neil.
         Dim SqlValue As String = Replace(TextValue, "'", "''")
@@ -297,5 +297,8 @@ Partial Public Class FrmSNE2
             End With
 
         End If
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
     End Sub
 End Class
