@@ -238,16 +238,11 @@ Partial Public Class FrmSNE2
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
+            Ok = False
             GDR = GSQLCmd.ExecuteReader
             ' Only the first matching row is compared with NumRec.
             GDR.Read()
-            If GDR.HasRows = False Then
-                Ok = True
-            ElseIf GDR.Item("Number") = NumRec Then
-                Ok = True
-            ElseIf GDR.Item("Number") <> NumRec Then
-                Ok = False
-            End If
+            Ok = (GDR.HasRows = False) OrElse (GDR.Item("Number") = NumRec)
             GDR.Close()
             GSQLCmd.Parameters.Clear()
         ElseIf DatabaseType = 1 Then
