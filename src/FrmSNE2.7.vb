@@ -37,7 +37,8 @@ Partial Public Class FrmSNE2
                     Send = True
                 End If
                 If Ok = True Then
-                    SS_Save()
+                    Err.Clear() : SS_Save()
+                    If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, vbCritical, STitle) : Close_Net() : Exit Sub
                     Call Majed() : MSolM = Val(SolM.Text)
                     Is_Save(18) = True : NumInv.Focus()
                     If IsRef = True Then
