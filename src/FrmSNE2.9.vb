@@ -82,7 +82,7 @@ Partial Public Class FrmSNE2
                     .Item(12, i).Value = Math.Round(Val(.Item(12, i).Value) - Val(.Item(12, i).Value) * Val(Discount.Text) / 100, Users_Digits)
                     .Item(13, i).Value = Val(.Item(8, i).Value) * Val(.Item(12, i).Value)
                     .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100, Users_Digits)
-                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
+                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
                 Next i
             End With
             ' Discount and SolH are cleared once the discount is in the prices.
