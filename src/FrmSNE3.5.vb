@@ -43,7 +43,7 @@ Partial Public Class FrmSNE3
                 For I = 0 To .RowCount - 1
                     If .Item(2, I).Value <> "" Then
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             Call DS.Tables("Stock_A").Clear()
                             Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
@@ -69,8 +69,8 @@ Partial Public Class FrmSNE3
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
                         End If
 
-                        If .Item(13, I).Value = "" Then vDate1 = Format(SDate.Value, S_Date) Else vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
-                        If .Item(14, I).Value = "" Then vDate2 = Format(SDate.Value, S_Date) Else vDate2 = Format(CDate(.Item(14, I).Value), S_Date)
+                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
+                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(CDate(.Item(14, I).Value), S_Date)
                         If .Item(1, I).Value <> "*" Then .Item(3, I).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
 
                         If DS.Tables("Stock_A").Rows(0).Item("Gather").ToString = True And NoInv.Text <> "Produce Sample" Then
@@ -277,7 +277,7 @@ Partial Public Class FrmSNE3
                                                        "[SolOther] = " & Val(SolOther.Text) & ", " & _
                                                        "[TSaleE] = '" & TSale.Text & "', " & _
                                                        "[TSale] = '" & To_Arabic(TSale.Text) & "', " & _
-                                                       "[Note] = '" & Note.Text & "', " & _
+                                                       "[Note] = '" & Replace(Note.Text, "'", "''") & "', " & _
                                                        "[Audit] = " & Change_To_String(Audit.Checked) & ", " & _
                                                        "[SP] = " & Change_To_String(SP.Checked) & ", " & _
                                                        "[Send] = " & Change_To_String(Send) & ", " & _
