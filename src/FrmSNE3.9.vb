@@ -91,6 +91,7 @@ Partial Public Class FrmSNE3
     ''' Double-click opens the same pickers as F4, but there is no RowCount check here.
     ''' </summary>
     Private Sub DG2_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG2.CellDoubleClick
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         If DG2.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo2)
 
@@ -140,6 +141,7 @@ Partial Public Class FrmSNE3
             ' ContextMenuStrip.Show returns at once. T_NumRec, tCode and tGroup are filled below
             ' before any menu item can be picked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
@@ -149,7 +151,7 @@ Partial Public Class FrmSNE3
                 GSQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG2.Item(2, DG2.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 ' The result of Read is not checked. When no stock row has this code, T_NumRec
-                ' keeps whatever it held before. When several rows match, the first row's Number
+                ' keeps the default value set above. When several rows match, the first row's Number
                 ' is used.
                 GDR.Read()
                 If GDR.HasRows Then
