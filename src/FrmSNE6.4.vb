@@ -381,8 +381,8 @@ Partial Public Class FrmSNE6
     Private Sub Is_Older()
         ' Sets Ok to True when the pair NoInv/NumInv is unused in Stock_L or belongs to record
         ' NumRec, and False when another record holds it. Ok is not reset first, so if
-        ' DatabaseType is not 0, 1 or 2, or a step fails under Resume Next, Ok keeps its earlier
-        ' value.
+        ' DatabaseType is not 0, 1 or 2, Ok keeps its earlier value; if the query or the first
+        ' read fails, Ok is set to False.
         On Error Resume Next
 
         ' The three branches run the same query: 0 through SqlClient with named @ parameters, 1
@@ -394,7 +394,9 @@ Partial Public Class FrmSNE6
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
-            If GDR.HasRows = False Then
+            If Err.Number <> 0 Then
+                Ok = False
+            ElseIf GDR.HasRows = False Then
                 Ok = True
             Else
                 ' A match on this very record (NumRec) still counts as free, so re-saving an
@@ -421,7 +423,9 @@ Partial Public Class FrmSNE6
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
-            If AccessDR.HasRows = False Then
+            If Err.Number <> 0 Then
+                Ok = False
+            ElseIf AccessDR.HasRows = False Then
                 Ok = True
             Else
                 If AccessDR("Number") = NumRec Then
@@ -440,7 +444,9 @@ Partial Public Class FrmSNE6
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
-            If MyDR.HasRows = False Then
+            If Err.Number <> 0 Then
+                Ok = False
+            ElseIf MyDR.HasRows = False Then
                 Ok = True
             Else
                 If MyDR("Number") = NumRec Then
