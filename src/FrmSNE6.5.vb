@@ -2,9 +2,9 @@ Partial Public Class FrmSNE6
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        ' With Resume Next, a failed insert or update does not stop the save; the later steps
-        ' and both header updates still run.
-        On Error Resume Next
+        ' A failed insert or update stops the save before the later steps and both header
+        ' updates, and Ok is set False so the caller does not treat the invoice as saved.
+        On Error GoTo SaveError
         'تحويل المؤشر إلى العمليات الحسابية
         Cursor = Cursors.WaitCursor
         Dim SS As String, SMoneyH As String, CurMoney As String
@@ -180,6 +180,11 @@ Partial Public Class FrmSNE6
         Majed()
         Cursor = Cursors.Default
         Text = "Summary Invoice / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveError:
+        Cursor = Cursors.Default
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub S_Save(ByVal IsRef As Boolean)
@@ -231,6 +236,7 @@ Partial Public Class FrmSNE6
                 End If
                 If Ok = True Then
                     SS_Save()
+                    If Ok = False Then Close_Net() : Exit Sub
                     Majed()
                     ' MSolM keeps the rate that was just saved.
                     MSolM = Val(SolM.Text)
