@@ -249,6 +249,7 @@ Partial Public Class FrmSNE6
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 SCode.Text = FrmDialog.DG(1, FrmDialog.DG.CurrentRow.Index).Value
             End If
+            FrmDialog.Dispose()
         End If
     End Sub
 
@@ -264,6 +265,7 @@ Partial Public Class FrmSNE6
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 SCode.Text = FrmDialog.DG(1, FrmDialog.DG.CurrentRow.Index).Value
             End If
+            FrmDialog.Dispose()
         End If
     End Sub
 
@@ -278,6 +280,7 @@ Partial Public Class FrmSNE6
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 CCode.Text = FrmDialog.DG(1, FrmDialog.DG.CurrentRow.Index).Value
             End If
+            FrmDialog.Dispose()
         End If
     End Sub
 
@@ -292,6 +295,7 @@ Partial Public Class FrmSNE6
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 CCode.Text = FrmDialog.DG(1, FrmDialog.DG.CurrentRow.Index).Value
             End If
+            FrmDialog.Dispose()
         End If
     End Sub
 
