@@ -35,9 +35,13 @@ Partial Public Class FrmSNE6
 
     Private Sub DG2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG2.MouseDown
         ' Any error, such as no current row or a failed query, skips to the next statement. A
-        ' failed lookup leaves T_NumRec at its previous value.
+        ' failed lookup leaves T_NumRec at zero.
         On Error Resume Next
         If DG2.RowCount = 0 Then Exit Sub
+        If e.Button = MouseButtons.Right Then
+            Dim Hit As DataGridView.HitTestInfo = DG2.HitTest(e.X, e.Y)
+            If Hit.RowIndex >= 0 AndAlso Hit.ColumnIndex >= 0 Then DG2.CurrentCell = DG2.Item(Hit.ColumnIndex, Hit.RowIndex)
+        End If
         ' In VB a Nothing cell compares equal to "", so rows with no account code get no menu.
         If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = MouseButtons.Right Then
@@ -51,14 +55,15 @@ Partial Public Class FrmSNE6
             ' ContextMenuStrip.Show returns without waiting for a choice, so T_NumRec and tCode
             ' below are set before any menu item's Click handler can run.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" turns a Nothing cell value into an empty string before it is bound.
                 GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")
                 GDR = GSQLCmd.ExecuteReader
-                ' Only the first matching row is read. When no row matches, T_NumRec keeps
-                ' whatever it held before.
+                ' Only the first matching row is read. When no row matches, T_NumRec stays
+                ' zero.
                 GDR.Read()
                 If GDR.HasRows = True Then T_NumRec = CInt(GDR.Item("Number"))
                 GDR.Close()
