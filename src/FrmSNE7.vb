@@ -387,6 +387,7 @@ Public Class FrmSNE7
     Private Sub Total_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Total.TextChanged, SolH.TextChanged
         ' Keep this rule in step with SS_Save. A zero VAT % means Total already includes VAT and
         ' SolNet equals Total; otherwise SolNet is Total plus SolH, e.g. 100 + 15 = 115.
+        If sender Is Total And Val(Discount.Text) <> 0 Then SolH.Text = Math.Round(Val(Total.Text) * Val(Discount.Text) / 100, Users_Digits)
         If Val(Discount.Text) = 0 Then SolNet.Text = Val(Total.Text) Else SolNet.Text = Math.Round(Val(Total.Text) + Val(SolH.Text), Users_Digits)
     End Sub
     Private Sub Discount_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Discount.TextChanged
