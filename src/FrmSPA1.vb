@@ -304,14 +304,19 @@ Public Class FrmSPA1
             Open_Net()
             Dim DRS As DataGridViewRow
             For Each DRS In DG.SelectedRows
+                Err.Clear()
                 ' The balance is reversed before the ACC_D record it reads from is deleted.
                 Call RemoveMasterVouchersBalance(DG.Item(0, DRS.Index).Value)
+                If Err.Number <> 0 Then Exit For
                 Call Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, DRS.Index).Value)
+                If Err.Number <> 0 Then Exit For
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, DRS.Index).Value)
+                If Err.Number <> 0 Then Exit For
                 DG.Rows.RemoveAt(DRS.Index)
                 Application.DoEvents()
             Next
             Me.Cursor = Cursors.Default
+            If Err.Number <> 0 Then MsgBox(Err.Description, 16, STitle)
             S_Enabled()
             Close_Net()
             ' Totals are recomputed with the SWhere from the last Flex_Ref, so they follow the
