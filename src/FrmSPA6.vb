@@ -8,6 +8,7 @@ Public Class FrmSPA6
     Private DT As New DataTable
     Private DS As New DataSet
     Dim Is_SP As Boolean = False
+    Dim Is_Del As Boolean = False
     '----------
     Private SWhere As String, STable As String
     '----------
@@ -153,6 +154,7 @@ Public Class FrmSPA6
         DG.DataSource = Nothing
         '----------
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             ' SWhere filters on Stock_L columns, so the INNER JOIN must stay. The column order
@@ -163,6 +165,7 @@ Public Class FrmSPA6
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
@@ -170,6 +173,7 @@ Public Class FrmSPA6
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
@@ -177,6 +181,7 @@ Public Class FrmSPA6
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
 
@@ -290,6 +295,7 @@ Public Class FrmSPA6
 
     Private Sub FrmSPA6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is on, so these keys reach the form even while a child control has focus.
+        If Is_Del Then Exit Sub
         If e.KeyCode = Keys.Escape Then
             Me.Close() : Exit Sub
         ElseIf e.KeyCode = Keys.F5 Then
@@ -334,6 +340,7 @@ Public Class FrmSPA6
             ' The same connection is held open across the whole loop and closed once afterwards.
             Call Open_Net()
             '----
+            Is_Del = True
             For Each MyRow In DG.SelectedRows
                 '--- قم بتقليل قيم الرصيد الافتتاحي أولاً
                 RemoveMasterVouchersBalance(CInt(DG(0, MyRow.Index).Value))
@@ -350,6 +357,7 @@ Public Class FrmSPA6
                 ' Keeps the window painting while many selected rows are deleted.
                 Application.DoEvents()
             Next
+            Is_Del = False
             '----
             Me.Cursor = Cursors.Default
             Call S_Enabled()
