@@ -328,9 +328,15 @@ Public Class FrmSPE7
             ' deleted. The matching Stock_D rows are those with NumInv 0, empty CodeA and UPrice
             ' equal to the payment Number.
             For Each Ro As DataGridViewRow In Me.DG.SelectedRows
+                Err.Clear()
                 Call RemoveMasterVouchersBalance(Me.DG.Item(0, Ro.Index).Value)
                 Call Data_Delete("ACC_D", " Where [Number] = " & Me.DG.Item(0, Ro.Index).Value)
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & Me.DG.Item(0, Ro.Index).Value)
+
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, vbCritical, STitle)
+                    Exit For
+                End If
 
                 Me.DG.Rows.RemoveAt(Ro.Index)
 
