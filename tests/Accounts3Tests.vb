@@ -133,6 +133,34 @@ Public Class Accounts3Tests
     End Sub
 
     <Fact>
+    Public Sub Q2_Arabic_Cash_Voucher_Keeps_A_Line_Note_With_An_Apostrophe()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Note As String = "Ali's rent " & Now.Ticks
+        xLang = 0
+        Try
+            Ui.When(Of FrmQAA2)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNA2)(Sub(F)
+                                    Try
+                                        F.CodeD.Text = "101"
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "601")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 0, "30")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 4, 0, Note)
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1, CInt(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_E WHERE Note = '" & Note.Replace("'", "''") & "'")))
+    End Sub
+
+    <Fact>
     Public Sub A4_Arabic_Balance_Sheet_Balances()
         FilesTests.Open_Company("admin", "secret")
         Accounts2Tests.Post_Receipt(0, "101", "404", 35)
