@@ -22,12 +22,13 @@ Partial Public Class FrmQNA2
                 If Sam = True And DG.Item(2, k).Value <> "" Or Sam = False Then
                     ' Rows with no currency, no column 2 value, or the form's own currency use the
                     ' form rate, and column 9 is stamped with the form's RMoney. Other rows use
-                    ' their own rate from column 6.
+                    ' their own rate from column 6, or the form rate when that is empty or zero.
                     If DG.Item(5, k).Value = "" Or DG.Item(2, k).Value = "" Or DG.Item(5, k).Value = SMoney.Text Then
                         A = Val(SolM.Text)
                         DG.Item(9, k).Value = RMoney.Text
                     Else
                         A = Val(DG.Item(6, k).Value)
+                        If A = 0 Then A = Val(SolM.Text)
                     End If
                     ' Users_Check(33) selects the rate convention. The totals are built with one
                     ' operation and converted back with the inverse. Example in multiply mode:
@@ -156,6 +157,7 @@ Partial Public Class FrmQNA2
             SumNumbers(False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
         End If
+        Frm_ExcelA.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdXls1.Click
@@ -299,8 +301,8 @@ Partial Public Class FrmQNA2
         ' SolM_TextChanged, which retotals the grid.
         LRMoney.SelectedIndex = SMoney.SelectedIndex
         LSolM.SelectedIndex = SMoney.SelectedIndex
-        SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
+        SolM.Text = LSolM.Text
 
     End Sub
 
@@ -362,6 +364,7 @@ Partial Public Class FrmQNA2
             If i = 1 Or i = 6 Then
                 CodeD.Text = ALFrm.DG.Item(1, ALFrm.DG.CurrentRow.Index).Value
             End If
+            ALFrm.Dispose()
         End If
     End Sub
 

@@ -28,12 +28,14 @@ Partial Public Class FrmQNE2
                 If ((Sam = True) And (DG.Item(2, R).Value <> "")) Or Sam = False Then
                     ' Rows with no currency or no account, or in the voucher currency, use the
                     ' voucher rate SolM and get the voucher's RMoney written to column 9. Any
-                    ' other row uses its own rate from column 6.
+                    ' other row uses its own rate from column 6, or SolM when that is empty or
+                    ' zero.
                     If ((DG.Item(5, R).Value = "") Or (DG.Item(2, R).Value = "")) Or DG.Item(5, R).Value = SMoney.Text Then
                         B = Val(SolM.Text)
                         DG.Item(9, R).Value = RMoney.Text
                     Else
                         B = Val(DG.Item(6, R).Value)
+                        If B = 0 Then B = Val(SolM.Text)
                     End If
                     ' Users_Check(33) decides whether rates multiply or divide. With 33 set, debit
                     ' 100 at row rate 3 and SolM 1.5 gives 100 * 3 / 1.5 = 200; without it, 100 /
@@ -169,6 +171,7 @@ Partial Public Class FrmQNE2
             SumNumbers(False)
             Cursor = Cursors.Default
         End If
+        FrmExcel.Dispose()
     End Sub
 
     Private Sub CmdXls1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdXls1.Click
@@ -392,6 +395,7 @@ Partial Public Class FrmQNE2
                 ' Setting CodeD.Text raises CodeD_TextChanged, which reloads the name and balance.
                 CodeD.Text = TF.DG.Item(1, TF.DG.CurrentRow.Index).Value
             End If
+            TF.Dispose()
         End If
     End Sub
 
