@@ -28,12 +28,14 @@ Partial Public Class FrmQNA1
                 If (Sam = True And DG(2, I69).Value <> "") Or Sam = False Then
                     ' A row with no currency, no account, or the voucher's own currency is
                     ' converted at the voucher rate, and column 9 takes the voucher's RMoney. Any
-                    ' other row uses its own rate from column 6.
+                    ' other row uses its own rate from column 6, or the voucher rate when that is
+                    ' empty or zero.
                     If DG(5, I69).Value = "" Or DG(2, I69).Value = "" Or DG(5, I69).Value = SMoney.Text Then
                         Mem = Val(SolM.Text)
                         DG(9, I69).Value = RMoney.Text
                     Else
                         Mem = Val(DG(6, I69).Value)
+                        If Mem = 0 Then Mem = Val(SolM.Text)
                     End If
                     If Users_Check(33) = True Then
                         ' Each row is brought to a common base before summing. For example, a
@@ -363,8 +365,8 @@ NxtCC5:         Next CC
         ' same currency's rate in each. Setting SolM re-runs the totals through SolM_TextChanged.
         LRMoney.SelectedIndex = SMoney.SelectedIndex
         LSolM.SelectedIndex = SMoney.SelectedIndex
-        SolM.Text = LSolM.Text
         RMoney.Text = LRMoney.Text
+        SolM.Text = LSolM.Text
     End Sub
 
     Private Sub SolM_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SolM.TextChanged

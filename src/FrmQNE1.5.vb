@@ -23,12 +23,14 @@ Partial Public Class FrmQNE1
                 If (Sam And DG.Item(2, A).Value <> "") Or (Sam = False) Then
                     ' A row is valued at the header rate SolM when column 5 is empty, column 2 is
                     ' empty, or column 5 is the voucher currency. Such a row also gets RMoney
-                    ' written into column 9. Any other row uses its own rate from column 6.
+                    ' written into column 9. Any other row uses its own rate from column 6, or
+                    ' SolM when that is empty or zero.
                     If DG.Item(5, A).Value = "" Or DG.Item(2, A).Value = "" Or DG.Item(5, A).Value = SMoney.Text Then
                         USolM = Val(SolM.Text)
                         DG.Item(9, A).Value = RMoney.Text
                     Else
                         USolM = Val(DG.Item(6, A).Value)
+                        If USolM = 0 Then USolM = Val(SolM.Text)
                     End If
                     ' Users_Check(33) decides whether rates multiply or divide the amounts in the
                     ' loop, and the totals below undo that with SolM to show them in the voucher
