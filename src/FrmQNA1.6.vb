@@ -122,11 +122,14 @@ Partial Public Class FrmQNA1
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        Dim Hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hit.RowIndex >= 0 Then DG.CurrentCell = DG.Item(2, Hit.RowIndex)
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' The menu is shown before the lookup. T_NumRec and tCode are then set for the menu's
-            ' items. If no ACC_A row matches, T_NumRec keeps its previous value.
+            ' items. If no ACC_A row matches, T_NumRec stays 0.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()

@@ -132,12 +132,15 @@ Partial Public Class FrmQNE1
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        Dim Hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hit.RowIndex >= 0 Then DG.CurrentCell = DG.Item(2, Hit.RowIndex)
         ' No menu unless the row has a value in column 2.
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' The menu opens before the lookup; T_NumRec and tCode are then set for the menu's
             ' actions.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -145,7 +148,7 @@ Partial Public Class FrmQNE1
                 GSQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' With no matching row, T_NumRec keeps whatever it held before.
+                ' With no matching row, T_NumRec stays 0.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If

@@ -67,9 +67,12 @@ Partial Public Class FrmQNE2
         ' The menu and lookup run only when the grid has rows and the current row has a code in
         ' column 2.
         If DG.RowCount = 0 Then Exit Sub
+        Dim Hit As System.Windows.Forms.DataGridView.HitTestInfo = DG.HitTest(e.X, e.Y)
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Hit.RowIndex >= 0 Then DG.CurrentCell = DG.Item(2, Hit.RowIndex)
         If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then ' if right mouse is clicked
             PopMnu.Show(MousePosition.X, MousePosition.Y) 'show the context menu at that position 
+            T_NumRec = 0
             ' DatabaseType picks the command and reader used. 0 and 2 bind @Code by name, and 1
             ' uses the OleDb command.
             If DatabaseType = 0 Then
@@ -79,7 +82,7 @@ Partial Public Class FrmQNE2
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 ' T_NumRec is assigned only when a matching ACC_A row exists. If none is found, it
-                ' keeps its earlier value.
+                ' stays 0.
                 If GDR.HasRows = True Then
                     T_NumRec = GDR.Item("Number")
                 End If
