@@ -304,10 +304,10 @@ Partial Public Class FrmQNA2
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If Not GDR.HasRows Then
-                Ok = True
+                If Err.Number = 0 Then Ok = True
             Else
                 If GDR("Number") = NumRec Then
-                    Ok = True
+                    If Err.Number = 0 Then Ok = True
                 ElseIf GDR("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -318,10 +318,10 @@ Partial Public Class FrmQNA2
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If Not AccessDR.HasRows Then
-                Ok = True
+                If Err.Number = 0 Then Ok = True
             Else
                 If AccessDR("Number") = NumRec Then
-                    Ok = True
+                    If Err.Number = 0 Then Ok = True
                 ElseIf AccessDR("Number") <> NumRec Then
                     Ok = False
                 End If
@@ -335,10 +335,10 @@ Partial Public Class FrmQNA2
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If Not MyDR.HasRows Then
-                Ok = True
+                If Err.Number = 0 Then Ok = True
             Else
                 If MyDR("Number") = NumRec Then
-                    Ok = True
+                    If Err.Number = 0 Then Ok = True
                 ElseIf MyDR("Number") <> NumRec Then
                     Ok = False
                 End If

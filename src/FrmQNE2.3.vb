@@ -539,13 +539,13 @@ Partial Public Class FrmQNE2
 
             If GDR.HasRows = False Then
 
-                Ok = True
+                If Err.Number = 0 Then Ok = True
 
             Else
 
                 If GDR("Number") = NumRec Then
 
-                    Ok = True
+                    If Err.Number = 0 Then Ok = True
 
                 ElseIf GDR("Number") <> NumRec Then
 
@@ -573,13 +573,13 @@ Partial Public Class FrmQNE2
 
             If AccessDR.HasRows = False Then
 
-                Ok = True
+                If Err.Number = 0 Then Ok = True
 
             Else
 
                 If AccessDR("Number") = NumRec Then
 
-                    Ok = True
+                    If Err.Number = 0 Then Ok = True
 
                 ElseIf AccessDR("Number") <> NumRec Then
 
@@ -609,13 +609,13 @@ Partial Public Class FrmQNE2
 
             If MyDR.HasRows = False Then
 
-                Ok = True
+                If Err.Number = 0 Then Ok = True
 
             Else
 
                 If MyDR("Number") = NumRec Then
 
-                    Ok = True
+                    If Err.Number = 0 Then Ok = True
 
                 ElseIf MyDR("Number") <> NumRec Then
 
