@@ -102,7 +102,7 @@ Last:       Next
                     .Item(12, i).Value = Math.Round(Val(.Item(12, i).Value) - (Val(.Item(12, i).Value) * Val(Discount.Text) / 100), Users_Digits)
                     .Item(13, i).Value = Val(.Item(8, i).Value) * Val(.Item(12, i).Value)
                     .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value) - (Val(.Item(13, i).Value) * Val(.Item(10, i).Value)) / 100, Users_Digits)
-                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
+                    .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
                 Next
                 ' The percent now lives in the prices, so the header fields are reset to 0.
                 Discount.Text = 0 : SolH.Text = 0
