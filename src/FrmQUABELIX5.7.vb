@@ -13,9 +13,10 @@ Partial Public Class FrmQUABELIX5
             If Ok Then
                 Call Open_Net()
                 Dim FrmQUABELIX As FrmQUABELIX1
-                ' NumP numbers the invoice lines from 1 and goes up once per written row. With
-                ' three filled rows it ends at 4, and that value is stored as NumB in ACC_D.
+                ' NumL numbers the invoice lines from 1 and goes up once per written row. NumP
+                ' holds the voucher number read below, and that value is stored as NumB in ACC_D.
                 NumP = 1
+                Dim NumL As Integer = 1
                 Dim NInv As Byte
                 Dim Code As Byte
                 With DG
@@ -53,13 +54,13 @@ Partial Public Class FrmQUABELIX5
                             If .Item(16, Row).Value = "" Then tCode = Format(SDate.Value, S_Date) Else tCode = Format(CDate(.Item(16, Row).Value), S_Date)
                             If .Item(17, Row).Value = "" Then tName = Format(SDate.Value, S_Date) Else tName = Format(CDate(.Item(17, Row).Value), S_Date)
                             Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", _
-                               "" & T_NumRec & ", " & NumP & ", '" & SqlText(.Item(0, Row).Value) & "', '" & SqlText(.Item(1, Row).Value) & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & SqlText(.Item(2, Row).Value) & "', '" & SqlText(.Item(3, Row).Value) & "', '" & SqlText(.Item(5, Row).Value) & "', '" & SqlText(.Item(4, Row).Value) & "', '" & SqlText(.Item(15, Row).Value) & "', '" _
+                               "" & T_NumRec & ", " & NumL & ", '" & SqlText(.Item(0, Row).Value) & "', '" & SqlText(.Item(1, Row).Value) & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", '" & SqlText(.Item(2, Row).Value) & "', '" & SqlText(.Item(3, Row).Value) & "', '" & SqlText(.Item(5, Row).Value) & "', '" & SqlText(.Item(4, Row).Value) & "', '" & SqlText(.Item(15, Row).Value) & "', '" _
                                & SqlText(.Item(6, Row).Value) & "', '" & SqlText(.Item(7, Row).Value) & "', '" & tCode & "', '" & tName & "', '" & SqlText(.Item(9, Row).Value) & "', '', " & Val(.Item(10, Row).Value) & ", " & Val(.Item(11, Row).Value) & ", " & Val(.Item(8, Row).Value) & ", " & Val(.Item(12, Row).Value) & ", " & Val(.Item(13, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", 0, " & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString))
 
                             ' The table is emptied for each row, so it holds one item lookup at a
                             ' time.
                             DS.Tables("Stock_A").Clear()
-                            NumP = NumP + 1
+                            NumL = NumL + 1
                         End If
                     Next
                 End With
