@@ -6,7 +6,7 @@ Partial Public Class FrmSNE5
 
     Private Sub CmdInv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdInv.Click
         ' Under On Error Resume Next a failed step does not stop the invoice. For example, an item
-        ' code with no Stock_A match fails on Rows(0), so that line's insert is skipped while NumP
+        ' code with no Stock_A match fails on Rows(0), so that line's insert is skipped while NumL
         ' still advances.
         On Error Resume Next
         If MsgBox("Are you sure for creating Invoice ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.No Then Exit Sub
@@ -18,6 +18,7 @@ Partial Public Class FrmSNE5
 
         Call Open_Net() 'Open Data
         NumP = 1
+        Dim NumL As Integer = 1
 
         Dim F5 As FrmSNE1
         Dim tCodeInv, tCodeInvE As Byte
@@ -43,9 +44,9 @@ Partial Public Class FrmSNE5
         T_NumRec = Add_Rec_Empty(13, "Stock_F")
 
         For I As Integer = 0 To DG.RowCount - 1
-            ' Rows with an empty code in column 2 are skipped and use up no NumP. Each saved row
-            ' takes NumP as its [Num], so starting at 1 with three filled rows gives 1, 2, 3, and
-            ' ACC_D.[NumB] is then written as 4.
+            ' Rows with an empty code in column 2 are skipped and use up no NumL. Each saved row
+            ' takes NumL as its [Num], so three filled rows give 1, 2, 3, and ACC_D.[NumB] keeps
+            ' the voucher number read into NumP.
             If DG.Item(2, I).Value = "" Then Continue For
             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(DG.Item(2, I).Value) & "'", "Stock_A", DS)
 
@@ -61,12 +62,12 @@ Partial Public Class FrmSNE5
                 tName = Format(CDate(DG.Item(17, I).Value), S_Date)
             End If
             Call Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]",
-            T_NumRec & ", " & NumP & ", " & "'" & SqlText(DG.Item(0, I).Value) & "', " & "'" & SqlText(DG.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", " & "'" & SqlText(DG.Item(2, I).Value) & "', " & "'" & SqlText(DG.Item(3, I).Value) & "', " & "'" & SqlText(DG.Item(5, I).Value) & "', " & "'" & SqlText(DG.Item(4, I).Value) & "', " & "'" & SqlText(DG.Item(15, I).Value) & "', " & "'" & SqlText(DG.Item(6, I).Value) & "', " & "'" & SqlText(DG.Item(7, I).Value) & "', " & "'" & tCode & "', " & "'" & tName & "', " & "'" & SqlText(DG.Item(9, I).Value) & "', " & "'', " & Val(DG.Item(10, I).Value) & ", " & Val(DG.Item(11, I).Value) & ", " & Val(DG.Item(8, I).Value) & ", " & Val(DG.Item(12, I).Value) & ", " & Val(DG.Item(13, I).Value) & ", " & Val(DG.Item(14, I).Value) & ", " & "0, " & "" & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString) & "")
+            T_NumRec & ", " & NumL & ", " & "'" & SqlText(DG.Item(0, I).Value) & "', " & "'" & SqlText(DG.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", " & "'" & SqlText(DG.Item(2, I).Value) & "', " & "'" & SqlText(DG.Item(3, I).Value) & "', " & "'" & SqlText(DG.Item(5, I).Value) & "', " & "'" & SqlText(DG.Item(4, I).Value) & "', " & "'" & SqlText(DG.Item(15, I).Value) & "', " & "'" & SqlText(DG.Item(6, I).Value) & "', " & "'" & SqlText(DG.Item(7, I).Value) & "', " & "'" & tCode & "', " & "'" & tName & "', " & "'" & SqlText(DG.Item(9, I).Value) & "', " & "'', " & Val(DG.Item(10, I).Value) & ", " & Val(DG.Item(11, I).Value) & ", " & Val(DG.Item(8, I).Value) & ", " & Val(DG.Item(12, I).Value) & ", " & Val(DG.Item(13, I).Value) & ", " & Val(DG.Item(14, I).Value) & ", " & "0, " & "" & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString) & "")
 
             ' Clearing the table stops Rows(0) from pointing at the previous item's record on the
             ' next pass.
             DS.Tables("Stock_A").Clear() '************** close DataSet
-            NumP = NumP + 1
+            NumL = NumL + 1
         Next
 
         Call Data_UpDate("ACC_D", "[NumB] = " & "" & NumP & ", " & "[Date] = " & "'" & Format(SDate.Value, S_Date) & "', " & "[NumRec] = " & "'" & SqlText(FoFo) & "', " & "[NumInv] = " & T_NumRec & ", " & "[Code] = " & tCodeInvE & ", " & "[NoInvE] = " & "'" & tNoInv & "', " & "[NoInv] = " & "'" & SqlText(To_Arabic(tNoInv)) & "', " & "[Money] = " & "'" & SqlText(SMoney.Text) & "', " & "[RMoney] = " & "'" & SqlText(RMoney.Text) & "', " & "[SolM] = " & Val(SolM.Text) & ", " & "[Note] = " & "'" & SqlText(Note.Text) & "', " & "[SP] = " & "" & Change_To_String(SP.Checked) & ", " & "[Audit] = " & "" & Change_To_String(Audit.Checked) & ", " & "[UserName] = " & "'" & SqlText(Users_UserName) & "', " & "[LastDate] = " & "'" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & tNumInv)
