@@ -2,7 +2,7 @@ Partial Public Class FrmSNE5
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SaveError
         Cursor = Cursors.WaitCursor
         Dim N_Date1 As String = "", N_Date2 As String = ""
         NumP = 1
@@ -84,6 +84,11 @@ Partial Public Class FrmSNE5
         Majed()
         Cursor = Cursors.Default
         Text = "Purchase Order Or Quote / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveError:
+        Cursor = Cursors.Default
+        Ok = False
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub S_Save(ByVal IsRef As Boolean)
@@ -103,7 +108,7 @@ Partial Public Class FrmSNE5
                 SS_Save()
                 Majed()
                 MSolM = Val(SolM.Text)
-                Is_Save(17) = True
+                Is_Save(17) = Ok
                 NumInv.Focus()
             Else
                 MsgBox("Card number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
@@ -160,7 +165,9 @@ Partial Public Class FrmSNE5
                 ' total of 100 with a quantity of 4 gives 25. A quantity of 0 recomputes the total
                 ' instead.
                 If Col = 13 And Val(.Item(8, Row).Value) <> 0 Then
-                    .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    Dim NetQty As Double = Val(.Item(8, Row).Value)
+                    If .Item(10, Row).Visible = True And Val(.Item(10, Row).Value) <> 100 Then NetQty = NetQty * (1 - Val(.Item(10, Row).Value) / 100)
+                    .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / NetQty, Users_Digits)
                 Else
                     .Item(13, Row).Value = Math.Round(Val(.Item(8, Row).Value) * Val(.Item(12, Row).Value), Users_Digits)
                     ' The line discount applies only while its column is visible. For example, 4 ×
