@@ -145,6 +145,7 @@ Partial Public Class FrmSNE5
                     DG.Item(12, DG.CurrentRow.Index).Value = Val(CutS(fSource.List1.Text))
                     Sum_Qty(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index)
                 End If
+                fSource.Dispose()
 
             ElseIf e.KeyCode = Keys.F5 Then
                 Cmd_Copy(DG, SDate)
@@ -187,6 +188,7 @@ Partial Public Class FrmSNE5
     Private Sub DG_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG.CellDoubleClick
         ' This mirrors the F4 column mapping in DG_KeyDown, so the two must be changed together.
         ' Unlike there, no On Error handler is active here.
+        If DG.CurrentCell Is Nothing Then Exit Sub
         If DG.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1)
@@ -242,6 +244,7 @@ Partial Public Class FrmSNE5
     End Sub
 
     Private Sub DG_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG.KeyPress
+        If DG.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(e.KeyChar, DG.CurrentCell.ColumnIndex, DG.CurrentCell.RowIndex)
     End Sub
 
@@ -276,6 +279,7 @@ Partial Public Class FrmSNE5
             MoveCustomer.Visible = False
 
             PopMnu.Show(System.Windows.Forms.Control.MousePosition.X, System.Windows.Forms.Control.MousePosition.Y)
+            T_NumRec = 0
 
             ' ContextMenuStrip.Show returns without waiting, so this lookup runs while the menu is
             ' open. It fills T_NumRec before an item editor or movement report can be picked.
@@ -288,7 +292,7 @@ Partial Public Class FrmSNE5
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader()
                 ' Read is called before HasRows is checked. When no stock row matches, T_NumRec
-                ' keeps whatever value it held before.
+                ' stays 0 from above, so no earlier item is picked.
                 GDR.Read()
 
                 If GDR.HasRows Then
