@@ -118,6 +118,7 @@ Partial Public Class FrmQUABELIX5
                 DS.Clear()
             Next
         End If
+        FrmBLA1.Dispose()
     End Sub
 
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.

@@ -111,6 +111,7 @@ Partial Public Class FrmSNE5
 
             Next
         End If
+        dialog.Dispose()
     End Sub
 
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
