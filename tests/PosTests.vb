@@ -145,12 +145,17 @@ Public Class PosTests
                                     Type(F.DG, F.Text1, 2, 1, "P2")
                                     F.SCode.Text = "101"
                                     F.CmdSave.PerformClick()
+                                    ' The quote becomes a sales invoice with its voucher.
+                                    F.CmdInv.PerformClick()
                                 Finally
                                     F.Close()
                                 End Try
                             End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F) F.Close())
         Ui.Click(Ui.Start().MenuI5)
         Assert.Equal("17", CStr(FilesTests.Scalar("SELECT SUM(Total) + 0 FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 4)")))
+        ' The voucher takes the next voucher number, not that number plus its line count.
+        Assert.Equal("1", CStr(FilesTests.Scalar("SELECT NumB - (SELECT COALESCE(MAX(NumB), 0) FROM ACC_D WHERE Number <> D.Number) FROM ACC_D D WHERE Number = (SELECT NumRec FROM Stock_F WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 0))")))
     End Sub
 
     ''' <summary>
