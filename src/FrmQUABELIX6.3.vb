@@ -103,8 +103,8 @@ Partial Public Class FrmQUABELIX6
                             .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
                             .Item(3, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
                             ' Currency, rate and RMoney are copied only when the account's
-                            ' currency differs from SMoney. Otherwise columns 6 to 8 keep whatever
-                            ' they held.
+                            ' currency differs from SMoney. Otherwise columns 6 to 8 are
+                            ' cleared.
                             If DS.Tables("ACC_A").Rows(0).Item("Money").ToString <> SMoney.Text Then
                                 Call Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(DS.Tables("ACC_A").Rows(0).Item("Money").ToString, "'", "''") & "'", "ACC_Y", DS)
                                 If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -112,6 +112,10 @@ Partial Public Class FrmQUABELIX6
                                     .Item(7, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                                     .Item(8, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                                 End If
+                            Else
+                                .Item(6, Row).Value = ""
+                                .Item(7, Row).Value = ""
+                                .Item(8, Row).Value = ""
                             End If
                             Call SumNumbers(2, False)
                         End If
@@ -137,6 +141,10 @@ Partial Public Class FrmQUABELIX6
                                     .Item(7, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
                                     .Item(8, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                                 End If
+                            Else
+                                .Item(6, Row).Value = ""
+                                .Item(7, Row).Value = ""
+                                .Item(8, Row).Value = ""
                             End If
                             Call SumNumbers(2, False)
                         End If
@@ -342,6 +350,10 @@ Partial Public Class FrmQUABELIX6
                                 DG2.Item(8, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("RMoney").ToString
                             End If
                             DS.Tables("ACC_Y").Clear()
+                        Else
+                            DG2.Item(6, Row).Value = ""
+                            DG2.Item(7, Row).Value = ""
+                            DG2.Item(8, Row).Value = ""
                         End If
                     End If
                 End If

@@ -95,8 +95,8 @@ Partial Public Class FrmSNE6
                             .Item(2, Row).Value = DS.Tables("ACC_A").Rows(0)("Code").ToString
                             .Item(3, Row).Value = DS.Tables("ACC_A").Rows(0)("Name").ToString
                             ' Currency, rate and column 8 are filled only for an account in
-                            ' another currency. For a same-currency account those cells keep their
-                            ' previous contents.
+                            ' another currency. For a same-currency account those cells are
+                            ' cleared.
                             If DS.Tables("ACC_A").Rows(0)("Money").ToString <> SMoney.Text Then
                                 Read_To_DataSet("SELECT * FROM [" & "ACC_Y" & "] Where [Money] = '" & DS.Tables("ACC_A").Rows(0)("Money").ToString & "'", "ACC_Y", DS)
                                 If DS.Tables("ACC_Y").Rows.Count > 0 Then
@@ -104,6 +104,10 @@ Partial Public Class FrmSNE6
                                     .Item(7, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
                                     .Item(8, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                                 End If
+                            Else
+                                .Item(6, Row).Value = ""
+                                .Item(7, Row).Value = ""
+                                .Item(8, Row).Value = ""
                             End If
                             SumNumbers(2, False)
                         End If
@@ -129,6 +133,10 @@ Partial Public Class FrmSNE6
                                     .Item(7, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
                                     .Item(8, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                                 End If
+                            Else
+                                .Item(6, Row).Value = ""
+                                .Item(7, Row).Value = ""
+                                .Item(8, Row).Value = ""
                             End If
                             SumNumbers(2, False)
                         End If
@@ -340,6 +348,10 @@ Partial Public Class FrmSNE6
                                 DG2.Item(8, Row).Value = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString
                             End If
                             DS.Tables("ACC_Y").Clear()
+                        Else
+                            DG2.Item(6, Row).Value = ""
+                            DG2.Item(7, Row).Value = ""
+                            DG2.Item(8, Row).Value = ""
                         End If
                     End If
                 End If
