@@ -147,6 +147,26 @@ Public Class SummaryInvoicesTests
         Assert.Equal("0", Sql("SELECT COUNT(*) FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_L WHERE Number = " & Order & ")"))
     End Sub
 
+    ''' <summary>I61: the sales line's account replaced by a dollar one and then by one in the invoice's currency posts at the invoice's rate.</summary>
+    <Fact>
+    Public Sub Journal_Line_Account_Replaced_By_One_In_The_Invoice_Currency_Drops_The_Foreign_Rate()
+        Login()
+        Sql("INSERT INTO ACC_Y (Money, RMoney, SolM) SELECT 'USD', 'Cent', 4 FROM DUAL WHERE NOT EXISTS (SELECT * FROM ACC_Y WHERE Money = 'USD')")
+        Sql("INSERT INTO ACC_A (Code, Name, Money) SELECT '105', 'Dollar Box', 'USD' FROM DUAL WHERE NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '105')")
+        Ui.Checks(True, 12)
+        Try
+            Dim Inv = Enter_Invoice(Ui.Start().MenuI61, "1041", "R1", Sub(F)
+                                                                     Lines(F, {"Lunch", "2", "10"}, {"Dinner", "3", "5"})
+                                                                     F.TabControl1.SelectedIndex = 1
+                                                                     PosTests.Type(F.DG2, F.Text2, 2, 1, "105")
+                                                                     PosTests.Type(F.DG2, F.Text2, 2, 1, "404")
+                                                                 End Sub)
+            Assert.Equal("R1 1041:35-0 404:0-35", Sql("SELECT NumInv FROM Stock_L WHERE Number = " & Inv) & " " & Journal(Inv))
+        Finally
+            Ui.Checks(False, 12)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub I67_Payment_Settles_A_Credit_Summary_Invoice()
         Login()
