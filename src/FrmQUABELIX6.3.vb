@@ -360,6 +360,7 @@ Partial Public Class FrmQUABELIX6
                 DS.Clear()
                 Call SumNumbers(2, False)
             End If
+            FrmB.Dispose()
         End If
     End Sub
 

@@ -203,6 +203,7 @@ NMJ7:             Next C1 : R2 = 0
             ' of the chosen row into SCode, which runs the code lookup.
             Dim NF As New FrmALA1 : tCode = SCode.Text : tName = SName.Text : i = NF.ShowDialog(Me)
             If i = vbOK Or i = vbYes Then SCode.Text = NF.DG.Item(1, NF.DG.CurrentRow.Index).Value
+            NF.Dispose()
         End If
     End Sub
 
@@ -215,6 +216,7 @@ NMJ7:             Next C1 : R2 = 0
             If Not Users_CheckL(1) Then Exit Sub
             Dim NF As New FrmALA1 : tCode = SCode.Text : tName = SName.Text : i = NF.ShowDialog(Me)
             If i = vbOK Or i = vbYes Then SCode.Text = NF.DG.Item(1, NF.DG.CurrentRow.Index).Value
+            NF.Dispose()
         End If
     End Sub
 
@@ -224,6 +226,7 @@ NMJ7:             Next C1 : R2 = 0
         If e.KeyCode = Keys.F4 And Users_CheckL(1) = True Then
             Dim NF As New FrmALA5 : tCode = CCode.Text : tName = Customer.Text : i = NF.ShowDialog(Me)
             If i = vbOK Or i = vbYes Then CCode.Text = NF.DG.Item(1, NF.DG.CurrentRow.Index).Value
+            NF.Dispose()
         End If
     End Sub
 
@@ -235,6 +238,7 @@ NMJ7:             Next C1 : R2 = 0
             If Not Users_CheckL(1) Then Exit Sub
             Dim NF As New FrmALA5 : tCode = CCode.Text : tName = Customer.Text : i = NF.ShowDialog(Me)
             If i = vbOK Or i = vbYes Then CCode.Text = NF.DG.Item(1, NF.DG.CurrentRow.Index).Value
+            NF.Dispose()
         End If
     End Sub
 

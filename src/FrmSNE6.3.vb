@@ -358,6 +358,7 @@ Partial Public Class FrmSNE6
                 DS.Clear()
                 SumNumbers(2, False)
             End If
+            FrmAL1.Dispose()
         End If
     End Sub
 
