@@ -81,7 +81,7 @@ NMJ7:             Next C1 : R2 = 0
             ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
             End If
-            If DS.Tables("ACC_A").Rows.Count > 0 Then
+            If DS.Tables.Contains("ACC_A") AndAlso DS.Tables("ACC_A").Rows.Count > 0 Then
                 NumCode = DS.Tables("ACC_A").Rows(0).Item("Number").ToString
                 SName.Text = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
                 ' SalesMan is replaced only when the account has a non-empty KindR.
@@ -127,7 +127,7 @@ NMJ7:             Next C1 : R2 = 0
             ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
             End If
-            If DS.Tables("ACC_B").Rows.Count > 0 Then
+            If DS.Tables.Contains("ACC_B") AndAlso DS.Tables("ACC_B").Rows.Count > 0 Then
                 Allow = Val(DS.Tables("ACC_B").Rows(0).Item("Allow").ToString)
                 NCustomer = DS.Tables("ACC_B").Rows(0).Item("Number").ToString
                 Customer.Text = DS.Tables("ACC_B").Rows(0).Item("Name").ToString

@@ -98,8 +98,8 @@ Partial Public Class FrmSNE6
         If SCode.Text <> "" Then
             Dim DS As New DataSet
             ' NoName is compared to the string 'False' when DatabaseType is 0 and to a boolean
-            ' literal when it is 1 or 2. For any other DatabaseType no query runs, and the error
-            ' raised on the missing table is skipped by On Error Resume Next.
+            ' literal when it is 1 or 2. For any other DatabaseType, or when the query fails, DS
+            ' has no ACC_A table and the code counts as unmatched.
             If DatabaseType = 0 Then
                 ' Single quotes are doubled so that a code containing an apostrophe keeps the SQL
                 ' literal intact.
@@ -107,7 +107,7 @@ Partial Public Class FrmSNE6
             ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
             End If
-            If DS.Tables("ACC_A").Rows.Count > 0 Then
+            If DS.Tables.Contains("ACC_A") AndAlso DS.Tables("ACC_A").Rows.Count > 0 Then
                 ' With no match, the name is cleared and NumCode becomes 0. NumCode being 0 is
                 ' what SName_KeyDown treats as an unresolved account.
                 NumCode = DS.Tables("ACC_A").Rows(0)!Number.ToString
@@ -154,7 +154,7 @@ Partial Public Class FrmSNE6
             ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
             End If
-            If DS.Tables("ACC_B").Rows.Count > 0 Then
+            If DS.Tables.Contains("ACC_B") AndAlso DS.Tables("ACC_B").Rows.Count > 0 Then
                 ' Val turns a blank or non-numeric Allow into 0. The lookup by name leaves Allow
                 ' unchanged.
                 Allow = Val(DS.Tables("ACC_B").Rows(0)!Allow.ToString)
