@@ -75,6 +75,7 @@ Partial Public Class FrmSNE6
                             DG2.Item(8, Ki).Value = RMoney.Text
                         Else
                             Num = Val(DG2.Item(7, Ki).Value)
+                            If Num = 0 Then Num = 1
                         End If
                         ' Users_Check(33) picks whether rates multiply or divide. The loop and the
                         ' final step against SolM must use the same convention. Example with it
