@@ -40,9 +40,13 @@ Partial Public Class FrmQUABELIX6
         ' Any error here, such as a missing current row, moves on to the next statement instead of
         ' stopping the handler.
         On Error Resume Next
-        ' The grid must have rows, and column 2 of the current row must hold a code. CurrentRow is
-        ' used, not the row under the pointer.
+        ' The grid must have rows, and column 2 of the row right-clicked, made the current row,
+        ' must hold a code.
         If DG2.RowCount = 0 Then Exit Sub
+        If e.Button = MouseButtons.Right Then
+            Dim Hit As DataGridView.HitTestInfo = DG2.HitTest(e.X, e.Y)
+            If Hit.RowIndex >= 0 AndAlso Hit.ColumnIndex >= 0 Then DG2.CurrentCell = DG2.Item(Hit.ColumnIndex, Hit.RowIndex)
+        End If
         If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = MouseButtons.Right Then
             ToolStripMenuItem1.Visible = False
