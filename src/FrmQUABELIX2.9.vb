@@ -67,7 +67,7 @@ Partial Public Class FrmQUABELIX2
                     .Item(12, N).Value = Math.Round(Val(.Item(12, N).Value) - Val(.Item(12, N).Value) * Val(Discount.Text) / 100, Users_Digits)
                     .Item(13, N).Value = Val(.Item(8, N).Value) * Val(.Item(12, N).Value)
                     .Item(13, N).Value = Math.Round(Val(.Item(13, N).Value) - Val(.Item(13, N).Value) * Val(.Item(10, N).Value) / 100, Users_Digits)
-                    .Item(14, N).Value = Math.Round(Val(.Item(13, N).Value) * Val(.Item(11, N).Value / 100), Users_Digits)
+                    .Item(14, N).Value = Math.Round(Val(.Item(13, N).Value) * Val(.Item(11, N).Value) / 100, Users_Digits)
                 Next
                 ' Discount and SolH go back to 0 because the percentage now sits inside the
                 ' prices.
