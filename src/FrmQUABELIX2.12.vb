@@ -105,6 +105,7 @@ Partial Public Class FrmQUABELIX2
     End Sub
 
     Private Sub DG1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         If DG1.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1, 1)
@@ -179,6 +180,7 @@ Partial Public Class FrmQUABELIX2
             ' are set before the user can pick an item.
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
             '/////// Search Inventory ID
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command object is shared, so its parameters are cleared before and after
@@ -187,8 +189,8 @@ Partial Public Class FrmQUABELIX2
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no code matches, T_NumRec is not reset and keeps the record number from an
-                ' earlier lookup. Only the first matching row is read.
+                ' If no code matches, T_NumRec stays 0 rather than keeping the record number
+                ' from an earlier lookup. Only the first matching row is read.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If

@@ -168,6 +168,7 @@ Partial Public Class FrmSNE2
     End Sub
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
         ' Every typed character goes to pEditGrid along with the current cell.
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(1, e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
     Private Sub DG1_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG1.CellFormatting
@@ -179,10 +180,12 @@ Partial Public Class FrmSNE2
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
         If DG1.RowCount = 0 Then Exit Sub
+        ' A right-click first moves the current cell to the cell under the pointer, so the menu
+        ' acts on the clicked row.
+        Dim ht As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
+        If e.Button = System.Windows.Forms.MouseButtons.Right And ht.RowIndex >= 0 And ht.ColumnIndex >= 0 Then DG1.CurrentCell = DG1.Item(ht.ColumnIndex, ht.RowIndex)
         ' Rows without an item code in column 2 get no menu and no lookup.
         If (DG1.Item(2, DG1.CurrentRow.Index).Value = "") Then Exit Sub
-        ' A right-click does not move the DataGridView current cell, so the menu acts on the
-        ' current row, which may not be the row under the pointer.
         If (e.Button = Windows.Forms.MouseButtons.Right) Then
             ' PopMnu is shared by DG1, DG2 and Label11, so every item's visibility is set on each
             ' show; an item left out would keep its state from the previous menu.
