@@ -7,9 +7,9 @@ Partial Public Class FrmQUABELIX2
     ''' empty TextValue never triggers a lookup.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' A failing statement is skipped and the next one still runs, so a row can keep the cells
-        ' set before the failure.
-        On Error Resume Next
+        ' Any error ends the check and empties the shared DS, so no cell is written after a
+        ' failed lookup or cast; the row keeps the cells set before the failure.
+        On Error GoTo Check_Wafa_Err
         ' Doubles single quotes so the text can sit inside the quoted SQL literals below; for
         ' example Tom's becomes Tom''s. LIKE wildcards such as % and _ are left as typed.
         Dim SqlText As String = Replace(TextValue, "'", "''")
@@ -276,6 +276,9 @@ Partial Public Class FrmQUABELIX2
                 End If
             End With
         End If
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
     End Sub
 
 End Class
