@@ -278,7 +278,7 @@ SkipC:
         If e.KeyCode <> Keys.F4 Then Exit Sub
         ' The previous number is offered as the default.
         SFind = InputBox("... أدخل رقم الفاتورة", STitle, SFind)
-        If SFind <> 0 Then
+        If SFind <> "" Then
             If DatabaseType = 0 Then ' SQLSERVER
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
