@@ -260,18 +260,11 @@ Partial Public Class FrmQUABELIX2
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
+            Ok = False
             GDR = GSQLCmd.ExecuteReader
             ' Only the first returned row is compared with NumRec.
             GDR.Read()
-            If GDR.HasRows = False Then
-                Ok = True
-            Else
-                If GDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf GDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = (GDR.HasRows = False) OrElse (GDR("Number") = NumRec)
             GDR.Close()
             ' The command object is shared, so its parameters are cleared after each use.
             GSQLCmd.Parameters.Clear()
@@ -279,17 +272,10 @@ Partial Public Class FrmQUABELIX2
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = @NumInv"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
+            Ok = False
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
-            If AccessDR.HasRows = False Then
-                Ok = True
-            Else
-                If AccessDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf AccessDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = (AccessDR.HasRows = False) OrElse (AccessDR("Number") = NumRec)
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -298,18 +284,11 @@ Partial Public Class FrmQUABELIX2
                 .CommandText = "Select Number from Stock_F Where (CodeInv = 0 Or CodeInv >= 8) And NumInv = @NumInv"
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@NumInv", NumInv.Text)
+                Ok = False
                 MyDR = .ExecuteReader
                 MyDR.Read()
             End With
-            If MyDR.HasRows = False Then
-                Ok = True
-            Else
-                If MyDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf MyDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            Ok = (MyDR.HasRows = False) OrElse (MyDR("Number") = NumRec)
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If

@@ -251,30 +251,20 @@ Partial Public Class FrmSNE2
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = ?"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
+            Ok = False
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
-            If AccessDR.HasRows = False Then
-                Ok = True
-            ElseIf AccessDR.Item("Number") = NumRec Then
-                Ok = True
-            ElseIf AccessDR.Item("Number") <> NumRec Then
-                Ok = False
-            End If
+            Ok = (AccessDR.HasRows = False) OrElse (AccessDR.Item("Number") = NumRec)
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where (CodeInv = 0 Or CodeInv >= 8) And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
+            Ok = False
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
-            If MyDR.HasRows = False Then
-                Ok = True
-            ElseIf MyDR.Item("Number") = NumRec Then
-                Ok = True
-            ElseIf MyDR.Item("Number") <> NumRec Then
-                Ok = False
-            End If
+            Ok = (MyDR.HasRows = False) OrElse (MyDR.Item("Number") = NumRec)
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
