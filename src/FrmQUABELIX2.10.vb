@@ -547,6 +547,10 @@ Partial Public Class FrmQUABELIX2
 
         ' Everything must fit on this one page, because no second page is ever requested.
         e.HasMorePages = False
+        Font6.Dispose()
+        Font7.Dispose()
+        Font8.Dispose()
+        Font9.Dispose()
     End Sub
 
 End Class

@@ -549,6 +549,10 @@ Partial Public Class FrmSNE2
                 sH = sH + 15
             End If
         Next
+        Myfont.Dispose()
+        my_fontSmallbold.Dispose()
+        my_fontToltal.Dispose()
+        my_fontSmall.Dispose()
         e.HasMorePages = False
     End Sub
 #End Region
