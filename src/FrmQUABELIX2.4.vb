@@ -17,11 +17,11 @@ Partial Public Class FrmQUABELIX2
                     If Col = 8 Or (Col >= 10 And Col <= 14) Then
 
                         ' The stock check applies only to quantity (column 8), only when
-                        ' Users_EmpChk(94) is set and Users_CheckL(0) is not.
-                        If Users_EmpChk(94) And Col = 8 And Not Users_CheckL(0) Then
+                        ' Users_EmpChk(94) and Users_CheckL(16) are set and Users_CheckL(0) is not.
+                        If Users_EmpChk(94) And Col = 8 And Not Users_CheckL(0) And Users_CheckL(16) Then
                             ' Column 18 holds the stock balance, which lookups fill only when
-                            ' Users_CheckL(16) is set. Otherwise the quantity is compared with an
-                            ' empty cell.
+                            ' Users_CheckL(16) is set. Without it there is no balance to compare
+                            ' with.
                             If Val(Text1.Text) > .Item(18, Row).Value Then
                                 MsgBox("الكمية المطلوبة أكثر من الكمية المتوفرة في المستودع", MsgBoxStyle.Exclamation, STitle)
                                 ' A refused quantity puts the cell's old value back into the
@@ -41,19 +41,21 @@ Partial Public Class FrmQUABELIX2
                         If (Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13)) And Not Users_CheckL(0) Then
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(Convert.ToString(.Item(2, Row).Value), "'", "''") & "'", "Stock_A", DS)
                             If DS.Tables("Stock_A").Rows.Count > 0 Then
+                                Dim bMin1 As Boolean = False
+                                Dim bMin2 As Boolean = False
+                                bMin1 = (DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value))
+                                bMin2 = (DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value))
 
                                 ' The minimum price depends on the row's unit in column 9: Sale01
                                 ' for Type1, Sale11 for Type2. Only the first Stock_A row for the
                                 ' code is checked.
-                                If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And _
-                                Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                                If bMin1 Then
                                     MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", MsgBoxStyle.Exclamation, STitle)
                                     ' The price is raised to the minimum and Sum_Qty runs again,
                                     ' so the totals use the corrected price.
                                     .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                     Call Sum_Qty(Col, Row)
-                                ElseIf DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And _
-                                Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                                ElseIf bMin2 Then
                                     MsgBox("السعر الإفرادي المدخل أقل من السعر المسموح به", MsgBoxStyle.Exclamation, STitle)
                                     .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                     Call Sum_Qty(Col, Row)
@@ -278,6 +280,7 @@ Partial Public Class FrmQUABELIX2
                 DS.Clear()
                 Call SumNumbers(2, False)
             End If
+            FrmALA.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -395,6 +398,7 @@ Partial Public Class FrmQUABELIX2
                     DS.Clear()
                 Next
             End If
+            FrmBLA.Dispose()
         End If
     End Sub
 

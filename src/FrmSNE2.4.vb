@@ -18,7 +18,7 @@ Partial Public Class FrmSNE2
                     ' Columns 8 and 10 to 14 are stored as numbers through Val, so text that is
                     ' not numeric becomes 0. All other columns are passed to Check_Wafa.
                     If Col = 8 Or (Col >= 10 And Col <= 14) Then
-                        If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(0) = False Then
+                        If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(0) = False And Users_CheckL(16) = True Then
                             If Val(Text1.Text) > .Item(18, Row).Value Then
                                 MsgBox("The required quantity is more than available in warehouse", MsgBoxStyle.Exclamation, STitle)
                                 ' When the quantity exceeds the warehouse balance in column 18,
@@ -35,14 +35,18 @@ Partial Public Class FrmSNE2
                             ' placed in the SQL text.
                             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
                             If DS.Tables("Stock_A").Rows.Count > 0 Then
+                                Dim bMin1 As Boolean = False
+                                Dim bMin2 As Boolean = False
+                                bMin1 = (DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value))
+                                bMin2 = (DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value))
                                 ' Only the unit that matches column 9 is checked, Type1 before
                                 ' Type2. A price in column 12 below that unit's minimum is raised
                                 ' to the minimum, and the row totals are recomputed.
-                                If DS.Tables("Stock_A").Rows(0).Item("Type1").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString) > Val(.Item(12, Row).Value) Then
+                                If bMin1 Then
                                     MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                     .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale01").ToString
                                     Sum_Qty(Col, Row)
-                                ElseIf DS.Tables("Stock_A").Rows(0).Item("Type2").ToString = .Item(9, Row).Value And Val(DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString) > Val(.Item(12, Row).Value) Then
+                                ElseIf bMin2 Then
                                     MsgBox("Entrance unit price lower than the price allowed", MsgBoxStyle.Exclamation, STitle)
                                     .Item(12, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Sale11").ToString
                                     Sum_Qty(Col, Row)
@@ -343,6 +347,7 @@ Partial Public Class FrmSNE2
             ' Totals are recomputed whenever the dialog is confirmed, even if nothing was filled.
             SumNumbers(2, False)
         End If
+        Temp.Dispose()
     End Sub
 
     Private Sub Activation_FrmBL1(ByVal ttCode As String, ByVal ttName As String, ByVal ttGroup As String, ByVal Row As Integer)
@@ -461,6 +466,7 @@ Partial Public Class FrmSNE2
                 DS.Clear()
             Next DR
         End If
+        Temp.Dispose()
     End Sub
 
 End Class
