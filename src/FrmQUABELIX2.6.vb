@@ -95,13 +95,13 @@ Partial Public Class FrmQUABELIX2
                                        "[Code], [Name], [Serial], [BarCode], [Note], [Mensure], " & _
                                        "[Color], [Date1], [Date2], [Type], [TypeE], [Discount], " & _
                                        "[VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", _
-                                       NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & _
+                                       NumRec & ", " & NumP & ", '" & SqlText(.Item(0, I).Value) & "', '" & SqlText(.Item(1, I).Value) & "', " & _
                                        DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                       .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & _
-                                       .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & _
-                                       .Item(15, I).Value & "', '" & .Item(6, I).Value & "', '" & _
-                                       .Item(7, I).Value & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
-                                       .Item(9, I).Value & "', " & _
+                                       SqlText(.Item(2, I).Value) & "', '" & SqlText(.Item(3, I).Value) & "', '" & _
+                                       SqlText(.Item(5, I).Value) & "', '" & SqlText(.Item(4, I).Value) & "', '" & _
+                                       SqlText(.Item(15, I).Value) & "', '" & SqlText(.Item(6, I).Value) & "', '" & _
+                                       SqlText(.Item(7, I).Value) & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
+                                       SqlText(.Item(9, I).Value) & "', " & _
                                        "'X', " & "0, 0, " & Val(.Item(8, I).Value) & ", " & Y1 & ", " & _
                                        Math.Round(Val(.Item(8, I).Value) * Y1, Users_Digits) & ", 0, 0, " & _
                                        Change_To_String(True))
@@ -119,13 +119,13 @@ Partial Public Class FrmQUABELIX2
                                      "[Code], [Name], [Serial], [BarCode], [Note], [Mensure], " & _
                                      "[Color], [Date1], [Date2], [Type], [TypeE], [Discount], " & _
                                      "[VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", _
-                                     NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & _
+                                     NumRec & ", " & NumP & ", '" & SqlText(.Item(0, I).Value) & "', '" & SqlText(.Item(1, I).Value) & "', " & _
                                      DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                     .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & _
-                                     .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & _
-                                     .Item(15, I).Value & "', '" & .Item(6, I).Value & "', '" & _
-                                     .Item(7, I).Value & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
-                                     .Item(9, I).Value & "', " & _
+                                     SqlText(.Item(2, I).Value) & "', '" & SqlText(.Item(3, I).Value) & "', '" & _
+                                     SqlText(.Item(5, I).Value) & "', '" & SqlText(.Item(4, I).Value) & "', '" & _
+                                     SqlText(.Item(15, I).Value) & "', '" & SqlText(.Item(6, I).Value) & "', '" & _
+                                     SqlText(.Item(7, I).Value) & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
+                                     SqlText(.Item(9, I).Value) & "', " & _
                                      "'', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & ", " & _
                                      Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & _
                                      Val(.Item(14, I).Value) & ", " & Y1 & ", " & _
@@ -133,8 +133,8 @@ Partial Public Class FrmQUABELIX2
 
                     If Val(.Item(12, I).Value) <> 0 Then Call Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], " & _
                                     "[Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & _
-                                    .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & _
-                                    SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                                    SqlText(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & _
+                                    SMoney.Text & "', " & Val(SolM.Text) & ", '" & SqlText(.Item(9, I).Value) & "'")
                     DS.Tables("Stock_A").Clear()
                     NumP += 1
                     If PassGo Then MsgBox("كمية المادة " & .Item(2, I).Value & " - " & .Item(3, I).Value & " سالبة", MsgBoxStyle.Exclamation, STitle)
@@ -147,7 +147,7 @@ Partial Public Class FrmQUABELIX2
         With DG2
             For I As Integer = 0 To .RowCount - 1
                 If .Item(2, I).Value <> "" Then
-                    Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I).Value & "'", "ACC_A", DS)
+                    Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(.Item(2, I).Value) & "'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
 
                         If Trim(.Item(5, I).Value) = "" Then .Item(9, I).Value = 0
@@ -174,13 +174,13 @@ Partial Public Class FrmQUABELIX2
                                              "[NCustomer], [CCode], [Customer], [Date]",
                                              NumQ & ", " & NumE & ", '" & RG & "', '" & X2 & "', " & X6 & ", " & _
                                              DS.Tables("ACC_A").Rows(0).Item("Number").ToString & ", '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Code").ToString & "', '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Code").ToString) & "', '" & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Name").ToString) & "', " & _
                                              Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & _
-                                             .Item(4, I).Value & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
-                                             Val(.Item(10, I).Value) & ", '" & .Item(5, I).Value & "', " & _
+                                             SqlText(.Item(4, I).Value) & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
+                                             Val(.Item(10, I).Value) & ", '" & SqlText(.Item(5, I).Value) & "', " & _
                                              Val(.Item(9, I).Value) & ", 0, " & NCustomer & ", '" & CCode.Text & "', '" & _
-                                             Customer.Text & "', '" & Format(SDate.Value, S_Date) & "'")
+                                             SqlText(Customer.Text) & "', '" & Format(SDate.Value, S_Date) & "'")
                         Else
                             Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], " & _
                                              "[NumCode], [Code], [Name], " & _
@@ -188,11 +188,11 @@ Partial Public Class FrmQUABELIX2
                                              "[NCustomer], [CCode], [Customer], [Date]",
                                              NumQ & ", " & NumE & ", '" & RG & "', '" & X2 & "', " & X6 & ", " & _
                                              DS.Tables("ACC_A").Rows(0).Item("Number").ToString & ", '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Code").ToString & "', '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Code").ToString) & "', '" & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Name").ToString) & "', " & _
                                              Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & _
-                                             .Item(4, I).Value & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
-                                             Val(.Item(10, I).Value) & ", '" & .Item(5, I).Value & "', " & _
+                                             SqlText(.Item(4, I).Value) & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
+                                             Val(.Item(10, I).Value) & ", '" & SqlText(.Item(5, I).Value) & "', " & _
                                              Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
                         End If
                         If Send Then
