@@ -201,4 +201,38 @@ Public Class PosTests
         Assert.Equal("1", CStr(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_D WHERE CodeB = 'P3' AND NumInv = (SELECT Number" & Inv & ")")))
     End Sub
 
+    ''' <summary>
+    ''' A sale's quantity with the stock check on (Users_EmpChk(94), Users_CheckL(0) off) and the
+    ''' balance not loaded (Users_CheckL(16) off) stays as typed: there is no balance to refuse it
+    ''' against.
+    ''' </summary>
+    <Fact>
+    Public Sub I2_Quantity_Stays_With_The_Stock_Check_And_No_Balance()
+        Login()
+        Dim Chk = Users_EmpChk(94), Free = Users_CheckL(0), Bal = Users_CheckL(16)
+        Dim Qty As Object = Nothing
+        Users_EmpChk(94) = True : Users_CheckL(0) = False : Users_CheckL(16) = False
+        Try
+            Ui.When(Of FrmSAE2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 1
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE2)(Sub(F)
+                                    Try
+                                        Type(F.DG1, F.Text1, 2, 0, "P1")
+                                        Type(F.DG1, F.Text1, 8, 0, "3")
+                                        Qty = F.DG1(8, 0).Value
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            Users_EmpChk(94) = Chk : Users_CheckL(0) = Free : Users_CheckL(16) = Bal
+        End Try
+        Assert.Equal(3.0, CDbl(Qty))
+        Assert.DoesNotContain("The required quantity is more than available in warehouse", Ui.Messages)
+    End Sub
+
 End Class
