@@ -133,7 +133,7 @@ Partial Public Class FrmSNE3
                 For I = 0 To .RowCount - 1
                     If .Item(2, I).Value <> "" Then
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             Call DS.Tables("Stock_A").Clear()
                             Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
@@ -159,8 +159,8 @@ Partial Public Class FrmSNE3
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
                         End If
 
-                        If .Item(13, I).Value = "" Then vDate1 = Format(SDate.Value, S_Date) Else vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
-                        If .Item(14, I).Value = "" Then vDate2 = Format(SDate.Value, S_Date) Else vDate2 = Format(CDate(.Item(14, I).Value), S_Date)
+                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
+                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(CDate(.Item(14, I).Value), S_Date)
 
                         If Val(Total2.Text) <> 0 Then
                             vShare = Math.Round(Val(.Item(11, I).Value) * Val(SolOther.Text) / Val(Total2.Text), Users_Digits)
@@ -202,7 +202,7 @@ Partial Public Class FrmSNE3
                 For I = 0 To .RowCount - 1
                     If .Item(2, I).Value <> "" Then
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             Call DS.Tables("Stock_A").Clear()
                             Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
@@ -228,8 +228,8 @@ Partial Public Class FrmSNE3
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
                         End If
 
-                        If .Item(13, I).Value = "" Then vDate1 = Format(SDate.Value, S_Date) Else vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
-                        If .Item(14, I).Value = "" Then vDate2 = Format(SDate.Value, S_Date) Else vDate2 = Format(CDate(.Item(14, I).Value), S_Date)
+                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
+                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(CDate(.Item(14, I).Value), S_Date)
 
                         If .Item(1, I).Value <> "*" Then .Item(3, I).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
 
