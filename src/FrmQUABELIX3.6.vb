@@ -90,15 +90,13 @@ Partial Public Class FrmQUABELIX3
                             ' row.
                             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, x).Value) & "'", "Stock_A", DS)
                         End If
-                        ' An empty date cell takes the document date.
-                        If .Item(13, x).Value = "" Then
-                            Stx = Format(SDate.Value, S_Date)
-                        Else
+                        ' An empty or unreadable date cell takes the document date.
+                        Stx = Format(SDate.Value, S_Date)
+                        If .Item(13, x).Value <> "" Then
                             Stx = Format(CDate(.Item(13, x).Value), S_Date)
                         End If
-                        If .Item(14, x).Value = "" Then
-                            STx1 = Format(SDate.Value, S_Date)
-                        Else
+                        STx1 = Format(SDate.Value, S_Date)
+                        If .Item(14, x).Value <> "" Then
                             STx1 = Format(CDate(.Item(14, x).Value), S_Date)
                         End If
                         ' Unless column 1 holds "*", the grid's name cell is replaced with the
@@ -170,14 +168,12 @@ Partial Public Class FrmQUABELIX3
                                   "[Serial1] = '" & SqlStr(.Item(4, x).Value) & "'", " Where [Number] = " & tNumInv)
                             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, x).Value) & "'", "Stock_A", DS)
                         End If
-                        If .Item(13, x).Value = "" Then
-                            Stx = Format(SDate.Value, S_Date)
-                        Else
+                        Stx = Format(SDate.Value, S_Date)
+                        If .Item(13, x).Value <> "" Then
                             Stx = Format(CDate(.Item(13, x).Value), S_Date)
                         End If
-                        If .Item(14, x).Value = "" Then
-                            STx1 = Format(SDate.Value, S_Date)
-                        Else
+                        STx1 = Format(SDate.Value, S_Date)
+                        If .Item(14, x).Value <> "" Then
                             STx1 = Format(CDate(.Item(14, x).Value), S_Date)
                         End If
                         If Val(Total2.Text) <> 0 Then
@@ -236,14 +232,12 @@ Partial Public Class FrmQUABELIX3
                                   "[Serial1] = '" & SqlStr(.Item(4, x).Value) & "'", " Where [Number] = " & tNumInv)
                             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, x).Value) & "'", "Stock_A", DS)
                         End If
-                        If .Item(13, x).Value = "" Then
-                            Stx = Format(SDate.Value, S_Date)
-                        Else
+                        Stx = Format(SDate.Value, S_Date)
+                        If .Item(13, x).Value <> "" Then
                             Stx = Format(CDate(.Item(13, x).Value), S_Date)
                         End If
-                        If .Item(14, x).Value = "" Then
-                            STx1 = Format(SDate.Value, S_Date)
-                        Else
+                        STx1 = Format(SDate.Value, S_Date)
+                        If .Item(14, x).Value <> "" Then
                             STx1 = Format(CDate(.Item(14, x).Value), S_Date)
                         End If
                         If .Item(1, x).Value <> "*" Then .Item(3, x).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
