@@ -40,7 +40,14 @@ Partial Public Class FrmQUABELIX3
                 Send = True
             End If
             If Ok Then
+                Err.Clear()
                 SS_Save()
+                If Err.Number <> 0 Then
+                    Ok = False
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Close_Net()
+                    Exit Sub
+                End If
                 Majed()
                 Is_Save(15) = True
                 NumInv.Focus()

@@ -45,7 +45,14 @@ Partial Public Class FrmSNE3
             End If
 
             If Ok Then
+                Err.Clear()
                 SS_Save()
+                If Err.Number <> 0 Then
+                    Ok = False
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Close_Net()
+                    Exit Sub
+                End If
                 Majed()
                 ' Slot 15 belongs to this form's Save button state.
                 Is_Save(15) = True 'For Save button
