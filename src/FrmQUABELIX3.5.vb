@@ -258,6 +258,7 @@ Partial Public Class FrmQUABELIX3
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
+        Err.Clear()
 
         ' 0 is SQL Server, 1 Access, 2 MySQL; each branch must apply the same Ok rules.
         If DatabaseType = 0 Then
@@ -320,5 +321,6 @@ Partial Public Class FrmQUABELIX3
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 End Class

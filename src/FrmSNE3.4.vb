@@ -166,6 +166,7 @@ Partial Public Class FrmSNE3
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
+        Err.Clear()
         If DatabaseType = 0 Then
             ' The shared command is cleared before and after use, so no parameters are carried
             ' over from other queries.
@@ -177,8 +178,8 @@ Partial Public Class FrmSNE3
             ' Only the first matching row is compared. If the pair is already stored more than
             ' once, that row alone decides.
             GDR.Read()
-            ' If the query fails, errors are skipped and Ok keeps its previous value. The same
-            ' holds for a DatabaseType other than 0, 1 or 2.
+            ' If the query fails, Ok is set to False at the end. With a DatabaseType other than
+            ' 0, 1 or 2, Ok keeps its previous value.
             If Not GDR.HasRows Then
                 Ok = True
             Else
@@ -230,6 +231,7 @@ Partial Public Class FrmSNE3
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
 End Class
