@@ -751,7 +751,10 @@ Public Class FrmQUABELIX4
                 j = Val(InputBox(LMessage(23), STitle, "1"))
                 If j <> 0 Then
                     For i = 0 To .RowCount - 1
-                        If Val(.Item(8, i).Value) <> 0 Then .Item(8, i).Value = Val(.Item(8, i).Value) * j
+                        If Val(.Item(8, i).Value) <> 0 Then
+                            .Item(8, i).Value = Val(.Item(8, i).Value) * j
+                            .Item(15, i).Value = Math.Round((Val(.Item(8, i).Value) * Val(.Item(14, i).Value)), Users_Digits)
+                        End If
                     Next i
                     SumNumbers()
                 End If

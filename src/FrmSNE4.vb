@@ -925,6 +925,7 @@ Public Class FrmSNE4
             For K = 0 To .RowCount - 1
                 If Val(.Item(8, K).Value) <> 0 Then
                     .Item(8, K).Value = Val(.Item(8, K).Value) * j
+                    .Item(15, K).Value = Math.Round(Val(.Item(8, K).Value) * Val(.Item(14, K).Value), Users_Digits)
                 End If
             Next
         End With
