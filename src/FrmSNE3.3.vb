@@ -13,9 +13,10 @@ Partial Public Class FrmSNE3
     ''' typed.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' A statement that raises an error is skipped and the next one runs. A failed lookup or
-        ' conversion can therefore leave a row only partly filled, with no message shown.
-        On Error Resume Next
+        ' A statement that raises an error ends the method through the handler at the end, which
+        ' clears DS. A failed lookup or conversion can therefore leave a row only partly filled,
+        ' with no message shown.
+        On Error GoTo Check_Wafa_Error
         ' Doubling single quotes lets the typed text sit inside a SQL string literal. For example,
         ' Chef's becomes Chef''s.
         Dim SqlValue As String = Replace(TextValue, "'", "''")
@@ -413,6 +414,9 @@ Partial Public Class FrmSNE3
                 End If
             End With
         End If
+        Exit Sub
+Check_Wafa_Error:
+        DS.Clear()
     End Sub
 
 End Class
