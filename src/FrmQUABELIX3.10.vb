@@ -86,6 +86,7 @@ Partial Public Class FrmQUABELIX3
     ''' This is the same column map as the F4 keys, reached by double-click.
     ''' </summary>
     Private Sub DG2_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG2.CellDoubleClick
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         If DG2.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo2)
             Activation_Item(2, 1)
@@ -124,6 +125,7 @@ Partial Public Class FrmQUABELIX3
 
 
     Private Sub DG2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG2.KeyPress
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         ' Every typed character goes to pEditGrid with the current cell. F2 arrives here as Chr of
         ' its key code.
         pEditGrid(2, e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
@@ -351,6 +353,7 @@ Partial Public Class FrmQUABELIX3
     ''' This mirrors DG2_CellDoubleClick without the column 9 price branch.
     ''' </summary>
     Private Sub DG3_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG3.CellDoubleClick
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         If DG3.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo3)
             Activation_Item(3, 1)
@@ -380,6 +383,7 @@ Partial Public Class FrmQUABELIX3
 
 
     Private Sub DG3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG3.KeyPress
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(3, e.KeyChar, DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
     End Sub
 

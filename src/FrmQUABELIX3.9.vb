@@ -182,6 +182,7 @@ Partial Public Class FrmQUABELIX3
     End Sub
 
     Private Sub DG1_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
 
         If DG1.CurrentCell.ColumnIndex = 0 Then
             Call Read_Stock(ACombo1)
@@ -211,6 +212,7 @@ Partial Public Class FrmQUABELIX3
     End Sub
 
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         ' Every printable key typed in the grid goes to pEditGrid with the current cell.
         Call pEditGrid(1, e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub

@@ -122,6 +122,7 @@ Partial Public Class FrmSNE3
     End Sub
 
     Private Sub DG2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG2.KeyPress
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(2, e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
     End Sub
 
@@ -318,6 +319,7 @@ Partial Public Class FrmSNE3
     End Sub
 
     Private Sub DG3_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG3.CellDoubleClick
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         If DG3.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo3)
             Activation_Item(3, 1)
@@ -341,6 +343,7 @@ Partial Public Class FrmSNE3
     End Sub
 
     Private Sub DG3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG3.KeyPress
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(3, e.KeyChar, DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
     End Sub
     Private Sub DG3_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG3.CellFormatting
