@@ -153,6 +153,7 @@ Partial Public Class FrmQUABELIX3
             ' The menu opens before the lookup runs. Menu items that read T_NumRec, tCode or
             ' tGroup see them only once this handler ends.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
@@ -162,8 +163,8 @@ Partial Public Class FrmQUABELIX3
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no stock row matches the code, T_NumRec keeps whatever value it held
-                ' before.
+                ' When no stock row matches the code, T_NumRec keeps the default value set
+                ' above.
                 If GDR.HasRows Then
                     T_NumRec = GDR!Number
                 End If
@@ -405,6 +406,7 @@ Partial Public Class FrmQUABELIX3
         'Checking If Mouse Button Clicked In The DataGrid
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"

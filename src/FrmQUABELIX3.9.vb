@@ -232,6 +232,7 @@ Partial Public Class FrmQUABELIX3
         If DG1(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
             ' The menu is shown first and the lookup runs after, so the menu handlers read
             ' T_NumRec as it is once this lookup finishes. The command objects are shared, so
             ' parameters are cleared before and after each use.
@@ -241,8 +242,8 @@ Partial Public Class FrmQUABELIX3
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' HasRows is false when no Stock_A row matches the code; T_NumRec then keeps its
-                ' previous value.
+                ' HasRows is false when no Stock_A row matches the code; T_NumRec then keeps the
+                ' default value set above.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If

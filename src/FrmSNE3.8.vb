@@ -241,6 +241,7 @@ Partial Public Class FrmSNE3
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' Show returns immediately, so the record lookup below runs while the menu is open.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
             ' DatabaseType picks the provider: 0 SQL Server, 1 Access, 2 MySQL. The commands are
             ' shared, so their parameters are cleared before and after each use.
             If DatabaseType = 0 Then
@@ -248,7 +249,7 @@ Partial Public Class FrmSNE3
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                ' If no row matches, T_NumRec keeps whatever value it held before.
+                ' If no row matches, T_NumRec keeps the default value set above.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()

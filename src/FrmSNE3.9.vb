@@ -356,6 +356,7 @@ Partial Public Class FrmSNE3
         If DG3.Item(2, DG3.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
