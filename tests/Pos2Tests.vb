@@ -196,6 +196,43 @@ Public Class Pos2Tests
     End Sub
 
     <Fact>
+    Public Sub I4_Quantity_Button_Multiplies_Line_Totals()
+        PosTests.Login()
+        ' The card prices a line at the item's average cost (the user's purchase price), 4 here.
+        Dim Cost As String = Sql("SELECT Pur04 FROM Stock_A WHERE Code = 'P1'")
+        FilesTests.Scalar("UPDATE Stock_A SET Pur04 = 4 WHERE Code = 'P1'")
+        Dim Line As String = ""
+        Ui.Checks(True, 12)
+        Ui.When(Of FrmSAE4)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE4)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 2, 0, "P1")
+                                    PosTests.Type(F.DG, F.Text1, 8, 0, "2")
+                                    ' The factor is asked in an InputBox, a plain form.
+                                    Ui.When(Of Form)(Sub(B)
+                                                         B.Controls.OfType(Of TextBox)().First().Text = "3"
+                                                         B.AcceptButton.PerformClick()
+                                                     End Sub)
+                                    F.CmdQty.PerformClick()
+                                    Line = F.DG(8, 0).Value & " " & F.DG(14, 0).Value & " " & F.DG(15, 0).Value
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI4)
+        Finally
+            Ui.Checks(False, 12)
+            FilesTests.Scalar("UPDATE Stock_A SET Pur04 = " & Val(Cost) & " WHERE Code = 'P1'")
+        End Try
+        ' Quantity 2 times 3, and the line's total with it.
+        Assert.Equal("6 4 24", Line)
+    End Sub
+
+    <Fact>
     Public Sub I3_Collection_Makes_A_Product_From_Others()
         PosTests.Login()
         Dim Before = Stock_B()
