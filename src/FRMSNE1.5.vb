@@ -62,9 +62,9 @@ Partial Public Class FrmSNE1
                 FlexKh.Item(4, 0).Value = "Returned Purchases Invoice"
             Case "Returned Out"
                 If (Audit.Checked = False) Then
-                    FlexKh(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
+                    FlexKh(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text) - MVAT, Users_Digits)
                 Else
-                    FlexKh(0, 0).Value = Math.Round(Val(Total.Text) + MVAT + Val(SolOther.Text), Users_Digits)
+                    FlexKh(0, 0).Value = Math.Round(Val(Total.Text) + Val(SolOther.Text), Users_Digits)
                 End If
                 ' An account the user already chose is kept unless CH forces the default. An unset
                 ' cell compares equal to "" here, so new rows get the default.
