@@ -321,9 +321,9 @@ Public Class InvoicesTests
         Assert.Equal(Out, Stock("NumOut1"))
     End Sub
 
-    ''' <summary>A Products Out note with 10% VAT inside its prices (Audit unchecked), notes not exempt from VAT (87): its journal balances.</summary>
-    <Theory, InlineData(1), InlineData(0)>
-    Public Sub I13_Products_Out_With_VAT_Journal_Balances(ByVal Lang As Byte)
+    ''' <summary>A Products Out (or Returned Out) note with 10% VAT inside its prices (Audit unchecked), notes not exempt from VAT (87): its journal balances.</summary>
+    <Theory, InlineData(1, "Products Out"), InlineData(0, "Products Out"), InlineData(1, "Returned Out"), InlineData(0, "Returned Out")>
+    Public Sub I13_Products_Out_With_VAT_Journal_Balances(ByVal Lang As Byte, ByVal Kind As String)
         Login()
         Ui.Messages.Clear()
         FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
@@ -346,14 +346,14 @@ Public Class InvoicesTests
         Try
             If Lang = 0 Then
                 Ui.When(Of FrmSAA1)(Sub(F)
-                                        F.NoInv.Text = "إخراج"
+                                        F.NoInv.Text = If(Kind = "Products Out", "إخراج", "مر.إخراج")
                                         F.P05.PerformClick()
                                         F.Close()
                                     End Sub)
                 Ui.When(Of FrmQUABELIX1)(Sub(F) Card(F, F.Audit, F.SCode, F.CmdSave))
             Else
                 Ui.When(Of FrmSAE1)(Sub(F)
-                                        F.NoInv.Text = "Products Out"
+                                        F.NoInv.Text = Kind
                                         F.P05.PerformClick()
                                         F.Close()
                                     End Sub)
@@ -368,8 +368,8 @@ Public Class InvoicesTests
         End Try
         Assert.Empty(Ui.Messages)
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
-        Assert.Equal("Products Out 44 4", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, MVAT + 0) FROM Stock_F WHERE Number = " & Inv))
-        ' 44 debited; 40 out of stock and the 4 of VAT credited.
+        Assert.Equal(Kind & " 44 4", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, MVAT + 0) FROM Stock_F WHERE Number = " & Inv))
+        ' 44 on the party's side; the 40 of stock and the 4 of VAT on the other.
         Assert.Equal("44 44", Sql("SELECT CONCAT_WS(' ', SUM(Maden) + 0, SUM(Daen) + 0) FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
     End Sub
 
