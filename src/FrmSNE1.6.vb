@@ -119,17 +119,11 @@ Partial Public Class FrmSNE1
                 GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = " & CodeInv & " And [NumInv] = @NumInv"
             End If
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
-            ' Only the first matching row decides the result.
-            GDR = GSQLCmd.ExecuteReader : GDR.Read()
-            If GDR.HasRows = False Then
-                Ok = True
-            Else
-                If GDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf GDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            ' Every matching row is compared, so a clash behind this record's own row is found.
+            GDR = GSQLCmd.ExecuteReader : Ok = True
+            Do While Err.Number = 0 AndAlso GDR.Read()
+                If GDR("Number") <> NumRec Then Ok = False
+            Loop
             ' The reader must be closed before the shared command or connection runs again.
             GDR.Close()
             ' Clearing stops @NumInv from carrying over to the next user of the shared command.
@@ -144,16 +138,10 @@ Partial Public Class FrmSNE1
             ' OLE DB binds ? by position, so this name is ignored and the order of parameters is
             ' what counts.
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
-            AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
-            If AccessDR.HasRows = False Then
-                Ok = True
-            Else
-                If AccessDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf AccessDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            AccessDR = AccessCmd.ExecuteReader : Ok = True
+            Do While Err.Number = 0 AndAlso AccessDR.Read()
+                If AccessDR("Number") <> NumRec Then Ok = False
+            Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
         ElseIf DatabaseType = 2 Then
@@ -164,16 +152,10 @@ Partial Public Class FrmSNE1
                 MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = " & CodeInv & " And NumInv = @NumInv"
             End If
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
-            MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
-            If MyDR.HasRows = False Then
-                Ok = True
-            Else
-                If MyDR("Number") = NumRec Then
-                    Ok = True
-                ElseIf MyDR("Number") <> NumRec Then
-                    Ok = False
-                End If
-            End If
+            MyDR = MySQLCmd.ExecuteReader : Ok = True
+            Do While Err.Number = 0 AndAlso MyDR.Read()
+                If MyDR("Number") <> NumRec Then Ok = False
+            Loop
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
