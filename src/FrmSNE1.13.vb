@@ -10,7 +10,7 @@ Partial Public Class FrmSNE1
     ''' hold English names here, so the Arabic columns get To_Arabic of them.
     ''' </summary>
     Private Sub SS_Save()
-        On Error Resume Next
+        On Error GoTo SaveFailed
         Me.Cursor = Cursors.WaitCursor
         Dim SDateP, SDateE, SS, SI, SO As String, i As Integer
         SDateP = ""
@@ -199,6 +199,10 @@ Partial Public Class FrmSNE1
         Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "Products Invoice / " & Users_UserName & " - " & NumB
+        Exit Sub
+SaveFailed:
+        Me.Cursor = Cursors.Default
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
     ''' <summary>

@@ -76,7 +76,9 @@ Partial Public Class FrmSNE1
                 End If
                 '--------------------------------------------------------------------
                 If Ok Then
+                    Err.Clear()
                     SS_Save()
+                    If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Ok = False : Close_Net() : Exit Sub
                     '--------------------------------------------------------------------
                     Majed()
                     '--------------------------------------------------------------------
