@@ -150,8 +150,11 @@ Partial Public Class FrmSNE1
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
         If DG1.RowCount = 0 Then Exit Sub
-        ' Right-click is ignored on rows whose code column is empty.
-        If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
+        ' Right-click is ignored on rows whose code column is empty. The row is the one under the
+        ' pointer, or the current row when the pointer is not on a row.
+        Dim hitRow As Integer = DG1.HitTest(e.X, e.Y).RowIndex
+        If hitRow < 0 Then hitRow = DG1.CurrentRow.Index
+        If DG1.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Infor_Stock()
             ' The item menu shows only Edit_E and Move_E with their separator. The account and
@@ -170,6 +173,7 @@ Partial Public Class FrmSNE1
             ' ContextMenuStrip.Show does not block, so T_NumRec and tCode below are already set
             ' when the user picks a menu item.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            Err.Clear()
             ' DatabaseType picks the command object: 0 GSQLCmd, 1 AccessCmd, 2 MySQLCmd. The MySQL
             ' text has no square brackets because MySQL does not accept them as identifier quotes.
             If DatabaseType = 0 Then
@@ -177,7 +181,7 @@ Partial Public Class FrmSNE1
                 ' The command objects are shared, so parameters are cleared before use and again
                 ' after the reader closes.
                 GSQLCmd.Parameters.Clear()
-                GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value)
+                GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
                 GDR = GSQLCmd.ExecuteReader
                 ' When no Stock_A row matches the code, T_NumRec keeps whatever value it had from
                 ' the last lookup.
@@ -188,7 +192,7 @@ Partial Public Class FrmSNE1
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
-                AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value)
+                AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
@@ -197,16 +201,17 @@ Partial Public Class FrmSNE1
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
-                MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value)
+                MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")
                 MyDR.Close()
                 MySQLCmd.Parameters.Clear()
             End If
-            tCode = DG1.Item(2, DG1.CurrentRow.Index).Value
+            If Err.Number <> 0 Then PopMnu.Close() : Exit Sub
+            tCode = DG1.Item(2, hitRow).Value
             ' tGroup is set only for stock rows. The account menu leaves it unchanged.
-            tGroup = DG1.Item(1, DG1.CurrentRow.Index).Value
+            tGroup = DG1.Item(1, hitRow).Value
         End If
     End Sub
 
@@ -324,7 +329,9 @@ Partial Public Class FrmSNE1
     Private Sub DG2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG2.MouseDown
         On Error Resume Next
         If DG2.RowCount = 0 Then Exit Sub
-        If DG2.Item(2, DG2.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim hitRow As Integer = DG2.HitTest(e.X, e.Y).RowIndex
+        If hitRow < 0 Then hitRow = DG2.CurrentRow.Index
+        If DG2.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Infor_ACC()
             ' The account menu shows EditAC and MoveAC with ToolStripSeparator12.
@@ -343,7 +350,7 @@ Partial Public Class FrmSNE1
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
-                GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value)
+                GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value)
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
@@ -352,7 +359,7 @@ Partial Public Class FrmSNE1
             ElseIf DatabaseType = 1 Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
-                AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value)
+                AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value)
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
@@ -361,14 +368,14 @@ Partial Public Class FrmSNE1
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
-                MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value)
+                MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value)
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")
                 MyDR.Close()
                 MySQLCmd.Parameters.Clear()
             End If
-            tCode = DG2.Item(2, DG2.CurrentRow.Index).Value
+            tCode = DG2.Item(2, hitRow).Value
         End If
     End Sub
     Private Sub SName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles RMoney.KeyPress, SalesMan.KeyPress, CCode.KeyPress, NumInv.KeyPress, NumOrder.KeyPress, SName.KeyPress, Text1.KeyPress, Text2.KeyPress, ACombo1.KeyPress, Customer.KeyPress, Note.KeyPress
