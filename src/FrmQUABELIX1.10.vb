@@ -61,7 +61,7 @@ Partial Public Class FrmQUABELIX1
                 .Item(13, i).Value = Val(.Item(8, i).Value) * Val(.Item(12, i).Value)
                 .Item(13, i).Value = Val(.Item(13, i).Value) - Val(.Item(13, i).Value) * Val(.Item(10, i).Value) / 100
                 .Item(13, i).Value = Math.Round(Val(.Item(13, i).Value), Users_Digits)
-                .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value / 100), Users_Digits)
+                .Item(14, i).Value = Math.Round(Val(.Item(13, i).Value) * Val(.Item(11, i).Value) / 100, Users_Digits)
             Next
         End With
         ' The discount now sits inside the unit prices, so both fields are zeroed before the
