@@ -527,6 +527,7 @@ Partial Public Class FrmQUABELIX1
             ' as the code, and setting SCode.Text runs the lookup.
             i = Form.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = Form.DG.Item(1, Form.DG.CurrentRow.Index).Value
+            Form.Dispose()
             Exit Sub
         End If
     End Sub
