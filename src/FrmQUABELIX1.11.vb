@@ -348,6 +348,7 @@ Partial Public Class FrmQUABELIX1
         Next
         ' The receipt is always a single page. Anything drawn below the page edge is lost.
         e.HasMorePages = False
+        Font.Dispose() : FBold.Dispose() : FBoldB.Dispose() : FBoldU.Dispose() : sF.Dispose()
     End Sub
 
 

@@ -310,6 +310,7 @@ Partial Public Class FrmSNE1
         ' Everything is drawn on one page, so anything placed below the paper's bottom edge is
         ' lost.
         e.HasMorePages = False
+        FntA.Dispose() : FntAB.Dispose() : FntE.Dispose() : FntV.Dispose() : StrFormat.Dispose()
 
     End Sub
 End Class
