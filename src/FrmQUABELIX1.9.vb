@@ -122,9 +122,10 @@ Partial Public Class FrmQUABELIX1
             ' Rows with no item in column 2 are ignored.
             If .Item(2, Row).Value <> "" Then
                 ' When the amount is edited, the unit price is worked back from it. For example,
-                ' 90 / 4 = 22.5.
+                ' 90 / 4 = 22.5, or with a shown 10% discount, 90 / 4 / 0.9 = 25.
                 If Col = 13 And Val(.Item(8, Row).Value) <> 0 Then
                     .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    If .Item(10, Row).Visible = True And Val(.Item(10, Row).Value) <> 0 And Val(.Item(10, Row).Value) <> 100 Then .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value) / (1 - Val(.Item(10, Row).Value) / 100), Users_Digits)
                 Else
                     .Item(13, Row).Value = Math.Round(Val(.Item(8, Row).Value) * Val(.Item(12, Row).Value), Users_Digits)
                     ' When the discount column is shown, the amount is net of that percentage. For

@@ -172,10 +172,11 @@ Partial Public Class FrmSNE1
         On Error Resume Next
         With DG1
             If .Item(2, Row).Value <> "" Then
-                ' Editing column 13 works back to the unit price in column 12; the quantity check
-                ' avoids a division by zero.
+                ' Editing column 13 works back to the unit price in column 12, before the column 10
+                ' percent when that column is visible; the quantity check avoids a division by zero.
                 If Col = 13 And Val(.Item(8, Row).Value) <> 0 Then
                     .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value), Users_Digits)
+                    If .Item(10, Row).Visible And Val(.Item(10, Row).Value) <> 0 And Val(.Item(10, Row).Value) <> 100 Then .Item(12, Row).Value = Math.Round(Val(.Item(13, Row).Value) / Val(.Item(8, Row).Value) / (1 - Val(.Item(10, Row).Value) / 100), Users_Digits)
                 Else
                     ' Column 13 is quantity times price, less the column 10 percent when that
                     ' column is visible: 4 at 2.5 is 10, less 10% gives 9.
