@@ -311,12 +311,17 @@ Public Class FrmSPA7
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Open_Net()
             For Each To_D As DataGridViewRow In DG.SelectedRows
+                Err.Clear()
                 ' For each selected payment, the balance is removed before its ACC_D record is
                 ' deleted. Its Stock_D lines are the ones with NumInv 0, empty CodeA and UPrice
                 ' equal to the payment number.
                 RemoveMasterVouchersBalance(DG.Item(0, To_D.Index).Value)
                 Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, To_D.Index).Value)
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, To_D.Index).Value)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Exit For
+                End If
                 DG.Rows.RemoveAt(To_D.Index)
                 Application.DoEvents()
             Next

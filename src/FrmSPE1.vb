@@ -286,11 +286,16 @@ Public Class FrmSPE1
             Cursor = Cursors.WaitCursor
             Call Open_Net()
             For Each Cr In DG.SelectedRows
+                Err.Clear()
                 ' Balances are removed before the ACC_D record is deleted. Matching Stock_D rows
                 ' carry the payment Number in UPrice, with NumInv 0 and an empty CodeA.
                 Call RemoveMasterVouchersBalance(DG.Item(0, Cr.Index).Value)
                 Call Data_Delete("ACC_D", " Where [Number] = " & DG.Item(0, Cr.Index).Value)
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, Cr.Index).Value)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Exit For
+                End If
                 DG.Rows.RemoveAt(Cr.Index)
                 Application.DoEvents()
             Next
