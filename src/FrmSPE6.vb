@@ -13,6 +13,7 @@ Public Class FrmSPE6
     ''' ACC_D_E.Number = 0. Load sets it True before the first query.
     ''' </summary>
     Dim Is_SP As Boolean = False
+    Dim Is_Del As Boolean = False
 
     Dim SWhere As String
     Dim STable As String
@@ -143,6 +144,7 @@ Public Class FrmSPE6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
             Gsqlcmd = New SqlClient.SqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
@@ -150,6 +152,7 @@ Public Class FrmSPE6
             DT.Load(Gdr)
             DG.DataSource = DT
             Gdr.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -158,6 +161,7 @@ Public Class FrmSPE6
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -166,6 +170,7 @@ Public Class FrmSPE6
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
 
@@ -260,6 +265,7 @@ Public Class FrmSPE6
     ''' KeyPreview is on, so Esc and F5 reach the form even when a child control has focus.
     ''' </summary>
     Private Sub FrmSPE6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If Is_Del Then Exit Sub
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         ElseIf e.KeyCode = Keys.F5 Then
@@ -299,6 +305,7 @@ Public Class FrmSPE6
             ' For each selected row, the balance is removed first, then the ACC_D entry, then the
             ' Stock_D lines whose UPrice holds the same number. The row then leaves the grid
             ' without a full reload.
+            Is_Del = True
             For Each RoWX As DataGridViewRow In DG.SelectedRows
                 RemoveMasterVouchersBalance(DG(0, RoWX.Index).Value)
 
@@ -309,6 +316,7 @@ Public Class FrmSPE6
                 DG.Rows.RemoveAt(RoWX.Index)
                 My.Application.DoEvents()
             Next
+            Is_Del = False
             Me.Cursor = Cursors.Default
             S_Enabled()
             Close_Net()
