@@ -108,7 +108,7 @@ Public Class FrmSLA1
             DG(4, DG.CurrentRow.Index).Value = GDR("Name")
             DG(5, DG.CurrentRow.Index).Value = GDR("Customer")
             DG(6, DG.CurrentRow.Index).Value = GDR("SolNet")
-            DG(7, DG.CurrentRow.Index).Value = Math.Round(GDR("SolNet") - GDR("SolPay"), Users_Digits)
+            DG(7, DG.CurrentRow.Index).Value = Math.Round(GDR("SolNet") - GDR("SolPay"), Users_Digits, MidpointRounding.AwayFromZero)
             DG(8, DG.CurrentRow.Index).Value = GDR("Date")
             DG(9, DG.CurrentRow.Index).Value = GDR("SSend")
 

@@ -76,7 +76,7 @@ Public Class FrmSLE1
             DG.Item(4, DG.CurrentRow.Index).Value = GDR.Item("Name")
             DG.Item(5, DG.CurrentRow.Index).Value = GDR.Item("Customer")
             DG.Item(6, DG.CurrentRow.Index).Value = GDR.Item("SolNet")
-            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR.Item("SolNet") - GDR.Item("SolPay")), Users_Digits)
+            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR.Item("SolNet") - GDR.Item("SolPay")), Users_Digits, MidpointRounding.AwayFromZero)
 
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR.Item("SSendE")

@@ -53,7 +53,7 @@ Public Class FrmSLE7
             DG.Item(4, DG.CurrentRow.Index).Value = GDR("Name")
             DG.Item(5, DG.CurrentRow.Index).Value = GDR("Note")
             DG.Item(6, DG.CurrentRow.Index).Value = GDR("SolNet")
-            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR("SolNet") - GDR("SolD")), Users_Digits)
+            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR("SolNet") - GDR("SolD")), Users_Digits, MidpointRounding.AwayFromZero)
             DG.Item(8, DG.CurrentRow.Index).Value = GDR("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR("SSendE")
             GDR.Close()
