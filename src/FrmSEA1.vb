@@ -174,6 +174,7 @@ Public Class FrmSEA1
         End With
         Call Close_Net()
         Me.Cursor = Cursors.Default
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         ' The rounded on-screen total is passed on through tSolM after saving.
         tSolM = Val(Total.Text)
     End Sub
@@ -298,6 +299,7 @@ Public Class FrmSEA1
                 bF2Edit = False
             ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
                 DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
+                Call SumNumbers()
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then
                 Call Read_Text(ACombo1, "Stock_I", "SDesc")
                 Call Activation_Item(1)
@@ -308,6 +310,7 @@ Public Class FrmSEA1
                 ACombo1.Text = DG.Item(2, DG.CurrentRow.Index).Value
             ElseIf e.KeyCode = Keys.F8 Then
                 DG.Rows.RemoveAt(DG.CurrentRow.Index)
+                Call SumNumbers()
             ElseIf e.KeyCode = Keys.Enter Then
                 ' Stops the grid's own Enter handling so the move goes only through CCell.
                 e.SuppressKeyPress = True

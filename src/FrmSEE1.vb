@@ -188,6 +188,7 @@ Public Class FrmSEE1
 
         Close_Net()
         Cursor = Cursors.Default
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         ' tSolM receives the rounded total shown on screen.
         tSolM = Val(Total.Text)
     End Sub
@@ -319,6 +320,7 @@ Public Class FrmSEE1
         ElseIf e.KeyCode = Keys.F3 And DG.CurrentCell.RowIndex > 0 Then
             ' F3 copies the value from the cell above; the first row has none above it.
             DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index).Value = DG.Item(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index - 1).Value
+            SumNumbers()
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 0 Then
             Read_Text(ACombo1, "Stock_I", "SDesc")
             Activation_Item(1) ' Enable ComboBox
@@ -331,6 +333,7 @@ Public Class FrmSEE1
             ' F8 only removes the grid row; the table changes on save, when the remaining rows are
             ' rewritten.
             DG.Rows.RemoveAt(DG.CurrentRow.Index)
+            SumNumbers()
         ElseIf e.KeyCode = Keys.Enter Then
             ' Stops the grid's own move-down, so only the CCell navigation applies.
             e.SuppressKeyPress = True
