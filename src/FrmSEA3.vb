@@ -222,6 +222,7 @@ Public Class FrmSEA3
         End With 'With DG
         Close_Net()
         Me.Cursor = Cursors.Default
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 #End Region
 

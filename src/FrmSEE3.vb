@@ -182,6 +182,7 @@ Public Class FrmSEE3
         End With
         Close_Net()
         Me.Cursor = Cursors.Default
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     Private Sub Majed()
         CmdSave.Enabled = Users_CheckL(140)
