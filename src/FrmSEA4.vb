@@ -165,7 +165,8 @@ Public Class FrmSEA4
         FrmMain.OpenFileDialog1.ShowDialog()
         If FrmMain.OpenFileDialog1.FileName <> "" Then
             ' Only the bare file name is kept. The preview and double-click rebuild the path under
-            ' Users_Text04.
+            ' Users_Text04, so a file from another folder is copied into that folder first.
+            If Not IO.File.Exists(Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName) Then IO.File.Copy(FrmMain.OpenFileDialog1.FileName, Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName)
             DG.Item(1, DG.CurrentRow.Index).Value = FrmMain.OpenFileDialog1.SafeFileName
 
             Cmd_Del.Enabled = True
@@ -252,7 +253,7 @@ Public Class FrmSEA4
                 DG.Focus()
                 SendKeys.Send("{Up}")
 
-                Load_Picx1(DG.CurrentRow.Index + 1)
+                Load_Picx1(Math.Max(DG.CurrentRow.Index - 1, 0))
             Case Keys.Down
                 PSetCellValue(LastCol, LastRow)
 

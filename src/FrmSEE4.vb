@@ -162,7 +162,8 @@ Public Class FrmSEE4
         FrmMain.OpenFileDialog1.ShowDialog()
         If FrmMain.OpenFileDialog1.FileName <> "" Then
             ' Only the bare file name is kept. Preview and open both put Users_Text04 in front of
-            ' it, so the file is looked up in that folder.
+            ' it, so a file from another folder is copied into that folder first.
+            If Not IO.File.Exists(Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName) Then IO.File.Copy(FrmMain.OpenFileDialog1.FileName, Users_Text04 & FrmMain.OpenFileDialog1.SafeFileName)
             DG.Item(1, DG.CurrentRow.Index).Value = FrmMain.OpenFileDialog1.SafeFileName
 
             Cmd_Del.Enabled = True
@@ -261,7 +262,7 @@ Public Class FrmSEE4
                 Call PSetCellValue(LastCol, LastRow)
                 DG.Focus()
                 System.Windows.Forms.SendKeys.Send("{Up}")
-                Load_Picx1(DG.CurrentRow.Index + 1)
+                Load_Picx1(Math.Max(DG.CurrentRow.Index - 1, 0))
             Case Keys.Down
                 Call PSetCellValue(LastCol, LastRow)
                 DG.Focus()
