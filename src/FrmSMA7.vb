@@ -86,7 +86,7 @@ Public Class FrmSMA7
             Dim Ok As Boolean
 
             If Col = 1 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '" & TextValue & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '" & Replace(TextValue, "'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", vbExclamation, STitle)
@@ -135,8 +135,8 @@ Public Class FrmSMA7
                 End If
                 DS.Clear()
             ElseIf Col = 3 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] like '%" & TextValue & "%'", "Stock_L", DS)
-                If DS.Tables("Stock_L").Rows.Count = 1 Then
+                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = '" & TextValue & "'", "Stock_L", DS)
+                If DS.Tables("Stock_L").Rows.Count > 0 Then
                     If MsgBox("رقم الفاتورة المدخل موجود مسبقاً !" & vbCr & "هل تريد إضافة حرف له ؟", MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
                         j = 64
                         Ok = True
@@ -337,6 +337,7 @@ Public Class FrmSMA7
                 Next dr
             End If
         End With
+        FrmALA1.Dispose()
     End Sub
 
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
@@ -554,13 +555,13 @@ Public Class FrmSMA7
                             If A = False Then
                                 NumP = 3 : Add_Rec(Math.Round(Val(.Item(6, j).Value) - Val(.Item(8, j).Value), Users_Digits), E_Code.Text, E_Name.Text, E_NumCode, False)
                             Else
-                                NumP = 3 : Add_Rec(Math.Round(Val(.Item(6, j).Value) - Val(.Item(8, j).Value), Users_Digits), Users_Code9, Users_Name10, Users_NumCode10, False)
+                                NumP = 3 : Add_Rec(Math.Round(Val(.Item(6, j).Value) - Val(.Item(8, j).Value), Users_Digits), Users_Code9, Users_Name9, Users_NumCode9, False)
                             End If
                         Else
                             If A = False Then
                                 NumP = 3 : Add_Rec(Val(.Item(6, j).Value), E_Code.Text, E_Name.Text, E_NumCode, False)
                             Else
-                                NumP = 3 : Add_Rec(Val(.Item(6, j).Value), Users_Code9, Users_Name10, Users_NumCode10, False)
+                                NumP = 3 : Add_Rec(Val(.Item(6, j).Value), Users_Code9, Users_Name9, Users_NumCode9, False)
                             End If
                         End If
                     ElseIf SNoInv = "فاتورة مصروف" Then
@@ -841,6 +842,7 @@ Public Class FrmSMA7
             If i = 1 Or i = 6 Then
                 E_Code.Text = FrmALA1.DG.Item(1, FrmALA1.DG.CurrentRow.Index).Value
             End If
+            FrmALA1.Dispose()
         End If
     End Sub
 
@@ -856,6 +858,7 @@ Public Class FrmSMA7
             If i = 1 Or i = 6 Then
                 E_Code.Text = FrmALA1.DG.Item(1, FrmALA1.DG.CurrentRow.Index).Value
             End If
+            FrmALA1.Dispose()
         End If
     End Sub
 

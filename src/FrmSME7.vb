@@ -83,7 +83,7 @@ Public Class FrmSME7
         Dim LExit As Boolean
         With Me.DG
             If Col = 1 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '" & TextValue & "'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '" & Replace(TextValue, "'", "''") & "'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("The account you entered is unacceptable, because it is a main account", MsgBoxStyle.Exclamation, STitle)
@@ -127,8 +127,8 @@ Public Class FrmSME7
                 End If
                 DS.Clear()
             ElseIf Col = 3 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] like '%" & TextValue & "%'", "Stock_L", DS)
-                If DS.Tables("Stock_L").Rows.Count = 1 Then
+                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = '" & TextValue & "'", "Stock_L", DS)
+                If DS.Tables("Stock_L").Rows.Count > 0 Then
                     If MsgBox("The Invoice No. Was Type Earlier !" & vbCr & "Add A Character For It ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
                         NumBB = 64
                         LExit = True
@@ -321,6 +321,7 @@ Public Class FrmSME7
                     Call SumNumbers()
                 Next
             End If
+            X.Dispose()
         End If
     End Sub
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
@@ -531,13 +532,13 @@ Public Class FrmSME7
                             If SP = False Then
                                 NumP = 3 : Add_Rec(Math.Round(Val(.Item(6, I).Value) - Val(.Item(8, I).Value), Users_Digits), E_Code.Text, E_Name.Text, E_NumCode, False)
                             Else
-                                NumP = 3 : Add_Rec(Math.Round(Val(.Item(6, I).Value) - Val(.Item(8, I).Value), Users_Digits), Users_Code9, Users_Name10, Users_NumCode10, False)
+                                NumP = 3 : Add_Rec(Math.Round(Val(.Item(6, I).Value) - Val(.Item(8, I).Value), Users_Digits), Users_Code9, Users_Name9, Users_NumCode9, False)
                             End If
                         Else
                             If SP = False Then
                                 NumP = 3 : Add_Rec(Val(.Item(6, I).Value), E_Code.Text, E_Name.Text, E_NumCode, False)
                             Else
-                                NumP = 3 : Add_Rec(Val(.Item(6, I).Value), Users_Code9, Users_Name10, Users_NumCode10, False)
+                                NumP = 3 : Add_Rec(Val(.Item(6, I).Value), Users_Code9, Users_Name9, Users_NumCode9, False)
                             End If
                         End If
                     ElseIf SNoInv = "Expenses Invoice" Then
@@ -756,6 +757,7 @@ Public Class FrmSME7
             tName = E_Name.Text
             I = X.ShowDialog(Me)
             If I = 1 Or I = 6 Then E_Code.Text = X.DG.Item(1, X.DG.CurrentRow.Index).Value
+            X.Dispose()
         End If
     End Sub
     Private Sub E_Name_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles E_Name.KeyDown
@@ -768,6 +770,7 @@ Public Class FrmSME7
             tName = E_Name.Text
             I = X.ShowDialog(Me)
             If I = 1 Or I = 6 Then E_Code.Text = X.DG.Item(1, X.DG.CurrentRow.Index).Value
+            X.Dispose()
         End If
     End Sub
     Private Sub Text1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Text1.KeyDown
