@@ -412,6 +412,11 @@ Public Class InvoicesTests
         Ui.When(Of FrmSEE1)(Sub(F)
                                 Type(F, 0, 0, "Freight", "DG")
                                 Type(F, 1, 0, "6", "DG")
+                                ' A second line deleted with F8 leaves the total at 6.
+                                Type(F, 0, 1, "Porterage", "DG")
+                                Type(F, 1, 1, "4", "DG")
+                                F.DG.CurrentCell = F.DG.Item(1, 1)
+                                Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.F8))
                                 F.CmdSave.PerformClick()
                                 F.Close()
                             End Sub)
