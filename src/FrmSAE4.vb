@@ -273,6 +273,7 @@ Public Class FrmSAE4
         New_Edit(16) = P04.Enabled
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler TForm.FormClosed, AddressOf TForm_Closed
             TForm.Show(Me)
         Else
             TForm.ShowDialog(Me)
@@ -286,10 +287,14 @@ Public Class FrmSAE4
         New_Edit(16) = True
         T_NumRec = 0
         If Users_Check(10) Then
+            AddHandler TForm.FormClosed, AddressOf TForm_Closed
             TForm.Show(Me)
         Else
             TForm.ShowDialog(Me)
         End If
+        If Is_Save(16) Then Flex_Ref()
+    End Sub
+    Private Sub TForm_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(16) Then Flex_Ref()
     End Sub
 
@@ -367,6 +372,7 @@ Public Class FrmSAE4
             Is_Save(16) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler TForm.FormClosed, AddressOf TForm_Closed
                 TForm.Show(Me)
             Else
                 TForm.ShowDialog(Me)
