@@ -118,7 +118,7 @@ Public Class FrmSAE3
 
         Reading_Record(SWhere)
 
-        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : Err.Clear()
 
 
         If DatabaseType = 0 Then
@@ -131,6 +131,7 @@ Public Class FrmSAE3
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
