@@ -199,6 +199,7 @@ Public Class FrmSAE6
         DG.DataSource = Nothing
 
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -222,6 +223,7 @@ Public Class FrmSAE6
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
