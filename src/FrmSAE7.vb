@@ -307,6 +307,7 @@ Public Class FrmSAE7
                 T_NumRec = DG.Item(0, SRowS.Index).Value
                 '....
                 Dim SNumRec As String = ""
+                Err.Clear()
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
                 SNumRec = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
                 If SNumRec = "" Then
@@ -326,7 +327,7 @@ Public Class FrmSAE7
                 DS.Clear()
                 Application.DoEvents()
                 '
-                DG.Rows.RemoveAt(SRowS.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(SRowS.Index)
             Next
             '
             Me.Cursor = Cursors.Default
