@@ -61,13 +61,13 @@ Public Class FrmSAE1
         If Users_CheckL(60 + 1) = False Then S1 &= " And [CodeInv] <> 0"
         If Users_CheckL(70 + 1) = False Then S1 &= " And [CodeInv] <> 2"
 
-        ' Missing any one of 56, 66 or 76 hides [SP] rows for every group. SQL Server compares the
+        ' Missing all of 56, 66 and 76 hides [SP] rows for every group. SQL Server compares the
         ' flag as a quoted string, the others as a bare boolean.
-        If (Users_CheckL(55 + 1) = False Or Users_CheckL(65 + 1) = False Or _
+        If (Users_CheckL(55 + 1) = False And Users_CheckL(65 + 1) = False And _
         Users_CheckL(75 + 1) = False) And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = 'False'"
 
-        If (Users_CheckL(55 + 1) = False Or Users_CheckL(65 + 1) = False Or _
+        If (Users_CheckL(55 + 1) = False And Users_CheckL(65 + 1) = False And _
         Users_CheckL(75 + 1) = False) And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = False"
 
