@@ -468,6 +468,7 @@ Public Class FrmSAE1
 
                 ' Column 0 is the record Number placed first by Get_Fields and Flex_Ref.
                 T_NumRec = CInt(DG.Item(0, ROW.Index).Value)
+                tNumInv = 0
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & _
                 T_NumRec, "Stock_F", DS)
                 ' NumRec is read before the Stock_F row is deleted; it is the [Number] of the
@@ -476,12 +477,12 @@ Public Class FrmSAE1
                 ' Called before the deletes below, while the invoice and its rows still exist.
                 RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 '---------------------------------------
-                Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
+                If tNumInv <> 0 Then Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
                 Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
                 Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
                 ' Stock_D rows tied to the invoice are matched by [UPrice] holding the ACC_D
                 ' number, with [NumInv] 0 and an empty [CodeA].
-                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                If tNumInv <> 0 Then Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
                 '------------------------------------------------
 
                 RemoveVouchersBalance(T_NumRec, 0)
