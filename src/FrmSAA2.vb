@@ -667,6 +667,7 @@ Public Class FrmSAA2
 
             Open_Net()
 
+            On Error GoTo P11_Err
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] >= 8 Order By [Date], [NumB]", "Stock_F", DS)
 
             For I = 0 To DS.Tables("Stock_F").Rows.Count - 1
@@ -717,6 +718,7 @@ Public Class FrmSAA2
                 NumBn = NumBn + 1
 
             Next
+            On Error Resume Next
 
             DS.Clear()
 
@@ -727,7 +729,16 @@ Public Class FrmSAA2
             Me.Cursor = Cursors.Default
 
         End If
-
+        Exit Sub
+P11_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        Resume P11_Fail
+P11_Fail:
+        On Error Resume Next
+        DS.Clear()
+        Flex_Ref()
+        Close_Net()
+        Me.Cursor = Cursors.Default
     End Sub
     Private Sub P12_Click(sender As System.Object, e As System.EventArgs) Handles P12.Click
 
