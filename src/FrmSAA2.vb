@@ -454,6 +454,7 @@ Public Class FrmSAA2
             For Each DRow In Me.DG.SelectedRows
 
                 T_NumRec = DG(0, DRow.Index).Value
+                Err.Clear()
 
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & CStr(T_NumRec), "Stock_F", DS)
                 If DS.Tables("Stock_F") Is Nothing OrElse DS.Tables("Stock_F").Rows.Count = 0 Then Continue For
@@ -472,7 +473,7 @@ Public Class FrmSAA2
 
                 System.Windows.Forms.Application.DoEvents()
 
-                DG.Rows.RemoveAt(DRow.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(DRow.Index)
 
             Next
 
