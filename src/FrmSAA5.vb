@@ -126,6 +126,7 @@ Public Class FrmSAA5
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT.Columns.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
