@@ -232,11 +232,12 @@ Public Class FrmSAA5
             Dim i As DataGridViewRow
             For Each i In DG.SelectedRows
                 T_NumRec = DG(0, i.Index).Value
+                Err.Clear()
                 Data_Delete("Stock_D", " Where [NumInv] <> 0 And [NumInv] = " & T_NumRec)
                 Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
                 Data_Delete("Stock_G", " Where [Number] = " & T_NumRec)
                 Application.DoEvents()
-                DG.Rows.RemoveAt(i.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(i.Index)
             Next
             Cursor = Cursors.Default
             S_Enabled()
