@@ -471,6 +471,53 @@ Public Class InvoicesTests
         End Try
     End Sub
 
+    ''' <summary>I14 with only the sales special-price right (66 of 56, 66, 76): a special-price sale shows when the Special box is ticked, in English and in Arabic.</summary>
+    <Fact>
+    Public Sub I14_Special_Price_Box_With_One_Of_The_Three_Rights()
+        Login()
+        Customer("10405")
+        Dim Listed As New List(Of Integer)
+        Dim Special = Sub(F As Form)
+                          Try
+                              CType(F.Controls.Find("CheckBox5", True)(0), CheckBox).Checked = True
+                              Listed.Add(CType(F.Controls.Find("DG", True)(0), DataGridView).RowCount)
+                          Finally
+                              F.Close()
+                          End Try
+                      End Sub
+        Dim Rights = {Users_CheckL(56), Users_CheckL(76)}
+        Users_CheckL(56) = False : Users_CheckL(76) = False
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "1")
+                                        F.SCode.Text = "10405"
+                                        F.SP.Checked = True
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Ui.When(Of FrmSAE1)(Special)
+            Ui.Click(Ui.Start().MenuI14)
+            xLang = 0
+            Ui.When(Of FrmSAA1)(Special)
+            Ui.Click(Ui.Start().MenuI14)
+        Finally
+            xLang = 1
+            Users_CheckL(56) = Rights(0) : Users_CheckL(76) = Rights(1)
+        End Try
+        Dim Saved = CInt(Sql("SELECT COUNT(*) FROM Stock_F WHERE SP = 1 AND CodeInv < 3"))
+        Assert.True(Saved > 0)
+        Assert.Equal({Saved, Saved}, Listed)
+    End Sub
+
     ''' <summary>I15 on a new company's own settings, where Close asks whether to save (option 3), the payment screens' only save.</summary>
     <Fact>
     Public Sub I15_Invoices_Payment_Pays_A_Credit_Sale()
