@@ -365,6 +365,7 @@ Partial Public Class FrmQUABELIX3
                     ' The same SQL text is repeated for each DatabaseType, so a change to one must
                     ' be made to all three. Its order by group, code and stock fixes the order of
                     ' the lines.
+                    Err.Clear()
                     If DatabaseType = 0 Then
                         GSQLCmd = New SqlClient.SqlCommand("Select Stock_A.Code AS SCode, Stock_B.Stock AS SStock, Stock_A.Type1 AS SType1, Stock_A.Type2 AS SType2, Stock_B.Mensure AS SMensure, Stock_B.Color AS SColor, Stock_B.NumNow1 AS SNumNow1, Stock_B.NumNow2 AS SNumNow2, Stock_A.NumType AS SNumType, Stock_A.NameA AS SNameA, Stock_A.SGroup AS SSGroup, Stock_A.Serial1 AS SSerial1, Stock_A.Serial2 AS SSerial2, Stock_A.Money AS SMoney FROM Stock_A INNER JOIN Stock_B ON Stock_A.Number = Stock_B.Number Where (Stock_B.NumNow1 <> 0 OR Stock_B.NumNow2 <> 0) And Stock_A.NoPec = 'مخزنية' And Stock_A.NumType > 1 Order By Stock_A.SGroup, Stock_A.Code, Stock_B.Stock", GSQLConnection)
                         GDR = GSQLCmd.ExecuteReader()
@@ -384,6 +385,11 @@ Partial Public Class FrmQUABELIX3
                         Stock.Load(MyDR)
                         MyDR.Close()
                         i = -1
+                    End If
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        Cursor = Cursors.Default
+                        Exit Sub
                     End If
 
                     ' The query keeps only NumType > 1, so the Mod and \ below never divide by
