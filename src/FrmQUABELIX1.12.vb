@@ -247,7 +247,7 @@ Partial Public Class FrmQUABELIX1
         End If
 
         If DS.Tables("ACC_B").Rows.Count > 0 Then
-            Allow = Val(Me.DS.Tables("ACC_B").Rows(0).Item("Allow").ToString)
+            Allow = Val(DS.Tables("ACC_B").Rows(0).Item("Allow").ToString)
             NCustomer = DS.Tables("ACC_B").Rows(0).Item("Number").ToString
             Customer.Text = DS.Tables("ACC_B").Rows(0).Item("Name").ToString
         Else
@@ -527,6 +527,7 @@ Partial Public Class FrmQUABELIX1
             ' as the code, and setting SCode.Text runs the lookup.
             i = Form.ShowDialog(Me)
             If i = 1 Or i = 6 Then SCode.Text = Form.DG.Item(1, Form.DG.CurrentRow.Index).Value
+            Form.Dispose()
             Exit Sub
         End If
     End Sub

@@ -105,6 +105,7 @@ Partial Public Class FrmQUABELIX2
     End Sub
 
     Private Sub DG1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         If DG1.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1, 1)
@@ -148,6 +149,7 @@ Partial Public Class FrmQUABELIX2
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
         ' Every typed character goes to pEditGrid with grid number 1. Enter never gets here
         ' because KeyDown suppresses it.
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(1, e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
     Private Sub DG1_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG1.CellFormatting
@@ -157,6 +159,8 @@ Partial Public Class FrmQUABELIX2
     Private Sub DG1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG1.MouseDown
         On Error Resume Next
         If DG1.RowCount = 0 Then Exit Sub
+        Dim ht As System.Windows.Forms.DataGridView.HitTestInfo = DG1.HitTest(e.X, e.Y)
+        If e.Button = System.Windows.Forms.MouseButtons.Right And ht.RowIndex >= 0 And ht.ColumnIndex >= 0 Then DG1.CurrentCell = DG1.Item(ht.ColumnIndex, ht.RowIndex)
         ' Rows without a code in column 2 get no context menu.
         If DG1.Item(2, DG1.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
@@ -176,6 +180,7 @@ Partial Public Class FrmQUABELIX2
             ' are set before the user can pick an item.
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
             '/////// Search Inventory ID
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command object is shared, so its parameters are cleared before and after
@@ -184,8 +189,8 @@ Partial Public Class FrmQUABELIX2
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' If no code matches, T_NumRec is not reset and keeps the record number from an
-                ' earlier lookup. Only the first matching row is read.
+                ' If no code matches, T_NumRec stays 0 rather than keeping the record number
+                ' from an earlier lookup. Only the first matching row is read.
                 If GDR.HasRows Then
                     T_NumRec = GDR.Item("Number")
                 End If

@@ -7,9 +7,9 @@ Partial Public Class FrmQUABELIX2
     ''' empty TextValue never triggers a lookup.
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
-        ' A failing statement is skipped and the next one still runs, so a row can keep the cells
-        ' set before the failure.
-        On Error Resume Next
+        ' Any error ends the check and empties the shared DS, so no cell is written after a
+        ' failed lookup or cast; the row keeps the cells set before the failure.
+        On Error GoTo Check_Wafa_Err
         ' Doubles single quotes so the text can sit inside the quoted SQL literals below; for
         ' example Tom's becomes Tom''s. LIKE wildcards such as % and _ are left as typed.
         Dim SqlText As String = Replace(TextValue, "'", "''")
@@ -129,7 +129,7 @@ Partial Public Class FrmQUABELIX2
                         If DS.Tables("Stock_C").Rows.Count > 0 Then
                             ' Stock_A is empty at this point, so after this query it holds only
                             ' the item linked to the colour.
-                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & DS.Tables("Stock_C").Rows(0)("Code").ToString & "'", "Stock_A", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(0)("Code").ToString, "'", "''") & "'", "Stock_A", DS)
                             If DS.Tables("Stock_C").Rows(0)("Type").ToString = "1" Then bl = False
                         End If
                     End If
@@ -276,6 +276,9 @@ Partial Public Class FrmQUABELIX2
                 End If
             End With
         End If
+        Exit Sub
+Check_Wafa_Err:
+        DS.Clear()
     End Sub
 
 End Class

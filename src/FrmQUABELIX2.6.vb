@@ -24,41 +24,41 @@ Partial Public Class FrmQUABELIX2
             For I As Integer = 0 To .RowCount - 1
                 If .Item(2, I).Value <> "" Then
 
-                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                    Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(.Item(2, I).Value) & "'", "Stock_A", DS)
 
                     If DS.Tables("Stock_A").Rows.Count = 0 Then
                         DS.Tables("Stock_A").Clear()
-                        Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlText(.Item(0, I).Value) & "'", "Stock_V", DS)
                         If DS.Tables("Stock_V").Rows.Count = 0 Then
                             SCodeA = Read_SCode_Stock("Stock_V")
                             T_NumRec = Add_Rec_Empty(17, "Stock_V")
                             Call Data_UpDate("Stock_V", "[Code] = '" & SCodeA & "', " & _
-                                             "[Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                             "[Name] = '" & SqlText(.Item(0, I).Value) & "'", " Where [Number] = " & T_NumRec)
                         End If
                         DS.Tables("Stock_V").Clear()
 
-                        Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlText(.Item(1, I).Value) & "'", "Stock_W", DS)
                         If DS.Tables("Stock_W").Rows.Count = 0 Then
                             SCodeA = Read_SCode_Stock("Stock_W")
                             T_NumRec = Add_Rec_Empty(17, "Stock_W")
                             Call Data_UpDate("Stock_W", "[Code] = '" & SCodeA & "', " & _
-                                             "[Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                             "[Name] = '" & SqlText(.Item(1, I).Value) & "'", " Where [Number] = " & T_NumRec)
                         Else
                             SCodeA = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                             T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
                         End If
                         DS.Tables("Stock_W").Clear()
                         tNumInv = Add_Rec_Empty(1, "Stock_A")
-                        Call Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & _
-                                        "[NameA] = '" & .Item(3, I).Value & "', " & _
-                                        "[SGroup] = '" & .Item(1, I).Value & "', " & _
-                                        "[Mensure] = '" & .Item(6, I).Value & "', " & _
-                                        "[Color] = '" & .Item(7, I).Value & "', " & _
+                        Call Data_UpDate("Stock_A", "[Code] = '" & SqlText(.Item(2, I).Value) & "', " & _
+                                        "[NameA] = '" & SqlText(.Item(3, I).Value) & "', " & _
+                                        "[SGroup] = '" & SqlText(.Item(1, I).Value) & "', " & _
+                                        "[Mensure] = '" & SqlText(.Item(6, I).Value) & "', " & _
+                                        "[Color] = '" & SqlText(.Item(7, I).Value) & "', " & _
                                         "[Money] = '" & SMoney.Text & "', " & _
                                         "[RMoney] = '" & RMoney.Text & "', " & _
-                                        "[Type1] = '" & .Item(9, I).Value & "', " & _
-                                        "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
-                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                                        "[Type1] = '" & SqlText(.Item(9, I).Value) & "', " & _
+                                        "[Serial1] = '" & SqlText(.Item(4, I).Value) & "'", " Where [Number] = " & tNumInv)
+                        Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(.Item(2, I).Value) & "'", "Stock_A", DS)
                     End If
 
                     If .Item(16, I).Value = "" Then
@@ -95,13 +95,13 @@ Partial Public Class FrmQUABELIX2
                                        "[Code], [Name], [Serial], [BarCode], [Note], [Mensure], " & _
                                        "[Color], [Date1], [Date2], [Type], [TypeE], [Discount], " & _
                                        "[VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", _
-                                       NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & _
+                                       NumRec & ", " & NumP & ", '" & SqlText(.Item(0, I).Value) & "', '" & SqlText(.Item(1, I).Value) & "', " & _
                                        DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                       .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & _
-                                       .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & _
-                                       .Item(15, I).Value & "', '" & .Item(6, I).Value & "', '" & _
-                                       .Item(7, I).Value & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
-                                       .Item(9, I).Value & "', " & _
+                                       SqlText(.Item(2, I).Value) & "', '" & SqlText(.Item(3, I).Value) & "', '" & _
+                                       SqlText(.Item(5, I).Value) & "', '" & SqlText(.Item(4, I).Value) & "', '" & _
+                                       SqlText(.Item(15, I).Value) & "', '" & SqlText(.Item(6, I).Value) & "', '" & _
+                                       SqlText(.Item(7, I).Value) & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
+                                       SqlText(.Item(9, I).Value) & "', " & _
                                        "'X', " & "0, 0, " & Val(.Item(8, I).Value) & ", " & Y1 & ", " & _
                                        Math.Round(Val(.Item(8, I).Value) * Y1, Users_Digits) & ", 0, 0, " & _
                                        Change_To_String(True))
@@ -119,13 +119,13 @@ Partial Public Class FrmQUABELIX2
                                      "[Code], [Name], [Serial], [BarCode], [Note], [Mensure], " & _
                                      "[Color], [Date1], [Date2], [Type], [TypeE], [Discount], " & _
                                      "[VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]", _
-                                     NumRec & ", " & NumP & ", '" & .Item(0, I).Value & "', '" & .Item(1, I).Value & "', " & _
+                                     NumRec & ", " & NumP & ", '" & SqlText(.Item(0, I).Value) & "', '" & SqlText(.Item(1, I).Value) & "', " & _
                                      DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                     .Item(2, I).Value & "', '" & .Item(3, I).Value & "', '" & _
-                                     .Item(5, I).Value & "', '" & .Item(4, I).Value & "', '" & _
-                                     .Item(15, I).Value & "', '" & .Item(6, I).Value & "', '" & _
-                                     .Item(7, I).Value & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
-                                     .Item(9, I).Value & "', " & _
+                                     SqlText(.Item(2, I).Value) & "', '" & SqlText(.Item(3, I).Value) & "', '" & _
+                                     SqlText(.Item(5, I).Value) & "', '" & SqlText(.Item(4, I).Value) & "', '" & _
+                                     SqlText(.Item(15, I).Value) & "', '" & SqlText(.Item(6, I).Value) & "', '" & _
+                                     SqlText(.Item(7, I).Value) & "', '" & SCodeA & "', '" & SCodeQ & "', '" & _
+                                     SqlText(.Item(9, I).Value) & "', " & _
                                      "'', " & Val(.Item(10, I).Value) & ", " & Val(.Item(11, I).Value) & ", " & _
                                      Val(.Item(8, I).Value) & ", " & Val(.Item(12, I).Value) & ", " & Val(.Item(13, I).Value) & ", " & _
                                      Val(.Item(14, I).Value) & ", " & Y1 & ", " & _
@@ -133,8 +133,8 @@ Partial Public Class FrmQUABELIX2
 
                     If Val(.Item(12, I).Value) <> 0 Then Call Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], " & _
                                     "[Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & _
-                                    .Item(2, I).Value & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & _
-                                    SMoney.Text & "', " & Val(SolM.Text) & ", '" & .Item(9, I).Value & "'")
+                                    SqlText(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & _
+                                    SMoney.Text & "', " & Val(SolM.Text) & ", '" & SqlText(.Item(9, I).Value) & "'")
                     DS.Tables("Stock_A").Clear()
                     NumP += 1
                     If PassGo Then MsgBox("كمية المادة " & .Item(2, I).Value & " - " & .Item(3, I).Value & " سالبة", MsgBoxStyle.Exclamation, STitle)
@@ -147,7 +147,7 @@ Partial Public Class FrmQUABELIX2
         With DG2
             For I As Integer = 0 To .RowCount - 1
                 If .Item(2, I).Value <> "" Then
-                    Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & .Item(2, I).Value & "'", "ACC_A", DS)
+                    Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(.Item(2, I).Value) & "'", "ACC_A", DS)
                     If DS.Tables("ACC_A").Rows.Count > 0 Then
 
                         If Trim(.Item(5, I).Value) = "" Then .Item(9, I).Value = 0
@@ -174,13 +174,13 @@ Partial Public Class FrmQUABELIX2
                                              "[NCustomer], [CCode], [Customer], [Date]",
                                              NumQ & ", " & NumE & ", '" & RG & "', '" & X2 & "', " & X6 & ", " & _
                                              DS.Tables("ACC_A").Rows(0).Item("Number").ToString & ", '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Code").ToString & "', '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Code").ToString) & "', '" & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Name").ToString) & "', " & _
                                              Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & _
-                                             .Item(4, I).Value & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
-                                             Val(.Item(10, I).Value) & ", '" & .Item(5, I).Value & "', " & _
+                                             SqlText(.Item(4, I).Value) & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
+                                             Val(.Item(10, I).Value) & ", '" & SqlText(.Item(5, I).Value) & "', " & _
                                              Val(.Item(9, I).Value) & ", 0, " & NCustomer & ", '" & CCode.Text & "', '" & _
-                                             Customer.Text & "', '" & Format(SDate.Value, S_Date) & "'")
+                                             SqlText(Customer.Text) & "', '" & Format(SDate.Value, S_Date) & "'")
                         Else
                             Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], " & _
                                              "[NumCode], [Code], [Name], " & _
@@ -188,11 +188,11 @@ Partial Public Class FrmQUABELIX2
                                              "[NCustomer], [CCode], [Customer], [Date]",
                                              NumQ & ", " & NumE & ", '" & RG & "', '" & X2 & "', " & X6 & ", " & _
                                              DS.Tables("ACC_A").Rows(0).Item("Number").ToString & ", '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Code").ToString & "', '" & _
-                                             DS.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Code").ToString) & "', '" & _
+                                             SqlText(DS.Tables("ACC_A").Rows(0).Item("Name").ToString) & "', " & _
                                              Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & _
-                                             .Item(4, I).Value & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
-                                             Val(.Item(10, I).Value) & ", '" & .Item(5, I).Value & "', " & _
+                                             SqlText(.Item(4, I).Value) & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
+                                             Val(.Item(10, I).Value) & ", '" & SqlText(.Item(5, I).Value) & "', " & _
                                              Val(.Item(9, I).Value) & ", 0, 0, '', '', '" & Format(SDate.Value, S_Date) & "'")
                         End If
                         If Send Then
@@ -241,7 +241,7 @@ Partial Public Class FrmQUABELIX2
                          "[Money] = '" & SMoney.Text & "', " & _
                          "[RMoney] = '" & RMoney.Text & "', " & _
                          "[SolM] = " & Val(SolM.Text) & ", " & _
-                         "[Note] = '" & Note.Text & "', " & _
+                         "[Note] = '" & SqlText(Note.Text) & "', " & _
                          "[Send] = " & Change_To_String(Send) & ", " & _
                          "[SSend] = '" & X2 & "', " & _
                          "[SSendE] = '" & To_English(X2) & "', " & _
@@ -271,17 +271,17 @@ Partial Public Class FrmQUABELIX2
                          "[SolM] = " & Val(SolM.Text) & ", " & _
                          "[NumCode] = " & NumCode & ", " & _
                          "[Code] = '" & SCode.Text & "', " & _
-                         "[Name] = '" & SName.Text & "', " & _
+                         "[Name] = '" & SqlText(SName.Text) & "', " & _
                          "[NCustomer] = " & NCustomer & ", " & _
                          "[CCode] = '" & CCode.Text & "', " & _
-                         "[Customer] = '" & Customer.Text & "', " & _
+                         "[Customer] = '" & SqlText(Customer.Text) & "', " & _
                          "[TSale] = '" & TSale.Text & "', " & _
                          "[TSaleE] = '" & To_English(TSale.Text) & "', " & _
                          "[TPay] = '" & TPay.Text & "', " & _
                          "[TPayE] = '" & To_English(TPay.Text) & "', " & _
                          "[PayTime] = " & Val(PayTime.Text) & ", " & _
-                         "[Note] = '" & Note.Text & "', " & _
-                         "[SalesMan] = '" & SalesMan.Text & "', " & _
+                         "[Note] = '" & SqlText(Note.Text) & "', " & _
+                         "[SalesMan] = '" & SqlText(SalesMan.Text) & "', " & _
                          "[Audit] = " & Change_To_String(Audit.Checked) & ", " & _
                          "[Send] = " & Change_To_String(Send) & ", " & _
                          "[SSend] = '" & X2 & "', " & _
@@ -293,4 +293,8 @@ Partial Public Class FrmQUABELIX2
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة نقاط البيع / " & Users_UserName & " - " & NumB
     End Sub
+
+    Private Function SqlText(ByVal V As Object) As String
+        Return Replace("" & V, "'", "''")
+    End Function
 End Class

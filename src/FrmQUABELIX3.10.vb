@@ -86,6 +86,7 @@ Partial Public Class FrmQUABELIX3
     ''' This is the same column map as the F4 keys, reached by double-click.
     ''' </summary>
     Private Sub DG2_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG2.CellDoubleClick
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         If DG2.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo2)
             Activation_Item(2, 1)
@@ -124,6 +125,7 @@ Partial Public Class FrmQUABELIX3
 
 
     Private Sub DG2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG2.KeyPress
+        If DG2.CurrentCell Is Nothing Then Exit Sub
         ' Every typed character goes to pEditGrid with the current cell. F2 arrives here as Chr of
         ' its key code.
         pEditGrid(2, e.KeyChar, DG2.CurrentCell.ColumnIndex, DG2.CurrentCell.RowIndex)
@@ -151,6 +153,7 @@ Partial Public Class FrmQUABELIX3
             ' The menu opens before the lookup runs. Menu items that read T_NumRec, tCode or
             ' tGroup see them only once this handler ends.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
@@ -160,8 +163,8 @@ Partial Public Class FrmQUABELIX3
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
-                ' When no stock row matches the code, T_NumRec keeps whatever value it held
-                ' before.
+                ' When no stock row matches the code, T_NumRec keeps the default value set
+                ' above.
                 If GDR.HasRows Then
                     T_NumRec = GDR!Number
                 End If
@@ -351,6 +354,7 @@ Partial Public Class FrmQUABELIX3
     ''' This mirrors DG2_CellDoubleClick without the column 9 price branch.
     ''' </summary>
     Private Sub DG3_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG3.CellDoubleClick
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         If DG3.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo3)
             Activation_Item(3, 1)
@@ -380,6 +384,7 @@ Partial Public Class FrmQUABELIX3
 
 
     Private Sub DG3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG3.KeyPress
+        If DG3.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(3, e.KeyChar, DG3.CurrentCell.ColumnIndex, DG3.CurrentCell.RowIndex)
     End Sub
 
@@ -401,6 +406,7 @@ Partial Public Class FrmQUABELIX3
         'Checking If Mouse Button Clicked In The DataGrid
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
 
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"

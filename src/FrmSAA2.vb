@@ -265,6 +265,7 @@ Public Class FrmSAA2
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
@@ -273,6 +274,7 @@ Public Class FrmSAA2
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
@@ -281,6 +283,7 @@ Public Class FrmSAA2
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
         End If
 
@@ -298,6 +301,7 @@ Public Class FrmSAA2
 
             S1 = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SCash, Sum(SolPay - SolD) As SCredit, Sum(SolNet - SolPay) As SDebit From Stock_F" & SWhere & TSFilter
 
+            Err.Clear()
             CreditTotal = 0
             CashTotal = 0
             TCheck = 0
@@ -331,6 +335,7 @@ Public Class FrmSAA2
                 TSolNet = Math.Round(MyDR!STotal, Users_Digits)
                 MyDR.Close()
             End If
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
             If Not CheckBox6.Checked And CheckBox7.Checked And CheckBox8.Checked Then
                 TSolNet = Math.Round(TSolNet - CashTotal, Users_Digits)
@@ -449,8 +454,10 @@ Public Class FrmSAA2
             For Each DRow In Me.DG.SelectedRows
 
                 T_NumRec = DG(0, DRow.Index).Value
+                Err.Clear()
 
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & CStr(T_NumRec), "Stock_F", DS)
+                If DS.Tables("Stock_F") Is Nothing OrElse DS.Tables("Stock_F").Rows.Count = 0 Then Continue For
 
                 tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString
                 Call RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0.0)
@@ -466,7 +473,7 @@ Public Class FrmSAA2
 
                 System.Windows.Forms.Application.DoEvents()
 
-                DG.Rows.RemoveAt(DRow.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(DRow.Index)
 
             Next
 
@@ -661,6 +668,7 @@ Public Class FrmSAA2
 
             Open_Net()
 
+            On Error GoTo P11_Err
             Read_To_DataSet("SELECT * FROM [Stock_F] Where [CodeInv] = 0 Or [CodeInv] >= 8 Order By [Date], [NumB]", "Stock_F", DS)
 
             For I = 0 To DS.Tables("Stock_F").Rows.Count - 1
@@ -711,6 +719,7 @@ Public Class FrmSAA2
                 NumBn = NumBn + 1
 
             Next
+            On Error Resume Next
 
             DS.Clear()
 
@@ -721,7 +730,16 @@ Public Class FrmSAA2
             Me.Cursor = Cursors.Default
 
         End If
-
+        Exit Sub
+P11_Err:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        Resume P11_Fail
+P11_Fail:
+        On Error Resume Next
+        DS.Clear()
+        Flex_Ref()
+        Close_Net()
+        Me.Cursor = Cursors.Default
     End Sub
     Private Sub P12_Click(sender As System.Object, e As System.EventArgs) Handles P12.Click
 

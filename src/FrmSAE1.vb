@@ -61,13 +61,13 @@ Public Class FrmSAE1
         If Users_CheckL(60 + 1) = False Then S1 &= " And [CodeInv] <> 0"
         If Users_CheckL(70 + 1) = False Then S1 &= " And [CodeInv] <> 2"
 
-        ' Missing any one of 56, 66 or 76 hides [SP] rows for every group. SQL Server compares the
+        ' Missing all of 56, 66 and 76 hides [SP] rows for every group. SQL Server compares the
         ' flag as a quoted string, the others as a bare boolean.
-        If (Users_CheckL(55 + 1) = False Or Users_CheckL(65 + 1) = False Or _
+        If (Users_CheckL(55 + 1) = False And Users_CheckL(65 + 1) = False And _
         Users_CheckL(75 + 1) = False) And DatabaseType = DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = 'False'"
 
-        If (Users_CheckL(55 + 1) = False Or Users_CheckL(65 + 1) = False Or _
+        If (Users_CheckL(55 + 1) = False And Users_CheckL(65 + 1) = False And _
         Users_CheckL(75 + 1) = False) And DatabaseType <> DatabaseTypes.SQLServer Then _
         S1 &= " And [SP] = False"
 
@@ -128,9 +128,11 @@ Public Class FrmSAE1
 
     End Sub
 
-    'Doubles the single quotes of a text value placed inside a quoted SQL literal
+    'Doubles the single quotes of a text value placed inside a quoted SQL literal, and on MySQL
+    'also doubles backslashes
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
+        If DatabaseType = DatabaseTypes.MySQL Then Return S.Replace("\", "\\").Replace("'", "''")
         Return S.Replace("'", "''")
     End Function
 
@@ -466,6 +468,7 @@ Public Class FrmSAE1
 
                 ' Column 0 is the record Number placed first by Get_Fields and Flex_Ref.
                 T_NumRec = CInt(DG.Item(0, ROW.Index).Value)
+                tNumInv = 0
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & _
                 T_NumRec, "Stock_F", DS)
                 ' NumRec is read before the Stock_F row is deleted; it is the [Number] of the
@@ -474,12 +477,12 @@ Public Class FrmSAE1
                 ' Called before the deletes below, while the invoice and its rows still exist.
                 RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 '---------------------------------------
-                Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
+                If tNumInv <> 0 Then Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
                 Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
                 Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
                 ' Stock_D rows tied to the invoice are matched by [UPrice] holding the ACC_D
                 ' number, with [NumInv] 0 and an empty [CodeA].
-                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                If tNumInv <> 0 Then Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
                 '------------------------------------------------
 
                 RemoveVouchersBalance(T_NumRec, 0)

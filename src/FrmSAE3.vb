@@ -118,7 +118,7 @@ Public Class FrmSAE3
 
         Reading_Record(SWhere)
 
-        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
+        DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : Err.Clear()
 
 
         If DatabaseType = 0 Then
@@ -131,6 +131,7 @@ Public Class FrmSAE3
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -221,6 +222,7 @@ Public Class FrmSAE3
 
             For Each DGR As DataGridViewRow In DG.SelectedRows
 
+                Err.Clear()
                 T_NumRec = DG.Item(0, DGR.Index).Value
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS) 'Reading...
                 Read_To_DataSet("SELECT * FROM [Stock_G] Where [Number] = " & T_NumRec & " Order By [Num]", "Stock_G", DS) 'Reading...
@@ -238,6 +240,7 @@ Public Class FrmSAE3
                     Next
                 End If
 
+                If Err.Number <> 0 Then DS.Clear() : Continue For
                 Data_Delete("Stock_D", " Where [NumInv] <> 0 And [NumInv] = " & T_NumRec)
                 Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
                 Data_Delete("Stock_G", " Where [Number] = " & T_NumRec)

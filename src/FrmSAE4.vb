@@ -117,6 +117,7 @@ Public Class FrmSAE4
         DG.ClearSelection()
         DG.DataSource = Nothing
         Dt.Clear()
+        Err.Clear()
         Select Case DatabaseType
             Case DatabaseTypes.SQLServer
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -140,6 +141,14 @@ Public Class FrmSAE4
                 MyDR.Close()
                 S_Enabled()
         End Select
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            TQty.Text = "Cards Total : 0"
+            STotal.Text = "Total Amount : 0"
+            S_Enabled()
+            Me.Cursor = Cursors.Default
+            Exit Sub
+        End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Cards Total : " & DG.Rows.Count
@@ -264,6 +273,7 @@ Public Class FrmSAE4
         New_Edit(16) = P04.Enabled
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler TForm.FormClosed, AddressOf TForm_Closed
             TForm.Show(Me)
         Else
             TForm.ShowDialog(Me)
@@ -277,10 +287,14 @@ Public Class FrmSAE4
         New_Edit(16) = True
         T_NumRec = 0
         If Users_Check(10) Then
+            AddHandler TForm.FormClosed, AddressOf TForm_Closed
             TForm.Show(Me)
         Else
             TForm.ShowDialog(Me)
         End If
+        If Is_Save(16) Then Flex_Ref()
+    End Sub
+    Private Sub TForm_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(16) Then Flex_Ref()
     End Sub
 
@@ -358,6 +372,7 @@ Public Class FrmSAE4
             Is_Save(16) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler TForm.FormClosed, AddressOf TForm_Closed
                 TForm.Show(Me)
             Else
                 TForm.ShowDialog(Me)

@@ -199,6 +199,7 @@ Public Class FrmSAE6
         DG.DataSource = Nothing
 
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
@@ -222,6 +223,7 @@ Public Class FrmSAE6
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -338,14 +340,19 @@ Public Class FrmSAE6
 
             Dim row As DataGridViewRow
             For Each row In DG.SelectedRows
+                Dim Found As Boolean = False
                 T_NumRec = DG(0, row.Index).Value
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
-                tNumInv = DS.Tables("Stock_L").Rows(0).Item("NumRec").ToString
+                Found = DS.Tables("Stock_L").Rows.Count > 0
 
-                RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
-                Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
-                Data_Delete("Stock_L", " Where [Number] = " & T_NumRec)
-                Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                If Found Then
+                    tNumInv = DS.Tables("Stock_L").Rows(0).Item("NumRec").ToString
+
+                    RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
+                    Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
+                    Data_Delete("Stock_L", " Where [Number] = " & T_NumRec)
+                    Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & tNumInv)
+                End If
 
                 DS.Clear()
                 Application.DoEvents()

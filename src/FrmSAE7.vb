@@ -306,8 +306,15 @@ Public Class FrmSAE7
             For Each SRowS In DG.SelectedRows
                 T_NumRec = DG.Item(0, SRowS.Index).Value
                 '....
+                Dim SNumRec As String = ""
+                Err.Clear()
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, "Stock_L", DS)
-                tNumInv = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
+                SNumRec = DS.Tables("Stock_L").Rows(0)("NumRec").ToString
+                If SNumRec = "" Then
+                    DS.Clear()
+                    Continue For
+                End If
+                tNumInv = SNumRec
                 '
                 RemoveAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 '
@@ -320,7 +327,7 @@ Public Class FrmSAE7
                 DS.Clear()
                 Application.DoEvents()
                 '
-                DG.Rows.RemoveAt(SRowS.Index)
+                If Err.Number = 0 Then DG.Rows.RemoveAt(SRowS.Index)
             Next
             '
             Me.Cursor = Cursors.Default

@@ -119,7 +119,7 @@ Public Class FrmSLE6
             DG.Item(4, DG.CurrentRow.Index).Value = GDR.Item("Name")
             DG.Item(5, DG.CurrentRow.Index).Value = GDR.Item("Note")
             DG.Item(6, DG.CurrentRow.Index).Value = GDR.Item("SolNet")
-            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round(GDR.Item("SolNet") - GDR.Item("SolD"), Users_Digits)
+            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round(GDR.Item("SolNet") - GDR.Item("SolD"), Users_Digits, MidpointRounding.AwayFromZero)
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR.Item("SSendE")
             GDR.Close()
@@ -185,6 +185,7 @@ Public Class FrmSLE6
         DG.DataSource = Nothing
         '------------------------------------------
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             'SQL Server
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " _
@@ -194,6 +195,7 @@ Public Class FrmSLE6
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 1 Then
@@ -205,6 +207,7 @@ Public Class FrmSLE6
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
         ElseIf DatabaseType = 2 Then
@@ -216,6 +219,7 @@ Public Class FrmSLE6
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
         '----------------------------------------------

@@ -53,7 +53,7 @@ Public Class FrmSLE7
             DG.Item(4, DG.CurrentRow.Index).Value = GDR("Name")
             DG.Item(5, DG.CurrentRow.Index).Value = GDR("Note")
             DG.Item(6, DG.CurrentRow.Index).Value = GDR("SolNet")
-            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR("SolNet") - GDR("SolD")), Users_Digits)
+            DG.Item(7, DG.CurrentRow.Index).Value = Math.Round((GDR("SolNet") - GDR("SolD")), Users_Digits, MidpointRounding.AwayFromZero)
             DG.Item(8, DG.CurrentRow.Index).Value = GDR("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR("SSendE")
             GDR.Close()
@@ -112,12 +112,14 @@ Public Class FrmSLE7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 1 Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
@@ -125,6 +127,7 @@ Public Class FrmSLE7
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         ElseIf DatabaseType = 2 Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, NumB, NumInv, NoInvE, Name, Note, SolNet, Round(SolNet - SolD, " & Users_Digits & ") AS Balance, Date, SSendE FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
@@ -132,6 +135,7 @@ Public Class FrmSLE7
             DT.Load(MyDR)
             DG.DataSource = DT
             MyDR.Close()
+            If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
         End If
         DG.Columns(1).HeaderText = "Serial No"

@@ -195,6 +195,7 @@ Partial Public Class FrmSNE3
     ''' Double-click opens the same pickers as F4, column by column.
     ''' </summary>
     Private Sub DG1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DG1.CellDoubleClick
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         If DG1.CurrentCell.ColumnIndex = 0 Then
             Read_Stock(ACombo1)
             Activation_Item(1, 1)
@@ -223,6 +224,7 @@ Partial Public Class FrmSNE3
     End Sub
 
     Private Sub DG1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DG1.KeyPress
+        If DG1.CurrentCell Is Nothing Then Exit Sub
         pEditGrid(1, e.KeyChar, DG1.CurrentCell.ColumnIndex, DG1.CurrentCell.RowIndex)
     End Sub
 
@@ -239,6 +241,7 @@ Partial Public Class FrmSNE3
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' Show returns immediately, so the record lookup below runs while the menu is open.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = Nothing
             ' DatabaseType picks the provider: 0 SQL Server, 1 Access, 2 MySQL. The commands are
             ' shared, so their parameters are cleared before and after each use.
             If DatabaseType = 0 Then
@@ -246,7 +249,7 @@ Partial Public Class FrmSNE3
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
-                ' If no row matches, T_NumRec keeps whatever value it held before.
+                ' If no row matches, T_NumRec keeps the default value set above.
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()

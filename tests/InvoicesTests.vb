@@ -321,9 +321,9 @@ Public Class InvoicesTests
         Assert.Equal(Out, Stock("NumOut1"))
     End Sub
 
-    ''' <summary>A Products Out note with 10% VAT inside its prices (Audit unchecked), notes not exempt from VAT (87): its journal balances.</summary>
-    <Theory, InlineData(1), InlineData(0)>
-    Public Sub I13_Products_Out_With_VAT_Journal_Balances(ByVal Lang As Byte)
+    ''' <summary>A Products Out (or Returned Out) note with 10% VAT inside its prices (Audit unchecked), notes not exempt from VAT (87): its journal balances.</summary>
+    <Theory, InlineData(1, "Products Out"), InlineData(0, "Products Out"), InlineData(1, "Returned Out"), InlineData(0, "Returned Out")>
+    Public Sub I13_Products_Out_With_VAT_Journal_Balances(ByVal Lang As Byte, ByVal Kind As String)
         Login()
         Ui.Messages.Clear()
         FilesTests.Scalar("UPDATE Stock_A SET VAT = 10 WHERE Code = '602'")
@@ -346,14 +346,14 @@ Public Class InvoicesTests
         Try
             If Lang = 0 Then
                 Ui.When(Of FrmSAA1)(Sub(F)
-                                        F.NoInv.Text = "إخراج"
+                                        F.NoInv.Text = If(Kind = "Products Out", "إخراج", "مر.إخراج")
                                         F.P05.PerformClick()
                                         F.Close()
                                     End Sub)
                 Ui.When(Of FrmQUABELIX1)(Sub(F) Card(F, F.Audit, F.SCode, F.CmdSave))
             Else
                 Ui.When(Of FrmSAE1)(Sub(F)
-                                        F.NoInv.Text = "Products Out"
+                                        F.NoInv.Text = Kind
                                         F.P05.PerformClick()
                                         F.Close()
                                     End Sub)
@@ -368,8 +368,8 @@ Public Class InvoicesTests
         End Try
         Assert.Empty(Ui.Messages)
         Dim Inv = Sql("SELECT MAX(Number) FROM Stock_F")
-        Assert.Equal("Products Out 44 4", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, MVAT + 0) FROM Stock_F WHERE Number = " & Inv))
-        ' 44 debited; 40 out of stock and the 4 of VAT credited.
+        Assert.Equal(Kind & " 44 4", Sql("SELECT CONCAT_WS(' ', NoInvE, Total + 0, MVAT + 0) FROM Stock_F WHERE Number = " & Inv))
+        ' 44 on the party's side; the 40 of stock and the 4 of VAT on the other.
         Assert.Equal("44 44", Sql("SELECT CONCAT_WS(' ', SUM(Maden) + 0, SUM(Daen) + 0) FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_F WHERE Number = " & Inv & ")"))
     End Sub
 
@@ -412,6 +412,11 @@ Public Class InvoicesTests
         Ui.When(Of FrmSEE1)(Sub(F)
                                 Type(F, 0, 0, "Freight", "DG")
                                 Type(F, 1, 0, "6", "DG")
+                                ' A second line deleted with F8 leaves the total at 6.
+                                Type(F, 0, 1, "Porterage", "DG")
+                                Type(F, 1, 1, "4", "DG")
+                                F.DG.CurrentCell = F.DG.Item(1, 1)
+                                Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.F8))
                                 F.CmdSave.PerformClick()
                                 F.Close()
                             End Sub)
@@ -464,6 +469,53 @@ Public Class InvoicesTests
         Finally
             Report.Close()
         End Try
+    End Sub
+
+    ''' <summary>I14 with only the sales special-price right (66 of 56, 66, 76): a special-price sale shows when the Special box is ticked, in English and in Arabic.</summary>
+    <Fact>
+    Public Sub I14_Special_Price_Box_With_One_Of_The_Three_Rights()
+        Login()
+        Customer("10405")
+        Dim Listed As New List(Of Integer)
+        Dim Special = Sub(F As Form)
+                          Try
+                              CType(F.Controls.Find("CheckBox5", True)(0), CheckBox).Checked = True
+                              Listed.Add(CType(F.Controls.Find("DG", True)(0), DataGridView).RowCount)
+                          Finally
+                              F.Close()
+                          End Try
+                      End Sub
+        Dim Rights = {Users_CheckL(56), Users_CheckL(76)}
+        Users_CheckL(56) = False : Users_CheckL(76) = False
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "1")
+                                        F.SCode.Text = "10405"
+                                        F.SP.Checked = True
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Ui.When(Of FrmSAE1)(Special)
+            Ui.Click(Ui.Start().MenuI14)
+            xLang = 0
+            Ui.When(Of FrmSAA1)(Special)
+            Ui.Click(Ui.Start().MenuI14)
+        Finally
+            xLang = 1
+            Users_CheckL(56) = Rights(0) : Users_CheckL(76) = Rights(1)
+        End Try
+        Dim Saved = CInt(Sql("SELECT COUNT(*) FROM Stock_F WHERE SP = 1 AND CodeInv < 3"))
+        Assert.True(Saved > 0)
+        Assert.Equal({Saved, Saved}, Listed)
     End Sub
 
     ''' <summary>I15 on a new company's own settings, where Close asks whether to save (option 3), the payment screens' only save.</summary>
