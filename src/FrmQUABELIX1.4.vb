@@ -313,8 +313,4 @@ Check_Wafa_Err:
         DS.Clear()
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
-
-    Private Function Field_Bool(ByVal Value As String) As Boolean
-        Return Value <> "" AndAlso CBool(Value)
-    End Function
 End Class

@@ -322,8 +322,4 @@ Check_Wafa_Err:
         MsgBox(Err.Description, vbExclamation + vbOKOnly, STitle)
     End Sub
 
-    Private Function Field_Bool(ByVal Value As String) As Boolean
-        Return Value <> "" AndAlso CBool(Value)
-    End Function
-
 End Class

@@ -246,6 +246,14 @@ Partial Module Module1
         If B Then Return "X"
         Return ""
     End Function
+
+    ''' <summary>
+    ''' A Yes/No field read back as text (DefType, NoName): empty, as a row that never set it
+    ''' holds, is False.
+    ''' </summary>
+    Public Function Field_Bool(ByVal Value As String) As Boolean
+        Return Value <> "" AndAlso CBool(Value)
+    End Function
 #End Region
 
 #Region "Report"
