@@ -32,7 +32,7 @@ Public Class FrmSVA7
              Sql_Text(Customer.Text) & "%' And [SalesMan] Like '%" & Sql_Text(SalesMan.Text) & "%' And [NumInv] Like '%" & _
              Sql_Text(NumInv.Text) & "%' And [SolH] <> 0" & SSP(12)
 
-        If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & NoInv.Text & "'"
+        If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & Sql_Text(NoInv.Text) & "'"
 
         'قراءة الفواتير المرفوعة إلكترونيا 
         '--------------------------------------------------------------
