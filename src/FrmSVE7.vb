@@ -163,6 +163,7 @@ Public Class FrmSVE7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
 
@@ -186,6 +187,7 @@ Public Class FrmSVE7
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
         If DG.RowCount > 0 Then
