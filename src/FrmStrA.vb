@@ -14,9 +14,9 @@ Public Class FrmStrA
     Dim SumRate As Double
     Dim SolRet As Double
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' Any runtime error skips to the next statement. A failed update or read does not stop the
-        ' later steps, and the controls are still re-enabled and the form closed at the end.
-        On Error Resume Next
+        ' Any runtime error jumps to ErrHandler. A failed update or read stops the later steps;
+        ' the controls are re-enabled and the error is shown without closing the form.
+        On Error GoTo ErrHandler
         Me.Cursor = Cursors.WaitCursor
 
         Call Open_Net()
@@ -410,6 +410,26 @@ Public Class FrmStrA
         CmdCancel.Enabled = True
 
         Me.Close()
+        Exit Sub
+
+ErrHandler:
+        Me.Cursor = Cursors.Default
+        DS.Clear()
+        DT1.Clear()
+        DT2.Clear()
+        DT3.Clear()
+
+        Call Close_Net()
+
+        Check5.Enabled = True
+        Check1.Enabled = True
+        Check2.Enabled = True
+        Check3.Enabled = True
+        Check4.Enabled = True
+        CmdOk.Enabled = True
+        CmdCancel.Enabled = True
+
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
