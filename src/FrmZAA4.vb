@@ -143,6 +143,7 @@ Public Class FrmZAA4
 
         ' TSFilter sits between the WHERE clause and Order By, so it must be empty or a fragment
         ' that continues the WHERE clause.
+        Err.Clear()
         If DatabaseType = 0 Then
             '-------------------------------------------
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & _
@@ -179,6 +180,10 @@ Public Class FrmZAA4
             DG.DataSource = DT
             MyDR.Close()
             Call S_Enabled()
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Err.Clear()
         End If
         '-------------------------------------
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -258,8 +263,14 @@ Public Class FrmZAA4
         Call Open_Net()
         '------------------------------------------
         For Each row As DataGridViewRow In DG.SelectedRows
+            Err.Clear()
             Call Data_Delete("Phones", " Where [Number] = " & DG.Item(0, row.Index).Value)
-            DG.Rows.RemoveAt(row.Index)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Err.Clear()
+            Else
+                DG.Rows.RemoveAt(row.Index)
+            End If
             Application.DoEvents()
         Next
         Me.Cursor = Cursors.Default
