@@ -115,6 +115,7 @@ Public Class FrmZAA6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & _
                                                TSFilter & " Order By [" & SS_Date & "], [Code]", GSQLConnection)
@@ -139,6 +140,9 @@ Public Class FrmZAA6
             DG.DataSource = DT
             MyDR.Close()
             S_Enabled()
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
@@ -203,7 +207,12 @@ Public Class FrmZAA6
         Open_Net()
         Dim M As DataGridViewRow
         For Each M In DG.SelectedRows
+            Err.Clear()
             Data_Delete("Employee", " Where [Number] = " & DG.Item(0, M.Index).Value)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Exit For
+            End If
             DG.Rows.RemoveAt(M.Index)
             Application.DoEvents()
         Next
