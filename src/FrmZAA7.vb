@@ -92,6 +92,7 @@ Partial Public Class FrmZAA7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" _
             & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
@@ -125,6 +126,7 @@ Partial Public Class FrmZAA7
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد السجلات : " & DG.Rows.Count
@@ -209,6 +211,7 @@ Partial Public Class FrmZAA7
         Is_Save(30) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler X.FormClosed, AddressOf EditForm_Closed
             X.Show(Me)
         Else
             X.ShowDialog(Me)
@@ -225,10 +228,17 @@ Partial Public Class FrmZAA7
         Is_Save(30) = False
         New_Edit(30) = True
         If Users_Check(10) = True Then
+            AddHandler X.FormClosed, AddressOf EditForm_Closed
             X.Show(Me)
         Else
             X.ShowDialog(Me)
         End If
+        If Is_Save(30) = True Then
+            Flex_Ref()
+        End If
+    End Sub
+
+    Private Sub EditForm_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         If Is_Save(30) = True Then
             Flex_Ref()
         End If
