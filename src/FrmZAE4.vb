@@ -111,6 +111,7 @@ Public Class FrmZAE4
             DG.ClearSelection()
             DG.DataSource = Nothing
             DT.Clear()
+            Err.Clear()
 
             If DatabaseType = DatabaseTypes.SQLServer Then
                 'SETUP WITH VARIABLES
@@ -154,6 +155,11 @@ Public Class FrmZAE4
 
                 MyDR.Close()
                 S_Enabled()
+            End If
+
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Err.Clear()
             End If
 
             Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
@@ -221,9 +227,15 @@ Public Class FrmZAE4
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
             For Each R As DataGridViewRow In DG.SelectedRows
+                Err.Clear()
                 Data_Delete("Phones", " Where [Number] = " & DG.Item(0, R.Index).Value)
 
-                DG.Rows.RemoveAt(R.Index)
+                If Err.Number = 0 Then
+                    DG.Rows.RemoveAt(R.Index)
+                Else
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Err.Clear()
+                End If
                 Application.DoEvents()
             Next
             Me.Cursor = Cursors.Default
