@@ -106,6 +106,8 @@ Public Class FrmZAE6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
+        Err.Clear()
         If DatabaseType = 0 Then
             ' Number must stay the first selected column: Get_Fields gives it width 0, and delete
             ' and edit read its value from cell 0.
@@ -144,6 +146,7 @@ Public Class FrmZAE6
             MyDR.Close()
             Call S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         ' Any failing step above is skipped under On Error Resume Next, so this line and the
         ' cursor reset still run.
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
