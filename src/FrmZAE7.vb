@@ -74,6 +74,7 @@ Public Class FrmZAE7
         DG.DataSource = Nothing
 
         DT.Clear()
+        Err.Clear()
 
         If DatabaseType = 0 Then
 
@@ -106,6 +107,7 @@ Public Class FrmZAE7
 
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -115,6 +117,9 @@ Public Class FrmZAE7
             TQty.Text = "Records Total : " & "0"
         End If
         Me.Cursor = Cursors.Default
+    End Sub
+    Private Sub OForm_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(30) Then Flex_Ref()
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
@@ -187,6 +192,7 @@ Public Class FrmZAE7
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
+            AddHandler OForm.FormClosed, AddressOf OForm_Closed
             OForm.Show(Me)
         Else
             OForm.ShowDialog(Me)
@@ -205,6 +211,7 @@ Public Class FrmZAE7
         New_Edit(30) = True
 
         If Users_Check(10) Then
+            AddHandler OForm.FormClosed, AddressOf OForm_Closed
             OForm.Show(Me)
         Else
             OForm.ShowDialog(Me)
@@ -250,6 +257,7 @@ Public Class FrmZAE7
             Is_Save(30) = False
 
             If Users_Check(10) Then
+                AddHandler OForm.FormClosed, AddressOf OForm_Closed
                 OForm.Show(Me)
             Else
                 OForm.ShowDialog(Me)
