@@ -98,6 +98,7 @@ Public Class FrmZNA4
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] From [Phones] Where [FirstName] = '" & Sql_Text(FirstName.Text) & "' And [LastName] = '" & Sql_Text(LastName.Text) & "' And [Father] = '" & Sql_Text(Father.Text) & "' And [Code] = '" & Sql_Text(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
@@ -141,6 +142,7 @@ Public Class FrmZNA4
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
