@@ -58,6 +58,7 @@ Public Class FrmZNA6
         ' Sets Ok to True when no Mos = 1 employee has this code, or when only this record has it.
         ' DatabaseType 0, 1 and 2 select the connection to query.
         On Error Resume Next
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] From [Employee] Where [Code] = @Code And [Mos] = 1"
             GSQLCmd.Parameters.Clear()
@@ -112,6 +113,7 @@ Public Class FrmZNA6
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     '################################################################
     Private Sub S_Save()
@@ -133,6 +135,7 @@ Public Class FrmZNA6
         ' update the same row.
         If Ok Then
             Open_Net()
+            Err.Clear()
             If NumRec = 0 Then
                 NumRec = Add_Rec_Empty(21, "Employee")
             End If
@@ -143,6 +146,13 @@ Public Class FrmZNA6
             Data_UpDate("Employee", "[Mos] = 1, [Code] = '" & Replace(SCode.Text, "'", "''") & "', [NameA] = '" & Replace(NameA.Text, "'", "''") & "', [NameE] = '" & Replace(NameE.Text, "'", "''") & "', [JobType] = '" & Replace(JobType.Text, "'", "''") & "', [Nationality] = '" & Replace(Nationality.Text, "'", "''") & _
             "', [JoiningDate] = '" & Format(JoiningDate.Value, S_Date) & "', [PassportIssueDate] = '" & Format(PassportIssueDate.Value, S_Date) & "', [PassportExpiryDate] = '" & Format(PassportExpiryDate.Value, S_Date) & "', [ResidentIssueDate] = '" & Format(ResidentIssueDate.Value, S_Date) & "', [ResidentExpiryDate] = '" & Format(ResidentExpiryDate.Value, S_Date) & "', [Notes] = '" & Replace(Notes.Text, "'", "''") & _
             "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+
+            If Err.Number <> 0 Then
+                Close_Net()
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                SCode.Focus() : Ok = False
+                Exit Sub
+            End If
 
             Is_Save(29) = True
             Close_Net()
