@@ -38,6 +38,7 @@ Public Class FrmZNA7
 
     Private Sub Is_Older()
         On Error Resume Next
+        Err.Clear()
         ' Each branch sets Ok the same way, through the command and reader of whichever database
         ' DatabaseType selects.
         If DatabaseType = 0 Then
@@ -95,6 +96,7 @@ Public Class FrmZNA7
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -113,6 +115,7 @@ Public Class FrmZNA7
                 Is_Older()
                 If Ok Then
                     Open_Net()
+                    Err.Clear()
                     ' NumRec 0 means a new card: an empty row is added first so the update below
                     ' has a Number to target, and later saves then update that same row.
                     If NumRec = 0 Then NumRec = Add_Rec_Empty(21, "Employee")
@@ -121,8 +124,10 @@ Public Class FrmZNA7
                     Data_UpDate("Employee", "[Mos] = 2, [Code] = '" & Replace(SCode.Text, "'", "''") & "', [NameA] = '" & Replace(NameA.Text, "'", "''") & "'," & _
                     " [Salary] = " & Val(Salary.Text) & ", [Nationality] = '" & Replace(Nationality.Text, "'", "''") & "', [JoiningDate] = '" & Format(JoiningDate.Value, S_Date) & "', [Notes] = '" & Replace(Notes.Text, "'", "''") & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
-                    Is_Save(30) = True
+                    If Err.Number <> 0 Then Ok = False
+                    If Ok Then Is_Save(30) = True
                     Close_Net()
+                    If Not Ok Then MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
 
                     SCode.Focus()
                     Majed()
