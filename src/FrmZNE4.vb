@@ -111,9 +111,10 @@ Public Class FrmZNE4
     ''' </summary>
     Private Sub Is_Older()
 
-        ' If the query fails, or DatabaseType is not 0, 1 or 2, Ok keeps whatever value it had
-        ' before the call.
+        ' If the query fails, Ok is False; if DatabaseType is not 0, 1 or 2, Ok keeps whatever
+        ' value it had before the call.
         On Error Resume Next
+        Err.Clear()
 
         If DatabaseType = 0 Then
 
@@ -180,6 +181,7 @@ Public Class FrmZNE4
             MyDR.Close()
 
         End If
+        If Err.Number <> 0 Then Ok = False
 
     End Sub
     ''' <summary>
@@ -208,8 +210,9 @@ Public Class FrmZNE4
             Open_Net()
             ' Once NumRec holds the returned Number, a second Save on the same card updates that
             ' row and does not add another.
+            Err.Clear()
             If NumRec = 0 Then NumRec = Add_Rec_Empty(8, "Phones")
-            Data_UpDate("Phones", "[Code] = '" & Sql_Text(SCode.Text) & "', " & _
+            If Err.Number = 0 Then Data_UpDate("Phones", "[Code] = '" & Sql_Text(SCode.Text) & "', " & _
                                   "[FirstName] = '" & Sql_Text(FirstName.Text) & "', " & _
                                   "[LastName] = '" & Sql_Text(LastName.Text) & "', " & _
                                   "[Father] = '" & Sql_Text(Father.Text) & "', " & _
@@ -238,6 +241,13 @@ Public Class FrmZNE4
                                   "[UserName] = '" & Change_To_Char(UserName.Checked) & "', " & _
                                   "[LastDate] = '" & Format(Now.Date, S_Date) & "'", _
                                   " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then
+                Close_Net()
+                MsgBox("The entry could not be saved: " & Err.Description, MsgBoxStyle.Exclamation, STitle)
+                FirstName.Focus()
+                Ok = False
+                Exit Sub
+            End If
             Is_Save(22) = True
             Close_Net()
             FirstName.Focus()
