@@ -93,6 +93,7 @@ Public Class FrmZNE7
 
             ' A new card has NumRec 0. It takes the number Add_Rec_Empty returns, and the update
             ' below targets that row.
+            Err.Clear()
             If NumRec = 0 Then NumRec = Add_Rec_Empty(21, "Employee")
 
             Data_UpDate("Employee", "[Mos] = 2, [Code] = '" & _
@@ -100,6 +101,10 @@ Public Class FrmZNE7
             Nationality.Text.Replace("'", "''") & "', [JoiningDate] = '" & Format(JoiningDate.Value, S_Date) & "', [Notes] = '" & _
             Notes.Text.Replace("'", "''") & "', [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
+            If Err.Number <> 0 Then
+                Close_Net() : MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                Ok = False : Exit Sub
+            End If
             Is_Save(30) = True
             Close_Net() : SCode.Focus() : Majed()
         Else
