@@ -514,7 +514,7 @@ Module MdlConnection
             Exit Sub
 
         Finally
-            Cn.Close()
+            If Cn IsNot Nothing Then Cn.Close()
         End Try
     End Sub
 
@@ -721,6 +721,7 @@ Module MdlConnection
 
             Catch Ex As Exception
 
+                sqlConn.Close()
                 MessageBox.Show(Ex.ToString())
                 CreateDatabase = False
             End Try
@@ -743,6 +744,7 @@ Module MdlConnection
                 End If
 
             Catch Ex As Exception
+                MyConn.Close()
                 MessageBox.Show(Ex.ToString())
                 CreateDatabase = False
             End Try
@@ -773,6 +775,7 @@ Module MdlConnection
             End If
 
         Catch Ex As Exception
+            sqlConn.Close()
             MessageBox.Show(Ex.ToString())
             AttachDatabase = False
         End Try
@@ -820,10 +823,9 @@ L0:     Open_DatabaseAccess = False
         Try
             If DataRc.State = 1 Then DataRc.Close()
             DataRc.Open(STable, TData, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+            Open_Rec = DataRc.RecordCount
         Catch ex As Exception
             Open_Rec = 0
-        Finally
-            Open_Rec = DataRc.RecordCount
         End Try
     End Function
 
