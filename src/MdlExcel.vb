@@ -34,6 +34,7 @@ Module MdlExcel
             xlWorkSheet = xlWorkBook.Sheets("ورقة1")
 
         Finally
+            Try
 
             ' This sits in Finally, so the export runs after whichever sheet lookup succeeded.
             Dim C, x As Integer
@@ -70,11 +71,11 @@ Module MdlExcel
                     If DG(C, R - 1).Value Is Nothing Then gStr = "" Else gStr = DG(C, R - 1).Value.ToString
                     ' The underscore keeps a value starting with "=" from being stored as a
                     ' formula.
-                    If gStr.Contains("=") Then gStr = "_" & gStr
+                    If gStr.StartsWith("=") Then gStr = "_" & gStr
                     xlWorkSheet.Cells(R + 2, x + 1) = gStr
                     ' Headers containing Date or تاريخ mark date columns. Their text must parse
                     ' with CDate, or this throws.
-                    If gStr <> "" And (DG.Columns(C).HeaderText Like "*Date*" Or DG.Columns(C).HeaderText Like "*تاريخ*") Then xlWorkSheet.Cells(R + 2, x + 1) = Convert.ToDateTime(Format(CDate(gStr), "dd/MM/yyyy")).GetDateTimeFormats(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat)
+                    If gStr <> "" And (DG.Columns(C).HeaderText Like "*Date*" Or DG.Columns(C).HeaderText Like "*تاريخ*") Then xlWorkSheet.Cells(R + 2, x + 1) = CDate(gStr)
                     x += 1
                 Next C
                 ' DoEvents lets the form repaint during a long export.
@@ -87,11 +88,13 @@ Module MdlExcel
             End If
             ' Excel is closed and its COM objects released so the Excel process does not stay
             ' running.
-            xlWorkBook.Close()
+            Finally
+            xlWorkBook.Close(False)
             xlApp.Quit()
             ReleaseObject(xlApp)
             ReleaseObject(xlWorkBook)
             ReleaseObject(xlWorkSheet)
+            End Try
             If xLang = 0 Then MsgBox("تمت عملية التصدير بنجاح", , STitle) Else MsgBox("Export process has successfully", , STitle)
         End Try
 
@@ -104,8 +107,8 @@ Module MdlExcel
     Public Sub Reading_Excel_File(ByVal Filename As String, ByVal Sheet As String, ByRef DG As DataGridView)
         Try
             Dim xlApp As New Excel.Application
-            Dim xlWorkBook As Excel.Workbook
-            Dim xlWorkSheet As Excel.Worksheet
+            Dim xlWorkBook As Excel.Workbook = Nothing
+            Dim xlWorkSheet As Excel.Worksheet = Nothing
             Dim R, C As Integer
             Dim range As Excel.Range
             Try
@@ -136,9 +139,13 @@ Module MdlExcel
                     MsgBox("An error in process of reading file", , STitle)
                 End If
 
-                ' On failure only the application is quit and released.
+                ' On failure the opened workbook is closed, then the application is quit and
+                ' released.
+                If xlWorkBook IsNot Nothing Then xlWorkBook.Close(False)
                 xlApp.Quit()
                 ReleaseObject(xlApp)
+                ReleaseObject(xlWorkBook)
+                ReleaseObject(xlWorkSheet)
             End Try
         Finally
 
@@ -148,6 +155,7 @@ Module MdlExcel
     Public Sub Edit_Excel()
         Dim xlApp As New Excel.Application
         xlWorkBook = xlApp.Workbooks.Add(misValue)
+        Try
 
         xlWorkSheet = xlWorkBook.Sheets("sheet1")
 
@@ -198,11 +206,16 @@ Module MdlExcel
         rng.BorderAround(Excel.XlLineStyle.xlContinuous, Excel.XlBorderWeight.xlMedium)
 
         xlWorkSheet.SaveAs("C:\vbexcel.xlsx")
-        xlWorkBook.Close()
+        Catch ex As Exception
+            MsgBox(ex.Message, , STitle)
+            Return
+        Finally
+        xlWorkBook.Close(False)
         xlApp.Quit()
         ReleaseObject(xlApp)
         ReleaseObject(xlWorkBook)
         ReleaseObject(xlWorkSheet)
+        End Try
         MsgBox("File created !")
 
     End Sub
