@@ -60,12 +60,15 @@ Module MdlPrint
             ' The RAW data type makes the spooler pass the bytes to the printer unchanged.
             documentInfo.pDataType = "RAW"
 
-            ' True means no managed exception was thrown. It does not reflect the Boolean results
-            ' of the spooler calls.
+            ' True means no managed exception was thrown and the printer was opened and the document
+            ' started. It does not reflect the Boolean results of the later spooler calls.
             Try
                 ' Passing 0 gives null printer defaults.
-                OpenPrinter(printerName, hPrinter, 0)               'Permet de d'ouvrir l'imprimante
-                StartDocPrinter(hPrinter, 1, documentInfo)
+                If Not OpenPrinter(printerName, hPrinter, 0) Then Return False 'Permet de d'ouvrir l'imprimante
+                If Not StartDocPrinter(hPrinter, 1, documentInfo) Then
+                    ClosePrinter(hPrinter)
+                    Return False
+                End If
                 StartPagePrinter(hPrinter)                          'Indique la création d'une nouvelle page
                 WritePrinter(hPrinter, documentPointer, documentLength, bytesPrinted) 'Envoi les données vers l'imprimante
                 EndPagePrinter(hPrinter)                            'Indique que la page est terminée
