@@ -713,7 +713,7 @@ Module Module2
         End If
         DS.Tables("Stock_1").Clear()
     End Function
-    Public Sub Read_NameE(ByVal SCode As String, ByRef NameE As String, ByVal GNum As Integer)
+    Public Sub Read_NameE(ByVal SCode As String, ByRef NameE As String, ByRef GNum As Integer)
         On Error Resume Next
         Read_To_DataSet("SELECT [NameE], [GNum] FROM [Stock_A] Where [Code] = '" & SqlText(SCode) & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
