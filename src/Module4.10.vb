@@ -143,6 +143,11 @@ Partial Module Module4
                     Format(Now.Date, R_Date) & "'", "Stock_F", DS)
             End If
 
+            If Err.Number <> 0 OrElse DS.Tables("Stock_F") Is Nothing Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                DS.Clear()
+                Exit Function
+            End If
             If DS.Tables("Stock_F").Rows.Count > 0 Then
                 If xLang = 0 Then
                     If MsgBox("يوجد " & DS.Tables("Stock_F").Rows.Count & " فاتورة لم تسدد، فهل أنت متأكد من الحفظ ؟", MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
@@ -197,7 +202,7 @@ Partial Module Module4
                     hChange = False
                 End If
                 '       المجاني
-                If Val(.Item(8, Nu).Value) >= NumT And .Item(9, Nu).Value = TypeG2 Then '**** Add One 
+                If NumT > 0 And Val(.Item(8, Nu).Value) >= NumT And .Item(9, Nu).Value = TypeG2 Then '**** Add One 
                     ' Gifts are earned per whole NumT block of the quantity in column 8, then
                     ' multiplied by the Gift value: 45 with NumT 20 and Gift 1 gives 2.
                     NumGift = Val(.Item(8, Nu).Value) \ NumT

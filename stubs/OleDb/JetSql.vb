@@ -55,10 +55,11 @@ Namespace Global.System.Data.OleDb
         ''' Jet SQL as SQLite SQL. Outside quotes and brackets: #date# becomes a quoted date in the
         ''' form SQLite's provider stores dates in, '&amp;' becomes '||', and every parameter marker
         ''' (? or @Name) becomes ?, so that values bind by position as in Jet. "Delete * From"
-        ''' becomes "Delete From".
+        ''' becomes "Delete From", and DateAdd('d', N, D) SQLite's datetime(D, N || ' days').
         ''' </summary>
         Function Rewrite(ByVal Sql As String) As String
             Sql = Regex.Replace(Sql, "^(\s*DELETE)\s+\*(\s+FROM\b)", "$1$2", RegexOptions.IgnoreCase)
+            Sql = Regex.Replace(Sql, "\bDateAdd\(\s*'d'\s*,\s*([^,()]+?)\s*,\s*([^,()]+?)\s*\)", "datetime($2, $1 || ' days')", RegexOptions.IgnoreCase)
             Dim Result As New StringBuilder
             Dim i As Integer = 0
             Do While i < Sql.Length
