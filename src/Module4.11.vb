@@ -51,7 +51,7 @@ Partial Module Module4
                         End If
                     Next
                     ' With no matching component, the item's own Stock_A Mensure decides.
-                    If Flag = False And DS.Tables("Stock_A").Rows(0)("Mensure").ToString = Section Then
+                    If Flag = False AndAlso DS.Tables("Stock_A").Rows.Count > 0 AndAlso DS.Tables("Stock_A").Rows(0)("Mensure").ToString = Section Then
                         Sections.Items.Add(Section)
                         Exit For
                     End If
@@ -95,7 +95,7 @@ Partial Module Module4
                         ' is compared.
                         DS.Tables("Stock_A").Clear()
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(DS.Tables("Stock_C").Rows(x)("Code").ToString, "'", "''") & "'", "Stock_A", DS)
-                        If DS.Tables("Stock_A").Rows(0)("Source").ToString = Source Then
+                        If DS.Tables("Stock_A").Rows.Count > 0 AndAlso DS.Tables("Stock_A").Rows(0)("Source").ToString = Source Then
                             Sources.Items.Add(Source)
                             y = DG1.RowCount
                             Flag = True
@@ -103,7 +103,7 @@ Partial Module Module4
                         End If
                     Next
                     ' Without a component match, grid column 4 decides, not Stock_A.
-                    If Not Flag And DG1.Item(4, y).Value = Source Then
+                    If Not Flag AndAlso DG1.Item(4, y).Value = Source Then
                         Sources.Items.Add(Source)
                         Exit For
                     End If
