@@ -11,9 +11,9 @@ Partial Module Module4
     ''' nothing changes, and SolRet and PassGo keep the values the caller passed in.
     ''' </summary>
     Public Sub Add_Items_Balance(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal R As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal UPrice As Double, ByVal Total As Double, ByRef SolRet As Double, ByVal NumInv As Integer, ByVal SDate As Date)
-        ' Any failing statement is skipped and execution carries on. A bad row can therefore leave
-        ' some counters updated and others not before UpDate_Stock_A_B writes them.
-        On Error Resume Next
+        ' Any failing statement stops the posting before UpDate_Stock_A_B writes the counters. DS is
+        ' cleared and the error is passed on to the caller.
+        On Error GoTo Post_Failed
         Dim TK As Double = Nothing
         ' Apostrophes in the code are doubled so the value stays inside the SQL string literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
@@ -347,6 +347,11 @@ Partial Module Module4
         End If
         ' Clears every table in DS, including Stock_A, so the next call reads the item afresh.
         DS.Clear()
+        Exit Sub
+Post_Failed:
+        Dim PostError As Exception = Err.GetException()
+        DS.Clear()
+        Throw PostError
     End Sub
 
 End Module
