@@ -15,9 +15,9 @@ Partial Module Module4
                                    ByVal TTotal As Double, ByVal SolOther As Double, ByVal SolH As Double, ByVal Send As Boolean, _
                                    ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, _
                                    ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal SolRet As Double, ByVal NumInv As Integer)
-        ' Errors do not stop the routine: a failing statement is skipped and later steps run with
-        ' whatever values are already held.
-        On Error Resume Next
+        ' An error stops the routine before anything further is saved: the shared DataSet is
+        ' cleared and the error is passed on to the caller.
+        On Error GoTo Remove_Failed
         Dim SolG As Double = 0
 
         ' Doubling apostrophes lets codes that contain a quote still match. If the code is not
@@ -206,6 +206,12 @@ Partial Module Module4
         End If
         ' Clears every table in the shared DataSet, including when the item was not found.
         DS.Clear()
+        Exit Sub
+
+Remove_Failed:
+        Dim RemoveError As Exception = Err.GetException()
+        DS.Clear()
+        Throw RemoveError
     End Sub
 
 End Module
