@@ -13,10 +13,9 @@ Partial Module Module4
     ByVal SolM As Double, ByVal Send As Boolean, ByVal NumCode As Integer, ByVal Stock As String, _
     ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, _
     ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal SDate As Date, ByVal Serial As String)
-        ' Any runtime error skips only the failing statement and the method carries on, so it
-        ' never raises to the caller. A missing Stock_A row, for example, makes the read of
-        ' Rows(0) fail silently. Later steps then run with whatever values were already set.
-        On Error Resume Next
+        ' Any runtime error stops the method: DS is cleared and the error is raised to the caller.
+        ' A missing Stock_A row, for example, makes the read of Rows(0) fail, and no later step runs.
+        On Error GoTo Gather_Failed
         '------------------------------------------------
         If Gather = False And Ok = True Then
             '------------------------------------------------
@@ -563,5 +562,10 @@ Partial Module Module4
         '------------------------------------------------
         DS.Clear()
         '------------------------------------------------
+        Exit Sub
+Gather_Failed:
+        Dim GatherError As Exception = Err.GetException()
+        DS.Clear()
+        Throw GatherError
     End Sub
 End Module
