@@ -3,8 +3,8 @@ Partial Module Module4
     Sub Remove_Items_Gather(ByVal NoInv As String, ByVal Money As String, ByVal SolM As Double, ByVal Send As Boolean, _
                             ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, _
                             ByVal Qty As Double, ByVal Total As Double, ByVal Gather As Boolean, ByVal NumInv As Integer)
-        ' Errors do not stop this routine. A failing step is passed over and the next one runs.
-        On Error Resume Next
+        ' An error stops this routine. The shared DataSet is emptied and the error goes to the caller.
+        On Error GoTo Remove_Failed
         ' Apostrophes are doubled so a code containing one stays inside the SQL literal.
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         ' When no card has this code, nothing is changed or saved.
@@ -149,6 +149,11 @@ Partial Module Module4
         End If
         ' The shared DataSet is emptied so the next call starts without this card.
         DS.Clear()
+        Exit Sub
+Remove_Failed:
+        Dim Failure As Exception = Err.GetException()
+        DS.Clear()
+        Throw Failure
     End Sub
 
 #End Region
