@@ -9,7 +9,8 @@ Partial Module Module4
                                       ByVal Qty As Double, ByVal UPrice As Double, _
                                       ByVal Total As Double, ByVal Money As String, _
                                        ByVal SolM As Double, ByVal NumInv As Integer, ByVal SDate As Date)
-        On Error Resume Next
+        ' An error stops the posting; DS is cleared and the error goes to the caller.
+        On Error GoTo Post_Failed
         'CodeInv=0 d. out
         'CodeInv=1 d. in
         'CodeInv=2 Out U.M.
@@ -193,5 +194,10 @@ Partial Module Module4
 
         End If
         DS.Clear()
+        Exit Sub
+Post_Failed:
+        Dim PostError As Exception = Err.GetException()
+        DS.Clear()
+        Throw PostError
     End Sub
 End Module
