@@ -15,9 +15,8 @@ Partial Module Module4
 ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double,
 ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal Money As String, ByVal SolM As Double, ByVal SDate As Date)
 
-        ' Any failing statement is skipped and execution goes on with the next one, so errors
-        ' never reach the caller.
-        On Error Resume Next
+        ' A failing statement stops the posting; DS is cleared and the error goes to the caller.
+        On Error GoTo Add_Gather_Items_Error
         ' Gather True takes this last branch whatever Ok holds.
         If Gather = False And Ok = True Then
             Dim ST As String
@@ -271,6 +270,11 @@ ByVal Gather As Boolean, ByRef TTotal As Double, ByVal Ok As Boolean, ByVal Mone
         End If
         ' DS lives at module level, so it is cleared for the next call.
         DS.Clear()
+        Exit Sub
+Add_Gather_Items_Error:
+        Dim Ex As Exception = Err.GetException()
+        DS.Clear()
+        Throw Ex
 
     End Sub
 End Module
