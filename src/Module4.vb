@@ -15,8 +15,8 @@ Partial Module Module4
     ''' </summary>
     Public Function Make_HR(ByVal Soler As Double, ByVal SolM As Double, ByVal Money As String, ByVal Cod As Boolean, ByVal SCode As String, ByVal NumRec As Integer, ByVal SDate As Date) As Double
 
-        ' Any failing statement is skipped and the next one runs, so no error reaches the caller.
-        On Error Resume Next
+        ' Any failing statement ends the walk, so no error reaches the caller.
+        On Error GoTo HR_Fail
 
         Dim Value, Daen, Maden, Rased, Sol As Double
         Dim SRased, SRasedE As String
@@ -119,6 +119,10 @@ Partial Module Module4
 
         Loop
 
+        Exit Function
+HR_Fail:
+        DS.Clear()
+
     End Function
 
     ''' <summary>
@@ -126,7 +130,7 @@ Partial Module Module4
     ''' </summary>
     Public Sub Make_HR_A(ByVal Soler As Double, ByVal SolM As Double, ByVal Money As String, ByVal Cod As Boolean, ByVal SCode As String, ByVal NumRec As Integer, ByVal SDate As Date)
 
-        On Error Resume Next
+        On Error GoTo HR_Fail
 
         Dim Daen, FRased, Maden, Rased As Double
         Dim SRased, SRasedE As String
@@ -191,6 +195,10 @@ Partial Module Module4
             End If
 
         Loop
+
+        Exit Sub
+HR_Fail:
+        DS.Clear()
 
     End Sub
 
