@@ -6,25 +6,27 @@ Partial Module Module5
     ''' writes the same name.
     ''' </summary>
     Private Sub Add_To_Temp(ByVal X As Integer, ByVal S As String)
-        ' Any failing statement is skipped and the next one runs. This covers a column missing on
-        ' either side, an X outside 0 to Rows.Count - 1, or a value the target field refuses. Such
-        ' a field keeps its default, and the copy carries on. Update is still reached, so a partly
-        ' filled or empty record is still sent to the store.
-        On Error Resume Next
+        ' Any failing statement stops the copy. This covers a column missing on either side, an X
+        ' outside 0 to Rows.Count - 1, or a value the target field refuses. The pending record is
+        ' then cancelled and the error is raised to the caller, so no partly filled or empty
+        ' record is sent to the store.
+        Dim Adding As Boolean = False
+        On Error GoTo Add_Failed
         ' AddNew comes before the Select so that every path ends at the Update below. That
         ' includes an S that matches no case, because there is no Case Else. Such an S still adds
         ' a record, but no field of it is copied from DS.
         TDataRc.AddNew()
+        Adding = True
         ' S selects both the source table in DS and the list of fields to copy, and it must equal
         ' one of the labels below. A column added to a table is copied only once a line for it is
-        ' added to that table's case. A name that differs by even one letter is skipped without
-        ' notice.
+        ' added to that table's case. A column name that differs by even one letter stops the copy
+        ' with an error.
         Select Case S
             Case "ACC_A"
                 ' Every value is passed as text through ToString. A DBNull column becomes an empty
                 ' string, not a null. Numbers and dates take their current-culture text form. The
                 ' type of the target field then decides whether the string is accepted; a rejected
-                ' one is skipped by the error handler.
+                ' one stops the copy with an error.
                 TDataRc.Fields("Number").Value = DS.Tables(S).Rows(X).Item("Number").ToString
                 TDataRc.Fields("Code").Value = DS.Tables(S).Rows(X).Item("Code").ToString
                 TDataRc.Fields("Name").Value = DS.Tables(S).Rows(X).Item("Name").ToString
@@ -427,7 +429,7 @@ Partial Module Module5
                 For I As Integer = 1 To 100
                     ' Str puts a leading space before a positive number, so Str(7) is " 7" and
                     ' Trim turns the name into "U7". Without Trim the name would be "U 7", and
-                    ' every lookup in this loop would fail silently under the error handler. This
+                    ' every lookup in this loop would fail and stop the copy. This
                     ' copies U1 to U100.
                     TDataRc.Fields("U" & Trim(Str(I))).Value = DS.Tables(S).Rows(X).Item("U" & Trim(Str(I))).ToString
                 Next I
@@ -880,9 +882,13 @@ Partial Module Module5
                     TDataRc.Fields("U" & Trim(Str(I))).Value = DS.Tables(S).Rows(X).Item("U" & Trim(Str(I))).ToString
                 Next I
         End Select
-        ' This writes the pending record that AddNew opened. Errors are resumed, so a failure here
-        ' is not raised to the caller. The caller cannot tell from this method whether a record
-        ' was written, or how many of its fields were filled.
+        ' This writes the pending record that AddNew opened. A failure here or above cancels that
+        ' record and is raised to the caller.
         TDataRc.Update()
+        Exit Sub
+Add_Failed:
+        Dim Failure As Exception = Err.GetException()
+        If Adding Then TDataRc.CancelUpdate()
+        Throw Failure
     End Sub
 End Module

@@ -132,6 +132,15 @@ Namespace Global.ADODB
             Adding = False
         End Sub
 
+        ''' <summary>
+        ''' Drops the row that AddNew opened, unwritten.
+        ''' </summary>
+        Public Sub CancelUpdate()
+            If Adding Then Rows.RemoveAt(Position) : Position = Rows.Count
+            Changed.Clear()
+            Adding = False
+        End Sub
+
         Public Sub Close()
             Names.Clear()
             Types.Clear()
