@@ -11,9 +11,9 @@ Partial Module Module5
     ''' status text.
     ''' </summary>
     Public Sub BackUp_Database_Access()
-        ' Any statement that raises an error is skipped and the next one runs. A table that fails
-        ' to open or copy does not stop the backup, and the final message still shows.
-        On Error Resume Next
+        ' Any statement that raises an error stops the backup. The handler at the end restores
+        ' the form and shows the error instead of the final message.
+        On Error GoTo Backup_Error
         Dim I As Integer
 
         With FrmMain
@@ -519,7 +519,14 @@ Partial Module Module5
             ' Shown once, after the last table, with no check of how many rows were copied.
             MessageBox.Show(LMessage(12), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End With
+        Exit Sub
 
+Backup_Error:
+        FrmMain.Cursor = System.Windows.Forms.Cursors.Default
+        FrmMain.Bar1.Visible = False
+        FrmMain.SP7.Text = NameData
+        If dbTemp.State = 1 Then dbTemp.Close()
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
     End Sub
 
