@@ -14,10 +14,10 @@ Partial Module Module5
     ''' <summary>
     ''' Copies the chosen groups into a new Access file: Check1 covers accounts and customers,
     ''' Check2 covers tables, sections, products and categories, and Check3 covers daily sales.
-    ''' Under On Error Resume Next, a step that fails is skipped and the export carries on.
+    ''' If a step fails, the export stops, the error is shown, and the rows of that step are not flagged.
     ''' </summary>
     Sub POS_Export_Database_Access(ByVal Check1 As Boolean, ByVal Check2 As Boolean, ByVal Check3 As Boolean)
-        On Error Resume Next
+        On Error GoTo ExportFailed
         Dim i As Integer, CBack As System.Type, BackObj As Object
         Dim SSql As String
         FrmMain.SaveFileDialog1.Filter = "Microsoft Office Access Files (*.MDB) | *.MDB"
@@ -29,7 +29,7 @@ Partial Module Module5
         If Not (FrmMain.SaveFileDialog1.FileName = "") Then
             Dim FlagTemp As Boolean
             FlagTemp = True
-            If Not Mid(FrmMain.SaveFileDialog1.FileName, Len(FrmMain.SaveFileDialog1.FileName) - 3, 4) = ".MDB" Then
+            If Not UCase(Mid(FrmMain.SaveFileDialog1.FileName, Len(FrmMain.SaveFileDialog1.FileName) - 3, 4)) = ".MDB" Then
                 FrmMain.SaveFileDialog1.FileName = FrmMain.SaveFileDialog1.FileName & ".MDB"
             End If
             ' CompactDatabase will not write over an existing file, so any file at the chosen path
@@ -251,6 +251,14 @@ Partial Module Module5
             FrmMain.SP7.Text = NameData
             MessageBox.Show(LMessage(12), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
+        Exit Sub
+ExportFailed:
+        FrmMain.Cursor = Cursors.Default
+        FrmMain.Bar1.Visible = False
+        FrmMain.SP7.Text = NameData
+        MessageBox.Show(Err.Description, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        DS.Clear()
+        If dbTemp.State = 1 Then dbTemp.Close()
     End Sub
     ''' <summary>
     ''' When DatabaseType is 1, this returns the file name without its folder or extension. For
@@ -288,9 +296,12 @@ Partial Module Module5
     ''' </summary>
     Public Function Database_BackUp(ByVal SS As String) As Boolean
         Database_BackUp = False
-        ' If the target file already exists, nothing is written and False is returned, the same
-        ' value as a successful backup.
-        If File.Exists(SS) Then Exit Function
+        ' If the target file already exists, nothing is written and True is returned, as for a
+        ' failed backup.
+        If File.Exists(SS) Then
+            Database_BackUp = True
+            Exit Function
+        End If
 
         If DatabaseType = DatabaseTypes.SQLServer Then
             Dim SrvrConn As New SqlConnection(SrvrConnectionString)
@@ -367,8 +378,8 @@ Partial Module Module5
             Restore.Partial = False
 
             Try
-                ' If verification fails, nothing is changed and False is returned, the same value
-                ' as a successful restore.
+                ' If verification fails, nothing is changed, the user is told, and True is returned,
+                ' as for a failed restore.
                 If Restore.SqlVerify(SrvrSrvr) Then
                     ' Order matters here. Open sessions are ended so the detach can proceed, and
                     ' the database is detached, with statistics updated, before the restore
@@ -376,6 +387,9 @@ Partial Module Module5
                     SrvrSrvr.KillAllProcesses(DataName)
                     SrvrSrvr.DetachDatabase(DataName, True)
                     Restore.SqlRestore(SrvrSrvr)
+                Else
+                    MessageBox.Show(LMessage(14), STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Database_Restore = True
                 End If
             Catch ex As Exception
                 MessageBox.Show(LMessage(14) & vbCrLf & "Exception message :" & vbCrLf & vbTab & ex.Message, STitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
