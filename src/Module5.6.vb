@@ -32,7 +32,7 @@ Partial Module Module5
                 ' Setting Path fills the list with that drive's files.
                 FrmMain.FileListBox1.Path = Flash_Driver
                 For Each Files In FrmMain.FileListBox1.Items
-                    If Mid(Files, 1, Len(SDB)) = SDB Then
+                    If Mid(Files, 1, Len(SDB) + 1) = SDB & "_" And Len(Files) = Len(SDB) + 13 Then
                         ' A name like SDB_DDMMYYYY.BAK is rearranged to YYYYMMDD, so a plain
                         ' string comparison orders the files by date.
                         SFileDate = Mid(Files, Len(SDB) + 1 + 5, 4) & Mid(Files, Len(SDB) + 1 + 3, 2) & Mid(Files, (Len(SDB) + 1 + 1), 2)
