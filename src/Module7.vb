@@ -591,16 +591,20 @@ Module Module7
                 ' Postings are reversed only when SSend holds exactly this status text. The
                 ' voucher and its lines are deleted in either case.
                 If DS.Tables("ACC_D").Rows(0).Item("SSend").ToString = "مرحل" Then
-                    If Not (Val(DS.Tables("ACC_E").Rows(I).Item("Maden").ToString) = 0) Then
-                        Make_HR(-Val(DS.Tables("ACC_E").Rows(I).Item("Maden").ToString), Val(DS.Tables("ACC_E").Rows(I).Item("SolM").ToString), DS.Tables("ACC_E").Rows(I).Item("Money").ToString, True, DS.Tables("ACC_E").Rows(I).Item("Code").ToString, DS.Tables("ACC_E").Rows(I).Item("Number").ToString, DS.Tables("ACC_E").Rows(I).Item("Date").ToString)
-                        Make_HR_A(-Val(DS.Tables("ACC_E").Rows(I).Item("Maden").ToString), Val(DS.Tables("ACC_E").Rows(I).Item("SolM").ToString), DS.Tables("ACC_E").Rows(I).Item("Money").ToString, True, DS.Tables("ACC_E").Rows(I).Item("CCode").ToString, DS.Tables("ACC_E").Rows(I).Item("Number").ToString, DS.Tables("ACC_E").Rows(I).Item("Date").ToString)
-                        ' The header's CodeD takes the other side of each reversed line.
-                        Make_HR(-Val(DS.Tables("ACC_E").Rows(I).Item("Maden").ToString), Val(DS.Tables("ACC_E").Rows(I).Item("SolM").ToString), DS.Tables("ACC_E").Rows(I).Item("Money").ToString, False, DS.Tables("ACC_D").Rows(0).Item("CodeD").ToString, DS.Tables("ACC_E").Rows(I).Item("Number").ToString, DS.Tables("ACC_E").Rows(I).Item("Date").ToString)
-                    Else
-                        Make_HR(-Val(DS.Tables("ACC_E").Rows(I).Item("Daen").ToString), Val(DS.Tables("ACC_E").Rows(I).Item("SolM").ToString), DS.Tables("ACC_E").Rows(I).Item("Money").ToString, False, DS.Tables("ACC_E").Rows(I).Item("Code").ToString, DS.Tables("ACC_E").Rows(I).Item("Number").ToString, DS.Tables("ACC_E").Rows(I).Item("Date").ToString)
-                        Make_HR_A(-Val(DS.Tables("ACC_E").Rows(I).Item("Daen").ToString), Val(DS.Tables("ACC_E").Rows(I).Item("SolM").ToString), DS.Tables("ACC_E").Rows(I).Item("Money").ToString, False, DS.Tables("ACC_E").Rows(I).Item("CCode").ToString, DS.Tables("ACC_E").Rows(I).Item("Number").ToString, DS.Tables("ACC_E").Rows(I).Item("Date").ToString)
-                        Make_HR(-Val(DS.Tables("ACC_E").Rows(I).Item("Daen").ToString), Val(DS.Tables("ACC_E").Rows(I).Item("SolM").ToString), DS.Tables("ACC_E").Rows(I).Item("Money").ToString, True, DS.Tables("ACC_D").Rows(0).Item("CodeD").ToString, DS.Tables("ACC_E").Rows(I).Item("Number").ToString, DS.Tables("ACC_E").Rows(I).Item("Date").ToString)
-                    End If
+                    Read_To_DataSet("SELECT * FROM [ACC_E] Where [Number] = " & tNumInv & " Order By [Num]", "ACC_V", DS)
+                    For J = 0 To DS.Tables("ACC_V").Rows.Count - 1
+                        If Not (Val(DS.Tables("ACC_V").Rows(J).Item("Maden").ToString) = 0) Then
+                            Make_HR(-Val(DS.Tables("ACC_V").Rows(J).Item("Maden").ToString), Val(DS.Tables("ACC_V").Rows(J).Item("SolM").ToString), DS.Tables("ACC_V").Rows(J).Item("Money").ToString, True, DS.Tables("ACC_V").Rows(J).Item("Code").ToString, DS.Tables("ACC_V").Rows(J).Item("Number").ToString, DS.Tables("ACC_V").Rows(J).Item("Date").ToString)
+                            Make_HR_A(-Val(DS.Tables("ACC_V").Rows(J).Item("Maden").ToString), Val(DS.Tables("ACC_V").Rows(J).Item("SolM").ToString), DS.Tables("ACC_V").Rows(J).Item("Money").ToString, True, DS.Tables("ACC_V").Rows(J).Item("CCode").ToString, DS.Tables("ACC_V").Rows(J).Item("Number").ToString, DS.Tables("ACC_V").Rows(J).Item("Date").ToString)
+                            ' The header's CodeD takes the other side of each reversed line.
+                            Make_HR(-Val(DS.Tables("ACC_V").Rows(J).Item("Maden").ToString), Val(DS.Tables("ACC_V").Rows(J).Item("SolM").ToString), DS.Tables("ACC_V").Rows(J).Item("Money").ToString, False, DS.Tables("ACC_D").Rows(0).Item("CodeD").ToString, DS.Tables("ACC_V").Rows(J).Item("Number").ToString, DS.Tables("ACC_V").Rows(J).Item("Date").ToString)
+                        Else
+                            Make_HR(-Val(DS.Tables("ACC_V").Rows(J).Item("Daen").ToString), Val(DS.Tables("ACC_V").Rows(J).Item("SolM").ToString), DS.Tables("ACC_V").Rows(J).Item("Money").ToString, False, DS.Tables("ACC_V").Rows(J).Item("Code").ToString, DS.Tables("ACC_V").Rows(J).Item("Number").ToString, DS.Tables("ACC_V").Rows(J).Item("Date").ToString)
+                            Make_HR_A(-Val(DS.Tables("ACC_V").Rows(J).Item("Daen").ToString), Val(DS.Tables("ACC_V").Rows(J).Item("SolM").ToString), DS.Tables("ACC_V").Rows(J).Item("Money").ToString, False, DS.Tables("ACC_V").Rows(J).Item("CCode").ToString, DS.Tables("ACC_V").Rows(J).Item("Number").ToString, DS.Tables("ACC_V").Rows(J).Item("Date").ToString)
+                            Make_HR(-Val(DS.Tables("ACC_V").Rows(J).Item("Daen").ToString), Val(DS.Tables("ACC_V").Rows(J).Item("SolM").ToString), DS.Tables("ACC_V").Rows(J).Item("Money").ToString, True, DS.Tables("ACC_D").Rows(0).Item("CodeD").ToString, DS.Tables("ACC_V").Rows(J).Item("Number").ToString, DS.Tables("ACC_V").Rows(J).Item("Date").ToString)
+                        End If
+                    Next
+                    DS.Tables("ACC_V").Clear()
                 End If
                 Data_Delete("ACC_D", " Where [Number] = " & tNumInv)
                 Data_Delete("ACC_E", " Where [Number] = " & tNumInv)
