@@ -11,10 +11,12 @@ Public Class OptionsA
             TDate.Value = Days_In_Month(CardG_Date1) & "/" & t_NumInv & "/" & CardG_Date1.Year
         Else
             CardG_Date1 = CDate("01/01/" & CardG_Date1.Year)
-            ' Week 3 gives January 15; the range then runs January 16 to 22.
+            ' Week 3 gives January 15; the range then runs January 16 to 22. Week 1 runs from
+            ' January 1, which the sheet also counts as week 1.
             CardG_Date1 = DateAdd(DateInterval.WeekOfYear, (t_NumInv - 1), CardG_Date1)
             FDate.Value = DateAdd(DateInterval.Day, 1, CardG_Date1)
             TDate.Value = DateAdd(DateInterval.Day, 6, FDate.Value)
+            If t_NumInv = 1 Then FDate.Value = CardG_Date1
         End If
         Me.AcceptButton = Me.BtnOK
     End Sub
