@@ -260,9 +260,9 @@ Public Class FrmSQA1
             i = F.ShowDialog(Me)
             If i = 6 Or i = 1 Then
                 With DG
-                    .Item(1, .CurrentRow.Index).Value = F.DG.Item(1, F.DG.CurrentRow.Index).Value
-                    .Item(2, .CurrentRow.Index).Value = F.DG.Item(2, F.DG.CurrentRow.Index).Value
-                    .Item(14, .CurrentRow.Index).Value = F.DG.Item(0, F.DG.CurrentRow.Index).Value
+                    .Item(1, Row).Value = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+                    .Item(2, Row).Value = F.DG.Item(2, F.DG.CurrentRow.Index).Value
+                    .Item(14, Row).Value = F.DG.Item(0, F.DG.CurrentRow.Index).Value
                 End With
             End If
         End If
@@ -276,7 +276,6 @@ Public Class FrmSQA1
         tCodeR = ""
         gStr = ttNumInv
         i = F.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & F.DG.Item(0, F.DG.CurrentRow.Index).Value, "Stock_F", DS)
@@ -842,11 +841,11 @@ Public Class FrmSQA1
                     TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
                 End If
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Call Read_SMoney(ACombo1)
                 Call Activation_Item(1)
@@ -888,11 +887,11 @@ Public Class FrmSQA1
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Call Read_SMoney(ACombo1)
             Call Activation_Item(1)
