@@ -417,6 +417,8 @@ Public Class FrmSQA1
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 If Send Then
                     Motamed = "مرحل"
@@ -548,6 +550,8 @@ Public Class FrmSQA1
                         NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, i1).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send Then
                         Motamed = "مرحل"
