@@ -191,8 +191,8 @@ Public Class FrmSQE6
                     SumNumbers()
                 End If
                 DS.Clear()
-            ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
-                .Item(8, Row).Value = TextValue
+            ElseIf Col = 8 And TextValue <> "" Then
+                If TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank" Then .Item(8, Row).Value = TextValue
             Else
                 .Item(Col, Row).Value = TextValue
             End If
