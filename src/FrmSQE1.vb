@@ -234,9 +234,9 @@ Public Class FrmSQE1
             i = MyForm.ShowDialog(Me)
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 With DG
-                    .Item(1, .CurrentRow.Index).Value = MyForm.DG.Item(1, MyForm.DG.CurrentRow.Index).Value
-                    .Item(2, .CurrentRow.Index).Value = MyForm.DG.Item(2, MyForm.DG.CurrentRow.Index).Value
-                    .Item(14, .CurrentRow.Index).Value = MyForm.DG.Item(0, MyForm.DG.CurrentRow.Index).Value
+                    .Item(1, Row).Value = MyForm.DG.Item(1, MyForm.DG.CurrentRow.Index).Value
+                    .Item(2, Row).Value = MyForm.DG.Item(2, MyForm.DG.CurrentRow.Index).Value
+                    .Item(14, Row).Value = MyForm.DG.Item(0, MyForm.DG.CurrentRow.Index).Value
                 End With
             End If
         End If
@@ -245,7 +245,7 @@ Public Class FrmSQE1
         On Error Resume Next
         Dim MyForm As New FrmSLE1
         tCode = ttCode : tName = ttName : tGroup = "" : tCodeR = "" : gStr = ttNumInv
-        i = MyForm.ShowDialog(Me) : Row = DG.CurrentRow.Index
+        i = MyForm.ShowDialog(Me)
         If i = DialogResult.OK Or i = DialogResult.Yes Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & MyForm.DG.Item(0, MyForm.DG.CurrentRow.Index).Value, "Stock_F", DS)
@@ -650,11 +650,11 @@ Public Class FrmSQE1
                 Call Activation_Item(3)
                 If DG.Item(0, DG.CurrentRow.Index).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Call Read_SMoney(ACombo1) : Call Activation_Item(1) : ACombo1.Text = DG.Item(6, DG.CurrentRow.Index).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 8 Then
@@ -680,11 +680,11 @@ Public Class FrmSQE1
             Call Activation_Item(3)
             If DG.Item(0, DG.CurrentRow.Index).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Call Read_SMoney(ACombo1) : Call Activation_Item(1) : ACombo1.Text = DG.Item(6, DG.CurrentRow.Index).Value
         ElseIf DG.CurrentCell.ColumnIndex = 8 Then
