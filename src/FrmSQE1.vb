@@ -349,6 +349,8 @@ Public Class FrmSQE1
                     Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 If Send Then
                     SSend = "مرحل"
@@ -434,6 +436,8 @@ Public Class FrmSQE1
                         Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         DG.Item(13, j).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send Then
                         SSend = "مرحل"
