@@ -73,7 +73,7 @@ Public Class FrmSQE1
         On Error Resume Next
         With DG
             If Col = 1 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '%" & TextValue & "%'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '%" & Replace(TextValue, "'", "''") & "%'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0)("NoName").ToString Then
                         MsgBox("The account you entered is unacceptable, because it is a main account", vbExclamation, STitle)
@@ -87,7 +87,7 @@ Public Class FrmSQE1
                 End If
                 DS.Clear()
             ElseIf Col = 2 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & TextValue & "%'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & Replace(TextValue, "'", "''") & "%'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0)("NoName").ToString Then
                         MsgBox("The account you entered is unacceptable, because it is a main account", vbExclamation, STitle)
@@ -101,7 +101,7 @@ Public Class FrmSQE1
                 End If
                 DS.Clear()
             ElseIf Col = 3 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] like '%" & TextValue & "%' And [SolPay] < [SolNet]", "Stock_F", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] like '%" & Replace(TextValue, "'", "''") & "%' And [SolPay] < [SolNet]", "Stock_F", DS)
                 If DS.Tables("Stock_F").Rows.Count = 1 Then
                     .Item(1, Row).Value = DS.Tables("Stock_F").Rows(0)("Code").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_F").Rows(0)("Name").ToString
@@ -128,7 +128,7 @@ Public Class FrmSQE1
                 End If
                 DS.Clear()
             ElseIf Col = 6 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & TextValue & "'", "ACC_Y", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(TextValue, "'", "''") & "'", "ACC_Y", DS)
                 If DS.Tables("ACC_Y").Rows.Count > 0 Then
                     .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0)("Money").ToString
                     .Item(7, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
