@@ -321,7 +321,7 @@ Public Class FrmSQE1
             Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & NumRec)
             If DG.Item(1, Row).Value <> "" And DG.Item(3, Row).Value <> "" Then
                 If DG.Item(0, Row).Value = "" Then DG.Item(0, Row).Value = Format(Me.SDate.Value, "dd/MM/yyyy")
-                TDate.Value = CDate(DG.Item(0, Row).Value)
+                TDate.Value = DateTime.ParseExact(CStr(DG.Item(0, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                 SDate = Format(TDate.Value, S_Date)
                 Select Case DG.Item(8, Row).Value
                     Case " Cheques"
@@ -404,7 +404,7 @@ Public Class FrmSQE1
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & NumRec)
                 If DG.Item(1, j).Value <> "" And DG.Item(3, j).Value <> "" Then
                     If DG.Item(0, j).Value = "" Then DG.Item(0, j).Value = Format(Me.SDate.Value, "dd/MM/yyyy")
-                    TDate.Value = CDate(DG.Item(0, j).Value)
+                    TDate.Value = DateTime.ParseExact(CStr(DG.Item(0, j).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                     SDate = Format(TDate.Value, S_Date)
                     Select Case DG.Item(8, j).Value
                         Case " Cheques"
