@@ -495,7 +495,7 @@ Public Class FrmSQE6
                 ' An empty payment date defaults to SDate, which Load sets to today, and the
                 ' default is written back into the grid.
                 If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Format(SDate.Value, "dd/MM/yyyy")
-                TDate.Value = CDate(.Item(0, Row).Value)
+                TDate.Value = DateTime.ParseExact(CStr(.Item(0, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                 DDate = Format(TDate.Value, S_Date)
                 ' The method of pay picks the posting account from the user's settings. " Cheques"
                 ' carries a leading space and must match the value Check_Wafa accepts.
@@ -672,7 +672,7 @@ Public Class FrmSQE6
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & NumRec)
                 If .Item(1, i).Value <> "" And .Item(3, i).Value <> "" Then
                     If .Item(0, i).Value = "" Then .Item(0, i).Value = Format(SDate.Value, "dd/MM/yyyy")
-                    TDate.Value = CDate(.Item(0, i).Value)
+                    TDate.Value = DateTime.ParseExact(CStr(.Item(0, i).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                     DDate = Format(TDate.Value, S_Date)
                     Select Case .Item(8, i).Value
                         Case " Cheques"
