@@ -355,11 +355,11 @@ Public Class FrmSQE6
             tName = ttName
             i = FrmALE1.ShowDialog(Me)
             If i = 6 Or i = 1 Then
-                DG.Item(1, DG.CurrentRow.Index).Value = FrmALE1.DG.Item(1, FrmALE1.DG.CurrentRow.Index).Value
-                DG.Item(2, DG.CurrentRow.Index).Value = FrmALE1.DG.Item(2, FrmALE1.DG.CurrentRow.Index).Value
+                DG.Item(1, Row).Value = FrmALE1.DG.Item(1, FrmALE1.DG.CurrentRow.Index).Value
+                DG.Item(2, Row).Value = FrmALE1.DG.Item(2, FrmALE1.DG.CurrentRow.Index).Value
                 ' The picker's column 0 holds the account number, which is stored in hidden column
                 ' 14.
-                DG.Item(14, DG.CurrentRow.Index).Value = FrmALE1.DG.Item(0, FrmALE1.DG.CurrentRow.Index).Value
+                DG.Item(14, Row).Value = FrmALE1.DG.Item(0, FrmALE1.DG.CurrentRow.Index).Value
             End If
         End If
     End Sub
@@ -373,7 +373,6 @@ Public Class FrmSQE6
         ' gStr carries the typed invoice number to the invoice picker as its filter.
         gStr = ttNumInv
         i = FrmSLE6.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 ' The full invoice is re-read by the Number in the picker's column 0.
@@ -1056,11 +1055,11 @@ Public Class FrmSQE6
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)
@@ -1105,11 +1104,11 @@ Public Class FrmSQE6
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)
