@@ -288,9 +288,9 @@ Public Class FrmSQA6
         ' DialogResult Yes (6) or OK (1) accepts the picked row; any other result leaves the grid
         ' as it was.
         If i = 6 Or i = 1 Then
-            DG.Item(1, DG.CurrentRow.Index).Value = FrmRef.DG.Item(1, FrmRef.DG.CurrentRow.Index).Value
-            DG.Item(2, DG.CurrentRow.Index).Value = FrmRef.DG.Item(2, FrmRef.DG.CurrentRow.Index).Value
-            DG.Item(14, DG.CurrentRow.Index).Value = FrmRef.DG.Item(0, FrmRef.DG.CurrentRow.Index).Value
+            DG.Item(1, Row).Value = FrmRef.DG.Item(1, FrmRef.DG.CurrentRow.Index).Value
+            DG.Item(2, Row).Value = FrmRef.DG.Item(2, FrmRef.DG.CurrentRow.Index).Value
+            DG.Item(14, Row).Value = FrmRef.DG.Item(0, FrmRef.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub Activation_FrmSL6(ByVal ttCode As String, ByVal ttName As String, ByVal ttNumInv As String, ByVal Row As Integer)
@@ -298,7 +298,7 @@ Public Class FrmSQA6
         Dim FrmRef = New FrmSLA6()
         tCode = ttCode : tName = ttName : tGroup = "" : tCodeR = ""
         gStr = ttNumInv
-        i = FrmRef.ShowDialog(Me) : Row = DG.CurrentRow.Index
+        i = FrmRef.ShowDialog(Me)
         If i = 6 Or i = 1 Then
             With DG
                 ' The chosen invoice is read again by its Number so the row gets its current SolD
@@ -917,12 +917,12 @@ Public Class FrmSQA6
                         TDate.Value = CDate(.Item(0, DG.CurrentRow.Index).Value)
                     End If
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 1 Then
-                    Call Activation_FrmAL1(.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                    Call Activation_FrmAL1(.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 2 Then
-                    Call Activation_FrmAL1("", .Item(2, DG.CurrentRow.Index).Value, 0)
+                    Call Activation_FrmAL1("", .Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 3 Then
                     Call Activation_FrmSL6(.Item(1, DG.CurrentRow.Index).Value, .Item(2, DG.CurrentRow.Index).Value, _
-                                           .Item(3, DG.CurrentRow.Index).Value, 0)
+                                           .Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 6 Then
                     Call Read_SMoney(ACombo1)
                     Call Activation_Item(1) : ACombo1.Text = .Item(6, DG.CurrentRow.Index).Value
@@ -967,12 +967,12 @@ Public Class FrmSQA6
                 TDate.Value = CDate(DG.Item(0, DG.CurrentRow.Index).Value)
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
             Call Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, _
-                                   DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                                   DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Call Read_SMoney(ACombo1)
             Call Activation_Item(1) : ACombo1.Text = DG.Item(6, DG.CurrentRow.Index).Value
