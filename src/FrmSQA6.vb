@@ -439,6 +439,8 @@ Public Class FrmSQA6
                 ' written back to column 13, so saving the row again updates the same record.
                 If NumRec = Nothing Then
                     Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i : NumRec = Add_Rec_Empty(12, "ACC_D") : .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 If Send = True Then Sol = "مرحل" Else Sol = "غير مرحل"
                 ' A receipt puts the amount on the ACC_D Maden side with a positive Betwen. For
@@ -590,6 +592,8 @@ Public Class FrmSQA6
                     DS.Tables("ACC_A").Clear()
                     If NumRec = Nothing Then
                         Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i : NumRec = Add_Rec_Empty(12, "ACC_D") : .Item(13, R).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send = True Then Sol = "مرحل" Else Sol = "غير مرحل"
                     If SNoInv = "إيصال قبض" Then
