@@ -540,6 +540,8 @@ Public Class FrmSQE6
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 ' Users_Check(12) decides whether the voucher is stored as posted. Account
                 ' balances, customer balances and invoice payments are changed only when it is.
@@ -710,6 +712,8 @@ Public Class FrmSQE6
                         NumB = Me.i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, i).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send Then
                         Send1 = "مرحل"
