@@ -1006,30 +1006,32 @@ Public Class FrmSQA6
     Private Sub DG_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        Dim HitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If HitRow < 0 Then HitRow = DG.CurrentRow.Index
         ' Right-clicking a row with no account code does not show the menu.
-        If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        If DG.Item(1, HitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             ' The account's Number goes into T_NumRec and its code into tCode for the two context
             ' menu items. Each backend uses its own command object, and MySQL is written without
             ' brackets.
             If DatabaseType = 0 Then 'SQL
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
             ElseIf DatabaseType = 1 Then 'Access
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then 'My SQL
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
 
