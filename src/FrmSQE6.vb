@@ -1140,17 +1140,20 @@ Public Class FrmSQE6
     End Sub
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
+        Dim HitRow As Integer
         With DG
             ' Rows without an account code do not open the menu.
             If .RowCount = 0 Then Exit Sub
-            If .Item(1, .CurrentRow.Index).Value = "" Then Exit Sub
+            HitRow = .HitTest(e.X, e.Y).RowIndex
+            If HitRow < 0 Then HitRow = .CurrentRow.Index
+            If .Item(1, HitRow).Value = "" Then Exit Sub
         End With
         ' A right-click stores the account's Number in T_NumRec and its code in tCode for the
         ' account card and statement forms.
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
             If DatabaseType = 0 Then
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then
@@ -1158,7 +1161,7 @@ Public Class FrmSQE6
                 End If
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then
@@ -1166,7 +1169,7 @@ Public Class FrmSQE6
                 End If
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then
@@ -1174,7 +1177,7 @@ Public Class FrmSQE6
                 End If
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
 
