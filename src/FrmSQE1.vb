@@ -708,23 +708,25 @@ Public Class FrmSQE1
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim HitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If HitRow < 0 Then HitRow = DG.CurrentRow.Index
+        If DG.Item(1, HitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             If DatabaseType = 0 Then
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, HitRow).Value & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR.Item("Number")
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
 
