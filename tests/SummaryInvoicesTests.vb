@@ -216,6 +216,50 @@ Public Class SummaryInvoicesTests
         End Try
     End Sub
 
+    ''' <summary>I67: a payment row saved again after another row was saved keeps its own voucher's number.</summary>
+    <Fact>
+    Public Sub I67_Payment_Row_Saved_Again_Keeps_Its_Voucher_Number()
+        Login()
+        Dim Before As String = "", After As String = ""
+        Enter_Invoice(Ui.Start().MenuI61, "1041", "P8", Sub(F) Lines(F, {"Lunch", "2", "10"}))
+        Ui.When(Of FrmSPE6)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSQE6)(Sub(F)
+                                Try
+                                    Dim NumB = Function() Sql("SELECT GROUP_CONCAT(NumB ORDER BY Number) FROM ACC_D WHERE Number IN (" & Val(F.DG(13, 0).Value) & ", " & Val(F.DG(13, 1).Value) & ")")
+                                    Dim Save = Sub(R As Integer)
+                                                   F.DG.CurrentCell = F.DG(11, R)
+                                                   AccountsTests.Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                               End Sub
+                                    ' 5 paid on each of two rows, Enter at a row's end saves it; then the first row is saved again.
+                                    For R = 0 To 1
+                                        PosTests.Type(F.DG, F.Text1, 3, R, "P8")
+                                        PosTests.Type(F.DG, F.Text1, 5, R, "5")
+                                        Save(R)
+                                    Next
+                                    Before = NumB()
+                                    Save(0)
+                                    After = NumB()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI67)
+        ' Both payments deleted from the list.
+        Ui.When(Of FrmSPE6)(Sub(F)
+                                F.SNumDoc.Text = "P8"
+                                F.P07.PerformClick()
+                                F.DG.SelectAll()
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI67)
+        Assert.Equal(2, Before.Split(","c).Distinct().Count())
+        Assert.Equal(Before, After)
+    End Sub
+
     <Fact>
     Public Sub I62_Arabic_Purchases_Summary_Invoice_Asks_To_Confirm_Then_Posts()
         Login()
