@@ -123,6 +123,7 @@ Public Class FrmSQA7
                     ' main account, which is refused.
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", MsgBoxStyle.Exclamation, STitle)
+                        DS.Clear()
                         Exit Sub
                     End If
                     .Item(1, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
@@ -140,6 +141,7 @@ Public Class FrmSQA7
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", MsgBoxStyle.Exclamation, STitle)
+                        DS.Clear()
                         Exit Sub
                     End If
                     .Item(1, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
