@@ -199,7 +199,7 @@ Public Class FrmSQA7
 
             ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
                 .Item(8, Row).Value = TextValue
-            ElseIf TextValue <> "" Then
+            ElseIf Col <> 8 And TextValue <> "" Then
                 .Item(Col, Row).Value = TextValue
             End If
         End With
