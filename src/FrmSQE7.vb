@@ -154,9 +154,9 @@ Public Class FrmSQE7
                 End If
                 DS.Clear()
 
-            ElseIf Col = 8 And Not TextValue = "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
+            ElseIf Col = 8 And Not TextValue = "" Then
 
-                .Item(8, Row).Value = TextValue
+                If TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank" Then .Item(8, Row).Value = TextValue
 
             Else
                 .Item(Col, Row).Value = TextValue
