@@ -337,7 +337,7 @@ Public Class FrmSQA7
     Private Sub Activation_FrmAL1(ByVal ttCode As String, ByVal ttName As String, ByVal Row As Integer)
         ' Account picker, which opens only with Users_CheckL(1). The filter is passed through the
         ' shared tCode and tName, and results 6 (Yes) and 1 (OK) accept. Picker columns 1, 2 and 0
-        ' fill code, name and account Number (column 14) of the current row.
+        ' fill code, name and account Number (column 14) of row Row.
         On Error Resume Next
 
         If Users_CheckL(1) = False Then Exit Sub
@@ -346,9 +346,9 @@ Public Class FrmSQA7
         tName = ttName
         i = A.ShowDialog(Me)
         If i = 6 Or i = 1 Then
-            DG.Item(1, DG.CurrentRow.Index).Value = A.DG.Item(1, A.DG.CurrentRow.Index).Value
-            DG.Item(2, DG.CurrentRow.Index).Value = A.DG.Item(2, A.DG.CurrentRow.Index).Value
-            DG.Item(14, DG.CurrentRow.Index).Value = A.DG.Item(0, A.DG.CurrentRow.Index).Value
+            DG.Item(1, Row).Value = A.DG.Item(1, A.DG.CurrentRow.Index).Value
+            DG.Item(2, Row).Value = A.DG.Item(2, A.DG.CurrentRow.Index).Value
+            DG.Item(14, Row).Value = A.DG.Item(0, A.DG.CurrentRow.Index).Value
         End If
     End Sub
     '==============================================================================
@@ -364,7 +364,6 @@ Public Class FrmSQA7
         tCodeR = ""
         gStr = ttNumInv
         i = A.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & A.DG.Item(0, A.DG.CurrentRow.Index).Value, "Stock_L", DS)
@@ -1094,11 +1093,11 @@ Public Class FrmSQA7
                     TDate.Value = CType(DG.Item(0, DG.CurrentRow.Index).Value, Date)
                 End If
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
@@ -1147,11 +1146,11 @@ Public Class FrmSQA7
                 TDate.Value = CType(DG.Item(0, DG.CurrentRow.Index).Value, Date)
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)
