@@ -290,9 +290,9 @@ Public Class FrmSQE7
                 i = MyF5.ShowDialog(Me)
 
                 If i = vbYes Or i = vbOK Then
-                    .Item(1, .CurrentRow.Index).Value = MyF5.DG.Item(1, MyF5.DG.CurrentRow.Index).Value
-                    .Item(2, .CurrentRow.Index).Value = MyF5.DG.Item(2, MyF5.DG.CurrentRow.Index).Value
-                    .Item(14, .CurrentRow.Index).Value = MyF5.DG.Item(0, MyF5.DG.CurrentRow.Index).Value
+                    .Item(1, Row).Value = MyF5.DG.Item(1, MyF5.DG.CurrentRow.Index).Value
+                    .Item(2, Row).Value = MyF5.DG.Item(2, MyF5.DG.CurrentRow.Index).Value
+                    .Item(14, Row).Value = MyF5.DG.Item(0, MyF5.DG.CurrentRow.Index).Value
                 End If
 
             End If
@@ -310,7 +310,6 @@ Public Class FrmSQE7
             tCodeR = ""
             gStr = ttNumInv
             i = MyF21.ShowDialog(Me)
-            Row = DG.CurrentRow.Index
             If i = vbYes Or i = vbOK Then
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & MyF21.DG.Item(0, MyF21.DG.CurrentRow.Index).Value, "Stock_L", DS)
                 .Item(1, Row).Value = DS.Tables("Stock_L").Rows(0).Item("Code").ToString
@@ -944,11 +943,11 @@ Public Class FrmSQE7
                     TDate.Value = CDate(DG.Item(0, DG.CurrentRow.Index).Value)
                 End If
             ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 1 Then
-                Activation_FrmAL1(.Item(1, .CurrentRow.Index).Value, "", 0)
+                Activation_FrmAL1(.Item(1, .CurrentRow.Index).Value, "", .CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 2 Then
-                Activation_FrmAL1("", .Item(2, .CurrentRow.Index).Value, 0)
+                Activation_FrmAL1("", .Item(2, .CurrentRow.Index).Value, .CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 3 Then
-                Activation_FrmSL7(.Item(1, .CurrentRow.Index).Value, .Item(2, .CurrentRow.Index).Value, .Item(3, .CurrentRow.Index).Value, 0)
+                Activation_FrmSL7(.Item(1, .CurrentRow.Index).Value, .Item(2, .CurrentRow.Index).Value, .Item(3, .CurrentRow.Index).Value, .CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 6 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
@@ -993,13 +992,13 @@ Public Class FrmSQE7
             End If
 
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
 
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
 
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
 
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
