@@ -294,6 +294,7 @@ Public Class FrmSQE7
                     .Item(2, Row).Value = MyF5.DG.Item(2, MyF5.DG.CurrentRow.Index).Value
                     .Item(14, Row).Value = MyF5.DG.Item(0, MyF5.DG.CurrentRow.Index).Value
                 End If
+                MyF5.Dispose()
 
             End If
         End With
@@ -334,6 +335,7 @@ Public Class FrmSQE7
                 DG.CurrentCell = DG.Rows(DG.CurrentRow.Index).Cells(DG.CurrentCell.ColumnIndex + 2)
 
             End If
+            MyF21.Dispose()
 
         End With
     End Sub
