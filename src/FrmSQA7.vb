@@ -350,6 +350,7 @@ Public Class FrmSQA7
             DG.Item(2, Row).Value = A.DG.Item(2, A.DG.CurrentRow.Index).Value
             DG.Item(14, Row).Value = A.DG.Item(0, A.DG.CurrentRow.Index).Value
         End If
+        A.Dispose()
     End Sub
     '==============================================================================
     Private Sub Activation_FrmSL7(ByVal ttCode As String, ByVal ttName As String, ByVal ttNumInv As String, ByVal Row As Integer)
@@ -391,6 +392,7 @@ Public Class FrmSQA7
                 .CurrentCell = .Rows(.CurrentRow.Index).Cells(.CurrentCell.ColumnIndex + 2)
             End With
         End If
+        A.Dispose()
     End Sub
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
     Private bF2Edit As Boolean = False
