@@ -554,6 +554,9 @@ Public Class FrmSQA7
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    ' An existing voucher keeps the NumB stored in its ACC_D record.
+                    NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
                 End If
                 '============================================
                 If Send Then
@@ -734,6 +737,8 @@ Public Class FrmSQA7
                         NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, Row).Value = NumRec
+                    Else
+                        NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
                     End If
                     '============================================
                     If Send Then
