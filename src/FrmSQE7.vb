@@ -465,6 +465,8 @@ Public Class FrmSQE7
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
                 End If
 
                 If Send Then
@@ -621,6 +623,8 @@ Public Class FrmSQE7
                         NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, ii).Value = NumRec
+                    Else
+                        NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
                     End If
 
                     If Send Then
