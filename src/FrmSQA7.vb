@@ -711,6 +711,9 @@ Public Class FrmSQA7
                         Case "Bank"
                             PayCode = Users_Text05
                             PayName = Users_Text06
+                        Case Else
+                            PayCode = ""
+                            PayName = ""
                     End Select
                     '-------------------
                     Select Case .Item(16, Row).Value
