@@ -594,6 +594,9 @@ Public Class FrmSQE7
                         Case "Bank"
                             CdNo = Users_Text05
                             Str1 = Users_Text06
+                        Case Else
+                            CdNo = ""
+                            Str1 = ""
                     End Select
 
                     Select Case .Item(16, ii).Value
