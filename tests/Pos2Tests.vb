@@ -93,6 +93,48 @@ Public Class Pos2Tests
         Assert.Equal("Payment Voucher 60 101:60-0", Sql("SELECT CONCAT(D.NoInvE, ' ', D.Daen + 0, ' ', E.Code, ':', E.Maden + 0, '-', E.Daen + 0) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher'"))
     End Sub
 
+    ''' <summary>I76: a payment saved again after the next row's keeps its own voucher number.</summary>
+    <Fact>
+    Public Sub I76_Payment_Saved_Again_Keeps_Its_Number()
+        PosTests.Login()
+        Ui.When(Of FrmSAE7)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSME7)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 1, 0, "101")
+                                    PosTests.Type(F.DG, F.Text1, 3, 0, "K1")
+                                    PosTests.Type(F.DG, F.Text1, 6, 0, "100")
+                                    PosTests.Type(F.DG, F.Text1, 1, 1, "101")
+                                    PosTests.Type(F.DG, F.Text1, 3, 1, "K2")
+                                    PosTests.Type(F.DG, F.Text1, 6, 1, "50")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI71)
+        Ui.When(Of FrmSPE7)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSQE7)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 3, 0, "K1")
+                                    PosTests.Type(F.DG, F.Text1, 3, 1, "K2")
+                                    ' Enter on a row's last column saves it: row 0, row 1, then row 0 again.
+                                    For Each Row As Integer In {0, 1, 0}
+                                        PosTests.Type(F.DG, F.Text1, 11, Row, CStr(F.DG(11, Row).Value))
+                                    Next
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI76)
+        Assert.Equal("2", Sql("SELECT COUNT(DISTINCT D.NumB) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher' AND E.SNumDoc IN ('K1', 'K2')"))
+    End Sub
+
     <Fact>
     Public Sub I73_Arabic_Expenses_Save_Then_Edit()
         PosTests.Login()
