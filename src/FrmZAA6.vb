@@ -115,6 +115,7 @@ Public Class FrmZAA6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
         Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & _
