@@ -208,7 +208,12 @@ Public Class FrmZAE6
             Call Open_Net()
             For Each DGR As DataGridViewRow In DG.SelectedRows
                 ' Cell 0 is the hidden Number column.
+                Err.Clear()
                 Call Data_Delete("Employee", " Where [Number] = " & DG.Item(0, DGR.Index).Value)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Exit For
+                End If
                 DG.Rows.RemoveAt(DGR.Index)
                 Application.DoEvents()
             Next
