@@ -283,6 +283,7 @@ Partial Public Class FrmZAA7
             New_Edit(30) = P04.Enabled
             Is_Save(30) = False
             If Users_Check(10) = True Then
+                AddHandler X.FormClosed, AddressOf EditForm_Closed
                 X.Show(Me)
             Else
                 X.ShowDialog(Me)
