@@ -44,7 +44,7 @@ Public Class FrmSVE7
 
 
         If NoInv.Text <> "" Then
-            S1 = S1 & " And [NoInvE] = '" & NoInv.Text & "'"
+            S1 = S1 & " And [NoInvE] = '" & Sql_Text(NoInv.Text) & "'"
         End If
         If Not Users_CheckL(127) And DatabaseType = 0 Then
             S1 = S1 & " And [Send] = 'False'"
