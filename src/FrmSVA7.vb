@@ -161,6 +161,7 @@ Public Class FrmSVA7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         'Access تهيئة طلب مجموعة السجلات لقواعد
         If DatabaseType = 0 Then
@@ -186,6 +187,7 @@ Public Class FrmSVA7
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
