@@ -185,7 +185,12 @@ Partial Public Class FrmZAA7
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
             For Each SelectedRow As DataGridViewRow In DG.SelectedRows
+                Err.Clear()
                 Data_Delete("Employee", " Where [Number] = " & DG.Item(0, SelectedRow.Index).Value)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Exit For
+                End If
                 DG.Rows.RemoveAt(SelectedRow.Index)
                 Application.DoEvents()
             Next

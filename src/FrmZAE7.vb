@@ -165,7 +165,12 @@ Public Class FrmZAE7
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
             For Each oRow As DataGridViewRow In DG.SelectedRows
+                Err.Clear()
                 Data_Delete("Employee", " Where [Number] = " & DG(0, oRow.Index).Value)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Exit For
+                End If
                 DG.Rows.RemoveAt(oRow.Index)
                 Application.DoEvents()
             Next
