@@ -140,6 +140,7 @@ Public Class FrmZAA4
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
 
         ' TSFilter sits between the WHERE clause and Order By, so it must be empty or a fragment
         ' that continues the WHERE clause.

@@ -92,6 +92,7 @@ Partial Public Class FrmZAA7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
         Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" _

@@ -111,6 +111,7 @@ Public Class FrmZAE4
             DG.ClearSelection()
             DG.DataSource = Nothing
             DT.Clear()
+            DT = New DataTable
             Err.Clear()
 
             If DatabaseType = DatabaseTypes.SQLServer Then

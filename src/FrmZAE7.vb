@@ -74,6 +74,7 @@ Public Class FrmZAE7
         DG.DataSource = Nothing
 
         DT.Clear()
+        DT = New DataTable
         Err.Clear()
 
         If DatabaseType = 0 Then
