@@ -454,6 +454,29 @@ Public Class EmployeesTests
         Assert.Equal("Oven Car", FilesTests.Scalar("SELECT GROUP_CONCAT(NameA ORDER BY Mos SEPARATOR ' ') FROM Employee WHERE Code IN ('M7', 'A7')"))
     End Sub
 
+    ''' <summary>Z7 with the right to open cards beside the list: a card saved and closed shows in the list.</summary>
+    <Fact>
+    Public Sub Z7_A_Card_Beside_The_List_Refreshes_It_When_Saved_And_Closed()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Old = Users_Check(10)
+        Users_Check(10) = True
+        Try
+            Ui.Click(Ui.Start().MenuZ7)
+            Dim L = Application.OpenForms.OfType(Of FrmZAE7)().Single()
+            Dim Before = L.DG.RowCount
+            L.P05.PerformClick()
+            Dim C = Application.OpenForms.OfType(Of FrmZNE7)().Single()
+            C.SCode.Text = "A8" : C.NameA.Text = "Bus" : C.CmdSave.PerformClick() : C.Close()
+            Application.DoEvents()
+            Assert.Equal(Before + 1, L.DG.RowCount)
+        Finally
+            Users_Check(10) = Old
+            For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(X) TypeOf X Is FrmZAE7 OrElse TypeOf X Is FrmZNE7).ToList()
+                F.Close()
+            Next
+        End Try
+    End Sub
+
     ''' <summary>Z3: About shows this computer's ID and offers registration; a registration ID that is not this computer's is refused.</summary>
     <Fact>
     Public Sub Z3_About_Shows_The_Computer_ID_And_Refuses_A_Wrong_Registration()
