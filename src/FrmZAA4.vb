@@ -196,6 +196,9 @@ Public Class FrmZAA4
         End If
         Me.Cursor = Cursors.Default
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(22) Then Flex_Ref()
+    End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, _
                                   ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs _
@@ -300,6 +303,7 @@ Public Class FrmZAA4
         ' Show returns at once, so on that path Is_Save is checked before anything can be saved
         ' and the list is not refreshed here.
         If Users_Check(10) = True Then
+            AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
         Else
             FrmZNA4.ShowDialog(Me)
@@ -317,6 +321,7 @@ Public Class FrmZAA4
         Is_Save(22) = False
         New_Edit(22) = True
         If Users_Check(10) = True Then
+            AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
         Else
             FrmZNA4.ShowDialog(Me)
@@ -376,6 +381,7 @@ Public Class FrmZAA4
         New_Edit(22) = P04.Enabled
         Is_Save(22) = False
         If Users_Check(10) = True Then
+            AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
         Else
             FrmZNA4.ShowDialog(Me)

@@ -153,6 +153,9 @@ Public Class FrmZAA6
         End If
         Cursor = Cursors.Default
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(29) Then Flex_Ref()
+    End Sub
     '======================================================
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
@@ -238,6 +241,7 @@ Public Class FrmZAA6
         Is_Save(29) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler NewF.FormClosed, AddressOf Card_Closed
             NewF.Show(Me)
         Else
             NewF.ShowDialog(Me)
@@ -254,6 +258,7 @@ Public Class FrmZAA6
         Is_Save(29) = False
         New_Edit(29) = True
         If Users_Check(10) = True Then
+            AddHandler NewF.FormClosed, AddressOf Card_Closed
             NewF.Show(Me)
         Else
             NewF.ShowDialog(Me)
@@ -317,6 +322,7 @@ Public Class FrmZAA6
             New_Edit(29) = P04.Enabled
             Is_Save(29) = False
             If Users_Check(10) = True Then
+                AddHandler NewF.FormClosed, AddressOf Card_Closed
                 NewF.Show(Me)
             Else
                 NewF.ShowDialog(Me)

@@ -175,6 +175,9 @@ Public Class FrmZAE4
             Me.Cursor = Cursors.Default
         End If
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(22) Then Flex_Ref()
+    End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
@@ -263,6 +266,7 @@ Public Class FrmZAE4
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
+            AddHandler New_Phone_List.FormClosed, AddressOf Card_Closed
             New_Phone_List.Show(Me)
         Else
             New_Phone_List.ShowDialog(Me)
@@ -283,6 +287,7 @@ Public Class FrmZAE4
         New_Edit(22) = True
 
         If Users_Check(10) Then
+            AddHandler New_Phone_List.FormClosed, AddressOf Card_Closed
             New_Phone_List.Show(Me)
         Else
             New_Phone_List.ShowDialog(Me)
@@ -337,6 +342,7 @@ Public Class FrmZAE4
             New_Edit(22) = P04.Enabled
             Is_Save(22) = False
             If Users_Check(10) Then
+                AddHandler New_Phone_List.FormClosed, AddressOf Card_Closed
                 New_Phone_List.Show(Me)
             Else
                 New_Phone_List.ShowDialog(Me)

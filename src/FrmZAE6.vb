@@ -153,6 +153,9 @@ Public Class FrmZAE6
         If DG.RowCount > 0 Then TQty.Text = "Records Total : " & DG.Rows.Count Else TQty.Text = "Records Total : 0"
         Cursor = Cursors.Default
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(29) Then Flex_Ref()
+    End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
         DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
@@ -234,6 +237,7 @@ Public Class FrmZAE6
         Is_Save(29) = False
         T_NumRec = CInt(Val(DG.Item(0, DG.CurrentRow.Index).Value))
         If Users_Check(10) Then
+            AddHandler frmtmp.FormClosed, AddressOf Card_Closed
             frmtmp.Show(Me)
         Else
             frmtmp.ShowDialog(Me)
@@ -248,6 +252,7 @@ Public Class FrmZAE6
         Is_Save(29) = False
         New_Edit(29) = True
         If Users_Check(10) Then
+            AddHandler frmtmp.FormClosed, AddressOf Card_Closed
             frmtmp.Show(Me)
         Else
             frmtmp.ShowDialog(Me)
@@ -302,6 +307,7 @@ Public Class FrmZAE6
             New_Edit(29) = P04.Enabled
             Is_Save(29) = False
             If Users_Check(10) Then
+                AddHandler frmtmp.FormClosed, AddressOf Card_Closed
                 frmtmp.Show(Me)
             Else
                 frmtmp.ShowDialog(Me)
