@@ -247,6 +247,9 @@ Public Class FrmSVA7
         End If
         Cursor = Cursors.Default
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(13) Then Flex_Ref()
+    End Sub
 
     Private Sub DG_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightBlue
@@ -306,6 +309,7 @@ Public Class FrmSVA7
         New_Edit(13) = P04.Enabled
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler Frm.FormClosed, AddressOf Card_Closed
             Frm.Show(Me)
         Else
             Frm.ShowDialog(Me)
@@ -377,6 +381,7 @@ Public Class FrmSVA7
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) Then
+                AddHandler Frm.FormClosed, AddressOf Card_Closed
                 Frm.Show(Me)
             Else
                 Frm.ShowDialog(Me)

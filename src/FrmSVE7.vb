@@ -234,6 +234,9 @@ Public Class FrmSVE7
 
         Cursor = Cursors.Default
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(13) Then Flex_Ref()
+    End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightBlue
         DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
@@ -277,6 +280,7 @@ Public Class FrmSVE7
         New_Edit(13) = P04.Enabled
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler F1.FormClosed, AddressOf Card_Closed
             F1.Show(Me)
         Else
             F1.ShowDialog(Me)
@@ -333,6 +337,7 @@ Public Class FrmSVE7
             tNoInv = NoInv.Text
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler F1.FormClosed, AddressOf Card_Closed
                 F1.Show(Me)
             Else
                 F1.ShowDialog(Me)
