@@ -161,6 +161,7 @@ Public Class FrmZNA4
 
             ' A new card has NumRec 0. The empty row must exist and NumRec must hold its number
             ' before the update below, because that update finds the row only by Number.
+            Err.Clear()
             If NumRec = 0 Then NumRec = Add_Rec_Empty(8, "Phones")
 
             Data_UpDate("Phones", "[Code] = '" & Sql_Text(SCode.Text) & _
@@ -192,6 +193,13 @@ Public Class FrmZNA4
                         "', [UserName] = '" & Change_To_Char(UserName.Checked) & _
                         "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", _
                         " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then
+                Close_Net()
+                MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                FirstName.Focus()
+                Ok = False
+                Exit Sub
+            End If
             Is_Save(22) = True
             Close_Net()
 
