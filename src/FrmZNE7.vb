@@ -33,6 +33,7 @@ Public Class FrmZNE7
     End Sub
     Private Sub Is_Older()
         On Error Resume Next
+        Err.Clear()
         ' Only the first matching row is read. The code counts as free when no asset row (Mos = 2)
         ' uses it, or when that row is the record being edited.
         If DatabaseType = 0 Then
@@ -75,6 +76,7 @@ Public Class FrmZNE7
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
     '======================================================================= S_Save
     Private Sub S_Save()
