@@ -40,6 +40,7 @@ Public Class FrmZNE6
 
     Private Sub Is_Older()
         On Error Resume Next
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = "Select [Number] From [Employee] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [Mos] = 1"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
@@ -74,6 +75,7 @@ Public Class FrmZNE6
             End If
             MyDR.Close()
         End If
+        If Err.Number <> 0 Then Ok = False
     End Sub
 
     Private Sub S_Save()
@@ -89,6 +91,7 @@ Public Class FrmZNE6
             Open_Net()
             ' A new card gets its Number only when it is first saved. NumRec keeps it, so saving
             ' again updates the same row instead of adding another.
+            Err.Clear()
             If NumRec = 0 Then NumRec = Add_Rec_Empty(21, "Employee")
             Data_UpDate("Employee", "[Mos] = 1, [Code] = '" & SCode.Text.Replace("'", "''") & "', [NameA] = '" & NameA.Text.Replace("'", "''") & "', [NameE] = '" & NameE.Text.Replace("'", "''") & "', " _
               & "[JobType] = '" & JobType.Text.Replace("'", "''") & "', [Nationality] = '" & Nationality.Text.Replace("'", "''") & "', " _
@@ -99,6 +102,10 @@ Public Class FrmZNE6
               & "[ResidentExpiryDate] = '" & Format(ResidentExpiryDate.Value, S_Date) & "', " _
               & "[Notes] = '" & Notes.Text.Replace("'", "''") & "', [UserName] = '" & Replace(Users_UserName, "'", "''") & "', [LastDate] = '" & Format(DateAndTime.Now.Date, S_Date) & "'", _
               " Where [Number] = " & NumRec)
+            If Err.Number <> 0 Then
+                Close_Net() : MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
+                Ok = False : Exit Sub
+            End If
             Is_Save(29) = True
             Close_Net() : SCode.Focus() : Majed()
         Else
