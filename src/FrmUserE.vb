@@ -23,30 +23,39 @@ Public Class FrmUserE
         ' 0 is SQL Server, 1 Access, 2 MySQL; any other value leaves both lists empty.
         If DatabaseType = 0 Then
             GSQLCmd.CommandText = ("SELECT * FROM Users")
+            Err.Clear()
             GDR = GSQLCmd.ExecuteReader
-            Do While GDR.Read
-                List_Id.Items.Add(GDR("Number"))
-                List1.Items.Add(GDR("UserName"))
-            Loop
+            If Err.Number = 0 Then
+                Do While GDR.Read
+                    List_Id.Items.Add(GDR("Number"))
+                    List1.Items.Add(GDR("UserName"))
+                Loop
+            End If
             GDR.Close()
         Else
             If DatabaseType = 1 Then
                 AccessCmd.CommandText = ("SELECT * FROM Users")
+                Err.Clear()
                 AccessDR = AccessCmd.ExecuteReader
-                Do While AccessDR.Read
-                    List_Id.Items.Add(AccessDR("Number"))
-                    List1.Items.Add(AccessDR("UserName"))
-                Loop
+                If Err.Number = 0 Then
+                    Do While AccessDR.Read
+                        List_Id.Items.Add(AccessDR("Number"))
+                        List1.Items.Add(AccessDR("UserName"))
+                    Loop
+                End If
                 AccessDR.Close()
             Else
                 If DatabaseType = 2 Then
 
                     MySQLCmd.CommandText = ("SELECT * FROM Users")
+                    Err.Clear()
                     MyDR = MySQLCmd.ExecuteReader
-                    Do While MyDR.Read
-                        List_Id.Items.Add(MyDR("Number"))
-                        List1.Items.Add(MyDR("UserName"))
-                    Loop
+                    If Err.Number = 0 Then
+                        Do While MyDR.Read
+                            List_Id.Items.Add(MyDR("Number"))
+                            List1.Items.Add(MyDR("UserName"))
+                        Loop
+                    End If
                     MyDR.Close()
                 End If
             End If
