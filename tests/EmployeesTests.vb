@@ -477,6 +477,21 @@ Public Class EmployeesTests
         End Try
     End Sub
 
+    ''' <summary>Z7: a card the database will not take (a name longer than its column) says so instead of passing as saved.</summary>
+    <Fact>
+    Public Sub Z7_A_Save_The_Database_Refuses_Is_Reported()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Before = Ui.Messages.Count
+        Ui.When(Of FrmZAE7)(Sub(L)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmZNE7)(Sub(C)
+                                C.SCode.Text = "A9" : C.NameA.Text = New String("x"c, 150) : C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuZ7)
+        Assert.Contains("too long", String.Join(" ", Ui.Messages.Skip(Before)))
+    End Sub
+
     ''' <summary>Z3: About shows this computer's ID and offers registration; a registration ID that is not this computer's is refused.</summary>
     <Fact>
     Public Sub Z3_About_Shows_The_Computer_ID_And_Refuses_A_Wrong_Registration()
