@@ -20,10 +20,9 @@ Public Class FrmStrE
     Dim SolRet As Double
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        ' From here on any failing statement is skipped and execution continues with the next one.
-        ' A step can therefore complete with only part of its updates applied, and no message is
-        ' shown.
-        On Error Resume Next
+        ' Any runtime error jumps to ErrHandler. A failed update or read stops the later steps;
+        ' the controls are re-enabled and the error is shown without closing the form.
+        On Error GoTo ErrHandler
         Dim Cnt As Integer
         Dim Cnt_A As Integer
         Dim Cnt_B As Integer
@@ -385,6 +384,26 @@ Public Class FrmStrE
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
         Me.Close()
+        Exit Sub
+
+ErrHandler:
+        Me.Cursor = Cursors.Default
+        DS.Clear()
+        DT1.Clear()
+        DT2.Clear()
+        DT3.Clear()
+
+        Call Close_Net()
+
+        Check5.Enabled = True
+        Check1.Enabled = True
+        Check2.Enabled = True
+        Check3.Enabled = True
+        Check4.Enabled = True
+        CmdOk.Enabled = True
+        CmdCancel.Enabled = True
+
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
