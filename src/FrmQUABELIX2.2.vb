@@ -205,7 +205,7 @@ Partial Public Class FrmQUABELIX2
 
                     ' The balance is looked up only for users who may see column 18.
                     If Users_CheckL(16) Then .Item(18, X).Value = Read_Balance(.Item(2, X).Value, .Item(0, X).Value, .Item(9, X).Value)
-                    Call Read_NameE(.Item(2, X).Value, .Item(19, X).Value, CInt(.Item(20, X).Value))
+                    Call Read_NameE(.Item(2, X).Value, .Item(19, X).Value, .Item(20, X).Value)
 
                 Next
                 ' Fifty blank rows are added after the loaded lines.
