@@ -260,6 +260,66 @@ Public Class InvoicesTests
         Assert.Equal("0 " & Sales, Balances("10401", "404"))
     End Sub
 
+    ''' <summary>I11: deleting a sale takes back the whole journal voucher that one of its lines links to the sale, every line of it.</summary>
+    <Fact>
+    Public Sub I11_Deleting_A_Sale_Takes_Back_Every_Line_Of_Its_Voucher()
+        Login()
+        Customer("10407")
+        Dim Before As String = ""
+        Ui.Checks(True, 12, 14, 37)
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "2")
+                                        F.NumInv.Text = "S19"
+                                        F.SCode.Text = "10407"
+                                        F.TPay.Text = "Credit"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Before = Balances("101", "301")
+            ' 10 into the cash box: 4 from the customer against S19, 6 from capital.
+            Ui.When(Of FrmQAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNE1)(Sub(F)
+                                    Try
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "101")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 0, 0, "10")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 1, "10407")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 1, "4")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 8, 1, "S19")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 2, "301")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 2, "6")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ1)
+        Finally
+            Ui.Checks(False, 12, 14, 37)
+        End Try
+        Assert.Equal("-4", Sql("SELECT SUM(Maden - Daen) FROM ACC_E WHERE NumDoc = (SELECT Number FROM Stock_F WHERE NumInv = 'S19')"))
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.DG.ClearSelection()
+                                F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI11)
+        Assert.Equal("0 " & Before, Balances("10407", "101", "301"))
+    End Sub
+
     <Fact>
     Public Sub I11_Arabic_Cash_Sale_Adds_VAT()
         Login()
