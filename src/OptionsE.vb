@@ -11,10 +11,12 @@ Public Class OptionsE
 
         Else
             CardG_Date1 = "01/01/" & CardG_Date1.Year
-            ' For week 3, From is 1 January plus 15 days and To is six days later.
+            ' For week 3, From is 1 January plus 15 days and To is six days later. Week 1 runs
+            ' from 1 January, which the sheet also counts as week 1.
             CardG_Date1 = DateAdd(DateInterval.WeekOfYear, t_NumInv - 1, CardG_Date1)
             FDate.Value = DateAdd("D", 1, CardG_Date1)
             TDate.Value = DateAdd("D", 6, FDate.Value)
+            If t_NumInv = 1 Then FDate.Value = CardG_Date1
         End If
         Me.AcceptButton = BtnOK
 
