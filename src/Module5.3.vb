@@ -6,12 +6,14 @@ Partial Module Module5
     ''' has a field mapping.
     ''' </summary>
     Private Sub Add_To_Temp1(ByVal X As Integer, ByVal S As String)
-        ' A failing assignment is skipped, so the rest still run and Update saves whatever fields
-        ' were set.
-        On Error Resume Next
+        ' A failing statement stops the copy: the pending record is cancelled and the error is
+        ' raised to the caller.
+        Dim Adding As Boolean = False
+        On Error GoTo Add_Failed
         ' AddNew runs for any S, so a name other than "Stock_G" still adds and saves an empty
         ' record.
         TDataRc1.AddNew()
+        Adding = True
         Select Case S
             Case "Stock_G"
                 ' ToString turns DBNull into an empty string and sends numbers and dates as text,
@@ -42,5 +44,10 @@ Partial Module Module5
                 TDataRc1.Fields("Gather").Value = DS.Tables(S).Rows(X).Item("Gather").ToString
         End Select
         TDataRc1.Update()
+        Exit Sub
+Add_Failed:
+        Dim Failure As Exception = Err.GetException()
+        If Adding Then TDataRc1.CancelUpdate()
+        Throw Failure
     End Sub
 End Module
