@@ -164,7 +164,7 @@ Public Class FrmCServer
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
-            Cn.Close()
+            If Cn IsNot Nothing Then Cn.Close()
             ' The dialog closes with OK even when the update throws; the error message is shown
             ' first.
             DialogResult = Windows.Forms.DialogResult.OK
