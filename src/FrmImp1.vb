@@ -29,7 +29,7 @@ Public Class FrmImp1
             ' The work below runs on the UI thread, so the label is repainted now or it would not
             ' show until the work finishes.
             Update()
-            Call Database_BackUp(FrmMain.SaveFileDialog1.FileName)
+            sErrguide = Database_BackUp(FrmMain.SaveFileDialog1.FileName)
             Me.Cursor = Cursors.Default
             Label1.Text = "Select Backup or Restore Button ..."
             If sErrguide = False Then
@@ -53,7 +53,7 @@ Public Class FrmImp1
             Me.Cursor = Cursors.WaitCursor
             Label1.Text = "Database Restore ..."
             Update()
-            Call Database_Restore(FrmMain.OpenFileDialog1.FileName)
+            sErrguide = Database_Restore(FrmMain.OpenFileDialog1.FileName)
             Me.Cursor = Cursors.Default
             Label1.Text = "Select Backup or Restore Button ..."
             If sErrguide = False Then
