@@ -166,6 +166,24 @@ Public Class FilesMenuTests
         Assert.True(IO.File.Exists(Daily))
     End Sub
 
+    ''' <summary>The daily backup's clean-up on the flash drive leaves another database's copies alone.</summary>
+    <Fact>
+    Public Sub Daily_Backup_Keeps_The_Flash_Copies_Of_Another_Database()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Other = IO.Path.Combine(Dir, FilesTests.Company & "2_01012000.BAK")
+        IO.Directory.CreateDirectory(Dir)
+        IO.File.WriteAllText(Other, "")
+        Dim Check = Users_Check(2), Drive = Flash_Driver
+        Users_Check(2) = True : Flash_Driver = Dir
+        Ui.Answers.Enqueue(DialogResult.No)
+        Try
+            Backup_Dealy()
+        Finally
+            Users_Check(2) = Check : Flash_Driver = Drive
+        End Try
+        Assert.True(IO.File.Exists(Other))
+    End Sub
+
     <Fact>
     Public Sub Copy_To_Access_File_Holds_The_Rows()
         FilesTests.Open_Company("admin", "secret")
