@@ -703,6 +703,7 @@ Public Class FrmBAA72
 
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, Xx, 265, 1))
         e.HasMorePages = False
+        Font1.Dispose() : Font2.Dispose() : Font3.Dispose() : SF.Dispose()
     End Sub
 
 End Class

@@ -726,6 +726,7 @@ Public Class FrmBAE72
         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(5, TopLogo, 265, 1))
 
         e.HasMorePages = False
+        FontBody.Dispose() : FontBodyBold.Dispose() : FontHdrBold.Dispose() : SFormat.Dispose()
 
     End Sub
 
