@@ -186,6 +186,7 @@ Partial Public Class FrmQUABELIX5
                 DG.Item(12, DG.CurrentRow.Index).Value = Val(CutS(G.List1.Text))
                 Sum_Qty(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index)
             End If
+            G.Dispose()
         End If
     End Sub
 
@@ -434,5 +435,6 @@ Partial Public Class FrmQUABELIX5
         F_Date = SDate.Value
         CardG_SP = True
         G.ShowDialog(Me)
+        G.Dispose()
     End Sub
 End Class

@@ -231,6 +231,7 @@ Partial Public Class FrmSNE5
                 DG.Item(12, DG.CurrentRow.Index).Value = Val(CutS(fSource.List1.Text))
                 Sum_Qty(DG.CurrentCell.ColumnIndex, DG.CurrentRow.Index)
             End If
+            fSource.Dispose()
 
         End If
     End Sub
@@ -472,6 +473,7 @@ Partial Public Class FrmSNE5
         F_Date = SDate.Value
         CardG_SP = True
         fEditAC.ShowDialog(Me)
+        fEditAC.Dispose()
 
     End Sub
 End Class
