@@ -188,6 +188,7 @@ Partial Public Class FrmQUABELIX1
             Err.Clear()
             ' DatabaseType picks one of three shared command and reader pairs, and 2 is the
             ' MySQL one. Any other value skips the lookup but still sets tCode and tGroup.
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
@@ -195,8 +196,7 @@ Partial Public Class FrmQUABELIX1
                 ' parameter.
                 GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value & "")
                 GDR = GSQLCmd.ExecuteReader
-                ' Only the first matching row is read. When no row matches, T_NumRec keeps
-                ' whatever value it held before.
+                ' Only the first matching row is read. When no row matches, T_NumRec stays 0.
                 GDR.Read()
                 If GDR.HasRows() Then
                     T_NumRec = GDR("Number")
@@ -371,6 +371,7 @@ Partial Public Class FrmQUABELIX1
             EditCustomer.Visible = False
             MoveCustomer.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()

@@ -176,6 +176,7 @@ Partial Public Class FrmSNE1
             Err.Clear()
             ' DatabaseType picks the command object: 0 GSQLCmd, 1 AccessCmd, 2 MySQLCmd. The MySQL
             ' text has no square brackets because MySQL does not accept them as identifier quotes.
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command objects are shared, so parameters are cleared before use and again
@@ -183,8 +184,7 @@ Partial Public Class FrmSNE1
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
                 GDR = GSQLCmd.ExecuteReader
-                ' When no Stock_A row matches the code, T_NumRec keeps whatever value it had from
-                ' the last lookup.
+                ' When no Stock_A row matches the code, T_NumRec stays 0.
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
@@ -347,6 +347,7 @@ Partial Public Class FrmSNE1
             EditCustomer.Visible = False
             MoveCustomer.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
