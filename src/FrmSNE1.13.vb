@@ -246,9 +246,8 @@ SaveFailed:
     ''' warehouse and, for users allowed to see it (as column 18), its balance in that unit into
     ''' the tooltip of the line's code cell.
     ''' </summary>
-    Private Sub Infor_Stock()
+    Private Sub Infor_Stock(ByVal R As Integer)
         On Error Resume Next
-        Dim R As Integer = DG1.CurrentRow.Index
         Dim SInfo As String = DG1.Item(2, R).Value & " - " & DG1.Item(3, R).Value & vbCrLf & "Warehouse: " & DG1.Item(0, R).Value
         If Users_CheckL(16) Then
             SInfo = SInfo & vbCrLf & "Balance: " & Read_Balance(DG1.Item(2, R).Value, DG1.Item(0, R).Value, DG1.Item(9, R).Value) & " " & DG1.Item(9, R).Value
@@ -260,9 +259,8 @@ SaveFailed:
     ''' Called on a right-click of an entry line before its menu opens: puts the line's account and
     ''' its debits, credits and balance from ACC_A into the tooltip of the line's code cell.
     ''' </summary>
-    Private Sub Infor_ACC()
+    Private Sub Infor_ACC(ByVal R As Integer)
         On Error Resume Next
-        Dim R As Integer = DG2.CurrentRow.Index
         Read_Sql("SELECT * FROM [ACC_A] Where [Code] = @P0", "ACC_A", DG2.Item(2, R).Value)
         If DS.Tables("ACC_A").Rows.Count > 0 Then
             With DS.Tables("ACC_A").Rows(0)

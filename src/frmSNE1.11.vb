@@ -156,7 +156,7 @@ Partial Public Class FrmSNE1
         If hitRow < 0 Then hitRow = DG1.CurrentRow.Index
         If DG1.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Infor_Stock()
+            Infor_Stock(hitRow)
             ' The item menu shows only Edit_E and Move_E with their separator. The account and
             ' customer entries are hidden.
             ToolStripMenuItem2.Visible = True
@@ -333,7 +333,7 @@ Partial Public Class FrmSNE1
         If hitRow < 0 Then hitRow = DG2.CurrentRow.Index
         If DG2.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Infor_ACC()
+            Infor_ACC(hitRow)
             ' The account menu shows EditAC and MoveAC with ToolStripSeparator12.
             ToolStripMenuItem2.Visible = False
             ToolStripMenuItem1.Visible = False
