@@ -119,6 +119,33 @@ Public Class InvoicesTests
         Assert.Empty(Ui.Messages)
     End Sub
 
+    ''' <summary>I12: the line menu of a line whose product has no card, right-clicked after a line of 501, holds no product to edit.</summary>
+    <Fact>
+    Public Sub I12_Line_Menu_Of_A_Product_Without_A_Card_Edits_No_Earlier_Product()
+        Login()
+        Dim Rec As Integer = -1
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    Type(F, 2, 0, "501")
+                                    F.DG1.Item(2, 1).Value = "999"
+                                    For R = 0 To 1
+                                        Dim C = F.DG1.GetCellDisplayRectangle(2, R, False)
+                                        Raise(F, "DG1_MouseDown", F.DG1, New MouseEventArgs(MouseButtons.Right, 1, C.X + 5, C.Y + 5, 0))
+                                        F.PopMnu.Close()
+                                    Next
+                                    Rec = T_NumRec
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI12)
+        Assert.Equal(0, Rec)
+    End Sub
+
     ''' <summary>I11 in English and in Arabic, 2 x 5 on credit with 4 paid: after Save the Balance box shows the 6 left.</summary>
     <Fact>
     Public Sub I11_Part_Paid_Sale_Shows_The_Balance_Left_After_Save()
