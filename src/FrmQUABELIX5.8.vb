@@ -212,9 +212,12 @@ Partial Public Class FrmQUABELIX5
 
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
-        ' The item menu opens only on a row that has an item code in column 2.
+        ' The item menu opens only on a row that has an item code in column 2. The row is the one
+        ' under the pointer, or the current row when the pointer is not on a row.
         If DG.RowCount = 0 Then Exit Sub
-        If DG(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim hitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If hitRow < 0 Then hitRow = DG.CurrentRow.Index
+        If DG(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ToolStripMenuItem2.Visible = True
             ToolStripMenuItem1.Visible = False
@@ -238,7 +241,7 @@ Partial Public Class FrmQUABELIX5
                 ' use. Otherwise a leftover @Code would be sent twice.
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
-                GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
+                GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 ' T_NumRec is reset to 0 above and set only when a matching Stock_A row exists, so
@@ -249,7 +252,7 @@ Partial Public Class FrmQUABELIX5
             ElseIf DatabaseType = 1 Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
-                AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
+                AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
@@ -258,7 +261,7 @@ Partial Public Class FrmQUABELIX5
             ElseIf DatabaseType = 2 Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
-                MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
+                MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR.Item("Number")
@@ -267,8 +270,8 @@ Partial Public Class FrmQUABELIX5
             End If
             ' tCode and tGroup are set before any menu item can be clicked, because the click
             ' waits for this handler to finish.
-            tCode = DG.Item(2, DG.CurrentRow.Index).Value
-            tGroup = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(2, hitRow).Value
+            tGroup = DG.Item(1, hitRow).Value
         End If
     End Sub
 

@@ -258,9 +258,12 @@ Partial Public Class FrmSNE5
 
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
-        ' The right-click menu is offered only for rows that have an item code.
+        ' The right-click menu is offered only for rows that have an item code. The row is the one
+        ' under the pointer, or the current row when the pointer is not on a row.
         If DG.RowCount = 0 Then Exit Sub
-        If DG.Item(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim hitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If hitRow < 0 Then hitRow = DG.CurrentRow.Index
+        If DG.Item(2, hitRow).Value = "" Then Exit Sub
 
         If e.Button = Windows.Forms.MouseButtons.Right Then
 
@@ -290,7 +293,7 @@ Partial Public Class FrmSNE5
                 ' The command object is shared, so parameters are cleared before and after use.
                 ' This stops stale values from binding to the next query.
                 GSQLCmd.Parameters.Clear()
-                GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
+                GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
                 GDR = GSQLCmd.ExecuteReader()
                 ' Read is called before HasRows is checked. When no stock row matches, T_NumRec
                 ' stays 0 from above, so no earlier item is picked.
@@ -308,7 +311,7 @@ Partial Public Class FrmSNE5
                 ' exactly one parameter. Its name is ignored.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
-                AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
+                AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
 
@@ -322,7 +325,7 @@ Partial Public Class FrmSNE5
 
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
-                MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, DG.CurrentRow.Index).Value))
+                MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then
@@ -333,8 +336,8 @@ Partial Public Class FrmSNE5
 
             End If
             ' tCode and tGroup pass the row's item to whichever item action is picked.
-            tCode = DG.Item(2, DG.CurrentRow.Index).Value
-            tGroup = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(2, hitRow).Value
+            tGroup = DG.Item(1, hitRow).Value
         End If
     End Sub
 
