@@ -130,6 +130,33 @@ Public Class PosTests
         Assert.Equal(CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', 1, SUM(SolD) + 0, SUM(SolPay - SolD) + 0, SUM(SolNet - SolPay) + 0, SUM(SolNet) + 0) FROM Stock_F WHERE Date = '" & Day.ToString("yyyy-MM-dd") & "'")), Totals)
     End Sub
 
+    ''' <summary>I5: a right-click on the quote's first line, while the second is current, gives the line menu the first line's product.</summary>
+    <Fact>
+    Public Sub I5_Line_Menu_Takes_The_Right_Clicked_Line()
+        Login()
+        Dim Picked As String = ""
+        Ui.When(Of FrmSAE5)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE5)(Sub(F)
+                                Try
+                                    F.TSale.SelectedIndex = 0
+                                    Type(F.DG, F.Text1, 2, 0, "P1")
+                                    Type(F.DG, F.Text1, 2, 1, "P2")
+                                    F.DG.CurrentCell = F.DG(2, 1)
+                                    Dim C = F.DG.GetCellDisplayRectangle(2, 0, False)
+                                    Fire(F.DG, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, C.X + 5, C.Y + 5, 0))
+                                    F.PopMnu.Close()
+                                    Picked = tCode
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI5)
+        Assert.Equal("P1", Picked)
+    End Sub
+
     <Fact>
     Public Sub I5_Quote_Saves_Its_Lines()
         Login()
