@@ -146,8 +146,8 @@ Public Class FrmSQA1
                     Call SumNumbers()
                 End If
                 DS.Clear()
-            ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
-                .Item(8, Row).Value = TextValue
+            ElseIf Col = 8 And TextValue <> "" Then
+                If TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank" Then .Item(8, Row).Value = TextValue
             Else
                 .Item(Col, Row).Value = TextValue
             End If
@@ -260,9 +260,9 @@ Public Class FrmSQA1
             i = F.ShowDialog(Me)
             If i = 6 Or i = 1 Then
                 With DG
-                    .Item(1, .CurrentRow.Index).Value = F.DG.Item(1, F.DG.CurrentRow.Index).Value
-                    .Item(2, .CurrentRow.Index).Value = F.DG.Item(2, F.DG.CurrentRow.Index).Value
-                    .Item(14, .CurrentRow.Index).Value = F.DG.Item(0, F.DG.CurrentRow.Index).Value
+                    .Item(1, Row).Value = F.DG.Item(1, F.DG.CurrentRow.Index).Value
+                    .Item(2, Row).Value = F.DG.Item(2, F.DG.CurrentRow.Index).Value
+                    .Item(14, Row).Value = F.DG.Item(0, F.DG.CurrentRow.Index).Value
                 End With
             End If
         End If
@@ -276,7 +276,6 @@ Public Class FrmSQA1
         tCodeR = ""
         gStr = ttNumInv
         i = F.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & F.DG.Item(0, F.DG.CurrentRow.Index).Value, "Stock_F", DS)
@@ -418,6 +417,8 @@ Public Class FrmSQA1
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 If Send Then
                     Motamed = "مرحل"
@@ -549,6 +550,8 @@ Public Class FrmSQA1
                         NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, i1).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send Then
                         Motamed = "مرحل"
@@ -842,11 +845,11 @@ Public Class FrmSQA1
                     TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
                 End If
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Call Read_SMoney(ACombo1)
                 Call Activation_Item(1)
@@ -888,11 +891,11 @@ Public Class FrmSQA1
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Call Read_SMoney(ACombo1)
             Call Activation_Item(1)
@@ -916,29 +919,31 @@ Public Class FrmSQA1
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim HitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If HitRow < 0 Then HitRow = DG.CurrentRow.Index
+        If DG.Item(1, HitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             If DatabaseType = 0 Then
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, HitRow).Value & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR.Item("Number")
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
     Private Sub Text1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Text1.KeyPress, ACombo1.KeyPress

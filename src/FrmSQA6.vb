@@ -161,8 +161,8 @@ Public Class FrmSQA6
                     Call SumNumbers()
                 End If
                 DS.Clear()
-            ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
-                .Item(8, Row).Value = TextValue
+            ElseIf Col = 8 And TextValue <> "" Then
+                If TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank" Then .Item(8, Row).Value = TextValue
             Else
                 .Item(Col, Row).Value = TextValue
             End If
@@ -288,9 +288,9 @@ Public Class FrmSQA6
         ' DialogResult Yes (6) or OK (1) accepts the picked row; any other result leaves the grid
         ' as it was.
         If i = 6 Or i = 1 Then
-            DG.Item(1, DG.CurrentRow.Index).Value = FrmRef.DG.Item(1, FrmRef.DG.CurrentRow.Index).Value
-            DG.Item(2, DG.CurrentRow.Index).Value = FrmRef.DG.Item(2, FrmRef.DG.CurrentRow.Index).Value
-            DG.Item(14, DG.CurrentRow.Index).Value = FrmRef.DG.Item(0, FrmRef.DG.CurrentRow.Index).Value
+            DG.Item(1, Row).Value = FrmRef.DG.Item(1, FrmRef.DG.CurrentRow.Index).Value
+            DG.Item(2, Row).Value = FrmRef.DG.Item(2, FrmRef.DG.CurrentRow.Index).Value
+            DG.Item(14, Row).Value = FrmRef.DG.Item(0, FrmRef.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub Activation_FrmSL6(ByVal ttCode As String, ByVal ttName As String, ByVal ttNumInv As String, ByVal Row As Integer)
@@ -298,7 +298,7 @@ Public Class FrmSQA6
         Dim FrmRef = New FrmSLA6()
         tCode = ttCode : tName = ttName : tGroup = "" : tCodeR = ""
         gStr = ttNumInv
-        i = FrmRef.ShowDialog(Me) : Row = DG.CurrentRow.Index
+        i = FrmRef.ShowDialog(Me)
         If i = 6 Or i = 1 Then
             With DG
                 ' The chosen invoice is read again by its Number so the row gets its current SolD
@@ -439,6 +439,8 @@ Public Class FrmSQA6
                 ' written back to column 13, so saving the row again updates the same record.
                 If NumRec = Nothing Then
                     Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i : NumRec = Add_Rec_Empty(12, "ACC_D") : .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 If Send = True Then Sol = "مرحل" Else Sol = "غير مرحل"
                 ' A receipt puts the amount on the ACC_D Maden side with a positive Betwen. For
@@ -590,6 +592,8 @@ Public Class FrmSQA6
                     DS.Tables("ACC_A").Clear()
                     If NumRec = Nothing Then
                         Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i : NumRec = Add_Rec_Empty(12, "ACC_D") : .Item(13, R).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send = True Then Sol = "مرحل" Else Sol = "غير مرحل"
                     If SNoInv = "إيصال قبض" Then
@@ -917,12 +921,12 @@ Public Class FrmSQA6
                         TDate.Value = CDate(.Item(0, DG.CurrentRow.Index).Value)
                     End If
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 1 Then
-                    Call Activation_FrmAL1(.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                    Call Activation_FrmAL1(.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 2 Then
-                    Call Activation_FrmAL1("", .Item(2, DG.CurrentRow.Index).Value, 0)
+                    Call Activation_FrmAL1("", .Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 3 Then
                     Call Activation_FrmSL6(.Item(1, DG.CurrentRow.Index).Value, .Item(2, DG.CurrentRow.Index).Value, _
-                                           .Item(3, DG.CurrentRow.Index).Value, 0)
+                                           .Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
                 ElseIf e.KeyCode = Keys.F4 And .CurrentCell.ColumnIndex = 6 Then
                     Call Read_SMoney(ACombo1)
                     Call Activation_Item(1) : ACombo1.Text = .Item(6, DG.CurrentRow.Index).Value
@@ -967,12 +971,12 @@ Public Class FrmSQA6
                 TDate.Value = CDate(DG.Item(0, DG.CurrentRow.Index).Value)
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
             Call Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, _
-                                   DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                                   DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Call Read_SMoney(ACombo1)
             Call Activation_Item(1) : ACombo1.Text = DG.Item(6, DG.CurrentRow.Index).Value
@@ -1002,30 +1006,32 @@ Public Class FrmSQA6
     Private Sub DG_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
+        Dim HitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If HitRow < 0 Then HitRow = DG.CurrentRow.Index
         ' Right-clicking a row with no account code does not show the menu.
-        If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        If DG.Item(1, HitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             ' The account's Number goes into T_NumRec and its code into tCode for the two context
             ' menu items. Each backend uses its own command object, and MySQL is written without
             ' brackets.
             If DatabaseType = 0 Then 'SQL
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
             ElseIf DatabaseType = 1 Then 'Access
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then 'My SQL
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
 

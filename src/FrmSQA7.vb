@@ -123,6 +123,7 @@ Public Class FrmSQA7
                     ' main account, which is refused.
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", MsgBoxStyle.Exclamation, STitle)
+                        DS.Clear()
                         Exit Sub
                     End If
                     .Item(1, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
@@ -140,6 +141,7 @@ Public Class FrmSQA7
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", MsgBoxStyle.Exclamation, STitle)
+                        DS.Clear()
                         Exit Sub
                     End If
                     .Item(1, Row).Value = DS.Tables("ACC_A").Rows(0).Item("Code").ToString
@@ -197,7 +199,7 @@ Public Class FrmSQA7
 
             ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
                 .Item(8, Row).Value = TextValue
-            ElseIf TextValue <> "" Then
+            ElseIf Col <> 8 And TextValue <> "" Then
                 .Item(Col, Row).Value = TextValue
             End If
         End With
@@ -335,7 +337,7 @@ Public Class FrmSQA7
     Private Sub Activation_FrmAL1(ByVal ttCode As String, ByVal ttName As String, ByVal Row As Integer)
         ' Account picker, which opens only with Users_CheckL(1). The filter is passed through the
         ' shared tCode and tName, and results 6 (Yes) and 1 (OK) accept. Picker columns 1, 2 and 0
-        ' fill code, name and account Number (column 14) of the current row.
+        ' fill code, name and account Number (column 14) of row Row.
         On Error Resume Next
 
         If Users_CheckL(1) = False Then Exit Sub
@@ -344,10 +346,11 @@ Public Class FrmSQA7
         tName = ttName
         i = A.ShowDialog(Me)
         If i = 6 Or i = 1 Then
-            DG.Item(1, DG.CurrentRow.Index).Value = A.DG.Item(1, A.DG.CurrentRow.Index).Value
-            DG.Item(2, DG.CurrentRow.Index).Value = A.DG.Item(2, A.DG.CurrentRow.Index).Value
-            DG.Item(14, DG.CurrentRow.Index).Value = A.DG.Item(0, A.DG.CurrentRow.Index).Value
+            DG.Item(1, Row).Value = A.DG.Item(1, A.DG.CurrentRow.Index).Value
+            DG.Item(2, Row).Value = A.DG.Item(2, A.DG.CurrentRow.Index).Value
+            DG.Item(14, Row).Value = A.DG.Item(0, A.DG.CurrentRow.Index).Value
         End If
+        A.Dispose()
     End Sub
     '==============================================================================
     Private Sub Activation_FrmSL7(ByVal ttCode As String, ByVal ttName As String, ByVal ttNumInv As String, ByVal Row As Integer)
@@ -362,7 +365,6 @@ Public Class FrmSQA7
         tCodeR = ""
         gStr = ttNumInv
         i = A.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_L] Where [Number] = " & A.DG.Item(0, A.DG.CurrentRow.Index).Value, "Stock_L", DS)
@@ -390,6 +392,7 @@ Public Class FrmSQA7
                 .CurrentCell = .Rows(.CurrentRow.Index).Cells(.CurrentCell.ColumnIndex + 2)
             End With
         End If
+        A.Dispose()
     End Sub
     ' True only while DG_KeyDown passes F2, whose key code 113 is also the character q.
     Private bF2Edit As Boolean = False
@@ -551,6 +554,9 @@ Public Class FrmSQA7
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    ' An existing voucher keeps the NumB stored in its ACC_D record.
+                    NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
                 End If
                 '============================================
                 If Send Then
@@ -705,6 +711,9 @@ Public Class FrmSQA7
                         Case "Bank"
                             PayCode = Users_Text05
                             PayName = Users_Text06
+                        Case Else
+                            PayCode = ""
+                            PayName = ""
                     End Select
                     '-------------------
                     Select Case .Item(16, Row).Value
@@ -731,6 +740,8 @@ Public Class FrmSQA7
                         NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, Row).Value = NumRec
+                    Else
+                        NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
                     End If
                     '============================================
                     If Send Then
@@ -1092,11 +1103,11 @@ Public Class FrmSQA7
                     TDate.Value = CType(DG.Item(0, DG.CurrentRow.Index).Value, Date)
                 End If
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Read_SMoney(ACombo1)
                 Activation_Item(1)
@@ -1145,11 +1156,11 @@ Public Class FrmSQA7
                 TDate.Value = CType(DG.Item(0, DG.CurrentRow.Index).Value, Date)
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL7(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)

@@ -73,7 +73,7 @@ Public Class FrmSQE1
         On Error Resume Next
         With DG
             If Col = 1 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '%" & TextValue & "%'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] like '%" & Replace(TextValue, "'", "''") & "%'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0)("NoName").ToString Then
                         MsgBox("The account you entered is unacceptable, because it is a main account", vbExclamation, STitle)
@@ -87,7 +87,7 @@ Public Class FrmSQE1
                 End If
                 DS.Clear()
             ElseIf Col = 2 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & TextValue & "%'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & Replace(TextValue, "'", "''") & "%'", "ACC_A", DS)
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0)("NoName").ToString Then
                         MsgBox("The account you entered is unacceptable, because it is a main account", vbExclamation, STitle)
@@ -101,7 +101,7 @@ Public Class FrmSQE1
                 End If
                 DS.Clear()
             ElseIf Col = 3 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] like '%" & TextValue & "%' And [SolPay] < [SolNet]", "Stock_F", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_F] Where [NumInv] like '%" & Replace(TextValue, "'", "''") & "%' And [SolPay] < [SolNet]", "Stock_F", DS)
                 If DS.Tables("Stock_F").Rows.Count = 1 Then
                     .Item(1, Row).Value = DS.Tables("Stock_F").Rows(0)("Code").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_F").Rows(0)("Name").ToString
@@ -128,7 +128,7 @@ Public Class FrmSQE1
                 End If
                 DS.Clear()
             ElseIf Col = 6 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & TextValue & "'", "ACC_Y", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(TextValue, "'", "''") & "'", "ACC_Y", DS)
                 If DS.Tables("ACC_Y").Rows.Count > 0 Then
                     .Item(6, Row).Value = DS.Tables("ACC_Y").Rows(0)("Money").ToString
                     .Item(7, Row).Value = DS.Tables("ACC_Y").Rows(0)("SolM").ToString
@@ -136,8 +136,8 @@ Public Class FrmSQE1
                     Call SumNumbers()
                 End If
                 DS.Clear()
-            ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
-                .Item(8, Row).Value = TextValue
+            ElseIf Col = 8 And TextValue <> "" Then
+                If TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank" Then .Item(8, Row).Value = TextValue
             Else
                 .Item(Col, Row).Value = TextValue
             End If
@@ -234,9 +234,9 @@ Public Class FrmSQE1
             i = MyForm.ShowDialog(Me)
             If i = DialogResult.OK Or i = DialogResult.Yes Then
                 With DG
-                    .Item(1, .CurrentRow.Index).Value = MyForm.DG.Item(1, MyForm.DG.CurrentRow.Index).Value
-                    .Item(2, .CurrentRow.Index).Value = MyForm.DG.Item(2, MyForm.DG.CurrentRow.Index).Value
-                    .Item(14, .CurrentRow.Index).Value = MyForm.DG.Item(0, MyForm.DG.CurrentRow.Index).Value
+                    .Item(1, Row).Value = MyForm.DG.Item(1, MyForm.DG.CurrentRow.Index).Value
+                    .Item(2, Row).Value = MyForm.DG.Item(2, MyForm.DG.CurrentRow.Index).Value
+                    .Item(14, Row).Value = MyForm.DG.Item(0, MyForm.DG.CurrentRow.Index).Value
                 End With
             End If
         End If
@@ -245,7 +245,7 @@ Public Class FrmSQE1
         On Error Resume Next
         Dim MyForm As New FrmSLE1
         tCode = ttCode : tName = ttName : tGroup = "" : tCodeR = "" : gStr = ttNumInv
-        i = MyForm.ShowDialog(Me) : Row = DG.CurrentRow.Index
+        i = MyForm.ShowDialog(Me)
         If i = DialogResult.OK Or i = DialogResult.Yes Then
             With DG
                 Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & MyForm.DG.Item(0, MyForm.DG.CurrentRow.Index).Value, "Stock_F", DS)
@@ -321,7 +321,7 @@ Public Class FrmSQE1
             Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & NumRec)
             If DG.Item(1, Row).Value <> "" And DG.Item(3, Row).Value <> "" Then
                 If DG.Item(0, Row).Value = "" Then DG.Item(0, Row).Value = Format(Me.SDate.Value, "dd/MM/yyyy")
-                TDate.Value = CDate(DG.Item(0, Row).Value)
+                TDate.Value = DateTime.ParseExact(CStr(DG.Item(0, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                 SDate = Format(TDate.Value, S_Date)
                 Select Case DG.Item(8, Row).Value
                     Case " Cheques"
@@ -349,6 +349,8 @@ Public Class FrmSQE1
                     Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 If Send Then
                     SSend = "مرحل"
@@ -356,13 +358,13 @@ Public Class FrmSQE1
                     SSend = "غير مرحل"
                 End If
                 If SNoInv = "إيصال قبض" Then
-                    Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Receipt Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Maden] = " & Val(.Item(5, Row).Value) & ", " & "[Daen] = 0, " & "[Betwen] = " & Val(.Item(5, Row).Value) & ", " & "[Money] = '" & .Item(6, Row).Value & "', " & "[RMoney] = '" & .Item(12, Row).Value & "', " & "[SolM] = " & Val(.Item(7, Row).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & .Item(11, Row).Value & "', " & "[SP] = " & Change_To_String(.Item(18, Row).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                    Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Receipt Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Maden] = " & Val(.Item(5, Row).Value) & ", " & "[Daen] = 0, " & "[Betwen] = " & Val(.Item(5, Row).Value) & ", " & "[Money] = '" & .Item(6, Row).Value & "', " & "[RMoney] = '" & .Item(12, Row).Value & "', " & "[SolM] = " & Val(.Item(7, Row).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & Replace(.Item(11, Row).Value, "'", "''") & "', " & "[SP] = " & Change_To_String(.Item(18, Row).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
                     SSend = "Invoices"
-                    Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & .Item(6, Row).Value & "', '" & .Item(12, Row).Value & "', " & Val(.Item(7, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", '" & .Item(1, Row).Value & "', '" & .Item(2, Row).Value & "', 0, " & Val(.Item(5, Row).Value) & ", '" & .Item(9, Row).Value & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & .Item(3, Row).Value & "', " & Val(.Item(15, Row).Value) & ", 0, " & Val(.Item(21, Row).Value) & ", '" & .Item(19, Row).Value & "', '" & .Item(20, Row).Value & "', '" & SDate & "'")
+                    Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & .Item(6, Row).Value & "', '" & .Item(12, Row).Value & "', " & Val(.Item(7, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", '" & .Item(1, Row).Value & "', '" & .Item(2, Row).Value & "', 0, " & Val(.Item(5, Row).Value) & ", '" & Replace(.Item(9, Row).Value, "'", "''") & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & .Item(3, Row).Value & "', " & Val(.Item(15, Row).Value) & ", 0, " & Val(.Item(21, Row).Value) & ", '" & .Item(19, Row).Value & "', '" & .Item(20, Row).Value & "', '" & SDate & "'")
                 ElseIf SNoInv = "إيصال دفع" Then
-                    Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Payment Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Daen] = " & Val(.Item(5, Row).Value) & ", " & "[Maden] = 0, " & "[Betwen] = " & -Val(.Item(5, Row).Value) & ", " & "[Money] = '" & .Item(6, Row).Value & "', " & "[RMoney] = '" & .Item(12, Row).Value & "', " & "[SolM] = " & Val(.Item(7, Row).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & .Item(11, Row).Value & "', " & "[SP] = " & Change_To_String(.Item(18, Row).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                    Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Payment Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Daen] = " & Val(.Item(5, Row).Value) & ", " & "[Maden] = 0, " & "[Betwen] = " & -Val(.Item(5, Row).Value) & ", " & "[Money] = '" & .Item(6, Row).Value & "', " & "[RMoney] = '" & .Item(12, Row).Value & "', " & "[SolM] = " & Val(.Item(7, Row).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & Replace(.Item(11, Row).Value, "'", "''") & "', " & "[SP] = " & Change_To_String(.Item(18, Row).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
                     SSend = "Invoices"
-                    Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & .Item(6, Row).Value & "', '" & .Item(12, Row).Value & "', " & Val(.Item(7, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", '" & .Item(1, Row).Value & "', '" & .Item(2, Row).Value & "', 0, " & Val(.Item(5, Row).Value) & ", '" & .Item(9, Row).Value & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & .Item(3, Row).Value & "', " & Val(.Item(15, Row).Value) & ", 0, " & Val(.Item(21, Row).Value) & ", '" & .Item(19, Row).Value & "', '" & .Item(20, Row).Value & "', '" & SDate & "'")
+                    Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & .Item(6, Row).Value & "', '" & .Item(12, Row).Value & "', " & Val(.Item(7, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", '" & .Item(1, Row).Value & "', '" & .Item(2, Row).Value & "', 0, " & Val(.Item(5, Row).Value) & ", '" & Replace(.Item(9, Row).Value, "'", "''") & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & .Item(3, Row).Value & "', " & Val(.Item(15, Row).Value) & ", 0, " & Val(.Item(21, Row).Value) & ", '" & .Item(19, Row).Value & "', '" & .Item(20, Row).Value & "', '" & SDate & "'")
                 End If
                 If Send Then
                     If Val(.Item(21, Row).Value) <> 0 Then
@@ -402,7 +404,7 @@ Public Class FrmSQE1
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & NumRec)
                 If DG.Item(1, j).Value <> "" And DG.Item(3, j).Value <> "" Then
                     If DG.Item(0, j).Value = "" Then DG.Item(0, j).Value = Format(Me.SDate.Value, "dd/MM/yyyy")
-                    TDate.Value = CDate(DG.Item(0, j).Value)
+                    TDate.Value = DateTime.ParseExact(CStr(DG.Item(0, j).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                     SDate = Format(TDate.Value, S_Date)
                     Select Case DG.Item(8, j).Value
                         Case " Cheques"
@@ -434,6 +436,8 @@ Public Class FrmSQE1
                         Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         DG.Item(13, j).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send Then
                         SSend = "مرحل"
@@ -441,13 +445,13 @@ Public Class FrmSQE1
                         SSend = "غير مرحل"
                     End If
                     If SNoInv = "إيصال قبض" Then
-                        Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Receipt Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Maden] = " & Val(DG.Item(5, j).Value) & ", " & "[Daen] = 0, " & "[Betwen] = " & Val(DG.Item(5, j).Value) & ", " & "[Money] = '" & DG.Item(6, j).Value & "', " & "[RMoney] = '" & DG.Item(12, j).Value & "', " & "[SolM] = " & Val(DG.Item(7, j).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & DG.Item(11, j).Value & "', " & "[SP] = " & Change_To_String(DG.Item(18, j).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                        Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Receipt Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Maden] = " & Val(DG.Item(5, j).Value) & ", " & "[Daen] = 0, " & "[Betwen] = " & Val(DG.Item(5, j).Value) & ", " & "[Money] = '" & DG.Item(6, j).Value & "', " & "[RMoney] = '" & DG.Item(12, j).Value & "', " & "[SolM] = " & Val(DG.Item(7, j).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & Replace(DG.Item(11, j).Value, "'", "''") & "', " & "[SP] = " & Change_To_String(DG.Item(18, j).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
                         SSend = "Invoices"
-                        Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & DG.Item(6, j).Value & "', '" & DG.Item(12, j).Value & "', " & Val(DG.Item(7, j).Value) & ", " & Val(DG.Item(14, j).Value) & ", '" & DG.Item(1, j).Value & "', '" & DG.Item(2, j).Value & "', 0, " & Val(DG.Item(5, j).Value) & ", '" & DG.Item(9, j).Value & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & DG.Item(3, j).Value & "', " & Val(DG.Item(15, j).Value) & ", 0, " & Val(DG.Item(21, j).Value) & ", '" & DG.Item(19, j).Value & "', '" & DG.Item(20, j).Value & "', '" & SDate & "'")
+                        Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & DG.Item(6, j).Value & "', '" & DG.Item(12, j).Value & "', " & Val(DG.Item(7, j).Value) & ", " & Val(DG.Item(14, j).Value) & ", '" & DG.Item(1, j).Value & "', '" & DG.Item(2, j).Value & "', 0, " & Val(DG.Item(5, j).Value) & ", '" & Replace(DG.Item(9, j).Value, "'", "''") & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & DG.Item(3, j).Value & "', " & Val(DG.Item(15, j).Value) & ", 0, " & Val(DG.Item(21, j).Value) & ", '" & DG.Item(19, j).Value & "', '" & DG.Item(20, j).Value & "', '" & SDate & "'")
                     ElseIf SNoInv = "إيصال دفع" Then
-                        Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Payment Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Daen] = " & Val(DG.Item(5, j).Value) & ", " & "[Maden] = 0, " & "[Betwen] = " & -Val(DG.Item(5, j).Value) & ", " & "[Money] = '" & DG.Item(6, j).Value & "', " & "[RMoney] = '" & DG.Item(12, j).Value & "', " & "[SolM] = " & Val(DG.Item(7, j).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & DG.Item(11, j).Value & "', " & "[SP] = " & Change_To_String(DG.Item(18, j).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                        Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Payment Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Daen] = " & Val(DG.Item(5, j).Value) & ", " & "[Maden] = 0, " & "[Betwen] = " & -Val(DG.Item(5, j).Value) & ", " & "[Money] = '" & DG.Item(6, j).Value & "', " & "[RMoney] = '" & DG.Item(12, j).Value & "', " & "[SolM] = " & Val(DG.Item(7, j).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & Replace(DG.Item(11, j).Value, "'", "''") & "', " & "[SP] = " & Change_To_String(DG.Item(18, j).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
                         SSend = "Invoices"
-                        Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & DG.Item(6, j).Value & "', '" & DG.Item(12, j).Value & "', " & Val(DG.Item(7, j).Value) & ", " & Val(DG.Item(14, j).Value) & ", '" & DG.Item(1, j).Value & "', '" & DG.Item(2, j).Value & "', 0, " & Val(DG.Item(5, j).Value) & ", '" & DG.Item(9, j).Value & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & DG.Item(3, j).Value & "', " & Val(DG.Item(15, j).Value) & ", 0, " & Val(DG.Item(21, j).Value) & ", '" & DG.Item(19, j).Value & "', '" & DG.Item(20, j).Value & "', '" & SDate & "'")
+                        Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & DG.Item(6, j).Value & "', '" & DG.Item(12, j).Value & "', " & Val(DG.Item(7, j).Value) & ", " & Val(DG.Item(14, j).Value) & ", '" & DG.Item(1, j).Value & "', '" & DG.Item(2, j).Value & "', 0, " & Val(DG.Item(5, j).Value) & ", '" & Replace(DG.Item(9, j).Value, "'", "''") & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & DG.Item(3, j).Value & "', " & Val(DG.Item(15, j).Value) & ", 0, " & Val(DG.Item(21, j).Value) & ", '" & DG.Item(19, j).Value & "', '" & DG.Item(20, j).Value & "', '" & SDate & "'")
                     End If
                     If Send Then
                         If Val(DG.Item(21, j).Value) <> 0 Then
@@ -650,11 +654,11 @@ Public Class FrmSQE1
                 Call Activation_Item(3)
                 If DG.Item(0, DG.CurrentRow.Index).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+                Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+                Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
                 Call Read_SMoney(ACombo1) : Call Activation_Item(1) : ACombo1.Text = DG.Item(6, DG.CurrentRow.Index).Value
             ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 8 Then
@@ -680,11 +684,11 @@ Public Class FrmSQE1
             Call Activation_Item(3)
             If DG.Item(0, DG.CurrentRow.Index).Value = "" Then TDate.Value = SDate.Value Else TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Call Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Call Activation_FrmSL1(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Call Read_SMoney(ACombo1) : Call Activation_Item(1) : ACombo1.Text = DG.Item(6, DG.CurrentRow.Index).Value
         ElseIf DG.CurrentCell.ColumnIndex = 8 Then
@@ -704,23 +708,25 @@ Public Class FrmSQE1
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
+        Dim HitRow As Integer = DG.HitTest(e.X, e.Y).RowIndex
+        If HitRow < 0 Then HitRow = DG.CurrentRow.Index
+        If DG.Item(1, HitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             If DatabaseType = 0 Then
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, HitRow).Value & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR.Item("Number")
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
 

@@ -191,8 +191,8 @@ Public Class FrmSQE6
                     SumNumbers()
                 End If
                 DS.Clear()
-            ElseIf Col = 8 And TextValue <> "" And (TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank") Then
-                .Item(8, Row).Value = TextValue
+            ElseIf Col = 8 And TextValue <> "" Then
+                If TextValue = " Cheques" Or TextValue = "Cash" Or TextValue = "Bank" Then .Item(8, Row).Value = TextValue
             Else
                 .Item(Col, Row).Value = TextValue
             End If
@@ -355,11 +355,11 @@ Public Class FrmSQE6
             tName = ttName
             i = FrmALE1.ShowDialog(Me)
             If i = 6 Or i = 1 Then
-                DG.Item(1, DG.CurrentRow.Index).Value = FrmALE1.DG.Item(1, FrmALE1.DG.CurrentRow.Index).Value
-                DG.Item(2, DG.CurrentRow.Index).Value = FrmALE1.DG.Item(2, FrmALE1.DG.CurrentRow.Index).Value
+                DG.Item(1, Row).Value = FrmALE1.DG.Item(1, FrmALE1.DG.CurrentRow.Index).Value
+                DG.Item(2, Row).Value = FrmALE1.DG.Item(2, FrmALE1.DG.CurrentRow.Index).Value
                 ' The picker's column 0 holds the account number, which is stored in hidden column
                 ' 14.
-                DG.Item(14, DG.CurrentRow.Index).Value = FrmALE1.DG.Item(0, FrmALE1.DG.CurrentRow.Index).Value
+                DG.Item(14, Row).Value = FrmALE1.DG.Item(0, FrmALE1.DG.CurrentRow.Index).Value
             End If
         End If
     End Sub
@@ -373,7 +373,6 @@ Public Class FrmSQE6
         ' gStr carries the typed invoice number to the invoice picker as its filter.
         gStr = ttNumInv
         i = FrmSLE6.ShowDialog(Me)
-        Row = DG.CurrentRow.Index
         If i = 6 Or i = 1 Then
             With DG
                 ' The full invoice is re-read by the Number in the picker's column 0.
@@ -495,7 +494,7 @@ Public Class FrmSQE6
                 ' An empty payment date defaults to SDate, which Load sets to today, and the
                 ' default is written back into the grid.
                 If .Item(0, Row).Value = "" Then .Item(0, Row).Value = Format(SDate.Value, "dd/MM/yyyy")
-                TDate.Value = CDate(.Item(0, Row).Value)
+                TDate.Value = DateTime.ParseExact(CStr(.Item(0, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                 DDate = Format(TDate.Value, S_Date)
                 ' The method of pay picks the posting account from the user's settings. " Cheques"
                 ' carries a leading space and must match the value Check_Wafa accepts.
@@ -541,6 +540,8 @@ Public Class FrmSQE6
                     NumB = i
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
+                Else
+                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                 End If
                 ' Users_Check(12) decides whether the voucher is stored as posted. Account
                 ' balances, customer balances and invoice payments are changed only when it is.
@@ -672,7 +673,7 @@ Public Class FrmSQE6
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & NumRec)
                 If .Item(1, i).Value <> "" And .Item(3, i).Value <> "" Then
                     If .Item(0, i).Value = "" Then .Item(0, i).Value = Format(SDate.Value, "dd/MM/yyyy")
-                    TDate.Value = CDate(.Item(0, i).Value)
+                    TDate.Value = DateTime.ParseExact(CStr(.Item(0, i).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                     DDate = Format(TDate.Value, S_Date)
                     Select Case .Item(8, i).Value
                         Case " Cheques"
@@ -711,6 +712,8 @@ Public Class FrmSQE6
                         NumB = Me.i
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, i).Value = NumRec
+                    Else
+                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
                     End If
                     If Send Then
                         Send1 = "مرحل"
@@ -1056,11 +1059,11 @@ Public Class FrmSQE6
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf e.KeyCode = Keys.F4 And DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)
@@ -1105,11 +1108,11 @@ Public Class FrmSQE6
                 TDate.Value = DG.Item(0, DG.CurrentRow.Index).Value
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 1 Then
-            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", 0)
+            Activation_FrmAL1(DG.Item(1, DG.CurrentRow.Index).Value, "", DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 2 Then
-            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmAL1("", DG.Item(2, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
-            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, 0)
+            Activation_FrmSL6(DG.Item(1, DG.CurrentRow.Index).Value, DG.Item(2, DG.CurrentRow.Index).Value, DG.Item(3, DG.CurrentRow.Index).Value, DG.CurrentRow.Index)
         ElseIf DG.CurrentCell.ColumnIndex = 6 Then
             Read_SMoney(ACombo1)
             Activation_Item(1)
@@ -1137,17 +1140,20 @@ Public Class FrmSQE6
     End Sub
     Private Sub DG_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DG.MouseDown
         On Error Resume Next
+        Dim HitRow As Integer
         With DG
             ' Rows without an account code do not open the menu.
             If .RowCount = 0 Then Exit Sub
-            If .Item(1, .CurrentRow.Index).Value = "" Then Exit Sub
+            HitRow = .HitTest(e.X, e.Y).RowIndex
+            If HitRow < 0 Then HitRow = .CurrentRow.Index
+            If .Item(1, HitRow).Value = "" Then Exit Sub
         End With
         ' A right-click stores the account's Number in T_NumRec and its code in tCode for the
         ' account card and statement forms.
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
             If DatabaseType = 0 Then
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then
@@ -1155,7 +1161,7 @@ Public Class FrmSQE6
                 End If
                 GDR.Close()
             ElseIf DatabaseType = 1 Then
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then
@@ -1163,7 +1169,7 @@ Public Class FrmSQE6
                 End If
                 AccessDR.Close()
             ElseIf DatabaseType = 2 Then
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, DG.CurrentRow.Index).Value) & "'"
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then
@@ -1171,7 +1177,7 @@ Public Class FrmSQE6
                 End If
                 MyDR.Close()
             End If
-            tCode = DG.Item(1, DG.CurrentRow.Index).Value
+            tCode = DG.Item(1, HitRow).Value
         End If
     End Sub
 

@@ -32,7 +32,7 @@ Public Class FrmSVA7
              Sql_Text(Customer.Text) & "%' And [SalesMan] Like '%" & Sql_Text(SalesMan.Text) & "%' And [NumInv] Like '%" & _
              Sql_Text(NumInv.Text) & "%' And [SolH] <> 0" & SSP(12)
 
-        If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & NoInv.Text & "'"
+        If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & Sql_Text(NoInv.Text) & "'"
 
         'قراءة الفواتير المرفوعة إلكترونيا 
         '--------------------------------------------------------------
@@ -161,6 +161,7 @@ Public Class FrmSVA7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
 
         'Access تهيئة طلب مجموعة السجلات لقواعد
         If DatabaseType = 0 Then
@@ -186,6 +187,7 @@ Public Class FrmSVA7
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
@@ -244,6 +246,9 @@ Public Class FrmSVA7
             MVAT.Text = "إجمالي الضريبة : 0"
         End If
         Cursor = Cursors.Default
+    End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(13) Then Flex_Ref()
     End Sub
 
     Private Sub DG_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -304,6 +309,7 @@ Public Class FrmSVA7
         New_Edit(13) = P04.Enabled
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler Frm.FormClosed, AddressOf Card_Closed
             Frm.Show(Me)
         Else
             Frm.ShowDialog(Me)
@@ -375,6 +381,7 @@ Public Class FrmSVA7
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
             If Users_Check(10) Then
+                AddHandler Frm.FormClosed, AddressOf Card_Closed
                 Frm.Show(Me)
             Else
                 Frm.ShowDialog(Me)

@@ -44,7 +44,7 @@ Public Class FrmSVE7
 
 
         If NoInv.Text <> "" Then
-            S1 = S1 & " And [NoInvE] = '" & NoInv.Text & "'"
+            S1 = S1 & " And [NoInvE] = '" & Sql_Text(NoInv.Text) & "'"
         End If
         If Not Users_CheckL(127) And DatabaseType = 0 Then
             S1 = S1 & " And [Send] = 'False'"
@@ -163,6 +163,7 @@ Public Class FrmSVE7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
 
@@ -186,6 +187,7 @@ Public Class FrmSVE7
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
         If DG.RowCount > 0 Then
@@ -232,6 +234,9 @@ Public Class FrmSVE7
 
         Cursor = Cursors.Default
     End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(13) Then Flex_Ref()
+    End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.LightBlue
         DG.AlternatingRowsDefaultCellStyle.BackColor = Color.White
@@ -275,6 +280,7 @@ Public Class FrmSVE7
         New_Edit(13) = P04.Enabled
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) Then
+            AddHandler F1.FormClosed, AddressOf Card_Closed
             F1.Show(Me)
         Else
             F1.ShowDialog(Me)
@@ -331,6 +337,7 @@ Public Class FrmSVE7
             tNoInv = NoInv.Text
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) Then
+                AddHandler F1.FormClosed, AddressOf Card_Closed
                 F1.Show(Me)
             Else
                 F1.ShowDialog(Me)

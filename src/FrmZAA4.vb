@@ -140,9 +140,11 @@ Public Class FrmZAA4
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
 
         ' TSFilter sits between the WHERE clause and Order By, so it must be empty or a fragment
         ' that continues the WHERE clause.
+        Err.Clear()
         If DatabaseType = 0 Then
             '-------------------------------------------
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & _
@@ -180,6 +182,10 @@ Public Class FrmZAA4
             MyDR.Close()
             Call S_Enabled()
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+            Err.Clear()
+        End If
         '-------------------------------------
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         '-----------------------
@@ -189,6 +195,9 @@ Public Class FrmZAA4
             TQty.Text = "عدد السجلات : 0"
         End If
         Me.Cursor = Cursors.Default
+    End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(22) Then Flex_Ref()
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, _
@@ -258,8 +267,14 @@ Public Class FrmZAA4
         Call Open_Net()
         '------------------------------------------
         For Each row As DataGridViewRow In DG.SelectedRows
+            Err.Clear()
             Call Data_Delete("Phones", " Where [Number] = " & DG.Item(0, row.Index).Value)
-            DG.Rows.RemoveAt(row.Index)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Err.Clear()
+            Else
+                DG.Rows.RemoveAt(row.Index)
+            End If
             Application.DoEvents()
         Next
         Me.Cursor = Cursors.Default
@@ -288,6 +303,7 @@ Public Class FrmZAA4
         ' Show returns at once, so on that path Is_Save is checked before anything can be saved
         ' and the list is not refreshed here.
         If Users_Check(10) = True Then
+            AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
         Else
             FrmZNA4.ShowDialog(Me)
@@ -305,6 +321,7 @@ Public Class FrmZAA4
         Is_Save(22) = False
         New_Edit(22) = True
         If Users_Check(10) = True Then
+            AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
         Else
             FrmZNA4.ShowDialog(Me)
@@ -364,6 +381,7 @@ Public Class FrmZAA4
         New_Edit(22) = P04.Enabled
         Is_Save(22) = False
         If Users_Check(10) = True Then
+            AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
         Else
             FrmZNA4.ShowDialog(Me)

@@ -115,6 +115,8 @@ Public Class FrmZAA6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
+        Err.Clear()
         If DatabaseType = 0 Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & _
                                                TSFilter & " Order By [" & SS_Date & "], [Code]", GSQLConnection)
@@ -140,6 +142,9 @@ Public Class FrmZAA6
             MyDR.Close()
             S_Enabled()
         End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+        End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد السجلات : " & DG.Rows.Count
@@ -147,6 +152,9 @@ Public Class FrmZAA6
             TQty.Text = "عدد السجلات : 0"
         End If
         Cursor = Cursors.Default
+    End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(29) Then Flex_Ref()
     End Sub
     '======================================================
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -203,7 +211,12 @@ Public Class FrmZAA6
         Open_Net()
         Dim M As DataGridViewRow
         For Each M In DG.SelectedRows
+            Err.Clear()
             Data_Delete("Employee", " Where [Number] = " & DG.Item(0, M.Index).Value)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Exit For
+            End If
             DG.Rows.RemoveAt(M.Index)
             Application.DoEvents()
         Next
@@ -228,6 +241,7 @@ Public Class FrmZAA6
         Is_Save(29) = False
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then
+            AddHandler NewF.FormClosed, AddressOf Card_Closed
             NewF.Show(Me)
         Else
             NewF.ShowDialog(Me)
@@ -244,6 +258,7 @@ Public Class FrmZAA6
         Is_Save(29) = False
         New_Edit(29) = True
         If Users_Check(10) = True Then
+            AddHandler NewF.FormClosed, AddressOf Card_Closed
             NewF.Show(Me)
         Else
             NewF.ShowDialog(Me)
@@ -307,6 +322,7 @@ Public Class FrmZAA6
             New_Edit(29) = P04.Enabled
             Is_Save(29) = False
             If Users_Check(10) = True Then
+                AddHandler NewF.FormClosed, AddressOf Card_Closed
                 NewF.Show(Me)
             Else
                 NewF.ShowDialog(Me)

@@ -111,6 +111,8 @@ Public Class FrmZAE4
             DG.ClearSelection()
             DG.DataSource = Nothing
             DT.Clear()
+            DT = New DataTable
+            Err.Clear()
 
             If DatabaseType = DatabaseTypes.SQLServer Then
                 'SETUP WITH VARIABLES
@@ -156,6 +158,11 @@ Public Class FrmZAE4
                 S_Enabled()
             End If
 
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                Err.Clear()
+            End If
+
             Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
 
             If DG.RowCount > 0 Then
@@ -167,6 +174,9 @@ Public Class FrmZAE4
 
             Me.Cursor = Cursors.Default
         End If
+    End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(22) Then Flex_Ref()
     End Sub
 
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
@@ -221,9 +231,15 @@ Public Class FrmZAE4
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
             For Each R As DataGridViewRow In DG.SelectedRows
+                Err.Clear()
                 Data_Delete("Phones", " Where [Number] = " & DG.Item(0, R.Index).Value)
 
-                DG.Rows.RemoveAt(R.Index)
+                If Err.Number = 0 Then
+                    DG.Rows.RemoveAt(R.Index)
+                Else
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Err.Clear()
+                End If
                 Application.DoEvents()
             Next
             Me.Cursor = Cursors.Default
@@ -250,6 +266,7 @@ Public Class FrmZAE4
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
         If Users_Check(10) Then
+            AddHandler New_Phone_List.FormClosed, AddressOf Card_Closed
             New_Phone_List.Show(Me)
         Else
             New_Phone_List.ShowDialog(Me)
@@ -270,6 +287,7 @@ Public Class FrmZAE4
         New_Edit(22) = True
 
         If Users_Check(10) Then
+            AddHandler New_Phone_List.FormClosed, AddressOf Card_Closed
             New_Phone_List.Show(Me)
         Else
             New_Phone_List.ShowDialog(Me)
@@ -324,6 +342,7 @@ Public Class FrmZAE4
             New_Edit(22) = P04.Enabled
             Is_Save(22) = False
             If Users_Check(10) Then
+                AddHandler New_Phone_List.FormClosed, AddressOf Card_Closed
                 New_Phone_List.Show(Me)
             Else
                 New_Phone_List.ShowDialog(Me)

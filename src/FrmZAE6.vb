@@ -106,6 +106,8 @@ Public Class FrmZAE6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
+        DT = New DataTable
+        Err.Clear()
         If DatabaseType = 0 Then
             ' Number must stay the first selected column: Get_Fields gives it width 0, and delete
             ' and edit read its value from cell 0.
@@ -144,11 +146,15 @@ Public Class FrmZAE6
             MyDR.Close()
             Call S_Enabled()
         End If
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         ' Any failing step above is skipped under On Error Resume Next, so this line and the
         ' cursor reset still run.
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then TQty.Text = "Records Total : " & DG.Rows.Count Else TQty.Text = "Records Total : 0"
         Cursor = Cursors.Default
+    End Sub
+    Private Sub Card_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If Is_Save(29) Then Flex_Ref()
     End Sub
     Private Sub DG_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles DG.CellFormatting
         DG.DefaultCellStyle.BackColor = Color.Yellow
@@ -205,7 +211,12 @@ Public Class FrmZAE6
             Call Open_Net()
             For Each DGR As DataGridViewRow In DG.SelectedRows
                 ' Cell 0 is the hidden Number column.
+                Err.Clear()
                 Call Data_Delete("Employee", " Where [Number] = " & DG.Item(0, DGR.Index).Value)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Exit For
+                End If
                 DG.Rows.RemoveAt(DGR.Index)
                 Application.DoEvents()
             Next
@@ -226,6 +237,7 @@ Public Class FrmZAE6
         Is_Save(29) = False
         T_NumRec = CInt(Val(DG.Item(0, DG.CurrentRow.Index).Value))
         If Users_Check(10) Then
+            AddHandler frmtmp.FormClosed, AddressOf Card_Closed
             frmtmp.Show(Me)
         Else
             frmtmp.ShowDialog(Me)
@@ -240,6 +252,7 @@ Public Class FrmZAE6
         Is_Save(29) = False
         New_Edit(29) = True
         If Users_Check(10) Then
+            AddHandler frmtmp.FormClosed, AddressOf Card_Closed
             frmtmp.Show(Me)
         Else
             frmtmp.ShowDialog(Me)
@@ -294,6 +307,7 @@ Public Class FrmZAE6
             New_Edit(29) = P04.Enabled
             Is_Save(29) = False
             If Users_Check(10) Then
+                AddHandler frmtmp.FormClosed, AddressOf Card_Closed
                 frmtmp.Show(Me)
             Else
                 frmtmp.ShowDialog(Me)

@@ -156,7 +156,7 @@ Partial Public Class FrmSNE1
         If hitRow < 0 Then hitRow = DG1.CurrentRow.Index
         If DG1.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Infor_Stock()
+            Infor_Stock(hitRow)
             ' The item menu shows only Edit_E and Move_E with their separator. The account and
             ' customer entries are hidden.
             ToolStripMenuItem2.Visible = True
@@ -176,6 +176,7 @@ Partial Public Class FrmSNE1
             Err.Clear()
             ' DatabaseType picks the command object: 0 GSQLCmd, 1 AccessCmd, 2 MySQLCmd. The MySQL
             ' text has no square brackets because MySQL does not accept them as identifier quotes.
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command objects are shared, so parameters are cleared before use and again
@@ -183,8 +184,7 @@ Partial Public Class FrmSNE1
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
                 GDR = GSQLCmd.ExecuteReader
-                ' When no Stock_A row matches the code, T_NumRec keeps whatever value it had from
-                ' the last lookup.
+                ' When no Stock_A row matches the code, T_NumRec stays 0.
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
@@ -333,7 +333,7 @@ Partial Public Class FrmSNE1
         If hitRow < 0 Then hitRow = DG2.CurrentRow.Index
         If DG2.Item(2, hitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            Infor_ACC()
+            Infor_ACC(hitRow)
             ' The account menu shows EditAC and MoveAC with ToolStripSeparator12.
             ToolStripMenuItem2.Visible = False
             ToolStripMenuItem1.Visible = False
@@ -347,6 +347,7 @@ Partial Public Class FrmSNE1
             EditCustomer.Visible = False
             MoveCustomer.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
+            T_NumRec = 0
             If DatabaseType = 0 Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()

@@ -119,6 +119,33 @@ Public Class InvoicesTests
         Assert.Empty(Ui.Messages)
     End Sub
 
+    ''' <summary>I12: the line menu of a line whose product has no card, right-clicked after a line of 501, holds no product to edit.</summary>
+    <Fact>
+    Public Sub I12_Line_Menu_Of_A_Product_Without_A_Card_Edits_No_Earlier_Product()
+        Login()
+        Dim Rec As Integer = -1
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    Type(F, 2, 0, "501")
+                                    F.DG1.Item(2, 1).Value = "999"
+                                    For R = 0 To 1
+                                        Dim C = F.DG1.GetCellDisplayRectangle(2, R, False)
+                                        Raise(F, "DG1_MouseDown", F.DG1, New MouseEventArgs(MouseButtons.Right, 1, C.X + 5, C.Y + 5, 0))
+                                        F.PopMnu.Close()
+                                    Next
+                                    Rec = T_NumRec
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI12)
+        Assert.Equal(0, Rec)
+    End Sub
+
     ''' <summary>I11 in English and in Arabic, 2 x 5 on credit with 4 paid: after Save the Balance box shows the 6 left.</summary>
     <Fact>
     Public Sub I11_Part_Paid_Sale_Shows_The_Balance_Left_After_Save()
@@ -258,6 +285,66 @@ Public Class InvoicesTests
         Assert.Equal(Out, Stock("NumOut1"))
         Assert.Equal(Now1, Stock("NumNow1"))
         Assert.Equal("0 " & Sales, Balances("10401", "404"))
+    End Sub
+
+    ''' <summary>I11: deleting a sale takes back the whole journal voucher that one of its lines links to the sale, every line of it.</summary>
+    <Fact>
+    Public Sub I11_Deleting_A_Sale_Takes_Back_Every_Line_Of_Its_Voucher()
+        Login()
+        Customer("10407")
+        Dim Before As String = ""
+        Ui.Checks(True, 12, 14, 37)
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "2")
+                                        F.NumInv.Text = "S19"
+                                        F.SCode.Text = "10407"
+                                        F.TPay.Text = "Credit"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Before = Balances("101", "301")
+            ' 10 into the cash box: 4 from the customer against S19, 6 from capital.
+            Ui.When(Of FrmQAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmQNE1)(Sub(F)
+                                    Try
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "101")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 0, 0, "10")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 1, "10407")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 1, "4")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 8, 1, "S19")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 2, "301")
+                                        AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 2, "6")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ1)
+        Finally
+            Ui.Checks(False, 12, 14, 37)
+        End Try
+        Assert.Equal("-4", Sql("SELECT SUM(Maden - Daen) FROM ACC_E WHERE NumDoc = (SELECT Number FROM Stock_F WHERE NumInv = 'S19')"))
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.DG.ClearSelection()
+                                F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI11)
+        Assert.Equal("0 " & Before, Balances("10407", "101", "301"))
     End Sub
 
     <Fact>
