@@ -418,7 +418,7 @@ Public Class FrmSQA1
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
                 Else
-                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                    NumB = Voucher_NumB(NumRec)
                 End If
                 If Send Then
                     Motamed = "مرحل"
@@ -551,7 +551,7 @@ Public Class FrmSQA1
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, i1).Value = NumRec
                     Else
-                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                        NumB = Voucher_NumB(NumRec)
                     End If
                     If Send Then
                         Motamed = "مرحل"

@@ -440,7 +440,7 @@ Public Class FrmSQA6
                 If NumRec = Nothing Then
                     Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i : NumRec = Add_Rec_Empty(12, "ACC_D") : .Item(13, Row).Value = NumRec
                 Else
-                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                    NumB = Voucher_NumB(NumRec)
                 End If
                 If Send = True Then Sol = "مرحل" Else Sol = "غير مرحل"
                 ' A receipt puts the amount on the ACC_D Maden side with a positive Betwen. For
@@ -593,7 +593,7 @@ Public Class FrmSQA6
                     If NumRec = Nothing Then
                         Call Read_NumB_ACC_D(SNoInv, i, "") : NumB = i : NumRec = Add_Rec_Empty(12, "ACC_D") : .Item(13, R).Value = NumRec
                     Else
-                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                        NumB = Voucher_NumB(NumRec)
                     End If
                     If Send = True Then Sol = "مرحل" Else Sol = "غير مرحل"
                     If SNoInv = "إيصال قبض" Then

@@ -556,7 +556,7 @@ Public Class FrmSQA7
                     .Item(13, Row).Value = NumRec
                 Else
                     ' An existing voucher keeps the NumB stored in its ACC_D record.
-                    NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
+                    NumB = Voucher_NumB(NumRec)
                 End If
                 '============================================
                 If Send Then
@@ -741,7 +741,7 @@ Public Class FrmSQA7
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, Row).Value = NumRec
                     Else
-                        NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
+                        NumB = Voucher_NumB(NumRec)
                     End If
                     '============================================
                     If Send Then

@@ -350,7 +350,7 @@ Public Class FrmSQE1
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
                 Else
-                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                    NumB = Voucher_NumB(NumRec)
                 End If
                 If Send Then
                     SSend = "مرحل"
@@ -437,7 +437,7 @@ Public Class FrmSQE1
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         DG.Item(13, j).Value = NumRec
                     Else
-                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                        NumB = Voucher_NumB(NumRec)
                     End If
                     If Send Then
                         SSend = "مرحل"

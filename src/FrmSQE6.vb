@@ -541,7 +541,7 @@ Public Class FrmSQE6
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
                 Else
-                    NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                    NumB = Voucher_NumB(NumRec)
                 End If
                 ' Users_Check(12) decides whether the voucher is stored as posted. Account
                 ' balances, customer balances and invoice payments are changed only when it is.
@@ -713,7 +713,7 @@ Public Class FrmSQE6
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, i).Value = NumRec
                     Else
-                        NumB = Val(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar() & "")
+                        NumB = Voucher_NumB(NumRec)
                     End If
                     If Send Then
                         Send1 = "مرحل"

@@ -466,7 +466,7 @@ Public Class FrmSQE7
                     NumRec = Add_Rec_Empty(12, "ACC_D")
                     .Item(13, Row).Value = NumRec
                 Else
-                    NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
+                    NumB = Voucher_NumB(NumRec)
                 End If
 
                 If Send Then
@@ -627,7 +627,7 @@ Public Class FrmSQE7
                         NumRec = Add_Rec_Empty(12, "ACC_D")
                         .Item(13, ii).Value = NumRec
                     Else
-                        NumB = Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
+                        NumB = Voucher_NumB(NumRec)
                     End If
 
                     If Send Then

@@ -150,6 +150,12 @@ Module Module2
         End If
         DS.Clear()
     End Sub
+    ''' <summary>
+    ''' The NumB stored in voucher NumRec of ACC_D, or 0 when it holds none.
+    ''' </summary>
+    Public Function Voucher_NumB(ByVal NumRec As Integer) As Integer
+        Return Val(Convert.ToString(Data_Command("SELECT [NumB] FROM [ACC_D] Where [Number] = @P0", NumRec).ExecuteScalar()))
+    End Function
     Public Sub Read_NumB_Stock_F(ByVal NoInv As String, ByRef NumB As Integer, ByRef NumInv As String)
         On Error Resume Next
         Dim Kind As Integer = 0
