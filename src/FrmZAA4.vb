@@ -300,8 +300,8 @@ Public Class FrmZAA4
         New_Edit(22) = P04.Enabled
         Is_Save(22) = False
         T_NumRec = CInt(Val(DG.Item(0, DG.CurrentRow.Index).Value))
-        ' Show returns at once, so on that path Is_Save is checked before anything can be saved
-        ' and the list is not refreshed here.
+        ' Show returns at once, so on that path Is_Save is checked before anything can be saved;
+        ' Card_Closed refreshes the list when the card closes after a save.
         If Users_Check(10) = True Then
             AddHandler FrmZNA4.FormClosed, AddressOf Card_Closed
             FrmZNA4.Show(Me)
