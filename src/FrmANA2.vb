@@ -541,7 +541,7 @@ Public Class FrmANA2
                     FrmOb.ShowDialog(Me)
                 End If
             Case 5, 6, 7
-                Dim FrmOb As New FrmQUABELIX1
+                Dim FrmOb As New FrmSNA1
                 Is_Save(9) = False : GSearch(3) = ""
                 If tNumInv = 5 Then
                     New_Edit(9) = Users_CheckL(62)
@@ -556,7 +556,7 @@ Public Class FrmANA2
                     FrmOb.ShowDialog(Me)
                 End If
             Case 8
-                Dim FrmOb As New FrmQUABELIX2
+                Dim FrmOb As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102) : Is_Save(18) = False : GSearch(5) = ""
                 If Users_Check(10) = True Then
                     FrmOb.Show(Me)
@@ -580,14 +580,14 @@ Public Class FrmANA2
                 End If
                 Is_Save(13) = False : New_Edit(13) = Users_CheckL(122)
                 If DataSet1.Tables("Stock_L").Rows(0)("NoInv").ToString = "فاتورة شراء" Or DataSet1.Tables("Stock_L").Rows(0)("NoInv").ToString = "مرتجع شراء" Or DataSet1.Tables("Stock_L").Rows(0)("NoInv").ToString = "فاتورة مصروف" Then
-                    Dim FrmOb As New FrmQUABELIX7
+                    Dim FrmOb As New FrmSNA7
                     If Users_Check(10) = True Then
                         FrmOb.Show(Me)
                     Else
                         FrmOb.ShowDialog(Me)
                     End If
                 Else
-                    Dim FrmOb As New FrmQUABELIX6
+                    Dim FrmOb As New FrmSNA6
                     If Users_Check(10) = True Then
                         FrmOb.Show(Me)
                     Else

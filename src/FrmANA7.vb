@@ -585,7 +585,7 @@ Public Class FrmANA7
                     AddFrm.ShowDialog(Me)
                 End If
             Case 5 To 7
-                Dim AddFrm As New FrmQUABELIX1
+                Dim AddFrm As New FrmSNA1
                 Is_Save(9) = False
                 GSearch(3) = ""
                 If tNumInv = 5 Then
@@ -601,7 +601,7 @@ Public Class FrmANA7
                     AddFrm.ShowDialog(Me)
                 End If
             Case 8
-                Dim AddFrm As New FrmQUABELIX2
+                Dim AddFrm As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False
                 GSearch(5) = ""
@@ -611,7 +611,7 @@ Public Class FrmANA7
                     AddFrm.ShowDialog(Me)
                 End If
             Case 9
-                Dim AddFrm As New FrmQUABELIX6
+                Dim AddFrm As New FrmSNA6
                 Is_Save(13) = False
                 New_Edit(13) = Users_CheckL(122)
                 If Users_Check(10) Then

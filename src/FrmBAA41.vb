@@ -818,7 +818,7 @@ Flex_Ref_Err:
 
         Select Case tNumInv
             Case 0, 1, 2
-                Dim Frm As New FrmQUABELIX1
+                Dim Frm As New FrmSNA1
                 Is_Save(9) = False
                 GSearch(3) = ""
                 If tNumInv = 0 Then
@@ -835,7 +835,7 @@ Flex_Ref_Err:
                 End If
 
             Case 4
-                Dim Frm As New FrmQUABELIX5
+                Dim Frm As New FrmSNA5
                 New_Edit(17) = Users_CheckL(112)
                 If Users_Check(10) Then
                     Frm.Show(Me)
@@ -853,7 +853,7 @@ Flex_Ref_Err:
                 End If
 
             Case 6
-                Dim Frm As New FrmQUABELIX3
+                Dim Frm As New FrmSNA3
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) Then
                     Frm.Show(Me)
@@ -862,7 +862,7 @@ Flex_Ref_Err:
                 End If
 
             Case 7
-                Dim Frm As New FrmQUABELIX4
+                Dim Frm As New FrmSNA4
                 New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) Then
                     Frm.Show(Me)
@@ -871,7 +871,7 @@ Flex_Ref_Err:
                 End If
 
             Case 8, 9, 10
-                Dim Frm As New FrmQUABELIX2
+                Dim Frm As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False
                 GSearch(5) = ""

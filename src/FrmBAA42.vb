@@ -739,7 +739,7 @@ Public Class FrmBAA42
         Select Case tNumInv
 
             Case 0, 1, 2
-                Dim NewForm = New FrmQUABELIX1
+                Dim NewForm = New FrmSNA1
                 Is_Save(9) = False
                 GSearch(3) = ""
                 If tNumInv = 0 Then
@@ -756,7 +756,7 @@ Public Class FrmBAA42
                 End If
 
             Case 4
-                Dim NewForm = New FrmQUABELIX5
+                Dim NewForm = New FrmSNA5
                 New_Edit(17) = Users_CheckL(112)
                 If Users_Check(10) = True Then
                     NewForm.Show(Me)
@@ -774,7 +774,7 @@ Public Class FrmBAA42
                 End If
 
             Case 6
-                Dim NewForm = New FrmQUABELIX3
+                Dim NewForm = New FrmSNA3
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) = True Then
                     NewForm.Show(Me)
@@ -783,7 +783,7 @@ Public Class FrmBAA42
                 End If
 
             Case 7
-                Dim NewForm = New FrmQUABELIX4
+                Dim NewForm = New FrmSNA4
                 New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) = True Then
                     NewForm.Show(Me)
@@ -792,7 +792,7 @@ Public Class FrmBAA42
                 End If
 
             Case 8, 9, 10
-                Dim NewForm = New FrmQUABELIX2
+                Dim NewForm = New FrmSNA2
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False
                 GSearch(5) = ""

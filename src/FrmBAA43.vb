@@ -562,13 +562,13 @@ Public Class FrmBAA43
 
         Select Case tNumInv
             Case 0, 1, 2
-                Dim FrmInvoiceStock As New FrmQUABELIX1
+                Dim FrmInvoiceStock As New FrmSNA1
                 Is_Save(9) = False
                 GSearch(3) = ""
                 If tNumInv = 0 Then New_Edit(9) = Users_CheckL(62) Else If tNumInv = 1 Then New_Edit(9) = Users_CheckL(52) Else If tNumInv = 2 Then New_Edit(9) = Users_CheckL(72)
                 If Users_Check(10) = True Then FrmInvoiceStock.Show(Me) Else FrmInvoiceStock.ShowDialog(Me)
             Case 4
-                Dim FrmInvoiceStock As New FrmQUABELIX5
+                Dim FrmInvoiceStock As New FrmSNA5
                 New_Edit(17) = Users_CheckL(112)
                 If Users_Check(10) = True Then FrmInvoiceStock.Show(Me) Else FrmInvoiceStock.ShowDialog(Me)
             Case 5
@@ -576,15 +576,15 @@ Public Class FrmBAA43
                 New_Edit(2) = Users_CheckL(52)
                 If Users_Check(10) = True Then FrmInvoiceSell.Show(Me) Else FrmInvoiceSell.ShowDialog(Me)
             Case 6
-                Dim FrmInvoicePurchase As New FrmQUABELIX3
+                Dim FrmInvoicePurchase As New FrmSNA3
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) = True Then FrmInvoicePurchase.Show(Me) Else FrmInvoicePurchase.ShowDialog(Me)
             Case 7
-                Dim FrmExchange As New FrmQUABELIX4
+                Dim FrmExchange As New FrmSNA4
                 New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) = True Then FrmExchange.Show(Me) Else FrmExchange.ShowDialog(Me)
             Case 8, 9, 10
-                Dim FrmBooking As New FrmQUABELIX2
+                Dim FrmBooking As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False
                 GSearch(5) = ""

@@ -378,7 +378,7 @@ Flex_Ref_Err:
         End If
 
         If tNumInv >= 8 Then
-            Dim FrmPOS1 As New FrmQUABELIX2
+            Dim FrmPOS1 As New FrmSNA2
             New_Edit.Item(18) = Users_CheckL.Item(102) : Is_Save.Item(18) = False
             GSearch.Item(5) = ""
             If Users_Check.Item(10) Then
@@ -389,7 +389,7 @@ Flex_Ref_Err:
                 If Is_Save.Item(18) Then Flex_Ref()
             End If
         Else
-            Dim FrmPOS1 As New FrmQUABELIX1
+            Dim FrmPOS1 As New FrmSNA1
             Is_Save.Item(9) = False : GSearch.Item(3) = "" : New_Edit.Item(9) = P04.Enabled
             If Users_Check.Item(10) Then
                 AddHandler FrmPOS1.FormClosed, AddressOf Edit_Closed
@@ -406,7 +406,7 @@ P04_Err:
     End Sub
 
     Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
-        If Is_Save.Item(If(TypeOf sender Is FrmQUABELIX2, 18, 9)) Then Flex_Ref()
+        If Is_Save.Item(If(TypeOf sender Is FrmSNA2, 18, 9)) Then Flex_Ref()
     End Sub
 
     Private Sub P06_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P06.Click
@@ -477,7 +477,7 @@ P04_Err:
             End If
 
             If tNumInv >= 8 Then
-                Dim FrmPOS1 As New FrmQUABELIX2
+                Dim FrmPOS1 As New FrmSNA2
                 New_Edit.Item(18) = Users_CheckL.Item(102) : Is_Save.Item(18) = False
                 GSearch.Item(5) = ""
                 If Users_Check.Item(10) Then
@@ -487,7 +487,7 @@ P04_Err:
                 End If
                 If Is_Save.Item(18) Then Flex_Ref()
             Else
-                Dim FrmPOS1 As New FrmQUABELIX1
+                Dim FrmPOS1 As New FrmSNA1
                 Is_Save.Item(9) = False : GSearch.Item(3) = "" : New_Edit.Item(9) = P04.Enabled
                 If Users_Check.Item(10) Then
                     FrmPOS1.Show(Me)

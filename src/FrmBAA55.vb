@@ -359,7 +359,7 @@ Flex_Err:
         End If
 
         If tNumInv >= 8 Then
-            Dim DSH As New FrmQUABELIX2
+            Dim DSH As New FrmSNA2
             New_Edit(18) = Users_CheckL(102)
             Is_Save(18) = False
             GSearch(5) = ""
@@ -371,7 +371,7 @@ Flex_Err:
                 If Is_Save(18) Then Flex_Ref()
             End If
         Else
-            Dim DSH1 As New FrmQUABELIX1
+            Dim DSH1 As New FrmSNA1
             Is_Save(9) = False
             GSearch(3) = ""
             New_Edit(9) = P04.Enabled
@@ -385,7 +385,7 @@ Flex_Err:
         End If
     End Sub
     Private Sub Edit_Closed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
-        If Is_Save(If(TypeOf sender Is FrmQUABELIX2, 18, 9)) Then Flex_Ref()
+        If Is_Save(If(TypeOf sender Is FrmSNA2, 18, 9)) Then Flex_Ref()
     End Sub
     Private Sub P06_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P06.Click
         Header = "* ضريبة القيمة المضافة *"
@@ -454,7 +454,7 @@ Flex_Err:
             End If
 
             If tNumInv >= 8 Then
-                Dim DSH As New FrmQUABELIX2
+                Dim DSH As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False
                 GSearch(5) = ""
@@ -465,7 +465,7 @@ Flex_Err:
                 End If
                 If Is_Save(18) Then Flex_Ref()
             Else
-                Dim DSH1 As New FrmQUABELIX1
+                Dim DSH1 As New FrmSNA1
                 Is_Save(9) = False
                 GSearch(3) = ""
                 New_Edit(9) = P04.Enabled

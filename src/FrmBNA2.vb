@@ -334,9 +334,9 @@ Public Class FrmBNA2
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
         S_Save()
         If Ok Then
-            Dim F As New FrmQUABELIX1
+            Dim F As New FrmSNA1
             tNoInv = "إخراج"
-            ' Passes the save permission on to FrmQUABELIX1 through the shared New_Edit array.
+            ' Passes the save permission on to FrmSNA1 through the shared New_Edit array.
             New_Edit(9) = CmdSave.Enabled
             F.ShowDialog(Me)
 

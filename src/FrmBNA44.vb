@@ -337,7 +337,7 @@ Public Class FrmBNA44
         T_NumRec = DG(DG.ColumnCount - 2, DG.CurrentRow.Index).Value
         Select Case tNumInv
             Case 0, 1, 2
-                Dim FrmQUABELIX1 As New FrmQUABELIX1
+                Dim FrmSNA1 As New FrmSNA1
                 Is_Save(9) = False : GSearch(3) = ""
                 If tNumInv = 0 Then
                     New_Edit(9) = Users_CheckL(62)
@@ -347,16 +347,16 @@ Public Class FrmBNA44
                     New_Edit(9) = Users_CheckL(72)
                 End If
                 If Users_Check(10) = True Then
-                    FrmQUABELIX1.Show(Me)
+                    FrmSNA1.Show(Me)
                 Else
-                    FrmQUABELIX1.ShowDialog(Me)
+                    FrmSNA1.ShowDialog(Me)
                 End If
             Case 4
-                Dim FrmQUABELIX5 As New FrmQUABELIX5 : New_Edit(17) = Users_CheckL(112)
+                Dim FrmSNA5 As New FrmSNA5 : New_Edit(17) = Users_CheckL(112)
                 If Users_Check(10) = True Then
-                    FrmQUABELIX5.Show(Me)
+                    FrmSNA5.Show(Me)
                 Else
-                    FrmQUABELIX5.ShowDialog(Me)
+                    FrmSNA5.ShowDialog(Me)
                 End If
             Case 5
                 Dim FrmBNA3 As New FrmBNA3 : New_Edit(2) = Users_CheckL(52)
@@ -366,26 +366,26 @@ Public Class FrmBNA44
                     FrmBNA3.ShowDialog(Me)
                 End If
             Case 6
-                Dim FrmQUABELIX3 As New FrmQUABELIX3 : New_Edit(15) = Users_CheckL(82)
+                Dim FrmSNA3 As New FrmSNA3 : New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) = True Then
-                    FrmQUABELIX3.Show(Me)
+                    FrmSNA3.Show(Me)
                 Else
-                    FrmQUABELIX3.ShowDialog(Me)
+                    FrmSNA3.ShowDialog(Me)
                 End If
             Case 7
-                Dim FrmQUABELIX4 As New FrmQUABELIX4 : New_Edit(16) = Users_CheckL(92)
+                Dim FrmSNA4 As New FrmSNA4 : New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) = True Then
-                    FrmQUABELIX4.Show(Me)
+                    FrmSNA4.Show(Me)
                 Else
-                    FrmQUABELIX4.ShowDialog(Me)
+                    FrmSNA4.ShowDialog(Me)
                 End If
             Case 8, 9, 10
-                Dim FrmQUABELIX2 As New FrmQUABELIX2
+                Dim FrmSNA2 As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102) : Is_Save(18) = False : GSearch(5) = ""
                 If Users_Check(10) = True Then
-                    FrmQUABELIX2.Show(Me)
+                    FrmSNA2.Show(Me)
                 Else
-                    FrmQUABELIX2.ShowDialog(Me)
+                    FrmSNA2.ShowDialog(Me)
                 End If
         End Select
     End Sub

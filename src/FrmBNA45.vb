@@ -332,7 +332,7 @@ Public Class FrmBNA45
         ' Codes not listed here open nothing.
         Select Case tNumInv
             Case 0, 1, 2
-                Dim Frm As New FrmQUABELIX1
+                Dim Frm As New FrmSNA1
                 Is_Save(9) = False : GSearch(3) = ""
                 If tNumInv = 0 Then
                     New_Edit(9) = Users_CheckL(62)
@@ -348,7 +348,7 @@ Public Class FrmBNA45
                     Frm.ShowDialog(Me)
                 End If
             Case 4
-                Dim Frm As New FrmQUABELIX5
+                Dim Frm As New FrmSNA5
                 New_Edit(17) = Users_CheckL(112)
                 If Users_Check(10) = True Then
                     Frm.Show(Me)
@@ -364,7 +364,7 @@ Public Class FrmBNA45
                     Frm.ShowDialog(Me)
                 End If
             Case 6
-                Dim Frm As New FrmQUABELIX3
+                Dim Frm As New FrmSNA3
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) = True Then
                     Frm.Show(Me)
@@ -372,7 +372,7 @@ Public Class FrmBNA45
                     Frm.ShowDialog(Me)
                 End If
             Case 7
-                Dim Frm As New FrmQUABELIX4
+                Dim Frm As New FrmSNA4
                 New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) = True Then
                     Frm.Show(Me)
@@ -380,7 +380,7 @@ Public Class FrmBNA45
                     Frm.ShowDialog(Me)
                 End If
             Case 8, 9, 10
-                Dim Frm As New FrmQUABELIX2
+                Dim Frm As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False : GSearch(5) = ""
                 If Users_Check(10) = True Then

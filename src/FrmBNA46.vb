@@ -416,7 +416,7 @@ Public Class FrmBNA46
         ' Codes not listed here open nothing.
         Select Case tNumInv
             Case 0, 1, 2
-                Dim FrmNew01 As New FrmQUABELIX1
+                Dim FrmNew01 As New FrmSNA1
 
                 Is_Save(9) = False
                 GSearch(3) = ""
@@ -432,7 +432,7 @@ Public Class FrmBNA46
                 End If
 
             Case 4
-                Dim FrmNew02 As New FrmQUABELIX5
+                Dim FrmNew02 As New FrmSNA5
 
                 New_Edit(17) = Users_CheckL(112)
                 If Users_Check(10) Then
@@ -452,7 +452,7 @@ Public Class FrmBNA46
                 End If
 
             Case 6
-                Dim FrmNew06 As New FrmQUABELIX3
+                Dim FrmNew06 As New FrmSNA3
                 New_Edit(15) = Users_CheckL(82)
                 If Users_Check(10) Then
                     FrmNew06.Show(Me)
@@ -461,7 +461,7 @@ Public Class FrmBNA46
                 End If
 
             Case 7
-                Dim FrmNew07 As New FrmQUABELIX4
+                Dim FrmNew07 As New FrmSNA4
                 New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) Then
                     FrmNew07.Show(Me)
@@ -470,7 +470,7 @@ Public Class FrmBNA46
                 End If
 
             Case 8, 9, 10
-                Dim FrmNew09 As New FrmQUABELIX2
+                Dim FrmNew09 As New FrmSNA2
 
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False

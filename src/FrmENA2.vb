@@ -447,7 +447,7 @@ Public Class FrmENA2
                     FrmQNA3.ShowDialog(Me)
                 End If
             Case 5, 6, 7
-                Dim FrmQUABELIX1 As New FrmQUABELIX1
+                Dim FrmSNA1 As New FrmSNA1
 
                 Is_Save(9) = False
                 GSearch(3) = ""
@@ -459,30 +459,30 @@ Public Class FrmENA2
                     New_Edit(9) = Users_CheckL(72)
                 End If
                 If Users_Check(10) Then
-                    FrmQUABELIX1.Show(Me)
+                    FrmSNA1.Show(Me)
                 Else
-                    FrmQUABELIX1.ShowDialog(Me)
+                    FrmSNA1.ShowDialog(Me)
                 End If
             Case 8
-                Dim FrmQUABELIX2 As New FrmQUABELIX2
+                Dim FrmSNA2 As New FrmSNA2
 
                 New_Edit(18) = Users_CheckL(102)
                 Is_Save(18) = False
                 GSearch(5) = ""
                 If Users_Check(10) Then
-                    FrmQUABELIX2.Show(Me)
+                    FrmSNA2.Show(Me)
                 Else
-                    FrmQUABELIX2.ShowDialog(Me)
+                    FrmSNA2.ShowDialog(Me)
                 End If
             Case 9
-                Dim FrmQUABELIX6 As New FrmQUABELIX6
+                Dim FrmSNA6 As New FrmSNA6
 
                 Is_Save(13) = False
                 New_Edit(13) = Users_CheckL(122)
                 If Users_Check(10) Then
-                    FrmQUABELIX6.Show(Me)
+                    FrmSNA6.Show(Me)
                 Else
-                    FrmQUABELIX6.ShowDialog(Me)
+                    FrmSNA6.ShowDialog(Me)
                 End If
             Case 11
                 Dim FrmENA4 As New FrmENA4

@@ -723,7 +723,7 @@ Partial Public Class FrmMain
             ' expect either text.
             T_NumRec = 0 : tNoInv = "مبيعات"
             ' Users_CheckL(69) opens FrmSAA1 or FrmSAE1. New_Edit(9) is set from Users_CheckL(62)
-            ' only on the FrmQUABELIX1 or FrmSNE1 path.
+            ' only on the FrmSNA1 or FrmSNE1 path.
             If Users_CheckL(69) Then
                 Dim frm As New FrmSAA1()
                 If Users_Check(10) Then
@@ -732,7 +732,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX1()
+                Dim frm As New FrmSNA1()
                 New_Edit(9) = Users_CheckL(62)
                 If Users_Check(10) Then
                     frm.Show(Me)

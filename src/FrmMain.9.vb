@@ -17,13 +17,13 @@ Partial Public Class FrmMain
     'فواتير ادخال يدوى المخزن
     Private Sub MenuI12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuI12.Click, ToolI12.Click
         ' FoFo takes 1 here, 2 in MenuI13 and 3 in MenuI14, and all three open the same
-        ' FrmSAA1/FrmQUABELIX1 pair (FrmSAE1/FrmSNE1 in English). Keep each assignment ahead of
+        ' FrmSAA1/FrmSNA1 pair (FrmSAE1/FrmSNE1 in English). Keep each assignment ahead of
         ' Show/ShowDialog, since the form is shown with whatever value is current at that moment.
         FoFo = 1
         If xLang = 0 Then
             T_NumRec = 0
             tNoInv = "مشتريات"
-            ' Users_CheckL(59) chooses between the two forms. Only the FrmQUABELIX1 branch writes
+            ' Users_CheckL(59) chooses between the two forms. Only the FrmSNA1 branch writes
             ' New_Edit(9).
             If Users_CheckL(59) Then
                 Dim frm As New FrmSAA1
@@ -37,7 +37,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX1
+                Dim frm As New FrmSNA1
                 ' New_Edit(9) is shared with MenuI13 and MenuI14, and each click overwrites it:
                 ' here from Users_CheckL(52), in MenuI13 from 72, and in MenuI14 from any of 52,
                 ' 62 or 72.
@@ -90,7 +90,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX1
+                Dim frm As New FrmSNA1
                 New_Edit(9) = Users_CheckL(72)
                 If Users_Check(10) Then
                     frm.Show(Me)
@@ -141,7 +141,7 @@ Partial Public Class FrmMain
                 ' The form is constructed before T_NumRec and tNoInv are assigned. Its constructor
                 ' therefore sees the previous values, and only code that runs from Show or
                 ' ShowDialog onward sees the new ones.
-                Dim frm As New FrmQUABELIX1
+                Dim frm As New FrmSNA1
                 T_NumRec = 0
                 tNoInv = "مبيعات"
                 ' New_Edit(9) is True when any of Users_CheckL(52), (62) or (72) holds. For
@@ -240,7 +240,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX3
+                Dim frm As New FrmSNA3
                 T_NumRec = 0
                 tNoInv = "تجميع"
                 New_Edit(15) = Users_CheckL(82)
@@ -276,7 +276,7 @@ Partial Public Class FrmMain
 #Region "طلبات احتياج"
     'طلبات احتياج 
     Private Sub MenuI4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuI4.Click
-        ' This handler never sets tNoInv, so FrmQUABELIX4/FrmSNE4 open with the text left by the last
+        ' This handler never sets tNoInv, so FrmSNA4/FrmSNE4 open with the text left by the last
         ' handler. The form choice comes from Users_CheckL(99) and New_Edit(16) from
         ' Users_CheckL(92). Menu only.
         If xLang = 0 Then
@@ -288,7 +288,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX4
+                Dim frm As New FrmSNA4
                 T_NumRec = 0
                 New_Edit(16) = Users_CheckL(92)
                 If Users_Check(10) Then
@@ -333,7 +333,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX5
+                Dim frm As New FrmSNA5
                 T_NumRec = 0
                 tNoInv = "عرض سعر"
                 New_Edit(17) = Users_CheckL(112)
@@ -369,7 +369,7 @@ Partial Public Class FrmMain
 #Region "فواتير مخزنية ومشتريات"
     'فواتير مبيعات 
     Private Sub MenuI61_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuI61.Click, ToolI61.Click
-        ' MenuI61 to MenuI65 all open the FrmSAA6/FrmQUABELIX6 pair (FrmSAE6/FrmSNE6 in English). They
+        ' MenuI61 to MenuI65 all open the FrmSAA6/FrmSNA6 pair (FrmSAE6/FrmSNE6 in English). They
         ' share the Users_CheckL(129) choice and New_Edit(13) from Users_CheckL(122). Only FoFo
         ' and tNoInv differ: 0 sales, 1 purchases, 2 quote, 3 purchase order, 4 sales again.
         FoFo = 0
@@ -384,7 +384,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX6
+                Dim frm As New FrmSNA6
                 New_Edit(13) = Users_CheckL(122)
                 If Users_Check(10) Then
                     frm.Show(Me)
@@ -432,7 +432,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX6
+                Dim frm As New FrmSNA6
                 New_Edit(13) = Users_CheckL(122)
                 If Users_Check(10) Then
                     frm.Show(Me)
@@ -466,7 +466,7 @@ Partial Public Class FrmMain
 #Region "فواتير عرض سعر"
     'فواتير عرض سعر 
     Private Sub MenuI63_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuI63.Click, ToolI63.Click
-        ' FoFo = 2 with the quote label. This opens FrmSAA6/FrmQUABELIX6, not the FrmSAA5/FrmQUABELIX5 pair
+        ' FoFo = 2 with the quote label. This opens FrmSAA6/FrmSNA6, not the FrmSAA5/FrmSNA5 pair
         ' that MenuI5 uses for quotes.
         FoFo = 2
         If xLang = 0 Then
@@ -480,7 +480,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX6
+                Dim frm As New FrmSNA6
                 New_Edit(13) = Users_CheckL(122)
                 If Users_Check(10) Then
                     frm.Show(Me)
@@ -527,7 +527,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX6
+                Dim frm As New FrmSNA6
                 New_Edit(13) = Users_CheckL(122)
                 If Users_Check(10) Then
                     frm.Show(Me)
@@ -573,7 +573,7 @@ Partial Public Class FrmMain
                     frm.ShowDialog(Me)
                 End If
             Else
-                Dim frm As New FrmQUABELIX6
+                Dim frm As New FrmSNA6
                 T_NumRec = 0
                 tNoInv = "مبيعات"
                 New_Edit(13) = Users_CheckL(122)

@@ -581,9 +581,9 @@ Public Class FrmQAA4
                 Dim QNA3_F As New FrmQNA3
                 Is_Save(12) = False : New_Edit(12) = Users_CheckL(32) : T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
                 If Users_Check(10) = True Then QNA3_F.Show(Me) Else QNA3_F.ShowDialog(Me)
-            ' Codes 5, 6 and 7 share FrmQUABELIX1. Only the edit right differs.
+            ' Codes 5, 6 and 7 share FrmSNA1. Only the edit right differs.
             Case 5, 6, 7
-                Dim QUABELIX1_F As New FrmQUABELIX1
+                Dim SNA1_F As New FrmSNA1
                 Is_Save(9) = False : GSearch(3) = ""
                 If tNumInv = 5 Then
                     New_Edit(9) = Users_CheckL(62)
@@ -592,12 +592,12 @@ Public Class FrmQAA4
                 ElseIf tNumInv = 7 Then
                     New_Edit(9) = Users_CheckL(72)
                 End If
-                If Users_Check(10) = True Then QUABELIX1_F.Show(Me) Else QUABELIX1_F.ShowDialog(Me)
+                If Users_Check(10) = True Then SNA1_F.Show(Me) Else SNA1_F.ShowDialog(Me)
             Case 8
-                Dim QUABELIX2_F As New FrmQUABELIX2
+                Dim SNA2_F As New FrmSNA2
                 New_Edit(18) = Users_CheckL(102) : Is_Save(18) = False
                 GSearch(5) = ""
-                If Users_Check(10) = True Then QUABELIX2_F.Show(Me) Else QUABELIX2_F.ShowDialog(Me)
+                If Users_Check(10) = True Then SNA2_F.Show(Me) Else SNA2_F.ShowDialog(Me)
             Case 9
                 Dim ShDS As New DataSet, GDA As New SqlDataAdapter, ADA As New OleDbDataAdapter, MDA As New MySqlDataAdapter
                 If DatabaseType = 0 Then
@@ -612,14 +612,14 @@ Public Class FrmQAA4
                     MDA.Fill(ShDS, "Stock_L")
                 End If
                 Is_Save(13) = False : New_Edit(13) = Users_CheckL(122)
-                ' The first Stock_L row's NoInv picks FrmQUABELIX7 for purchase, purchase-return and
-                ' expense invoices, and FrmQUABELIX6 for everything else.
+                ' The first Stock_L row's NoInv picks FrmSNA7 for purchase, purchase-return and
+                ' expense invoices, and FrmSNA6 for everything else.
                 If ShDS.Tables("Stock_L").Rows(0).Item("NoInv").ToString = "فاتورة شراء" Or ShDS.Tables("Stock_L").Rows(0).Item("NoInv").ToString = "مرتجع شراء" Or ShDS.Tables("Stock_L").Rows(0).Item("NoInv").ToString = "فاتورة مصروف" Then
-                    Dim QUABELIX7_F As New FrmQUABELIX7
-                    If Users_Check(10) = True Then QUABELIX7_F.Show(Me) Else QUABELIX7_F.ShowDialog(Me)
+                    Dim SNA7_F As New FrmSNA7
+                    If Users_Check(10) = True Then SNA7_F.Show(Me) Else SNA7_F.ShowDialog(Me)
                 Else
-                    Dim QUABELIX6_F As New FrmQUABELIX6
-                    If Users_Check(10) = True Then QUABELIX6_F.Show(Me) Else QUABELIX6_F.ShowDialog(Me)
+                    Dim SNA6_F As New FrmSNA6
+                    If Users_Check(10) = True Then SNA6_F.Show(Me) Else SNA6_F.ShowDialog(Me)
                 End If
                 ShDS.Clear()
             Case 10

@@ -230,28 +230,28 @@ NxtCC4:         Next CC
                 MdlConnection.New_Edit(12) = Users_CheckL(32)
                 If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
             Case 5
-                Dim frm As New FrmQUABELIX1()
+                Dim frm As New FrmSNA1()
                 T_NumRec = NumInv
                 tNoInv = NoInv
                 MdlConnection.New_Edit(9) = Users_CheckL(62)
                 GSearch(3) = ""
                 If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
             Case 6
-                Dim frm As New FrmQUABELIX1()
+                Dim frm As New FrmSNA1()
                 T_NumRec = NumInv
                 tNoInv = NoInv
                 MdlConnection.New_Edit(9) = Users_CheckL(52)
                 GSearch(3) = ""
                 If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
             Case 7
-                Dim frm As New FrmQUABELIX1()
+                Dim frm As New FrmSNA1()
                 T_NumRec = NumInv
                 tNoInv = NoInv
                 MdlConnection.New_Edit(9) = Users_CheckL(72)
                 GSearch(3) = ""
                 If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
             Case 8
-                Dim frm As New FrmQUABELIX2()
+                Dim frm As New FrmSNA2()
                 T_NumRec = NumInv
                 tNoInv = NoInv
                 MdlConnection.New_Edit(18) = Users_CheckL(102)
@@ -262,12 +262,12 @@ NxtCC4:         Next CC
                 T_NumRec = NumInv
                 tNoInv = NoInv
                 MdlConnection.New_Edit(13) = Users_CheckL(122)
-                ' These three document types open FrmQUABELIX7. Every other type opens FrmQUABELIX6.
+                ' These three document types open FrmSNA7. Every other type opens FrmSNA6.
                 If NoInv = "فاتورة شراء" Or NoInv = "مرتجع شراء" Or NoInv = "فاتورة مصروف" Then
-                    Dim frm As New FrmQUABELIX7()
+                    Dim frm As New FrmSNA7()
                     If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
                 Else
-                    Dim frm As New FrmQUABELIX6()
+                    Dim frm As New FrmSNA6()
                     If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
                 End If
             Case 10

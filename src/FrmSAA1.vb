@@ -408,7 +408,7 @@ Public Class FrmSAA1
 
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim Frm As New FrmQUABELIX1
+        Dim Frm As New FrmSNA1
 
         DG.Focus()
         New_Edit(9) = P04.Enabled
@@ -427,7 +427,7 @@ Public Class FrmSAA1
 
     Private Sub P05_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P05.Click  'إضافة
         On Error Resume Next
-        Dim Frm As New FrmQUABELIX1
+        Dim Frm As New FrmSNA1
 
         New_Edit(9) = True : T_NumRec = 0 : Is_Save(9) = False : tNoInv = NoInv.Text
         If Users_Check(10) Then
@@ -553,7 +553,7 @@ Public Class FrmSAA1
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim Frm As New FrmQUABELIX1
+            Dim Frm As New FrmSNA1
 
             New_Edit(9) = P04.Enabled
             Is_Save(9) = False

@@ -568,7 +568,7 @@ Public Class FrmSAA2
 
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim NewForm As New FrmQUABELIX2
+        Dim NewForm As New FrmSNA2
 
         Is_Save(18) = False
         tNoInv = CodeInv.Text
@@ -591,7 +591,7 @@ Public Class FrmSAA2
 
         On Error Resume Next
 
-        Dim NewForm As New FrmQUABELIX2
+        Dim NewForm As New FrmSNA2
 
         tNoInv = CodeInv.Text
         New_Edit(18) = True
@@ -767,7 +767,7 @@ P11_Fail:
 
             e.SuppressKeyPress = True
 
-            Dim NewForm As New FrmQUABELIX2
+            Dim NewForm As New FrmSNA2
 
             Is_Save(18) = False
             tNoInv = CodeInv.Text

@@ -331,7 +331,7 @@ Public Class FrmSAA3
         On Error Resume Next
 
         If DG.RowCount = 0 Then Exit Sub
-        Dim Frm As New FrmQUABELIX3
+        Dim Frm As New FrmSNA3
         Is_Save(15) = False
         tNoInv = NoInv.Text
         DG.Focus()
@@ -348,7 +348,7 @@ Public Class FrmSAA3
     Private Sub P05_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
 
-        Dim Frm As New FrmQUABELIX3
+        Dim Frm As New FrmSNA3
         Is_Save(15) = False
         tNoInv = NoInv.Text
         New_Edit(15) = True
@@ -440,7 +440,7 @@ Public Class FrmSAA3
 
         If e.KeyCode = Keys.Return And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim Frm As New FrmQUABELIX3
+            Dim Frm As New FrmSNA3
             New_Edit(15) = P04.Enabled
             Is_Save(15) = False
             tNoInv = NoInv.Text

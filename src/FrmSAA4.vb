@@ -275,7 +275,7 @@ Public Class FrmSAA4
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim FNT4 As New FrmQUABELIX4
+        Dim FNT4 As New FrmSNA4
         Is_Save(16) = False
         DG.Focus()
         New_Edit(16) = Me.P04.Enabled
@@ -291,7 +291,7 @@ Public Class FrmSAA4
     End Sub
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim FNT4 As New FrmQUABELIX4
+        Dim FNT4 As New FrmSNA4
         Is_Save(16) = False
         New_Edit(16) = True
         T_NumRec = 0
@@ -373,7 +373,7 @@ Public Class FrmSAA4
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim FNT4 As New FrmQUABELIX4
+            Dim FNT4 As New FrmSNA4
             New_Edit(16) = Me.P04.Enabled
             Is_Save(16) = False
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)

@@ -273,7 +273,7 @@ Public Class FrmSAA5
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim FrmNA = New FrmQUABELIX5
+        Dim FrmNA = New FrmSNA5
         Is_Save(17) = False
         tNoInv = NoInv.Text
         DG.Focus()
@@ -289,7 +289,7 @@ Public Class FrmSAA5
 
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim FrmNA = New FrmQUABELIX5
+        Dim FrmNA = New FrmSNA5
         Is_Save(17) = False
         tNoInv = NoInv.Text
         New_Edit(17) = True
@@ -388,7 +388,7 @@ Public Class FrmSAA5
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim FrmNA = New FrmQUABELIX5
+            Dim FrmNA = New FrmSNA5
             New_Edit(17) = P04.Enabled
             Is_Save(17) = False
             tNoInv = NoInv.Text

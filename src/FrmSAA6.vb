@@ -258,7 +258,7 @@ Public Class FrmSAA6
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim frm As New FrmQUABELIX6
+        Dim frm As New FrmSNA6
         Is_Save(13) = False : tNoInv = NoInv.Text : DG.Focus()
         New_Edit(13) = P04.Enabled : T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
@@ -266,7 +266,7 @@ Public Class FrmSAA6
     End Sub
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim frm As New FrmQUABELIX6
+        Dim frm As New FrmSNA6
         Is_Save(13) = False : tNoInv = NoInv.Text
         New_Edit(13) = True : T_NumRec = 0
         If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)
@@ -333,7 +333,7 @@ Public Class FrmSAA6
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim frm As New FrmQUABELIX6
+            Dim frm As New FrmSNA6
             New_Edit(13) = P04.Enabled
             Is_Save(13) = False : tNoInv = NoInv.Text : T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
             If Users_Check(10) = True Then frm.Show(Me) Else frm.ShowDialog(Me)

@@ -361,7 +361,7 @@ Public Class FrmSAA7
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim FI As New FrmQUABELIX7()
+        Dim FI As New FrmSNA7()
 
         Is_Save(13) = False
         tNoInv = NoInv.Text
@@ -482,7 +482,7 @@ Public Class FrmSAA7
 
     Private Sub P12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles P12.Click
         On Error Resume Next
-        Dim FI As New FrmQUABELIX7()
+        Dim FI As New FrmSNA7()
 
         Is_Save(13) = False
         tNoInv = NoInv.Text
@@ -515,7 +515,7 @@ Public Class FrmSAA7
     Private Sub DG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DG.KeyDown
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
-            e.SuppressKeyPress = True : Dim FI As New FrmQUABELIX7()
+            e.SuppressKeyPress = True : Dim FI As New FrmSNA7()
 
             New_Edit(13) = P04.Enabled
             Is_Save(13) = False

@@ -329,7 +329,7 @@ Public Class FrmSLA1
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim FrmV As New FrmQUABELIX1
+        Dim FrmV As New FrmSNA1
         Is_Save(9) = False
 
         tNoInv = NoInv.Text : DG.Focus()
@@ -349,7 +349,7 @@ Public Class FrmSLA1
 
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim FrmV As New FrmQUABELIX1
+        Dim FrmV As New FrmSNA1
         Is_Save(9) = False
 
         tNoInv = NoInv.Text

@@ -355,7 +355,7 @@ Public Class FrmSLA6
 
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim frm As FrmQUABELIX6 = New FrmQUABELIX6
+        Dim frm As FrmSNA6 = New FrmSNA6
         ' Reset before the editor opens so an earlier save does not cause a refresh.
         Is_Save(13) = False
 
@@ -381,7 +381,7 @@ Public Class FrmSLA6
 
     Private Sub P05_Click(sender As Object, e As System.EventArgs) Handles P05.Click
         On Error Resume Next
-        Dim frm As FrmQUABELIX6 = New FrmQUABELIX6
+        Dim frm As FrmSNA6 = New FrmSNA6
         Is_Save(13) = False
 
         tNoInv = NoInv.Text

@@ -329,7 +329,7 @@ Public Class FrmSLA7
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
 
-        Dim H As New FrmQUABELIX7
+        Dim H As New FrmSNA7
 
         Is_Save(13) = False
 
@@ -355,7 +355,7 @@ Public Class FrmSLA7
     Private Sub P05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P05.Click
         On Error Resume Next
 
-        Dim H As New FrmQUABELIX7
+        Dim H As New FrmSNA7
 
         Is_Save(13) = False
 

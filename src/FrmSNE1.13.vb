@@ -4,7 +4,7 @@ Partial Public Class FrmSNE1
 #Region "SS_Save"
 
     ''' <summary>
-    ''' Writes the invoice as FrmQUABELIX1's SS_Save does: the item lines of DG1 to Stock_G (with
+    ''' Writes the invoice as FrmSNA1's SS_Save does: the item lines of DG1 to Stock_G (with
     ''' Stock_D prices and the stock balances), the entry lines of DG2 to ACC_E (with the account
     ''' balances when Send is set), then the ACC_D and Stock_F headers. NoInv, TSale, TPay and Pay
     ''' hold English names here, so the Arabic columns get To_Arabic of them.

@@ -301,7 +301,7 @@ Public Class FrmSVA7
     Private Sub P04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P04.Click, DG.MouseDoubleClick
         On Error Resume Next
         If DG.RowCount = 0 Then Exit Sub
-        Dim Frm As New FrmQUABELIX7
+        Dim Frm As New FrmSNA7
         Is_Save(13) = False
         tNoInv = NoInv.Text
         DG.Focus()
@@ -374,7 +374,7 @@ Public Class FrmSVA7
         On Error Resume Next
         If e.KeyCode = Keys.Enter And DG.RowCount > 0 Then
             e.SuppressKeyPress = True
-            Dim Frm As New FrmQUABELIX7
+            Dim Frm As New FrmSNA7
             New_Edit(13) = P04.Enabled
             Is_Save(13) = False
             tNoInv = NoInv.Text

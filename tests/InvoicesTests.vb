@@ -177,7 +177,7 @@ Public Class InvoicesTests
                                     F.P05.PerformClick()
                                     F.Close()
                                 End Sub)
-            Ui.When(Of FrmQUABELIX1)(Sub(F) Sale(F, "على الحساب", F.Balance))
+            Ui.When(Of FrmSNA1)(Sub(F) Sale(F, "على الحساب", F.Balance))
             Ui.Click(Ui.Start().MenuI11)
         Finally
             xLang = 1
@@ -362,7 +362,7 @@ Public Class InvoicesTests
                                     F.P05.PerformClick()
                                     F.Close()
                                 End Sub)
-            Ui.When(Of FrmQUABELIX1)(Sub(F)
+            Ui.When(Of FrmSNA1)(Sub(F)
                                          Try
                                              F.Audit.Checked = True
                                              Type(F, 2, 0, "501")
@@ -437,7 +437,7 @@ Public Class InvoicesTests
                                         F.P05.PerformClick()
                                         F.Close()
                                     End Sub)
-                Ui.When(Of FrmQUABELIX1)(Sub(F) Card(F, F.Audit, F.SCode, F.CmdSave))
+                Ui.When(Of FrmSNA1)(Sub(F) Card(F, F.Audit, F.SCode, F.CmdSave))
             Else
                 Ui.When(Of FrmSAE1)(Sub(F)
                                         F.NoInv.Text = Kind

@@ -158,7 +158,7 @@ Public Class Pos2Tests
                                         F.Close()
                                     End Try
                                 End Sub)
-            Ui.When(Of FrmQUABELIX7)(Sub(F)
+            Ui.When(Of FrmSNA7)(Sub(F)
                                          Try
                                              F.Total.Text = "45"
                                              F.CmdSave.PerformClick()

@@ -24,7 +24,7 @@ Public Class Pos3Tests
                                     F.P05.PerformClick()
                                     F.Close()
                                 End Sub)
-            Ui.When(Of FrmQUABELIX3)(Sub(F)
+            Ui.When(Of FrmSNA3)(Sub(F)
                                          Try
                                              PosTests.Type(F.DG1, F.Text1, 2, 0, "P1")
                                              PosTests.Type(F.DG1, F.Text1, 8, 0, "2")
@@ -41,7 +41,7 @@ Public Class Pos3Tests
                                     F.P05.PerformClick()
                                     F.Close()
                                 End Sub)
-            Ui.When(Of FrmQUABELIX4)(Sub(F)
+            Ui.When(Of FrmSNA4)(Sub(F)
                                          Try
                                              PosTests.Type(F.DG, F.Text1, 2, 0, "P1")
                                              PosTests.Type(F.DG, F.Text1, 8, 0, "3")

@@ -77,7 +77,7 @@ Public Class PosTests
                                     F.P10.PerformClick()
                                     F.Close()
                                 End Sub)
-            Ui.When(Of FrmQUABELIX2)(Sub(F)
+            Ui.When(Of FrmSNA2)(Sub(F)
                                          Try
                                              Type(F.DG1, F.Text1, 2, 0, "P2")
                                              Type(F.DG1, F.Text1, 8, 0, "2")
@@ -204,7 +204,7 @@ Public Class PosTests
                                 End Sub)
             For Each Sale In {"17 P1 P2", "7 P3", "5 P2"}
                 Dim S = Sale.Split(" "c)
-                Ui.When(Of FrmQUABELIX2)(Sub(F)
+                Ui.When(Of FrmSNA2)(Sub(F)
                                              Try
                                                  For R = 1 To S.Length - 1
                                                      Type(F.DG1, F.Text1, 2, R - 1, S(R))

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Invoices menu, summary invoices: I61 to I65 (list FrmSAE6/FrmSAA6, entry FrmSNE6/FrmQUABELIX6)
+''' Invoices menu, summary invoices: I61 to I65 (list FrmSAE6/FrmSAA6, entry FrmSNE6/FrmSNA6)
 ''' and I67 their payment (FrmSPE6/FrmSQE6); totals, VAT and discount as the entry form works them
 ''' out, the journal they post when confirmed, and the payment that settles a credit invoice.
 ''' </summary>
@@ -270,7 +270,7 @@ Public Class SummaryInvoicesTests
                                     F.P05.PerformClick()
                                     F.Close()
                                 End Sub)
-            Ui.When(Of FrmQUABELIX6)(Sub(F)
+            Ui.When(Of FrmSNA6)(Sub(F)
                                          Try
                                              Lines(F, {"Flour", "5", "3"}, {"Oil", "2", "8"})
                                              F.SCode.Text = "102"

@@ -1,0 +1,4 @@
+Partial Class FrmSNA3
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class FrmSNA6
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents CmdExit As System.Windows.Forms.Button
+    Friend WithEvents CmdSave As System.Windows.Forms.Button
+    Friend WithEvents SDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DG1 As System.Windows.Forms.DataGridView
+    Friend WithEvents Text1 As System.Windows.Forms.TextBox
+    Friend WithEvents ACombo1 As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdInsert As System.Windows.Forms.Button
+    Friend WithEvents CmdCopy As System.Windows.Forms.Button
+    Friend WithEvents CmdCut As System.Windows.Forms.Button
+    Friend WithEvents CmdPast As System.Windows.Forms.Button
+    Friend WithEvents CmdDel As System.Windows.Forms.Button
+    Friend WithEvents CmdFind As System.Windows.Forms.Button
+    Friend WithEvents Total As System.Windows.Forms.TextBox
+    Friend WithEvents SumNum As System.Windows.Forms.TextBox
+    Friend WithEvents CmdPrint As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents PopMnu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents EditAC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MoveAC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NumInv As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents SName As System.Windows.Forms.TextBox
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Note As System.Windows.Forms.TextBox
+    Friend WithEvents Text2 As System.Windows.Forms.TextBox
+    Friend WithEvents SCode As System.Windows.Forms.TextBox
+    Friend WithEvents SolM As System.Windows.Forms.TextBox
+    Friend WithEvents RMoney As System.Windows.Forms.TextBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents SMoney As System.Windows.Forms.ComboBox
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents CmdMaster As System.Windows.Forms.Button
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents DG2 As System.Windows.Forms.DataGridView
+    Friend WithEvents ACombo2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Daen As System.Windows.Forms.TextBox
+    Friend WithEvents Betwen As System.Windows.Forms.TextBox
+    Friend WithEvents Maden As System.Windows.Forms.TextBox
+    Friend WithEvents CmdXls1 As System.Windows.Forms.Button
+    Friend WithEvents CmdQty As System.Windows.Forms.Button
+End Class
