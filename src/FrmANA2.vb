@@ -412,14 +412,14 @@ Public Class FrmANA2
             Me.Cursor = Cursors.WaitCursor : Open_Net()
             Data_UpDate("ACC_A", "[Date] = '" & Format(T_Date, S_Date) & "'", " Where [Number] = " & NumCode)
             If DatabaseType = 0 Then
-                Data_UpDate("ACC_D", "[Velverio] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
-                Data_UpDate("ACC_E", "[Velverio] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
+                Data_UpDate("ACC_D", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
+                Data_UpDate("ACC_E", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
             ElseIf DatabaseType = 1 Then
-                Data_UpDate("ACC_D", "[Velverio] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCodeD] = " & NumCode)
-                Data_UpDate("ACC_E", "[Velverio] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCode] = " & NumCode)
+                Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCodeD] = " & NumCode)
+                Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCode] = " & NumCode)
             ElseIf DatabaseType = 2 Then
-                Data_UpDate("ACC_D", "[Velverio] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
-                Data_UpDate("ACC_E", "[Velverio] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
+                Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
+                Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
             End If
             Me.Cursor = Cursors.Default : Close_Net()
         End If

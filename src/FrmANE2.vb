@@ -504,14 +504,14 @@ Public Class FrmANE2
             Module1.Data_UpDate("ACC_A", "[Date] = '" & Format(MdlConnection.T_Date, MdlConnection.S_Date) & "'", " Where [Number] = " & NumCode)
 
             If MdlConnection.DatabaseType = 0 Then
-                Module1.Data_UpDate("ACC_D", "[Velverio] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
-                Module1.Data_UpDate("ACC_E", "[Velverio] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
+                Module1.Data_UpDate("ACC_D", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
+                Module1.Data_UpDate("ACC_E", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
             ElseIf MdlConnection.DatabaseType = 1 Then
-                Module1.Data_UpDate("ACC_D", "[Velverio] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCodeD] = " & NumCode)
-                Module1.Data_UpDate("ACC_E", "[Velverio] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCode] = " & NumCode)
+                Module1.Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCodeD] = " & NumCode)
+                Module1.Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCode] = " & NumCode)
             ElseIf MdlConnection.DatabaseType = 2 Then
-                Module1.Data_UpDate("ACC_D", "[Velverio] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
-                Module1.Data_UpDate("ACC_E", "[Velverio] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
+                Module1.Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
+                Module1.Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
             End If
 
             Cursor = Cursors.Default

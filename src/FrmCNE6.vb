@@ -65,10 +65,10 @@ Public Class FrmCNE6
             End If
             MyDR.Close()
         End If
-        Garsarex()
+        Majed()
     End Sub
 
-    Private Sub Garsarex()
+    Private Sub Majed()
         ' CmdNew sets New_Edit(8) to True before Fill_Card, so Save is enabled on a new card.
         CmdSave.Enabled = New_Edit(8)
         CmdNew.Enabled = Users_CheckL(133)

@@ -818,10 +818,10 @@ Public Class FrmENA4
         On Error Resume Next
 
         If Users_CheckL(0) = False And New_Edit(26) = True And Val(Users_ACC_T_Num3) > 0 Then
-            Dim Fooz As Date = SDate.Value
-            Fooz = DateAdd("D", Val(Users_ACC_T_Num3) - 1, Fooz)
+            Dim MajedDate As Date = SDate.Value
+            MajedDate = DateAdd("D", Val(Users_ACC_T_Num3) - 1, MajedDate)
 
-            If Date.Now.Date > Fooz Then
+            If Date.Now.Date > MajedDate Then
                 New_Edit(26) = False
             End If
         End If

@@ -83,10 +83,10 @@ Public Class FrmENA7
             MyDR.Close()
         End If
         '***************************************
-        Garsarex()
+        Majed()
     End Sub
 
-    Private Sub Garsarex()
+    Private Sub Majed()
         Me.CmdSave.Enabled = New_Edit(25)
         Me.CmdNew.Enabled = Users_EmpChk(63)
     End Sub
@@ -159,7 +159,7 @@ Public Class FrmENA7
             End If
         End If
         If Ok Then
-            ' New_Edit(25) is set before Fill_Card because Garsarex reads it to enable Save.
+            ' New_Edit(25) is set before Fill_Card because Majed reads it to enable Save.
             New_Edit(25) = True : NumRec = 0
             Call Fill_Card() : Shift.Focus()
         End If

@@ -9,8 +9,6 @@ Imports MySql.Data.MySqlClient
 Partial Public Class FrmQNA1
     Inherits System.Windows.Forms.Form
 
-    Dim Lorvator As Boolean
-
     Private Sub SumNumbers(ByVal Sam As Boolean)
         On Error Resume Next
         Dim Mem As Double = 0

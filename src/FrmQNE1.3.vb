@@ -268,7 +268,7 @@ Partial Public Class FrmQNE1
             Me.Text = "Journal Voucher / " & Users_UserName & " - New"
         End If
         DS.Clear()
-        Garsarex()
+        Majed()
         ' A fresh card always refreshes and recalculates totals. A reload does so only when
         ' Users_Check(24) is False.
         If MR = True Then

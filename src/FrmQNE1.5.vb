@@ -347,8 +347,8 @@ Partial Public Class FrmQNE1
         NumRec = T_NumRec
         Read_Money(SMoney, LRMoney, LSolM)
         SFind = ""
-        ' Lorvator keeps the New_Edit(10) value the form was opened with.
-        Lorvator = New_Edit(10)
+        ' Ayman keeps the New_Edit(10) value the form was opened with.
+        Ayman = New_Edit(10)
         Auto_Size()
         Fill_Card(True)
     End Sub

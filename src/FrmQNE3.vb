@@ -152,7 +152,7 @@ Public Class FrmQNE3
 
         '----------------------------------------------------
 
-        Call Garsarex()
+        Call Majed()
 
     End Sub
     ''' <summary>
@@ -481,7 +481,7 @@ Public Class FrmQNE3
                 If Ok Then
                     ' This reruns after saving so CmdMaster becomes available now that NumRec is
                     ' non-zero, and the editing window is checked again.
-                    Call Garsarex()
+                    Call Majed()
                     Is_Save(12) = True
                     SNumRec.Focus()
                 End If
@@ -507,7 +507,7 @@ Public Class FrmQNE3
         Call Close_Net()
 
     End Sub
-    Private Sub Garsarex()
+    Private Sub Majed()
 
         '-------------------------------------------------------
         'purpose   : Set Enabled list Depend on User Permssions. 

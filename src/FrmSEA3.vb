@@ -227,7 +227,7 @@ Public Class FrmSEA3
 #End Region
 
 #Region "أصغر صلاحيه"
-    Private Sub Garsarex()
+    Private Sub Majed()
         CmdSave.Enabled = Users_CheckL(140)
     End Sub
 #End Region
@@ -272,7 +272,7 @@ Public Class FrmSEA3
 
     Private Sub FrmSEA3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Ref()
-        Garsarex()
+        Majed()
     End Sub
 
     Private Sub Text1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Text1.KeyDown

@@ -194,7 +194,7 @@ Public Class FrmSEE1
     End Sub
 
     '--------------------------------------------------------------------------------
-    Private Sub Garsarex()
+    Private Sub Majed()
         CmdSave.Enabled = New_Edit(9)
     End Sub
 
@@ -260,7 +260,7 @@ Public Class FrmSEE1
     '--------------------------------------------------------------------------------
     Private Sub FrmSEE1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Ref()
-        Garsarex()
+        Majed()
     End Sub
     '--------------------------------------------------------------------------------
     Private Sub Text1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Text1.KeyDown

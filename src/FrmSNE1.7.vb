@@ -204,12 +204,12 @@ Partial Public Class FrmSNE1
         '----------------------------------------------------
         Dim L, K As Int32
         '----------------------------------------------------
-        Dim Solit As Double
-        Dim Czin As Double
+        Dim SolH2 As Double
+        Dim SolM2 As Double
         '----------------------------------------------------
         If Not dano Then Exit Sub
         '----------------------------------------------------
-        Solit = 0
+        SolH2 = 0
         ' dano is cleared while totals are written and set again at the end, so any call that
         ' arrives while dano is False returns at once without touching the grids or Balance.
         dano = False
@@ -238,7 +238,7 @@ Partial Public Class FrmSNE1
                     SumNum.Text = Val(SumNum.Text) + Val(DG1.Item(8, L).Value)
                     '---------------------------------------------------
                     If Val(Discount.Text) <> 0 And Val(DG1.Item(20, L).Value) <> -1 Then
-                        Solit = Solit + Val(DG1.Item(13, L).Value) * Val(Discount.Text) / 100
+                        SolH2 = SolH2 + Val(DG1.Item(13, L).Value) * Val(Discount.Text) / 100
                     End If
                     '---------------------------------------------------
                     If DG1.Item(2, L).Value <> "" Then
@@ -253,7 +253,7 @@ Partial Public Class FrmSNE1
                 If Val(Discount.Text) <> 0 Then
                     ' SolH is replaced only when a discount percent is set; otherwise it keeps the
                     ' value already in the box.
-                    SolH.Text = Math.Round(Solit, Users_Digits)
+                    SolH.Text = Math.Round(SolH2, Users_Digits)
                 End If
                 '---------------------------------------------------
                 If Val(SolH.Text) <> 0 And Val(Total.Text) <> 0 Then
@@ -304,7 +304,7 @@ Partial Public Class FrmSNE1
                 Ins_To_Flex2(Sam)
             End If
         Else
-            Czin = 0
+            SolM2 = 0
             '----------------------------------------
             If Val(SolM.Text) = 0 Then SolM.Text = 1
             '----------------------------------------
@@ -322,25 +322,25 @@ Partial Public Class FrmSNE1
                         ' own rate from column 7.
                         If DG2.Item(6, K).Value = "" Or DG2.Item(2, K).Value = "" Or DG2.Item(6, K).Value = SMoney.Text Then
                             '-------------------------------------
-                            Czin = SolM.Text
+                            SolM2 = SolM.Text
                             '-------------------------------------
                             DG2.Item(8, K).Value = RMoney.Text
                             '-------------------------------------
                         Else
                             '-------------------------------------
-                            Czin = Val(DG2.Item(7, K).Value)
+                            SolM2 = Val(DG2.Item(7, K).Value)
                             '-------------------------------------
                         End If
                         '-------------------------------------
                         If Users_Check(33) Then
                             '-------------------------------------
-                            Maden.Text = Val(Maden.Text) + (Val(DG2.Item(0, K).Value) * Czin)
-                            Daen.Text = Val(Daen.Text) + (Val(DG2.Item(1, K).Value) * Czin)
+                            Maden.Text = Val(Maden.Text) + (Val(DG2.Item(0, K).Value) * SolM2)
+                            Daen.Text = Val(Daen.Text) + (Val(DG2.Item(1, K).Value) * SolM2)
                             '-------------------------------------
                         Else
                             '-------------------------------------
-                            Maden.Text = Val(Maden.Text) + (Val(DG2.Item(0, K).Value) / Czin)
-                            Daen.Text = Val(Daen.Text) + (Val(DG2.Item(1, K).Value) / Czin)
+                            Maden.Text = Val(Maden.Text) + (Val(DG2.Item(0, K).Value) / SolM2)
+                            Daen.Text = Val(Daen.Text) + (Val(DG2.Item(1, K).Value) / SolM2)
                             '-------------------------------------
                         End If
                     End If

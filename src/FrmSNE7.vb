@@ -79,7 +79,7 @@ Public Class FrmSNE7
             Me.Text = "Invoice / " & Users_UserName & " - New"
         End If
         DS.Clear()
-        Garsarex()
+        Majed()
     End Sub
     ''' <summary>
     ''' Doubles single quotes for every database type. For DatabaseType 2 it also doubles
@@ -228,7 +228,7 @@ Public Class FrmSNE7
             Else
                 Send = True
             End If
-            If Ok Then SS_Save() : Garsarex() : Is_Save(13) = True : NumInv.Focus()
+            If Ok Then SS_Save() : Majed() : Is_Save(13) = True : NumInv.Focus()
         Else
             MsgBox("Invoice number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
             ' Ok False keeps CmdNew and CmdExit from discarding the card.
@@ -240,7 +240,7 @@ Public Class FrmSNE7
     ''' Without right 0, saving is locked once the invoice is older than Users_ACC_T_Num3 days. A
     ''' limit of 3 on an invoice dated day 10 gives D = day 12, so from day 13 Save is disabled.
     ''' </summary>
-    Private Sub Garsarex()
+    Private Sub Majed()
         On Error Resume Next
         If Users_CheckL(0) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim D As Date = SDate.Value : D = DateAdd("D", Val(Users_ACC_T_Num3) - 1, D)

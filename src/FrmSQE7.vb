@@ -398,7 +398,7 @@ Public Class FrmSQE7
     End Sub
     Private Sub Fill_Card()
         Send = False
-        Garsarex()
+        Majed()
         Ref()
         SumNumbers()
     End Sub
@@ -718,7 +718,7 @@ Public Class FrmSQE7
         Close_Net()
         Me.Cursor = Cursors.Default
     End Sub
-    Private Sub Garsarex()
+    Private Sub Majed()
         On Error Resume Next
         CmdNew.Enabled = Users_CheckL(33)
 

@@ -1,8 +1,6 @@
 Partial Public Class FrmQNE1
     Inherits System.Windows.Forms.Form
 
-    Dim Lorvator As Boolean
-
     ''' <summary>
     ''' Doubles single quotes so the value stays one SQL literal; O'Neil becomes O''Neil. Numbers go
     ''' through Val instead.
@@ -154,8 +152,8 @@ Partial Public Class FrmQNE1
                     ' is not written and k does not advance.
                     If V = True Then
                         ' Num is k, numbered 1, 2, 3 over the written lines only. Type is always 0
-                        ' and Velverio always False.
-                        Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Velverio], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
+                        ' and Abeer always False.
+                        Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
                                     NumRec & ", " & k & ", '" & SqlText(C_Money) & "', '" & SqlText(CertMoney) & "', " & FTotal & ", " & i & ", '" & SqlText(.Item(2, Row).Value) & "', '" & SqlText(.Item(3, Row).Value) & "', " & Val(.Item(0, Row).Value) & ", " & Val(.Item(1, Row).Value) & ", '" & SqlText(.Item(4, Row).Value) & "', " & Change_To_String(False) & ", '" & SqlText(.Item(7, Row).Value) & "', " & Val(.Item(10, Row).Value) & ", '" & SqlText(.Item(8, Row).Value) & "', " & Val(.Item(11, Row).Value) & ", " & TypeNo & ", " & j & ", '" & SqlText(.Item(12, Row).Value) & "', '" & SqlText(.Item(13, Row).Value) & "', '" & To_Text & "'")
                         ' Balances and payments change only for posted vouchers.
                         If Send = True Then
@@ -229,9 +227,9 @@ SS_Save_Error:
                     If Err.Number <> 0 Then
                         MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
                         Ok = False
-                        Call Garsarex()
+                        Call Majed()
                     Else
-                        Call Garsarex()
+                        Call Majed()
                         Is_Save(10) = True
                     End If
                     SNumRec.Focus()
@@ -249,7 +247,7 @@ SS_Save_Error:
         End If
         Close_Net()
     End Sub
-    Private Sub Garsarex()
+    Private Sub Majed()
         Dim D1, D2 As Date
         ' For users without right 0, editing stays open for Users_ACC_T_Num3 days counting the
         ' voucher date. With 3 and a date of the 1st, the voucher is editable through the 3rd and
@@ -259,7 +257,7 @@ SS_Save_Error:
             D1 = DateAdd("D", Val(Users_ACC_T_Num3) - 1, D1)
             D2 = Now
             If D2.Date > D1 Then New_Edit(10) = False
-            Lorvator = New_Edit(10)
+            Ayman = New_Edit(10)
         End If
         CmdNew.Enabled = Users_CheckL(23)
         CmdPrint.Enabled = Users_CheckL(25)
@@ -273,7 +271,7 @@ SS_Save_Error:
         Else
             CmdMaster.Visible = False
             CmdSave.Visible = True
-            New_Edit(10) = Lorvator
+            New_Edit(10) = Ayman
             CmdMaster.Text = NoInv
         End If
         CmdSave.Enabled = New_Edit(10)
