@@ -9,7 +9,7 @@
 BEGIN TRANSACTION;
 
 -- Server settings: GetConnection, Read_SrvrConnectionString (MdlConnection.vb), FrmServer,
--- FrmOpenE (SType), FrmMain.4 View_By_Lang and FrmMain.10 xLangMenu_Click (Lang: 0 Arabic, 1 English).
+-- FrmOpenE (SType), FrmMain.LanguageCaptions View_By_Lang and FrmMain.ServicesAndLanguage xLangMenu_Click (Lang: 0 Arabic, 1 English).
 -- MySQL mode (SType 2) on this machine with the MariaDB account restaurant / restaurant.
 DROP TABLE IF EXISTS ConnectionToServer;
 CREATE TABLE ConnectionToServer (
@@ -25,7 +25,7 @@ CREATE TABLE ConnectionToServer (
 INSERT INTO ConnectionToServer (SType, OnLocalComputer, OnComputerServer, ServerIPAddress, ServerName, UserName, UserPassword, Lang)
 VALUES (2, 1, 0, '', '', 'restaurant', 'restaurant', 1);
 
--- Source of an import or export: FrmCServer (load and save), FrmImpA2.2/FrmImpE2.2 and
+-- Source of an import or export: FrmCServer (load and save), FrmImpA2.ConnectionCheck/FrmImpE2.ConnectionCheck and
 -- FrmExpA1/FrmExpE1 Check_Connection. ServerName holds the database name, which the user picks.
 DROP TABLE IF EXISTS ConnectionImport;
 CREATE TABLE ConnectionImport (
@@ -41,7 +41,7 @@ INSERT INTO ConnectionImport (SType, OnLocalComputer, OnComputerServer, ServerIP
 VALUES (2, 1, 0, '', '', 'restaurant', 'restaurant');
 
 -- Company databases: FrmOpenE (grid over Select *, so the column order stays Id, DataName,
--- FileName, Type, SType), FrmNewA/FrmNewE and FrmNDocA/FrmNDocE (INSERT), FrmMain.6 Timer1_Tick
+-- FileName, Type, SType), FrmNewA/FrmNewE and FrmNDocA/FrmNDocE (INSERT), FrmMain.LoadAndTimers Timer1_Tick
 -- (the default one: [Type] = True). Empty until a database is made.
 DROP TABLE IF EXISTS Files;
 CREATE TABLE Files (
@@ -52,7 +52,7 @@ CREATE TABLE Files (
     SType INTEGER NOT NULL DEFAULT 0
 );
 
--- Main toolbar buttons: FrmMain.5 Read_Tools (Tool_Width and Tool_Caption2 in Arabic,
+-- Main toolbar buttons: FrmMain.ToolbarSettings Read_Tools (Tool_Width and Tool_Caption2 in Arabic,
 -- Def_Tool_Width and Def_Tool_Caption2 in English; width 0 hides a button), FrmFixed1 and
 -- FrmFixed2 (Serial_Number runs 1..N). One row for each button that Read_Tools names, with the
 -- width and Arabic caption of FrmMain's designer.

@@ -1,4 +1,0 @@
-Partial Class FrmSNA3
-    Inherits System.Windows.Forms.Form
-
-End Class
