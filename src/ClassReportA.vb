@@ -29,7 +29,7 @@ Public Class ClassReportA
                     AccessDataAdapter = New OleDb.OleDbDataAdapter("SELECT * FROM Constants Where [Number] = " & Users_Number, AccessConnection)
                     AccessDataAdapter.Fill(DataSet1, "Constants")
 
-                ElseIf DatabaseType = DatabaseTypes.MySQL Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                     MySQLDataAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & Users_Number, MySQLConnection)
                     MySQLDataAdapter.Fill(DataSet1, "Constants")

@@ -30,13 +30,13 @@ Public Class ClassReportE
                                     " Where [Number] = " & CStr(mdlConnection.Users_Number))
                 ' DatabaseType 0 is SQL Server, 1 is Access through OleDb and 2 is MySQL. Any
                 ' other value leaves Constants unfilled.
-                If mdlConnection.DatabaseType = 0 Then
+                If mdlConnection.DatabaseType = DatabaseTypes.SQLServer Then
                     adp1 = New System.Data.SqlClient.SqlDataAdapter("SELECT * FROM Constants Where [Number] = " & CStr(mdlConnection.Users_Number), mdlConnection.GSQLConnection)
                     adp1.Fill(DataSet1, "Constants")
-                ElseIf mdlConnection.DatabaseType = 1 Then
+                ElseIf mdlConnection.DatabaseType = DatabaseTypes.Access Then
                     adp2 = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Constants Where [Number] = " & CStr(mdlConnection.Users_Number), mdlConnection.AccessConnection)
                     adp2.Fill(DataSet1, "Constants")
-                ElseIf mdlConnection.DatabaseType = 2 Then
+                ElseIf mdlConnection.DatabaseType = DatabaseTypes.MySql Then
                     ' MySQL does not accept square-bracket identifiers, so the column name is left
                     ' bare here.
                     adp3 = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Constants Where Number = " & CStr(mdlConnection.Users_Number), mdlConnection.MySQLConnection)

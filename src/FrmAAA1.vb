@@ -14,7 +14,7 @@ Public Class FrmAAA1
 #End Region
     Private Function Sql_Text(ByVal Value As Object) As String
         Dim T As String = Convert.ToString(Value)
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             T = Replace(T, "\", "\\")
         End If
         Return Replace(T, "'", "''")
@@ -29,11 +29,11 @@ Public Class FrmAAA1
 
         S1 = " Where [Code] Like '%" & Sql_Text(SCode.Text) & "%' And [Name] Like '%" & Sql_Text(SName.Text) & "%' And [Kind] Like '%" & Sql_Text(Kind.Text) & "%' And [NameKh] Like '%" & Sql_Text(NameKh.Text) & "%'" & S1 & SSP(0)
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
 
-        If CheckBox1.Checked And DatabaseType <> 0 Then
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -49,7 +49,7 @@ Public Class FrmAAA1
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -128,7 +128,7 @@ Public Class FrmAAA1
             P11.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         MoveAC.Enabled = Users_CheckL(153)
         NewAC.Enabled = Users_CheckL(3)
@@ -147,19 +147,19 @@ Public Class FrmAAA1
         Dim Node7 As New TreeNode
         Dim Node8 As New TreeNode
         Dim Node9 As New TreeNode
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT * FROM [ACC_A] Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Clear()
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT * FROM [ACC_A] Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Clear()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * FROM ACC_A Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT1.Clear()
@@ -213,7 +213,7 @@ Public Class FrmAAA1
         DG.DataSource = Nothing
         DT.Clear() : DT.Columns.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
@@ -221,7 +221,7 @@ Public Class FrmAAA1
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
@@ -229,7 +229,7 @@ Public Class FrmAAA1
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(0) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
@@ -243,7 +243,7 @@ Public Class FrmAAA1
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الحسابات : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -257,7 +257,7 @@ Public Class FrmAAA1
 
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -271,7 +271,7 @@ Public Class FrmAAA1
 
                 Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -363,19 +363,19 @@ Public Class FrmAAA1
                 PassGo = True
 
                 If PassGo Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Sql_Text(DG.Item(1, SRow.Index).Value) & "' OR E_Code = " & "'" & Sql_Text(DG.Item(1, SRow.Index).Value) & "'"
                         GDR = GSQLCmd.ExecuteReader
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Sql_Text(DG.Item(1, SRow.Index).Value) & "' OR E_Code = " & "'" & Sql_Text(DG.Item(1, SRow.Index).Value) & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
                         If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where CodeD = '" & Sql_Text(DG.Item(1, SRow.Index).Value) & "' OR E_Code = " & "'" & Sql_Text(DG.Item(1, SRow.Index).Value) & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()
@@ -385,19 +385,19 @@ Public Class FrmAAA1
                 End If
 
                 If PassGo Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Sql_Text(DG.Item(1, SRow.Index).Value) & "'"
                         GDR = GSQLCmd.ExecuteReader
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Sql_Text(DG.Item(1, SRow.Index).Value) & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
                         If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & Sql_Text(DG.Item(1, SRow.Index).Value) & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()
@@ -424,7 +424,7 @@ Public Class FrmAAA1
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الحسابات : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -438,7 +438,7 @@ Public Class FrmAAA1
 
                     Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -452,7 +452,7 @@ Public Class FrmAAA1
 
                     Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -515,19 +515,19 @@ Public Class FrmAAA1
         If DG.RowCount > 0 Then
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tCodeR = GDR("CodeR")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tCodeR = AccessDR("CodeR")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value : MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
                 If MyDR.HasRows Then tCodeR = MyDR("CodeR")
@@ -590,19 +590,19 @@ Public Class FrmAAA1
             Dim FrmAAA2 As New FrmAAA2
 
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tCode = GDR("Code")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tCode = AccessDR("Code")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -697,21 +697,21 @@ Public Class FrmAAA1
         New_Edit(0) = True
         T_NumRec = 0
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then If GDR("NoName") Then tCodeR = GDR("Code") Else tCodeR = GDR("CodeR")
             GDR.Close()
             Is_Save(0) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then If AccessDR("NoName") Then tCodeR = AccessDR("Code") Else tCodeR = AccessDR("CodeR")
             AccessDR.Close()
             Is_Save(0) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Val(Tree1.SelectedNode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -741,21 +741,21 @@ Public Class FrmAAA1
         tCodeR = ""
         New_Edit(0) = P04.Enabled
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then T_NumRec = GDR("Number")
             GDR.Close()
             Is_Save(0) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
             AccessDR.Close()
             Is_Save(0) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Val(Tree1.SelectedNode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -790,19 +790,19 @@ Public Class FrmAAA1
 
             PassGo = True
             If PassGo Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Val(Tree1.SelectedNode.Text) & "' OR E_Code = '" & Val(Tree1.SelectedNode.Text) & "'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     If GDR.HasRows Then PassGo = False
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Val(Tree1.SelectedNode.Text) & "' OR E_Code = '" & Val(Tree1.SelectedNode.Text) & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     If AccessDR.HasRows Then PassGo = False
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where CodeD = '" & Val(Tree1.SelectedNode.Text) & "' OR E_Code = '" & Val(Tree1.SelectedNode.Text) & "'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -812,19 +812,19 @@ Public Class FrmAAA1
             End If
 
             If PassGo Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Val(Tree1.SelectedNode.Text) & "'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     If GDR.HasRows Then PassGo = False
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Val(Tree1.SelectedNode.Text) & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     If AccessDR.HasRows Then PassGo = False
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & Val(Tree1.SelectedNode.Text) & "'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -853,19 +853,19 @@ Public Class FrmAAA1
         If Tree1.SelectedNode Is Nothing Then Exit Sub
         Dim FrmAAA2 As New FrmAAA2
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then tCode = GDR("Code")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then tCode = AccessDR("Code")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Val(Tree1.SelectedNode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

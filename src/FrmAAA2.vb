@@ -640,12 +640,12 @@ Public Class FrmAAA2
         ' ends compare against a boolean literal.
         If Check16.Checked Then
             FDate.Value = DDT
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = " And Abeer = 'False'"
             Else
                 S1 = " And Abeer = False"
             End If
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S2 = " And E_Abeer = 'False'"
             Else
                 S2 = " And E_Abeer = False"
@@ -674,14 +674,14 @@ Public Class FrmAAA2
         End If
         ' Codes 5, 6 and 9 are removed for users without the matching rights. The MySQL form
         ' leaves out square brackets, which is the SQL Server and Access way of quoting names.
-        If Users_CheckL(61) = False And DatabaseType = 2 Then S3 = S3 & " And Code <> 5"
-        If Users_CheckL(51) = False And DatabaseType = 2 Then S3 = S3 & " And Code <> 6"
-        If Users_CheckL(121) = False And DatabaseType = 2 Then S3 = S3 & " And Code <> 9"
-        If Users_CheckL(61) = False And DatabaseType <> 2 Then S3 = S3 & " And [Code] <> 5"
-        If Users_CheckL(51) = False And DatabaseType <> 2 Then S3 = S3 & " And [Code] <> 6"
-        If Users_CheckL(121) = False And DatabaseType <> 2 Then S3 = S3 & " And [Code] <> 9"
+        If Users_CheckL(61) = False And DatabaseType = DatabaseTypes.MySql Then S3 = S3 & " And Code <> 5"
+        If Users_CheckL(51) = False And DatabaseType = DatabaseTypes.MySql Then S3 = S3 & " And Code <> 6"
+        If Users_CheckL(121) = False And DatabaseType = DatabaseTypes.MySql Then S3 = S3 & " And Code <> 9"
+        If Users_CheckL(61) = False And DatabaseType <> DatabaseTypes.MySql Then S3 = S3 & " And [Code] <> 5"
+        If Users_CheckL(51) = False And DatabaseType <> DatabaseTypes.MySql Then S3 = S3 & " And [Code] <> 6"
+        If Users_CheckL(121) = False And DatabaseType <> DatabaseTypes.MySql Then S3 = S3 & " And [Code] <> 9"
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New System.Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And (([CodeD] = @SCode1" & S1 & ") OR (E_Code = @SCode2" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@SCode1", SCode.Text)
             GSQLCmd.Parameters.AddWithValue("@SCode2", SCode.Text)
@@ -689,7 +689,7 @@ Public Class FrmAAA2
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' OleDb binds parameters by position, not by name. The values must therefore be added
             ' in the order the placeholders appear: @SCode1, @SCode2, then @CCode from S3. Access
             ' date literals take # delimiters.
@@ -700,7 +700,7 @@ Public Class FrmAAA2
             AccessDR = AccessCmd.ExecuteReader
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And ((CodeD = @SCode1" & S1 & ") OR (E_Code = @SCode2" & S2 & "))" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@SCode1", SCode.Text)
             MySQLCmd.Parameters.AddWithValue("@SCode2", SCode.Text)
@@ -709,7 +709,7 @@ Public Class FrmAAA2
             DT2.Load(MyDR)
             MyDR.Close()
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' This query uses the same S3 filters with no date range and without S1 and S2. It is
             ' read only to build the opening balance.
             GSQLCmd = New System.Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE ([CodeD] = @SCode1 OR E_Code = @SCode2)" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
@@ -719,7 +719,7 @@ Public Class FrmAAA2
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE ([CodeD] = @SCode1 OR E_Code = @SCode2)" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@SCode1", SCode.Text)
             AccessCmd.Parameters.AddWithValue("@SCode2", SCode.Text)
@@ -727,7 +727,7 @@ Public Class FrmAAA2
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE (CodeD = @SCode1 OR E_Code = @SCode2)" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@SCode1", SCode.Text)
             MySQLCmd.Parameters.AddWithValue("@SCode2", SCode.Text)
@@ -907,7 +907,7 @@ Public Class FrmAAA2
                         Create_Tables(TTi1, 2)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' The archive queries have no date range, so every matching row in that
                         ' database is read.
                         OldGSQLCmd = New System.Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE (([CodeD] = @SCode1" & S1 & ") OR (E_Code = @SCode2" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
@@ -917,7 +917,7 @@ Public Class FrmAAA2
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New System.Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE (([CodeD] = @SCode1" & S1 & ") OR (E_Code = @SCode2" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessCmd.Parameters.AddWithValue("@SCode1", SCode.Text)
                         OldAccessCmd.Parameters.AddWithValue("@SCode2", SCode.Text)
@@ -925,7 +925,7 @@ Public Class FrmAAA2
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE ((CodeD = @SCode1" & S1 & ") OR (E_Code = @SCode2" & S2 & "))" & S3 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMySQLCmd.Parameters.AddWithValue("@SCode1", SCode.Text)
                         OldMySQLCmd.Parameters.AddWithValue("@SCode2", SCode.Text)
@@ -994,21 +994,21 @@ Public Class FrmAAA2
                     S_DataBase = ""
                     ' The next database name is read from the archive just processed, through the
                     ' same command object.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.Parameters.Clear()
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         S_DataBase = OldGDR.Item("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.Parameters.Clear()
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read()
                         S_DataBase = OldAccessDR.Item("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.Parameters.Clear()
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -1241,11 +1241,11 @@ Public Class FrmAAA2
         On Error Resume Next
 
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Quotes are doubled inside the literal. SQL Server compares NoName with the text
                 ' 'False'; the others compare with a boolean.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'" & SSP(0), "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False" & SSP(0), "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -1276,9 +1276,9 @@ Public Class FrmAAA2
         On Error Resume Next
 
         If CCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'" & SSP(0), "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False" & SSP(0), "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then

@@ -25,7 +25,7 @@ Public Class FrmAAA3
     ''' treats as escapes inside literals by default.
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 
@@ -208,17 +208,17 @@ Public Class FrmAAA3
                     End If
                 End If
             End If
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlClient.SqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money WHERE [NoName] = 'True'" & S1 & SSP(0), GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money WHERE [NoName] = True" & S1 & SSP(0), AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' S1 was built above with bracketed names, and only this branch passes it through
                 ' Replace_MySql.
                 S1 = Replace_MySql(S1)
@@ -276,12 +276,12 @@ Public Class FrmAAA3
         Next i
         ' The same three exclusions are written twice because MySQL does not accept square
         ' brackets around Code. They use the same permission numbers that Add_List1 checks.
-        If Users_CheckL(61) = False And DatabaseType = 2 Then S2 = S2 & " And Code <> 5"
-        If Users_CheckL(51) = False And DatabaseType = 2 Then S2 = S2 & " And Code <> 6"
-        If Users_CheckL(121) = False And DatabaseType = 2 Then S2 = S2 & " And Code <> 9"
-        If Users_CheckL(61) = False And DatabaseType <> 2 Then S2 = S2 & " And [Code] <> 5"
-        If Users_CheckL(51) = False And DatabaseType <> 2 Then S2 = S2 & " And [Code] <> 6"
-        If Users_CheckL(121) = False And DatabaseType <> 2 Then S2 = S2 & " And [Code] <> 9"
+        If Users_CheckL(61) = False And DatabaseType = DatabaseTypes.MySql Then S2 = S2 & " And Code <> 5"
+        If Users_CheckL(51) = False And DatabaseType = DatabaseTypes.MySql Then S2 = S2 & " And Code <> 6"
+        If Users_CheckL(121) = False And DatabaseType = DatabaseTypes.MySql Then S2 = S2 & " And Code <> 9"
+        If Users_CheckL(61) = False And DatabaseType <> DatabaseTypes.MySql Then S2 = S2 & " And [Code] <> 5"
+        If Users_CheckL(51) = False And DatabaseType <> DatabaseTypes.MySql Then S2 = S2 & " And [Code] <> 6"
+        If Users_CheckL(121) = False And DatabaseType <> DatabaseTypes.MySql Then S2 = S2 & " And [Code] <> 9"
         If Not Code1.Text = "" And Code2.Text = "" Then
             S1 = " And E_Code >= '" & SqlText(Code1.Text) & "'"
         Else
@@ -296,7 +296,7 @@ Public Class FrmAAA3
             End If
         End If
         '================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' In mixed mode amounts are summed unconverted and grouped by entry currency and rate,
             ' so one account can yield several rows that Add_to_Mezan converts. Otherwise the SQL
             ' converts to the selected rate LSolM. With flag 33 this is E_Maden * E_SolM / LSolM,
@@ -313,7 +313,7 @@ Public Class FrmAAA3
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' Jet needs # around date literals, where the other two databases take quoted strings.
             If SMoney.Text = "مختلفة" Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_D_E.Name AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_D_E.Name, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
@@ -327,7 +327,7 @@ Public Class FrmAAA3
             AccessDR = AccessCmd.ExecuteReader()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If SMoney.Text = "مختلفة" Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_D_E.Name AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_D_E.Name, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
             Else
@@ -362,7 +362,7 @@ Public Class FrmAAA3
         ' Sum(E_Daen) as SMaden, so each entry's debit is credited to its counter account and its
         ' credit is debited to it. Add_to_Mezan reads only SMaden and SDaen and cannot tell which
         ' pass it is in.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             If SMoney.Text = "مختلفة" Then
                 GSQLCmd = New SqlClient.SqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_D_E.NameD AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_D_E.NameD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", GSQLConnection)
             Else
@@ -375,7 +375,7 @@ Public Class FrmAAA3
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If SMoney.Text = "مختلفة" Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_D_E.NameD AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_D_E.NameD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
             Else
@@ -388,7 +388,7 @@ Public Class FrmAAA3
             AccessDR = AccessCmd.ExecuteReader()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If SMoney.Text = "مختلفة" Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_D_E.NameD AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_D_E.NameD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
             Else

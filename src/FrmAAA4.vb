@@ -18,17 +18,17 @@ Public Class FrmAAA4
 
     Private Sub Write_ACC_A()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM, ACC_A.Maden AS SMaden, ACC_A.Daen AS SDaen, ACC_A.Rased AS TRased, ACC_A.NameKh AS SNameKh, ACC_A.NoName AS SNoName FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM, ACC_A.Maden AS SMaden, ACC_A.Daen AS SDaen, ACC_A.Rased AS TRased, ACC_A.NameKh AS SNameKh, ACC_A.NoName AS SNoName FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM, ACC_A.Maden AS SMaden, ACC_A.Daen AS SDaen, ACC_A.Rased AS TRased, ACC_A.NameKh AS SNameKh, ACC_A.NoName AS SNoName FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT1.Load(MyDR)
@@ -132,17 +132,17 @@ Public Class FrmAAA4
             Dim Str As String = ""
             dbTemp.Execute("UPDATE [" & TTi & "] SET Maden = 0, Daen = 0, RMaden = 0, RDaen = 0")
             If CheckBox6.Checked = False Then Str = " And SSend = 'مرحل'"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlClient.SqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & Str & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT2.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & Str & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT2.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & Str & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)
@@ -150,17 +150,17 @@ Public Class FrmAAA4
             End If
             Add_to_ACC_A()
             DT2.Clear()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlClient.SqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & Str & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT2.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & Str & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT2.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & Str & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)
@@ -176,19 +176,19 @@ Public Class FrmAAA4
         SPrice2 = ""
         Get_Prices(TSale.Text)
         If SPrice1 = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & " ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & " ELSE 0 END - CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ") - ([G_SolRet] * Stock_F_G.SolM / " & Val(SolM.Text) & ") ELSE 0 END) AS SumJ" & gStr
                 Else
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM ELSE 0 END - CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM) - ([G_SolRet] * " & Val(SolM.Text) & " / Stock_F_G.SolM) ELSE 0 END) AS SumJ" & gStr
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ", 0) + IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ", 0) - IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ") - ([G_SolRet] * Stock_F_G.SolM / " & Val(SolM.Text) & "), 0)) AS SumJ" & gStr
                 Else
                     AccessCmd.CommandText = "Select Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM, 0) + IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM, 0) - IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM) - ([G_SolRet] * " & Val(SolM.Text) & " / Stock_F_G.SolM), 0)) AS SumJ" & gStr
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(CASE WHEN NoInv = 'أول المدة' THEN GG_Total * Stock_F_G.SolM / " & Val(SolM.Text) & " ELSE 0 END + CASE WHEN NoInv <> 'أول المدة' And QtyOut = 0 THEN GG_Total * Stock_F_G.SolM / " & Val(SolM.Text) & " ELSE 0 END - CASE WHEN NoInv <> 'أول المدة' And QtyIn = 0 THEN (GG_Total * Stock_F_G.SolM / " & Val(SolM.Text) & ") - (G_SolRet * Stock_F_G.SolM / " & Val(SolM.Text) & ") ELSE 0 END) AS SumJ" & gStr
                 Else
@@ -196,19 +196,19 @@ Public Class FrmAAA4
                 End If
             End If
         Else
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [Type] = [Type1] THEN ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * ACC_Y.SolM / " & Val(SolM.Text) & " ELSE 0 END + CASE WHEN [Type] = [Type2] THEN ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * ACC_Y.SolM / " & Val(SolM.Text) & " ELSE 0 END) AS SumJ" & gStr
                 Else
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [Type] = [Type1] THEN ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM ELSE 0 END + CASE WHEN [Type] = [Type2] THEN ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM ELSE 0 END) AS SumJ" & gStr
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum(IIf([Type] = [Type1], ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * ACC_Y.SolM / " & Val(SolM.Text) & ", 0) + IIf([Type] = [Type2], ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * ACC_Y.SolM / " & Val(SolM.Text) & ", 0)) AS SumJ" & gStr
                 Else
                     AccessCmd.CommandText = "Select Sum(IIf([Type] = [Type1], ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM, 0) + IIf([Type] = [Type2], ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM, 0)) AS SumJ" & gStr
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(CASE WHEN Type = Type1 THEN (QtyIn - QtyOut) * " & SPrice1 & " * ACC_Y.SolM / " & Val(SolM.Text) & " ELSE 0 END + CASE WHEN Type = Type2 THEN (QtyIn - QtyOut) * " & SPrice2 & " * ACC_Y.SolM / " & Val(SolM.Text) & " ELSE 0 END) AS SumJ" & gStr
                 Else
@@ -221,16 +221,16 @@ Public Class FrmAAA4
         On Error Resume Next
         Dim Str As String = ""
         If CheckBox6.Checked = False Then Str = " And SSend = 'مرحل'"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= '" & Format(F_Date1, R_Date) & "' And [Date] < '" & Format(FDate.Value, R_Date) & "'" & Str
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= #" & Format(F_Date1, R_Date) & "# And [Date] < #" & Format(FDate.Value, R_Date) & "#" & Str
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية' And CodeInv <> 4 And Date >= '" & Format(F_Date1, R_Date) & "' And Date < '" & Format(FDate.Value, R_Date) & "'" & Str
         End If
         Jared()
         SumJ = 0
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows = True Then
@@ -239,7 +239,7 @@ Public Class FrmAAA4
                 SumJ = 0
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows = True Then
@@ -248,7 +248,7 @@ Public Class FrmAAA4
                 SumJ = 0
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows = True Then
@@ -258,25 +258,25 @@ Public Class FrmAAA4
             End If
             MyDR.Close()
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية'  And [CodeInv] <> 4 And [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'" & Str
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية'  And [CodeInv] <> 4 And [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#" & Str
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية'  And CodeInv <> 4 And Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'" & Str
         End If
         Jared()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows = True Then SumJ = Math.Round(SumJ + GDR("SumJ"), Users_Digits)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows = True Then SumJ = Math.Round(SumJ + AccessDR("SumJ"), Users_Digits)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
             If MyDR.HasRows = True Then SumJ = Math.Round(SumJ + MyDR("SumJ"), Users_Digits)

@@ -32,12 +32,12 @@ Public Class FrmAAA5
         If Is_SP = False Then
             S1 = S1 & " And [Number] = 0"
         End If
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Function Sql_Text(ByVal Value As Object) As String
         Dim S As String = Replace(Convert.ToString(Value), "'", "''")
         If S Is Nothing Then S = ""
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
 #End Region
@@ -122,7 +122,7 @@ Public Class FrmAAA5
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 #End Region
 #Region "Reading Into Flex"
@@ -144,7 +144,7 @@ Public Class FrmAAA5
         DG.DataSource = Nothing
         DT.Clear()
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             STmp = "SELECT [Number], " & STable & " FROM ACC_B" & SWhere & TSFilter & " Order By [Code]"
             GSQLCmd = New SqlClient.SqlCommand(STmp, GSQLConnection)
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -157,7 +157,7 @@ Public Class FrmAAA5
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STmp = "SELECT [Number], " & STable & " FROM ACC_B" & SWhere & TSFilter & " Order By [Code]"
             AccessCmd = New OleDb.OleDbCommand(STmp, AccessConnection)
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -170,7 +170,7 @@ Public Class FrmAAA5
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             STmp = "SELECT Number, " & STable & " FROM ACC_B" & SWhere & TSFilter & " Order By Code"
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand(STmp, MySQLConnection)
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -189,7 +189,7 @@ Public Class FrmAAA5
         If Me.DG.RowCount > 0 Then
             TQty.Text = "عدد الزبائن : " & Me.DG.Rows.Count
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -203,7 +203,7 @@ Public Class FrmAAA5
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -217,7 +217,7 @@ Public Class FrmAAA5
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -311,7 +311,7 @@ Public Class FrmAAA5
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 PassGo = True
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                         GSQLCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = '" & Sql_Text(DG.Item(1, SQLRow.Index).Value) & "'"
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -321,7 +321,7 @@ Public Class FrmAAA5
                             PassGo = False
                         End If
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = '" & Sql_Text(DG.Item(1, SQLRow.Index).Value) & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
@@ -329,7 +329,7 @@ Public Class FrmAAA5
                             PassGo = False
                         End If
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                         MySQLCmd.CommandText = "SELECT * FROM ACC_E Where CCode = '" & Sql_Text(DG.Item(1, SQLRow.Index).Value) & "'"
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -343,7 +343,7 @@ Public Class FrmAAA5
                 End If
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [CodeR] = '" & Sql_Text(DG.Item(1, SQLRow.Index).Value) & "'"
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -353,7 +353,7 @@ Public Class FrmAAA5
                             PassGo = False
                         End If
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [CodeR] = '" & Sql_Text(DG.Item(1, SQLRow.Index).Value) & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
@@ -361,7 +361,7 @@ Public Class FrmAAA5
                             PassGo = False
                         End If
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                         MySQLCmd.CommandText = "SELECT * FROM ACC_B Where CodeR = '" & Sql_Text(DG.Item(1, SQLRow.Index).Value) & "'"
                         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -392,7 +392,7 @@ Public Class FrmAAA5
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الزبائن : " & Me.DG.Rows.Count
                 '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -406,7 +406,7 @@ Public Class FrmAAA5
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                     Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -420,7 +420,7 @@ Public Class FrmAAA5
                     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
                     Daen.Text = "الأرصدة الدائنة : " & Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -472,7 +472,7 @@ Public Class FrmAAA5
         If DG.RowCount > 0 Then
             DG.Focus()
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -481,7 +481,7 @@ Public Class FrmAAA5
                     tCodeR = GDR("CodeR")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -490,7 +490,7 @@ Public Class FrmAAA5
                     tCodeR = AccessDR("CodeR")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -547,7 +547,7 @@ Public Class FrmAAA5
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         DG.Focus()
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -555,7 +555,7 @@ Public Class FrmAAA5
                 tCode = GDR("Code")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -563,7 +563,7 @@ Public Class FrmAAA5
                 tCode = AccessDR("Code")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

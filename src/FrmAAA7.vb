@@ -429,26 +429,26 @@ Public Class FrmAAA7
         Next
         ' MySQL takes bare column names while the other types use brackets. Missing permissions
         ' 61, 51 and 121 drop codes 5, 6 and 9.
-        If Users_CheckL(61) = False And DatabaseType = 2 Then
+        If Users_CheckL(61) = False And DatabaseType = DatabaseTypes.MySql Then
             S3 = S3 & " And Code <> 5"
         End If
-        If Users_CheckL(51) = False And DatabaseType = 2 Then
+        If Users_CheckL(51) = False And DatabaseType = DatabaseTypes.MySql Then
             S3 = S3 & " And Code <> 6"
         End If
-        If Users_CheckL(121) = False And DatabaseType = 2 Then
+        If Users_CheckL(121) = False And DatabaseType = DatabaseTypes.MySql Then
             S3 = S3 & " And Code <> 9"
         End If
-        If Users_CheckL(61) = False And DatabaseType <> 2 Then
+        If Users_CheckL(61) = False And DatabaseType <> DatabaseTypes.MySql Then
             S3 = S3 & " And [Code] <> 5"
         End If
-        If Users_CheckL(51) = False And DatabaseType <> 2 Then
+        If Users_CheckL(51) = False And DatabaseType <> DatabaseTypes.MySql Then
             S3 = S3 & " And [Code] <> 6"
         End If
-        If Users_CheckL(121) = False And DatabaseType <> 2 Then
+        If Users_CheckL(121) = False And DatabaseType <> DatabaseTypes.MySql Then
             S3 = S3 & " And [Code] <> 9"
         End If
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' SQL Server and MySQL take the dates as quoted strings in R_Date format, while Access
             ' needs # delimiters. The customer code goes in as a parameter, and Access binds it by
             ' position.
@@ -457,13 +457,13 @@ Public Class FrmAAA7
             GDR = GSQLCmd.ExecuteReader()
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select * From ACC_D_E " & "WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And [CCode] = ?" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
             AccessDR = AccessCmd.ExecuteReader()
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E " & "WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And CCode = @CCode" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
             MyDR = MySQLCmd.ExecuteReader()
@@ -472,19 +472,19 @@ Public Class FrmAAA7
         End If
         ' DT1 holds every row of the customer with no date limit and is used only for the
         ' carried-in sum.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("Select * From ACC_D_E " & "WHERE [CCode] = @CCode" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
             GDR = GSQLCmd.ExecuteReader()
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select * From ACC_D_E " & "WHERE [CCode] = ?" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
             AccessDR = AccessCmd.ExecuteReader()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E " & "WHERE CCode = @CCode" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
             MyDR = MySQLCmd.ExecuteReader()
@@ -615,19 +615,19 @@ Public Class FrmAAA7
                         Create_Tables(TTi1, 2)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd = New SqlClient.SqlCommand("Select * From ACC_D_E " & "WHERE [CCode] = @CCode" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGSQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
                         OldGDR = OldGSQLCmd.ExecuteReader()
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New OleDb.OleDbCommand("Select * From ACC_D_E " & "WHERE [CCode] = ?" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E " & "WHERE CCode = @CCode" & S3 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
                         OldMyDR = OldMySQLCmd.ExecuteReader()
@@ -680,19 +680,19 @@ Public Class FrmAAA7
                     Next
                     DT2.Clear() : TDataRc.Close()
                     F = F + 1
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.Parameters.Clear()
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read() : OldDB = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.Parameters.Clear()
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read() : OldDB = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.Parameters.Clear()
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -843,7 +843,7 @@ Public Class FrmAAA7
     Private Sub SCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Quotes in the code are doubled. SQL Server compares NoName with the text
                 ' 'False', and the other types use a boolean literal. OK is enabled only when a
                 ' customer is found, and that record supplies FRased.

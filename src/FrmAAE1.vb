@@ -20,7 +20,7 @@ Public Class FrmAAE1
         Dim T As String = Convert.ToString(S)
         ' MySQL gets its own escaping. SQL Server and Access double the single quotes. Nothing
         ' becomes an empty string.
-        If DatabaseType = 2 Then Return MySql.Data.MySqlClient.MySqlHelper.EscapeString(T)
+        If DatabaseType = DatabaseTypes.MySql Then Return MySql.Data.MySqlClient.MySqlHelper.EscapeString(T)
         Return Replace(T, "'", "''")
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
@@ -43,13 +43,13 @@ Public Class FrmAAE1
         S1 = S1 & SSP(0)
         ' The SQL Server branch compares SP with the string 'True'. The other databases compare it
         ' with the literal True.
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And [Rased] <> 0"
         If CheckBox3.Checked = True Then S1 = S1 & " And [SSelect] = 'X'"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
         ' Runs last so that it sees the whole clause, including the checkbox conditions.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -122,7 +122,7 @@ Public Class FrmAAE1
             P11.Enabled = False
         End If
         ' P08 ends up following permission 0 whatever the row count.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         ' The context menu items depend only on permissions, not on whether the grid has rows.
         MoveAC.Enabled = Users_CheckL(153)
         NewAC.Enabled = Users_CheckL(3)
@@ -140,15 +140,15 @@ Public Class FrmAAE1
         Dim Node7 As New TreeNode
         Dim Node8 As New TreeNode
         Dim Node9 As New TreeNode
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT * FROM [ACC_A] Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT1.Clear()
             DT1.Load(GDR) : GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT * FROM [ACC_A] Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT1.Clear()
             DT1.Load(AccessDR) : AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT * FROM ACC_A Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT1.Clear()
             DT1.Load(MyDR) : MyDR.Close()
@@ -206,7 +206,7 @@ Public Class FrmAAE1
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear() : DT.Columns.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             ' Stores the Number-only form of the query, with the same filter and order as the
             ' grid, in GSearch(0).
@@ -215,14 +215,14 @@ Public Class FrmAAE1
             DT.Load(GDR) : DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR) : DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM ACC_A" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(0) = "SELECT Number FROM ACC_A" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
@@ -234,7 +234,7 @@ Public Class FrmAAE1
         If DG.RowCount > 0 Then
             TQty.Text = "Accounts Total : " & DG.Rows.Count
             Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' TSFilter is appended right after SWhere, so it must be empty or begin with a
                 ' connective such as " And". The Arabic literals must match the stored SRased and
                 ' SNoName text exactly. If no row matches, Sum returns NULL, Math.Round fails, and
@@ -249,7 +249,7 @@ Public Class FrmAAE1
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 Daen.Text = "Credits Balance : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(AccessDR("SMaden"), Users_Digits)
@@ -258,7 +258,7 @@ Public Class FrmAAE1
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Daen.Text = "Credits Balance : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(MyDR("SMaden"), Users_Digits)
@@ -336,7 +336,7 @@ Public Class FrmAAE1
         For Each Row1 In DG.SelectedRows
             PassGo = True
             If PassGo = True Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' An account is refused if any journal line in ACC_D_E refers to its code as
                     ' either CodeD or E_Code. This code is read from grid column 1.
                     GSQLCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Sql_Text(DG.Item(1, Row1.Index).Value) & "' OR E_Code = " & "'" & _
@@ -344,13 +344,13 @@ Public Class FrmAAE1
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read() : If GDR.HasRows Then PassGo = False
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Sql_Text(DG.Item(1, Row1.Index).Value) & "' OR E_Code = " & "'" & _
                     Sql_Text(DG.Item(1, Row1.Index).Value) & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read() : If AccessDR.HasRows Then PassGo = False
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where CodeD = '" & Sql_Text(DG.Item(1, Row1.Index).Value) & "' OR E_Code = " & "'" & _
                     Sql_Text(DG.Item(1, Row1.Index).Value) & "'"
                     MyDR = MySQLCmd.ExecuteReader
@@ -359,19 +359,19 @@ Public Class FrmAAE1
                 End If
             End If
             If PassGo = True Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' An account is also refused while any other account has it as its parent
                     ' (CodeR).
                     GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Sql_Text(DG.Item(1, Row1.Index).Value) & "'"
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read() : If GDR.HasRows Then PassGo = False
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Sql_Text(DG.Item(1, Row1.Index).Value) & "'"
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read() : If AccessDR.HasRows Then PassGo = False
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & Sql_Text(DG.Item(1, Row1.Index).Value) & "'"
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read() : If MyDR.HasRows Then PassGo = False
@@ -400,7 +400,7 @@ Public Class FrmAAE1
         If DG.RowCount > 0 Then
             TQty.Text = "Accounts Total : " & DG.Rows.Count
             Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(GDR("SMaden"), Users_Digits)
@@ -409,7 +409,7 @@ Public Class FrmAAE1
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 Daen.Text = "Credits Balance : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_A]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(AccessDR("SMaden"), Users_Digits)
@@ -418,7 +418,7 @@ Public Class FrmAAE1
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Daen.Text = "Credits Balance : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_A" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(MyDR("SMaden"), Users_Digits)
@@ -465,18 +465,18 @@ Public Class FrmAAE1
         tCodeR = "" : T_NumRec = 0
         If DG.RowCount > 0 Then
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The new account starts with the same parent (CodeR) as the selected grid row.
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then tCodeR = GDR("CodeR")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then tCodeR = AccessDR("CodeR")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then tCodeR = MyDR("CodeR")
@@ -525,18 +525,18 @@ Public Class FrmAAE1
         If DG.RowCount <= 0 Then Exit Sub
         Dim FrmAAE2 As FrmAAE2 = New FrmAAE2
         DG.Focus()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             ' If no account matches, tCode keeps whatever value it had before.
             If GDR.HasRows Then tCode = GDR("Code")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then tCode = AccessDR("Code")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then tCode = MyDR("Code")
@@ -600,7 +600,7 @@ Public Class FrmAAE1
         On Error Resume Next
         Dim FrmAAE1 As FrmANE1 = New FrmANE1
         tCodeR = "" : New_Edit(0) = True : T_NumRec = 0
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Val leaves only the digits of the node text, so the code is used without escaping.
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
@@ -610,14 +610,14 @@ Public Class FrmAAE1
                 If GDR("NoName") Then tCodeR = GDR("Code") Else tCodeR = GDR("CodeR")
             End If
             GDR.Close() : Is_Save(0) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then
                 If AccessDR("NoName") Then tCodeR = AccessDR("Code") Else tCodeR = AccessDR("CodeR")
             End If
             AccessDR.Close() : Is_Save(0) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Val(Tree1.SelectedNode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then
@@ -635,17 +635,17 @@ Public Class FrmAAE1
         If DG.RowCount = 0 Then Exit Sub
         Dim FrmAAE1 As FrmANE1 = New FrmANE1
         tCodeR = "" : New_Edit(0) = P04.Enabled
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then T_NumRec = GDR("Number")
             GDR.Close() : Is_Save(0) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
             AccessDR.Close() : Is_Save(0) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Val(Tree1.SelectedNode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then T_NumRec = MyDR("Number")
@@ -663,19 +663,19 @@ Public Class FrmAAE1
         Call Open_Net()
         PassGo = True
         If PassGo = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' These are the same two refusal checks as P03, but keyed by the tree node's code
                 ' rather than a grid row.
                 GSQLCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Val(Tree1.SelectedNode.Text) & "' OR E_Code = '" & Val(Tree1.SelectedNode.Text) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read() : If GDR.HasRows Then PassGo = False
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM ACC_D_E Where [CodeD] = '" & Val(Tree1.SelectedNode.Text) & "' OR E_Code = '" & Val(Tree1.SelectedNode.Text) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read() : If AccessDR.HasRows Then PassGo = False
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where CodeD = '" & Val(Tree1.SelectedNode.Text) & "' OR E_Code = '" & Val(Tree1.SelectedNode.Text) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read() : If MyDR.HasRows Then PassGo = False
@@ -683,17 +683,17 @@ Public Class FrmAAE1
             End If
         End If
         If PassGo = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Val(Tree1.SelectedNode.Text) & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then PassGo = False
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [CodeR] = '" & Val(Tree1.SelectedNode.Text) & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then PassGo = False
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & Val(Tree1.SelectedNode.Text) & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then PassGo = False
@@ -714,19 +714,19 @@ Public Class FrmAAE1
     Private Sub MoveAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveAC.Click
         If Tree1.SelectedNode Is Nothing Then Exit Sub
         Dim FrmAAE2 As FrmAAE2 = New FrmAAE2
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader() : GDR.Read()
             ' Passes the selected node's code to FrmAAE2 in tCode. If nothing matches, tCode keeps
             ' its prior value.
             If GDR.HasRows Then tCode = GDR("Code")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Val(Tree1.SelectedNode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
             If AccessDR.HasRows Then tCode = AccessDR("Code")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Val(Tree1.SelectedNode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
             If MyDR.HasRows Then tCode = MyDR("Code")

@@ -14,7 +14,7 @@ Public Class FrmAAE2
     Private LRMoney As New ListBox, LSolM As New ListBox
 
     Private Function SqlText(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 
@@ -595,12 +595,12 @@ Public Class FrmAAE2
 
         If Check16.Checked Then
             FDate.Value = DDT
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = " And Abeer = 'False'"
             Else
                 S1 = " And Abeer = False"
             End If
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S2 = " And E_Abeer = 'False'"
             Else
                 S2 = " And E_Abeer = False"
@@ -629,28 +629,28 @@ Public Class FrmAAE2
             S3 = S3 & " And CCode = '" & SqlText(CCode.Text) & "'"
         End If
 
-        If (Not Users_CheckL(61)) And DatabaseType = 2 Then S3 = S3 & " And Code <> 5"
-        If (Not Users_CheckL(51)) And DatabaseType = 2 Then S3 = S3 & " And Code <> 6"
-        If (Not Users_CheckL(121)) And DatabaseType = 2 Then S3 = S3 & " And Code <> 9"
+        If (Not Users_CheckL(61)) And DatabaseType = DatabaseTypes.MySql Then S3 = S3 & " And Code <> 5"
+        If (Not Users_CheckL(51)) And DatabaseType = DatabaseTypes.MySql Then S3 = S3 & " And Code <> 6"
+        If (Not Users_CheckL(121)) And DatabaseType = DatabaseTypes.MySql Then S3 = S3 & " And Code <> 9"
 
-        If (Not Users_CheckL(61)) And DatabaseType <> 2 Then S3 = S3 & " And [Code] <> 5"
-        If (Not Users_CheckL(51)) And DatabaseType <> 2 Then S3 = S3 & " And [Code] <> 6"
-        If (Not Users_CheckL(121)) And DatabaseType <> 2 Then S3 = S3 & " And [Code] <> 9"
+        If (Not Users_CheckL(61)) And DatabaseType <> DatabaseTypes.MySql Then S3 = S3 & " And [Code] <> 5"
+        If (Not Users_CheckL(51)) And DatabaseType <> DatabaseTypes.MySql Then S3 = S3 & " And [Code] <> 6"
+        If (Not Users_CheckL(121)) And DatabaseType <> DatabaseTypes.MySql Then S3 = S3 & " And [Code] <> 9"
 
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(CDate(FDate.Value), R_Date) & "' And E_Date <= '" & Format(CDate(TDate.Value), R_Date) _
             & "' And (([CodeD] = '" & SqlText(SCode.Text) & "'" & S1 & ") OR (E_Code = '" & SqlText(SCode.Text) & "'" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & Format(CDate(FDate.Value), R_Date) & "# And E_Date <= #" & Format(CDate(TDate.Value), R_Date) _
             & "# And (([CodeD] = '" & SqlText(SCode.Text) & "'" & S1 & ") OR (E_Code = '" & SqlText(SCode.Text) & "'" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(CDate(FDate.Value), R_Date) & "' And E_Date <= '" & Format(CDate(TDate.Value), R_Date) _
             & "' And ((CodeD = '" & SqlText(SCode.Text) & "'" & S1 & ") OR (E_Code = '" & SqlText(SCode.Text) & "'" & S2 & "))" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -658,17 +658,17 @@ Public Class FrmAAE2
             MyDR.Close()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("Select * From ACC_D_E WHERE ([CodeD] = '" & SqlText(SCode.Text) & "' OR E_Code = '" & SqlText(SCode.Text) & "')" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select * From ACC_D_E WHERE ([CodeD] = '" & SqlText(SCode.Text) & "' OR E_Code = '" & SqlText(SCode.Text) & "')" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE (CodeD = '" & SqlText(SCode.Text) & "' OR E_Code = '" & SqlText(SCode.Text) & "')" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT1.Load(MyDR)
@@ -806,19 +806,19 @@ Public Class FrmAAE2
                         Create_Tables(TTi1, 2)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd = New SqlClient.SqlCommand("Select * From ACC_D_E WHERE (([CodeD] = '" & SqlText(SCode.Text) & "'" & S1 & ") OR (E_Code = '" & SqlText(SCode.Text) _
                         & "'" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New OleDb.OleDbCommand("Select * From ACC_D_E WHERE (([CodeD] = '" & SqlText(SCode.Text) & "'" & S1 & ") OR (E_Code = '" & SqlText(SCode.Text) _
                         & "'" & S2 & "))" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE ((CodeD = '" & SqlText(SCode.Text) & "'" & S1 & ") OR (E_Code = '" & SqlText(SCode.Text) _
                         & "'" & S2 & "))" & S3 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -877,17 +877,17 @@ Public Class FrmAAE2
                     DT2.Clear()
                     TDataRc.Close()
                     CT = CT + 1 : DBName = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read() : DBName = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read() : DBName = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read() : DBName = OldMyDR("SDataBase")
@@ -1094,9 +1094,9 @@ Public Class FrmAAE2
     Private Sub SCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = 'False'" & SSP(0), "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = False" & SSP(0), "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -1117,9 +1117,9 @@ Public Class FrmAAE2
     Private Sub CCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CCode.TextChanged
         On Error Resume Next
         If CCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = 'False'" & SSP(0), "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = False" & SSP(0), "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then

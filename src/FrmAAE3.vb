@@ -27,7 +27,7 @@ Public Class FrmAAE3
     Private Function Sql_Text(ByVal Value As String) As String
         ' MySQL treats backslash as an escape in string literals, so it is doubled there; other
         ' back ends need only the quote doubling. On MySQL, a'b\c becomes a''b\\c.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
@@ -211,15 +211,15 @@ Add:
                 S1 = " And [Code] >= '" & Sql_Text(Code1.Text) & "' And [Code] <= '" & Sql_Text(Code2.Text) & "'"
             End If
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlClient.SqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money WHERE [NoName] = 'True'" & S1 & SSP(0), GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader : DT1.Load(GDR) : GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money WHERE [NoName] = True" & S1 & SSP(0), AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader : DT1.Load(AccessDR) : AccessDR.Close()
                 '=========
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 S1 = Replace_MySql(S1)
                 MySQLCmd = New MySqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money WHERE NoName = True" & S1 & SSP(0), MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader : DT1.Load(MyDR) : MyDR.Close()
@@ -272,13 +272,13 @@ Add:
             End If
         Next
         '=====
-        If Users_CheckL(61) = False And DatabaseType = 2 Then S2 = S2 & " And Code <> 5" 'كود المبيعات
-        If Users_CheckL(51) = False And DatabaseType = 2 Then S2 = S2 & " And Code <> 6" 'كود المشتريات
-        If Users_CheckL(121) = False And DatabaseType = 2 Then S2 = S2 & " And Code <> 9" 'كود فوترة المشتريات
+        If Users_CheckL(61) = False And DatabaseType = DatabaseTypes.MySql Then S2 = S2 & " And Code <> 5" 'كود المبيعات
+        If Users_CheckL(51) = False And DatabaseType = DatabaseTypes.MySql Then S2 = S2 & " And Code <> 6" 'كود المشتريات
+        If Users_CheckL(121) = False And DatabaseType = DatabaseTypes.MySql Then S2 = S2 & " And Code <> 9" 'كود فوترة المشتريات
 
-        If Users_CheckL(61) = False And DatabaseType <> 2 Then S2 = S2 & " And [Code] <> 5" 'كود المبيعات
-        If Users_CheckL(51) = False And DatabaseType <> 2 Then S2 = S2 & " And [Code] <> 6" 'كود المشتريات
-        If Users_CheckL(121) = False And DatabaseType <> 2 Then S2 = S2 & " And [Code] <> 9" 'كود فوترة المشتريات
+        If Users_CheckL(61) = False And DatabaseType <> DatabaseTypes.MySql Then S2 = S2 & " And [Code] <> 5" 'كود المبيعات
+        If Users_CheckL(51) = False And DatabaseType <> DatabaseTypes.MySql Then S2 = S2 & " And [Code] <> 6" 'كود المشتريات
+        If Users_CheckL(121) = False And DatabaseType <> DatabaseTypes.MySql Then S2 = S2 & " And [Code] <> 9" 'كود فوترة المشتريات
 
         ' The first pass filters by the entry's own account E_Code; the second pass applies the
         ' same range to CodeD.
@@ -292,7 +292,7 @@ Add:
             S1 = ""
         End If
         '======================================================================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' DatabaseType selects the back end: 0 uses SqlClient, 1 uses OleDb with #...# date
             ' literals, and 2 uses MySQL. Both date bounds are inclusive and formatted by R_Date.
             If SMoney.Text = "Different" Then
@@ -314,7 +314,7 @@ Add:
             End If
             GDR = GSQLCmd.ExecuteReader : DT1.Load(GDR) : GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If SMoney.Text = "Different" Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_D_E.Name AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_D_E.Name, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
             Else
@@ -327,7 +327,7 @@ Add:
             AccessDR = AccessCmd.ExecuteReader : DT1.Load(AccessDR) : AccessDR.Close()
             '=========================================================================================
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If SMoney.Text = "Different" Then
                 MySQLCmd = New MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_D_E.Name AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_D_E.Name, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
             Else
@@ -352,7 +352,7 @@ Add:
             S1 = ""
         End If
         '======================================================================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             If SMoney.Text = "Different" Then
                 ' Second pass over the same entries, keyed on the counter account CodeD with the
                 ' sides swapped: E_Maden is summed as SDaen and E_Daen as SMaden. An entry with
@@ -368,7 +368,7 @@ Add:
             End If
             GDR = GSQLCmd.ExecuteReader : DT1.Load(GDR) : GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If SMoney.Text = "Different" Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_D_E.NameD AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_D_E.NameD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
             Else
@@ -381,7 +381,7 @@ Add:
             AccessDR = AccessCmd.ExecuteReader : DT1.Load(AccessDR) : AccessDR.Close()
             '=========================================================================================
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If SMoney.Text = "Different" Then
                 MySQLCmd = New MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_D_E.NameD AS SName, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S1 & S2 & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_D_E.NameD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
             Else

@@ -23,19 +23,19 @@ Public Class FrmAAE4
         ' On any error the next line runs. A failed load leaves DT1 empty and no rows are written.
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM, ACC_A.Maden AS SMaden, ACC_A.Daen AS SDaen, ACC_A.Rased AS TRased, ACC_A.NameKhE AS SNameKh, ACC_A.NoName AS SNoName FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM, ACC_A.Maden AS SMaden, ACC_A.Daen AS SDaen, ACC_A.Rased AS TRased, ACC_A.NameKhE AS SNameKh, ACC_A.NoName AS SNoName FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_A.Number AS SNumber, ACC_A.Code AS SCode, ACC_A.Name AS SName, ACC_A.CodeR AS SCodeR, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM, ACC_A.Maden AS SMaden, ACC_A.Daen AS SDaen, ACC_A.Rased AS TRased, ACC_A.NameKhE AS SNameKh, ACC_A.NoName AS SNoName FROM ACC_Y INNER JOIN ACC_A ON ACC_Y.Money = ACC_A.Money", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT1.Load(MyDR)
@@ -185,7 +185,7 @@ Public Class FrmAAE4
             If CheckBox6.Checked = False Then S = " And SSend = 'مرحل'"
 
             '------------------------------------------------------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' E_Money and E_SolM are in the GROUP BY, so each rate used for an account gets
                 ' its own row. Add_to_ACC_A then converts each row at that row's rate.
                 GSQLCmd = New SqlClient.SqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", GSQLConnection)
@@ -193,7 +193,7 @@ Public Class FrmAAE4
                 DT2.Load(GDR)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' Access wraps dates in #, while SQL Server and MySQL use quotes. R_Date must
                 ' produce a form each engine accepts.
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & S & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
@@ -201,7 +201,7 @@ Public Class FrmAAE4
                 DT2.Load(AccessDR)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCode AS SNumCode, ACC_D_E.E_Code AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SMaden, Sum(ACC_D_E.E_Daen) AS SDaen, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.E_Code) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCode, ACC_D_E.E_Code, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)
@@ -216,7 +216,7 @@ Public Class FrmAAE4
             ' into it.
             DT2.Clear()
             '------------------------------------------------------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Same query as above, but grouped on the CodeD side with the sum aliases swapped:
                 ' Sum(E_Maden) becomes SDaen and Sum(E_Daen) becomes SMaden. Each entry therefore
                 ' posts the opposite side to the CodeD account.
@@ -225,13 +225,13 @@ Public Class FrmAAE4
                 DT2.Load(GDR)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "#" & S & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT2.Load(AccessDR)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select ACC_D_E.E_Money AS S_Money, ACC_D_E.E_RMoney AS SR_Money, ACC_D_E.E_SolM AS S_SolM, ACC_D_E.NumCodeD AS SNumCode, ACC_D_E.CodeD AS SCode, ACC_A.CodeR AS SCodeR, Sum(ACC_D_E.E_Maden) AS SDaen, Sum(ACC_D_E.E_Daen) AS SMaden, ACC_A.Money AS SMoney, ACC_A.RMoney AS SRMoney, ACC_Y.SolM AS SSolM FROM ACC_Y INNER JOIN (ACC_A INNER JOIN ACC_D_E ON ACC_A.Code = ACC_D_E.CodeD) ON ACC_Y.Money = ACC_A.Money WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "'" & S & " GROUP BY ACC_D_E.E_Money, ACC_D_E.E_RMoney, ACC_D_E.E_SolM, ACC_D_E.NumCodeD, ACC_D_E.CodeD, ACC_A.CodeR, ACC_Y.SolM, ACC_A.Money, ACC_A.RMoney", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)
@@ -254,7 +254,7 @@ Public Class FrmAAE4
         SPrice1 = "" : SPrice2 = ""
         Get_Prices(TSale.Text)
         If SPrice1 = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then
                     ' Movement branch: it adds GG_Total for rows whose NoInv equals the fixed text
                     ' and for rows with QtyOut = 0. It subtracts GG_Total minus G_SolRet for other
@@ -265,14 +265,14 @@ Public Class FrmAAE4
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM ELSE 0 END - CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM) - ([G_SolRet] * " & Val(SolM.Text) & " / Stock_F_G.SolM) ELSE 0 END) AS SumJ" & gStr
                 End If
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ", 0) + IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ", 0) - IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] * Stock_F_G.SolM / " & Val(SolM.Text) & ") - ([G_SolRet] * Stock_F_G.SolM / " & Val(SolM.Text) & "), 0)) AS SumJ" & gStr
                 Else
                     AccessCmd.CommandText = "Select Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM, 0) + IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM, 0) - IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] * " & Val(SolM.Text) & " / Stock_F_G.SolM) - ([G_SolRet] * " & Val(SolM.Text) & " / Stock_F_G.SolM), 0)) AS SumJ" & gStr
                 End If
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(CASE WHEN NoInv = 'أول المدة' THEN GG_Total * Stock_F_G.SolM / " & Val(SolM.Text) & " ELSE 0 END + CASE WHEN NoInv <> 'أول المدة' And QtyOut = 0 THEN GG_Total * Stock_F_G.SolM / " & Val(SolM.Text) & " ELSE 0 END - CASE WHEN NoInv <> 'أول المدة' And QtyIn = 0 THEN (GG_Total * Stock_F_G.SolM / " & Val(SolM.Text) & ") - (G_SolRet * Stock_F_G.SolM / " & Val(SolM.Text) & ") ELSE 0 END) AS SumJ" & gStr
                 Else
@@ -281,7 +281,7 @@ Public Class FrmAAE4
             End If
 
         Else
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then
                     ' Price branch: net quantity QtyIn - QtyOut is valued at column SPrice1 when
                     ' Type = Type1, or at SPrice2 when Type = Type2. Both names are inserted as
@@ -291,14 +291,14 @@ Public Class FrmAAE4
                     GSQLCmd.CommandText = "Select Sum(CASE WHEN [Type] = [Type1] THEN ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM ELSE 0 END + CASE WHEN [Type] = [Type2] THEN ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM ELSE 0 END) AS SumJ" & gStr
                 End If
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(IIf([Type] = [Type1], ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * ACC_Y.SolM / " & Val(SolM.Text) & ", 0) + IIf([Type] = [Type2], ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * ACC_Y.SolM / " & Val(SolM.Text) & ", 0)) AS SumJ" & gStr
                 Else
                     AccessCmd.CommandText = "Select Sum(IIf([Type] = [Type1], ([QtyIn] - [QtyOut]) * [" & SPrice1 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM, 0) + IIf([Type] = [Type2], ([QtyIn] - [QtyOut]) * [" & SPrice2 & "] * " & Val(SolM.Text) & " / ACC_Y.SolM, 0)) AS SumJ" & gStr
                 End If
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(CASE WHEN Type = Type1 THEN (QtyIn - QtyOut) * " & SPrice1 & " * ACC_Y.SolM / " & Val(SolM.Text) & " ELSE 0 END + CASE WHEN Type = Type2 THEN (QtyIn - QtyOut) * " & SPrice2 & " * ACC_Y.SolM / " & Val(SolM.Text) & " ELSE 0 END) AS SumJ" & gStr
                 Else
@@ -316,16 +316,16 @@ Public Class FrmAAE4
         ' entries.
         If CheckBox6.Checked = False Then S = " And SSend = 'مرحل'"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The first window covers dates from F_Date1 onwards and strictly before FDate.
             ' Example: F_Date1 on day 1 and FDate on day 10 gives days 1 to 9. When FDate equals
             ' F_Date1, the window is empty.
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= '" & Format(F_Date1, R_Date) & "' And [Date] < '" & Format(FDate.Value, R_Date) & "'" & S
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية' And [CodeInv] <> 4 And [Date] >= #" & Format(F_Date1, R_Date) & "# And [Date] < #" & Format(FDate.Value, R_Date) & "#" & S
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية' And CodeInv <> 4 And Date >= '" & Format(F_Date1, R_Date) & "' And Date < '" & Format(FDate.Value, R_Date) & "'" & S
         End If
 
@@ -336,7 +336,7 @@ Public Class FrmAAE4
 
         '- - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - -
         SumJ = 0
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
             If GDR.HasRows Then
@@ -349,7 +349,7 @@ Public Class FrmAAE4
             End If
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
             If AccessDR.HasRows Then
@@ -359,7 +359,7 @@ Public Class FrmAAE4
             End If
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
             If MyDR.HasRows Then
@@ -371,33 +371,33 @@ Public Class FrmAAE4
         End If
         '- - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - -
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The second window is FDate to TDate with Between, so both ends are included. Its sum
             ' is added to the first window's SumJ.
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية'  And [CodeInv] <> 4 And [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'" & S
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where [NoInv] <> 'نموذج صنع' And [NoInv] <> 'تصحيح' And [NoPec] = 'مخزنية'  And [CodeInv] <> 4 And [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#" & S
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             gStr = " FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where NoInv <> 'نموذج صنع' And NoInv <> 'تصحيح' And NoPec = 'مخزنية'  And CodeInv <> 4 And Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'" & S
         End If
 
         Jared()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
             If GDR.HasRows Then SumJ = Math.Round(SumJ + GDR("SumJ"), Users_Digits)
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
             If AccessDR.HasRows Then SumJ = Math.Round(SumJ + AccessDR("SumJ"), Users_Digits)
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
             If MyDR.HasRows Then SumJ = Math.Round(SumJ + MyDR("SumJ"), Users_Digits)

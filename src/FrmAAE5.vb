@@ -31,7 +31,7 @@ Public Class FrmAAE5
         If CheckBox2.Checked = True Then S1 = S1 & " And [Rased] <> 0"
         If CheckBox3.Checked = True Then S1 = S1 & " And [SSelect] = 'X'"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     '***********************************
     Private Sub Get_Fields()
@@ -121,7 +121,7 @@ Public Class FrmAAE5
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     '***************************************
     Private Sub Flex_Ref()
@@ -133,15 +133,15 @@ Public Class FrmAAE5
         DG.ClearSelection()
         DG.DataSource = Nothing : DT.Clear()
         '1.Checking DatabaseType 2.Go To select Statment
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM ACC_B" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_B" & SWhere & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM ACC_B" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(2) = "SELECT [Number] FROM ACC_B" & SWhere & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM ACC_B" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             GSearch(2) = "SELECT Number FROM ACC_B" & SWhere & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
@@ -153,7 +153,7 @@ Public Class FrmAAE5
         If DG.RowCount > 0 Then
             TQty.Text = "Customers Total : " & DG.Rows.Count
             '///1.Checking DatabaseType 2.Go To select Statment
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
@@ -162,7 +162,7 @@ Public Class FrmAAE5
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
@@ -171,7 +171,7 @@ Public Class FrmAAE5
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
@@ -239,17 +239,17 @@ Public Class FrmAAE5
                 PassGo = True
                 If PassGo = True Then
                     '1.Checking DatabaseType 2.Go To select Statment
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = @CCode"
                         GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@CCode", Convert.ToString(DG(1, Selected_Row.Index).Value))
                         GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then PassGo = False
                         GDR.Close() : GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = ?"
                         AccessCmd.Parameters.Clear() : AccessCmd.Parameters.AddWithValue("@CCode", Convert.ToString(DG(1, Selected_Row.Index).Value))
                         AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close() : AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_E Where CCode = @CCode"
                         MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@CCode", Convert.ToString(DG(1, Selected_Row.Index).Value))
                         MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then PassGo = False
@@ -258,17 +258,17 @@ Public Class FrmAAE5
                 End If
                 If PassGo = True Then
                     '1.Checking DatabaseType 2.Go To select Statment
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [CodeR] = @CodeR"
                         GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@CodeR", Convert.ToString(DG(1, Selected_Row.Index).Value))
                         GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then PassGo = False
                         GDR.Close() : GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [CodeR] = ?"
                         AccessCmd.Parameters.Clear() : AccessCmd.Parameters.AddWithValue("@CodeR", Convert.ToString(DG(1, Selected_Row.Index).Value))
                         AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close() : AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_B Where CodeR = @CodeR"
                         MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@CodeR", Convert.ToString(DG(1, Selected_Row.Index).Value))
                         MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then PassGo = False
@@ -289,7 +289,7 @@ Public Class FrmAAE5
             If DG.RowCount > 0 Then
                 TQty.Text = "Customers Total : " & DG.Rows.Count
                 '1.Checking DatabaseType 2.Go To select Statment
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits)
@@ -298,7 +298,7 @@ Public Class FrmAAE5
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([Rased]) AS SMaden From [ACC_B]" & SWhere & TSFilter & " And [SRased] = 'مدين' And [SNoName] = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits)
@@ -307,7 +307,7 @@ Public Class FrmAAE5
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     Daen.Text = "Credits Balance : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Rased) AS SMaden From ACC_B" & SWhere & TSFilter & " And SRased = 'مدين' And SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     Maden.Text = "Debits Balance : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits)
@@ -341,17 +341,17 @@ Public Class FrmAAE5
         If DG.RowCount > 0 Then
             DG.Focus()
             '1.Checking DatabaseType 2.Go To select Statment
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then tCodeR = GDR("CodeR")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then tCodeR = AccessDR("CodeR")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then tCodeR = MyDR("CodeR")
@@ -397,17 +397,17 @@ Public Class FrmAAE5
             Dim Frm As New FrmAAE7
             DG.Focus()
             '1.Checking DatabaseType 2.Go To select Statment
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then tCode = GDR("Code")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then tCode = AccessDR("Code")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then tCode = MyDR("Code")

@@ -440,29 +440,29 @@ Public Class FrmAAE7
             End If
         Next
         '--------------------------------------
-        If Not Users_CheckL(61) And DatabaseType = 2 Then
+        If Not Users_CheckL(61) And DatabaseType = DatabaseTypes.MySql Then
             S3 = S3 + " And Code <> 5"
         End If
-        If Not Users_CheckL(51) And DatabaseType = 2 Then
+        If Not Users_CheckL(51) And DatabaseType = DatabaseTypes.MySql Then
             S3 = S3 + " And Code <> 6"
         End If
-        If Not Users_CheckL(121) And DatabaseType = 2 Then
+        If Not Users_CheckL(121) And DatabaseType = DatabaseTypes.MySql Then
             S3 = S3 + " And Code <> 9"
         End If
         '---------------------------------------------------------
-        If Not Users_CheckL(61) And DatabaseType <> 2 Then
+        If Not Users_CheckL(61) And DatabaseType <> DatabaseTypes.MySql Then
             S3 = S3 + " And [Code] <> 5"
         End If
-        If Not Users_CheckL(51) And DatabaseType <> 2 Then
+        If Not Users_CheckL(51) And DatabaseType <> DatabaseTypes.MySql Then
             S3 = S3 + " And [Code] <> 6"
         End If
-        If Not Users_CheckL(121) And DatabaseType <> 2 Then
+        If Not Users_CheckL(121) And DatabaseType <> DatabaseTypes.MySql Then
             S3 = S3 + " And [Code] <> 9"
         End If
         '---------------------------------------------------------
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
         '----------------------------------------------------------------- «·—’Ìœ ÌœÊÌ«
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The date bounds go into the SQL as R_Date text, quoted for SQL Server and MySQL and
             ' enclosed in # for Access. Only CCode is a parameter. OleDb parameters bind by
             ' position, so the name given for Access does not matter.
@@ -473,7 +473,7 @@ Public Class FrmAAE7
             GDR = GSQLCmd.ExecuteReader()
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & Format(FDate.Value, R_Date) _
                                                           & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And [CCode] = ?" _
                                                           & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
@@ -481,7 +481,7 @@ Public Class FrmAAE7
             AccessDR = AccessCmd.ExecuteReader()
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) _
                                                           & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And CCode = @CCode" _
                                                           & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
@@ -491,7 +491,7 @@ Public Class FrmAAE7
             MyDR.Close()
         End If
         '----------------------------------------------------------------- «·—’Ìœ «·„—Õ·
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Second query: all of the customer's entries with no date limit, used only for the
             ' opening balance.
             GSQLCmd = New System.Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE [CCode] = @CCode" _
@@ -500,14 +500,14 @@ Public Class FrmAAE7
             GDR = GSQLCmd.ExecuteReader()
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE [CCode] = ?" _
                                                           & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
             AccessDR = AccessCmd.ExecuteReader()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE CCode = @CCode" _
                                                           & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
@@ -645,21 +645,21 @@ Public Class FrmAAE7
                     ' collect in one table.
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
                     '----------------------------------------------------------------- ÕﬁÊﬁ …Ê÷Ì… ∆· —’Ìœ ÌœÊÌ«
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd = New System.Data.SqlClient.SqlCommand("Select * From ACC_D_E WHERE [CCode] = @CCode" _
                                                                        & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGSQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
                         OldGDR = OldGSQLCmd.ExecuteReader()
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New System.Data.OleDb.OleDbCommand("Select * From ACC_D_E WHERE [CCode] = ?" _
                                                                        & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From ACC_D_E WHERE CCode = @CCode" _
                                                                        & S3 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
@@ -717,19 +717,19 @@ Public Class FrmAAE7
                     DT2.Clear()
                     TDataRc.Close()
                     I = I + 1
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.Parameters.Clear()
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read() : DataBase = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.Parameters.Clear()
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read() : DataBase = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.Parameters.Clear()
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -971,7 +971,7 @@ Public Class FrmAAE7
     Private Sub SCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' SQL Server gets the NoName flag as the string 'False', the other providers get
                 ' the literal False. Quotes in the code are doubled.
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [NoName] = 'False'" & SSP(0), "ACC_B", DS)

@@ -14,7 +14,7 @@ Public Class FrmALA1
 
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -27,7 +27,7 @@ Public Class FrmALA1
             DG(7, DG.CurrentRow.Index).Value = GDR("Phone3")
             DG(8, DG.CurrentRow.Index).Value = GDR("SSelect")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -40,7 +40,7 @@ Public Class FrmALA1
             DG(7, DG.CurrentRow.Index).Value = AccessDR("Phone3")
             DG(8, DG.CurrentRow.Index).Value = AccessDR("SSelect")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -68,7 +68,7 @@ Public Class FrmALA1
         End If
     End Sub
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Flex_Ref()
@@ -88,12 +88,12 @@ Public Class FrmALA1
         DT.Clear()
 
 
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And SP = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And SP = True"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And SP = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And SP = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And Rased <> 0"
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             GDR = GSQLCmd.ExecuteReader
@@ -102,7 +102,7 @@ Public Class FrmALA1
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]", AccessConnection)
             GSearch(0) = "SELECT [Number] FROM ACC_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Kind] Like '" & SqlText(Kind.Text) & "%' And [NameKh] Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             AccessDR = AccessCmd.ExecuteReader
@@ -111,7 +111,7 @@ Public Class FrmALA1
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone3, SSelect FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & SqlText(Kind.Text) & "%' And NameKh Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By Code", MySQLConnection)
             GSearch(0) = "SELECT Number FROM ACC_A Where Code Like '%" & SqlText(SCode.Text) & "%' And Name Like '%" & SqlText(SName.Text) & "%' And Kind Like '" & SqlText(Kind.Text) & "%' And NameKh Like '%" & SqlText(NameKh.Text) & "%'" & S1 & TSFilter & " Order By Code"
             MyDR = MySQLCmd.ExecuteReader
@@ -245,19 +245,19 @@ Public Class FrmALA1
 
         If DG.RowCount > 0 Then
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tCodeR = GDR("CodeR")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tCodeR = AccessDR("CodeR")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

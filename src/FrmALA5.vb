@@ -16,7 +16,7 @@ Public Class FrmALA5
 
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -30,7 +30,7 @@ Public Class FrmALA5
             DG(8, DG.CurrentRow.Index).Value = GDR("SSelect")
             DG(9, DG.CurrentRow.Index).Value = GDR("Allow")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -44,7 +44,7 @@ Public Class FrmALA5
             DG(8, DG.CurrentRow.Index).Value = AccessDR("SSelect")
             DG(9, DG.CurrentRow.Index).Value = AccessDR("Allow")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
@@ -82,7 +82,7 @@ Public Class FrmALA5
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect], [Allow] FROM ACC_B Where [Code] Like @SCode And [Name] Like @SName" & TSFilter & SAllow & " Order By [Code]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
             GSQLCmd.Parameters.AddWithValue("@SName", "%" & SName.Text & "%")
@@ -93,7 +93,7 @@ Public Class FrmALA5
             GDR.Close()
             GSQLCmd.Parameters.Clear()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone3], [SSelect], [Allow] FROM ACC_B Where [Code] Like ? And [Name] Like ?" & TSFilter & SAllow & " Order By [Code]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
             AccessCmd.Parameters.AddWithValue("@SName", "%" & SName.Text & "%")
@@ -104,7 +104,7 @@ Public Class FrmALA5
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone3, SSelect, Allow FROM ACC_B Where Code Like @SCode And Name Like @SName" & TSFilter & SAllow & " Order By Code", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@SName", "%" & SName.Text & "%")
@@ -244,7 +244,7 @@ Public Class FrmALA5
         T_NumRec = 0
         If DG.RowCount > 0 Then
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -252,7 +252,7 @@ Public Class FrmALA5
                     tCodeR = GDR("CodeR")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -260,7 +260,7 @@ Public Class FrmALA5
                     tCodeR = AccessDR("CodeR")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

@@ -6,13 +6,13 @@ Public Class FrmALE1
     Dim Ek As Boolean, Xi As Integer, Ni As Integer, DT As New DataTable, TSFilter As String, S1 As String, Is_SP As Boolean = False
     Private Function SqlStr(ByVal Txt As String) As String
         If Txt Is Nothing Then Return ""
-        If DatabaseType = 2 Then Txt = Txt.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Txt = Txt.Replace("\", "\\")
         Return Txt.Replace("'", "''")
     End Function
     '-----------------------------------------------------------------
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -25,7 +25,7 @@ Public Class FrmALE1
             DG.Item(7, DG.CurrentRow.Index).Value = GDR.Item("Phone3")  'ÇáåÇÊÝ 3:
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("SSelect")  'ÇáÊÕäíÝ ÇáËÇäí:
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -38,7 +38,7 @@ Public Class FrmALE1
             DG.Item(7, DG.CurrentRow.Index).Value = AccessDR.Item("Phone3")  'ÇáåÇÊÝ 3:
             DG.Item(8, DG.CurrentRow.Index).Value = AccessDR.Item("SSelect")  'ÇáÊÕäíÝ ÇáËÇäí:
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -77,12 +77,12 @@ Public Class FrmALE1
         DG.DataSource = Nothing
         DT.Clear()
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 += " And SP = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 += " And SP = True"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And SP = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And SP = True"
         If CheckBox2.Checked Then S1 += " And Rased <> 0"
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone3], [SSelect] FROM ACC_A" & _
                                      " Where [Code] Like '%" & SqlStr(SCode.Text) & "%'" & _
                                      " And [Name] Like '%" & SqlStr(SName.Text) & "%'" & _
@@ -101,7 +101,7 @@ Public Class FrmALE1
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone3], [SSelect] FROM ACC_A" & _
                                          " Where [Code] Like '%" & SqlStr(SCode.Text) & "%'" & _
                                          " And [Name] Like '%" & SqlStr(SName.Text) & "%'" & _
@@ -120,7 +120,7 @@ Public Class FrmALE1
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoNameE, Rased, RMoney, SRasedE, Phone3, SSelect FROM ACC_A" & _
                                          " Where Code Like '%" & SqlStr(SCode.Text) & "%'" & _
                                          " And Name Like '%" & SqlStr(SName.Text) & "%'" & _
@@ -260,19 +260,19 @@ Public Class FrmALE1
         T_NumRec = 0
         If DG.RowCount > 0 Then
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tCodeR = GDR.Item("CodeR")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tCodeR = AccessDR.Item("CodeR")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -8,7 +8,7 @@ Public Class FrmALE5
     Private Sub Write_DG()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
@@ -26,7 +26,7 @@ Public Class FrmALE5
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
@@ -44,7 +44,7 @@ Public Class FrmALE5
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
@@ -97,7 +97,7 @@ Public Class FrmALE5
         DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone3], [SSelect], [Allow] FROM ACC_B Where [Code] Like '%" & Replace(Me.SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(Me.SName.Text, "'", "''") & "%'" & TSFilter & SAllow & " Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -108,7 +108,7 @@ Public Class FrmALE5
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone3], [SSelect], [Allow] FROM ACC_B Where [Code] Like '%" & Replace(Me.SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(Me.SName.Text, "'", "''") & "%'" & TSFilter & SAllow & " Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -119,7 +119,7 @@ Public Class FrmALE5
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, SNoNameE, Rased, RMoney, SRasedE, Phone3, SSelect, Allow FROM ACC_B Where Code Like '%" & Replace(Replace(Me.SCode.Text, "\", "\\"), "'", "''") & "%' And Name Like '%" & Replace(Replace(Me.SName.Text, "\", "\\"), "'", "''") & "%'" & TSFilter & SAllow & " Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -296,7 +296,7 @@ Public Class FrmALE5
         If DG.RowCount > 0 Then
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
@@ -304,7 +304,7 @@ Public Class FrmALE5
                 If GDR.HasRows Then tCodeR = GDR.Item("CodeR")
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
@@ -312,7 +312,7 @@ Public Class FrmALE5
                 If AccessDR.HasRows Then tCodeR = AccessDR.Item("CodeR")
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader

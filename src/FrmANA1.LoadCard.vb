@@ -124,7 +124,7 @@ Partial Public Class FrmANA1
         ' Price and move actions need an account with a record number, so they stay off for a new
         ' card.
         If NumRec > 0 Then
-            CmdPrice.Enabled = Users_CheckL(0)
+            CmdPrice.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             CmdMove.Enabled = Users_CheckL(153)
         Else
             CmdPrice.Enabled = False
@@ -148,7 +148,7 @@ Partial Public Class FrmANA1
         ' On an error Ok is False. A DatabaseType other than 0, 1 or 2 leaves Ok at its previous
         ' value.
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = @Code"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -166,7 +166,7 @@ Partial Public Class FrmANA1
             ' connection are shared with later queries.
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = @Code"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -182,7 +182,7 @@ Partial Public Class FrmANA1
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' The MySQL query omits the square brackets used in the other two branches.
             MySQLCmd.CommandText = "Select Number From ACC_A Where Code = @Code"
             MySQLCmd.Parameters.Clear()

@@ -21,7 +21,7 @@ Partial Public Class FrmANA1
         ' it is generated under tCodeR instead.
         If SCode.Text.Trim = "" And CodeR.Text = "" Then SCode.Text = Read_SCode(MdlConnection.tCodeR, "", "", "", True, "ACC_A")
         If SCode.Text.Trim = "" And CodeR.Text <> "" Then SCode.Text = Read_SCode(CodeR.Text, "", "", "", True, "ACC_A")
-        If MdlConnection.DatabaseType = 0 Then
+        If MdlConnection.DatabaseType = DatabaseTypes.SQLServer Then
             MdlConnection.GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & SqlText(LCode) & "'"
             MdlConnection.GDR = MdlConnection.GSQLCmd.ExecuteReader
             MdlConnection.GDR.Read()
@@ -29,13 +29,13 @@ Partial Public Class FrmANA1
             ' meaning it has no sub accounts.
             Val1 = Not MdlConnection.GDR.HasRows
             MdlConnection.GDR.Close()
-        ElseIf MdlConnection.DatabaseType = 1 Then
+        ElseIf MdlConnection.DatabaseType = DatabaseTypes.Access Then
             MdlConnection.AccessCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & SqlText(LCode) & "'"
             MdlConnection.AccessDR = MdlConnection.AccessCmd.ExecuteReader
             MdlConnection.AccessDR.Read()
             Val1 = Not MdlConnection.AccessDR.HasRows
             MdlConnection.AccessDR.Close()
-        ElseIf MdlConnection.DatabaseType = 2 Then
+        ElseIf MdlConnection.DatabaseType = DatabaseTypes.MySql Then
             ' MySQL does not accept square-bracket identifiers, so this branch leaves them out.
             MdlConnection.MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & SqlText(LCode) & "'"
             MdlConnection.MyDR = MdlConnection.MySQLCmd.ExecuteReader

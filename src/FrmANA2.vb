@@ -153,7 +153,7 @@ Public Class FrmANA2
             P09.Enabled = False
             P10.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -411,13 +411,13 @@ Public Class FrmANA2
         If MsgBox("مطابقة رصيد " & SName.Text & " بتاريخ : " & T_Date & vbCr & "فهل أنت متأكد من المطابقة ؟", MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor : Open_Net()
             Data_UpDate("ACC_A", "[Date] = '" & Format(T_Date, S_Date) & "'", " Where [Number] = " & NumCode)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Data_UpDate("ACC_D", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
                 Data_UpDate("ACC_E", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCodeD] = " & NumCode)
                 Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCode] = " & NumCode)
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
                 Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
             End If
@@ -568,13 +568,13 @@ Public Class FrmANA2
                 Dim SqlDRC As New SqlDataAdapter
                 Dim AccessDRC As New OleDbDataAdapter
                 Dim MySqlDRC As New MySqlDataAdapter
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDRC = New SqlDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, GSQLConnection)
                     SqlDRC.Fill(DataSet1, "Stock_L")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessDRC = New OleDbDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, AccessConnection)
                     AccessDRC.Fill(DataSet1, "Stock_L")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDRC = New MySqlDataAdapter("SELECT * FROM Stock_L Where Number = " & T_NumRec, MySQLConnection)
                     MySqlDRC.Fill(DataSet1, "Stock_L")
                 End If

@@ -73,7 +73,7 @@ Partial Public Class FrmANA4
         On Error Resume Next
         If DG.RowCount > 0 Then
 
-            P03.Enabled = Users_CheckL(0)
+            P03.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P04.Enabled = Users_CheckL(2)
             P06.Enabled = Users_CheckL(160)
             P09.Enabled = Users_CheckL(160)
@@ -92,7 +92,7 @@ Partial Public Class FrmANA4
         End If
         ' P08 is set after the row check, so it follows the permission even when the grid is
         ' empty.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         ' P03 stays enabled only for the statement named "الميزانية", overriding the earlier
         ' setting.

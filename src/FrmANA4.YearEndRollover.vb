@@ -12,7 +12,7 @@ Partial Public Class FrmANA4
         PassGo = True
 
         If PassGo Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'"
                 GDR = GSQLCmd.ExecuteReader
 
@@ -28,7 +28,7 @@ Partial Public Class FrmANA4
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'"
                 AccessDR = AccessCmd.ExecuteReader
@@ -45,7 +45,7 @@ Partial Public Class FrmANA4
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'"
                 MyDR = MySQLCmd.ExecuteReader
@@ -69,7 +69,7 @@ Partial Public Class FrmANA4
 
         If PassGo Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'"
                 GDR = GSQLCmd.ExecuteReader
 
@@ -85,7 +85,7 @@ Partial Public Class FrmANA4
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'"
                 AccessDR = AccessCmd.ExecuteReader
@@ -102,7 +102,7 @@ Partial Public Class FrmANA4
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'"
                 MyDR = MySQLCmd.ExecuteReader
@@ -125,7 +125,7 @@ Partial Public Class FrmANA4
 
         If PassGo Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'"
                 GDR = GSQLCmd.ExecuteReader
 
@@ -141,7 +141,7 @@ Partial Public Class FrmANA4
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'"
                 AccessDR = AccessCmd.ExecuteReader
@@ -158,7 +158,7 @@ Partial Public Class FrmANA4
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Users_Code2 & "'"
                 MyDR = MySQLCmd.ExecuteReader
@@ -230,17 +230,17 @@ Partial Public Class FrmANA4
 
             '-------------------------------------------------------
 
-            If Not DatabaseType = 1 Then
+            If Not DatabaseType = DatabaseTypes.Access Then
 
                 DataName = FrmNDocA.SFile.Text
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLConnection.Close()
                     GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
                     SQLConnection_Old.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataFile_Old & ";"
                     GSQLConnection.Open()
                     SQLConnection_Old.Open()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLConnection.Close()
                     MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                     MySQLConnection_Old.ConnectionString = SrvrConnectionString & "Database=" & DataFile_Old & ";"
@@ -250,11 +250,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول الحسابات"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_A")
                     Bar1.Maximum = DataSet.Tables("ACC_A").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_A")
                     Bar1.Maximum = DataSet.Tables("ACC_A").Rows.Count
@@ -317,11 +317,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول الزبائن"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_B Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_B")
                     Bar1.Maximum = DataSet.Tables("ACC_B").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_B Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_B")
                     Bar1.Maximum = DataSet.Tables("ACC_B").Rows.Count
@@ -371,11 +371,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول الطاولات"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_X Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_X")
                     Bar1.Maximum = DataSet.Tables("ACC_X").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_X Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_X")
                     Bar1.Maximum = DataSet.Tables("ACC_X").Rows.Count
@@ -395,11 +395,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول العملات"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_Y Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_Y")
                     Bar1.Maximum = DataSet.Tables("ACC_Y").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Y Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_Y")
                     Bar1.Maximum = DataSet.Tables("ACC_Y").Rows.Count
@@ -424,11 +424,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول الأقسام"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_Z Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_Z")
                     Bar1.Maximum = DataSet.Tables("ACC_Z").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Z Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_Z")
                     Bar1.Maximum = DataSet.Tables("ACC_Z").Rows.Count
@@ -448,11 +448,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول الورديات"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Emp_S Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Emp_S")
                     Bar1.Maximum = DataSet.Tables("Emp_S").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Emp_S Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Emp_S")
                     Bar1.Maximum = DataSet.Tables("Emp_S").Rows.Count
@@ -479,11 +479,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول أذونات المستثمرين"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Users Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Users")
                     Bar1.Maximum = DataSet.Tables("Users").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Users Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Users")
                     Bar1.Maximum = DataSet.Tables("Users").Rows.Count
@@ -505,10 +505,10 @@ Partial Public Class FrmANA4
                                  " Where [Number] = " & CStr(T_NumRec))
 
                     '------
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, SQLConnection_Old)
                         SqlDataAdapter.Fill(DataSet, "Constants")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Constants")
                     End If
@@ -566,10 +566,10 @@ Partial Public Class FrmANA4
                                      " Where [Number] = " & CStr(T_NumRec))
 
                     '------
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code1").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code1").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -579,10 +579,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code2").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code2").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -592,10 +592,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code3").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code3").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -605,10 +605,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code4").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code4").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -618,10 +618,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code5").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code5").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -631,10 +631,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code6").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code6").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -644,10 +644,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code7").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code7").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -657,10 +657,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code8").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code8").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -670,10 +670,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code9").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code9").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -683,10 +683,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code10").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code10").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -696,10 +696,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code11").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code11").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -709,10 +709,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code12").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code12").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -722,10 +722,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code13").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code13").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -735,10 +735,10 @@ Partial Public Class FrmANA4
                     End If
                     DataSetX.Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DataSet.Tables("Constants").Rows(0).Item("Code14").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code14").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -750,11 +750,11 @@ Partial Public Class FrmANA4
 
                     DataSet.Tables("Constants").Clear()
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Others Where [Number] = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, SQLConnection_Old)
                         SqlDataAdapter.Fill(DataSet, "Others")
                         T_NumRec = Add_Rec_Empty(6, "Others")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Others Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Others")
                         T_NumRec = Add_Rec_Empty(6, "Others")
@@ -783,11 +783,11 @@ Partial Public Class FrmANA4
 
                     '------
                     DataSet.Tables("Others").Clear()
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Emp_Users Where [Number] = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, SQLConnection_Old)
                         SqlDataAdapter.Fill(DataSet, "Emp_Users")
                         T_NumRec = Add_Rec_Empty(15, "Emp_Users")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Emp_Users Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Emp_Users")
                         T_NumRec = Add_Rec_Empty(15, "Emp_Users")
@@ -808,11 +808,11 @@ Partial Public Class FrmANA4
                 Next
 
                 '-----------
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_T Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_T")
                     Bar1.Maximum = DataSet.Tables("ACC_T").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_T Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_T")
                     Bar1.Maximum = DataSet.Tables("ACC_T").Rows.Count
@@ -834,11 +834,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول القوائم"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM [List]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "List")
                     Bar1.Maximum = DataSet.Tables("List").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM List", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "List")
                     Bar1.Maximum = DataSet.Tables("List").Rows.Count
@@ -860,11 +860,11 @@ Partial Public Class FrmANA4
                 Next
 
                 '-----------
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM [Panel]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Panel")
                     Bar1.Maximum = DataSet.Tables("Panel").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Panel", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Panel")
                     Bar1.Maximum = DataSet.Tables("Panel").Rows.Count
@@ -886,11 +886,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول دليل الهاتف"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Phones", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Phones")
                     Bar1.Maximum = DataSet.Tables("Phones").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Phones", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Phones")
                     Bar1.Maximum = DataSet.Tables("Phones").Rows.Count
@@ -935,11 +935,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول الموظفين"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Employee", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Employee")
                     Bar1.Maximum = DataSet.Tables("Employee").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Employee", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Employee")
                     Bar1.Maximum = DataSet.Tables("Employee").Rows.Count
@@ -987,11 +987,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول المستودعات"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_V Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Stock_V")
                     Bar1.Maximum = DataSet.Tables("Stock_V").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_V Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_V")
                     Bar1.Maximum = DataSet.Tables("Stock_V").Rows.Count
@@ -1016,11 +1016,11 @@ Partial Public Class FrmANA4
 
                 '-----------
                 ToolText.Text = "جاري نسخ جدول المجموعات"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_W Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Stock_W")
                     Bar1.Maximum = DataSet.Tables("Stock_W").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_W Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_W")
                     Bar1.Maximum = DataSet.Tables("Stock_W").Rows.Count
@@ -1046,11 +1046,11 @@ Partial Public Class FrmANA4
                 ToolText.Text = "جاري نسخ جداول المواد"
 
                 '-----------
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_A Order By [Number]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Stock_A")
                     Bar1.Maximum = DataSet.Tables("Stock_A").Rows.Count
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A Order By Number", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
                     Bar1.Maximum = DataSet.Tables("Stock_A").Rows.Count
@@ -1060,10 +1060,10 @@ Partial Public Class FrmANA4
                 For J = 0 To DataSet.Tables("Stock_A").Rows.Count - 1
 
                     '------------
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_W Where [Code] = '" & DataSet.Tables("Stock_A").Rows(J).Item("GCode").ToString & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "Stock_W")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_W Where Code = '" & DataSet.Tables("Stock_A").Rows(J).Item("GCode").ToString & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "Stock_W")
                     End If
@@ -1160,10 +1160,10 @@ Partial Public Class FrmANA4
                                  " Where [Number] = " & CStr(T_NumRec))
 
                     '---------------------------
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_C Where [Number] = " & DataSet.Tables("Stock_A").Rows(J).Item("Number").ToString, SQLConnection_Old)
                         SqlDataAdapter.Fill(DataSet, "Stock_C")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_C Where Number = " & DataSet.Tables("Stock_A").Rows(J).Item("Number").ToString, MySQLConnection_Old)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_C")
                     End If
@@ -1197,10 +1197,10 @@ Partial Public Class FrmANA4
                 ToolText.Text = "جاري نسخ جدول أسعار المواد"
 
                 '-----------
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_D Where [NumInv] <> 0 And [CodeA] <> '' And [CodeB] <> '' Order By [NumInv]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Stock_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_D Where NumInv <> 0 And CodeA <> '' And CodeB <> '' Order By NumInv", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_D")
                 End If
@@ -1262,7 +1262,7 @@ Partial Public Class FrmANA4
                     SPrice2 = ", " & SPrice1
                 End If
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SQLCmd_Old.CommandType = CommandType.Text
                     SQLCmd_Old.Connection = SQLConnection_Old
                     SQLCmd_Old.CommandText = "Select " & _
@@ -1300,7 +1300,7 @@ Partial Public Class FrmANA4
                     OldGDR = SQLCmd_Old.ExecuteReader
                     DataTable.Load(OldGDR)
                     OldGDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd_Old.CommandType = CommandType.Text
                     MySQLCmd_Old.Connection = MySQLConnection_Old
                     MySQLCmd_Old.CommandText = "Select " & _
@@ -1341,7 +1341,7 @@ Partial Public Class FrmANA4
                 End If
 
                 '-----------------------
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessConnection.Close()
                 DataName = FrmNDocA.Folder.Text & FrmNDocA.SFile.Text & ".DAT"
@@ -1430,13 +1430,13 @@ Partial Public Class FrmANA4
             '------------------------
             ToolText.Text = "جاري نسخ جداول الأمانات ونماذج الصنع"
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_F Where [NoInv] = 'نموذج صنع' Or [NoInv] = 'إدخال أمانات' Or [NoInv] = 'إخراج أمانات' Order By [Number]", SQLConnection_Old)
                 SqlDataAdapter.Fill(DataSet, "Stock_F")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM Stock_F Where [NoInv] = 'نموذج صنع' Or [NoInv] = 'إدخال أمانات' Or [NoInv] = 'إخراج أمانات' Order By [Number]", AccessConnection_Old)
                 AccessDataAdapter.Fill(DataSet, "Stock_F")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_F Where NoInv = 'نموذج صنع' Or NoInv = 'إدخال أمانات' Or NoInv = 'إخراج أمانات' Order By Number", MySQLConnection_Old)
                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_F")
             End If
@@ -1501,13 +1501,13 @@ Partial Public Class FrmANA4
                     "', [LastDate] = '" & Format(CDate(DataSet.Tables("Stock_F").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
                                  " Where [Number] = " & CStr(tNumInv))
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_G Where [Number] = " & DataSet.Tables("Stock_F").Rows(J).Item("Number").ToString & " Order By [Num]", SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM Stock_G Where [Number] = " & DataSet.Tables("Stock_F").Rows(J).Item("Number").ToString & " Order By [Num]", AccessConnection_Old)
                     AccessDataAdapter.Fill(DataSet, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DataSet.Tables("Stock_F").Rows(J).Item("Number").ToString & " Order By Num", MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_G")
                 End If
@@ -1585,13 +1585,13 @@ Partial Public Class FrmANA4
 
                 If T_NumRec = 0 Then GoTo 51
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_D Where [Number] = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_D")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_D Where [Number] = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, AccessConnection_Old)
                     AccessDataAdapter.Fill(DataSet, "ACC_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_D")
                 End If
@@ -1623,13 +1623,13 @@ Partial Public Class FrmANA4
 
                 DataSet.Tables("ACC_D").Clear()
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_E Where [Number] = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, SQLConnection_Old)
                     SqlDataAdapter.Fill(DataSet, "ACC_E")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_E Where [Number] = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, AccessConnection_Old)
                     AccessDataAdapter.Fill(DataSet, "ACC_E")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_E Where Number = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, MySQLConnection_Old)
                     DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_E")
                 End If
@@ -1669,13 +1669,13 @@ Partial Public Class FrmANA4
             '-----------------------------------
 
             '------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'", GSQLConnection)
                 SqlDataAdapter.Fill(DataSetX, "ACC_A")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'", AccessConnection)
                 AccessDataAdapter.Fill(DataSetX, "ACC_A")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code2 & "'", MySQLConnection)
                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
             End If
@@ -1694,13 +1694,13 @@ Partial Public Class FrmANA4
             DataSetX.Clear()
 
             '------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", GSQLConnection)
                 SqlDataAdapter.Fill(DataSetX, "ACC_A")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", AccessConnection)
                 AccessDataAdapter.Fill(DataSetX, "ACC_A")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'", MySQLConnection)
                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
             End If
@@ -1717,13 +1717,13 @@ Partial Public Class FrmANA4
             DataSetX.Clear()
 
             '------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", GSQLConnection)
                 SqlDataAdapter.Fill(DataSetX, "ACC_A")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", AccessConnection)
                 AccessDataAdapter.Fill(DataSetX, "ACC_A")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'", MySQLConnection)
                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
             End If
@@ -1752,21 +1752,21 @@ Partial Public Class FrmANA4
 
                 For j = 0 To .RowCount - 1
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         If Val(.Item(0, j).Value) = 0 Then
                             SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", GSQLConnection)
                         Else
                             SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & .Item(4, j).Value & "'", GSQLConnection)
                         End If
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         If Val(.Item(0, j).Value) = 0 Then
                             AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", AccessConnection)
                         Else
                             AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & .Item(4, j).Value & "'", AccessConnection)
                         End If
                         AccessDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         If Val(.Item(0, j).Value) = 0 Then
                             MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'", MySQLConnection)
                         Else
@@ -1797,21 +1797,21 @@ Partial Public Class FrmANA4
 
                             If SMoney.Text = "العملة المستخدمة : مختلفة" Then
 
-                                If DatabaseType = 0 Then
+                                If DatabaseType = DatabaseTypes.SQLServer Then
                                     If .Item(6, j).Value <> "" Then
                                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & .Item(6, j).Value & "'", GSQLConnection)
                                     Else
                                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & Users_Money & "'", GSQLConnection)
                                     End If
                                     SqlDataAdapter.Fill(DataSetX, "ACC_Y")
-                                ElseIf DatabaseType = 1 Then
+                                ElseIf DatabaseType = DatabaseTypes.Access Then
                                     If .Item(6, j).Value <> "" Then
                                         AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & .Item(6, j).Value & "'", AccessConnection)
                                     Else
                                         AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & Users_Money & "'", AccessConnection)
                                     End If
                                     AccessDataAdapter.Fill(DataSetX, "ACC_Y")
-                                ElseIf DatabaseType = 2 Then
+                                ElseIf DatabaseType = DatabaseTypes.MySql Then
                                     If .Item(6, j).Value <> "" Then
                                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Y Where Money = '" & .Item(6, j).Value & "'", MySQLConnection)
                                     Else
@@ -1862,13 +1862,13 @@ Partial Public Class FrmANA4
 
                 If Ok = False And Not SumJ = 0 Then
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", GSQLConnection)
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", AccessConnection)
                         AccessDataAdapter.Fill(DataSetX, "ACC_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'", MySQLConnection)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
                     End If
@@ -1885,13 +1885,13 @@ Partial Public Class FrmANA4
 
                         If SMoney.Text = "العملة المستخدمة : مختلفة" Then
 
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DatabaseTypes.SQLServer Then
                                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & DataSetX.Tables("ACC_A").Rows(0).Item("Money").ToString & "'", GSQLConnection)
                                 SqlDataAdapter.Fill(DataSetX, "ACC_Y")
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DatabaseTypes.Access Then
                                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & DataSetX.Tables("ACC_A").Rows(0).Item("Money").ToString & "'", AccessConnection)
                                 AccessDataAdapter.Fill(DataSetX, "ACC_Y")
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DatabaseTypes.MySql Then
                                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Y Where Money = '" & DataSetX.Tables("ACC_A").Rows(0).Item("Money").ToString & "'", MySQLConnection)
                                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_Y")
 
@@ -1978,13 +1978,13 @@ Partial Public Class FrmANA4
 
                 If Y = True Then
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", SQLConnection_Old)
                         SqlDataAdapter.Fill(DataSet, "Stock_A")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", AccessConnection_Old)
                         AccessDataAdapter.Fill(DataSet, "Stock_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A Where Code = '" & CardG_Code & "'", MySQLConnection_Old)
                         DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
                     End If
@@ -2006,13 +2006,13 @@ Partial Public Class FrmANA4
 
                     If CardG_Code = DataTable.Rows(j + 1).Item("SCode").ToString And Not CardG_Type = DataTable.Rows(j + 1).Item("SType").ToString And (CardG_Qty < 0 Or CDbl(DataTable.Rows(j + 1).Item("QtyNow").ToString) < 0) Then
 
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             SqlDataAdapter = New SqlDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", SQLConnection_Old)
                             SqlDataAdapter.Fill(DataSet, "Stock_A")
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DatabaseTypes.Access Then
                             AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", AccessConnection_Old)
                             AccessDataAdapter.Fill(DataSet, "Stock_A")
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A Where Code = '" & CardG_Code & "'", MySQLConnection_Old)
                             DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
                         End If
@@ -2161,19 +2161,19 @@ Partial Public Class FrmANA4
             ToolText.Text = "جاري ترتيب أرقام الحسابات والزبائن"
 
             '------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM [ACC_A]", GSQLConnection)
                 SqlDataAdapter.Fill(DataSet, "ACC_A")
 
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM [ACC_B]", GSQLConnection)
                 SqlDataAdapter.Fill(DataSet, "ACC_B")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM [ACC_A]", AccessConnection)
                 AccessDataAdapter.Fill(DataSet, "ACC_A")
 
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM [ACC_B]", AccessConnection)
                 AccessDataAdapter.Fill(DataSet, "ACC_B")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A", MySQLConnection)
                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_A")
 
@@ -2231,19 +2231,19 @@ Partial Public Class FrmANA4
             ToolText.Text = "جاري ترتيب أرقام المواد والمجموعات"
 
             '------------------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM [Stock_A]", GSQLConnection)
                 SqlDataAdapter.Fill(DataSet, "Stock_A")
 
                 SqlDataAdapter = New SqlDataAdapter("SELECT * FROM [Stock_W]", GSQLConnection)
                 SqlDataAdapter.Fill(DataSet, "Stock_W")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM [Stock_A]", AccessConnection)
                 AccessDataAdapter.Fill(DataSet, "Stock_A")
 
                 AccessDataAdapter = New OleDbDataAdapter("SELECT * FROM [Stock_W]", AccessConnection)
                 AccessDataAdapter.Fill(DataSet, "Stock_W")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A", MySQLConnection)
                 DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
 
@@ -2282,17 +2282,17 @@ Partial Public Class FrmANA4
             DataName = DataFile_Old
             Betwen.Visible = True
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SQLConnection_Old.Close()
                 GSQLConnection.Close()
                 GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
                 GSQLConnection.Open()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessConnection_Old.Close()
                 AccessConnection.Close()
                 AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
                 AccessConnection.Open()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLConnection_Old.Close()
                 MySQLConnection.Close()
                 MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"

@@ -128,7 +128,7 @@ Public Class FrmANA5
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -142,7 +142,7 @@ Public Class FrmANA5
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -156,7 +156,7 @@ Public Class FrmANA5
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From ACC_B Where Code = '" & SqlText(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -185,19 +185,19 @@ Public Class FrmANA5
         End If
         ' LBoo is True when no record lists LCode as its parent, meaning the loaded account has no
         ' sub-accounts.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_B Where [CodeR] = '" & SqlText(LCode) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             LBoo = Not GDR.HasRows
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_B Where [CodeR] = '" & SqlText(LCode) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             LBoo = Not AccessDR.HasRows
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where CodeR = '" & SqlText(LCode) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -159,7 +159,7 @@ Public Class FrmANA7
             P09.Enabled = False
             P10.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()

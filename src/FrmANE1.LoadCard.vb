@@ -124,7 +124,7 @@ Partial Public Class FrmANE1
         CmdNew.Enabled = Users_CheckL(3)
         ' Price and move need a saved account; with NumRec 0 or less both stay disabled.
         If NumRec > 0 Then
-            CmdPrice.Enabled = Users_CheckL(0)
+            CmdPrice.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             CmdMove.Enabled = Users_CheckL(153)
         Else
             CmdPrice.Enabled = False
@@ -145,7 +145,7 @@ Partial Public Class FrmANE1
         ' another account holds it or the lookup fails. For any other DatabaseType, Ok is left
         ' unchanged.
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = @Code"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -161,7 +161,7 @@ Partial Public Class FrmANE1
             GDR.Close()
             ' The shared command is left with no @Code parameter for its next use.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_A] Where [Code] = @Code"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -175,7 +175,7 @@ Partial Public Class FrmANE1
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL does not accept bracket quoting, so names are written bare here.
             MySQLCmd.CommandText = "Select Number From ACC_A Where Code = @Code"
             MySQLCmd.Parameters.Clear()

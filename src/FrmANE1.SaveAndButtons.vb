@@ -8,7 +8,7 @@ Partial Public Class FrmANE1
         ' treats a backslash as an escape inside string literals, so only there C:\a becomes
         ' C:\\a.
         Value = Replace(Value, "'", "''")
-        If DatabaseType = DatabaseTypes.MySQL Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Value
     End Function
     Private Sub S_Save()
@@ -24,7 +24,7 @@ Partial Public Class FrmANE1
             GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & Replace(LCode, "'", "''") & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Tad = Not GDR.HasRows : GDR.Close()
         ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_A Where [CodeR] = '" & Replace(LCode, "'", "''") & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Tad = Not AccessDR.HasRows : AccessDR.Close()
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where CodeR = '" & SqlText(LCode) & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Tad = Not MyDR.HasRows : MyDR.Close()
         End If
         ' The checks run in order and the first failure wins. Each one sets Ok to False and jumps

@@ -152,7 +152,7 @@ Public Class FrmANE2
             P10.Enabled = False
         End If
 
-        P08.Enabled = MdlConnection.Users_CheckL(0)
+        P08.Enabled = MdlConnection.Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -503,13 +503,13 @@ Public Class FrmANE2
 
             Module1.Data_UpDate("ACC_A", "[Date] = '" & Format(MdlConnection.T_Date, MdlConnection.S_Date) & "'", " Where [Number] = " & NumCode)
 
-            If MdlConnection.DatabaseType = 0 Then
+            If MdlConnection.DatabaseType = DatabaseTypes.SQLServer Then
                 Module1.Data_UpDate("ACC_D", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
                 Module1.Data_UpDate("ACC_E", "[Abeer] = 'True'", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
-            ElseIf MdlConnection.DatabaseType = 1 Then
+            ElseIf MdlConnection.DatabaseType = DatabaseTypes.Access Then
                 Module1.Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCodeD] = " & NumCode)
                 Module1.Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [NumCode] = " & NumCode)
-            ElseIf MdlConnection.DatabaseType = 2 Then
+            ElseIf MdlConnection.DatabaseType = DatabaseTypes.MySql Then
                 Module1.Data_UpDate("ACC_D", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCodeD] = " & NumCode)
                 Module1.Data_UpDate("ACC_E", "[Abeer] = True", " Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [NumCode] = " & NumCode)
             End If
@@ -706,13 +706,13 @@ Public Class FrmANE2
                 Dim DataAAdapter As New OleDbDataAdapter
                 Dim DataMAdapter As New MySql.Data.MySqlClient.MySqlDataAdapter
 
-                If MdlConnection.DatabaseType = 0 Then
+                If MdlConnection.DatabaseType = DatabaseTypes.SQLServer Then
                     DataSAdapter = New SqlDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, GSQLConnection)
                     DataSAdapter.Fill(Stock_ck, "Stock_L")
-                ElseIf MdlConnection.DatabaseType = 1 Then
+                ElseIf MdlConnection.DatabaseType = DatabaseTypes.Access Then
                     DataAAdapter = New OleDbDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, AccessConnection)
                     DataAAdapter.Fill(Stock_ck, "Stock_L")
-                ElseIf MdlConnection.DatabaseType = 2 Then
+                ElseIf MdlConnection.DatabaseType = DatabaseTypes.MySql Then
                     DataMAdapter = New MySql.Data.MySqlClient.MySqlDataAdapter("SELECT * FROM Stock_L Where Number = " & T_NumRec, MySQLConnection)
                     DataMAdapter.Fill(Stock_ck, "Stock_L")
                 End If

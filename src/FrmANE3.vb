@@ -68,7 +68,7 @@ Public Class FrmANE3
             Me.P09.Enabled = False
             Me.P10.Enabled = False
         End If
-        Me.P08.Enabled = Users_CheckL(0)
+        Me.P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error GoTo Flex_Err
@@ -202,14 +202,14 @@ Flex_Err:
         If Me.DG.RowCount > 0 Then
             Dim FrmAA2 As New FrmAAE2
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tCode = GDR("Code")
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader
@@ -217,7 +217,7 @@ Flex_Err:
                 If AccessDR.HasRows Then tCode = AccessDR("Code")
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader

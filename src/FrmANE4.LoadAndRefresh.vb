@@ -65,7 +65,7 @@ Partial Public Class FrmANE4
         On Error Resume Next
 
         If DG.RowCount > 0 Then
-            P03.Enabled = Users_CheckL(0)    'Search
+            P03.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)    'Search
             P04.Enabled = Users_CheckL(2)    'Edit
             P06.Enabled = Users_CheckL(160)    'Edit Expensive
             P09.Enabled = Users_CheckL(160)    'Delete Expensive
@@ -83,7 +83,7 @@ Partial Public Class FrmANE4
 
         ' Refresh is set after the branch, so it depends only on the permission, even when the
         ' grid is empty.
-        P08.Enabled = Users_CheckL(0)    'Refresh
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)    'Refresh
         ' Search stays available only for the balance sheet.
         If NameKh <> "Balance Sheet" Then
             P03.Enabled = False    'Search

@@ -50,7 +50,7 @@ Partial Public Class FrmANE4
 
             ' The same lookup runs on whichever backend DatabaseType selects. When no row matches,
             ' tCode is not assigned and keeps its earlier value.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & T_NumRec
 
                 GDR = GSQLCmd.ExecuteReader
@@ -60,7 +60,7 @@ Partial Public Class FrmANE4
                 End If
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & T_NumRec
 
@@ -71,7 +71,7 @@ Partial Public Class FrmANE4
                 End If
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & T_NumRec
                 MyDR = MySQLCmd.ExecuteReader

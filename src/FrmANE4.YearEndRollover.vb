@@ -10,7 +10,7 @@ Partial Public Class FrmANE4
         On Error Resume Next
         PassGo = True
         If PassGo Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'"
                 GDR = GSQLCmd.ExecuteReader()
                 Call GDR.Read()
@@ -19,7 +19,7 @@ Partial Public Class FrmANE4
                     MsgBox("You may not rotating ...!  'Gains & Losses' account not found !", MsgBoxStyle.Exclamation, STitle)
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'"
                 AccessDR = AccessCmd.ExecuteReader()
                 Call AccessDR.Read()
@@ -28,7 +28,7 @@ Partial Public Class FrmANE4
                     MsgBox("You may not rotating ...!  'Gains & Losses' account not found !", MsgBoxStyle.Exclamation, STitle)
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'"
                 MyDR = MySQLCmd.ExecuteReader()
                 Call MyDR.Read()
@@ -40,7 +40,7 @@ Partial Public Class FrmANE4
             End If
         End If
         If PassGo Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'"
                 GDR = GSQLCmd.ExecuteReader()
                 Call GDR.Read()
@@ -49,7 +49,7 @@ Partial Public Class FrmANE4
                     MsgBox("You may not rotating ...!  'Capital' account not found !", MsgBoxStyle.Exclamation, STitle)
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'"
                 AccessDR = AccessCmd.ExecuteReader()
                 Call AccessDR.Read()
@@ -58,7 +58,7 @@ Partial Public Class FrmANE4
                     MsgBox("You may not rotating ...!  'Capital' account not found !", MsgBoxStyle.Exclamation, STitle)
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'"
                 MyDR = MySQLCmd.ExecuteReader()
                 Call MyDR.Read()
@@ -70,7 +70,7 @@ Partial Public Class FrmANE4
             End If
         End If
         If PassGo Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'"
                 GDR = GSQLCmd.ExecuteReader()
                 Call GDR.Read()
@@ -79,7 +79,7 @@ Partial Public Class FrmANE4
                     MsgBox("You may not rotating ...!  'Opening Inventory' account not found !", MsgBoxStyle.Exclamation, STitle)
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'"
                 AccessDR = AccessCmd.ExecuteReader()
                 Call AccessDR.Read()
@@ -88,7 +88,7 @@ Partial Public Class FrmANE4
                     MsgBox("You may not rotating ...!  'Opening Inventory' account not found !", MsgBoxStyle.Exclamation, STitle)
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Users_Code2 & "'"
                 MyDR = MySQLCmd.ExecuteReader()
                 Call MyDR.Read()
@@ -132,15 +132,15 @@ Partial Public Class FrmANE4
         Me.Cursor = Cursors.WaitCursor : Bar1.Visible = True : Betwen.Visible = False
         If SMoney.Text = "Currency Used : Different" Then TMoney = Users_Money : RMoney = Users_RmzMoney : SolM = Users_SolM Else TMoney = TMoney1 : RMoney = RMoney1 : SolM = SolM1
         Call Data_UpDate("Stock_G", "[Color] = ''", "")
-        If DatabaseType <> 1 Then
+        If DatabaseType <> DatabaseTypes.Access Then
             DataName = FrmNDocE.SFile.Text
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLConnection.Close()
                 GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
                 SQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataNamel & ";"
                 GSQLConnection.Open()
                 SQLConnection.Open()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLConnection.Close()
                 MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 oldMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataNamel & ";"
@@ -149,11 +149,11 @@ Partial Public Class FrmANE4
             End If
             '***** Starting(1) Copy Accounts Table *****
             ToolText.Text = "Copying Accounts Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM ACC_A Order By [Number]", SQLConnection)
                 DA.Fill(DS, "ACC_A")
                 Bar1.Maximum = DS.Tables("ACC_A").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "ACC_A")
                 Bar1.Maximum = DS.Tables("ACC_A").Rows.Count
@@ -212,11 +212,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '***** Starting(2) Copy Customers Table *****
             ToolText.Text = "Copying Customers Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM ACC_B Order By [Number]", SQLConnection)
                 DA.Fill(DS, "ACC_B")
                 Bar1.Maximum = DS.Tables("ACC_B").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM ACC_B Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "ACC_B")
                 Bar1.Maximum = DS.Tables("ACC_B").Rows.Count
@@ -262,11 +262,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '***** Starting(3) Copy Tables List Table *****
             ToolText.Text = "Copying Tables List"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM ACC_X Order By [Number]", SQLConnection)
                 DA.Fill(DS, "ACC_X")
                 Bar1.Maximum = DS.Tables("ACC_X").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM ACC_X Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "ACC_X")
                 Bar1.Maximum = DS.Tables("ACC_X").Rows.Count
@@ -282,11 +282,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(4) Copy Currencies Table ****
             ToolText.Text = "Copying Currencies Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM ACC_Y Order By [Number]", SQLConnection)
                 DA.Fill(DS, "ACC_Y")
                 Bar1.Maximum = DS.Tables("ACC_Y").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM ACC_Y Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "ACC_Y")
                 Bar1.Maximum = DS.Tables("ACC_Y").Rows.Count
@@ -307,11 +307,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '***** Starting(5) Copy Sections Table *****
             ToolText.Text = "Copying Sections Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM ACC_Z Order By [Number]", SQLConnection)
                 DA.Fill(DS, "ACC_Z")
                 Bar1.Maximum = DS.Tables("ACC_Z").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM ACC_Z Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "ACC_Z")
                 Bar1.Maximum = DS.Tables("ACC_Z").Rows.Count
@@ -327,11 +327,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '***** Starting(6) Copy Shifts Table *****
             ToolText.Text = "Copying Shifts Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Emp_S Order By [Number]", SQLConnection)
                 DA.Fill(DS, "Emp_S")
                 Bar1.Maximum = DS.Tables("Emp_S").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Emp_S Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "Emp_S")
                 Bar1.Maximum = DS.Tables("Emp_S").Rows.Count
@@ -354,11 +354,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(7) Copy Private Operations Users Table ****
             ToolText.Text = "Copying Private Operations Tables"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Users Order By [Number]", SQLConnection)
                 DA.Fill(DS, "Users")
                 Bar1.Maximum = DS.Tables("Users").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Users Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "Users")
                 Bar1.Maximum = DS.Tables("Users").Rows.Count
@@ -373,10 +373,10 @@ Partial Public Class FrmANE4
                                  "', [PassWord] = '" & DS.Tables("Users").Rows(Lc7)("PassWord").ToString & _
                                  "', [Code] = " & Change_To_String(DS.Tables("Users").Rows(Lc7)("Code").ToString) & ", " & gStr & _
                                  "[U169] = " & Change_To_String(DS.Tables("Users").Rows(Lc7)("U169").ToString), " Where [Number] = " & T_NumRec)
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM Constants Where [Number] = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, SQLConnection)
                     DA.Fill(DS, "Constants")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM Constants Where Number = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "Constants")
                 End If
@@ -425,138 +425,138 @@ Partial Public Class FrmANE4
                                  "', [Title3] = '" & DS.Tables("Constants").Rows(0)("Title3").ToString & _
                                  "', [SDataBase] = '" & DS.Tables("Constants").Rows(0)("SDataBase").ToString & _
                                  "', [UserName] = '" & DS.Tables("Constants").Rows(0)("UserName").ToString & "'", " Where [Number] = " & T_NumRec)
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code1").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code1").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode1] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code2").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code2").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode2] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code3").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code3").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode3] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code4").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code4").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode4] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code5").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code5").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode5] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code6").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code6").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode6] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code7").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code7").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode7] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code8").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code8").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode8] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code9").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code9").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode9] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code10").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code10").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode10] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code11").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code11").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode11] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code12").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code12").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode12] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code13").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code13").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode13] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & DS.Tables("Constants").Rows(0)("Code14").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & DS.Tables("Constants").Rows(0)("Code14").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then Call Data_UpDate("Constants", "[NumCode14] = " & DS2.Tables("ACC_A").Rows(0)("Number").ToString, " Where [Number] = " & T_NumRec)
                 DS2.Clear()
                 DS.Tables("Constants").Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM Others Where [Number] = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, SQLConnection)
                     DA.Fill(DS, "Others")
                     T_NumRec = Add_Rec_Empty(6, "Others")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM Others Where Number = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "Others")
                     T_NumRec = Add_Rec_Empty(6, "Others")
@@ -583,11 +583,11 @@ Partial Public Class FrmANE4
                                  "', [Text20] = '" & DS.Tables("Others").Rows(0)("Text20").ToString & _
                                  "'", " Where [Number] = " & T_NumRec)
                 DS.Tables("Others").Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM Emp_Users Where [Number] = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, SQLConnection)
                     DA.Fill(DS, "Emp_Users")
                     T_NumRec = Add_Rec_Empty(15, "Emp_Users")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM Emp_Users Where Number = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "Emp_Users")
                     T_NumRec = Add_Rec_Empty(15, "Emp_Users")
@@ -601,11 +601,11 @@ Partial Public Class FrmANE4
                 Application.DoEvents() : Bar1.Value = Lc7 + 1
             Next
             '***** Starting(8) Copy Self Accounts Table *****
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM ACC_T Order By [Number]", SQLConnection)
                 DA.Fill(DS, "ACC_T")
                 Bar1.Maximum = DS.Tables("ACC_T").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM ACC_T Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "ACC_T")
                 Bar1.Maximum = DS.Tables("ACC_T").Rows.Count
@@ -622,11 +622,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(9) Copy Lists Table ****
             ToolText.Text = "Copying Lists Tables"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM [List]", SQLConnection)
                 DA.Fill(DS, "List")
                 Bar1.Maximum = DS.Tables("List").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM List", oldMySQLConnection)
                 daaccA.Fill(DS, "List")
                 Bar1.Maximum = DS.Tables("List").Rows.Count
@@ -644,11 +644,11 @@ Partial Public Class FrmANE4
                 Application.DoEvents() : Bar1.Value = Lc8 + 1
             Next
             '**** Starting(10) Copy Panel Table ****
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM [Panel]", SQLConnection)
                 DA.Fill(DS, "Panel")
                 Bar1.Maximum = DS.Tables("Panel").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Panel", oldMySQLConnection)
                 daaccA.Fill(DS, "Panel")
                 Bar1.Maximum = DS.Tables("Panel").Rows.Count
@@ -665,11 +665,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(11) Copy Phones Book Table ****
             ToolText.Text = "Copying Telephone Book Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Phones", SQLConnection)
                 DA.Fill(DS, "Phones")
                 Bar1.Maximum = DS.Tables("Phones").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Phones", oldMySQLConnection)
                 daaccA.Fill(DS, "Phones")
                 Bar1.Maximum = DS.Tables("Phones").Rows.Count
@@ -709,11 +709,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(12) Copy Employees Table ****
             ToolText.Text = "Copying Employees Table"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Employee", SQLConnection)
                 DA.Fill(DS, "Employee")
                 Bar1.Maximum = DS.Tables("Employee").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Employee", oldMySQLConnection)
                 daaccA.Fill(DS, "Employee")
                 Bar1.Maximum = DS.Tables("Employee").Rows.Count
@@ -761,11 +761,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(13) Copying Warehouses Table ****
             ToolText.Text = "Copying Warehouses Tables"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Stock_V Order By [Number]", SQLConnection)
                 DA.Fill(DS, "Stock_V")
                 Bar1.Maximum = DS.Tables("Stock_V").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Stock_V Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "Stock_V")
                 Bar1.Maximum = DS.Tables("Stock_V").Rows.Count
@@ -783,11 +783,11 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(14) Copy Categorise Stock Table ****
             ToolText.Text = "Copying Categories Tables"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Stock_W Order By [Number]", SQLConnection)
                 DA.Fill(DS, "Stock_W")
                 Bar1.Maximum = DS.Tables("Stock_W").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Stock_W Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "Stock_W")
                 Bar1.Maximum = DS.Tables("Stock_W").Rows.Count
@@ -805,21 +805,21 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(15) Copy Products Table ****
             ToolText.Text = "Copying Products Tables"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Stock_A Order By [Number]", SQLConnection)
                 DA.Fill(DS, "Stock_A")
                 Bar1.Maximum = DS.Tables("Stock_A").Rows.Count
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Stock_A Order By Number", oldMySQLConnection)
                 daaccA.Fill(DS, "Stock_A")
                 Bar1.Maximum = DS.Tables("Stock_A").Rows.Count
             End If
             Call Quote_Text(DS.Tables("Stock_A"))
             For Lc13 = 0 To DS.Tables("Stock_A").Rows.Count - 1
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM Stock_W Where [Code] = '" & DS.Tables("Stock_A").Rows(Lc13)("GCode").ToString & "'", GSQLConnection)
                     DA.Fill(DS2, "Stock_W")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM Stock_W Where Code = '" & DS.Tables("Stock_A").Rows(Lc13)("GCode").ToString & "'", MySQLConnection)
                     daaccA.Fill(DS2, "Stock_W")
                 End If
@@ -906,10 +906,10 @@ Partial Public Class FrmANE4
                                  "', [UserName] = '" & DS.Tables("Stock_A").Rows(Lc13)("UserName").ToString & _
                                  "', [LastDate] = '" & Format(CDate(DS.Tables("Stock_A").Rows(Lc13)("LastDate").ToString), S_Date) & _
                                  "'", " Where [Number] = " & T_NumRec)
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM Stock_C Where [Number] = " & DS.Tables("Stock_A").Rows(Lc13)("Number").ToString, SQLConnection)
                     DA.Fill(DS, "Stock_C")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM Stock_C Where Number = " & DS.Tables("Stock_A").Rows(Lc13)("Number").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "Stock_C")
                 End If
@@ -923,10 +923,10 @@ Partial Public Class FrmANE4
             DS.Clear()
             '**** Starting(16) Copy Prices Of Products Table ****
             ToolText.Text = "Copying Prices Of Products Tables"
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Stock_D Where [NumInv] <> 0 And [CodeA] <> '' And [CodeB] <> '' Order By [NumInv]", SQLConnection)
                 DA.Fill(DS, "Stock_D")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Stock_D Where NumInv <> 0 And CodeA <> '' And CodeB <> '' Order By NumInv", oldMySQLConnection)
                 daaccA.Fill(DS, "Stock_D")
             End If
@@ -952,18 +952,18 @@ Partial Public Class FrmANE4
                 End If
                 SPrice2 = ", " & SPrice1
             End If
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 oldSQlCmd.CommandType = CommandType.Text
                 oldSQlCmd.Connection = SQLConnection
                 oldSQlCmd.CommandText = "Select Stock_F_G.G_NumCode AS SNumCode, Stock_F_G.G_Code AS SCode, Stock_F_G.G_Name AS SName, Stock_F_G.Mensure AS SMensure, Stock_F_G.Color AS SColor, Stock_F_G.Type AS SType, Stock_F_G.Stock AS SStock, Stock_F_G.SGroup AS SSGroup, Sum(Stock_F_G.QtyIn - Stock_F_G.QtyOut) AS QtyNow, " & SPrice1 & " AS SUPrice FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where Stock_F_G.NoInv <> '" & "نموذج صنع" & "' And Stock_F_G.NoInv <> '" & "تصحيح" & "' And Stock_F_G.NoInv <> '" & "إدخال أمانات" & "' And Stock_F_G.NoInv <> '" & "إخراج أمانات" & "' And Stock_A.NoPec = '" & "مخزنية" & "' And Stock_F_G.CodeInv <> 4 And Stock_F_G.Date Between '" & Format(F_Date, R_Date) & "' And '" & Format(T_Date, R_Date) & "' Group By Stock_F_G.G_NumCode, Stock_F_G.G_Code, Stock_F_G.G_Name, Stock_F_G.Mensure, Stock_F_G.Color, Stock_F_G.Type, Stock_F_G.Stock, Stock_F_G.SGroup , ACC_Y.Money, ACC_Y.SolM" & SPrice2 & " Having Sum(Stock_F_G.QtyIn - Stock_F_G.QtyOut) <> 0 Order By Stock_F_G.SGroup , Stock_F_G.G_Code, Stock_F_G.Stock"
                 OldGDR = oldSQlCmd.ExecuteReader : TS.Load(OldGDR) : OldGDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 oldMySqlCmd.CommandType = CommandType.Text
                 oldMySqlCmd.Connection = oldMySQLConnection
                 oldMySqlCmd.CommandText = "Select Stock_F_G.G_NumCode AS SNumCode, Stock_F_G.G_Code AS SCode, Stock_F_G.G_Name AS SName, Stock_F_G.Mensure AS SMensure, Stock_F_G.Color AS SColor, Stock_F_G.Type AS SType, Stock_F_G.Stock AS SStock, Stock_F_G.SGroup AS SSGroup, Sum(Stock_F_G.QtyIn - Stock_F_G.QtyOut) AS QtyNow, " & SPrice1 & " AS SUPrice FROM (Stock_F_G INNER JOIN Stock_A ON Stock_F_G.G_Code = Stock_A.Code) INNER JOIN ACC_Y ON Stock_A.Money = ACC_Y.Money Where Stock_F_G.NoInv <> '" & "نموذج صنع" & "' And Stock_F_G.NoInv <> '" & "تصحيح" & "' And Stock_F_G.NoInv <> '" & "إدخال أمانات" & "' And Stock_F_G.NoInv <> '" & "إخراج أمانات" & "' And Stock_A.NoPec = '" & "مخزنية" & "' And Stock_F_G.CodeInv <> 4 And Stock_F_G.Date Between '" & Format(F_Date, R_Date) & "' And '" & Format(T_Date, R_Date) & "' Group By Stock_F_G.G_NumCode, Stock_F_G.G_Code, Stock_F_G.G_Name, Stock_F_G.Mensure, Stock_F_G.Color, Stock_F_G.Type, Stock_F_G.Stock, Stock_F_G.SGroup , ACC_Y.Money, ACC_Y.SolM" & SPrice2 & " Having Sum(Stock_F_G.QtyIn - Stock_F_G.QtyOut) <> 0 Order By Stock_F_G.SGroup , Stock_F_G.G_Code, Stock_F_G.Stock"
                 OldMyDR = oldMySqlCmd.ExecuteReader : TS.Load(OldMyDR) : OldMyDR.Close()
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessConnection.Close()
             DataName = FrmNDocE.Folder.Text & FrmNDocE.SFile.Text & ".DAT"
             AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
@@ -994,13 +994,13 @@ Partial Public Class FrmANE4
         End If
         '*** Starting (17) Copy Secretariats Tables And Produce Samples Tables ***
         ToolText.Text = "Copying Secretariats And Produce Samples Tables"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             DA = New SqlDataAdapter("SELECT * FROM Stock_F Where [NoInv] = '" & "نموذج صنع" & "' Or [NoInv] = '" & "إدخال أمانات" & "' Or [NoInv] = '" & "إخراج أمانات" & "' Order By [Number]", SQLConnection)
             DA.Fill(DS, "Stock_F")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             DtA = New OleDbDataAdapter("SELECT * FROM Stock_F Where [NoInv] = '" & "نموذج صنع" & "' Or [NoInv] = '" & "إدخال أمانات" & "' Or [NoInv] = '" & "إخراج أمانات" & "' Order By [Number]", dbconnection2)
             DtA.Fill(DS, "Stock_F")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             daaccA = New MySQLDataAdapter("SELECT * FROM Stock_F Where NoInv = '" & "نموذج صنع" & "' Or NoInv = '" & "إدخال أمانات" & "' Or NoInv = '" & "إخراج أمانات" & "' Order By Number", oldMySQLConnection)
             daaccA.Fill(DS, "Stock_F")
         End If
@@ -1055,13 +1055,13 @@ Partial Public Class FrmANE4
                              "', [UserName] = '" & DS.Tables("Stock_F").Rows(Jump2)("UserName").ToString & _
                              "', [LastDate] = '" & Format(CDate(DS.Tables("Stock_F").Rows(Jump2)("LastDate").ToString), S_Date) & _
                              "'", " Where [Number] = " & tNumInv)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 DA = New SqlDataAdapter("SELECT * FROM Stock_G Where [Number] = " & DS.Tables("Stock_F").Rows(Jump2)("Number").ToString & " Order By [Num]", SQLConnection)
                 DA.Fill(DS, "Stock_G")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 DtA = New OleDbDataAdapter("SELECT * FROM Stock_G Where [Number] = " & DS.Tables("Stock_F").Rows(Jump2)("Number").ToString & " Order By [Num]", dbconnection2)
                 DtA.Fill(DS, "Stock_G")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 daaccA = New MySQLDataAdapter("SELECT * FROM Stock_G Where Number = " & DS.Tables("Stock_F").Rows(Jump2)("Number").ToString & " Order By Num", oldMySQLConnection)
                 daaccA.Fill(DS, "Stock_G")
             End If
@@ -1107,13 +1107,13 @@ Partial Public Class FrmANE4
             Next
             DS.Tables("Stock_G").Clear()
             If T_NumRec <> 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_D Where [Number] = " & DS.Tables("Stock_F").Rows(Jump2)("NumRec").ToString, SQLConnection)
                     DA.Fill(DS, "ACC_D")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     DtA = New OleDbDataAdapter("SELECT * FROM ACC_D Where [Number] = " & DS.Tables("Stock_F").Rows(Jump2)("NumRec").ToString, dbconnection2)
                     DtA.Fill(DS, "ACC_D")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_D Where Number = " & DS.Tables("Stock_F").Rows(Jump2)("NumRec").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "ACC_D")
                 End If
@@ -1121,13 +1121,13 @@ Partial Public Class FrmANE4
                     Call Data_UpDate("ACC_D", "[Date] = '" & Format(CDate(DS.Tables("ACC_D").Rows(0)("Date").ToString), S_Date) & "', [NumInv] = " & tNumInv & ", [NumB] = " & DS.Tables("ACC_D").Rows(0)("NumB").ToString & ", [NumRec] = '" & DS.Tables("ACC_D").Rows(0)("NumRec").ToString & "', [Code] = " & DS.Tables("ACC_D").Rows(0)("Code").ToString & ", [NoInv] = '" & DS.Tables("ACC_D").Rows(0)("NoInv").ToString & "', [NoInvE] = '" & DS.Tables("ACC_D").Rows(0)("NoInvE").ToString & "', [Maden] = " & DS.Tables("ACC_D").Rows(0)("Maden").ToString & ", [Daen] = " & DS.Tables("ACC_D").Rows(0)("Daen").ToString & ", [Betwen] = " & DS.Tables("ACC_D").Rows(0)("Betwen").ToString & ", [Money] = '" & DS.Tables("ACC_D").Rows(0)("Money").ToString & "', [RMoney] = '" & DS.Tables("ACC_D").Rows(0)("RMoney").ToString & "', [SolM] = " & DS.Tables("ACC_D").Rows(0)("SolM").ToString & ", [Note] = '" & DS.Tables("ACC_D").Rows(0)("Note").ToString & "', [SP] = " & Change_To_String(DS.Tables("ACC_D").Rows(0)("SP").ToString) & ", [Audit] = " & Change_To_String(DS.Tables("ACC_D").Rows(0)("Audit").ToString) & ", [Send] = " & Change_To_String(DS.Tables("ACC_D").Rows(0)("Send").ToString) & ", [SSend] = '" & DS.Tables("ACC_D").Rows(0)("SSend").ToString & "', [SSendE] = '" & DS.Tables("ACC_D").Rows(0)("SSendE").ToString & "', [UserName] = '" & DS.Tables("ACC_D").Rows(0)("UserName").ToString & "', [LastDate] = '" & Format(CDate(DS.Tables("ACC_D").Rows(0)("LastDate").ToString), S_Date) & "'", " Where [Number] = " & T_NumRec)
                 End If
                 DS.Tables("ACC_D").Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_E Where [Number] = " & DS.Tables("Stock_F").Rows(Jump2)("NumRec").ToString, SQLConnection)
                     DA.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     DtA = New OleDbDataAdapter("SELECT * FROM ACC_E Where [Number] = " & DS.Tables("Stock_F").Rows(Jump2)("NumRec").ToString, dbconnection2)
                     DtA.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_E Where Number = " & DS.Tables("Stock_F").Rows(Jump2)("NumRec").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "ACC_E")
                 End If
@@ -1160,13 +1160,13 @@ Partial Public Class FrmANE4
         Next
         DS.Clear()
         '*** Starting (17.1) Make Open Journal Voucher ***
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'", GSQLConnection)
             DA.Fill(DS2, "ACC_A")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             DtA = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code2 & "'", AccessConnection)
             DtA.Fill(DS2, "ACC_A")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code2 & "'", MySQLConnection)
             daaccA.Fill(DS2, "ACC_A")
         End If
@@ -1182,13 +1182,13 @@ Partial Public Class FrmANE4
             TName = ""
         End If
         DS2.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", GSQLConnection)
             DA.Fill(DS2, "ACC_A")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             DtA = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", AccessConnection)
             DtA.Fill(DS2, "ACC_A")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'", MySQLConnection)
             daaccA.Fill(DS2, "ACC_A")
         End If
@@ -1202,13 +1202,13 @@ Partial Public Class FrmANE4
             TName2 = ""
         End If
         DS2.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", GSQLConnection)
             DA.Fill(DS2, "ACC_A")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             DtA = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", AccessConnection)
             DtA.Fill(DS2, "ACC_A")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'", MySQLConnection)
             daaccA.Fill(DS2, "ACC_A")
         End If
@@ -1227,13 +1227,13 @@ Partial Public Class FrmANE4
         With DG
             Bar1.Maximum = .RowCount
             For Lc18 = 0 To .RowCount - 1
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Val(.Item(0, Lc18).Value) = 0 Then DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", GSQLConnection) Else DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & .Item(4, Lc18).Value & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Val(.Item(0, Lc18).Value) = 0 Then DtA = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code3 & "'", AccessConnection) Else DtA = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & .Item(4, Lc18).Value & "'", AccessConnection)
                     DtA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Val(.Item(0, Lc18).Value) = 0 Then daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'", MySQLConnection) Else daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & .Item(4, Lc18).Value & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
@@ -1251,13 +1251,13 @@ Partial Public Class FrmANE4
                     End If
                     If DS2.Tables("ACC_A").Rows(0)("NoName").ToString = False And (CardG_Maden + CardG_Daen) <> 0 Then
                         If SMoney.Text = "Currency Used : Different" Then
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DatabaseTypes.SQLServer Then
                                 If .Item(6, Lc18).Value <> "" Then DA = New SqlDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & .Item(6, Lc18).Value & "'", GSQLConnection) Else DA = New SqlDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & Users_Money & "'", GSQLConnection)
                                 DA.Fill(DS2, "ACC_Y")
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DatabaseTypes.Access Then
                                 If .Item(6, Lc18).Value <> "" Then DtA = New OleDbDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & .Item(6, Lc18).Value & "'", AccessConnection) Else DtA = New OleDbDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & Users_Money & "'", AccessConnection)
                                 DtA.Fill(DS2, "ACC_Y")
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DatabaseTypes.MySql Then
                                 If .Item(6, Lc18).Value <> "" Then daaccA = New MySQLDataAdapter("SELECT * FROM ACC_Y Where Money = '" & .Item(6, Lc18).Value & "'", MySQLConnection) Else daaccA = New MySQLDataAdapter("SELECT * FROM ACC_Y Where Money = '" & Users_Money & "'", MySQLConnection)
                                 daaccA.Fill(DS2, "ACC_Y")
                             End If
@@ -1274,26 +1274,26 @@ Partial Public Class FrmANE4
                 DS2.Clear() : Bar1.Value = Lc18 + 1 : Application.DoEvents()
             Next
             If Ok = False And SumJ <> 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", GSQLConnection)
                     DA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     DtA = New OleDbDataAdapter("SELECT * FROM ACC_A Where [Code] = '" & Users_Code13 & "'", AccessConnection)
                     DtA.Fill(DS2, "ACC_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'", MySQLConnection)
                     daaccA.Fill(DS2, "ACC_A")
                 End If
                 If DS2.Tables("ACC_A").Rows.Count > 0 Then
                     If SumJ > 0 Then CardG_Maden = SumJ : CardG_Daen = 0 Else CardG_Daen = Math.Abs(SumJ) : CardG_Maden = 0
                     If SMoney.Text = "Currency Used : Different" Then
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             DA = New SqlDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & DS2.Tables("ACC_A").Rows(0)("Money").ToString & "'", GSQLConnection)
                             DA.Fill(DS2, "ACC_Y")
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DatabaseTypes.Access Then
                             DtA = New OleDbDataAdapter("SELECT * FROM ACC_Y Where [Money] = '" & DS2.Tables("ACC_A").Rows(0)("Money").ToString & "'", AccessConnection)
                             DtA.Fill(DS2, "ACC_Y")
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             daaccA = New MySQLDataAdapter("SELECT * FROM ACC_Y Where Money = '" & DS2.Tables("ACC_A").Rows(0)("Money").ToString & "'", MySQLConnection)
                             daaccA.Fill(DS2, "ACC_Y")
                         End If
@@ -1336,13 +1336,13 @@ Partial Public Class FrmANE4
             CardG_Mensure = TS.Rows(Lc2)("SMensure").ToString
             CardG_Qty = Math.Round(Val(TS.Rows(Lc2)("QtyNow").ToString), Users_Digits)
             If Inn = True Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     DA = New SqlDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", SQLConnection)
                     DA.Fill(DS, "Stock_A")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     DtA = New OleDbDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", dbconnection2)
                     DtA.Fill(DS, "Stock_A")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     daaccA = New MySQLDataAdapter("SELECT * FROM Stock_A Where Code = '" & CardG_Code & "'", oldMySQLConnection)
                     daaccA.Fill(DS, "Stock_A")
                 End If
@@ -1357,13 +1357,13 @@ Partial Public Class FrmANE4
             End If
             If Lc2 < TS.Rows.Count - 1 Then
                 If CardG_Code = TS.Rows(Lc2 + 1)("SCode").ToString And CardG_Type <> TS.Rows(Lc2 + 1)("SType").ToString And (CardG_Qty < 0 Or CDbl(TS.Rows(Lc2 + 1)("QtyNow").ToString) < 0) Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         DA = New SqlDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", SQLConnection)
                         DA.Fill(DS, "Stock_A")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         DtA = New OleDbDataAdapter("SELECT * FROM Stock_A Where [Code] = '" & CardG_Code & "'", dbconnection2)
                         DtA.Fill(DS, "Stock_A")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         daaccA = New MySQLDataAdapter("SELECT * FROM Stock_A Where Code = '" & CardG_Code & "'", oldMySQLConnection)
                         daaccA.Fill(DS, "Stock_A")
                     End If
@@ -1457,17 +1457,17 @@ Partial Public Class FrmANE4
         Call Data_UpDate("ACC_D", "[NumB] = 2, [Code] = 10, [NoInv] = '" & "أول المدة" & "', [NoInvE] = '" & "Opening Inventory" & "', [NumRec] = '" & "1" & "', [NumInv] = " & tNumInv & ", [Maden] = " & SumJ & ", [Daen] = " & SumJ & ", [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & SolM & ", [Send] = " & Change_To_String(True) & ", [SSend] = '" & "مرحل" & "', [SSendE] = '" & To_English("مرحل") & "'", " Where [Number] = " & T_NumRec)
         Call Data_UpDate("Stock_F", "[NumB] = 1, [CodeInv] = 5, [NoInv] = '" & "أول المدة" & "', [NoInvE] = '" & "Opening Inventory" & "', [NumInv] = '" & "1" & "', [NumRec] = " & T_NumRec & ", [Total] = " & SumJ & ", [SolNet] = " & SumJ & ", [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & SolM & ", [NumCode] = " & TNumAcc & ", [Code] = '" & TCode1 & "', [Name] = '" & TName & "', [TSale] = '" & TSale & "', [TSaleE] = '" & To_English(TSale) & "', [Send] = " & Change_To_String(True) & ", [SSend] = '" & "مرحل" & "', [SSendE] = '" & To_English("مرحل") & "'", " Where [Number] = " & tNumInv)
         ToolText.Text = "Arrangement Accounts And Customers Numbers"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             DA = New SqlDataAdapter("SELECT * FROM [ACC_A]", GSQLConnection)
             DA.Fill(DS, "ACC_A")
             DA = New SqlDataAdapter("SELECT * FROM [ACC_B]", GSQLConnection)
             DA.Fill(DS, "ACC_B")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             DtA = New OleDbDataAdapter("SELECT * FROM [ACC_A]", AccessConnection)
             DtA.Fill(DS, "ACC_A")
             DtA = New OleDbDataAdapter("SELECT * FROM [ACC_B]", AccessConnection)
             DtA.Fill(DS, "ACC_B")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             daaccA = New MySQLDataAdapter("SELECT * FROM ACC_A", MySQLConnection)
             daaccA.Fill(DS, "ACC_A")
             daaccA = New MySQLDataAdapter("SELECT * FROM ACC_B", MySQLConnection)
@@ -1509,17 +1509,17 @@ Partial Public Class FrmANE4
         Next
         DS.Clear()
         ToolText.Text = "Arrangement Products And Categoris Numbers"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             DA = New SqlDataAdapter("SELECT * FROM [Stock_A]", GSQLConnection)
             DA.Fill(DS, "Stock_A")
             DA = New SqlDataAdapter("SELECT * FROM [Stock_W]", GSQLConnection)
             DA.Fill(DS, "Stock_W")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             DtA = New OleDbDataAdapter("SELECT * FROM [Stock_A]", AccessConnection)
             DtA.Fill(DS, "Stock_A")
             DtA = New OleDbDataAdapter("SELECT * FROM [Stock_W]", AccessConnection)
             DtA.Fill(DS, "Stock_W")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             daaccA = New MySQLDataAdapter("SELECT * FROM Stock_A", MySQLConnection)
             daaccA.Fill(DS, "Stock_A")
             daaccA = New MySQLDataAdapter("SELECT * FROM Stock_W", MySQLConnection)
@@ -1543,14 +1543,14 @@ Partial Public Class FrmANE4
         Next
         DS.Clear()
         DataName = DataNamel : Betwen.Visible = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SQLConnection.Close() : GSQLConnection.Close()
             GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";" : GSQLConnection.Open()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             dbconnection2.Close() : AccessConnection.Close()
             AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             AccessConnection.Open()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             oldMySQLConnection.Close() : MySQLConnection.Close()
             MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";" : MySQLConnection.Open()
         End If

@@ -14,7 +14,7 @@ Public Class FrmANE5
     Private Function Sql_Text(ByVal Value As String) As String
         ' MySQL treats a backslash as an escape, so it is doubled there. A single quote is doubled
         ' for all three databases.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
     ''' <summary>
@@ -124,7 +124,7 @@ Public Class FrmANE5
     Private Sub Is_Older()
         ' Any failing line is skipped, and Ok is then False.
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & Sql_Text(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -140,7 +140,7 @@ Public Class FrmANE5
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & Sql_Text(SCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -154,7 +154,7 @@ Public Class FrmANE5
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From ACC_B Where Code = '" & Sql_Text(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()
@@ -178,7 +178,7 @@ Public Class FrmANE5
         ' An empty code is generated from the parent: tCodeR when no parent is typed, otherwise
         ' CodeR.
         If SCode.Text.Trim() = "" And CodeR.Text = "" Then SCode.Text = Read_SCode(tCodeR, "", "", "", True, "ACC_B") Else If SCode.Text.Trim() = "" And Not CodeR.Text = "" Then SCode.Text = Read_SCode(CodeR.Text, "", "", "", True, "ACC_B")
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_B Where [CodeR] = '" & Sql_Text(LCode) & "'"
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -186,13 +186,13 @@ Public Class FrmANE5
             ' sub customers.
             Nw = Not GDR.HasRows()
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_B Where [CodeR] = '" & Sql_Text(LCode) & "'"
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
             Nw = Not AccessDR.HasRows()
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where CodeR = '" & Sql_Text(LCode) & "'"
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()

@@ -36,10 +36,10 @@ Public Class FrmBAA1
         If Check1.Checked Then
             S1 = S1 & " And ([NumNow1] <> 0 Or [NumNow2] <> 0)"
         End If
-        If Check3.Checked And DatabaseType = 0 Then
+        If Check3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Gather] = '" & True & "'"
         End If
-        If Check3.Checked And DatabaseType <> 0 Then
+        If Check3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Gather] = " & True
         End If
         If Check4.Checked Then
@@ -62,7 +62,7 @@ Public Class FrmBAA1
 
         If Is_SP = False Then S1 = S1 & " And [Number] = " & 0
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Read_Table()
         '  =====================================================
@@ -83,7 +83,7 @@ Public Class FrmBAA1
             End If
         Next Xi
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             STable = Replace_MySql(STable)
         End If
     End Sub
@@ -103,10 +103,10 @@ Public Class FrmBAA1
         Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 3)
 
         For Xi = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(0) = False And Field_List.Items(Xi) = "SolRet" Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(Xi) = "SolRet" Then
                 Width_List.Items(Xi) = 0
             End If
-            If Users_CheckL(16) = False Then
+            If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then
                 If Field_List.Items(Xi) = "NumIn1" Or Field_List.Items(Xi) = "NumOut1" Or
                       Field_List.Items(Xi) = "NumNow1" Or Field_List.Items(Xi) = "FNum1" Or
                       Field_List.Items(Xi) = "NumIn2" Or Field_List.Items(Xi) = "NumOut2" Or
@@ -237,7 +237,7 @@ Public Class FrmBAA1
             P11.Enabled = False
             P12.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
     End Sub
     Private Sub Flex_Ref()
@@ -260,7 +260,7 @@ Public Class FrmBAA1
         DT = New DataTable
         Err.Clear()
         '  ============================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
@@ -273,7 +273,7 @@ Public Class FrmBAA1
             S_Enabled()
 
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
                 GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
@@ -285,7 +285,7 @@ Public Class FrmBAA1
 
                 S_Enabled()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
 
                     MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
                     GSearch(1) = "SELECT Number FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code"
@@ -380,21 +380,21 @@ Public Class FrmBAA1
                 PassGo = True
                 If PassGo Then
                     Err.Clear()
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G" & " Where [Code] = '" & Replace(DG.Item(1, dr.Index).Value & "", "'", "''") & "'"
                         GDR = GSQLCmd.ExecuteReader
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DatabaseTypes.Access Then
                             AccessCmd.CommandText = "SELECT * FROM Stock_G" & " Where [Code] = '" & Replace(DG.Item(1, dr.Index).Value & "", "'", "''") & "'"
                             AccessDR = AccessCmd.ExecuteReader
                             AccessDR.Read()
                             If AccessDR.HasRows Then PassGo = False
                             AccessDR.Close()
                         Else
-                            If DatabaseType = 2 Then
+                            If DatabaseType = DatabaseTypes.MySql Then
                                 MySQLCmd.CommandText = "SELECT * FROM Stock_G" & " Where Code = '" & Replace(DG.Item(1, dr.Index).Value & "", "'", "''") & "'"
                                 MyDR = MySQLCmd.ExecuteReader
                                 MyDR.Read()
@@ -496,7 +496,7 @@ Public Class FrmBAA1
             Dim FrmMyBAA44 As New FrmBAA44
             '  ============================================
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
 
                 GDR = GSQLCmd.ExecuteReader
@@ -510,7 +510,7 @@ Public Class FrmBAA1
                 End If
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
 
                     AccessDR = AccessCmd.ExecuteReader
@@ -524,7 +524,7 @@ Public Class FrmBAA1
                     End If
                     AccessDR.Close()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
 
                         MyDR = MySQLCmd.ExecuteReader

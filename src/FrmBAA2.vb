@@ -61,8 +61,8 @@ Public Class FrmBAA2
 
         ' The Gather test is written differently per database type: as the string 'True' for type
         ' 0 and as a boolean for the others.
-        If Check3.Checked = True And DatabaseType = 0 Then S1 &= " And [Gather] = 'True'"
-        If Check3.Checked = True And DatabaseType <> 0 Then S1 &= " And [Gather] = True"
+        If Check3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Gather] = 'True'"
+        If Check3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Gather] = True"
 
         If SGroup.Text <> "" Then S1 &= " And [SGroup] = " & Add_Value(SGroup.Text)
         If SStock.Text <> "" And Option5.Checked = False Then S1 &= " And [Stock] = " & Add_Value(SStock.Text)
@@ -71,7 +71,7 @@ Public Class FrmBAA2
         If Is_SP = False Then S1 &= " And [Number] = 0"
         ' Replace_MySql is applied once, after every condition has been appended, so that the
         ' whole clause is converted.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Read_Table()
         STable = ""
@@ -129,7 +129,7 @@ Public Class FrmBAA2
 
         Next
 
-        If DatabaseType = 2 Then STable = Replace_MySql(STable)
+        If DatabaseType = DatabaseTypes.MySql Then STable = Replace_MySql(STable)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -144,7 +144,7 @@ Public Class FrmBAA2
         Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 16)
 
         For J As Integer = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(16) = False Then
+            If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then
                 If Field_List.Items(J) = "SNumIn1" Or Field_List.Items(J) = "SNumOut1" Or Field_List.Items(J) = "SNumNow1" Or Field_List.Items(J) = "SFNum1" Or Field_List.Items(J) = "SNumIn2" Or Field_List.Items(J) = "SNumOut2" Or Field_List.Items(J) = "SNumNow2" Or Field_List.Items(J) = "SFNum2" Or Field_List.Items(J) = "Qty1" Or Field_List.Items(J) = "Qty2" Then Width_List.Items(J) = 0
             End If
 
@@ -240,7 +240,7 @@ Public Class FrmBAA2
 
         ' This runs after the branch, so column setup follows permission 0 even when the grid is
         ' empty.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error GoTo Flex_Err
@@ -259,7 +259,7 @@ Public Class FrmBAA2
         DT.Clear()
         DT.Columns.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             If Option5.Checked = True Then
                 GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             ElseIf Option6.Checked = True Then
@@ -271,7 +271,7 @@ Public Class FrmBAA2
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Option5.Checked = True Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
             ElseIf Option6.Checked = True Then
@@ -283,7 +283,7 @@ Public Class FrmBAA2
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If Option5.Checked = True Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
             ElseIf Option6.Checked = True Then
@@ -315,21 +315,21 @@ Public Class FrmBAA2
                 SCmd = "Select Count([Number]) AS CNumber, Sum(((" & SQty1 & " * " & SPrice1 & ") + (" & SQty2 & " * " & SPrice2 & ")) / [SolM]) AS STotal From Stock_" & SCmd & SWhere & TSFilter
             End If
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = SCmd
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 TQty.Text = "عدد المواد : " & GDR.Item("CNumber")
                 STotal.Text = "القيمة الإجمالية : " & Math.Round(GDR.Item("STotal"), Users_Digits) & " " & Users_Money
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = SCmd
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 TQty.Text = "عدد المواد : " & AccessDR.Item("CNumber")
                 STotal.Text = "القيمة الإجمالية : " & Math.Round(AccessDR.Item("STotal"), Users_Digits) & " " & Users_Money
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = Replace_MySql(SCmd)
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -345,11 +345,11 @@ Public Class FrmBAA2
         ' These clears must stay after the totals query. That query reuses the same command object
         ' and relies on the @P parameters still bound from the grid query. Clearing them here lets
         ' the next refresh bind a fresh set.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
         End If
 
@@ -361,13 +361,13 @@ Flex_Err:
         Resume Flex_Close
 Flex_Close:
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR.Close()
             MySQLCmd.Parameters.Clear()
         End If
@@ -483,7 +483,7 @@ Flex_Close:
         Dim MyFrm As New FrmBAA44
         DG.Focus()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -492,7 +492,7 @@ Flex_Close:
                 tGroup = GDR.Item("SGroup")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -501,7 +501,7 @@ Flex_Close:
                 tGroup = AccessDR.Item("SGroup")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

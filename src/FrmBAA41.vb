@@ -19,17 +19,17 @@ Public Class FrmBAA41
 
     Private Function Sql_Text(ByVal Value As String) As String
         Sql_Text = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -55,9 +55,9 @@ Public Class FrmBAA41
             SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "' And G_Code <= '" & Sql_Text(T_Code.Text) & "'"
         End If
 
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -77,7 +77,7 @@ Public Class FrmBAA41
             SS = SS & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
 
@@ -104,7 +104,7 @@ Public Class FrmBAA41
 
         Dim I As Integer
         For I = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(0) = False And Field_List.Items(I) = "G_SolRet" Then Width_List.Items(I) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(I) = "G_SolRet" Then Width_List.Items(I) = 0
         Next
 
     End Sub
@@ -171,9 +171,9 @@ Public Class FrmBAA41
             P11.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -191,7 +191,7 @@ Public Class FrmBAA41
         DT.Clear()
 
         If IsSerial = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], " _
                     & "Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , " _
                     & "[G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", GSQLConnection)
@@ -202,7 +202,7 @@ Public Class FrmBAA41
 
                 Call S_Enabled()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], " _
                     & "Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , " _
                     & "[G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", AccessConnection)
@@ -213,7 +213,7 @@ Public Class FrmBAA41
 
                 Call S_Enabled()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT Stock, SGroup, G_Code, G_Name, Type, Color, Mensure, Serial, " _
                     & "Sum(QtyIn - QtyOut) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And Serial <> '' Group By Type, Stock, SGroup, G_Code, G_Name, " _
                     & "Color, Mensure, Serial Having (Sum(QtyIn - QtyOut) / 2) > 0 Order By G_Code", MySQLConnection)
@@ -244,7 +244,7 @@ Public Class FrmBAA41
             DG.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
 
         Else
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT.Load(GDR)
@@ -253,7 +253,7 @@ Public Class FrmBAA41
 
                 Call S_Enabled()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT.Load(AccessDR)
@@ -262,7 +262,7 @@ Public Class FrmBAA41
 
                 Call S_Enabled()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM Stock_F_G" & SWhere & TSFilter & " Order By Date, Number, Num, TypeE", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT.Load(MyDR)
@@ -286,7 +286,7 @@ Public Class FrmBAA41
         NH.Text = "نسبة الربح : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 If Users_Check(33) = True Then
                     GSQLCmd.CommandText = "Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SumRet, " _
@@ -314,7 +314,7 @@ Public Class FrmBAA41
                 End If
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SumRet, " _
@@ -342,7 +342,7 @@ Public Class FrmBAA41
                 End If
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SumRet, " _
@@ -546,7 +546,7 @@ Flex_Ref_Err:
         New_Edit(3) = P04.Enabled
         GSearch(1) = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) _
                                 & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
@@ -557,7 +557,7 @@ Flex_Ref_Err:
             GDR.Close()
             Is_Save(3) = False
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) _
                                     & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader
@@ -568,7 +568,7 @@ Flex_Ref_Err:
             AccessDR.Close()
             Is_Save(3) = False
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) _
                                & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader
@@ -622,7 +622,7 @@ Flex_Ref_Err:
             Dim Frm As New FrmBAA44
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) _
                                     & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
@@ -633,7 +633,7 @@ Flex_Ref_Err:
                 End If
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) _
                                         & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader
@@ -644,7 +644,7 @@ Flex_Ref_Err:
                 End If
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) _
                                         & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader
@@ -774,7 +774,7 @@ Flex_Ref_Err:
         Dim Found As Boolean = False
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -786,7 +786,7 @@ Flex_Ref_Err:
             GDR.Close()
             Is_Save(3) = False
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -798,7 +798,7 @@ Flex_Ref_Err:
             AccessDR.Close()
             Is_Save(3) = False
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

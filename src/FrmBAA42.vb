@@ -28,18 +28,18 @@ Public Class FrmBAA42
     Private Function SqlText(ByVal S As String) As String
         If S Is Nothing Then Return ""
         S = S.Replace("'", "''")
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = S.Replace("\", "\\")
         Return S
     End Function
 
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And" & " #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -79,9 +79,9 @@ Public Class FrmBAA42
 
         ' Without Users_Check(34), only rows with [SP] false are listed. SQL Server compares
         ' against the string 'False'; Access and MySQL use the boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS += " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS += " And [SP] = False"
         End If
 
@@ -97,7 +97,7 @@ Public Class FrmBAA42
 
         ' This must stay after every clause is appended, or later clauses skip the MySQL
         ' conversion.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
 
     End Sub
     ''' <summary>
@@ -122,9 +122,9 @@ Public Class FrmBAA42
 
         Dim i As Integer
         For i = 0 To Field_List.Items.Count - 1
-            ' Without Users_CheckL(0), the SG_SolRet column gets width 0. The same right hides the
+            ' Without Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), the SG_SolRet column gets width 0. The same right hides the
             ' profit labels in S_Enabled.
-            If Users_CheckL(0) = False And Field_List.Items(i) = "SG_SolRet" Then Width_List.Items(i) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(i) = "SG_SolRet" Then Width_List.Items(i) = 0
         Next
 
         Field_List.Items.Add("TypeE")
@@ -215,11 +215,11 @@ Public Class FrmBAA42
             P11.Enabled = False
         End If
 
-        ' P08 follows Users_CheckL(0) alone, whether or not the grid has rows.
-        P08.Enabled = Users_CheckL(0)
+        ' P08 follows Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) alone, whether or not the grid has rows.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -239,7 +239,7 @@ Public Class FrmBAA42
         DT.Columns.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             ' Every non-aggregate column that STable adds must also appear in this Group By, or
             ' SQL Server and Access reject the query. The CASE is repeated because SQL Server
@@ -255,7 +255,7 @@ Public Class FrmBAA42
 
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
@@ -267,7 +267,7 @@ Public Class FrmBAA42
 
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" _
                & SWhere & " Group By Number, Rmoney, Stock, SGroup, NoInv , NumInv, Date, Code, Name, Ccode, Customer, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
@@ -299,7 +299,7 @@ Public Class FrmBAA42
         End If
         If DG.RowCount > 0 Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 ' The inner query repeats the grid's Where, Group By and HAVING, so the totals
                 ' cover the same groups the grid shows; the outer query then sums them. Rows of
@@ -338,7 +338,7 @@ Public Class FrmBAA42
                 GDR.Close()
 
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From " & _
@@ -365,7 +365,7 @@ Public Class FrmBAA42
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From " & _
@@ -692,7 +692,7 @@ Public Class FrmBAA42
         Dim Found As Boolean = False
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Column 0 is always Number, because Get_Fields adds it first. Val of an empty cell
             ' gives 0.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
@@ -706,7 +706,7 @@ Public Class FrmBAA42
             End If
             GDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -717,7 +717,7 @@ Public Class FrmBAA42
             End If
             AccessDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

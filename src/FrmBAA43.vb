@@ -17,7 +17,7 @@ Public Class FrmBAA43
 
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
 
@@ -25,11 +25,11 @@ Public Class FrmBAA43
         On Error Resume Next
         Dim I, J As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         For I = 0 To List1.Items.Count - 1
@@ -44,12 +44,12 @@ Public Class FrmBAA43
         Next
         SS = SS & " And ([Code] Like '%" & Sql_Text(SCode.Text) & "%' OR [Name] Like '%" & Sql_Text(SCode.Text) & "%') And ([CCode] Like '%" & Sql_Text(CCode.Text) & "%' OR [Customer] Like '%" & Sql_Text(CCode.Text) & "%') And [Money] Like '%" & Sql_Text(SMoney.Text) & "%' And [NumInv] Like '%" & Sql_Text(NumInv.Text) & "%' And [CodeInv] <> 4 And [G_Name] Like '%" & Sql_Text(BName.Text) & "%' And [NoInv] <> 'نموذج صنع'"
         If (Trim(F_Code.Text) <> "" And Trim(T_Code.Text) = "") Then SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "'" Else If (Trim(F_Code.Text) = "" And Trim(T_Code.Text) <> "") Then SS = SS & " And G_Code <= '" & Sql_Text(T_Code.Text) & "'" Else If (Trim(F_Code.Text) <> "" And Trim(T_Code.Text) <> "") Then SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "' And G_Code <= '" & Sql_Text(T_Code.Text) & "'"
-        If Users_Check(34) = False And DatabaseType = 0 Then SS = SS & " And [SP] = 'False'" Else If Users_Check(34) = False And DatabaseType <> 0 Then SS = SS & " And [SP] = False"
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then SS = SS & " And [SP] = 'False'" Else If Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then SS = SS & " And [SP] = False"
         If SGroup.Text <> "" Then SS = SS & " And [SGroup] = '" & Sql_Text(SGroup.Text) & "'"
         If Mensure.Text <> "" Then SS = SS & " And [Mensure] = '" & Sql_Text(Mensure.Text) & "'"
         If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & Sql_Text(SStock.Text) & "'"
         If Is_SP = False Then SS = SS & " And [Number] = 0"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -66,7 +66,7 @@ Public Class FrmBAA43
 
         Call Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 28)
         For I = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(0) = False And Field_List.Items(I) = "SG_SolRet" Then Width_List.Items(I) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(I) = "SG_SolRet" Then Width_List.Items(I) = 0
         Next
         Field_List.Items.Add("TypeE")
         Width_List.Items.Add("0")
@@ -141,9 +141,9 @@ Public Class FrmBAA43
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -160,7 +160,7 @@ Public Class FrmBAA43
         Err.Clear()
 
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             If Err.Number <> 0 Then ErrText = Err.Description
@@ -168,7 +168,7 @@ Public Class FrmBAA43
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInv] , [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend] , [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             If Err.Number <> 0 Then ErrText = Err.Description
@@ -176,7 +176,7 @@ Public Class FrmBAA43
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By Number, Rmoney, Stock, NoInv , NumInv, Date, Code, Name, Ccode, Customer, Ssend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             If Err.Number <> 0 Then ErrText = Err.Description
@@ -201,7 +201,7 @@ Public Class FrmBAA43
         NH.Text = "نسبة الربح : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then GSQLCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(CASE WHEN [QtyOut] = 0 And [NoInv] <> 'مناقلة' THEN [GG_Total] * [SolM] ELSE 0 END) AS TotalIn, Sum(CASE WHEN [QtyIn] = 0 And [NoInv] <> 'مناقلة' THEN [GG_Total] * [SolM] ELSE 0 END) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & ") AS STable" Else GSQLCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] / [SolM]) AS SG_SolRet, Sum(CASE WHEN [QtyOut] = 0 And [NoInv] <> 'مناقلة' THEN [GG_Total] / [SolM] ELSE 0 END) AS TotalIn, Sum(CASE WHEN [QtyIn] = 0 And [NoInv] <> 'مناقلة' THEN [GG_Total] / [SolM] ELSE 0 END) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 TQtyIn.Text = "مجموع الإدخال : " & Math.Round(GDR!SSQtyIn, Users_Digits)
@@ -215,7 +215,7 @@ Public Class FrmBAA43
                     NH.Text = "نسبة الربح : 0"
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And [NoInv] <> 'مناقلة', [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And [NoInv] <> 'مناقلة', [GG_Total] * [SolM], 0)) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & ")" Else AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] / [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And [NoInv] <> 'مناقلة', [GG_Total] / [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And [NoInv] <> 'مناقلة', [GG_Total] / [SolM], 0)) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 TQtyIn.Text = "مجموع الإدخال : " & Math.Round(AccessDR!SSQtyIn, Users_Digits)
@@ -229,7 +229,7 @@ Public Class FrmBAA43
                     NH.Text = "نسبة الربح : 0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And NoInv <> 'مناقلة' THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And NoInv <> 'مناقلة' THEN GG_Total * SolM ELSE 0 END) AS TotalOut, Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And NoInv <> 'تصحيح' Group By Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & ") AS STable" Else MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet / SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And NoInv <> 'مناقلة' THEN GG_Total / SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And NoInv <> 'مناقلة' THEN GG_Total / SolM ELSE 0 END) AS TotalOut, Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And NoInv <> 'تصحيح' Group By Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 TQtyIn.Text = "مجموع الإدخال : " & Math.Round(MyDR!SSQtyIn, Users_Digits)
@@ -517,7 +517,7 @@ Public Class FrmBAA43
         Err.Clear()
 
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
 
@@ -529,7 +529,7 @@ Public Class FrmBAA43
             GDR.Close()
 
             Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
 
@@ -541,7 +541,7 @@ Public Class FrmBAA43
             AccessDR.Close()
 
             Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
 

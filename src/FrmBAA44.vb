@@ -41,7 +41,7 @@ Public Class FrmBAA44
     ''' there it is doubled first.
     ''' </summary>
     Private Function SqlStr(ByVal Value As String) As String
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             Value = Replace(Value, "\", "\\")
         End If
         Return Replace(Value, "'", "''")
@@ -232,9 +232,9 @@ Public Class FrmBAA44
         Next I
         ' Unless Users_Check(34) is set, rows with SP true are hidden. SQL Server compares SP with
         ' the string 'False'; Access and MySQL use the boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = False"
         End If
         ' The account filter depends on SName, so a code that matched no account is ignored rather
@@ -261,7 +261,7 @@ Public Class FrmBAA44
         S1 = S1 & " And [NoInv] <> 'نموذج صنع' And [CodeInv] <> 4"
         ' S1 is written with bracketed names. For MySQL it goes through Replace_MySql before being
         ' appended to the unbracketed queries.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
@@ -272,7 +272,7 @@ Public Class FrmBAA44
         ' pairing, or the first report row will not match the running balance. Example: 100 in and
         ' 30 out of Type1, plus one correction with NNoInv -1 moving 10 out and 10 in, gives
         ' Rased1 = 60 and Rased2 = 10.
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             ' SQL Server and MySQL take the date as a quoted string, while Access needs it between
             ' # signs. R_Date is the format for all three.
             GSQLCmd = New SqlClient.SqlCommand("Select Sum([QtyIn] - [QtyOut])" & _
@@ -282,7 +282,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select Sum([QtyIn] - [QtyOut])" & _
                                         " AS Rased1 From Stock_F_G WHERE [Date] < #" & Format(FDate.Value, R_Date) & _
                                         "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -290,7 +290,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Sum(QtyIn - QtyOut)" & _
                                         " AS Rased1 From Stock_F_G WHERE Date < '" & Format(FDate.Value, R_Date) & _
                                         "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -305,7 +305,7 @@ Public Class FrmBAA44
             Rased1 = Math.Round(Rased1 + DT1.Rows(0)("Rased1").ToString, Users_Digits)
         End If
         DT1.Clear()
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             GSQLCmd = New SqlClient.SqlCommand("Select Sum([QtyOut])" & _
                                         " AS Rased1 From Stock_F_G WHERE [Date] < '" & Format(FDate.Value, R_Date) & _
                                         "' And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -313,7 +313,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select Sum([QtyOut])" & _
                                             " AS Rased1 From Stock_F_G WHERE [Date] < #" & Format(FDate.Value, R_Date) & _
                                         "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -321,7 +321,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Sum(QtyOut)" & _
                                         " AS Rased1 From Stock_F_G WHERE Date < '" & Format(FDate.Value, R_Date) & _
                                         "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -334,7 +334,7 @@ Public Class FrmBAA44
             Rased1 = Math.Round(Rased1 - DT1.Rows(0)("Rased1").ToString, Users_Digits)
         End If
         DT1.Clear()
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             GSQLCmd = New SqlClient.SqlCommand("Select Sum([QtyIn])" & _
                                         " AS Rased1 From Stock_F_G WHERE [Date] < '" & Format(FDate.Value, R_Date) & _
                                         "' And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -342,7 +342,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select Sum([QtyIn])" & _
                                             " AS Rased1 From Stock_F_G WHERE [Date] < #" & Format(FDate.Value, R_Date) & _
                                         "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -350,7 +350,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Sum(QtyIn)" & _
                                         " AS Rased1 From Stock_F_G WHERE Date < '" & Format(FDate.Value, R_Date) & _
                                         "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -363,7 +363,7 @@ Public Class FrmBAA44
             Rased1 = Math.Round(Rased1 + DT1.Rows(0)("Rased1").ToString, Users_Digits)
         End If
         DT1.Clear()
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             GSQLCmd = New SqlClient.SqlCommand("Select Sum([QtyIn] - [QtyOut])" & _
                                         " AS Rased2 From Stock_F_G WHERE [Date] < '" & Format(FDate.Value, R_Date) & _
                                         "' And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -371,7 +371,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select Sum([QtyIn] - [QtyOut])" & _
                                         " AS Rased2 From Stock_F_G WHERE [Date] < #" & Format(FDate.Value, R_Date) & _
                                         "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -379,7 +379,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Sum(QtyIn - QtyOut)" & _
                                         " AS Rased2 From Stock_F_G WHERE Date < '" & Format(FDate.Value, R_Date) & _
                                         "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -392,7 +392,7 @@ Public Class FrmBAA44
             Rased2 = Math.Round(Rased2 + DT1.Rows(0)("Rased2").ToString, Users_Digits)
         End If
         DT1.Clear()
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             GSQLCmd = New SqlClient.SqlCommand("Select Sum([QtyOut])" & _
                                         " AS Rased2 From Stock_F_G WHERE [Date] < '" & Format(FDate.Value, R_Date) & _
                                         "' And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -400,7 +400,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select Sum([QtyOut])" & _
                                             " AS Rased2 From Stock_F_G WHERE [Date] < #" & Format(FDate.Value, R_Date) & _
                                             "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -408,7 +408,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Sum(QtyOut)" & _
                                             " AS Rased2 From Stock_F_G WHERE Date < '" & Format(FDate.Value, R_Date) & _
                                             "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -421,7 +421,7 @@ Public Class FrmBAA44
             Rased2 = Math.Round(Rased2 - DT1.Rows(0)("Rased2").ToString, Users_Digits)
         End If
         DT1.Clear()
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             GSQLCmd = New SqlClient.SqlCommand("Select Sum([QtyIn])" & _
                                         " AS Rased2 From Stock_F_G WHERE [Date] < '" & Format(FDate.Value, R_Date) & _
                                         "' And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -429,7 +429,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select Sum([QtyIn])" & _
                                             " AS Rased2 From Stock_F_G WHERE [Date] < #" & Format(FDate.Value, R_Date) & _
                                             "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -437,7 +437,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Sum(QtyIn)" & _
                                         " AS Rased2 From Stock_F_G WHERE Date < '" & Format(FDate.Value, R_Date) & _
                                         "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -459,7 +459,7 @@ Public Class FrmBAA44
         Err.Clear()
         ' Rows are read in Date, NumB, Number, Num order, and Add_To_Ti keeps running totals, so
         ' this order decides the balance printed on each row.
-        If DatabaseType = 0 Then ' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
             GSQLCmd = New SqlClient.SqlCommand("Select * From Stock_F_G WHERE [Date] >= '" & Format(FDate.Value, R_Date) & _
                                                "' And [Date] <= '" & Format(TDate.Value, R_Date) & _
                                                "' And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -467,7 +467,7 @@ Public Class FrmBAA44
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
             AccessCmd = New OleDb.OleDbCommand("Select * From Stock_F_G WHERE [Date] >= #" & Format(FDate.Value, R_Date) & _
                                "# And [Date] <= #" & Format(TDate.Value, R_Date) & _
                                "# And [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -475,7 +475,7 @@ Public Class FrmBAA44
             AccessDR = AccessCmd.ExecuteReader
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From Stock_F_G WHERE Date >= '" & Format(FDate.Value, R_Date) & _
                                                "' And Date <= '" & Format(TDate.Value, R_Date) & _
                                                "' And G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -512,7 +512,7 @@ Public Class FrmBAA44
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
                     Err.Clear()
-                    If DatabaseType = 0 Then ' SQL
+                    If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
                         ' No date range is applied here. Every movement of the item that passes S1
                         ' is copied.
                         OldGSQLCmd = New SqlClient.SqlCommand("Select * From Stock_F_G WHERE [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
@@ -520,13 +520,13 @@ Public Class FrmBAA44
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then ' Access
+                    ElseIf DatabaseType = DatabaseTypes.Access Then ' Access
                         OldAccessCmd = New OleDb.OleDbCommand("Select * From Stock_F_G WHERE [G_Code] = '" & SqlStr(BCode.Text) & "'" & S1 & _
                                            " Order By [Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then ' MySQL
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select * From Stock_F_G WHERE G_Code = '" & SqlStr(BCode.Text) & "'" & S1 & _
                                            " Order By Date, NumB, Number, Num", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -544,19 +544,19 @@ Public Class FrmBAA44
                     ' The next database name is read through the command just used, before the
                     ' connections below are closed.
                     TTt = ""
-                    If DatabaseType = 0 Then ' SQL
+                    If DatabaseType = DatabaseTypes.SQLServer Then ' SQL
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         TTt = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read()
                         TTt = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then ' MySQL
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read()
@@ -758,7 +758,7 @@ Public Class FrmBAA44
     Private Sub SCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' SQL Server compares NoName with the string 'False'; the other databases use a
                 ' boolean.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlStr(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
@@ -778,7 +778,7 @@ Public Class FrmBAA44
     Private Sub CCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CCode.TextChanged
         On Error Resume Next
         If CCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)

@@ -9,7 +9,7 @@ Public Class FrmBAA45
     Private Function SqlText(ByVal Value As String) As String
         ' MySQL treats backslash as an escape inside string literals by default, so it is doubled
         ' there first. Quotes are then doubled for every database, e.g. a'b becomes a''b.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
@@ -135,9 +135,9 @@ Public Class FrmBAA45
         Next
         ' SQL Server (type 0) compares SP with the string 'False'. Access and MySQL compare with
         ' the boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And Not DatabaseType = 0 Then
+        ElseIf Users_Check(34) = False And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = False"
         End If
         S1 = S1 & " And [SGroup] = '" & SqlText(SGroup.Text) & "'"
@@ -151,7 +151,7 @@ Public Class FrmBAA45
         ' date range and "Number > 0" below.
         S1 = S1 & " And [NoInv] <> 'نموذج صنع' And [CodeInv] <> 4"
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             ' S1 is written with bracketed names. For MySQL it goes through Replace_MySql before
             ' being appended to the unbracketed MySQL queries.
             S1 = Replace_MySql(S1)
@@ -160,7 +160,7 @@ Public Class FrmBAA45
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
 
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' SVAT takes VAT only for CodeInv 6. The same CASE is repeated in GROUP BY because it
             ' is a non-aggregated select expression.
             GSQLCmd = New SqlClient.SqlCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT" & _
@@ -169,14 +169,14 @@ Public Class FrmBAA45
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT" & _
                 " From Stock_F_G WHERE [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#" & S1 & _
                 " Group By [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], [SSend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) Order By [Date], [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock, SGroup, G_Note, Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(GG_Total) AS SGG_Total, Sum(G_SolRet) AS SG_SolRet, SSend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT" & _
                 " From Stock_F_G WHERE Date >= '" & Format(FDate.Value, R_Date) & "' And Date <= '" & Format(TDate.Value, R_Date) & "'" & S1 & _
                 " Group By Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock, SGroup, G_Note, SSend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END Order By Date, Number", MySQLConnection)
@@ -211,19 +211,19 @@ Public Class FrmBAA45
                     End If
 
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd = New SqlClient.SqlCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT" & _
                         " From Stock_F_G WHERE [Number] > 0" & S1 & " Group By [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], [SSend], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END Order By [Date], [Number]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT1.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New OleDb.OleDbCommand("Select [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([GG_Total]) AS SGG_Total, Sum([G_SolRet]) AS SG_SolRet, [SSend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT" & _
                         " From Stock_F_G WHERE [Number] > 0" & S1 & " Group By [Number], [NumInv], [CodeInv], [NoInv], [Date], [Money], [RMoney], [SolM], [Code], [Name], [CCode], [Customer], [Note], [Stock], SGroup , [G_Note], [SSend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) Order By [Date], [Number]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT1.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("Select Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock, SGroup, G_Note, Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(GG_Total) AS SGG_Total, Sum(G_SolRet) AS SG_SolRet, SSend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT" & _
                          " From Stock_F_G WHERE Number > 0" & S1 & " Group By Number, NumInv, CodeInv, NoInv , Date, Money, RMoney, SolM, Code, Name, CCode, Customer, Note, Stock, SGroup, G_Note, SSend , TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END Order By Date, Number", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader
@@ -239,19 +239,19 @@ Public Class FrmBAA45
                     TDataRc.Close()
                     X = X + 1
                     D = ""
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read()
                         D = OldGDR.Item("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read()
                         D = OldAccessDR.Item("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read()
@@ -440,7 +440,7 @@ Public Class FrmBAA45
     Private Sub SCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If Not Me.SCode.Text = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Runs on every change of the code. A code with no match blanks SName, which
                 ' removes the item filter in MoveAC.
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Me.SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
@@ -463,7 +463,7 @@ Public Class FrmBAA45
     Private Sub CCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CCode.TextChanged
         On Error Resume Next
         If Not Me.CCode.Text = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(Me.CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
 
             Else

@@ -28,7 +28,7 @@ Public Class FrmBAA47
         If S Is Nothing Then Return ""
         ' MySQL reads a backslash inside a quoted string as an escape, so it is doubled first;
         ' doubling single quotes then keeps the text inside its literal on every database.
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
 
@@ -36,13 +36,13 @@ Public Class FrmBAA47
         Dim i As Integer, j As Integer
 
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Each engine gets its own date literal: quoted strings for SQL Server and MySQL,
             ' #...# for Access. BETWEEN includes both end dates.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -79,9 +79,9 @@ Public Class FrmBAA47
 
         ' SP is compared with the string 'False' on SQL Server and with a boolean literal on
         ' Access and MySQL. Users without right 34 only see rows whose SP is false.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -101,7 +101,7 @@ Public Class FrmBAA47
         End If
 
         ' This runs last so every condition added above goes through Replace_MySql.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -145,7 +145,7 @@ Public Class FrmBAA47
                 Width_List.Items(i) = 0
             End If
 
-            If Users_CheckL(0) = False And Field_List.Items(i) = "SG_SolRet" Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(i) = "SG_SolRet" Then
                 Width_List.Items(i) = 0
             End If
         Next
@@ -232,7 +232,7 @@ Public Class FrmBAA47
         SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -251,7 +251,7 @@ Public Class FrmBAA47
         DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' STable is the select list, not a table name. TSFilter holds an optional HAVING
             ' clause, which must come after GROUP BY and before ORDER BY.
             SSource1 = "SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere
@@ -265,7 +265,7 @@ Public Class FrmBAA47
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SSource1 = "SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere
             SSource2 = " Group By [Stock], [SGroup], [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter
             AccessCmd = New OleDb.OleDbCommand(SSource1 & SSource2 & " Order By [SGroup], [G_Code], [Stock], [Type]", AccessConnection)
@@ -276,7 +276,7 @@ Public Class FrmBAA47
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SSource1 = "SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere
             SSource2 = " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode" & TSFilter
             MySQLCmd = New MySqlCommand(SSource1 & SSource2 & " Order By SGroup, G_Code, Stock, Type", MySQLConnection)
@@ -300,7 +300,7 @@ Public Class FrmBAA47
         SumIn3.Text = "كلفة المتبقي : 0"
         SG_SolRet.Text = "قيمة الربح : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The totals wrap the same grouped query, including the HAVING filter, as a
                 ' derived table, so they always match the rows in the grid. SQL Server and MySQL
                 ' require an alias on a derived table; the Access version omits it.
@@ -316,7 +316,7 @@ Public Class FrmBAA47
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & "SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -329,7 +329,7 @@ Public Class FrmBAA47
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (" & "SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

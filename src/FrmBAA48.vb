@@ -46,12 +46,12 @@ Public Class FrmBAA48
         ' being bound again.
         SParams.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Access needs # around date literals. SQL Server and MySQL take quoted strings.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -85,11 +85,11 @@ Public Class FrmBAA48
             SS = SS & " And G_Code >= " & Add_Param(F_Code.Text) & " And G_Code <= " & Add_Param(T_Code.Text)
         End If
         '----------------------------------------------------------------
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             ' SQL Server compares SP against the string 'False'. The other databases take a bare
             ' boolean.
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         '-----------------------
@@ -113,7 +113,7 @@ Public Class FrmBAA48
 
         ' Runs last so the conversion sees every clause added above, including the bracketed
         ' names.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
 
     End Sub
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -147,7 +147,7 @@ Public Class FrmBAA48
             If Users_CheckL(18) = False And Field_List.Items(K) = "SumOut" Then
                 Width_List.Items(K) = 0
             End If
-            If Users_CheckL(0) = False And Field_List.Items(K) = "SG_SolRet" Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(K) = "SG_SolRet" Then
                 Width_List.Items(K) = 0
             End If
         Next
@@ -230,7 +230,7 @@ Public Class FrmBAA48
         SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -247,7 +247,7 @@ Public Class FrmBAA48
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' TSFilter is a HAVING clause, so it has to sit between the GROUP BY and the ORDER BY.
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM " & "Stock_F_G" & _
                              SWhere & " Group By [Stock], [SGroup]" & TSFilter & " Order By [SGroup], [Stock]", GSQLConnection)
@@ -260,7 +260,7 @@ Public Class FrmBAA48
             GDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM " & "Stock_F_G" & _
                              SWhere & " Group By [Stock], [SGroup]" & TSFilter & " Order By [SGroup], [Stock]", AccessConnection)
             Call Add_Params(AccessCmd)
@@ -270,7 +270,7 @@ Public Class FrmBAA48
             AccessDR.Close()
             Call S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM " & "Stock_F_G" & _
                              SWhere & " Group By Stock, SGroup" & TSFilter & " Order By SGroup, Stock", MySQLConnection)
             Call Add_Params(MySQLCmd)
@@ -293,7 +293,7 @@ Public Class FrmBAA48
         SG_SolRet.Text = "قيمة الربح : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2," & _
             " Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet" & _
             " From (SELECT " & STable & " FROM " & "Stock_F_G" & _
@@ -309,7 +309,7 @@ Public Class FrmBAA48
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR.Item("SSG_SolRet"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2," & _
             " Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet" & _
             " From (SELECT " & STable & " FROM " & "Stock_F_G" & _
@@ -324,7 +324,7 @@ Public Class FrmBAA48
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round((AccessDR.Item("SSG_SolRet")), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2," & _
             " Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet" & _
             " From (SELECT " & STable & " FROM " & "Stock_F_G" & _

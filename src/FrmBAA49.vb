@@ -12,7 +12,7 @@ Public Class FrmBAA49
     Dim SWhere As String
     Dim STable As String
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             Return MySql.Data.MySqlClient.MySqlHelper.EscapeString(S)
         End If
         Return Replace(S, "'", "''")
@@ -21,11 +21,11 @@ Public Class FrmBAA49
         On Error Resume Next
         Dim I, J As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -45,9 +45,9 @@ Public Class FrmBAA49
             SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "' And G_Code <= '" & Sql_Text(T_Code.Text) & "'"
         End If
 
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         If SGroup.Text <> "" Then
@@ -62,7 +62,7 @@ Public Class FrmBAA49
         If Is_SP = False Then
             SS = SS & " And [Stock] = ''"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
 
@@ -81,7 +81,7 @@ Public Class FrmBAA49
             If Users_CheckL(17) = False And Field_List.Items.Item(I) = "SumIn2" Then Width_List.Items.Item(I) = 0
             If Users_CheckL(17) = False And Field_List.Items.Item(I) = "SumIn3" Then Width_List.Items.Item(I) = 0
             If Users_CheckL(18) = False And Field_List.Items.Item(I) = "SumOut" Then Width_List.Items.Item(I) = 0
-            If Users_CheckL(0) = False And Field_List.Items.Item(I) = "SG_SolRet" Then Width_List.Items.Item(I) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items.Item(I) = "SG_SolRet" Then Width_List.Items.Item(I) = 0
         Next
     End Sub
     Private Sub Auto_Size()
@@ -152,7 +152,7 @@ Public Class FrmBAA49
         SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -166,7 +166,7 @@ Public Class FrmBAA49
         DT.Clear()
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -174,7 +174,7 @@ Public Class FrmBAA49
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -182,7 +182,7 @@ Public Class FrmBAA49
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & " Order By Stock", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -202,7 +202,7 @@ Public Class FrmBAA49
         SG_SolRet.Text = "قيمة الربح : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -213,7 +213,7 @@ Public Class FrmBAA49
                 SumIn3.Text = "كلفة المتبقي : " & Math.Round(GDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -224,7 +224,7 @@ Public Class FrmBAA49
                 SumIn3.Text = "كلفة المتبقي : " & Math.Round(AccessDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -27,8 +27,8 @@ Public Class FrmBAA51
         If Check1.Checked = True Then S1 = S1 & " And ([NumNow1] <> 0 Or [NumNow2] <> 0)"
         ' Gather is compared as the string 'True' for DatabaseType 0 and as a boolean for the
         ' other types.
-        If Check3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Gather] = 'True'"
-        If Check3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Gather] = True"
+        If Check3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Gather] = 'True'"
+        If Check3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Gather] = True"
         If Check4.Checked = True Then S1 = S1 & " And [SSelect] = 'X'"
         ' @SGroup is only in the clause when a group is chosen; Add_Search_Parameters adds it
         ' under the same test, so the two must change together.
@@ -36,7 +36,7 @@ Public Class FrmBAA51
         ' While Is_SP is False the clause only matches Number = 0.
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Add_Search_Parameters(ByVal Cmd As System.Data.Common.DbCommand)
         Cmd.Parameters.Clear()
@@ -74,8 +74,8 @@ Public Class FrmBAA51
         ' Width 0 hides a column the user has no right to see; the column is still loaded, printed
         ' data aside.
         For I As Integer = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(0) = False And (Field_List.Items.Item(I) = "SolRet" Or Field_List.Items.Item(I) = "PSolRet") Then Width_List.Items.Item(I) = 0
-            If Users_CheckL(16) = False Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And (Field_List.Items.Item(I) = "SolRet" Or Field_List.Items.Item(I) = "PSolRet") Then Width_List.Items.Item(I) = 0
+            If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then
                 If (Field_List.Items.Item(I) = "NumIn1" Or Field_List.Items.Item(I) = "NumOut1" Or Field_List.Items.Item(I) = "NumNow1" Or Field_List.Items.Item(I) = "FNum1" Or Field_List.Items.Item(I) = "NumIn2" Or Field_List.Items.Item(I) = "NumOut2" Or Field_List.Items.Item(I) = "NumNow2" Or Field_List.Items.Item(I) = "FNum2") Then
                     Width_List.Items.Item(I) = 0
                 End If
@@ -142,8 +142,8 @@ Public Class FrmBAA51
             P11.Enabled = False
             P12.Enabled = False
         End If
-        ' Runs after both branches, so P08 follows Users_CheckL(0) even when the grid is empty.
-        P08.Enabled = Users_CheckL(0)
+        ' Runs after both branches, so P08 follows Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) even when the grid is empty.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     '========================================================================
     Private Sub Flex_Ref()
@@ -162,7 +162,7 @@ Public Class FrmBAA51
         DT.Clear()
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             Add_Search_Parameters(GSQLCmd)
 
@@ -172,7 +172,7 @@ Public Class FrmBAA51
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
             Add_Search_Parameters(AccessCmd)
 
@@ -182,7 +182,7 @@ Public Class FrmBAA51
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
             Add_Search_Parameters(MySQLCmd)
 
@@ -199,7 +199,7 @@ Public Class FrmBAA51
         ' would fail on it.
         If DG.RowCount > 0 Then
             TQty.Text = "عدد المواد : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The sum reuses the same command so the search parameters are still attached;
                 ' they are cleared only after this.
                 GSQLCmd.CommandText = "Select Sum([SolRet]) AS SSolRet From [Stock_A]" & SWhere & TSFilter
@@ -207,13 +207,13 @@ Public Class FrmBAA51
                 GDR.Read()
                 SolRet.Text = "إجمالي الأرباح : " & Math.Round(GDR.Item("SSolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SolRet]) AS SSolRet From [Stock_A]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 SolRet.Text = "إجمالي الأرباح : " & Math.Round(AccessDR.Item("SSolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SolRet) AS SSolRet From Stock_A" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -226,11 +226,11 @@ Public Class FrmBAA51
         End If
 
         ' Cleared last, after the sum query has used them.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
         End If
 
@@ -323,7 +323,7 @@ Public Class FrmBAA51
             Dim Frm As New FrmBAA44
 
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Uses the Number in hidden column 0; if no row comes back tCode and tGroup keep
                 ' their earlier values.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
@@ -334,7 +334,7 @@ Public Class FrmBAA51
                     tGroup = GDR.Item("SGroup")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -343,7 +343,7 @@ Public Class FrmBAA51
                     tGroup = AccessDR.Item("SGroup")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -16,11 +16,11 @@ Public Class FrmBAA52
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format$(FDate.Value, R_Date) & "' And '" & Format$(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & CStr(Format$(FDate.Value, R_Date)) & "# And #" & CStr(Format$(TDate.Value, R_Date)) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & CStr(Format$(FDate.Value, R_Date)) & "' And '" & CStr(Format$(TDate.Value, R_Date)) & "'"
         End If
         For I = 0 To List1.Items.Count - 1
@@ -58,7 +58,7 @@ Public Class FrmBAA52
         If Is_SP = False Then
             SS = SS & " And [NumCode] = 0"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -75,7 +75,7 @@ Public Class FrmBAA52
         Caption2_List.Items.Add("")
         Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 36)
         For I = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(0) = False And Field_List.Items(I) = "SSolRet" Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(I) = "SSolRet" Then
                 Width_List.Items(I) = 0
             End If
         Next
@@ -140,8 +140,8 @@ Public Class FrmBAA52
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error GoTo Err_Ref
@@ -152,7 +152,7 @@ Public Class FrmBAA52
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [NumCode], " & STable & _
             " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & _
             " Order By [Code]", GSQLConnection)
@@ -161,7 +161,7 @@ Public Class FrmBAA52
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [NumCode], " & STable & _
             " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & _
             " Order By [Code]", AccessConnection)
@@ -170,7 +170,7 @@ Public Class FrmBAA52
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT NumCode, " & STable & _
             " FROM Stock_F_G" & SWhere & " Group By NumCode, Code, Name" & TSFilter & _
             " Order By Code", MySQLConnection)
@@ -185,7 +185,7 @@ Public Class FrmBAA52
         Daen.Text = "إجمالي المبيعات : 0"
         SumRet.Text = "إجمالي الربح : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", [NumCode] FROM Stock_F_G" & SWhere _
                                       & " Group By [Code], [Name], [NumCode]" & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
@@ -194,7 +194,7 @@ Public Class FrmBAA52
                 Daen.Text = "إجمالي المبيعات : " & Math.Round(GDR("SDaen"), Users_Digits)
                 SumRet.Text = "إجمالي الربح : " & Math.Round(GDR("SumRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", [NumCode] FROM Stock_F_G" & SWhere _
                                       & " Group By [Code], [Name], [NumCode]" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader
@@ -203,7 +203,7 @@ Public Class FrmBAA52
                 Daen.Text = "إجمالي المبيعات : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 SumRet.Text = "إجمالي الربح : " & Math.Round(AccessDR("SumRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", NumCode FROM Stock_F_G" & SWhere _
                                       & " Group By Code, Name, NumCode" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
@@ -357,7 +357,7 @@ Err_Ref:
         Dim S_Form As New FrmAAA2
         DG.Focus()
         tCode = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -365,7 +365,7 @@ Err_Ref:
                 tCode = GDR("Code")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -373,7 +373,7 @@ Err_Ref:
                 tCode = AccessDR("Code")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

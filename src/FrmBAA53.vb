@@ -14,7 +14,7 @@ Public Class FrmBAA53
     Private Function SqlText(ByVal S As String) As String
         ' MySQL treats backslash as an escape in string literals, so it is doubled there before
         ' quotes are doubled for every database type.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S = Replace(S, "\", "\\")
         End If
         Return Replace(S, "'", "''")
@@ -25,13 +25,13 @@ Public Class FrmBAA53
         Dim I As Integer
         Dim J As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Types 0 and 2 take quoted date literals, and type 1 (OleDb) takes #date#. Both ends
             ' are inclusive.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -96,7 +96,7 @@ Public Class FrmBAA53
         End If
 
         ' Runs last so the whole clause, including every filter above, is converted.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
 
@@ -125,7 +125,7 @@ Public Class FrmBAA53
         For X = 0 To Field_List.Items.Count - 1
             ' The profit column gets width 0 for users without right 0, the same right that hides
             ' the SumRet label.
-            If (Not Users_CheckL(0)) And Field_List.Items(X) = "SSolRet" Then
+            If (Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)) And Field_List.Items(X) = "SSolRet" Then
                 Width_List.Items(X) = 0
             End If
         Next
@@ -217,9 +217,9 @@ Public Class FrmBAA53
         ' Set after the If/Else on purpose: in the empty-grid branch P08 is first forced off, then
         ' this line restores it from right 0. Moving it into the branches would lock column setup
         ' when nothing is listed.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
-        SumRet.Visible = Users_CheckL(0)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
     End Sub
     Private Sub Flex_Ref()
@@ -236,7 +236,7 @@ Public Class FrmBAA53
         DT.Clear()
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NCustomer], " & STable & _
                                                 " FROM Stock_F_G" & SWhere & _
@@ -250,7 +250,7 @@ Public Class FrmBAA53
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [NCustomer], " & STable & _
                                                 " FROM Stock_F_G" & SWhere & _
@@ -264,7 +264,7 @@ Public Class FrmBAA53
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NCustomer, " & STable & _
                                                 " FROM Stock_F_G" & SWhere & _
@@ -288,7 +288,7 @@ Public Class FrmBAA53
         ' Totals run only when the grid has rows. SUM over no rows yields NULL, which Math.Round
         ' could not take, so an empty result keeps the zero texts set above.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The inner query repeats the grid query's WHERE, GROUP BY and HAVING, so the
                 ' three totals are sums of exactly the rows shown. Any change to the grid query
                 ' must be mirrored here and in the two other branches.
@@ -303,7 +303,7 @@ Public Class FrmBAA53
                 Daen.Text = "إجمالي المبيعات : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                 SumRet.Text = "إجمالي الربح : " & Math.Round(GDR.Item("SumRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (" & _
                                       "SELECT " & STable & ", [NCustomer]" & _
                                       " FROM Stock_F_G" & SWhere & _
@@ -315,7 +315,7 @@ Public Class FrmBAA53
                 Daen.Text = "إجمالي المبيعات : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                 SumRet.Text = "إجمالي الربح : " & Math.Round(AccessDR.Item("SumRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (" & _
                                       "SELECT " & STable & ", NCustomer" & _
                                       " FROM Stock_F_G" & SWhere & _
@@ -508,7 +508,7 @@ Public Class FrmBAA53
 
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Uses the command object created in Flex_Ref, so Flex_Ref must have run first. If
                 ' no ACC_B row matches, tCode keeps its previous value.
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
@@ -518,7 +518,7 @@ Public Class FrmBAA53
                     tCode = GDR.Item("Code")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -526,7 +526,7 @@ Public Class FrmBAA53
                     tCode = AccessDR.Item("Code")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

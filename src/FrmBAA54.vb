@@ -17,19 +17,19 @@ Public Class FrmBAA54
 
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "'" & _
                  " And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "#" & _
                   " And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "'" & _
                  " And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -54,64 +54,64 @@ Public Class FrmBAA54
         If Not Users_CheckL.Item(101) Then S1 &= " And [CodeInv] <> 8 And [CodeInv] <> 9"
 
         If (Not Users_CheckL.Item(56) Or Not Users_CheckL.Item(66) Or _
-            Not Users_CheckL.Item(76) Or Not Users_CheckL.Item(106)) And DatabaseType = 0 Then
+            Not Users_CheckL.Item(76) Or Not Users_CheckL.Item(106)) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [SP] = 'False'"
         End If
         If (Not Users_CheckL.Item(56) Or Not Users_CheckL.Item(66) Or _
-            Not Users_CheckL.Item(76) Or Not Users_CheckL.Item(106)) And DatabaseType <> 0 Then
+            Not Users_CheckL.Item(76) Or Not Users_CheckL.Item(106)) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [SP] = False"
         End If
 
         If (Not Users_CheckL.Item(57) Or Not Users_CheckL.Item(67) Or _
-            Not Users_CheckL.Item(77) Or Not Users_CheckL.Item(107)) And DatabaseType = 0 Then
+            Not Users_CheckL.Item(77) Or Not Users_CheckL.Item(107)) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'False'"
         End If
         If (Not Users_CheckL.Item(57) Or Not Users_CheckL.Item(67) Or _
-            Not Users_CheckL.Item(77) Or Not Users_CheckL.Item(107)) And DatabaseType <> 0 Then
+            Not Users_CheckL.Item(77) Or Not Users_CheckL.Item(107)) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = False"
         End If
 
         If (Not Users_CheckL.Item(58) Or Not Users_CheckL.Item(68) Or _
-            Not Users_CheckL.Item(78) Or Not Users_CheckL.Item(108)) And DatabaseType = 0 Then
+            Not Users_CheckL.Item(78) Or Not Users_CheckL.Item(108)) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'True'"
         End If
         If (Not Users_CheckL.Item(58) Or Not Users_CheckL.Item(68) Or _
-            Not Users_CheckL.Item(78) Or Not Users_CheckL.Item(108)) And DatabaseType <> 0 Then
+            Not Users_CheckL.Item(78) Or Not Users_CheckL.Item(108)) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = True"
         End If
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked And DatabaseType <> 0 Then
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked And DatabaseType <> 0 Then
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = False"
         End If
 
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked And DatabaseType <> 0 Then
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = True"
         End If
 
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked And DatabaseType <> 0 Then
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And [SP] = True"
         End If
 
@@ -123,7 +123,7 @@ Public Class FrmBAA54
             S1 &= " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -206,21 +206,21 @@ Public Class FrmBAA54
         DG.DataBindings.Clear() : DG.DataMember = ""
         DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
 
             GDR = GSQLCmd.ExecuteReader
 
             DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
 
             AccessDR = AccessCmd.ExecuteReader
 
             DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
 
@@ -237,7 +237,7 @@ Public Class FrmBAA54
 
             TQty.Text = "عدد الفواتير : " & CStr(DG.Rows.Count)
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check.Item(33) Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -251,7 +251,7 @@ Public Class FrmBAA54
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check.Item(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -265,7 +265,7 @@ Public Class FrmBAA54
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check.Item(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(SolRet * SolM) AS SSolRet From Stock_F" & SWhere & TSFilter
                 Else
@@ -360,17 +360,17 @@ Flex_Ref_Err:
         tNoInv = NoInv.Text : DG.Focus()
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
-        If DatabaseType = 0 Then ' SQL Server
+        If DatabaseType = DatabaseTypes.SQLServer Then ' SQL Server
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then tNumInv = GDR("CodeInv")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' MS Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' MS Access
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then tNumInv = MyDR("CodeInv")
@@ -459,17 +459,17 @@ P04_Err:
             tNoInv = NoInv.Text
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
 
-            If DatabaseType = 0 Then ' SQL Server
+            If DatabaseType = DatabaseTypes.SQLServer Then ' SQL Server
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then tNumInv = GDR("CodeInv")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then ' MS Access
+            ElseIf DatabaseType = DatabaseTypes.Access Then ' MS Access
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then ' MySQL
+            ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then tNumInv = MyDR("CodeInv")

@@ -22,16 +22,16 @@ Public Class FrmBAA55
     Dim STable As String
     Private Function SqlText(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Note] Like '%" & SqlText(Note.Text) & "%' And [CCode] Like '%" & SqlText(CCode.Text) & "%' And [Customer] Like '%" & SqlText(Customer.Text) & "%' And [SalesMan] Like '%" & SqlText(SalesMan.Text) & "%' And [NumInv] Like '%" & SqlText(NumInv.Text) & "%' And ([CodeInv] < 3 or [CodeInv] > 7) And [MVAT] <> 0"
@@ -50,52 +50,52 @@ Public Class FrmBAA55
         If Not Users_CheckL(101) Then
             S1 = S1 & " And [CodeInv] <> 8 And [CodeInv] <> 9"
         End If
-        If (Not Users_CheckL(56) Or Not Users_CheckL(66) Or Not Users_CheckL(76) Or Not Users_CheckL(106)) And DatabaseType = 0 Then
+        If (Not Users_CheckL(56) Or Not Users_CheckL(66) Or Not Users_CheckL(76) Or Not Users_CheckL(106)) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'False'"
         End If
-        If (Not Users_CheckL(56) Or Not Users_CheckL(66) Or Not Users_CheckL(76) Or Not Users_CheckL(106)) And DatabaseType <> 0 Then
+        If (Not Users_CheckL(56) Or Not Users_CheckL(66) Or Not Users_CheckL(76) Or Not Users_CheckL(106)) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = False"
         End If
-        If (Not Users_CheckL(57) Or Not Users_CheckL(67) Or Not Users_CheckL(77) Or Not Users_CheckL(107)) And DatabaseType = 0 Then
+        If (Not Users_CheckL(57) Or Not Users_CheckL(67) Or Not Users_CheckL(77) Or Not Users_CheckL(107)) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If (Not Users_CheckL(57) Or Not Users_CheckL(67) Or Not Users_CheckL(77) Or Not Users_CheckL(107)) And DatabaseType <> 0 Then
+        If (Not Users_CheckL(57) Or Not Users_CheckL(67) Or Not Users_CheckL(77) Or Not Users_CheckL(107)) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If (Not Users_CheckL(58) Or Not Users_CheckL(68) Or Not Users_CheckL(78) Or Not Users_CheckL(108)) And DatabaseType = 0 Then
+        If (Not Users_CheckL(58) Or Not Users_CheckL(68) Or Not Users_CheckL(78) Or Not Users_CheckL(108)) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If (Not Users_CheckL(58) Or Not Users_CheckL(68) Or Not Users_CheckL(78) Or Not Users_CheckL(108)) And DatabaseType <> 0 Then
+        If (Not Users_CheckL(58) Or Not Users_CheckL(68) Or Not Users_CheckL(78) Or Not Users_CheckL(108)) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked And DatabaseType <> 0 Then
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked And DatabaseType <> 0 Then
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked And DatabaseType <> 0 Then
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = True"
         End If
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked And DatabaseType <> 0 Then
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = False"
         End If
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
         If CheckBox6.Checked Then
@@ -105,7 +105,7 @@ Public Class FrmBAA55
         If Not Is_SP Then
             S1 = S1 & " And [Number] = 0"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -182,7 +182,7 @@ Public Class FrmBAA55
             P06.Enabled = False
             P08.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error GoTo Flex_Err
@@ -194,7 +194,7 @@ Public Class FrmBAA55
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -202,7 +202,7 @@ Public Class FrmBAA55
             GDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -210,7 +210,7 @@ Public Class FrmBAA55
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -224,7 +224,7 @@ Public Class FrmBAA55
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([MVAT] * [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -235,7 +235,7 @@ Public Class FrmBAA55
                 STotal.Text = "صافي الفواتير : " & Math.Round(GDR("STotal"), Users_Digits)
                 MVAT.Text = "إجمالي الضريبة : " & Math.Round(GDR("SMVAT"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([MVAT] * [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -246,7 +246,7 @@ Public Class FrmBAA55
                 STotal.Text = "صافي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 MVAT.Text = "إجمالي الضريبة : " & Math.Round(AccessDR("SMVAT"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(MVAT * SolM) AS SMVAT From Stock_F" & SWhere & TSFilter
                 Else
@@ -332,7 +332,7 @@ Flex_Err:
         tNoInv = NoInv.Text
         DG.Focus()
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -340,7 +340,7 @@ Flex_Err:
                 tNumInv = GDR("CodeInv")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -348,7 +348,7 @@ Flex_Err:
                 tNumInv = AccessDR("CodeInv")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -427,7 +427,7 @@ Flex_Err:
             e.SuppressKeyPress = True
             tNoInv = NoInv.Text
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -435,7 +435,7 @@ Flex_Err:
                     tNumInv = GDR("CodeInv")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -443,7 +443,7 @@ Flex_Err:
                     tNumInv = AccessDR("CodeInv")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -18,7 +18,7 @@ Public Class FrmBAA61
     '-------------------------------------------------------------------
     Private Function Add_Param(ByVal Value As String) As String
         SParams.Add(Value)
-        If DatabaseType = 1 Then Return "?"
+        If DatabaseType = DatabaseTypes.Access Then Return "?"
         Return "@p" & (SParams.Count - 1)
     End Function
     Private Sub Reading_Record(ByRef SS As String)
@@ -28,11 +28,11 @@ Public Class FrmBAA61
         ' Otherwise stale values would shift every index.
         SParams.Clear()
         '---------------------------------------------------------
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         '---------------------------------------------------------
@@ -56,9 +56,9 @@ Public Class FrmBAA61
             SS = SS & " And G_Code <= " & Add_Param(T_Code.Text)
         End If
         '---------------------------------------------------------
-        If Not Users_Check(34) And DatabaseType = 0 Then
+        If Not Users_Check(34) And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Not Users_Check(34) And Not DatabaseType = 0 Then
+        ElseIf Not Users_Check(34) And Not DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         '---------------------------------------------------------
@@ -76,7 +76,7 @@ Public Class FrmBAA61
         '---------------------------------------------------------
         If Not (Is_SP) Then SS = SS & " And [G_NumCode] = 0"
         '---------------------------------------------------------
-        If (DatabaseType = 2) Then SS = Replace_MySql(SS)
+        If (DatabaseType = DatabaseTypes.MySql) Then SS = Replace_MySql(SS)
         '---------------------------------------------------------
     End Sub
     Private Sub Get_Fields()
@@ -104,7 +104,7 @@ Public Class FrmBAA61
             If Not Users_CheckL(17) And (Field_List.Items(I) = "SumIn2") Then Width_List.Items.Item(I) = 0
             If Not Users_CheckL(17) And (Field_List.Items(I) = "SumIn3") Then Width_List.Items.Item(I) = 0
             If Not Users_CheckL(18) And (Field_List.Items(I) = "SumOut") Then Width_List.Items.Item(I) = 0
-            If Not Users_CheckL(0) And (Field_List.Items(I) = "SG_SolRet") Then Width_List.Items.Item(I) = 0
+            If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And (Field_List.Items(I) = "SG_SolRet") Then Width_List.Items.Item(I) = 0
         Next
     End Sub
     Private Sub Auto_Size()
@@ -171,7 +171,7 @@ Public Class FrmBAA61
         P08.Enabled = Users_CheckL(17)
         SFQty.Visible = Users_CheckL(17) : SumIn1.Visible = Users_CheckL(17) : SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
-        SumOut.Visible = Users_CheckL(18) : SG_SolRet.Visible = Users_CheckL(0)
+        SumOut.Visible = Users_CheckL(18) : SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         '---------------------------------------------------------------------------------------------
     End Sub
     Private Sub Flex_Ref()
@@ -183,7 +183,7 @@ Public Class FrmBAA61
         '--------------------------------------------------------------------------
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
         '--------------------------------------------------------------------------
-        If (DatabaseType = 0) Then
+        If (DatabaseType = DatabaseTypes.SQLServer) Then
             ' Slow-moving means each Stock/Group/Code/Unit/Type group has at most Val(Text1.Text)
             ' counted movements. An empty or non-numeric box gives 0. A leading number is kept, so
             ' "3 x" gives 3. TSFilter is placed after the HAVING count, so it must begin with "
@@ -193,13 +193,13 @@ Public Class FrmBAA61
                 GSQLCmd.Parameters.AddWithValue("@p" & I, SParams(I))
             Next
             GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : Call S_Enabled()
-        ElseIf (DatabaseType = 1) Then
+        ElseIf (DatabaseType = DatabaseTypes.Access) Then
             AccessCmd = New OleDbCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & Val(Text1.Text) & TSFilter & " Order By SGroup, [G_Code], [Stock], [Type]", AccessConnection)
             For I = 0 To SParams.Count - 1
                 AccessCmd.Parameters.AddWithValue("?", SParams(I))
             Next
             AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : Call S_Enabled()
-        ElseIf (DatabaseType = 2) Then 'MySql
+        ElseIf (DatabaseType = DatabaseTypes.MySql) Then 'MySql
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode Having Count(Number) <= " & Val(Text1.Text) & TSFilter & " Order By SGroup, G_Code, Stock, Type", MySQLConnection)
             For I = 0 To SParams.Count - 1
                 MySQLCmd.Parameters.AddWithValue("@p" & I, SParams(I))
@@ -214,7 +214,7 @@ Public Class FrmBAA61
         SumOut.Text = "قيمة الإخراج : 0" : SumIn3.Text = "كلفة المتبقي : 0" : SG_SolRet.Text = "قيمة الربح : 0"
         '-------------------------------------------------------------------------------------------------
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then 'SQL Express
+            If DatabaseType = DatabaseTypes.SQLServer Then 'SQL Express
                 ' This reuses the command that already holds the bound SParams values, so the same
                 ' WHERE placeholders still resolve. A new command object would need the parameters
                 ' added again.
@@ -227,7 +227,7 @@ Public Class FrmBAA61
                 SumIn3.Text = "كلفة المتبقي : " & Math.Round(GDR("SSumIn3" & ""), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR("SSG_SolRet" & ""), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then 'Access
+            ElseIf DatabaseType = DatabaseTypes.Access Then 'Access
                 ' Access gets no alias on the derived table. SQL Server and MySQL are given "AS
                 ' STable".
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & Val(Text1.Text) & TSFilter & ")"
@@ -239,7 +239,7 @@ Public Class FrmBAA61
                 SumIn3.Text = "كلفة المتبقي : " & Math.Round(AccessDR("SSumIn3" & ""), Users_Digits)
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(AccessDR("SSG_SolRet" & ""), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then 'MySql
+            ElseIf DatabaseType = DatabaseTypes.MySql Then 'MySql
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode Having Count(Number) <= " & Val(Text1.Text) & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                 SFQty.Text = "كلفة أول المدة : " & Math.Round(MyDR("SSFQty" & ""), Users_Digits)

@@ -14,7 +14,7 @@ Public Class FrmBAA62
 
 #Region "Reading Records"
     Private Function Sql_Str(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -24,13 +24,13 @@ Public Class FrmBAA62
 
         Dim X, I As Integer
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And " & _
             "'" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And " & _
             "#" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And " & _
             "'" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -61,9 +61,9 @@ Public Class FrmBAA62
             SS = SS & " And G_Code >= '" & Sql_Str(F_Code.Text) & "' And G_Code <= '" & Sql_Str(T_Code.Text) & "'"
         End If
 
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -75,7 +75,7 @@ Public Class FrmBAA62
 
         If Is_SP = False Then SS = SS & " And [G_NumCode] = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
 
     End Sub
 
@@ -122,7 +122,7 @@ Public Class FrmBAA62
                 Width_List.Items(I) = 0
             End If
 
-            If Users_CheckL(0) = False And Field_List.Items.Item(I) = "SG_SolRet" Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items.Item(I) = "SG_SolRet" Then
                 Width_List.Items(I) = 0
             End If
         Next I
@@ -209,7 +209,7 @@ Public Class FrmBAA62
         SumIn3.Visible = Users_CheckL(17)
 
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
     End Sub
 
@@ -230,7 +230,7 @@ Public Class FrmBAA62
 
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
             SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) > " & Val(Text1.Text) & TSFilter & _
@@ -243,7 +243,7 @@ Public Class FrmBAA62
 
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New Data.OleDb.OleDbCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
             SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) > " & Val(Text1.Text) & TSFilter & _
@@ -257,7 +257,7 @@ Public Class FrmBAA62
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & ", G_NumCode FROM Stock_F_G" & _
             SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode Having Count(Number) > " & Val(Text1.Text) & TSFilter & _
@@ -283,7 +283,7 @@ Public Class FrmBAA62
         SG_SolRet.Text = "قيمة الربح : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
                 SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) > " & Val(Text1.Text) & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader()
@@ -298,7 +298,7 @@ Public Class FrmBAA62
                 SG_SolRet.Text = "قيمة الربح : " & Math.Round(GDR.Item("SSG_SolRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
                 SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) > " & Val(Text1.Text) & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader()
@@ -314,7 +314,7 @@ Public Class FrmBAA62
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", G_NumCode FROM Stock_F_G" & _
                 SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode Having Count(Number) > " & Val(Text1.Text) & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader()

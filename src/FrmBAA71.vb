@@ -21,11 +21,11 @@ Public Class FrmBAA71
         ' Date literal syntax depends on the engine: quotes for types 0 and 2, and #...# for type
         ' 1. The WHERE clause always starts with the date range, so every later condition is
         ' appended with And.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -60,32 +60,32 @@ Public Class FrmBAA71
         ' SQL Server compares Send with the string 'True', while the other engines use a boolean
         ' literal. Ticking both CheckBox4 and CheckBox5 requires Send to be true and false at
         ' once, so no rows are returned.
-        If CheckBox4.Checked = True And DatabaseType = 0 Then
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = 'True'"
         End If
-        If CheckBox4.Checked = True And Not DatabaseType = 0 Then
+        If CheckBox4.Checked = True And Not DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = True"
         End If
 
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = 'False'"
         End If
-        If CheckBox5.Checked = True And Not DatabaseType = 0 Then
+        If CheckBox5.Checked = True And Not DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = False"
         End If
 
         ' An empty TPay matches every payment method through Like '%%'. CodeInv >= 8 is always
         ' applied, so codes above 10 pass no matter how boxes 1 to 3 are set.
-        SS = SS & " And [TPay] Like '%" & Replace(If(DatabaseType = 2, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%' And [CodeInv] >= 8"
+        SS = SS & " And [TPay] Like '%" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%' And [CodeInv] >= 8"
         If UserName.Text <> "" Then
-            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
+            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
         If Is_SP = False Then
             SS = SS & " And [Number] = 0" '  أول مدة
         End If
         ' Replace_MySql runs last so it sees the whole clause. Anything appended after this line
         ' is not passed through it.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     ''' <summary>
@@ -132,15 +132,15 @@ Public Class FrmBAA71
         DT.Clear()
 
         STable = "[G_NumCode], [SGroup], [G_Code], [G_Name], [Type]"
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Quantity and value count only rows whose NoInv is not the opening-balance label and
             ' whose QtyIn is 0. All other rows contribute 0 to the group sums.
             STable = STable & ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END), " & Users_Digits & ") AS SQtyOut"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = STable & ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0)), " & Users_Digits & ") AS SQtyOut"
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' When Users_Check(33) is on, the line total is multiplied by SolM, otherwise it is
             ' divided. With GG_Total 10 and SolM 2 this gives 20 or 5.
             If Users_Check(33) Then
@@ -148,7 +148,7 @@ Public Class FrmBAA71
             Else
                 STable = STable & ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total / [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Users_Check(33) Then
                 STable = STable & ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total * [SolM], 0)), " & Users_Digits & ") AS SumOut"
             Else
@@ -156,25 +156,25 @@ Public Class FrmBAA71
             End If
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             STable = STable & ", CASE WHEN [CodeInv] = 8 THEN 'طاولات' WHEN [CodeInv] = 9 THEN 'سفري' ELSE 'توصيل' END AS SCodeInv"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = STable & ", IIf([CodeInv] = 8, 'طاولات', IIf ([CodeInv] = 9, 'سفري', 'توصيل')) AS SCodeInv"
         End If
 
         STable = STable & ", [CodeInv]"
-        If DatabaseType = 2 Then STable = Replace_MySql(STable)
+        If DatabaseType = DatabaseTypes.MySql Then STable = Replace_MySql(STable)
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' The CASE/IIf is repeated in full here because the SCodeInv alias cannot be used in
             ' GROUP BY. It must stay identical to the select-list expression.
             SGroupBy = " Group By [G_NumCode], [SGroup], [G_Code], [G_Name], [Type], CASE WHEN [CodeInv] = 8 THEN 'طاولات' WHEN [CodeInv] = 9 THEN 'سفري' ELSE 'توصيل' END, [CodeInv]"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SGroupBy = " Group By [G_NumCode], [SGroup], [G_Code], [G_Name], [Type], IIf([CodeInv] = 8, 'طاولات', IIf([CodeInv] = 9, 'سفري', 'توصيل')), [CodeInv]"
         End If
-        If DatabaseType = 2 Then SGroupBy = Replace_MySql(SGroupBy)
+        If DatabaseType = DatabaseTypes.MySql Then SGroupBy = Replace_MySql(SGroupBy)
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             ' TypeE = '' is appended directly after SWhere, which always begins with Where. The
             ' Order By on CodeInv keeps order types contiguous for the receipt.
@@ -187,7 +187,7 @@ Public Class FrmBAA71
 
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup], [G_Name], [Type]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
@@ -198,7 +198,7 @@ Public Class FrmBAA71
 
             Call S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, SGroup, G_Name, Type", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
@@ -262,7 +262,7 @@ Public Class FrmBAA71
 
             SS = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther, Sum(SolD) AS SCash, Sum(SolPay - SolD) As SCredit, Sum(SolNet - SolPay) As SDebit From Stock_F" & SWhere
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 GSQLCmd.CommandText = SS
                 GDR = GSQLCmd.ExecuteReader()
@@ -276,7 +276,7 @@ Public Class FrmBAA71
                 Total = Math.Round(GDR("STotal"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = SS
                 AccessDR = AccessCmd.ExecuteReader()
@@ -290,7 +290,7 @@ Public Class FrmBAA71
                 Total = Math.Round(AccessDR("STotal"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = SS
                 MyDR = MySQLCmd.ExecuteReader()
@@ -575,7 +575,7 @@ Public Class FrmBAA71
                 ' CodeInv, not from the grid rows. Only non-zero lines are printed, and each one
                 ' moves Y down 20.
                 Dim SS As String = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther From Stock_F" & SWhere & " And CodeInv = " & SCodeInv
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = SS
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
@@ -587,7 +587,7 @@ Public Class FrmBAA71
                     If Math.Round(GDR("STotal"), Users_Digits) <> 0 Then Y += 20 : e.Graphics.DrawString("المجموع", TFont_Bold, Brushes.Black, New RectangleF(115, Y, 155, 20), StrFormat) : e.Graphics.DrawString(Math.Round(GDR("STotal"), Users_Digits), TFont_Bold, Brushes.Black, New RectangleF(5, Y, 70, 20), StrFormat)
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
 
                     AccessCmd.CommandText = SS
                     AccessDR = AccessCmd.ExecuteReader()
@@ -598,7 +598,7 @@ Public Class FrmBAA71
                     If Math.Round(AccessDR("STotal"), Users_Digits) <> 0 Then Y += 20 : e.Graphics.DrawString("المجموع", TFont_Bold, Brushes.Black, New RectangleF(115, Y, 155, 20), StrFormat) : e.Graphics.DrawString(Math.Round(AccessDR("STotal"), Users_Digits), TFont_Bold, Brushes.Black, New RectangleF(5, Y, 70, 20), StrFormat)
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                     MySQLCmd.CommandText = SS
                     MyDR = MySQLCmd.ExecuteReader()

@@ -15,11 +15,11 @@ Public Class FrmBAA72
 
         ' Both dates are inclusive. Types 0 and 2 quote dates as strings, and type 1 wraps them in
         ' # marks.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -46,26 +46,26 @@ Public Class FrmBAA72
 
         ' CheckBox4 keeps sent rows and CheckBox5 unsent rows. If both are checked, both
         ' conditions apply and no row matches.
-        If CheckBox4.Checked = True And DatabaseType = 0 Then
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SS &= " And [Send] = 'True'"
         End If
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             SS &= " And [Send] = True"
         End If
 
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SS &= " And [Send] = 'False'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             SS &= " And [Send] = False"
         End If
 
         ' An empty TPay matches every non-null TPay. Single quotes, and for MySQL backslashes, are
         ' doubled inside the literal.
-        SS &= " And [TPay] Like '%" & Replace(If(DatabaseType = 2, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%'" & " And [CodeInv] >= 8"
+        SS &= " And [TPay] Like '%" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(TPay.Text, "\", "\\"), TPay.Text), "'", "''") & "%'" & " And [CodeInv] >= 8"
         ' An empty cashier entry means all cashiers.
         If UserName.Text <> "" Then
-            SS &= " And [UserName] = " & "'" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
+            SS &= " And [UserName] = " & "'" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
 
         If Is_SP = False Then
@@ -73,7 +73,7 @@ Public Class FrmBAA72
         End If
 
         ' The MySQL conversion runs last so that every part appended above is converted.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -114,16 +114,16 @@ Public Class FrmBAA72
 
         DT.Clear()
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Only outgoing rows count: rows with QtyIn other than zero, and rows whose NoInv
             ' equals the fixed marker text, add nothing.
             STable = "[SGroup], Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END), " & Users_Digits & ") AS SQtyOut"
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = "[SGroup], Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0)), " & Users_Digits & ") AS SQtyOut"
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Users_Check(33) decides whether GG_Total is multiplied or divided by SolM. For
             ' GG_Total 50 and SolM 2 that is 100 or 25.
             If Users_Check(33) = True Then
@@ -131,7 +131,7 @@ Public Class FrmBAA72
             Else
                 STable &= ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total / [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Users_Check(33) = True Then
                 STable &= ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total * [SolM], 0)), " & Users_Digits & ") AS SumOut"
             Else
@@ -139,33 +139,33 @@ Public Class FrmBAA72
             End If
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Code 8 is labelled tables and 9 takeaway. Any other code, which here means 10 or
             ' above because of the CodeInv >= 8 filter, is labelled delivery.
             STable &= ", CASE WHEN [CodeInv] = 8 THEN 'طاولات' WHEN [CodeInv] = 9 THEN 'سفري' ELSE 'توصيل' END AS SCodeInv"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable &= ", IIf([CodeInv] = 8, 'طاولات', IIf ([CodeInv] = 9, 'سفري', 'توصيل')) AS SCodeInv"
         End If
         ' The raw CodeInv is column 4. It stays hidden, and the slip uses it for the per-type
         ' totals query.
         STable &= ", [CodeInv]"
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             STable = Replace_MySql(STable)
         End If
 
         ' The GROUP BY has to repeat the same CASE/IIf expression as the SELECT, so change both
         ' together.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             SGroupBy = " Group By [SGroup], CASE WHEN [CodeInv] = 8 THEN 'طاولات' WHEN [CodeInv] = 9 THEN 'سفري' ELSE 'توصيل' END, [CodeInv]"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SGroupBy = " Group By [SGroup], IIf([CodeInv] = 8, 'طاولات', IIf([CodeInv] = 9, 'سفري', 'توصيل')), [CodeInv]"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SGroupBy = Replace_MySql(SGroupBy)
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The Order By keeps all rows of one order type together; the slip printer relies on
             ' this to print one heading per type and its totals when the type changes.
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup]", GSQLConnection)
@@ -175,7 +175,7 @@ Public Class FrmBAA72
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -183,7 +183,7 @@ Public Class FrmBAA72
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' This statement is not passed through Replace_MySql, so its column names are written
             ' without brackets.
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, SGroup", MySQLConnection)
@@ -226,7 +226,7 @@ Public Class FrmBAA72
             ' gives 50, 20 and 30, which add up to 100.
             Dim SS3 As String = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther, Sum(SolD) AS SCash, Sum(SolPay - SolD) As SCredit, Sum(SolNet - SolPay) As SDebit From Stock_F" & SWhere
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The command object from the grid query is reused. The grid reader was closed
                 ' above, so a new reader can open on it.
                 GSQLCmd.CommandText = SS3
@@ -244,7 +244,7 @@ Public Class FrmBAA72
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = SS3
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -260,7 +260,7 @@ Public Class FrmBAA72
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = SS3
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -563,7 +563,7 @@ Public Class FrmBAA72
                 ' minus.
                 Dim SS3 As String = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther From Stock_F" & SWhere & " And CodeInv = " & Su
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = SS3
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -597,7 +597,7 @@ Public Class FrmBAA72
                     End If
 
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = SS3
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -631,7 +631,7 @@ Public Class FrmBAA72
                     End If
 
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = SS3
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

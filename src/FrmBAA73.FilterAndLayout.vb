@@ -11,19 +11,19 @@ Partial Public Class FrmBAA73
     ''' </summary>
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] = '" & Format(SDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' This type wraps the date literal in # instead of quotes.
             SS = " Where [Date] = #" & Format(SDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] = '" & Format(SDate.Value, R_Date) & "'"
         End If
         ' This clause is added for every database type. If DatabaseType is not 0, 1 or 2, SS keeps
         ' the caller's value and only gets this clause appended.
         SS = SS & " And [CodeInv] >= 8"
         ' This must run after the CodeInv clause so the whole filter goes through Replace_MySql.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
     Private Sub DG_Size()
         On Error Resume Next

@@ -64,7 +64,7 @@ Partial Public Class FrmBAA73
             ' Reading_Record fills SWhere. The queries below append " And ..." straight after it,
             ' so SWhere must already hold a WHERE clause.
             Call Reading_Record(SWhere)
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     ' Only sales rows count: rows with QtyIn = 0 and whose NoInv is not the fixed
                     ' marker text add to SumOut, and all other rows add 0. Users_Check(33) chooses
@@ -74,34 +74,34 @@ Partial Public Class FrmBAA73
                 Else
                     STable = "[SGroup], Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total / [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     STable = "[SGroup], Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total * [SolM], 0)), " & Users_Digits & ") AS SumOut"
                 Else
                     STable = "[SGroup], Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total / [SolM], 0)), " & Users_Digits & ") AS SumOut"
                 End If
             End If
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 ' CodeInv 8 is labelled as tables and 9 as takeaway, and every other value as
                 ' delivery. The grid code column below is filled only for 8, 9 and 10.
                 STable = STable & ", CASE WHEN [CodeInv] = 8 THEN 'طاولات' WHEN [CodeInv] = 9 THEN 'سفري' ELSE 'توصيل' END AS SCodeInv"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 STable = STable & ", IIf([CodeInv] = 8, 'طاولات', IIf ([CodeInv] = 9, 'سفري', 'توصيل')) AS SCodeInv"
             End If
             STable = STable & ", [CodeInv], [PayE], [VAT]"
             ' Replace_MySql runs only after the whole select list is built, so every part appended
             ' above goes through it.
-            If DatabaseType = 2 Then STable = Replace_MySql(STable)
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.MySql Then STable = Replace_MySql(STable)
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 ' The Group By repeats the whole service-label expression, because SQL Server and
                 ' Access do not accept a select-list alias there. It must stay identical to the
                 ' expression in the select list.
                 SGroupBy = " Group By [SGroup], CASE WHEN [CodeInv] = 8 THEN 'طاولات' WHEN [CodeInv] = 9 THEN 'سفري' ELSE 'توصيل' END, [CodeInv], [PayE], [VAT]"
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 SGroupBy = " Group By [SGroup], IIf([CodeInv] = 8, 'طاولات', IIf([CodeInv] = 9, 'سفري', 'توصيل')), [CodeInv], [PayE], [VAT]"
             End If
-            If DatabaseType = 2 Then SGroupBy = Replace_MySql(SGroupBy)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.MySql Then SGroupBy = Replace_MySql(SGroupBy)
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The Order By on CodeInv, then PayE, then SGroup is required: the break test
                 ' before the totals query only sees the next row, so each service and payment pair
                 ' must come as one unbroken run, or its discount, tax and payment rows would be
@@ -112,12 +112,12 @@ Partial Public Class FrmBAA73
                 ' starts.
                 DT.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [PayE], [SGroup]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' The MySQL Order By uses plain names because this text does not pass through
                 ' Replace_MySql.
                 MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, PayE, SGroup", MySQLConnection)
@@ -213,7 +213,7 @@ Partial Public Class FrmBAA73
                         ' by card, and SolNet - SolPay the part left unpaid. For example, SolNet
                         ' 100, SolPay 70 and SolD 50 give cash 50, card 20 and unpaid 30.
                         Str_RW = "Select Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther, Sum(SolD) AS SSolD, Sum(SolPay - SolD) AS Credit, Sum(SolNet - SolPay) AS Debit From Stock_F" & SWhere & " And CodeInv = " & C_NS & " And PayE = '" & Replace(Check_Zero, "'", "''") & "'"
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             ' The same command and connection are reused with new text. The group
                             ' reader was closed right after DT.Load, and this reader is closed at
                             ' the end of the branch, so only one reader is open at a time.
@@ -349,7 +349,7 @@ Partial Public Class FrmBAA73
                                 End If
                             End If
                             GDR.Close()
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DatabaseTypes.Access Then
                             ' The same rows as the SQL Server branch, read through OleDb.
                             AccessCmd.CommandText = Str_RW
                             AccessDR = AccessCmd.ExecuteReader
@@ -475,7 +475,7 @@ Partial Public Class FrmBAA73
                                 End If
                             End If
                             AccessDR.Close()
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             ' The same rows as the SQL Server branch, read through the MySQL
                             ' connector.
                             MySQLCmd.CommandText = Str_RW

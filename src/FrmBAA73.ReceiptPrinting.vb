@@ -75,17 +75,17 @@ Partial Public Class FrmBAA73
         ' DatabaseType picks the provider: 0 SqlClient, 1 OleDb, 2 MySQL. All three run the same
         ' query text.
         On Error GoTo PrintFailed
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = " & T_NumRec & " Group By Note, CCode Order By CCode, Note", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = " & T_NumRec & " Group By Note, CCode Order By CCode, Note", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = " & T_NumRec & " Group By Note, CCode Order By CCode, Note", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)

@@ -80,7 +80,7 @@ ErrHandler:
             Is_SP = False
             ' DatabaseType 1 takes the date between # delimiters; other types take it as a quoted
             ' string.
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_S] Where [Date] = " & "#" & Format(SDate.Value, R_Date) & "#", "ACC_S", DS)
             Else
                 Call Read_To_DataSet("SELECT * FROM [ACC_S] Where [Date] = " & "'" & Format(SDate.Value, R_Date) & "'", "ACC_S", DS)

@@ -18,17 +18,17 @@ Public Class FrmBAA74
         Dim Num As String = NumInv.Text
         ' Only the MySQL branch doubles backslashes, because MySQL reads a backslash in a quoted
         ' string as an escape. Quotes are doubled for every database.
-        If DatabaseType = 2 Then Num = Replace(Num, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Num = Replace(Num, "\", "\\")
         Num = Replace(Num, "'", "''")
 
-        If (DatabaseType = 0) Then
+        If (DatabaseType = DatabaseTypes.SQLServer) Then
             ' Between includes both end dates.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' Access takes date literals between # marks. SQL Server and MySQL take quoted
             ' strings.
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' The match is a substring match. An empty box gives Like '%%', which keeps every row with
@@ -37,7 +37,7 @@ Public Class FrmBAA74
         '--------------------------------------------------------------------------------------------
         If Is_SP = False Then SS = SS & " And [Number] = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
 
     End Sub
 
@@ -77,7 +77,7 @@ Public Class FrmBAA74
 
         '-------------------------------------------------------------
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
 
             If Option1.Checked = True Then
@@ -102,7 +102,7 @@ Public Class FrmBAA74
                 '-----------------------------------------------------------------------------------------------------------------------------------------
             End If
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Option1.Checked = True Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumInv], [Date], [Money], [SolM], [RMoney], [Code1], [Name1], [Code2], [Total], [NoInv], [Name2] FROM ACC_S" & SWhere & " Order By [Date]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
@@ -123,7 +123,7 @@ Public Class FrmBAA74
                 '-----------------------------------------------------------------------------------------------------------------------------------------
             End If
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             If Option1.Checked = True Then
                 MySQLCmd = New MySqlCommand("SELECT Number, NumInv, Date, Money, SolM, RMoney, Code1, Name1, Code2, Total, NoInv, Name2 FROM ACC_S" & SWhere & " Order By Date", MySQLConnection)
@@ -207,7 +207,7 @@ Public Class FrmBAA74
             Err.Clear()
             ' The totals run only when the grid has rows, so each Sum has input. An empty result
             ' falls to the zeros below.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 If Option1.Checked = True Then
                     ' Money, RMoney, NoInv, Code1, Name1, Code2 and Name2 are converted before
@@ -236,7 +236,7 @@ Public Class FrmBAA74
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 If Option1.Checked = True Then
                     AccessCmd.CommandText = "Select Sum(Val([Money])) AS SCash, Sum([SolM]) AS SCard, Sum(Val([RMoney])) AS SCredit, Sum([Total]) AS STotal, Sum(Val([NoInv])) AS SVAT, Sum(Val([Code1])) AS Eatin, Sum(Val([Name1])) AS Takeaway, Sum(Val([Code2])) AS Delivery, Sum(Val([Name2])) AS NoVAT From [ACC_S]" & SWhere
@@ -261,7 +261,7 @@ Public Class FrmBAA74
                 AccessDR.Close()
 
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 If Option1.Checked = True Then
                     ' DECIMAL(12, Users_Digits) leaves 12 - Users_Digits digits before the point.

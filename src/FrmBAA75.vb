@@ -16,12 +16,12 @@ Public Class FrmBAA75
     Private Sub Reading_Record(ByRef SS As String)
         ' Any failing statement is skipped and the next one still runs.
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' This database type needs # around date literals; the other two use quotes.
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -34,7 +34,7 @@ Public Class FrmBAA75
         End If
         ' The MySQL clause is built in the bracketed form first and then passed through
         ' Replace_MySql.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     ''' <summary>
@@ -67,7 +67,7 @@ Public Class FrmBAA75
         DT1.Clear()
         DT2.Clear()
         DT3.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             If TPay.SelectedIndex = 0 Then
                 ' SelectedIndex 0 groups by day, 1 by month, 2 by year. Day and month are grouped
@@ -86,7 +86,7 @@ Public Class FrmBAA75
                 GDR = GSQLCmd.ExecuteReader : DT3.Load(GDR) : DG.DataSource = DT3 : GDR.Close() : S_Enabled()
             End If
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             If TPay.SelectedIndex = 0 Then
                 ' This branch uses IIf where the other two use CASE; the totals line further down
@@ -101,7 +101,7 @@ Public Class FrmBAA75
                 AccessDR = AccessCmd.ExecuteReader : DT3.Load(AccessDR) : DG.DataSource = DT3 : AccessDR.Close() : S_Enabled()
             End If
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             If TPay.SelectedIndex = 0 Then
                 ' MySQL column names are written without brackets here.
@@ -134,16 +134,16 @@ Public Class FrmBAA75
         ' returns one row, but on an empty range its sums would be NULL.
         If DG.RowCount > 0 Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Reuses the command created in the branch above, so only the text changes and the
                 ' connection stays. Totals are summed from raw rows and rounded once. With
                 ' Users_Digits = 2, two days of 0.004 each show 0.00 per row but 0.01 in the
                 ' total.
                 GSQLCmd.CommandText = "Select Round(Sum(CASE WHEN [TSaleE] = 'Eat in Price' THEN [SolNet] ELSE 0 END), " & Users_Digits & ") AS EatIn, Round(Sum(CASE WHEN [TSaleE] = 'Takeaway Price' THEN [SolNet] ELSE 0 END), " & Users_Digits & ") AS Takeaway, Round(Sum(CASE WHEN [TSaleE] = 'Delivery Price' THEN [SolNet] ELSE 0 END), " & Users_Digits & ") AS Delivery, Round(Sum([SolNet]), " & Users_Digits & ") AS SSolNet From [Stock_F]" & SWhere
                 GDR = GSQLCmd.ExecuteReader() : GDR.Read() : EatIn.Text = "مبيعات طاولة : " & Math.Round(GDR("EatIn"), Users_Digits) : Takeaway.Text = "مبيعات سفري : " & Math.Round(GDR("Takeaway"), Users_Digits) : Delivery.Text = "مبيعات توصيل : " & Math.Round(GDR("Delivery"), Users_Digits) : Total.Text = "إجمالي المبيعات : " & Math.Round(GDR("SSolNet"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Round(Sum(IIf ([TSaleE] = 'Eat in Price', [SolNet], 0)), " & Users_Digits & ") AS EatIn, Round(Sum(IIf ([TSaleE] = 'Takeaway Price', [SolNet], 0)), " & Users_Digits & ") AS Takeaway, Round(Sum(IIf ([TSaleE] = 'Delivery Price', [SolNet], 0)), " & Users_Digits & ") AS Delivery, Round(Sum([SolNet]), " & Users_Digits & ") AS SSolNet From [Stock_F]" & SWhere : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read() : EatIn.Text = "مبيعات طاولة : " & Math.Round(AccessDR("EatIn"), Users_Digits) : Takeaway.Text = "مبيعات سفري : " & Math.Round(AccessDR("Takeaway"), Users_Digits) : Delivery.Text = "مبيعات توصيل : " & Math.Round(AccessDR("Delivery"), Users_Digits) : Total.Text = "إجمالي المبيعات : " & Math.Round(AccessDR("SSolNet"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS EatIn, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS Delivery, Round(Sum(SolNet), " & Users_Digits & ") AS SSolNet From Stock_F" & SWhere : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read() : EatIn.Text = "مبيعات طاولة : " & Math.Round(MyDR("EatIn"), Users_Digits) : Takeaway.Text = "مبيعات سفري : " & Math.Round(MyDR("Takeaway"), Users_Digits) : Delivery.Text = "مبيعات توصيل : " & Math.Round(MyDR("Delivery"), Users_Digits) : Total.Text = "إجمالي المبيعات : " & Math.Round(MyDR("SSolNet"), Users_Digits) : MyDR.Close()
             End If
 

@@ -6,7 +6,7 @@ Public Class FrmBAE1
 
     Private Function Sql_Text(ByVal S As Object) As String
         Sql_Text = Replace(S & "", "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
@@ -22,8 +22,8 @@ Public Class FrmBAE1
 
         If Check1.Checked = True Then S1 = S1 & " And ([NumNow1] <> 0 Or [NumNow2] <> 0)"
 
-        If Check3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Gather] = 'True'"
-        If Check3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Gather] = True"
+        If Check3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Gather] = 'True'"
+        If Check3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Gather] = True"
 
         If Check4.Checked = True Then S1 = S1 & " And [SSelect] = 'X'"
         If Check5.Checked = True Then S1 = S1 & " And [NoPec] = 'مخزنية' And ([NumNow1] + ([NumNow2] * [NumType])) < [NumLow]"
@@ -34,7 +34,7 @@ Public Class FrmBAE1
 
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Dim Xi As Integer
@@ -66,7 +66,7 @@ Public Class FrmBAE1
             End If
         Next
 
-        If DatabaseType = 2 Then STable = Replace_MySql(STable)
+        If DatabaseType = DatabaseTypes.MySql Then STable = Replace_MySql(STable)
     End Sub
 
     Private Sub Get_Fields()
@@ -85,9 +85,9 @@ Public Class FrmBAE1
 
         For Cnt As Integer = 0 To Field_List.Items.Count - 1
 
-            If Users_CheckL(0) = False And Field_List.Items(Cnt) = "SolRet" Then Width_List.Items(Cnt) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(Cnt) = "SolRet" Then Width_List.Items(Cnt) = 0
 
-            If Users_CheckL(16) = False Then
+            If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then
                 If Field_List.Items(Cnt) = "NumIn1" Or _
                    Field_List.Items(Cnt) = "NumOut1" Or _
                    Field_List.Items(Cnt) = "NumNow1" Or _
@@ -231,7 +231,7 @@ Public Class FrmBAE1
             P12.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
     End Sub
 
@@ -250,7 +250,7 @@ Public Class FrmBAE1
         DT = New DataTable
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
@@ -261,7 +261,7 @@ Public Class FrmBAE1
 
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
             GSearch(1) = "SELECT [Number] FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]"
 
@@ -272,7 +272,7 @@ Public Class FrmBAE1
 
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
             GSearch(1) = "SELECT Number FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code"
 
@@ -376,19 +376,19 @@ Public Class FrmBAE1
 
                 If PassGo = True Then
                     Err.Clear()
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [Code] = '" & Sql_Text(DG.Item(1, Rw.Index).Value) & "'"
                         GDR = GSQLCmd.ExecuteReader()
                         GDR.Read()
                         If GDR.HasRows = True Then PassGo = False
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_G Where [Code] = '" & Sql_Text(DG.Item(1, Rw.Index).Value) & "'"
                         AccessDR = AccessCmd.ExecuteReader()
                         AccessDR.Read()
                         If AccessDR.HasRows = True Then PassGo = False
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_G Where Code = '" & Sql_Text(DG.Item(1, Rw.Index).Value) & "'"
                         MyDR = MySQLCmd.ExecuteReader()
                         MyDR.Read()
@@ -498,7 +498,7 @@ Public Class FrmBAE1
             Dim F As New FrmBAE44
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -507,7 +507,7 @@ Public Class FrmBAE1
                     tGroup = GDR("SGroup")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -516,7 +516,7 @@ Public Class FrmBAE1
                     tGroup = AccessDR("SGroup")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

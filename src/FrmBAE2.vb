@@ -24,7 +24,7 @@ Public Class FrmBAE2
 
     Private Function Sql_Text(ByVal Value As String) As String
         Sql_Text = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
@@ -46,14 +46,14 @@ Public Class FrmBAE2
 
         If Check2.Checked = True Then S1 = S1 & " And Style = ''"
         If Check5.Checked = True Then S1 = S1 & " And Style <> ''"
-        If Check3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Gather] = 'True'"
-        If Check3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Gather] = True"
+        If Check3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Gather] = 'True'"
+        If Check3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Gather] = True"
         If SGroup.Text <> "" Then S1 = S1 & " And [SGroup] = '" & Sql_Text(SGroup.Text) & "'"
         If SStock.Text <> "" And Option5.Checked = False Then S1 = S1 & " And [Stock] = '" & Sql_Text(SStock.Text) & "'"
         If Mensure.Text <> "" Then S1 = S1 & " And [Mensure] = '" & Sql_Text(Mensure.Text) & "'"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Read_Table()
@@ -110,7 +110,7 @@ Public Class FrmBAE2
             If Field_List.Items(Xi) = "Mensure" Then Width_List.Items(Xi) = W2
         Next Xi
 
-        If DatabaseType = 2 Then STable = Replace_MySql(STable)
+        If DatabaseType = DatabaseTypes.MySql Then STable = Replace_MySql(STable)
     End Sub
 
     Private Sub Get_Fields()
@@ -128,7 +128,7 @@ Public Class FrmBAE2
         Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 116)
 
         For Xi = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(16) = False Then
+            If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then
                 If Field_List.Items(Xi) = "SNumIn1" Or Field_List.Items(Xi) = "SNumOut1" Or Field_List.Items(Xi) = "SNumNow1" Or Field_List.Items(Xi) = "SFNum1" Or Field_List.Items(Xi) = "SNumIn2" Or Field_List.Items(Xi) = "SNumOut2" Or Field_List.Items(Xi) = "SNumNow2" Or Field_List.Items(Xi) = "SFNum2" Or Field_List.Items(Xi) = "Qty1" Or Field_List.Items(Xi) = "Qty2" Then Width_List.Items(Xi) = 0
             End If
 
@@ -218,7 +218,7 @@ Public Class FrmBAE2
             P12.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -238,7 +238,7 @@ Public Class FrmBAE2
         DT.Clear()
         DT.Columns.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             If Option5.Checked = True Then
                 GSQLCmd = New SqlCommand("SELECT [Number]," & " " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
 
@@ -254,7 +254,7 @@ Public Class FrmBAE2
 
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Option5.Checked = True Then
                 AccessCmd = New OleDbCommand("SELECT [Number]," & " " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
 
@@ -269,7 +269,7 @@ Public Class FrmBAE2
 
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If Option5.Checked = True Then
                 MySQLCmd = New MySqlCommand("SELECT Number," & " " & STable & " FROM Stock_0" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
 
@@ -302,7 +302,7 @@ Public Class FrmBAE2
                 Sqls = "Select Count([Number]) AS CNumber, Sum(((" & SQty1 & " * " & SPrice1 & ") + (" & SQty2 & " * " & SPrice2 & ")) / [SolM]) AS STotal From Stock_" & Sqls & SWhere & TSFilter
             End If
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = Sqls
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -311,7 +311,7 @@ Public Class FrmBAE2
                 STotal.Text = "Total Amount : " & Round(GDR("STotal"), Users_Digits) & " " & Users_Money
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = Sqls
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -320,7 +320,7 @@ Public Class FrmBAE2
                 STotal.Text = "Total Amount : " & Round(AccessDR("STotal"), Users_Digits) & " " & Users_Money
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = Replace_MySql(Sqls)
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -343,11 +343,11 @@ Flex_Err:
         Resume Flex_Close
 Flex_Close:
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR.Close()
         End If
         Me.Cursor = Cursors.Default
@@ -464,7 +464,7 @@ Flex_Close:
 
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -476,7 +476,7 @@ Flex_Close:
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -488,7 +488,7 @@ Flex_Close:
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

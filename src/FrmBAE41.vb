@@ -29,7 +29,7 @@ Public Class FrmBAE41
     Private Function Sql_Text(ByVal S As String) As String
         ' MySQL string literals treat a backslash as an escape by default, so only that server
         ' needs backslashes doubled. Single quotes are doubled for all three.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -39,13 +39,13 @@ Public Class FrmBAE41
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim K As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' DatabaseType 0 is SQL Server, 1 is Access with # date delimiters, and 2 is MySQL.
             ' R_Date must give a date text the chosen server reads.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         '----
@@ -75,11 +75,11 @@ Public Class FrmBAE41
         ElseIf Trim(F_Code.Text) <> "" And Trim(T_Code.Text) <> "" Then
             SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "' And G_Code <= '" & Sql_Text(T_Code.Text) & "'"
         End If
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             ' On SQL Server the bit column is compared with the string 'False', which the server
             ' converts. Access and MySQL take the bare literal.
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         '---
@@ -89,7 +89,7 @@ Public Class FrmBAE41
         ' While Is_SP is False, only rows with Number 0 are kept.
         If Is_SP = False Then SS = SS & " And [Number] = 0"
         '-------
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
         '-------
     End Sub
     Private Sub Get_Fields()
@@ -116,9 +116,9 @@ Public Class FrmBAE41
         Caption2_List.Items.Add("")
 
         For I = 0 To Field_List.Items.Count - 1
-            ' Without Users_CheckL(0), the G_SolRet column gets width 0, matching S_Enabled hiding
+            ' Without Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), the G_SolRet column gets width 0, matching S_Enabled hiding
             ' the profit labels.
-            If Users_CheckL(0) = False And Field_List.Items(I) = "G_SolRet" Then Width_List.Items(I) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(I) = "G_SolRet" Then Width_List.Items(I) = 0
         Next
     End Sub
     Private Sub Auto_Size()
@@ -170,10 +170,10 @@ Public Class FrmBAE41
             P04.Enabled = False : P06.Enabled = False
             P08.Enabled = False : P09.Enabled = False : P11.Enabled = False
         End If
-        ' This is set after the branch, so P08 follows Users_CheckL(0) even when the grid is
+        ' This is set after the branch, so P08 follows Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) even when the grid is
         ' empty.
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0) : SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) : SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     ''' <summary>
     ''' Rebuilds SWhere, reloads the grid and recomputes the totals. The totals query reuses the
@@ -197,7 +197,7 @@ Public Class FrmBAE41
         '--
         Err.Clear()
         If IsSerial Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Dividing by 2 keeps the sign, so the Having keeps groups with a positive net
                 ' quantity.
                 GSQLCmd = New SqlCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , [G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", GSQLConnection)
@@ -207,7 +207,7 @@ Public Class FrmBAE41
                 DG.DataSource = DT1
                 GDR.Close()
                 Call S_Enabled()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Stock], SGroup , [G_Code], [G_Name], [Type], [Color], [Mensure], [Serial], Sum([QtyIn] - [QtyOut]) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And [Serial] <> '' Group By [Type], [Stock], SGroup , [G_Code], [G_Name], [Color], [Mensure], [Serial] Having (Sum([QtyIn] - [QtyOut]) / 2) > 0 Order By [G_Code]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 If Err.Number <> 0 Then ErrText = Err.Description
@@ -215,7 +215,7 @@ Public Class FrmBAE41
                 DG.DataSource = DT1
                 AccessDR.Close()
                 Call S_Enabled()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT Stock, SGroup, G_Code, G_Name, Type, Color, Mensure, Serial, Sum(QtyIn - QtyOut) AS QtyNow FROM Stock_F_G" & SWhere & TSFilter & " And Serial <> '' Group By Type, Stock, SGroup, G_Code, G_Name, Color, Mensure, Serial Having (Sum(QtyIn - QtyOut) / 2) > 0 Order By G_Code", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 If Err.Number <> 0 Then ErrText = Err.Description
@@ -234,7 +234,7 @@ Public Class FrmBAE41
             DG.Columns(6).Width = 100 : DG.Columns(5).Visible = False : DG.Columns(7).Visible = False
             DG.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         Else
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 If Err.Number <> 0 Then ErrText = Err.Description
@@ -242,7 +242,7 @@ Public Class FrmBAE41
                 DG.DataSource = DT
                 GDR.Close()
                 Call S_Enabled()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM Stock_F_G" & SWhere & TSFilter & " Order By [Date], [Number], [Num], [TypeE]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 If Err.Number <> 0 Then ErrText = Err.Description
@@ -250,7 +250,7 @@ Public Class FrmBAE41
                 DG.DataSource = DT
                 AccessDR.Close()
                 Call S_Enabled()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM Stock_F_G" & SWhere & TSFilter & " Order By Date, Number, Num, TypeE", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 If Err.Number <> 0 Then ErrText = Err.Description
@@ -269,7 +269,7 @@ Public Class FrmBAE41
         SumRet.Text = "Profit Value : 0" : NH.Text = "Profit Ratio : 0"
         If ErrText <> "" Then Me.Cursor = Cursors.Default : MsgBox(ErrText, MsgBoxStyle.Critical) : Exit Sub
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then
                     ' Users_Check(33) decides whether values are multiplied or divided by SolM,
                     ' and the three database branches must stay in step. Rows with NoInv 'مناقلة'
@@ -293,7 +293,7 @@ Public Class FrmBAE41
                     NH.Text = "Profit Ratio : 0"
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SumRet, Sum(IIf ([QtyOut] = 0 And [NoInv] <> 'مناقلة', [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And [NoInv] <> 'مناقلة', [GG_Total] * [SolM], 0)) AS TotalOut From Stock_F_G" & SWhere & TSFilter & " And [NoInv] <> 'تصحيح'"
                 Else
@@ -309,7 +309,7 @@ Public Class FrmBAE41
                     NH.Text = "Profit Ratio : 0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SumRet, Sum(CASE WHEN QtyOut = 0 And NoInv <> 'مناقلة' THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And NoInv <> 'مناقلة' THEN GG_Total * SolM ELSE 0 END) AS TotalOut From Stock_F_G" & SWhere & TSFilter & " And NoInv <> 'تصحيح'"
                 Else
@@ -446,19 +446,19 @@ Public Class FrmBAE41
         If DG.RowCount = 0 Then Exit Sub
         Dim I As New FrmBNE1
         DG.Focus() : New_Edit(3) = P04.Enabled : GSearch(1) = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Number and Num are read from the first and last grid columns. If no row matches,
             ' T_NumRec keeps its earlier value.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then T_NumRec = GDR("G_NumCode")
             GDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then T_NumRec = AccessDR("G_NumCode")
             AccessDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then T_NumRec = MyDR("G_NumCode")
@@ -504,19 +504,19 @@ Public Class FrmBAE41
         If DG.RowCount > 0 Then
             Dim I As New FrmBAE44
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 ' tCode and tGroup are handed to FrmBAE44 through shared variables. tColor and
                 ' tMensure are cleared so no earlier colour or unit narrows it.
                 If GDR.HasRows Then tCode = GDR("G_Code") : tGroup = GDR("SGroup")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then tCode = AccessDR("G_Code") : tGroup = AccessDR("SGroup")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then tCode = MyDR("G_Code") : tGroup = MyDR("SGroup")
@@ -617,19 +617,19 @@ Public Class FrmBAE41
         On Error Resume Next
         Dim Found As Boolean = False
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Only Number is used here. CodeInv picks which document form opens and T_NumRec tells
             ' it which record; if nothing is found, no form opens.
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number") : Found = True
             GDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number") : Found = True
             AccessDR.Close() : Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number") : Found = True

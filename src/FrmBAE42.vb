@@ -8,20 +8,20 @@ Public Class FrmBAE42
     Dim SWhere As String
     Dim STable As String
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         '1. Period
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & _
                 "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & _
                 "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & _
                 "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -50,9 +50,9 @@ Public Class FrmBAE42
         ElseIf Trim(F_Code.Text) <> "" And Trim(T_Code.Text) <> "" Then
             SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "' And G_Code <= '" & Sql_Text(T_Code.Text) & "'"
         End If
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         'S Group
@@ -63,7 +63,7 @@ Public Class FrmBAE42
         If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & Sql_Text(SStock.Text) & "'"
         'Debug-Open Table
         If Is_SP = False Then SS = SS & " And [Number] = 0"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Get_Fields()
@@ -80,7 +80,7 @@ Public Class FrmBAE42
         Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 127)
         Dim I As Integer
         For I = 0 To Field_List.Items.Count - 1
-            If Users_CheckL(0) = False And Field_List.Items(I) = "SG_SolRet" Then
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(I) = "SG_SolRet" Then
                 Width_List.Items.Item(I) = 0
             End If
         Next I
@@ -157,9 +157,9 @@ Public Class FrmBAE42
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0) 'Edit Field Columns
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) 'Edit Field Columns
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -173,7 +173,7 @@ Public Class FrmBAE42
         DT.Columns.Clear()
 
         '2. Reading
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather]" & _
                 ", CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT" & _
                 " FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup]" & _
@@ -184,7 +184,7 @@ Public Class FrmBAE42
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather]" & _
                 ", IIf([CodeInv] = 6, [VAT], 0) AS SVAT" & _
                 " FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [SGroup]" & _
@@ -195,7 +195,7 @@ Public Class FrmBAE42
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather" & _
                 ", CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT" & _
                 " FROM Stock_F_G" & SWhere & " Group By Number, Rmoney, Stock, SGroup" & _
@@ -222,7 +222,7 @@ Public Class FrmBAE42
         SumRet.Text = "Profit Value : 0"
         NH.Text = "Profit Ratio : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut" & _
                         ", Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut" & _
@@ -273,7 +273,7 @@ Public Class FrmBAE42
                 End If
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut" & _
                         ", Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut" & _
@@ -322,7 +322,7 @@ Public Class FrmBAE42
                 End If
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut" & _
                         ", Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut" & _
@@ -379,9 +379,9 @@ Public Class FrmBAE42
         Exit Sub
 Flex_Err:
         Me.Cursor = Cursors.Default
-        If DatabaseType = 0 AndAlso GDR IsNot Nothing Then GDR.Close()
-        If DatabaseType = 1 AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
-        If DatabaseType = 2 AndAlso MyDR IsNot Nothing Then MyDR.Close()
+        If DatabaseType = DatabaseTypes.SQLServer AndAlso GDR IsNot Nothing Then GDR.Close()
+        If DatabaseType = DatabaseTypes.Access AndAlso AccessDR IsNot Nothing Then AccessDR.Close()
+        If DatabaseType = DatabaseTypes.MySql AndAlso MyDR IsNot Nothing Then MyDR.Close()
         MsgBox(Err.Description, MsgBoxStyle.Exclamation)
     End Sub
 
@@ -588,17 +588,17 @@ Flex_Err:
         On Error Resume Next
         Dim Found As Boolean = False
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows Then tNumInv = GDR("CodeInv") : T_NumRec = GDR("Number") : Found = True
             GDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv") : T_NumRec = AccessDR("Number") : Found = True
             AccessDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows Then tNumInv = MyDR("CodeInv") : T_NumRec = MyDR("Number") : Found = True
             MyDR.Close()

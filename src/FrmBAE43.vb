@@ -24,7 +24,7 @@ Public Class FrmBAE43
         SValues.Add(Value)
         ' OleDb binds "?" markers by position, so on Access the names given in Set_Params do not
         ' matter and only the order of SValues does.
-        If DatabaseType = 1 Then Return "?"
+        If DatabaseType = DatabaseTypes.Access Then Return "?"
         Return "@P" & (SValues.Count - 1)
     End Function
     Private Sub Set_Params(ByVal Cmd As DbCommand)
@@ -46,13 +46,13 @@ Public Class FrmBAE43
         Dim i, j As Integer
         ' Clears SValues first so placeholder numbering restarts at @P0 for each refresh.
         SValues.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' BETWEEN includes both end dates. Access needs # delimiters around dates, while SQL
             ' Server and MySQL take quoted strings.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' Each unchecked document type in either list removes that NoInvE value. The item captions
@@ -82,9 +82,9 @@ Public Class FrmBAE43
         End If
         ' Users without right 34 see only rows with SP false. SQL Server gets the quoted literal
         ' 'False'; the other databases get the bare boolean.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         ' Empty combo boxes add no condition, so an empty group, unit or store means all of them.
@@ -95,7 +95,7 @@ Public Class FrmBAE43
         If Is_SP = False Then SS = SS & " And [Number] = 0"
         ' Runs last so the complete clause, with every condition appended, goes through
         ' Replace_MySql.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
     ''' <summary>
     ''' Rebuilds the four parallel lists that describe the grid columns. Entry i of each list
@@ -118,7 +118,7 @@ Public Class FrmBAE43
         For i = 0 To Field_List.Items.Count - 1
             ' Users without right 0 get a zero width for the SG_SolRet column. This matches
             ' S_Enabled, which hides the profit labels for the same users.
-            If Not Users_CheckL(0) And Field_List.Items(i) = "SG_SolRet" Then
+            If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And Field_List.Items(i) = "SG_SolRet" Then
                 Width_List.Items(i) = 0
             End If
         Next
@@ -202,9 +202,9 @@ Public Class FrmBAE43
             P11.Enabled = False
         End If
         ' This runs after both branches, so P08 follows right 0 even when the grid is empty.
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     ''' <summary>
     ''' Reloads the grid and then the totals. Both queries use the same SWhere and TSFilter, so they
@@ -223,7 +223,7 @@ Public Class FrmBAE43
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The CASE expression is repeated in Group By because it is a selected column.
             ' TSFilter holds a HAVING clause, so it must sit between Group By and Order By.
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInvE], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [SsendE], [TypeE], [Gather], CASE WHEN [CodeInv] = 6 THEN [VAT] ELSE 0 END" & TSFilter & " Order By [Date], [Number]", GSQLConnection)
@@ -234,7 +234,7 @@ Public Class FrmBAE43
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) AS SVAT FROM Stock_F_G" & SWhere & " Group By [Number], [Rmoney], [Stock], [NoInvE], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [SsendE], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & " Order By [Date], [Number]", AccessConnection)
             Set_Params(AccessCmd)
             AccessDR = AccessCmd.ExecuteReader
@@ -243,7 +243,7 @@ Public Class FrmBAE43
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT FROM Stock_F_G" & SWhere & " Group By Number, Rmoney, Stock, NoInvE, NumInv, Date, Code, Name, Ccode, Customer, SsendE, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & " Order By Date, Number", MySQLConnection)
             Set_Params(MySQLCmd)
             MyDR = MySQLCmd.ExecuteReader
@@ -262,7 +262,7 @@ Public Class FrmBAE43
         SumRet.Text = "Profit Value : 0"
         NH.Text = "Profit Ratio : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Right 33 chooses whether values are multiplied or divided by SolM.
                 If Users_Check(33) Then
                     ' This reuses GSQLCmd, so the parameters bound above still fill the
@@ -291,7 +291,7 @@ Public Class FrmBAE43
                     NH.Text = "Profit Ratio : 0"
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SQtyIn]) AS SSQtyIn, Sum([SQtyOut]) AS SSQtyOut, Sum([SG_SolRet]) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum([QtyIn]) AS SQtyIn, Sum([QtyOut]) AS SQtyOut, Sum([G_SolRet] * [SolM]) AS SG_SolRet, Sum(IIf ([QtyOut] = 0 And [NoInv] <> 'مناقلة', [GG_Total] * [SolM], 0)) AS TotalIn, Sum(IIf ([QtyIn] = 0 And [NoInv] <> 'مناقلة', [GG_Total] * [SolM], 0)) AS TotalOut, [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0) From Stock_F_G" & SWhere & " And [NoInv] <> 'تصحيح' Group By [Number], [Rmoney], [Stock], [NoInv], [NumInv], [Date], [Code], [Name], [Ccode], [Customer], [Ssend], [TypeE], [Gather], IIf([CodeInv] = 6, [VAT], 0)" & TSFilter & ")"
                 Else
@@ -311,7 +311,7 @@ Public Class FrmBAE43
                     NH.Text = "Profit Ratio : 0"
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SQtyIn) AS SSQtyIn, Sum(SQtyOut) AS SSQtyOut, Sum(SG_SolRet) AS SumRet, Sum(TotalIn) AS STotalIn, Sum(TotalOut) AS STotalOut From (Select Sum(QtyIn) AS SQtyIn, Sum(QtyOut) AS SQtyOut, Sum(G_SolRet * SolM) AS SG_SolRet, Sum(CASE WHEN QtyOut = 0 And NoInv <> 'مناقلة' THEN GG_Total * SolM ELSE 0 END) AS TotalIn, Sum(CASE WHEN QtyIn = 0 And NoInv <> 'مناقلة' THEN GG_Total * SolM ELSE 0 END) AS TotalOut, Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END AS SVAT From Stock_F_G" & SWhere & " And NoInv <> 'تصحيح' Group By Number, Rmoney, Stock, NoInv, NumInv, Date, Code, Name, Ccode, Customer, Ssend, TypeE, Gather, CASE WHEN CodeInv = 6 THEN VAT ELSE 0 END" & TSFilter & ") AS STable"
                 Else
@@ -334,11 +334,11 @@ Public Class FrmBAE43
             End If
         End If
         ' Drops the bound values so Open_Form can run plain text on the same command object.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
         End If
         Me.Cursor = Cursors.Default
@@ -621,7 +621,7 @@ Public Class FrmBAE43
         On Error Resume Next
         Dim Found As Boolean = False
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -632,7 +632,7 @@ Public Class FrmBAE43
             End If
             GDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F_G] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -643,7 +643,7 @@ Public Class FrmBAE43
             End If
             AccessDR.Close()
             Is_Save(3) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F_G Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader()
             MyDR.Read()

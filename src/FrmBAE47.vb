@@ -5,11 +5,11 @@ Public Class FrmBAE47
     Dim Width_List As New ListBox, Field_List As New ListBox, Caption1_List As New ListBox, Caption2_List As New ListBox
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & (Format(FDate.Value, R_Date)) & "' And '" & (Format(TDate.Value, R_Date)) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & (Format(FDate.Value, R_Date)) & "# And #" & (Format(TDate.Value, R_Date)) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & (Format(FDate.Value, R_Date)) & "' And '" & (Format(TDate.Value, R_Date)) & "'"
         End If
         Dim I, J As Integer
@@ -31,18 +31,18 @@ Public Class FrmBAE47
         ElseIf Trim(F_Code.Text) <> "" And Trim(T_Code.Text) <> "" Then
             SS = SS & " And G_Code >= '" & Sql_Text(F_Code.Text) & "' And G_Code <= '" & Sql_Text(T_Code.Text) & "'"
         End If
-        If Not Users_Check(34) And DatabaseType = 0 Then SS = SS & " And [SP] = 'False'" _
-        Else If Not Users_Check(34) And Not DatabaseType = 0 Then SS = SS & " And [SP] = False"
+        If Not Users_Check(34) And DatabaseType = DatabaseTypes.SQLServer Then SS = SS & " And [SP] = 'False'" _
+        Else If Not Users_Check(34) And Not DatabaseType = DatabaseTypes.SQLServer Then SS = SS & " And [SP] = False"
         If SGroup.Text <> "" Then SS = SS & " And [SGroup] = '" & Sql_Text(SGroup.Text) & "'"
         If Mensure.Text <> "" Then SS = SS & " And [Mensure] = '" & Sql_Text(Mensure.Text) & "'"
         If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & Sql_Text(SStock.Text) & "'"
 
         If Is_SP = False Then SS = SS & " And [G_NumCode] = 0"
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
     Private Sub Get_Fields()
@@ -56,7 +56,7 @@ Public Class FrmBAE47
             If Not Users_CheckL(17) And Field_List.Items(i) = "SumIn2" Then Width_List.Items(i) = 0
             If Not Users_CheckL(17) And Field_List.Items(i) = "SumIn3" Then Width_List.Items(i) = 0
             If Not Users_CheckL(18) And Field_List.Items(i) = "SumOut" Then Width_List.Items(i) = 0
-            If Not Users_CheckL(0) And Field_List.Items(i) = "SG_SolRet" Then Width_List.Items(i) = 0
+            If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And Field_List.Items(i) = "SG_SolRet" Then Width_List.Items(i) = 0
         Next
     End Sub
     Private Sub Auto_Size()
@@ -78,24 +78,24 @@ Public Class FrmBAE47
         Else
             P04.Enabled = False : P06.Enabled = False : P08.Enabled = False : P09.Enabled = False : P10.Enabled = False : P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(17) : SFQty.Visible = Users_CheckL(17) : SumIn1.Visible = Users_CheckL(17) : SumIn2.Visible = Users_CheckL(17) : SumIn3.Visible = Users_CheckL(17) : SumOut.Visible = Users_CheckL(18) : SG_SolRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(17) : SFQty.Visible = Users_CheckL(17) : SumIn1.Visible = Users_CheckL(17) : SumIn2.Visible = Users_CheckL(17) : SumIn3.Visible = Users_CheckL(17) : SumOut.Visible = Users_CheckL(18) : SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New System.Data.SqlClient.SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], [SGroup], [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & " Order By [SGroup], [G_Code], [Stock], [Type]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader() : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], [SGroup], [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & " Order By [SGroup], [G_Code], [Stock], [Type]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader() : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode" & TSFilter & " Order By SGroup, G_Code, Stock, Type", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader() : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
@@ -104,7 +104,7 @@ Public Class FrmBAE47
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         SFQty.Text = "Opening Cost : " & 0 : SumIn1.Text = "Input Cost : " & 0 : SumIn2.Text = "Output Cost : " & 0 : SumOut.Text = "Output Value : " & 0 : SumIn3.Text = "Balance Cost : " & 0 : SG_SolRet.Text = "Profit Value : " & 0
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & ") AS STable" : GDR = GSQLCmd.ExecuteReader() : GDR.Read()
                 SFQty.Text = "Opening Cost : " & Math.Round(GDR("SSFQty"), Users_Digits)
                 SumIn1.Text = "Input Cost : " & Math.Round(GDR("SSumIn1"), Users_Digits)
@@ -112,7 +112,7 @@ Public Class FrmBAE47
                 SumOut.Text = "Output Value : " & Math.Round(GDR("SSumOut"), Users_Digits)
                 SumIn3.Text = "Balance Cost : " & Math.Round(GDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode]" & TSFilter & ")" : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                 SFQty.Text = "Opening Cost : " & Math.Round(AccessDR("SSFQty"), Users_Digits)
                 SumIn1.Text = "Input Cost : " & Math.Round(AccessDR("SSumIn1"), Users_Digits)
@@ -120,7 +120,7 @@ Public Class FrmBAE47
                 SumOut.Text = "Output Value : " & Math.Round(AccessDR("SSumOut"), Users_Digits)
                 SumIn3.Text = "Balance Cost : " & Math.Round(AccessDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode" & TSFilter & ") AS STable" : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                 SFQty.Text = "Opening Cost : " & Math.Round(MyDR("SSFQty"), Users_Digits)
                 SumIn1.Text = "Input Cost : " & Math.Round(MyDR("SSumIn1"), Users_Digits)

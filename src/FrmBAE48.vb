@@ -24,7 +24,7 @@ Public Class FrmBAE48
         ' Doubles single quotes. On MySQL it also doubles backslashes, because MySQL string
         ' literals treat a backslash as an escape: O'B\1 becomes O''B\\1.
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S = Replace(S, "\", "\\")
         End If
         Return S
@@ -36,11 +36,11 @@ Public Class FrmBAE48
 
         ' Only the date literal syntax differs by type. Access needs # delimiters, and the others
         ' take quoted strings in R_Date format.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -86,9 +86,9 @@ Public Class FrmBAE48
         End If
         ' Without right 34, only rows with SP false are shown. SQL Server compares against the
         ' string 'False', and the other types use a boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
 
@@ -111,7 +111,7 @@ Public Class FrmBAE48
 
         ' SS is built in bracket syntax for every database type and passes through Replace_MySql
         ' last on MySQL, so any new clause must be added above this call.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
 
@@ -147,7 +147,7 @@ Public Class FrmBAE48
             If (Not Users_CheckL(18)) And Field_List.Items(I) = "SumOut" Then
                 Width_List.Items(I) = 0
             End If
-            If (Not Users_CheckL(0)) And Field_List.Items(I) = "SG_SolRet" Then
+            If (Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)) And Field_List.Items(I) = "SG_SolRet" Then
                 Width_List.Items(I) = 0
             End If
         Next
@@ -225,7 +225,7 @@ Public Class FrmBAE48
         SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -241,7 +241,7 @@ Public Class FrmBAE48
 
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G" _
                                 & SWhere & " Group By [Stock], [SGroup]" & TSFilter _
                                 & " Order By [SGroup], [Stock]", GSQLConnection)
@@ -251,7 +251,7 @@ Public Class FrmBAE48
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" _
                                 & SWhere & " Group By [Stock], [SGroup]" & TSFilter _
                                 & " Order By [SGroup], [Stock]", AccessConnection)
@@ -261,7 +261,7 @@ Public Class FrmBAE48
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Exclamation)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" _
                                 & SWhere & " Group By Stock, SGroup" & TSFilter _
                                 & " Order By SGroup, Stock", MySQLConnection)
@@ -286,7 +286,7 @@ Public Class FrmBAE48
 
         ' The totals are queried only when the grouped select returned rows.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 With GSQLCmd
                     .CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable _
                         & " FROM Stock_F_G" _
@@ -301,7 +301,7 @@ Public Class FrmBAE48
                     SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                     GDR.Close()
                 End With
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 With AccessCmd
                     .CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable _
                         & " FROM Stock_F_G" _
@@ -316,7 +316,7 @@ Public Class FrmBAE48
                     SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                     AccessDR.Close()
                 End With
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 With MySQLCmd
                     .CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable _
                         & " FROM Stock_F_G" _

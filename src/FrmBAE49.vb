@@ -24,11 +24,11 @@ Public Class FrmBAE49
         Dim i As Int32
         ' Each engine needs its own date literal: quoted text for the SqlClient and MySQL
         ' branches, #...# for OleDb. Between keeps both end dates.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' An item unchecked in either list is excluded. Types the user has no permission for exist
@@ -59,9 +59,9 @@ Public Class FrmBAE49
         End If
         ' Without permission 34, rows flagged SP are hidden. DatabaseType 0 gets the quoted
         ' literal 'False'; the other engines get a boolean literal.
-        If Users_Check(34) = False And DatabaseType = 0 Then
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = 'False'"
-        ElseIf Users_Check(34) = False And DatabaseType <> 0 Then
+        ElseIf Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [SP] = False"
         End If
         If SGroup.Text <> "" Then
@@ -79,7 +79,7 @@ Public Class FrmBAE49
             SS = SS & " And [Stock] = ''"
         End If
         ' Applied last so it sees every condition appended above.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -100,7 +100,7 @@ Public Class FrmBAE49
             If Users_CheckL(17) = False And Field_List.Items(i) = "SumIn2" Then Width_List.Items(i) = 0
             If Users_CheckL(17) = False And Field_List.Items(i) = "SumIn3" Then Width_List.Items(i) = 0
             If Users_CheckL(18) = False And Field_List.Items(i) = "SumOut" Then Width_List.Items(i) = 0
-            If Users_CheckL(0) = False And Field_List.Items(i) = "SG_SolRet" Then Width_List.Items(i) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(i) = "SG_SolRet" Then Width_List.Items(i) = 0
         Next
     End Sub
 
@@ -178,7 +178,7 @@ Public Class FrmBAE49
         SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -195,7 +195,7 @@ Public Class FrmBAE49
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' TSFilter is a HAVING clause, so it must come after Group By and before Order By.
             ' STable is the select list for both this query and the totals.
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", GSQLConnection)
@@ -207,7 +207,7 @@ Public Class FrmBAE49
 
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By [Stock]" & TSFilter & " Order By [Stock]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
 
@@ -217,7 +217,7 @@ Public Class FrmBAE49
 
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & " Order By Stock", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
 
@@ -238,7 +238,7 @@ Public Class FrmBAE49
         SumIn3.Text = "Balance Cost : 0"
         SG_SolRet.Text = "Profit Value : 0"
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The totals rerun the same grouped SELECT, HAVING filter included, as a subquery,
                 ' so they always sum exactly the rows shown in the grid.
                 GSQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From " & _
@@ -256,7 +256,7 @@ Public Class FrmBAE49
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' The OleDb branch uses the derived table without an alias; SQL Server and MySQL
                 ' require one, hence AS STable in the other two branches.
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From " & _
@@ -272,7 +272,7 @@ Public Class FrmBAE49
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From " & _
                                         "(SELECT " & STable & " FROM Stock_F_G" & SWhere & " Group By Stock" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader

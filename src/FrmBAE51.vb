@@ -25,7 +25,7 @@ Public Class FrmBAE51
     Private Function Sql_Text(ByVal S As String) As String
         ' MySQL treats backslash as an escape inside string literals, so it is doubled there
         ' first; the quote doubling below applies to every database type.
-        If (DatabaseType = 2) Then S = Replace(S, "\", "\\")
+        If (DatabaseType = DatabaseTypes.MySql) Then S = Replace(S, "\", "\\")
         S = Replace(S, "'", "''")
         Return S
     End Function
@@ -45,13 +45,13 @@ Public Class FrmBAE51
         If (Check1.Checked = True) Then S1 += " And ([NumNow1] <> 0 Or [NumNow2] <> 0)"
         ' On SQL Server (type 0) Gather is compared with the string 'True'. OleDb and MySQL below
         ' use a boolean literal.
-        If (Check3.Checked = True And DatabaseType = 0) Then S1 += " And [Gather] = 'True'"
-        If (Check3.Checked = True And DatabaseType <> 0) Then S1 += " And [Gather] = True"
+        If (Check3.Checked = True And DatabaseType = DatabaseTypes.SQLServer) Then S1 += " And [Gather] = 'True'"
+        If (Check3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer) Then S1 += " And [Gather] = True"
         If (Check4.Checked = True) Then S1 += " And [SSelect] = 'X'"
         If (SGroup.Text <> "") Then S1 += " And [SGroup] = '" & Sql_Text(SGroup.Text) & "'"
         If (Is_SP = False) Then S1 += " And [Number] = 0"
         ' This runs last so the MySQL rewrite sees every clause added above.
-        If (DatabaseType = 2) Then S1 = Replace_MySql(S1)
+        If (DatabaseType = DatabaseTypes.MySql) Then S1 = Replace_MySql(S1)
     End Sub
     '-----------------------------------------------
     Private Sub Get_Fields()
@@ -70,8 +70,8 @@ Public Class FrmBAE51
         For I As Integer = 0 To Field_List.Items.Count - 1
             ' A width of 0 hides the column, so access rights hide columns without changing the
             ' query.
-            If (Users_CheckL(0) = False And (Field_List.Items(I) = "SolRet" Or Field_List.Items(I) = "PSolRet")) Then Width_List.Items(I) = 0
-            If (Users_CheckL(16) = False) Then
+            If (Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And (Field_List.Items(I) = "SolRet" Or Field_List.Items(I) = "PSolRet")) Then Width_List.Items(I) = 0
+            If (Users_CheckL(Enum_CheckL.Balance_Stock) = False) Then
                 If (Field_List.Items(I) = "NumIn1" Or Field_List.Items(I) = "NumOut1" Or Field_List.Items(I) = "NumNow1" Or Field_List.Items(I) = "FNum1" Or Field_List.Items(I) = "NumIn2" Or Field_List.Items(I) = "NumOut2" Or Field_List.Items(I) = "NumNow2" Or Field_List.Items(I) = "FNum2") Then Width_List.Items(I) = 0
             End If
             If (Users_CheckL(17) = False) Then
@@ -142,7 +142,7 @@ Public Class FrmBAE51
         End If
         ' This runs after the If, so P08 depends only on right 0 and overrides the False set for
         ' an empty grid.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     '-----------------------------------------------
     Private Sub Flex_Ref()
@@ -159,7 +159,7 @@ Public Class FrmBAE51
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If (DatabaseType = 0) Then
+        If (DatabaseType = DatabaseTypes.SQLServer) Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -167,7 +167,7 @@ Public Class FrmBAE51
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf (DatabaseType = 1) Then
+        ElseIf (DatabaseType = DatabaseTypes.Access) Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By [SGroup], [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -175,7 +175,7 @@ Public Class FrmBAE51
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf (DatabaseType = 2) Then
+        ElseIf (DatabaseType = DatabaseTypes.MySql) Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_A" & SWhere & TSFilter & " Order By SGroup, Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -190,7 +190,7 @@ Public Class FrmBAE51
         ' shown. With no rows, fixed zero texts are shown instead.
         If (DG.RowCount > 0) Then
             TQty.Text = "Products Total : " & DG.Rows.Count
-            If (DatabaseType = 0) Then
+            If (DatabaseType = DatabaseTypes.SQLServer) Then
                 ' This reuses the command created above in the same call, with only the text
                 ' replaced.
                 GSQLCmd.CommandText = "Select Sum([SolRet]) AS SSolRet From [Stock_A]" & SWhere & TSFilter
@@ -198,13 +198,13 @@ Public Class FrmBAE51
                 GDR.Read()
                 SolRet.Text = "Profit Total : " & Math.Round(GDR.Item("SSolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf (DatabaseType = 1) Then
+            ElseIf (DatabaseType = DatabaseTypes.Access) Then
                 AccessCmd.CommandText = "Select Sum([SolRet]) AS SSolRet From [Stock_A]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 SolRet.Text = "Profit Total : " & Math.Round(AccessDR.Item("SSolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf (DatabaseType = 2) Then
+            ElseIf (DatabaseType = DatabaseTypes.MySql) Then
                 MySQLCmd.CommandText = "Select Sum(SolRet) AS SSolRet From Stock_A" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -319,7 +319,7 @@ Public Class FrmBAE51
         If (DG.RowCount > 0) Then
             Dim StForm As New FrmBAE44
             DG.Focus()
-            If (DatabaseType = 0) Then
+            If (DatabaseType = DatabaseTypes.SQLServer) Then
                 ' The current row's Code and SGroup are loaded into tCode and tGroup for FrmBAE44,
                 ' and tColor and tMensure are cleared.
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
@@ -330,7 +330,7 @@ Public Class FrmBAE51
                     tGroup = GDR.Item("SGroup")
                 End If
                 GDR.Close()
-            ElseIf (DatabaseType = 1) Then
+            ElseIf (DatabaseType = DatabaseTypes.Access) Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -339,7 +339,7 @@ Public Class FrmBAE51
                     tGroup = AccessDR.Item("SGroup")
                 End If
                 AccessDR.Close()
-            ElseIf (DatabaseType = 2) Then
+            ElseIf (DatabaseType = DatabaseTypes.MySql) Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -5,19 +5,19 @@ Public Class FrmBAE52
     Dim TSFilter As String, SWhere As String, STable As String
 
     Private Function SqlText(ByVal S As String) As String
-        If MdlConnection.DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If MdlConnection.DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
 
-        If MdlConnection.DatabaseType = 0 Then
+        If MdlConnection.DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, MdlConnection.R_Date) & "' And '" & Format(TDate.Value, MdlConnection.R_Date) & "'"
         Else
-            If MdlConnection.DatabaseType = 1 Then
+            If MdlConnection.DatabaseType = DatabaseTypes.Access Then
                 SS = " Where [Date] Between #" & Format(FDate.Value, MdlConnection.R_Date) & "# And #" & Format(TDate.Value, MdlConnection.R_Date) & "#"
             Else
-                If MdlConnection.DatabaseType = 2 Then
+                If MdlConnection.DatabaseType = DatabaseTypes.MySql Then
                     SS = " Where [Date] Between '" & Format(FDate.Value, MdlConnection.R_Date) & "' And '" & Format(TDate.Value, MdlConnection.R_Date) & "'"
                 End If
             End If
@@ -56,7 +56,7 @@ Public Class FrmBAE52
         If Is_SP = False Then
             SS = SS & " And [NumCode] = 0"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = MdlConnection.Replace_MySql(SS)
         End If
     End Sub
@@ -75,7 +75,7 @@ Public Class FrmBAE52
 
         Read_Records(STable, Field_List, Caption1_List, Caption2_List, Width_List, 136)
         For i = 0 To Field_List.Items.Count - 1
-            If Not MdlConnection.Users_CheckL(0) And Field_List.Items(i) = "SSolRet" Then Width_List.Items(i) = 0
+            If Not MdlConnection.Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And Field_List.Items(i) = "SSolRet" Then Width_List.Items(i) = 0
         Next
     End Sub
     Private Sub Auto_Size()
@@ -137,9 +137,9 @@ Public Class FrmBAE52
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = MdlConnection.Users_CheckL(0)
+        P08.Enabled = MdlConnection.Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
-        SumRet.Visible = MdlConnection.Users_CheckL(0)
+        SumRet.Visible = MdlConnection.Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -153,7 +153,7 @@ Public Class FrmBAE52
         DT.Clear()
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NumCode], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & " Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -161,7 +161,7 @@ Public Class FrmBAE52
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [NumCode], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NumCode], [Code], [Name]" & TSFilter & " Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -169,7 +169,7 @@ Public Class FrmBAE52
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NumCode, " & STable & " FROM Stock_F_G" & SWhere & " Group By NumCode, Code, Name" & TSFilter & " Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -186,7 +186,7 @@ Public Class FrmBAE52
         SumRet.Text = "Profits Total : 0"
 
         If DG.RowCount > 0 Then
-            If MdlConnection.DatabaseType = 0 Then
+            If MdlConnection.DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", [NumCode] FROM Stock_F_G" & SWhere & " Group By [Code], [Name], [NumCode]" & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -194,7 +194,7 @@ Public Class FrmBAE52
                 Daen.Text = "Sales Total : " & Math.Round(GDR("SDaen"), MdlConnection.Users_Digits)
                 SumRet.Text = "Profits Total : " & Math.Round(GDR("SumRet"), MdlConnection.Users_Digits)
                 GDR.Close()
-            ElseIf MdlConnection.DatabaseType = 1 Then
+            ElseIf MdlConnection.DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", [NumCode] FROM Stock_F_G" & SWhere & " Group By [Code], [Name], [NumCode]" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -202,7 +202,7 @@ Public Class FrmBAE52
                 Daen.Text = "Sales Total : " & Math.Round(AccessDR("SDaen"), MdlConnection.Users_Digits)
                 SumRet.Text = "Profits Total : " & Math.Round(AccessDR("SumRet"), MdlConnection.Users_Digits)
                 AccessDR.Close()
-            ElseIf MdlConnection.DatabaseType = 2 Then
+            ElseIf MdlConnection.DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", NumCode FROM Stock_F_G" & SWhere & " Group By Code, Name, NumCode" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -352,7 +352,7 @@ Public Class FrmBAE52
             Dim FO As New FrmAAE2
             DG.Focus()
             MdlConnection.tCode = ""
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -360,7 +360,7 @@ Public Class FrmBAE52
                     MdlConnection.tCode = GDR("Code")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -368,7 +368,7 @@ Public Class FrmBAE52
                     MdlConnection.tCode = AccessDR("Code")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -14,7 +14,7 @@ Public Class FrmBAE53
     Dim TSFilter, SWhere, STable As String
 
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -22,11 +22,11 @@ Public Class FrmBAE53
         Dim ic, I As Integer
 
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -62,7 +62,7 @@ Public Class FrmBAE53
 
         If Is_SP = False Then SS = SS & " And [NumCode] = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Get_Fields()
@@ -83,7 +83,7 @@ Public Class FrmBAE53
         Dim I As Integer
 
         For I = 0 To Field_List.Items.Count - 1
-            If Not Users_CheckL(0) And Field_List.Items.Item(I) = "SSolRet" Then Width_List.Items.Item(I) = 0
+            If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And Field_List.Items.Item(I) = "SSolRet" Then Width_List.Items.Item(I) = 0
         Next
     End Sub
     Private Sub Auto_Size()
@@ -159,9 +159,9 @@ Public Class FrmBAE53
             P11.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
-        SumRet.Visible = Users_CheckL(0)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -177,21 +177,21 @@ Public Class FrmBAE53
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [NCustomer], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NCustomer], [CCode], [Customer]" & TSFilter & " Order By [CCode]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [NCustomer], " & STable & " FROM Stock_F_G" & SWhere & " Group By [NCustomer], [CCode], [Customer]" & TSFilter & " Order By [CCode]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT NCustomer, " & STable & " FROM Stock_F_G" & SWhere & " Group By NCustomer, CCode, Customer" & TSFilter & " Order By CCode", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -207,7 +207,7 @@ Public Class FrmBAE53
         SumRet.Text = "Profits Total : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", [NCustomer] FROM Stock_F_G" & SWhere & " Group By [CCode], [Customer], [NCustomer]" & TSFilter & ") AS STable"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -218,7 +218,7 @@ Public Class FrmBAE53
                 SumRet.Text = "Profits Total : " & Math.Round(GDR.Item("SumRet"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", [NCustomer] FROM Stock_F_G" & SWhere & " Group By [CCode], [Customer], [NCustomer]" & TSFilter & ")"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -229,7 +229,7 @@ Public Class FrmBAE53
                 SumRet.Text = "Profits Total : " & Math.Round(AccessDR.Item("SumRet"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Maden) AS SMaden, Sum(Daen) AS SDaen, Sum(SSolRet) AS SumRet From (SELECT " & STable & ", NCustomer FROM Stock_F_G" & SWhere & " Group By CCode, Customer, NCustomer" & TSFilter & ") AS STable"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -413,7 +413,7 @@ Err_Flex:
             Dim FrmAAE7 As New FrmAAE7
             DG.Focus()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
 
@@ -424,7 +424,7 @@ Err_Flex:
                 End If
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Val(DG(0, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader
 
@@ -435,7 +435,7 @@ Err_Flex:
                 End If
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & Val(DG(0, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader
 

@@ -24,16 +24,16 @@ Public Class FrmBAE54
 
     Private Function Safe_Text(ByVal S As String) As String
         Safe_Text = Replace(S, "'", "''")
-        If DatabaseType = 2 Then Safe_Text = Replace(Safe_Text, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Safe_Text = Replace(Safe_Text, "\", "\\")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -47,31 +47,31 @@ Public Class FrmBAE54
         If Users_CheckL(71) = False Then S1 = S1 & " And [CodeInv] <> 2"
         If Users_CheckL(101) = False Then S1 = S1 & " And [CodeInv] <> 8 And [CodeInv] <> 9"
 
-        If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False Or Users_CheckL(106) = False) And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'False'"
-        If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False Or Users_CheckL(106) = False) And DatabaseType <> 0 Then S1 = S1 & " And [SP] = False"
+        If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False Or Users_CheckL(106) = False) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'False'"
+        If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False Or Users_CheckL(106) = False) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = False"
 
-        If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False Or Users_CheckL(107) = False) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False Or Users_CheckL(107) = False) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False Or Users_CheckL(107) = False) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False Or Users_CheckL(107) = False) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False Or Users_CheckL(108) = False) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False Or Users_CheckL(108) = False) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-
-
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False Or Users_CheckL(108) = False) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False Or Users_CheckL(108) = False) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
 
-        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+
+        If CheckBox3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = True"
+
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
+
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
 
         If CheckBox6.Checked Then
             S1 = S1 & " And [SolNet] <> [SolPay]"
@@ -81,7 +81,7 @@ Public Class FrmBAE54
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -155,7 +155,7 @@ Public Class FrmBAE54
             P08.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -173,7 +173,7 @@ Public Class FrmBAE54
         DT.Clear()
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -182,7 +182,7 @@ Public Class FrmBAE54
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -191,7 +191,7 @@ Public Class FrmBAE54
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -208,7 +208,7 @@ Public Class FrmBAE54
 
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -220,7 +220,7 @@ Public Class FrmBAE54
                 SolRet.Text = "Profits Total : " & Math.Round(GDR("SSolRet"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolRet] * [SolM]) AS SSolRet From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -232,7 +232,7 @@ Public Class FrmBAE54
                 SolRet.Text = "Profits Total : " & Math.Round(AccessDR("SSolRet"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(SolRet * SolM) AS SSolRet From Stock_F" & SWhere & TSFilter
                 Else
@@ -320,19 +320,19 @@ Public Class FrmBAE54
 
         T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then tNumInv = GDR!CodeInv
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then tNumInv = AccessDR!CodeInv
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -428,19 +428,19 @@ P04_Err:
             tNoInv = NoInv.Text
             T_NumRec = Val(DG(0, DG.CurrentRow.Index).Value)
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tNumInv = GDR!CodeInv
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tNumInv = AccessDR!CodeInv
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

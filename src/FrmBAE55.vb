@@ -18,17 +18,17 @@ Public Class FrmBAE55
     Private STable As String
 
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         ' On Error Resume Next
-        If (DatabaseType = 0) Then
+        If (DatabaseType = DatabaseTypes.SQLServer) Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf (DatabaseType = 1) Then
+        ElseIf (DatabaseType = DatabaseTypes.Access) Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf (DatabaseType = 2) Then
+        ElseIf (DatabaseType = DatabaseTypes.MySql) Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -44,29 +44,29 @@ Public Class FrmBAE55
         If Not (Users_CheckL(71)) Then S1 = S1 & " And [CodeInv] <> 2"
         If Not (Users_CheckL(101)) Then S1 = S1 & " And [CodeInv] <> 8 And [CodeInv] <> 9"
 
-        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106)) And (DatabaseType = 0) Then S1 = S1 & " And [SP] = 'False'"
-        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106)) And Not (DatabaseType = 0) Then S1 = S1 & " And [SP] = False"
+        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106)) And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [SP] = 'False'"
+        If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76) Or Users_CheckL(106)) And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [SP] = False"
 
-        If Not (Users_CheckL(57) Or Users_CheckL(67) Or Users_CheckL(77) Or Users_CheckL(107)) And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'False'"
-        If Not (Users_CheckL(57) Or Users_CheckL(67) Or Users_CheckL(77) Or Users_CheckL(107)) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
-        If Not (Users_CheckL(58) Or Users_CheckL(68) Or Users_CheckL(78) Or Users_CheckL(108)) And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'True'"
-        If Not (Users_CheckL(58) Or Users_CheckL(68) Or Users_CheckL(78) Or Users_CheckL(108)) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+        If Not (Users_CheckL(57) Or Users_CheckL(67) Or Users_CheckL(77) Or Users_CheckL(107)) And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'False'"
+        If Not (Users_CheckL(57) Or Users_CheckL(67) Or Users_CheckL(77) Or Users_CheckL(107)) And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = False"
+        If Not (Users_CheckL(58) Or Users_CheckL(68) Or Users_CheckL(78) Or Users_CheckL(108)) And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'True'"
+        If Not (Users_CheckL(58) Or Users_CheckL(68) Or Users_CheckL(78) Or Users_CheckL(108)) And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = False"
-        If CheckBox5.Checked And (DatabaseType = 0) Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [SP] = True"
+        If CheckBox1.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [SP] = True"
         If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
 
         If Not (Is_SP) Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -145,21 +145,21 @@ Public Class FrmBAE55
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -171,7 +171,7 @@ Public Class FrmBAE55
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([MVAT] * [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -182,7 +182,7 @@ Public Class FrmBAE55
                 STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
                 MVAT.Text = "VAT Amount : " & Math.Round(GDR("SMVAT"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([MVAT] * [SolM]) AS SMVAT From [Stock_F]" & SWhere & TSFilter
                 Else
@@ -193,7 +193,7 @@ Public Class FrmBAE55
                 STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 MVAT.Text = "VAT Amount : " & Math.Round(AccessDR("SMVAT"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(MVAT * SolM) AS SMVAT From Stock_F" & SWhere & TSFilter
                 Else
@@ -274,19 +274,19 @@ Public Class FrmBAE55
         tNoInv = NoInv.Text
         DG.Focus()
         T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             If GDR.HasRows Then tNumInv = GDR("CodeInv")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -370,19 +370,19 @@ Public Class FrmBAE55
             e.SuppressKeyPress = True
             tNoInv = NoInv.Text
             T_NumRec = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then tNumInv = GDR("CodeInv")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then tNumInv = AccessDR("CodeInv")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

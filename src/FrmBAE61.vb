@@ -4,15 +4,15 @@ Imports MySql.Data.MySqlClient
 
 Public Class FrmBAE61
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
-        If DatabaseType = 0 Then SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'" _
-                        Else If DatabaseType = 1 Then SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#" _
-                        Else If DatabaseType = 2 Then SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
+        If DatabaseType = DatabaseTypes.SQLServer Then SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'" _
+                        Else If DatabaseType = DatabaseTypes.Access Then SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#" _
+                        Else If DatabaseType = DatabaseTypes.MySql Then SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         Dim I As Integer
         For I = 0 To List1.Items.Count - 1
             If List1.GetItemChecked(I) = False Then SS = SS & " And [NoInvE] <> '" & List1.Items(I) & "'"
@@ -28,8 +28,8 @@ Public Class FrmBAE61
         Else If Trim(F_Code.Text) = "" And Trim(T_Code.Text) <> "" Then SS = SS & " And G_Code <= '" & SqlText(T_Code.Text) & "'" _
         Else If Trim(F_Code.Text) <> "" And Trim(T_Code.Text) <> "" Then SS = SS & " And G_Code >= '" & SqlText(F_Code.Text) & "' And G_Code <= '" & SqlText(T_Code.Text) & "'"
 
-        If Users_Check(34) = False And DatabaseType = 0 Then SS = SS & " And [SP] = 'False'" _
-                Else If Users_Check(34) = False And DatabaseType <> 0 Then SS = SS & " And [SP] = False"
+        If Users_Check(34) = False And DatabaseType = DatabaseTypes.SQLServer Then SS = SS & " And [SP] = 'False'" _
+                Else If Users_Check(34) = False And DatabaseType <> DatabaseTypes.SQLServer Then SS = SS & " And [SP] = False"
 
         If SGroup.Text <> "" Then SS = SS & " And [SGroup] = '" & SqlText(SGroup.Text) & "'"
 
@@ -37,7 +37,7 @@ Public Class FrmBAE61
         If SStock.Text <> "" Then SS = SS & " And [Stock] = '" & SqlText(SStock.Text) & "'"
         If Is_SP = False Then SS = SS & " And [G_NumCode] = 0"
 
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub Get_Fields()
@@ -59,7 +59,7 @@ Public Class FrmBAE61
             If Users_CheckL(17) = False And Field_List.Items(I) = "SumIn2" Then Width_List.Items(I) = 0
             If Users_CheckL(17) = False And Field_List.Items(I) = "SumIn3" Then Width_List.Items(I) = 0
             If Users_CheckL(18) = False And Field_List.Items(I) = "SumOut" Then Width_List.Items(I) = 0
-            If Users_CheckL(0) = False And Field_List.Items(I) = "SG_SolRet" Then Width_List.Items(I) = 0
+            If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Field_List.Items(I) = "SG_SolRet" Then Width_List.Items(I) = 0
         Next
 
     End Sub
@@ -129,7 +129,7 @@ Public Class FrmBAE61
         SumIn2.Visible = Users_CheckL(17)
         SumIn3.Visible = Users_CheckL(17)
         SumOut.Visible = Users_CheckL(18)
-        SG_SolRet.Visible = Users_CheckL(0)
+        SG_SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -142,7 +142,7 @@ Public Class FrmBAE61
         DT.Clear()
 
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , " & _
                                     "[G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & Val(Text1.Text) & TSFilter & " Order By SGroup, [G_Code], [Stock], [Type]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -151,7 +151,7 @@ Public Class FrmBAE61
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & SWhere & " Group By [Stock], SGroup , " & _
                                 "[G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & Val(Text1.Text) & TSFilter & " Order By SGroup, [G_Code], [Stock], [Type]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -160,7 +160,7 @@ Public Class FrmBAE61
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT " & STable & ", G_NumCode FROM Stock_F_G" & SWhere & " Group By Stock, SGroup, " & _
                             "G_Code, G_Name, Mensure, Type, G_NumCode Having Count(Number) <= " & Val(Text1.Text) & TSFilter & " Order By SGroup, G_Code, Stock, Type", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -181,7 +181,7 @@ Public Class FrmBAE61
         SG_SolRet.Text = "Profit Value : 0"
 
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, " & _
                                 "Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
                                 SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & _
@@ -196,7 +196,7 @@ Public Class FrmBAE61
                 SumIn3.Text = "Balance Cost : " & Math.Round(GDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(GDR("SSG_SolRet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, " & _
                                 "Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", [G_NumCode] FROM Stock_F_G" & _
                                 SWhere & " Group By [Stock], SGroup , [G_Code], [G_Name], [Mensure], [Type], [G_NumCode] Having Count([Number]) <= " & _
@@ -212,7 +212,7 @@ Public Class FrmBAE61
                 SumIn3.Text = "Balance Cost : " & Math.Round(AccessDR("SSumIn3"), Users_Digits)
                 SG_SolRet.Text = "Profit Value : " & Math.Round(AccessDR("SSG_SolRet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SFQty) AS SSFQty, Sum(SumIn1) AS SSumIn1, Sum(SumIn2) AS SSumIn2, Sum(SumIn3) AS SSumIn3, " & _
                                 "Sum(SumOut) AS SSumOut, Sum(SG_SolRet) AS SSG_SolRet From (SELECT " & STable & ", G_NumCode FROM Stock_F_G" & _
                                 SWhere & " Group By Stock, SGroup, G_Code, G_Name, Mensure, Type, G_NumCode Having Count(Number) <= " & _

@@ -10,14 +10,14 @@ Public Class FrmBAE71
     Dim Is_SP As Boolean = False
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' DatabaseType 0 is SQL Server, 1 is Access and 2 is MySQL, matching the connections
             ' used in Flex_Ref. Access needs # around dates, and MySQL gets its clause rewritten
             ' by Replace_MySql at the end.
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -46,21 +46,21 @@ Public Class FrmBAE71
 
         ' The SQL Server path compares Send as text, and the other databases use boolean literals.
         ' If both boxes are checked, both conditions are applied together.
-        If CheckBox4.Checked And DatabaseType = 0 Then SS = SS & " And [Send] = 'True'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then SS = SS & " And [Send] = True"
-        If CheckBox5.Checked And DatabaseType = 0 Then SS = SS & " And [Send] = 'False'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then SS = SS & " And [Send] = False"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then SS = SS & " And [Send] = 'True'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then SS = SS & " And [Send] = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then SS = SS & " And [Send] = 'False'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then SS = SS & " And [Send] = False"
 
         ' Doubling single quotes, and for MySQL backslashes, keeps the selected text inside the SQL
         ' literal. Like with % on both sides matches the text anywhere in TPayE. CodeInv >= 8 keeps
         ' only restaurant order types.
-        SS = SS & " And [TPayE] Like '%" & Replace(If(DatabaseType = 2, Replace(TPayE.Text, "\", "\\"), TPayE.Text), "'", "''") & "%' And [CodeInv] >= 8"
+        SS = SS & " And [TPayE] Like '%" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(TPayE.Text, "\", "\\"), TPayE.Text), "'", "''") & "%' And [CodeInv] >= 8"
 
-        If UserName.Text <> "" Then SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
+        If UserName.Text <> "" Then SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
 
         If Is_SP = False Then SS = SS & " And [Number] = 0"
         ' The conversion runs last so it sees every condition added above.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
@@ -90,23 +90,23 @@ Public Class FrmBAE71
         DT.Clear()
 
         STable = "[G_NumCode], [SGroup], [G_Code], [G_Name], [Type]"
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Only rows with QtyIn = 0 and an NoInv different from the fixed literal count toward
             ' quantity. Other rows still form groups but add 0.
             STable = STable & ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END), " & Users_Digits & ") AS SQtyOut"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = STable & ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0)), " & Users_Digits & ") AS SQtyOut"
         End If
 
         ' Option 33 decides whether the amount is multiplied or divided by SolM. Example: GG_Total
         ' 100 with SolM 4 gives 400 or 25. The result is rounded to Users_Digits.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             If Users_Check(33) Then
                 STable = STable & ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total * [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
             Else
                 STable = STable & ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total / [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Users_Check(33) Then
                 STable = STable & ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total * [SolM], 0)), " & Users_Digits & ") AS SumOut"
             Else
@@ -114,35 +114,35 @@ Public Class FrmBAE71
             End If
         End If
 
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             STable = STable & ", CASE WHEN [CodeInv] = 8 THEN 'Eat in' WHEN [CodeInv] = 9 THEN 'Takeaway' ELSE 'Delivery' END AS SCodeInv"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = STable & ", IIf([CodeInv] = 8, 'Eat in', IIf ([CodeInv] = 9, 'Takeaway', 'Delivery')) AS SCodeInv"
         End If
         STable = STable & ", [CodeInv]"
-        If DatabaseType = 2 Then STable = Replace_MySql(STable)
+        If DatabaseType = DatabaseTypes.MySql Then STable = Replace_MySql(STable)
 
         ' The label expression is repeated in Group By instead of using the SCodeInv alias,
         ' because SQL Server and Access do not accept select aliases in Group By.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             SGroupBy = " Group By [G_NumCode], [SGroup], [G_Code], [G_Name], [Type], CASE WHEN [CodeInv] = 8 THEN 'Eat in' WHEN [CodeInv] = 9 THEN 'Takeaway' ELSE 'Delivery' END, [CodeInv]"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SGroupBy = " Group By [G_NumCode], [SGroup], [G_Code], [G_Name], [Type], IIf([CodeInv] = 8, 'Eat in', IIf([CodeInv] = 9, 'Takeaway', 'Delivery')), [CodeInv]"
         End If
-        If DatabaseType = 2 Then SGroupBy = Replace_MySql(SGroupBy)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.MySql Then SGroupBy = Replace_MySql(SGroupBy)
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' SWhere always starts with " Where", so " And TypeE = ''" can be appended directly.
             ' The totals query below reuses GSQLCmd with new CommandText.
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup], [G_Name], [Type]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup], [G_Name], [Type]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, SGroup, G_Name, Type", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
@@ -174,7 +174,7 @@ Public Class FrmBAE71
             ' Totals are summed from Stock_F with the same SWhere and no TypeE condition. SCash,
             ' SCredit and SDebit use the same split as the payment boxes in Reading_Record.
             Dim SC As String = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther, Sum(SolD) AS SCash, Sum(SolPay - SolD) As SCredit, Sum(SolNet - SolPay) As SDebit From Stock_F" & SWhere
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = SC : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 Me.Cash = Math.Round(GDR("SCash"), Users_Digits)
                 Me.Credit = Math.Round(GDR("SCredit"), Users_Digits)
@@ -183,7 +183,7 @@ Public Class FrmBAE71
                 Me.VAT = Math.Round(GDR("SMVAT"), Users_Digits)
                 Me.Other = Math.Round(GDR("SSolOther"), Users_Digits)
                 Me.Total = Math.Round(GDR("STotal"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = SC : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 Me.Cash = Math.Round(AccessDR("SCash"), Users_Digits)
                 Me.Credit = Math.Round(AccessDR("SCredit"), Users_Digits)
@@ -192,7 +192,7 @@ Public Class FrmBAE71
                 Me.VAT = Math.Round(AccessDR("SMVAT"), Users_Digits)
                 Me.Other = Math.Round(AccessDR("SSolOther"), Users_Digits)
                 Me.Total = Math.Round(AccessDR("STotal"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = SC : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 Me.Cash = Math.Round(MyDR("SCash"), Users_Digits)
                 Me.Credit = Math.Round(MyDR("SCredit"), Users_Digits)
@@ -402,7 +402,7 @@ Public Class FrmBAE71
                     ' The subtotal reuses SWhere plus the group's CodeInv, so it honours the same
                     ' date, payment, cashier and sent filters as the grid.
                     SS = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther From Stock_F" & SWhere & " And CodeInv = " & Yaxis6
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = SS : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                         ' Each subtotal line is printed only when its rounded value is non-zero,
                         ' and Yaxis1 moves down only for printed lines. Discount gets a trailing
@@ -436,7 +436,7 @@ Public Class FrmBAE71
                             e.Graphics.DrawString(Format(GDR("STotal"), "0.00"), Font1, Brushes.Black, New RectangleF(200, Yaxis1, 70, 20), SF)
                         End If
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = SS : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                         If Math.Round(AccessDR("SSolH"), Users_Digits) <> 0 Then
                             Yaxis1 += 20
@@ -467,7 +467,7 @@ Public Class FrmBAE71
                             e.Graphics.DrawString(Format(AccessDR("STotal"), "0.00"), Font1, Brushes.Black, New RectangleF(200, Yaxis1, 70, 20), SF)
                         End If
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = SS : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                         If Math.Round(MyDR("SSolH"), Users_Digits) <> 0 Then
                             Yaxis1 += 20

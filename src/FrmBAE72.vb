@@ -23,11 +23,11 @@ Public Class FrmBAE72
         ' Type 0 runs through SqlCommand and type 1 through OleDb, which takes # date delimiters.
         ' Type 2 uses the bracketed type 0 syntax, and the finished clause is passed through
         ' Replace_MySql at the end.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' In Flex_Ref, CodeInv 8 is labeled Eat in, 9 Takeaway, and any other value Delivery. An
@@ -61,31 +61,31 @@ Public Class FrmBAE72
 
         ' Type 0 compares Send against the text 'True' or 'False'; the other types use the bare
         ' literal. Checking both CheckBox4 and CheckBox5 appends both conditions together.
-        If CheckBox4.Checked = True And DatabaseType = 0 Then
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = 'True'"
         End If
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = True"
         End If
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = 'False'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             SS = SS & " And [Send] = False"
         End If
 
         ' Quotes, and for MySQL backslashes, are doubled to keep the text inside the literal. An
         ' empty payment selection gives Like '%%', which matches every non-null TPayE. CodeInv >= 8
         ' keeps type 8 and above, and anything besides 8 and 9 is labeled Delivery.
-        SS = SS & " And [TPayE] Like '%" & Replace(If(DatabaseType = 2, Replace(TPayE.Text, "\", "\\"), TPayE.Text), "'", "''") & "%' And [CodeInv] >= 8"
+        SS = SS & " And [TPayE] Like '%" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(TPayE.Text, "\", "\\"), TPayE.Text), "'", "''") & "%' And [CodeInv] >= 8"
 
         If UserName.Text <> "" Then
-            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = 2, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
+            SS = SS & " And [UserName] = '" & Replace(If(DatabaseType = DatabaseTypes.MySql, Replace(UserName.Text, "\", "\\"), UserName.Text), "'", "''") & "'"
         End If
         If Is_SP = False Then
             SS = SS & " And [Number] = 0"
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
 
@@ -115,15 +115,15 @@ Public Class FrmBAE72
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Rows whose NoInv equals the fixed marker text, or whose QtyIn is nonzero, add
             ' nothing to the quantity or the amount. Sums are rounded to Users_Digits in the query
             ' itself.
             STable = "[SGroup], Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END), " & Users_Digits & ") AS SQtyOut"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = "[SGroup], Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0)), " & Users_Digits & ") AS SQtyOut"
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             ' Users_Check(33) decides whether GG_Total is multiplied or divided by SolM before
             ' summing.
             If Users_Check(33) = True Then
@@ -131,50 +131,50 @@ Public Class FrmBAE72
             Else
                 STable = STable & ", Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total / [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Users_Check(33) = True Then
                 STable = STable & ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total * [SolM], 0)), " & Users_Digits & ") AS SumOut"
             Else
                 STable = STable & ", Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total / [SolM], 0)), " & Users_Digits & ") AS SumOut"
             End If
         End If
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             STable = STable & ", CASE WHEN [CodeInv] = 8 THEN 'Eat in' WHEN [CodeInv] = 9 THEN 'Takeaway' ELSE 'Delivery' END AS SCodeInv"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             STable = STable & ", IIf([CodeInv] = 8, 'Eat in', IIf ([CodeInv] = 9, 'Takeaway', 'Delivery')) AS SCodeInv"
         End If
         STable = STable & ", [CodeInv]"
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             STable = Replace_MySql(STable)
         End If
 
         ' The Group By repeats the label expression from STable word for word, because these
         ' engines group by expression, not by the select alias. Keep the two identical.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             SGroupBy = " Group By [SGroup], CASE WHEN [CodeInv] = 8 THEN 'Eat in' WHEN [CodeInv] = 9 THEN 'Takeaway' ELSE 'Delivery' END, [CodeInv]"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SGroupBy = " Group By [SGroup], IIf([CodeInv] = 8, 'Eat in', IIf([CodeInv] = 9, 'Takeaway', 'Delivery')), [CodeInv]"
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SGroupBy = Replace_MySql(SGroupBy)
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [SGroup]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, SGroup", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -225,7 +225,7 @@ Public Class FrmBAE72
             Dim STotal As String = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther, Sum(SolD) AS SCash, Sum(SolPay - SolD) As SCredit, Sum(SolNet - SolPay) As SDebit From Stock_F" & SWhere
             ' This reuses the command object created for the grid query, so it depends on that
             ' branch having run first. PrintPageHandler reuses it the same way.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = STotal
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -239,7 +239,7 @@ Public Class FrmBAE72
                 Other = Math.Round(GDR("SSolOther"), Users_Digits)
                 Total = Math.Round(GDR("STotal"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = STotal
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -251,7 +251,7 @@ Public Class FrmBAE72
                 Other = Math.Round(AccessDR("SSolOther"), Users_Digits)
                 Total = Math.Round(AccessDR("STotal"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = STotal
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -580,7 +580,7 @@ Public Class FrmBAE72
                     ' CodeInv. Lines that round to zero are left out, and the discount prints with
                     ' a trailing minus.
                     SS = "Select Sum(SolNet) AS STotal, Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther From Stock_F" & SWhere & " And CodeInv = " & CodeInv
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = SS
                         GDR = GSQLCmd.ExecuteReader
                         GDR.Read()
@@ -613,7 +613,7 @@ Public Class FrmBAE72
                             e.Graphics.DrawString(Format(GDR("STotal"), "0.00"), FontBodyBold, Brushes.Black, New RectangleF(200, TopLogo, 70, 20), SFormat)
                         End If
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = SS
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
@@ -646,7 +646,7 @@ Public Class FrmBAE72
                             e.Graphics.DrawString(Format(AccessDR("STotal"), "0.00"), FontBodyBold, Brushes.Black, New RectangleF(200, TopLogo, 70, 20), SFormat)
                         End If
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = SS
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()

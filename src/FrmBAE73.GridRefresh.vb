@@ -96,7 +96,7 @@ Partial Public Class FrmBAE73
                 ' start the WHERE clause and already contain a condition.
                 Call Reading_Record(SWhere)
 
-                If DatabaseType = 0 Or DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                     ' Users_Check(33) decides whether GG_Total is multiplied or divided by SolM.
                     ' Example: GG_Total 120 and SolM 4 give 480 when it is set and 30 when it is
                     ' not. Only rows with QtyIn = 0 and NoInv different from the fixed text are
@@ -108,7 +108,7 @@ Partial Public Class FrmBAE73
                         STable = "[SGroup], Round(Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN GG_Total / [SolM] ELSE 0 END), " & Users_Digits & ") AS SumOut"
                     End If
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         If Users_Check(33) = True Then
                             STable = "[SGroup], Round(Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, GG_Total * [SolM], 0)), " & Users_Digits & ") AS SumOut"
                         Else
@@ -119,11 +119,11 @@ Partial Public Class FrmBAE73
                 ' CodeInv 8 is labelled Eat in and 9 is labelled Takeaway. Every other value, not
                 ' just 10, is labelled Delivery. Such a row still gets no code in column 5,
                 ' because only 8, 9 and 10 are mapped further down.
-                If DatabaseType = 0 Or DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                     STable = STable & _
                     ", CASE WHEN [CodeInv] = 8 THEN 'Eat in' WHEN [CodeInv] = 9 THEN 'Takeaway' ELSE 'Delivery' END AS SCodeInv"
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         STable = STable & ", IIf([CodeInv] = 8, 'Eat in', IIf ([CodeInv] = 9, 'Takeaway', 'Delivery')) AS SCodeInv"
                     End If
                 End If
@@ -134,29 +134,29 @@ Partial Public Class FrmBAE73
                 ' STable and SGroupBy keep bracketed names and go through Replace_MySql for MySQL.
                 ' The MySQL Order By is written without brackets because it does not pass through
                 ' that call.
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     STable = Replace_MySql(STable)
                 End If
 
-                If DatabaseType = 0 Or DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                     ' The Group By repeats the whole CASE/IIf expression instead of the SCodeInv
                     ' alias, because SQL Server and Access do not accept a select alias there. It
                     ' must list exactly the non-aggregated columns of STable, so change both
                     ' together.
                     SGroupBy = " Group By [SGroup], CASE WHEN [CodeInv] = 8 THEN 'Eat in' WHEN [CodeInv] = 9 THEN 'Takeaway' ELSE 'Delivery' END, [CodeInv], [PayE], [VAT]"
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         SGroupBy = " Group By [SGroup], IIf([CodeInv] = 8, 'Eat in', IIf([CodeInv] = 9, 'Takeaway', 'Delivery')), [CodeInv], [PayE], [VAT]"
                     End If
                 End If
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     SGroupBy = Replace_MySql(SGroupBy)
                 End If
 
                 ' DatabaseType 0 runs on SqlClient, 1 on OleDb and 2 on MySQL Connector/NET. All
                 ' three branches build the same text and load it the same way, so change them
                 ' together.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' The Order By on CodeInv and PayE keeps every block's rows next to each
                     ' other, and the look-ahead test further down depends on that. Dropping or
                     ' reordering these keys would close blocks early and repeat the summary lines.
@@ -171,13 +171,13 @@ Partial Public Class FrmBAE73
                     ' The same applies to AccessDR and MyDR.
                     GDR.Close()
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         AccessCmd = New OleDbCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By [CodeInv], [PayE], [SGroup]", AccessConnection)
                         AccessDR = AccessCmd.ExecuteReader
                         DT.Load(AccessDR)
                         AccessDR.Close()
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DatabaseTypes.MySql Then
                             MySQLCmd = New MySqlCommand("SELECT " & STable & " FROM Stock_F_G" & SWhere & " And TypeE = ''" & SGroupBy & " Order By CodeInv, PayE, SGroup", MySQLConnection)
                             MyDR = MySQLCmd.ExecuteReader
                             DT.Load(MyDR)
@@ -316,7 +316,7 @@ Partial Public Class FrmBAE73
                         ' rows the SUMs come back as NULL rather than 0.
                         Rs3 = "Select Sum(SolH) AS SSolH, Sum(MVAT) AS SMVAT, Sum(SolOther) AS SSolOther, Sum(SolD) AS SSolD, " & _
                         "Sum(SolPay - SolD) AS Credit, Sum(SolNet - SolPay) AS Debit From Stock_F" & SWhere & " And CodeInv = " & I_NCode & " And PayE = '" & RNote & "'"
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             GSQLCmd.CommandText = Rs3
                             GDR = GSQLCmd.ExecuteReader
                             GDR.Read()
@@ -497,7 +497,7 @@ Partial Public Class FrmBAE73
                             ' would make that later ExecuteReader fail.
                             GDR.Close()
                         Else
-                            If DatabaseType = 1 Then
+                            If DatabaseType = DatabaseTypes.Access Then
                                 AccessCmd.CommandText = Rs3
                                 AccessDR = AccessCmd.ExecuteReader
                                 AccessDR.Read()
@@ -668,7 +668,7 @@ Partial Public Class FrmBAE73
                                 End If
                                 AccessDR.Close()
                             Else
-                                If DatabaseType = 2 Then
+                                If DatabaseType = DatabaseTypes.MySql Then
                                     MySQLCmd.CommandText = Rs3
                                     MyDR = MySQLCmd.ExecuteReader
                                     MyDR.Read()

@@ -81,7 +81,7 @@ Partial Public Class FrmBAE73
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Note, Sum(Payment) AS SPayment, CCode FROM Stock_J Where NumInv = @NumInv Group By Note, CCode Order By CCode, Note", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@NumInv", T_NumRec)
             MyDR = MySQLCmd.ExecuteReader

@@ -77,7 +77,7 @@ Partial Public Class FrmBAE73
             ' reload. Ref then runs once.
             Is_SP = False
             ' DatabaseType 1 takes #-delimited date literals. Other types take a quoted string.
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 Read_To_DataSet("SELECT * FROM [ACC_S] Where [Date] = #" & Format(SDate.Value, R_Date) & "#", "ACC_S", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_S] Where [Date] = '" & Format(SDate.Value, R_Date) & "'", "ACC_S", DS)

@@ -32,13 +32,13 @@ Public Class FrmBAE74
         On Error Resume Next
         ' Between includes both ends. Access needs # around date literals, while SQL Server and
         ' MySQL take quoted strings.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' MSSQLSERVER
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' MSACCESS
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -46,7 +46,7 @@ Public Class FrmBAE74
         Dim FindNum As String = NumInv.Text
         ' MySQL treats a backslash in a string literal as an escape, so it is doubled there only.
         ' Quotes are doubled for all three engines, so O'5 becomes O''5.
-        If DatabaseType = 2 Then FindNum = FindNum.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then FindNum = FindNum.Replace("\", "\\")
         FindNum = FindNum.Replace("'", "''")
         ' This is a substring match. An empty box gives '%%', which matches any non-null NumInv.
         SS = SS & " And [NumInv] Like '%" & FindNum & "%'"
@@ -54,7 +54,7 @@ Public Class FrmBAE74
 
         ' This runs last, so the whole clause, with its bracketed column names, passes through
         ' Replace_MySql.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     ' Enabled
@@ -89,7 +89,7 @@ Public Class FrmBAE74
         DG.DataSource = Nothing
         DT2.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' MSSQLSERVER
             If Option1.Checked = True Then
                 ' This returns twelve columns in the same positions as the daily query. The header
@@ -113,7 +113,7 @@ Public Class FrmBAE74
 
                 S_Enabled()
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' MSACCESS
             If Option1.Checked = True Then
                 AccessCmd = New OleDbCommand("SELECT [Number], [NumInv], [Date], [Money], [SolM], [RMoney], [Code1], [Name1], [Code2], [Total], [NoInv], [Name2] FROM ACC_S" & SWhere & " Order By [Date]", AccessConnection)
@@ -133,7 +133,7 @@ Public Class FrmBAE74
 
                 S_Enabled()
             End If
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL
             If Option1.Checked = True Then
                 MySQLCmd = New MySqlCommand("SELECT Number, NumInv, Date, Money, SolM, RMoney, Code1, Name1, Code2, Total, NoInv, Name2 FROM ACC_S" & SWhere & " Order By Date", MySQLConnection)
@@ -206,7 +206,7 @@ Public Class FrmBAE74
             ' In the daily view this counts days, since there is one row per Date.
             TQty.Text = "Reports : " & DG.Rows.Count
             Err.Clear()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' MSSQLSERVER
                 If Option1.Checked = True Then
                     ' These ACC_S columns are cast before summing. NoInv feeds VAT, Code1 feeds
@@ -234,7 +234,7 @@ Public Class FrmBAE74
                 Takeaway.Text = Math.Round(GDR("Takeaway"), Users_Digits)
                 Delivery.Text = Math.Round(GDR("Delivery"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' MSACCESS
                 If Option1.Checked = True Then
                     ' Val turns the text columns into numbers for Access.
@@ -257,7 +257,7 @@ Public Class FrmBAE74
                 Takeaway.Text = Math.Round(AccessDR("Takeaway"), Users_Digits)
                 Delivery.Text = Math.Round(AccessDR("Delivery"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' MySQL
                 If Option1.Checked = True Then
                     ' DECIMAL(12, Users_Digits) leaves 12 - Users_Digits integer digits. With 2

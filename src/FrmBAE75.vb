@@ -13,11 +13,11 @@ Public Class FrmBAE75
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' Only rows whose NoInv equals this fixed label are counted.
@@ -28,7 +28,7 @@ Public Class FrmBAE75
 
         ' The clause is written in bracket syntax shared by all kinds, so for MySQL it goes
         ' through Replace_MySql before use.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
 
     Private Sub S_Enabled()
@@ -68,7 +68,7 @@ Public Class FrmBAE75
         DT3.Clear()
 
         ' If TPay has no selection (-1), no branch runs and the grid stays empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             If TPay.SelectedIndex = 0 Then
                 ' Only the exact TSaleE values 'Eat in Price', 'Takeaway Price' and 'Delivery
                 ' Price' fill the three split columns. SSolNet sums every row, so the splits need
@@ -95,7 +95,7 @@ Public Class FrmBAE75
                 GDR.Close()
                 S_Enabled()
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If TPay.SelectedIndex = 0 Then
                 AccessCmd = New OleDb.OleDbCommand("SELECT Day([Date]) AS SDay, Month([Date]) AS SMonth, Year([Date]) AS SYear, Round(Sum(IIf ([TSaleE] = 'Eat in Price', [SolNet], 0)), " & Users_Digits & ") AS EatIn, Round(Sum(IIf ([TSaleE] = 'Takeaway Price', [SolNet], 0)), " & Users_Digits & ") AS Takeaway, Round(Sum(IIf ([TSaleE] = 'Delivery Price', [SolNet], 0)), " & Users_Digits & ") AS Delivery, Round(Sum([SolNet]), " & Users_Digits & ") AS SSolNet, Count([Number]) AS CNumber FROM Stock_F" & SWhere & " Group By Day([Date]), Month([Date]), Year([Date]) Order By Year([Date]), Month([Date]), Day([Date])", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
@@ -118,7 +118,7 @@ Public Class FrmBAE75
                 AccessDR.Close()
                 S_Enabled()
             End If
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             If TPay.SelectedIndex = 0 Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Day(Date) AS SDay, Month(Date) AS SMonth, Year(Date) AS SYear, Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS EatIn, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS Delivery, Round(Sum(SolNet), " & Users_Digits & ") AS SSolNet, Count(Number) AS CNumber FROM Stock_F" & SWhere & " Group By Day(Date), Month(Date), Year(Date) Order By Year(Date), Month(Date), Day(Date)", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
@@ -201,7 +201,7 @@ Public Class FrmBAE75
         ' The grand-total query runs only when rows exist. Sum over no rows gives NULL, and
         ' Math.Round would fail on DBNull.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' This reuses the command object created in the grouped branch above. Totals come
                 ' from the raw SolNet and are rounded once, so they can differ from adding the
                 ' rounded rows. For example, with Users_Digits 2, rows of 1.004 and 1.004 each
@@ -214,7 +214,7 @@ Public Class FrmBAE75
                 Delivery.Text = "Delivery : " & Math.Round(GDR("Delivery"), Users_Digits)
                 Total.Text = "Total Sales : " & Math.Round(GDR("SSolNet"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Round(Sum(IIf ([TSaleE] = 'Eat in Price', [SolNet], 0)), " & Users_Digits & ") AS EatIn, Round(Sum(IIf ([TSaleE] = 'Takeaway Price', [SolNet], 0)), " & Users_Digits & ") AS Takeaway, Round(Sum(IIf ([TSaleE] = 'Delivery Price', [SolNet], 0)), " & Users_Digits & ") AS Delivery, Round(Sum([SolNet]), " & Users_Digits & ") AS SSolNet From [Stock_F]" & SWhere
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -223,7 +223,7 @@ Public Class FrmBAE75
                 Delivery.Text = "Delivery : " & Math.Round(AccessDR("Delivery"), Users_Digits)
                 Total.Text = "Total Sales : " & Math.Round(AccessDR("SSolNet"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Round(Sum(CASE WHEN TSaleE = 'Eat in Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS EatIn, Round(Sum(CASE WHEN TSaleE = 'Takeaway Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS Takeaway, Round(Sum(CASE WHEN TSaleE = 'Delivery Price' THEN SolNet ELSE 0 END), " & Users_Digits & ") AS Delivery, Round(Sum(SolNet), " & Users_Digits & ") AS SSolNet From Stock_F" & SWhere
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -12,7 +12,7 @@ Public Class FrmBLA1
     ''' treat a backslash as an escape.
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
@@ -22,7 +22,7 @@ Public Class FrmBLA1
     ''' </summary>
     Private Sub Write_DG()
         On Error GoTo Write_Err
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -34,7 +34,7 @@ Public Class FrmBLA1
             DG.Item(8, DG.CurrentRow.Index).Value = GDR("SSelect")
 
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -47,7 +47,7 @@ Public Class FrmBLA1
 
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -65,9 +65,9 @@ Write_Err:
         Resume Write_Ref
 Write_Ref:
         On Error Resume Next
-        If DatabaseType = 0 Then GDR.Close()
-        If DatabaseType = 1 Then AccessDR.Close()
-        If DatabaseType = 2 Then MyDR.Close()
+        If DatabaseType = DatabaseTypes.SQLServer Then GDR.Close()
+        If DatabaseType = DatabaseTypes.Access Then AccessDR.Close()
+        If DatabaseType = DatabaseTypes.MySql Then MyDR.Close()
         Flex_Ref()
     End Sub
 
@@ -109,7 +109,7 @@ Write_Ref:
         If Users_CheckL(19) Then
             S1 = S1 & " And Style = ''"
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' US puts a prefix on the quantity column names. With US = "U" the query reads
             ' UNumNow1 and UNumNow2; with "" it reads NumNow1 and NumNow2. Both are rounded to
             ' Users_Digits places and returned as Exp1 and Exp2.
@@ -124,7 +124,7 @@ Write_Ref:
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [NameA], [SGroup], [NameE], Round([" & US & "NumNow1], " & Users_Digits & ") AS Exp1, Round([" & US & "NumNow2], " & Users_Digits & ") AS Exp2, [NoPec], SSelect FROM Stock_A Where [Code] Like '%" & SqlText(SCode.Text) & "%' And ([NameA] Like '%" & SqlText(NameA.Text) & "%' Or [NameE] Like '%" & SqlText(NameA.Text) & "%') And [Quality] Like '%" & SqlText(Quality.Text) & "%'" & S1 & TSFilter & " Order By [Code]", AccessConnection)
 
             AccessDR = AccessCmd.ExecuteReader
@@ -136,7 +136,7 @@ Write_Ref:
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, NameA, SGroup, NameE, Round(" & US & "NumNow1, " & Users_Digits & ") AS Exp1, Round(" & US & "NumNow2, " & Users_Digits & ") AS Exp2, NoPec, SSelect FROM Stock_A Where Code Like '%" & SqlText(SCode.Text) & "%' And (NameA Like '%" & SqlText(NameA.Text) & "%' Or NameE Like '%" & SqlText(NameA.Text) & "%') And Quality Like '%" & SqlText(Quality.Text) & "%'" & S1 & TSFilter & " Order By Code", MySQLConnection)
 
             GSearch(1) = "SELECT Number FROM Stock_A Where Code Like '%" & SqlText(SCode.Text) & "%' And (NameA Like '%" & SqlText(NameA.Text) & "%' Or NameE Like '%" & SqlText(NameA.Text) & "%') And Quality Like '%" & SqlText(Quality.Text) & "%'" & S1 & TSFilter & " Order By Code"

@@ -9,13 +9,13 @@ Public Class FrmBLE1
 
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
     Private Sub Write_DG()
         On Error GoTo Write_Err
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -26,7 +26,7 @@ Public Class FrmBLE1
             DG(7, DG.CurrentRow.Index).Value = GDR("NoPecE")
             DG(8, DG.CurrentRow.Index).Value = GDR("SSelect")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -37,7 +37,7 @@ Public Class FrmBLE1
             DG(7, DG.CurrentRow.Index).Value = AccessDR("NoPecE")
             DG(8, DG.CurrentRow.Index).Value = AccessDR("SSelect")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -54,9 +54,9 @@ Write_Err:
         Resume Write_Ref
 Write_Ref:
         On Error Resume Next
-        If DatabaseType = 0 Then GDR.Close()
-        If DatabaseType = 1 Then AccessDR.Close()
-        If DatabaseType = 2 Then MyDR.Close()
+        If DatabaseType = DatabaseTypes.SQLServer Then GDR.Close()
+        If DatabaseType = DatabaseTypes.Access Then AccessDR.Close()
+        If DatabaseType = DatabaseTypes.MySql Then MyDR.Close()
         Flex_Ref()
     End Sub
     Private Sub S_Enabled()
@@ -86,7 +86,7 @@ Write_Ref:
         If Users_CheckL(19) Then
             S1 = S1 & " And Style = ''"
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [NameA], [SGroup], [NameE], Round([" & US & "NumNow1], " & Users_Digits & ") AS Exp1, Round([" & US & "NumNow2], " & Users_Digits & ") AS Exp2, NoPecE , SSelect FROM Stock_A Where [Code] Like '%" & Sql_Text(SCode.Text) & "%' And ([NameA] Like '%" & Sql_Text(NameA.Text) & "%' Or [NameE] Like '%" & Sql_Text(NameA.Text) & "%') And [Quality] Like '%" & Sql_Text(Quality.Text) & "%'" & S1 & TSFilter & " Order By [Code]", GSQLConnection)
             Dim argExp_CmdStr = "SELECT [Number] FROM Stock_A Where [Code] Like '%" & Sql_Text(SCode.Text) & "%' And ([NameA] Like '%" & Sql_Text(NameA.Text) & "%' Or [NameE] Like '%" & Sql_Text(NameA.Text) & "%') And [Quality] Like '%" & Sql_Text(Quality.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
             GSearch(1) = argExp_CmdStr
@@ -95,7 +95,7 @@ Write_Ref:
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [NameA], [SGroup], [NameE], Round([" & US & "NumNow1], " & Users_Digits & ") AS Exp1, Round([" & US & "NumNow2], " & Users_Digits & ") AS Exp2, NoPecE , SSelect FROM Stock_A Where [Code] Like '%" & Sql_Text(SCode.Text) & "%' And ([NameA] Like '%" & Sql_Text(NameA.Text) & "%' Or [NameE] Like '%" & Sql_Text(NameA.Text) & "%') And [Quality] Like '%" & Sql_Text(Quality.Text) & "%'" & S1 & TSFilter & " Order By [Code]", AccessConnection)
             Dim argExp_CmdStr = "SELECT [Number] FROM Stock_A Where [Code] Like '%" & Sql_Text(SCode.Text) & "%' And ([NameA] Like '%" & Sql_Text(NameA.Text) & "%' Or [NameE] Like '%" & Sql_Text(NameA.Text) & "%') And [Quality] Like '%" & Sql_Text(Quality.Text) & "%'" & S1 & TSFilter & " Order By [Code]"
@@ -105,7 +105,7 @@ Write_Ref:
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, NameA, SGroup, NameE, Round(" & US & "NumNow1, " & Users_Digits & ") AS Exp1, Round(" & US & "NumNow2, " & Users_Digits & ") AS Exp2, NoPecE,SSelect FROM Stock_A Where Code Like '%" & Sql_Text(SCode.Text) & "%' And (NameA Like '%" & Sql_Text(NameA.Text) & "%' Or NameE Like '%" & Sql_Text(NameA.Text) & "%') And Quality Like '%" & Sql_Text(Quality.Text) & "%'" & S1 & TSFilter & " Order By Code", MySQLConnection)
             Dim argExp_CmdStr = "SELECT Number FROM Stock_A Where Code Like '%" & Sql_Text(SCode.Text) & "%' And (NameA Like '%" & Sql_Text(NameA.Text) & "%' Or NameE Like '%" & Sql_Text(NameA.Text) & "%') And Quality Like '%" & Sql_Text(Quality.Text) & "%'" & S1 & TSFilter & " Order By Code"
             GSearch(1) = argExp_CmdStr

@@ -119,7 +119,7 @@ Partial Public Class FrmBNA1
         If CodeG.Text <> "" Then
             ' When DatabaseType is 0, Gather is compared with the text 'False'; otherwise it is
             ' compared as a boolean literal. Only non-gathered items can be components.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & CodeG.Text.Replace("'", "''") & "' And [Gather] = 'False'" _
               , "Stock_A", DS1)
             Else
@@ -154,7 +154,7 @@ Partial Public Class FrmBNA1
         ' would start a code lookup that sets NameG, and the two handlers would keep triggering
         ' each other.
         If NameG.Text <> "" And CodeG.Text = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [NameA] = '" & NameG.Text.Replace("'", "''") & "' And [Gather] = 'False'" _
               , "Stock_A", DS1)
             Else

@@ -19,7 +19,7 @@ Partial Public Class FrmBNA1
         ' off whatever the rights.
         If NumRec > 0 Then
             CmdPrint.Enabled = Users_CheckL(15)    'زر طباعة
-            CmdPrice.Enabled = Users_CheckL(0)     'زر تسعيرة
+            CmdPrice.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)     'زر تسعيرة
             CmdMove.Enabled = Users_CheckL(161)    'زر نقل
             ' Barcode printing follows the same right (15) as ordinary printing.
             CmdBarCode.Enabled = Users_CheckL(15)  'زر طباعة باركود
@@ -72,20 +72,20 @@ Partial Public Class FrmBNA1
         PurF22.Visible = Users_CheckL(17)
 
 
-        SolRet.Visible = Users_CheckL(0)      'رصيد
+        SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)      'رصيد
 
-        FNum1.Visible = Users_CheckL(16)      'رقم الفاتورة
-        FNum2.Visible = Users_CheckL(16)
+        FNum1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)      'رقم الفاتورة
+        FNum2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
-        NumIn1.Visible = Users_CheckL(16)     'الرصيد الافتتاحي
-        NumIn2.Visible = Users_CheckL(16)
+        NumIn1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)     'الرصيد الافتتاحي
+        NumIn2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
 
-        NumOut1.Visible = Users_CheckL(16)    'المنصرف
-        NumOut2.Visible = Users_CheckL(16)
+        NumOut1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)    'المنصرف
+        NumOut2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
-        NumNow1.Visible = Users_CheckL(16)    'الكمية الحالية
-        NumNow2.Visible = Users_CheckL(16)
+        NumNow1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)    'الكمية الحالية
+        NumNow2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
         ' Rased1 follows the purchase right (17) and Rased2 the sales right (18), not right 16
         ' like the other balance fields.
@@ -97,7 +97,7 @@ Partial Public Class FrmBNA1
         End If
 
         ' The grid shares right 16 with the quantity fields.
-        DG1.Visible = Users_CheckL(16)
+        DG1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
         Style.Visible = Users_CheckL(19)   'تفعيل الثيم (طريقة عرض)
 
     End Sub
@@ -165,7 +165,7 @@ Partial Public Class FrmBNA1
         Oky2 = True
 
         ' First Record
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = @Code"
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -189,7 +189,7 @@ Partial Public Class FrmBNA1
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
             ' OleDb binds ? markers by position, not by name, so the parameter names here are not
             ' used for matching.
@@ -209,7 +209,7 @@ Partial Public Class FrmBNA1
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number From Stock_A Where Code = @Code"
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -230,7 +230,7 @@ Partial Public Class FrmBNA1
         End If
         ' Repeat the check for the first serial
         If Ok = True And Serial1.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.Parameters.Clear()
                 ' A serial clashes whether another item holds it as its first or its second
                 ' serial.
@@ -250,7 +250,7 @@ Partial Public Class FrmBNA1
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
                 ' The same serial is added twice because each ? needs its own parameter, in order.
@@ -270,7 +270,7 @@ Partial Public Class FrmBNA1
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial1.Text)
@@ -292,7 +292,7 @@ Partial Public Class FrmBNA1
         End If
         ' Repeat the check for the second serial
         If Ok = True And Oky1 = True And Serial2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = @Serial OR [Serial2] = @Serial"
                 GSQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)
@@ -310,7 +310,7 @@ Partial Public Class FrmBNA1
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
                 AccessCmd.Parameters.AddWithValue("@Serial1", Serial2.Text)
@@ -329,7 +329,7 @@ Partial Public Class FrmBNA1
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)

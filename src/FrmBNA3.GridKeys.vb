@@ -217,7 +217,7 @@ Partial Public Class FrmBNA3
             ' DatabaseType picks one of three command and reader pairs; each path runs the same
             ' query on the Stock_A table.
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))
@@ -230,7 +230,7 @@ Partial Public Class FrmBNA3
                 ' user.
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 ' The ? marker binds by position, so the name given to AddWithValue only labels
                 ' the value.
@@ -242,7 +242,7 @@ Partial Public Class FrmBNA3
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))
@@ -382,7 +382,7 @@ Partial Public Class FrmBNA3
             Edit_E.Visible = False
             Move_E.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2(2, DG2.CurrentRow.Index).Value))
@@ -392,7 +392,7 @@ Partial Public Class FrmBNA3
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG2(2, DG2.CurrentRow.Index).Value))
@@ -402,7 +402,7 @@ Partial Public Class FrmBNA3
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG2(2, DG2.CurrentRow.Index).Value))

@@ -310,7 +310,7 @@ Partial Public Class FrmBNA3
 
         ' DatabaseType picks one of three shared commands running the same query; the Access form
         ' uses a positional ? placeholder, so its parameter is bound by order, not by name.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             'عند التعديل
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'أول المدة' And [NumInv] = @NumInv"
@@ -328,7 +328,7 @@ Partial Public Class FrmBNA3
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             'عند التعديل
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'أول المدة' And [NumInv] = ?"
@@ -346,7 +346,7 @@ Partial Public Class FrmBNA3
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             'عند التعديل
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'أول المدة' And NumInv = @NumInv"

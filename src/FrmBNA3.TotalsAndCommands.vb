@@ -10,7 +10,7 @@ Partial Public Class FrmBNA3
 #Region "Majed"
     Private Sub Majed()
         On Error Resume Next
-        If Not Users_CheckL(0) And New_Edit(2) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(2) And Val(Users_ACC_T_Num3) > 0 Then
             Dim T_Time As Date = SDate.Value
             ' The last editable day is the voucher date plus the day count minus one. Example: a
             ' date on the 1st with 3 days gives the 3rd, and from the 4th Save stays disabled.
@@ -21,7 +21,7 @@ Partial Public Class FrmBNA3
 
         CmdSave.Enabled = New_Edit(2)
         CmdPrint.Enabled = Users_CheckL(55)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         EditAC.Enabled = Users_CheckL(2)
         Edit_E.Enabled = Users_CheckL(12)
@@ -415,7 +415,7 @@ Next_:
         On Error Resume Next
         If SCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The two database types need different literals for NoName: a quoted 'False' for
                 ' type 0 and a boolean False otherwise. Only the first matching row is used.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
@@ -444,7 +444,7 @@ Next_:
         ' lookup, which replaces SName with that account's stored name.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SName.Text.Replace("'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SName.Text.Replace("'", "''") & "' And [NoName] = False", "ACC_A", DS)

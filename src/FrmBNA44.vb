@@ -31,7 +31,7 @@ Public Class FrmBNA44
         For I As Integer = 0 To Field_List.Items.Count - 1
             Select Case Field_List.Items(I)
                 Case "SolRet"
-                    If Not (Checks(1) And Users_CheckL(0)) Then
+                    If Not (Checks(1) And Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)) Then
                         Width_List.Items(I) = 0
                     End If
                 Case "Uprice", "Total"
@@ -110,9 +110,9 @@ Public Class FrmBNA44
             P08.Enabled = False
             P09.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next

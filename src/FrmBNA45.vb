@@ -38,7 +38,7 @@ Public Class FrmBNA45
         For i = 0 To Field_List.Items.Count - 1
             Select Case Field_List.Items(i)
                 Case "SolRet"
-                    If Checks(1) = False Or Users_CheckL(0) = False Then
+                    If Checks(1) = False Or Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Total"
@@ -102,9 +102,9 @@ Public Class FrmBNA45
             P12.Enabled = False : P06.Enabled = False
             P08.Enabled = False : P09.Enabled = False
         End If
-        ' P08 and the profit labels follow Users_CheckL(0) whatever the row count.
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0) : SumRet.Visible = Users_CheckL(0)
+        ' P08 and the profit labels follow Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) whatever the row count.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) : SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next

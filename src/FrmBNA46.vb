@@ -63,9 +63,9 @@ Public Class FrmBNA46
         For i = 0 To Field_List.Items.Count - 1
             Select Case Field_List.Items(i)
                 Case "SolRet"
-                    ' A width of 0 hides the column. SolRet needs the same Users_CheckL(0) right
+                    ' A width of 0 hides the column. SolRet needs the same Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) right
                     ' that shows the profit labels in S_Enabled.
-                    If Not (Checks(1) And Users_CheckL(0)) Then Width_List.Items(i) = 0
+                    If Not (Checks(1) And Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)) Then Width_List.Items(i) = 0
                 Case "Total"
                     If Not Checks(2) Then Width_List.Items(i) = 0
                 Case "SGroup"
@@ -137,10 +137,10 @@ Public Class FrmBNA46
             P09.Enabled = False
         End If
 
-        ' Set outside the If, so P08 follows Users_CheckL(0) whether or not there are rows.
-        P08.Enabled = Users_CheckL(0)
-        Me.NH.Visible = Users_CheckL(0)
-        Me.SumRet.Visible = Users_CheckL(0)
+        ' Set outside the If, so P08 follows Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) whether or not there are rows.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        Me.NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        Me.SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
     End Sub
 

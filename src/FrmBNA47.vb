@@ -59,17 +59,17 @@ Public Class FrmBNA47
             End While
 
             ' Any DatabaseType other than 0, 1 or 2 loads nothing, leaving only the headers.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlClient.SqlCommand(US, GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDb.OleDbCommand(US, AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand(US, MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT.Load(MyDR)
@@ -88,7 +88,7 @@ Public Class FrmBNA47
                 D = F_Date
                 I = 5
                 While (D <= T_Date)
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' W begins with "And", so SQty1 must end inside a condition that this
                         ' filter extends, and SQty2 closes the query.
                         W = " And [Date] = '" & Format(D, R_Date) & "' And G_Code = @G_Code"
@@ -99,7 +99,7 @@ Public Class FrmBNA47
                         GDR = GSQLCmd.ExecuteReader
                         DT1.Load(GDR)
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         ' Access wants dates between # signs and matches "?" parameters by
                         ' position, not by name.
                         W = " And [Date] = #" & Format(D, R_Date) & "# And G_Code = ?"
@@ -108,7 +108,7 @@ Public Class FrmBNA47
                         AccessDR = AccessCmd.ExecuteReader
                         DT1.Load(AccessDR)
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         W = " And Date = '" & Format(D, R_Date) & "' And G_Code = @G_Code"
                         MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand(SQty1 & W & SQty2, MySQLConnection)
                         MySQLCmd.Parameters.AddWithValue("@G_Code", .Item(1, J).Value)

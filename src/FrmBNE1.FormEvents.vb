@@ -107,7 +107,7 @@ Partial Public Class FrmBNE1
         On Error Resume Next
         Dim SQL As String
         If CodeG.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Gather is compared as the text 'False' when DatabaseType is 0 and as a boolean
                 ' literal otherwise. Doubling each apostrophe keeps a code that contains one
                 ' inside the SQL string.
@@ -140,7 +140,7 @@ Partial Public Class FrmBNE1
         ' The CodeG guard stops the two lookups from calling each other over and over. Writing
         ' CodeG below raises CodeG_TextChanged, which writes NameG back.
         If NameG.Text <> "" And CodeG.Text = "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SQL = "SELECT * FROM [Stock_A] Where [NameA] = '" & NameG.Text.Replace("'", "''") & "' And [Gather] = 'False'"
             Else
                 SQL = "SELECT * FROM [Stock_A] Where [NameA] = '" & NameG.Text.Replace("'", "''") & "' And [Gather] = False"

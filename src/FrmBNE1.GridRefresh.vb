@@ -109,15 +109,15 @@ Partial Public Class FrmBNE1
     ''' connection of DatabaseType (Access binds "?" by position).
     ''' </summary>
     Private Sub Read_NumRec(ByVal SQL As String, ByVal STable As String)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim DA As New SqlClient.SqlDataAdapter(SQL, GSQLConnection)
             DA.SelectCommand.Parameters.AddWithValue("@Number", NumRec)
             DA.Fill(DS, STable)
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Dim DA As New OleDb.OleDbDataAdapter(Replace(SQL, "@Number", "?"), AccessConnection)
             DA.SelectCommand.Parameters.AddWithValue("@Number", NumRec)
             DA.Fill(DS, STable)
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), MySQLConnection)
             DA.SelectCommand.Parameters.AddWithValue("@Number", NumRec)
             DA.Fill(DS, STable)

@@ -19,7 +19,7 @@ Partial Public Class FrmBNE1
         ' is 0 or less, whatever the permissions.
         If NumRec > 0 Then
             CmdPrint.Enabled = Users_CheckL(15)
-            CmdPrice.Enabled = Users_CheckL(0)
+            CmdPrice.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             CmdMove.Enabled = Users_CheckL(161)
             CmdBarCode.Enabled = Users_CheckL(15)
         Else
@@ -72,19 +72,19 @@ Partial Public Class FrmBNE1
         PurF21.Visible = Users_CheckL(17)
         PurF22.Visible = Users_CheckL(17)
 
-        SolRet.Visible = Users_CheckL(0)
+        SolRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
-        FNum1.Visible = Users_CheckL(16)
-        FNum2.Visible = Users_CheckL(16)
+        FNum1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
+        FNum2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
-        NumIn1.Visible = Users_CheckL(16)
-        NumIn2.Visible = Users_CheckL(16)
+        NumIn1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
+        NumIn2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
-        NumOut1.Visible = Users_CheckL(16)
-        NumOut2.Visible = Users_CheckL(16)
+        NumOut1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
+        NumOut2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
-        NumNow1.Visible = Users_CheckL(16)
-        NumNow2.Visible = Users_CheckL(16)
+        NumNow1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
+        NumNow2.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
         Rased1.Visible = Users_CheckL(17)
         Rased2.Visible = Users_CheckL(18)
@@ -95,7 +95,7 @@ Partial Public Class FrmBNE1
             Cmd_Del.Enabled = False
         End If
 
-        DG1.Visible = Users_CheckL(16)
+        DG1.Visible = Users_CheckL(Enum_CheckL.Balance_Stock)
 
         Style.Visible = Users_CheckL(19)
 
@@ -166,7 +166,7 @@ Partial Public Class FrmBNE1
         Oky1 = True
         Oky2 = True
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = @Code"
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -188,7 +188,7 @@ Partial Public Class FrmBNE1
             ' is reused, and its connection cannot run a new command while a reader is still open.
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Code] = ?"
             AccessCmd.Parameters.AddWithValue("?", SCode.Text)
@@ -205,7 +205,7 @@ Partial Public Class FrmBNE1
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number From Stock_A Where Code = @Code"
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -226,7 +226,7 @@ Partial Public Class FrmBNE1
 
         ' A blank serial is not checked, so many items may leave it empty.
         If Ok = True And Serial1.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.Parameters.Clear()
                 ' The serial is matched against both serial columns, so it cannot appear in either
                 ' slot of another item.
@@ -245,7 +245,7 @@ Partial Public Class FrmBNE1
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
                 ' OLE DB parameters bind by position, one value for each "?", so the serial is
@@ -265,7 +265,7 @@ Partial Public Class FrmBNE1
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial1.Text)
@@ -288,7 +288,7 @@ Partial Public Class FrmBNE1
 
         ' The second serial is checked only after the code and the first serial have passed.
         If Ok = True And Oky1 = True And Serial2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = @Serial OR [Serial2] = @Serial"
                 GSQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)
@@ -305,7 +305,7 @@ Partial Public Class FrmBNE1
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "Select [Number] From [Stock_A] Where [Serial1] = ? OR [Serial2] = ?"
                 AccessCmd.Parameters.AddWithValue("?", Serial2.Text)
@@ -323,7 +323,7 @@ Partial Public Class FrmBNE1
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "Select Number From Stock_A Where Serial1 = @Serial OR Serial2 = @Serial"
                 MySQLCmd.Parameters.AddWithValue("@Serial", Serial2.Text)

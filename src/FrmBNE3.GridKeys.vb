@@ -161,7 +161,7 @@ Partial Public Class FrmBNE3
             ' PopMnu.Show does not block, so this lookup runs while the menu is already open.
             ' T_NumRec and tCode are set before the user picks an entry.
             T_NumRec = 0
-            If DatabaseType = 0 Then ' SQL 
+            If DatabaseType = DatabaseTypes.SQLServer Then ' SQL 
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
@@ -172,7 +172,7 @@ Partial Public Class FrmBNE3
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then '   Ms Access 
+            ElseIf DatabaseType = DatabaseTypes.Access Then '   Ms Access 
                 ' OleDb binds "?" placeholders by position, so the parameter name added below has
                 ' no effect for Access.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -183,7 +183,7 @@ Partial Public Class FrmBNE3
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then ' MySQL 
+            ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL 
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
@@ -324,7 +324,7 @@ Partial Public Class FrmBNE3
             Move_E.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
 
-            If DatabaseType = 0 Then ' SQL 
+            If DatabaseType = DatabaseTypes.SQLServer Then ' SQL 
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' The account code in column 2 is the lookup key in ACC_A.
@@ -334,7 +334,7 @@ Partial Public Class FrmBNE3
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then '   Ms Access 
+            ElseIf DatabaseType = DatabaseTypes.Access Then '   Ms Access 
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -343,7 +343,7 @@ Partial Public Class FrmBNE3
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then ' MySQL 
+            ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySQL 
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))

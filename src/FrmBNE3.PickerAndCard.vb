@@ -281,7 +281,7 @@ Partial Public Class FrmBNE3
         On Error Resume Next
         ' The three branches run the same query on the engine chosen by DatabaseType, so any
         ' change to the rule must be made in all three.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'أول المدة' And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -302,7 +302,7 @@ Partial Public Class FrmBNE3
             End If
             ' Closing the reader frees the shared connection for the next command.
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'أول المدة' And [NumInv] = @NumInv"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -319,7 +319,7 @@ Partial Public Class FrmBNE3
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'أول المدة' And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)

@@ -301,7 +301,7 @@ SaveFailed:
         On Error Resume Next
         ' Only for users without right 0. New_Edit(2) is only ever switched off here, never back
         ' on.
-        If Users_CheckL(0) = False And New_Edit(2) And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(2) And Val(Users_ACC_T_Num3) > 0 Then
             Dim SH2 As Date = SDate.Value
             ' The last editable day is SDate plus N-1 days: SDate 1 March with N = 3 allows edits
             ' through 3 March and locks from 4 March.
@@ -310,7 +310,7 @@ SaveFailed:
         End If
         CmdSave.Enabled = New_Edit(2)
         CmdPrint.Enabled = Users_CheckL(55)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         Edit_E.Enabled = Users_CheckL(12)
         Move_E.Enabled = Users_CheckL(161)

@@ -364,7 +364,7 @@ Partial Public Class FrmBNE3
         On Error Resume Next
         If SCode.Text <> "" Then
             Dim BS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The NoName test is written as a quoted string for DatabaseType 0 and as a bare
                 ' boolean otherwise. Quotes in the code are doubled.
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", BS)
@@ -392,7 +392,7 @@ Partial Public Class FrmBNE3
         ' and because SCode is no longer empty, this handler does not loop.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim BS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", BS)
             Else
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", BS)

@@ -46,7 +46,7 @@ Public Class FrmBNE44
         For i As Integer = 0 To Field_List.Items.Count - 1
             Select Case Field_List.Items(i)
                 Case "SolRet"
-                    If Not Checks(1) Or Not Users_CheckL(0) Then
+                    If Not Checks(1) Or Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Uprice", "Total"
@@ -142,11 +142,11 @@ Public Class FrmBNE44
             P08.Enabled = False
             P09.Enabled = False
         End If
-        ' This follows the If, so P08, SumRet and NH depend only on Users_CheckL(0), whatever the
+        ' This follows the If, so P08, SumRet and NH depend only on Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), whatever the
         ' row count.
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next

@@ -30,9 +30,9 @@ Public Class FrmBNE45
         For i = 0 To Field_List.Items.Count - 1
             Select Case Field_List.Items(i)
                 Case "SolRet"
-                    ' SolRet needs the same Users_CheckL(0) right that shows the profit labels in
+                    ' SolRet needs the same Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) right that shows the profit labels in
                     ' S_Enabled.
-                    If Not Checks(1) Or Not Users_CheckL(0) Then Width_List.Items(i) = 0
+                    If Not Checks(1) Or Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) Then Width_List.Items(i) = 0
                 Case "Total"
                     If Not Checks(2) Then Width_List.Items(i) = 0
                 Case "Stock"
@@ -84,8 +84,8 @@ Public Class FrmBNE45
             P12.Enabled = False : P06.Enabled = False : P08.Enabled = False
             P09.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0) : SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) : SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next

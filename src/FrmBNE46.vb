@@ -34,11 +34,11 @@ Public Class FrmBNE46
         Caption1_List.Items.Add("")
         Caption2_List.Items.Add("")
         ' A column is switched off by setting its width entry to 0. SolRet needs both Checks(1)
-        ' and Users_CheckL(0).
+        ' and Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice).
         For i = 0 To Field_List.Items.Count - 1
             Select Case Field_List.Items(i)
                 Case "SolRet"
-                    If Not Checks(1) Or Not Users_CheckL(0) Then
+                    If Not Checks(1) Or Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) Then
                         Width_List.Items(i) = 0
                     End If
                 Case "Total"
@@ -106,11 +106,11 @@ Public Class FrmBNE46
             P08.Enabled = False
             P09.Enabled = False
         End If
-        ' This runs after the empty-grid branch, so P08 follows only Users_CheckL(0), even when
+        ' This runs after the empty-grid branch, so P08 follows only Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), even when
         ' there are no rows.
-        P08.Enabled = Users_CheckL(0)
-        NH.Visible = Users_CheckL(0)
-        SumRet.Visible = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        NH.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+        SumRet.Visible = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     ''' <summary>
     ''' DG and OldDG share DataSet1 under different table names. Clearing it first stops a refresh

@@ -10,7 +10,7 @@ Public Class FrmCAA3
     ''' </summary>
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_W] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -19,7 +19,7 @@ Public Class FrmCAA3
             DG.Item(3, DG.CurrentRow.Index).Value = GDR.Item("UserName")
             DG.Item(4, DG.CurrentRow.Index).Value = GDR.Item("Note")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_W] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -28,7 +28,7 @@ Public Class FrmCAA3
             DG.Item(3, DG.CurrentRow.Index).Value = AccessDR.Item("UserName")
             DG.Item(4, DG.CurrentRow.Index).Value = AccessDR.Item("Note")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_W Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -73,19 +73,19 @@ Public Class FrmCAA3
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Code], [Name], [UserName], [Note] FROM Stock_W Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [UserName], [Note] FROM Stock_W Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, UserName, Note FROM Stock_W Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -154,7 +154,7 @@ Public Class FrmCAA3
                 Err.Clear()
                 PassGo = True
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_A Where [GCode] = @Code"
                         GSQLCmd.Parameters.Clear()
                         GSQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(1, ROW.Index).Value))
@@ -167,7 +167,7 @@ Public Class FrmCAA3
                         ' The parameters are cleared after use because the command object is
                         ' shared and must not carry them into the next query.
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_A Where [GCode] = ?"
                         AccessCmd.Parameters.Clear()
                         AccessCmd.Parameters.AddWithValue("?", Convert.ToString(DG.Item(1, ROW.Index).Value))
@@ -178,7 +178,7 @@ Public Class FrmCAA3
                         End If
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_A Where GCode = @Code"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(1, ROW.Index).Value))
@@ -193,7 +193,7 @@ Public Class FrmCAA3
                 End If
 
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [SGroup] = @Group"
                         GSQLCmd.Parameters.Clear()
                         ' Subgroups refer to a group by its Name (column 2), not its Code.
@@ -205,7 +205,7 @@ Public Class FrmCAA3
                         End If
                         GDR.Close()
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_G Where [SGroup] = ?"
                         AccessCmd.Parameters.Clear()
                         AccessCmd.Parameters.AddWithValue("?", Convert.ToString(DG.Item(2, ROW.Index).Value))
@@ -216,7 +216,7 @@ Public Class FrmCAA3
                         End If
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_G Where SGroup = @Group"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Group", Convert.ToString(DG.Item(2, ROW.Index).Value))

@@ -28,19 +28,19 @@ Public Class FrmCAA4
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then 'database
+        If DatabaseType = DatabaseTypes.SQLServer Then 'database
             GSQLCmd = New SqlCommand("SELECT [Number], [Money], [RMoney], [SolM], [SolN], [PMoney], [SolO] FROM ACC_Y Order By [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
-        ElseIf DatabaseType = 1 Then 'database
+        ElseIf DatabaseType = DatabaseTypes.Access Then 'database
             AccessCmd = New OleDbCommand("SELECT [Number], [Money], [RMoney], [SolM], [SolN], [PMoney], [SolO] FROM ACC_Y Order By [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then 'database
+        ElseIf DatabaseType = DatabaseTypes.MySql Then 'database
             MySQLCmd = New MySqlCommand("SELECT Number, Money, RMoney, SolM, SolN, PMoney, SolO FROM ACC_Y Order By Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)

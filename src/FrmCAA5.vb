@@ -54,7 +54,7 @@ Public Class FrmCAA5
 
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlCommand("SELECT [Number], [UserName], [Note] FROM ACC_X Order By [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -65,7 +65,7 @@ Public Class FrmCAA5
             ' close Data Reader
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDbCommand("SELECT [Number], [UserName], [Note] FROM ACC_X Order By [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -76,7 +76,7 @@ Public Class FrmCAA5
             ' close Data Reader
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySqlCommand("SELECT Number, UserName, Note FROM ACC_X Order By Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader

@@ -7,7 +7,7 @@ Public Class FrmCAA6
         On Error Resume Next
         ' Only the current row is reread after an edit, using its hidden Number.
         Ni = CInt(Val(DG.Item(0, DG.CurrentRow.Index).Value))
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_V] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -17,7 +17,7 @@ Public Class FrmCAA6
             DG.Item(3, DG.CurrentRow.Index).Value = GDR.Item("Note")
 
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_V] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -27,7 +27,7 @@ Public Class FrmCAA6
             DG.Item(3, DG.CurrentRow.Index).Value = AccessDR.Item("Note")
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_V Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -72,7 +72,7 @@ Public Class FrmCAA6
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The column order here fixes the grid indexes used throughout the form: 0 Number, 1
             ' Code, 2 Name, 3 Note.
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Note] FROM Stock_V Order By [Code]", GSQLConnection)
@@ -80,13 +80,13 @@ Public Class FrmCAA6
             DT.Load(GDR)
             Me.DG.DataSource = DT
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [Name], [Note] FROM Stock_V Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             Me.DG.DataSource = DT
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL does not accept bracketed identifiers, so this branch names the columns bare.
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, Note FROM Stock_V Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -156,7 +156,7 @@ Public Class FrmCAA6
 
                 'Check Stock in Bills
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' The reference checks match bills and stock counts on the warehouse name
                         ' (grid column 2), while the delete below matches on Number (column 0).
                         GSQLCmd.CommandText = "SELECT * FROM Stock_B Where [Stock] = @Stock"
@@ -173,7 +173,7 @@ Public Class FrmCAA6
 
                         GDR.Close()
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         ' OleDb binds "?" placeholders by position, so the parameter name given
                         ' below is not used.
                         AccessCmd.CommandText = "SELECT * FROM Stock_B Where [Stock] = ?"
@@ -188,7 +188,7 @@ Public Class FrmCAA6
 
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_B Where Stock = @Stock"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Stock", DG.Item(2, ClSel.Index).Value)
@@ -206,7 +206,7 @@ Public Class FrmCAA6
 
                 'Check Stock in Gard
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [Stock] = @Stock"
                         GSQLCmd.Parameters.Clear()
                         GSQLCmd.Parameters.AddWithValue("@Stock", DG.Item(2, ClSel.Index).Value)
@@ -219,7 +219,7 @@ Public Class FrmCAA6
 
                         GDR.Close()
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_G Where [Stock] = ?"
                         AccessCmd.Parameters.Clear()
                         AccessCmd.Parameters.AddWithValue("@Stock", DG.Item(2, ClSel.Index).Value)
@@ -232,7 +232,7 @@ Public Class FrmCAA6
 
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_G Where Stock = @Stock"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Stock", DG.Item(2, ClSel.Index).Value)

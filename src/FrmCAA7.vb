@@ -34,21 +34,21 @@ Public Class FrmCAA7
         DT.Clear()
 
         ' 0 is SQL Server, 1 is Access and 2 is MySQL. MySQL gets a query without square brackets.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Ras], [UserName] FROM ACC_Z Order By [Ras]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Ras], [UserName] FROM ACC_Z Order By [Ras]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Ras, UserName FROM ACC_Z Order By Ras", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -111,19 +111,19 @@ Public Class FrmCAA7
                 ' A department can be deleted only if no row in Stock_A or Stock_G has a Mensure
                 ' equal to its name. Stock_G is not queried once Stock_A has already matched.
                 If PassGo Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_A Where [Mensure] = '" & MensureSql & "'"
                         GDR = GSQLCmd.ExecuteReader
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_A Where [Mensure] = '" & MensureSql & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
                         If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Mensure = '" & MensureMy & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()
@@ -133,19 +133,19 @@ Public Class FrmCAA7
                 End If
 
                 If PassGo Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [Mensure] = '" & MensureSql & "'"
                         GDR = GSQLCmd.ExecuteReader
                         GDR.Read()
                         If GDR.HasRows Then PassGo = False
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_G Where [Mensure] = '" & MensureSql & "'"
                         AccessDR = AccessCmd.ExecuteReader
                         AccessDR.Read()
                         If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_G Where Mensure = '" & MensureMy & "'"
                         MyDR = MySQLCmd.ExecuteReader
                         MyDR.Read()

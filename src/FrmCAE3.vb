@@ -11,7 +11,7 @@ Public Class FrmCAE3
         Ni = Val(DG.Item(0, DG.CurrentRow.Index).Value)
         ' DatabaseType picks the provider: 0 = SqlClient, 1 = OleDb, 2 = MySQL. All three branches
         ' must stay in step.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_W] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             '=========================================================================================
@@ -21,7 +21,7 @@ Public Class FrmCAE3
             DG.Item(3, DG.CurrentRow.Index).Value = GDR.Item("UserName")
             DG.Item(4, DG.CurrentRow.Index).Value = GDR.Item("Note")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_W] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             '=========================================================================================
@@ -30,7 +30,7 @@ Public Class FrmCAE3
             DG.Item(3, DG.CurrentRow.Index).Value = AccessDR.Item("UserName")
             DG.Item(4, DG.CurrentRow.Index).Value = AccessDR.Item("Note")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_W Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             '=========================================================================================
@@ -66,13 +66,13 @@ Public Class FrmCAE3
         DG.DataBindings.Clear() : DG.DataMember = ""
         DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
         '============================================================================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [UserName], [Note] FROM Stock_W Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [Name], [UserName], [Note] FROM Stock_W Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, UserName, Note FROM Stock_W Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close()
         End If
@@ -142,14 +142,14 @@ Public Class FrmCAE3
                 If PassGo = True Then
                     ' A category cannot be deleted while any Stock_A row has GCode equal to its
                     ' Code (column 1).
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_A Where [GCode] = @GCode"
                         GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@GCode", DG.Item(1, TargetRow.Index).Value)
                         GDR = GSQLCmd.ExecuteReader : GDR.Read()
                         ' Only HasRows decides the check; the Read result is not used.
                         If GDR.HasRows() Then PassGo = False
                         GDR.Close() : GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         ' OleDb binds ? placeholders by position, so the parameter name here has
                         ' no effect.
                         AccessCmd.CommandText = "SELECT * FROM Stock_A Where [GCode] = ?"
@@ -157,7 +157,7 @@ Public Class FrmCAE3
                         AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                         If AccessDR.HasRows() Then PassGo = False
                         AccessDR.Close() : AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_A Where GCode = @GCode"
                         MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@GCode", DG.Item(1, TargetRow.Index).Value)
                         MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
@@ -169,19 +169,19 @@ Public Class FrmCAE3
                 If PassGo = True Then
                     ' Second rule: no Stock_G row may have SGroup equal to the category Name
                     ' (column 2). It is checked only if the first rule passed.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [SGroup] = @SGroup"
                         GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@SGroup", DG.Item(2, TargetRow.Index).Value)
                         GDR = GSQLCmd.ExecuteReader : GDR.Read()
                         If GDR.HasRows() Then PassGo = False
                         GDR.Close() : GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_G Where [SGroup] = ?"
                         AccessCmd.Parameters.Clear() : AccessCmd.Parameters.AddWithValue("@SGroup", DG.Item(2, TargetRow.Index).Value)
                         AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                         If AccessDR.HasRows() Then PassGo = False
                         AccessDR.Close() : AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_G Where SGroup = @SGroup"
                         MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@SGroup", DG.Item(2, TargetRow.Index).Value)
                         MyDR = MySQLCmd.ExecuteReader : MyDR.Read()

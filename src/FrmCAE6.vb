@@ -10,7 +10,7 @@ Public Class FrmCAE6
         On Error Resume Next
         ' Val returns 0 for an empty or non-numeric cell instead of raising an error.
         Ni = CInt(Val(DG(0, DG.CurrentRow.Index).Value))
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_V] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -18,7 +18,7 @@ Public Class FrmCAE6
             DG(2, DG.CurrentRow.Index).Value = GDR!Name
             DG(3, DG.CurrentRow.Index).Value = GDR!Note
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_V] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -26,7 +26,7 @@ Public Class FrmCAE6
             DG(2, DG.CurrentRow.Index).Value = AccessDR!Name
             DG(3, DG.CurrentRow.Index).Value = AccessDR!Note
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_V Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -59,19 +59,19 @@ Public Class FrmCAE6
         ' refilled.
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Code], [Name], [Note] FROM Stock_V Order By [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Code], [Name], [Note] FROM Stock_V Order By [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Code, Name, Note FROM Stock_V Order By Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -125,7 +125,7 @@ Public Class FrmCAE6
                 Err.Clear()
                 PassGo = True
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' Purchase and grouping records refer to a warehouse by its name (column
                         ' 2), not by its number, so the check matches on name while the delete
                         ' matches on number.
@@ -141,7 +141,7 @@ Public Class FrmCAE6
                         ' Parameters are cleared after each query because the same shared command
                         ' object is reused for the next query.
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         ' Access binds parameters by position through "?", so the "@Stock" name is
                         ' ignored there.
                         AccessCmd.CommandText = "SELECT * FROM Stock_B Where [Stock] = ?"
@@ -154,7 +154,7 @@ Public Class FrmCAE6
                         End If
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_B Where Stock = @Stock"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Stock", DG(2, DgvRow.Index).Value)
@@ -168,7 +168,7 @@ Public Class FrmCAE6
                     End If
                 End If
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [Stock] = @Stock"
                         GSQLCmd.Parameters.Clear()
                         GSQLCmd.Parameters.AddWithValue("@Stock", DG(2, DgvRow.Index).Value)
@@ -179,7 +179,7 @@ Public Class FrmCAE6
                         End If
                         GDR.Close()
                         GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM Stock_G Where [Stock] = ?"
                         AccessCmd.Parameters.Clear()
                         AccessCmd.Parameters.AddWithValue("@Stock", DG(2, DgvRow.Index).Value)
@@ -190,7 +190,7 @@ Public Class FrmCAE6
                         End If
                         AccessDR.Close()
                         AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_G Where Stock = @Stock"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Stock", DG(2, DgvRow.Index).Value)

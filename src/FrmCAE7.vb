@@ -31,19 +31,19 @@ Public Class FrmCAE7
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [Ras], [UserName] FROM ACC_Z Order By [Ras]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Ras], [UserName] FROM ACC_Z Order By [Ras]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, Ras, UserName FROM ACC_Z Order By Ras", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -126,7 +126,7 @@ Public Class FrmCAE7
 
                 ' A section is deletable only if no row in Stock_A or Stock_G has it in Mensure.
                 ' The match is on the section name (column 1), not on its Number.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' GSQLCmd, AccessCmd and MySQLCmd are reused from Flex_Ref with only their
                     ' text and parameters changed. Flex_Ref must therefore have run first, which
                     ' Load does.
@@ -142,7 +142,7 @@ Public Class FrmCAE7
                     GDR.Close()
                     GSQLCmd.Parameters.Clear()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.Parameters.Clear()
                     ' OleDb parameters are positional, so the "@Mensure" name given below is
                     ' ignored and only the order of the "?" marks counts.
@@ -156,7 +156,7 @@ Public Class FrmCAE7
                     End If
                     AccessDR.Close()
                     AccessCmd.Parameters.Clear()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.Parameters.Clear()
                     MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Mensure = @Mensure"
                     MySQLCmd.Parameters.AddWithValue("@Mensure", DG(1, dr.Index).Value & "")
@@ -173,7 +173,7 @@ Public Class FrmCAE7
 
             If PassGo = True Then
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.Parameters.Clear()
                     GSQLCmd.CommandText = "SELECT * FROM Stock_G Where [Mensure] = @Mensure"
                     GSQLCmd.Parameters.AddWithValue("@Mensure", DG(1, dr.Index).Value & "")
@@ -186,7 +186,7 @@ Public Class FrmCAE7
                     GDR.Close()
                     GSQLCmd.Parameters.Clear()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.Parameters.Clear()
                     AccessCmd.CommandText = "SELECT * FROM Stock_G Where [Mensure] = ?"
                     AccessCmd.Parameters.AddWithValue("@Mensure", DG(1, dr.Index).Value & "")
@@ -198,7 +198,7 @@ Public Class FrmCAE7
                     End If
                     AccessDR.Close()
                     AccessCmd.Parameters.Clear()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.Parameters.Clear()
                     MySQLCmd.CommandText = "SELECT * FROM Stock_G Where Mensure = @Mensure"
                     MySQLCmd.Parameters.AddWithValue("@Mensure", DG(1, dr.Index).Value & "")

@@ -19,7 +19,7 @@ Partial Public Class FrmCNA1
 
         ' Any DatabaseType other than 1 picks a server name from FrmLServer. A value of 1 picks a
         ' .DAT file. Either way, the result is stored in upper case.
-        If DatabaseType <> 1 Then
+        If DatabaseType <> DatabaseTypes.Access Then
             If FrmLServer.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 SDataBase.Text = UCase(FrmLServer.List1.Text)
             End If

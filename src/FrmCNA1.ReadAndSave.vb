@@ -10,7 +10,7 @@ Partial Public Class FrmCNA1
 
         ' Each branch runs the same query on a different connection (0, 1 or 2). Any other
         ' DatabaseType leaves both lists empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader()
             Do While GDR.Read
@@ -18,7 +18,7 @@ Partial Public Class FrmCNA1
                 Users_List.Items.Add(GDR("UserName"))
             Loop
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
             Do While AccessDR.Read
@@ -26,7 +26,7 @@ Partial Public Class FrmCNA1
                 Users_List.Items.Add(AccessDR("UserName"))
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
             Do While MyDR.Read
@@ -42,7 +42,7 @@ Partial Public Class FrmCNA1
         ' MySQL treats a backslash inside a string literal as an escape by default, so a trailing
         ' backslash would swallow the closing quote. Other database types take backslashes
         ' literally and skip this step.
-        If DatabaseType = 2 Then Result = Result.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Result = Result.Replace("\", "\\")
         ' Doubling single quotes lets text such as O'Brien go inside the '...' literals that
         ' S_Save builds. A Nothing value has already been turned into an empty string, so an empty
         ' literal is written instead of failing.

@@ -39,7 +39,7 @@ Partial Public Class FrmCNA1
         ' The three branches run the same three queries and fill the same controls. A change to
         ' one branch has to be repeated in the other two. Any other DatabaseType skips the table
         ' reads, but the Read_ACC_T calls below still run.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -125,7 +125,7 @@ Partial Public Class FrmCNA1
                 Users_EmpChk(I) = GDR("U" & Convert.ToString(I))
             Next
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -204,7 +204,7 @@ Partial Public Class FrmCNA1
                 Users_EmpChk(I) = AccessDR("U" & Convert.ToString(I))
             Next
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL does not accept square brackets as identifier quotes, so this branch leaves
             ' the table and column names unquoted.
             MySQLCmd.CommandText = "SELECT * FROM Constants Where Number = " & NumRec
@@ -373,7 +373,7 @@ Partial Public Class FrmCNA1
         Check15.Checked = Users_Check(15)
         Check16.Checked = Users_Check(16)
         Check17.Checked = Users_Check(17)
-        Check18.Checked = Users_Check(18)
+        Check18.Checked = Users_Check(Enum_Check.Warning_Lower_Price)
         Check19.Checked = Users_Check(19)
         Check20.Checked = Users_Check(20)
         Check21.Checked = Users_Check(21)

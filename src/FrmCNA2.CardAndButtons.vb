@@ -15,7 +15,7 @@ Partial Public Class FrmCNA2
                 ChkEmpList(I) = False
             Next I
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -38,7 +38,7 @@ Partial Public Class FrmCNA2
             Next I
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -61,7 +61,7 @@ Partial Public Class FrmCNA2
             Next I
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Users Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -41,7 +41,7 @@ Partial Public Class FrmCNA2
         Users_List.Items.Clear()
         List_Id.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
@@ -54,7 +54,7 @@ Partial Public Class FrmCNA2
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
@@ -67,7 +67,7 @@ Partial Public Class FrmCNA2
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
@@ -110,7 +110,7 @@ Partial Public Class FrmCNA2
 
             Do While I <= 39
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
 
                     TXT = TXT & "[Check" & Trim(Str(I)) & "] = '" & Users_Check(I) & "', "
 
@@ -131,7 +131,7 @@ Partial Public Class FrmCNA2
         If OldPass.Text = PassW Then PassW = NewPass.Text
 
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             TXT = ""
             XI1 = 1
@@ -227,7 +227,7 @@ Partial Public Class FrmCNA2
 
             XA = 0
             Users_UserName = UserName.Text
-            Users_CheckL(0) = Check0.Checked
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = Check0.Checked
 
             For I = 1 To 169
 
@@ -238,13 +238,13 @@ Partial Public Class FrmCNA2
                     I = 86 Or I = 96 Or I = 106 Or I = 116 Or I = 126) And _
                     (Not Users_CheckL(I)) Then
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SSP(XA) = " And [SP] = 'False'"
 
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         SSP(XA) = " And [SP] = False"
 
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         SSP(XA) = " And SP = False"
                     End If
 

@@ -20,7 +20,7 @@ Public Class FrmCNA3
 
         Text = "بطاقة المجموعة / جديد"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -36,7 +36,7 @@ Public Class FrmCNA3
                 Picx1.Load(Users_Text04 & FileName)
             End If : GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -52,7 +52,7 @@ Public Class FrmCNA3
                 Picx1.Load(Users_Text04 & FileName)
             End If : AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_W Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -97,7 +97,7 @@ Public Class FrmCNA3
     Private Sub Is_Older()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [Stock_W] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' Or [Name] = '" & Replace(SName.Text, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -116,7 +116,7 @@ Public Class FrmCNA3
                 End While
             End If : GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Stock_W] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' Or [Name] = '" & Replace(SName.Text, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -133,7 +133,7 @@ Public Class FrmCNA3
                 End While
             End If : AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Stock_W Where Code = '" & Replace(SCode.Text, "'", "''") & "' Or Name = '" & Replace(SName.Text, "'", "''") & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

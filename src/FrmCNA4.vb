@@ -11,7 +11,7 @@ Public Class FrmCNA4
         Money.Text = "" : RMoney.Text = "" : PMoney.Text = "" : SolM.Text = 1 : SolN.Text = 1 : SolO.Text = 100
         Me.Text = "بطاقة العملة / جديد"
         LMoney = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_Y Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then
@@ -24,7 +24,7 @@ Public Class FrmCNA4
                 Me.Text = "بطاقة العملة / " & GDR.Item("UserName") & " - " & GDR.Item("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_Y Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then
@@ -35,7 +35,7 @@ Public Class FrmCNA4
                 Me.Text = "بطاقة العملة / " & AccessDR.Item("UserName") & " - " & AccessDR.Item("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then

@@ -8,7 +8,7 @@ Public Class FrmCNA5
         Note.Text = ""
         Me.Text = "بطاقة الطاولة / جديد"
         '------------------------------
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_X Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -19,7 +19,7 @@ Public Class FrmCNA5
                 Me.Text = "بطاقة الطاولة / " & GDR("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             '-------------
             AccessCmd.CommandText = "SELECT * FROM ACC_X Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
@@ -31,7 +31,7 @@ Public Class FrmCNA5
                 Me.Text = "بطاقة الطاولة / " & AccessDR("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             '-------------
             MySQLCmd.CommandText = "SELECT * FROM ACC_X Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader

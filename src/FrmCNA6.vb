@@ -19,7 +19,7 @@ Public Class FrmCNA6
         SCode.Text = Read_SCode_Stock("Stock_V")
         Me.Text = "بطاقة المستودع / جديد"
 
-        If DatabaseType = 0 Then                                'Sql
+        If DatabaseType = DatabaseTypes.SQLServer Then                                'Sql
             GSQLCmd.CommandText = "SELECT * FROM Stock_V Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -34,7 +34,7 @@ Public Class FrmCNA6
                 Me.Text = "بطاقة المستودع / " & GDR("UserName") & " - " & GDR("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then                            'Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then                            'Access
             AccessCmd.CommandText = "SELECT * FROM Stock_V Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -47,7 +47,7 @@ Public Class FrmCNA6
                 Me.Text = "بطاقة المستودع / " & AccessDR("UserName") & " - " & AccessDR("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then                            'MySql
+        ElseIf DatabaseType = DatabaseTypes.MySql Then                            'MySql
             MySQLCmd.CommandText = "SELECT * FROM Stock_V Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -76,7 +76,7 @@ Public Class FrmCNA6
         ' Doubles single quotes for string literals. MySQL also treats backslash as an escape, so
         ' backslashes are doubled there too.
         SqlText = Value.Replace("'", "''")
-        If DatabaseType = 2 Then SqlText = SqlText.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then SqlText = SqlText.Replace("\", "\\")
     End Function
     '=========================================================================================[ Is_Older    ]=====================================================================================
     Private Sub Is_Older()
@@ -84,7 +84,7 @@ Public Class FrmCNA6
 
         ' Sets Ok to True when no other location already uses this code or name. S_Save and the
         ' New and Exit handlers all read the same Ok flag.
-        If DatabaseType = 0 Then                                'Sql
+        If DatabaseType = DatabaseTypes.SQLServer Then                                'Sql
             GSQLCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & SqlText(SCode.Text) & "' Or [Name] = '" & SqlText(SName.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             ' Every matching row is read. A match on this record's own Number passes, so saving
@@ -94,7 +94,7 @@ Public Class FrmCNA6
                 If GDR("Number") <> NumRec Then Ok = False
             Loop
             GDR.Close()
-        ElseIf DatabaseType = 1 Then                            'Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then                            'Access
             AccessCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & SqlText(SCode.Text) & "' Or [Name] = '" & SqlText(SName.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             Ok = True
@@ -102,7 +102,7 @@ Public Class FrmCNA6
                 If AccessDR("Number") <> NumRec Then Ok = False
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then                            'MySql
+        ElseIf DatabaseType = DatabaseTypes.MySql Then                            'MySql
             MySQLCmd.CommandText = "Select Number From Stock_V Where Code = '" & SqlText(SCode.Text) & "' Or Name = '" & SqlText(SName.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             Ok = True

@@ -12,7 +12,7 @@ Public Class FrmCNA7
         Ras.Text = "" : LRas = ""
         Me.Text = "بطاقة القسم / جديد"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_Z Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -26,7 +26,7 @@ Public Class FrmCNA7
             End If
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_Z Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -39,7 +39,7 @@ Public Class FrmCNA7
             End If
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_Z Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

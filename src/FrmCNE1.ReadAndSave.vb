@@ -12,7 +12,7 @@ Partial Public Class FrmCNE1
         ' entries.
         List_Id.Items.Clear()
         ' Only types 0, 1 and 2 are handled. Any other value leaves both lists empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read
@@ -22,7 +22,7 @@ Partial Public Class FrmCNE1
             ' The reader is closed here because an open reader blocks further commands on the same
             ' connection.
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read
@@ -30,7 +30,7 @@ Partial Public Class FrmCNE1
                 Users_List.Items.Add(AccessDR("UserName"))
             End While
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read

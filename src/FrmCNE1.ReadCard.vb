@@ -27,7 +27,7 @@ Partial Public Class FrmCNE1
         Dim I As Integer
         ' 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value skips all three tables, but
         ' the Read_ACC_T calls below still run.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' NumRec is joined into the SQL text, so it must hold a plain number.
             GSQLCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
@@ -76,7 +76,7 @@ Partial Public Class FrmCNE1
                 Users_EmpChk(I) = GDR("U" & Convert.ToString(I))
             Next I
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -114,7 +114,7 @@ Partial Public Class FrmCNE1
                 Users_EmpChk(I) = AccessDR("U" & Convert.ToString(I))
             Next I
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL does not accept square-bracket identifiers, so the table and column names are
             ' left bare in this branch.
             MySQLCmd.CommandText = "SELECT * FROM Constants Where Number = " & NumRec
@@ -238,7 +238,7 @@ Partial Public Class FrmCNE1
         Check15.Checked = Users_Check(15)
         Check16.Checked = Users_Check(16)
         Check17.Checked = Users_Check(17)
-        Check18.Checked = Users_Check(18)
+        Check18.Checked = Users_Check(Enum_Check.Warning_Lower_Price)
         Check19.Checked = Users_Check(19)
         Check20.Checked = Users_Check(20)
         Check21.Checked = Users_Check(21)

@@ -17,7 +17,7 @@ Partial Public Class FrmCNE2
                 ChkEmpList(X) = False
             Next
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
@@ -41,7 +41,7 @@ Partial Public Class FrmCNE2
                 ChkEmpList(X) = GDR("U" & Trim(Str(X)))
             Next
             GDR.Close()
-        ElseIf DatabaseType = 1 Then '==== For Access =====
+        ElseIf DatabaseType = DatabaseTypes.Access Then '==== For Access =====
 
             AccessCmd.CommandText = "SELECT * FROM [Users] Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
@@ -66,7 +66,7 @@ Partial Public Class FrmCNE2
             Next
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then '==== For My SQL ====
+        ElseIf DatabaseType = DatabaseTypes.MySql Then '==== For My SQL ====
 
             MySQLCmd.CommandText = "SELECT * FROM Users Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader

@@ -11,7 +11,7 @@ Partial Public Class FrmCNE2
         Users_List.Items.Clear()
         List_Id.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM Users"
             GDR = GSQLCmd.ExecuteReader
             Do While GDR.Read
@@ -20,7 +20,7 @@ Partial Public Class FrmCNE2
             Loop
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM Users"
             AccessDR = AccessCmd.ExecuteReader
             Do While AccessDR.Read
@@ -29,7 +29,7 @@ Partial Public Class FrmCNE2
             Loop
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             MyDR = MySQLCmd.ExecuteReader
             Do While MyDR.Read
@@ -61,7 +61,7 @@ Partial Public Class FrmCNE2
 
         If IsAddNew = True Then
             For I = 0 To 39
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     StrgC = StrgC & "[Check" & Trim(Str(I)) & "] = '" & Users_Check(I) & "', "
                 Else
                     StrgC = StrgC & "[Check" & Trim(Str(I)) & "] = " & Users_Check(I) & ", "
@@ -74,7 +74,7 @@ Partial Public Class FrmCNE2
             PassW = NewPass.Text
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             StrgC = ""
             For I = 1 To 168
                 StrgC = StrgC & "[U" & Trim(Str(I)) & "] = '" & (CheckList(I)) & "', "
@@ -116,16 +116,16 @@ Partial Public Class FrmCNE2
         If NumRec = Users_Number Then
             Pin = 0
             Users_UserName = UserName.Text
-            Users_CheckL(0) = Check0.Checked
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = Check0.Checked
 
             For L = 1 To 169
                 Users_CheckL(L) = CheckList(L)
                 If (L = 7 Or L = 19 Or L = 26 Or L = 36 Or L = 46 Or L = 56 Or L = 66 Or L = 76 Or L = 86 Or L = 96 Or L = 106 Or L = 116 Or L = 126) And Users_CheckL(L) = False Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SSP(Pin) = " And [SP] = 'False'"
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         SSP(Pin) = " And [SP] = False"
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         SSP(Pin) = " And SP = False"
                     End If
                     Pin = Pin + 1

@@ -29,7 +29,7 @@ Public Class FrmCNE3
 
         Me.Text = "Category Card / " & "New"
 
-        If DatabaseType = 0 Then ' sql
+        If DatabaseType = DatabaseTypes.SQLServer Then ' sql
             ' >>>> SQL command 
             GSQLCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec
             ' >>>> SQL execute to command >>> GDR = Data Reader Command
@@ -49,7 +49,7 @@ Public Class FrmCNE3
                 Picx1.Load(Users_Text04 & FileName)
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then ' Access 
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' Access 
             AccessCmd.CommandText = "SELECT * FROM Stock_W Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -66,7 +66,7 @@ Public Class FrmCNE3
             End If
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then ' MySql 
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' MySql 
             MySQLCmd.CommandText = "SELECT * FROM Stock_W Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -117,7 +117,7 @@ Public Class FrmCNE3
         On Error Resume Next
         Ok = False
         '==== Sql Server 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = @Code Or [Name] = @Name) And [Number] <> @Num"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -135,7 +135,7 @@ Public Class FrmCNE3
             GDR.Close()
             GSQLCmd.Parameters.Clear()
             '==== Access 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' OleDb ignores parameter names and binds "?" by order, so Code must be added before
             ' Name.
             AccessCmd.CommandText = "Select [Number] From [Stock_W] Where ([Code] = ? Or [Name] = ?) And [Number] <> ?"
@@ -155,7 +155,7 @@ Public Class FrmCNE3
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
             '==== MySql 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Stock_W Where (Code = @Code Or Name = @Name) And Number <> @Num"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -238,11 +238,11 @@ Public Class FrmCNE3
 
     Private Sub Update_Rows(ByVal Table As String, ByVal Fields() As String, ByVal Values() As Object, ByVal KeyField As String, ByVal KeyValue As Object)
         Dim Cmd As System.Data.Common.DbCommand
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Cmd = GSQLCmd
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Cmd = AccessCmd
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Cmd = MySQLCmd
         Else
             Exit Sub
@@ -254,8 +254,8 @@ Public Class FrmCNE3
         Cmd.Parameters.Clear()
         For i As Integer = 0 To Names.Count - 1
             ' MySQL does not accept square brackets, so names are left bare there.
-            Dim Col As String = If(DatabaseType = 2, Names(i), "[" & Names(i) & "]")
-            Parts.Add(Col & " = " & If(DatabaseType = 1, "?", "@P" & i))
+            Dim Col As String = If(DatabaseType = DatabaseTypes.MySql, Names(i), "[" & Names(i) & "]")
+            Parts.Add(Col & " = " & If(DatabaseType = DatabaseTypes.Access, "?", "@P" & i))
             Dim P As System.Data.Common.DbParameter = Cmd.CreateParameter()
             P.ParameterName = "@P" & i
             P.Value = Vals(i)
@@ -265,7 +265,7 @@ Public Class FrmCNE3
         ' last. OleDb needs this because it binds "?" markers by position.
         Dim KeyPart As String = Parts(Parts.Count - 1)
         Parts.RemoveAt(Parts.Count - 1)
-        Cmd.CommandText = "Update " & If(DatabaseType = 2, Table, "[" & Table & "]") & " Set " & String.Join(", ", Parts.ToArray()) & " Where " & KeyPart
+        Cmd.CommandText = "Update " & If(DatabaseType = DatabaseTypes.MySql, Table, "[" & Table & "]") & " Set " & String.Join(", ", Parts.ToArray()) & " Where " & KeyPart
         Cmd.ExecuteNonQuery()
         Cmd.Parameters.Clear()
     End Sub

@@ -12,7 +12,7 @@ Public Class FrmCNE4
         SolO.Text = 100
         Text = "Currency Card / New"
         LMoney = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_Y Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -30,7 +30,7 @@ Public Class FrmCNE4
                 Text = "Currency Card / " & GDR("UserName") & " - " & GDR("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_Y Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -47,7 +47,7 @@ Public Class FrmCNE4
                 Text = "Currency Card / " & AccessDR("UserName") & " - " & AccessDR("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -15,7 +15,7 @@ Public Class FrmCNE5
 
         Me.Text = "Table Card / New"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_X Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -27,7 +27,7 @@ Public Class FrmCNE5
                 Me.Text = "Table Card / " & GDR("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_X Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -39,7 +39,7 @@ Public Class FrmCNE5
                 Me.Text = "Table Card / " & AccessDR("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_X Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -25,7 +25,7 @@ Public Class FrmCNE6
         SCode.Text = Read_SCode_Stock("Stock_V")
         Me.Text = "Warehouse Card / New"
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM Stock_V Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -38,7 +38,7 @@ Public Class FrmCNE6
                 Me.Text = "Warehouse Card / " & GDR.Item("UserName") & " - " & GDR.Item("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM Stock_V Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -51,7 +51,7 @@ Public Class FrmCNE6
                 Me.Text = "Warehouse Card / " & AccessDR.Item("UserName") & " - " & AccessDR.Item("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_V Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -82,12 +82,12 @@ Public Class FrmCNE6
     Private Function Sql_Text(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
         Sql_Text = Value.Replace("'", "''")
-        If DatabaseType = 2 Then Sql_Text = Sql_Text.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Sql_Text = Sql_Text.Replace("\", "\\")
     End Function
 
     Private Sub Is_Older()
         On Error GoTo Failed
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Every matching row is read: Ok is True when no row other than the record being
             ' edited has this code or name.
             GSQLCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & Sql_Text(SCode.Text) & "' Or [Name] = '" & Sql_Text(SName.Text) & "'"
@@ -97,7 +97,7 @@ Public Class FrmCNE6
                 If GDR.Item("Number") <> NumRec Then Ok = False
             Loop
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Stock_V] Where [Code] = '" & Sql_Text(SCode.Text) & "' Or [Name] = '" & Sql_Text(SName.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             Ok = True
@@ -105,7 +105,7 @@ Public Class FrmCNE6
                 If AccessDR.Item("Number") <> NumRec Then Ok = False
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Stock_V Where Code = '" & Sql_Text(SCode.Text) & "' Or Name = '" & Sql_Text(SName.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             Ok = True

@@ -8,7 +8,7 @@ Public Class FrmCNE7
         Ras.Text = ""
         LRas = ""
         Me.Text = "Section Card / New"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM ACC_Z Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -19,7 +19,7 @@ Public Class FrmCNE7
                 Me.Text = "Section Card / " & GDR.Item("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM ACC_Z Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -30,7 +30,7 @@ Public Class FrmCNE7
                 Me.Text = "Section Card / " & AccessDR.Item("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL takes the column name without brackets.
             MySQLCmd.CommandText = "SELECT * FROM ACC_Z Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader

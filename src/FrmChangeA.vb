@@ -98,21 +98,21 @@ Public Class FrmChangeA
         ' Chooses the input control. List2 is used for fields whose values come from a lookup
         ' table or a fixed set, Date1 for [Date], and Text1 for everything else.
         If Field_List.Text = "[Money]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                 GDR = GSQLCmd.ExecuteReader()
                 Do While GDR.Read
                     List2.Items.Add(GDR.Item("Money"))
                 Loop
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                 AccessDR = AccessCmd.ExecuteReader()
                 Do While AccessDR.Read
                     List2.Items.Add(AccessDR.Item("Money"))
                 Loop
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                 MyDR = MySQLCmd.ExecuteReader()
                 Do While MyDR.Read
@@ -125,21 +125,21 @@ Public Class FrmChangeA
             ' Next lets the method carry on.
             Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = List2.Items(0).ToString
         ElseIf Field_List.Text = "[SGroup]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                 GDR = GSQLCmd.ExecuteReader()
                 Do While GDR.Read
                     List2.Items.Add(GDR.Item("Name"))
                 Loop
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                 AccessDR = AccessCmd.ExecuteReader()
                 Do While AccessDR.Read
                     List2.Items.Add(AccessDR.Item("Name"))
                 Loop
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                 MyDR = MySQLCmd.ExecuteReader()
                 Do While MyDR.Read
@@ -149,21 +149,21 @@ Public Class FrmChangeA
             End If
             Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = List2.Items(0).ToString
         ElseIf Field_List.Text = "[Mensure]" Or Field_List.Text = "[Source]" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]"
                 GDR = GSQLCmd.ExecuteReader()
                 Do While GDR.Read
                     List2.Items.Add(GDR.Item("Ras"))
                 Loop
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_Z]"
                 AccessDR = AccessCmd.ExecuteReader()
                 Do While AccessDR.Read
                     List2.Items.Add(AccessDR.Item("Ras"))
                 Loop
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_Z"
                 MyDR = MySQLCmd.ExecuteReader()
                 Do While MyDR.Read
@@ -276,7 +276,7 @@ Public Class FrmChangeA
         If Types_List.Items(List1.SelectedIndex) = "S" And List2.Visible = False Then ComboBox1.Items.Add("= قيمة + الحقل")
         ' On DatabaseType 2 text fields are limited to the fixed-value rule. The concatenation
         ' rules build SSet with &, which MySQL does not treat as string joining.
-        If DatabaseType = 2 And Types_List.Items(List1.SelectedIndex) = "S" Then ComboBox1.Items.Clear() : ComboBox1.Items.Add("= قيمة ثابتة")
+        If DatabaseType = DatabaseTypes.MySql And Types_List.Items(List1.SelectedIndex) = "S" Then ComboBox1.Items.Clear() : ComboBox1.Items.Add("= قيمة ثابتة")
         ' ComboBox1 is a DropDownList, so setting Text selects the matching item. That raises
         ' ComboBox1_SelectedIndexChanged, which rebuilds the preview and SSet.
         ComboBox1.Text = "= قيمة ثابتة"
@@ -307,13 +307,13 @@ Public Class FrmChangeA
     End Sub
 
     Private Sub Date1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Date1.ValueChanged
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The preview uses a fixed day-first format, while the SQL uses S_Date. Access
             ' (DatabaseType 1) needs date literals wrapped in #.
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "dd/MM/yyyy") & "'" : SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Label5.Text = List1.Text & " = #" & Format(Date1.Value, "dd/MM/yyyy") & "#" : SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'" : SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
         End If
     End Sub
@@ -368,11 +368,11 @@ Public Class FrmChangeA
                 List3.Visible = False
                 If List2.Visible = True Then
                     Label5.Text = List1.Text & " = '" & List2.Text & "'" : SSet = Field_List.Text & " = '" & SqlText(List2.Text) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 0 Then
+                ElseIf Date1.Visible = True And DatabaseType = DatabaseTypes.SQLServer Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy/MM/dd") & "'" : SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 1 Then
+                ElseIf Date1.Visible = True And DatabaseType = DatabaseTypes.Access Then
                     Label5.Text = List1.Text & " = #" & Format(Date1.Value, "yyyy/MM/dd") & "#" : SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-                ElseIf Date1.Visible = True And DatabaseType = 2 Then
+                ElseIf Date1.Visible = True And DatabaseType = DatabaseTypes.MySql Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'" : SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
                 ElseIf Text1.Visible = True Then
                     If Types_List.Text = "S" Then
@@ -435,13 +435,13 @@ Public Class FrmChangeA
             Case "[NoPec]"
                 Data_UpDate("Stock_A", "[NoPecE] = '" & To_English(List2.Text) & "', [SP] = " & Change_To_String(False), SFilter)
             Case "[Money]"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' Reads RMoney from the ACC_Y row whose Money equals the chosen currency, and
                     ' then writes it to the same rows.
                     GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & SqlText(List2.Text) & "'" : GDR = GSQLCmd.ExecuteReader() : GDR.Read() : FF = GDR.Item("RMoney") : GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & SqlText(List2.Text) & "'" : AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read() : FF = AccessDR.Item("RMoney") : AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = '" & SqlText(List2.Text) & "'" : MyDR = MySQLCmd.ExecuteReader() : MyDR.Read() : FF = MyDR.Item("RMoney") : MyDR.Close()
                 End If
                 Data_UpDate("Stock_A", "[RMoney] = '" & SqlText(FF) & "', [SP] = " & Change_To_String(False), SFilter)

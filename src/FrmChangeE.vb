@@ -4,7 +4,7 @@ Public Class FrmChangeE
     Dim Field_List As New ListBox
     Private Function Escape_Text(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             Return MySql.Data.MySqlClient.MySqlHelper.EscapeString(Value)
         End If
         Return Value.Replace("'", "''")
@@ -89,7 +89,7 @@ Public Class FrmChangeE
 
         If Field_List.Text = "[Money]" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                 GDR = GSQLCmd.ExecuteReader
                 While GDR.Read = True
@@ -97,14 +97,14 @@ Public Class FrmChangeE
                 End While
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                     AccessDR = AccessCmd.ExecuteReader
                     While AccessDR.Read = True
                         List2.Items.Add(AccessDR("Money"))
                     End While
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                     MyDR = MySQLCmd.ExecuteReader
                     While MyDR.Read = True
@@ -121,7 +121,7 @@ Public Class FrmChangeE
 
         ElseIf Field_List.Text = "[SGroup]" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                 GDR = GSQLCmd.ExecuteReader
                 While GDR.Read = True
@@ -129,14 +129,14 @@ Public Class FrmChangeE
                 End While
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                     AccessDR = AccessCmd.ExecuteReader
                     While AccessDR.Read = True
                         List2.Items.Add(AccessDR("Name"))
                     End While
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                     MyDR = MySQLCmd.ExecuteReader
                     While MyDR.Read = True
@@ -153,7 +153,7 @@ Public Class FrmChangeE
 
         ElseIf Field_List.Text = "[Mensure]" Or Field_List.Text = "[Source]" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]"
                 GDR = GSQLCmd.ExecuteReader
                 While GDR.Read = True
@@ -161,14 +161,14 @@ Public Class FrmChangeE
                 End While
                 GDR.Close()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "SELECT * FROM [ACC_Z]"
                     AccessDR = AccessCmd.ExecuteReader
                     While AccessDR.Read = True
                         List2.Items.Add(AccessDR("Ras"))
                     End While
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "SELECT * FROM ACC_Z"
                     MyDR = MySQLCmd.ExecuteReader
                     While MyDR.Read = True
@@ -338,7 +338,7 @@ Public Class FrmChangeE
             ComboBox1.Items.Add("= Value + Field")
         End If
 
-        If DatabaseType = 2 And Types_List.Items(List1.SelectedIndex) = "S" Then
+        If DatabaseType = DatabaseTypes.MySql And Types_List.Items(List1.SelectedIndex) = "S" Then
             ComboBox1.Items.Clear() : ComboBox1.Items.Add("= Fixed Value")
         End If
 
@@ -379,13 +379,13 @@ Public Class FrmChangeE
     End Sub
     Private Sub Date1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Date1.ValueChanged
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "dd/MM/yyyy") & "'"
             SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Label5.Text = List1.Text & " = #" & Format(Date1.Value, "dd/MM/yyyy") & "#"
             SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'"
             SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
         End If
@@ -465,13 +465,13 @@ Public Class FrmChangeE
                 If List2.Visible = True Then
                     Label5.Text = List1.Text & " = '" & List2.Text & "'"
                     SSet = Field_List.Text & " = '" & Escape_Text(List2.Text) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 0 Then
+                ElseIf Date1.Visible = True And DatabaseType = DatabaseTypes.SQLServer Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "dd/MM/yyyy") & "'"
                     SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
-                ElseIf Date1.Visible = True And DatabaseType = 1 Then
+                ElseIf Date1.Visible = True And DatabaseType = DatabaseTypes.Access Then
                     Label5.Text = List1.Text & " = #" & Format(Date1.Value, "dd/MM/yyyy") & "#"
                     SSet = Field_List.Text & " = #" & Format(Date1.Value, S_Date) & "#"
-                ElseIf Date1.Visible = True And DatabaseType = 2 Then
+                ElseIf Date1.Visible = True And DatabaseType = DatabaseTypes.MySql Then
                     Label5.Text = List1.Text & " = '" & Format(Date1.Value, "yyyy-MM-dd") & "'"
                     SSet = Field_List.Text & " = '" & Format(Date1.Value, S_Date) & "'"
                 ElseIf Text1.Visible = True Then
@@ -572,7 +572,7 @@ Public Class FrmChangeE
 
                     Dim SMoney As String = ""
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = @Money"
                         GSQLCmd.Parameters.Clear()
                         GSQLCmd.Parameters.AddWithValue("@Money", List2.Text)
@@ -582,7 +582,7 @@ Public Class FrmChangeE
                         GDR.Close()
                         GSQLCmd.Parameters.Clear()
                     Else
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DatabaseTypes.Access Then
                             AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = ?"
                             AccessCmd.Parameters.Clear()
                             AccessCmd.Parameters.AddWithValue("@Money", List2.Text)
@@ -591,7 +591,7 @@ Public Class FrmChangeE
                             SMoney = AccessDR("RMoney")
                             AccessDR.Close()
                             AccessCmd.Parameters.Clear()
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = @Money"
                             MySQLCmd.Parameters.Clear()
                             MySQLCmd.Parameters.AddWithValue("@Money", List2.Text)

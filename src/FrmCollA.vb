@@ -21,7 +21,7 @@ Public Class FrmCollA
     Private Function SqlText(ByVal Value As String) As String
         ' MySQL strings are escaped with MySqlHelper.EscapeString, while the other providers
         ' double the apostrophes. Only text columns pass through here.
-        If DatabaseType = 2 Then Return MySqlHelper.EscapeString(Value)
+        If DatabaseType = DatabaseTypes.MySql Then Return MySqlHelper.EscapeString(Value)
         Return Value.Replace("'", "''")
     End Function
     '*************************************************
@@ -41,17 +41,17 @@ Public Class FrmCollA
             & "' And [TPay] = '" & SqlText(DS.Tables("Stock_F").Rows(i)("TPay").ToString) _
             & "' And [SalesMan] = '" & SqlText(DS.Tables("Stock_F").Rows(i)("SalesMan").ToString) _
             & "' And [PayE] ='" & SqlText(DS.Tables("Stock_F").Rows(i)("PayE").ToString) & "'"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' On SQL Server the booleans are compared as the quoted strings True/False. Access and
             ' MySQL get them unquoted, and Access dates use # delimiters.
             Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F]" & Sql & " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) _
                 & "' And [SP] = '" & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & "' And [Send] = '" & CBool(DS.Tables("Stock_F").Rows(i)("Send").ToString) & "' Order By [Date], [NumB]", GSQLConnection)
             Adapt.Fill(DS1, "Stock_F")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]" & Sql & " And [Date] = #" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) _
                 & "# And [SP] = " & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & " And [Send] = " & CBool(DS.Tables("Stock_F").Rows(i)("Send").ToString) & " Order By [Date], [NumB]", AccessConnection)
             AAdapt.Fill(DS1, "Stock_F")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F" & Replace_MySql(Sql) & " And Date = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) _
     & "' And SP = " & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & " And Send = " & CBool(DS.Tables("Stock_F").Rows(i)("Send").ToString) & " Order By Date, NumB", MySQLConnection)
             MAdapt.Fill(DS1, "Stock_F")
@@ -62,21 +62,21 @@ Public Class FrmCollA
             ' If no duplicates are found, this never runs and the result stays False.
             Collecting = True
             '*************************************************
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS1.Tables("Stock_F").Rows(l)("Number").ToString & " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "Stock_G")
                 Adapt = New SqlDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS1.Tables("Stock_F").Rows(l)("NumRec").ToString, GSQLConnection)
                 Adapt.Fill(DS1, "ACC_D")
                 Adapt = New SqlDataAdapter("SELECT * FROM [ACC_E] Where [Number] = " & DS1.Tables("Stock_F").Rows(l)("NumRec").ToString & " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "ACC_E")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS1.Tables("Stock_F").Rows(l)("Number").ToString & " Order By [Num]", AccessConnection)
                 AAdapt.Fill(DS1, "Stock_G")
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS1.Tables("Stock_F").Rows(l)("NumRec").ToString, AccessConnection)
                 AAdapt.Fill(DS1, "ACC_D")
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E] Where [Number] = " & DS1.Tables("Stock_F").Rows(l)("NumRec").ToString & " Order By [Num]", AccessConnection)
                 AAdapt.Fill(DS1, "ACC_E")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DS1.Tables("Stock_F").Rows(l)("Number").ToString & " Order By Num", MySQLConnection)
                 MAdapt.Fill(DS1, "Stock_G")
                 MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DS1.Tables("Stock_F").Rows(l)("NumRec").ToString, MySQLConnection)
@@ -94,15 +94,15 @@ Public Class FrmCollA
                        & "' And [Type] = '" & SqlText(DS1.Tables("Stock_G").Rows(k)("Type").ToString) _
                        & "' And [TypeE] = '" & SqlText(DS1.Tables("Stock_G").Rows(k)("TypeE").ToString) _
                        & "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(k)("UPrice").ToString
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Sql = Sql & " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(k)("Gather").ToString) & "'"
                     Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G]" & Sql, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     Sql = Sql & " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(k)("Gather").ToString)
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G]" & Sql, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     Sql = Replace_MySql(Sql) & " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(k)("Gather").ToString)
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G" & Sql, MySQLConnection)
                     MAdapt.Fill(DS, "Stock_G")
@@ -141,13 +141,13 @@ Public Class FrmCollA
                 ' Accounting entries are paired by Code and by position Num within the target's
                 ' entry set.
                 Sql = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString & " And [Code] = '" & SqlText(DS1.Tables("ACC_E").Rows(j)("Code").ToString) & "' And [Num] = " & DS1.Tables("ACC_E").Rows(j)("Num").ToString
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_E]" & Sql, GSQLConnection)
                     Adapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E]" & Sql, AccessConnection)
                     AAdapt.Fill(DS, "ACC_E")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     Sql = Replace_MySql(Sql)
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_E" & Sql, MySQLConnection)
                     MAdapt.Fill(DS, "ACC_E")
@@ -206,13 +206,13 @@ Public Class FrmCollA
             ' click would start a nested run.
             CmdOk.Enabled = False : CmdCancel.Enabled = False
             Dim j As Integer, i As Integer
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", GSQLConnection)
                 Adapt.Fill(DS, "Stock_F")
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", AccessConnection)
                 AAdapt.Fill(DS, "Stock_F")
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where Date >= '" & Format(F_Date, R_Date) & "' And Date <= '" & Format(T_Date, R_Date) & "' And CodeInv = " & CodeInv & " Order By Date, NumB", MySQLConnection)
                 MAdapt.Fill(DS, "Stock_F")
             End If
@@ -221,17 +221,17 @@ Public Class FrmCollA
             Bar1.Maximum = j : i = 0
             ' If the range is empty, j is 0 and the loop body never runs.
             Do Until i > j - 1
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, GSQLConnection)
                     Adapt.Fill(DS, "ACC_D")
                     Adapt = New SqlDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, AccessConnection)
                     AAdapt.Fill(DS, "ACC_D")
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G] Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, MySQLConnection)
                     MAdapt.Fill(DS, "ACC_D")
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, MySQLConnection)
@@ -278,17 +278,17 @@ Public Class FrmCollA
                         & ", [SolD] = " & F_SolD & ", [SolPay] = " & F_SolPay & ", [SolRet] = " & F_SolRet _
                         & ", [MVAT] = " & F_MVAT & ", [Payment] = " & F_Payment & ", [PayTime] = " & F_PayTime & ", [FPay] = '" & Format(FPay.Value, S_Date) _
                         & "', Discount = 0", " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString)
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= '" & Format(F_Date, R_Date) & "' And [Date] <= '" & Format(T_Date, R_Date) & "' And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", GSQLConnection)
                         ' Fill appends rows, so all of DS is cleared first. Otherwise the reload
                         ' would sit on top of the old rows.
                         DS.Clear()
                         Adapt.Fill(DS, "Stock_F")
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [Date] >= #" & Format(F_Date, R_Date) & "# And [Date] <= #" & Format(T_Date, R_Date) & "# And [CodeInv] = " & CodeInv & " Order By [Date], [NumB]", AccessConnection)
                         DS.Clear()
                         AAdapt.Fill(DS, "Stock_F")
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where Date >= '" & Format(F_Date, R_Date) & "' And Date <= '" & Format(T_Date, R_Date) & "' And CodeInv = " & CodeInv & " Order By Date, NumB", MySQLConnection)
                         DS.Clear()
                         MAdapt.Fill(DS, "Stock_F")

@@ -36,7 +36,7 @@ Public Class FrmCollE
                             "' And [TPay] = '" & DS.Tables("Stock_F").Rows(i)("TPay").ToString.Replace("'", "''") & _
                             "' And [SalesMan] = '" & DS.Tables("Stock_F").Rows(i)("SalesMan").ToString.Replace("'", "''") & _
                             "' And [PayE] ='" & DS.Tables("Stock_F").Rows(i)("PayE").ToString.Replace("'", "''") & "'"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_F]" & str & _
                                                  " And [Date] = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
                                                  "' And [SP] = '" & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & _
@@ -44,7 +44,7 @@ Public Class FrmCollE
                                                  "' Order By [Date], [NumB]", GSQLConnection)
             Adapt.Fill(DS1, "Stock_F")
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]" & str & _
                                                  " And [Date] = #" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
                                                  "# And [SP] = " & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & _
@@ -52,7 +52,7 @@ Public Class FrmCollE
                                                  " Order By [Date], [NumB]", AccessConnection)
                 AAdapt.Fill(DS1, "Stock_F")
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F" & Replace_MySql(str) & _
                                                  " And Date = '" & Format(CDate(DS.Tables("Stock_F").Rows(i)("Date").ToString), R_Date) & _
                                                  "' And SP = " & CBool(DS.Tables("Stock_F").Rows(i)("SP").ToString) & _
@@ -65,7 +65,7 @@ Public Class FrmCollE
         
         For i1 As Integer = 0 To DS1.Tables("Stock_F").Rows.Count - 1
             Collecting = True
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                  ' Stock_G
                 Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_G]" & _
                                                     " Where [Number] = " & DS1.Tables("Stock_F").Rows(i1)("Number").ToString & _
@@ -81,7 +81,7 @@ Public Class FrmCollE
                                                     " Order By [Num]", GSQLConnection)
                 Adapt.Fill(DS1, "ACC_E")
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     ' Stock_G
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G]" & _
                                                         " Where [Number] = " & DS1.Tables("Stock_F").Rows(i1)("Number").ToString & _
@@ -97,7 +97,7 @@ Public Class FrmCollE
                                                         " Order By [Num]", AccessConnection)
                     AAdapt.Fill(DS1, "ACC_E")
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DatabaseTypes.MySql Then
                         ' Stock_G
                         MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G" & _
                                                             " Where Number = " & DS1.Tables("Stock_F").Rows(i1)("Number").ToString & _
@@ -124,17 +124,17 @@ Public Class FrmCollE
                       "' And [Type] = '" & DS1.Tables("Stock_G").Rows(i2)("Type").ToString.Replace("'", "''") & _
                       "' And [TypeE] = '" & DS1.Tables("Stock_G").Rows(i2)("TypeE").ToString.Replace("'", "''") & _
                       "' And [UPrice] = " & DS1.Tables("Stock_G").Rows(i2)("UPrice").ToString
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     str &= " And Gather = '" & CBool(DS1.Tables("Stock_G").Rows(i2)("Gather").ToString) & "'"
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_G]" & str, GSQLConnection)
                     Adapt.Fill(DS, "Stock_G")
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         str &= " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(i2)("Gather").ToString)
                         AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_G]" & str, AccessConnection)
                         AAdapt.Fill(DS, "Stock_G")
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DatabaseTypes.MySql Then
                             str = Replace_MySql(str) & " And Gather = " & CBool(DS1.Tables("Stock_G").Rows(i2)("Gather").ToString)
                             MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_G" & str, MySQLConnection)
                             MAdapt.Fill(DS, "Stock_G")
@@ -169,15 +169,15 @@ Public Class FrmCollE
                 str = " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString & _
                     " And [Code] = '" & DS1.Tables("ACC_E").Rows(i2)("Code").ToString.Replace("'", "''") & _
                     "' And [Num] = " & DS1.Tables("ACC_E").Rows(i2)("Num").ToString
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_E]" & str, GSQLConnection)
                     Adapt.Fill(DS, "ACC_E")
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_E]" & str, AccessConnection)
                         AAdapt.Fill(DS, "ACC_E")
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DatabaseTypes.MySql Then
                             str = Replace_MySql(str)
                             MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_E" & str, MySQLConnection)
                             MAdapt.Fill(DS, "ACC_E")
@@ -233,7 +233,7 @@ Public Class FrmCollE
         Open_Net()
         CmdOk.Enabled = False
         CmdCancel.Enabled = False
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_F]" & _
                                                 " Where [Date] >= '" & Format(F_Date, R_Date) & _
                                                 "' And [Date] <= '" & Format(T_Date, R_Date) & _
@@ -241,7 +241,7 @@ Public Class FrmCollE
                                                 " Order By [Date], [NumB]", GSQLConnection)
             Adapt.Fill(DS, "Stock_F")
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]" & _
                                                 " Where [Date] >= #" & Format(F_Date, R_Date) & _
                                                 "# And [Date] <= #" & Format(T_Date, R_Date) & _
@@ -249,7 +249,7 @@ Public Class FrmCollE
                                                 " Order By [Date], [NumB]", AccessConnection)
                 AAdapt.Fill(DS, "Stock_F")
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F" & _
                                                 " Where Date >= '" & Format(F_Date, R_Date) & _
                                                 "' And Date <= '" & Format(T_Date, R_Date) & _
@@ -265,7 +265,7 @@ Public Class FrmCollE
         Dim i As Integer = 0
         While i <= RC - 1
             'ACC_D
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_D]" & _
                                                      " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, GSQLConnection)
                 Adapt.Fill(DS, "ACC_D")
@@ -274,7 +274,7 @@ Public Class FrmCollE
                                                      " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, GSQLConnection)
                 Adapt.Fill(DS, "Stock_G")
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     'ACC_D
                     AAdapt = New OleDbDataAdapter("SELECT * FROM [ACC_D]" & _
                                                      " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, AccessConnection)
@@ -284,7 +284,7 @@ Public Class FrmCollE
                                                      " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString, AccessConnection)
                     AAdapt.Fill(DS, "Stock_G")
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DatabaseTypes.MySql Then
                         'ACC_D
                         MAdapt = New MySqlDataAdapter("SELECT * FROM ACC_D" & _
                                                     " Where Number = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, MySQLConnection)
@@ -335,7 +335,7 @@ Public Class FrmCollE
                                       ", [FPay] = '" & Format(FPay.Value, S_Date) & "', Discount = 0", _
                                       " Where [Number] = " & DS.Tables("Stock_F").Rows(i)("Number").ToString)
                 DS.Clear()
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [Stock_F]" & _
                                     " Where [Date] >= '" & Format(F_Date, R_Date) & _
                                     "' And [Date] <= '" & Format(T_Date, R_Date) & _
@@ -343,7 +343,7 @@ Public Class FrmCollE
                                     " Order By [Date], [NumB]", GSQLConnection)
                     Adapt.Fill(DS, "Stock_F")
                 Else
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F]" & _
                                         " Where [Date] >= #" & Format(F_Date, R_Date) & _
                                         "# And [Date] <= #" & Format(T_Date, R_Date) & _
@@ -351,7 +351,7 @@ Public Class FrmCollE
                                         " Order By [Date], [NumB]", AccessConnection)
                         AAdapt.Fill(DS, "Stock_F")
                     Else
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DatabaseTypes.MySql Then
                             MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F" & _
                                         " Where Date >= '" & Format(F_Date, R_Date) & _
                                         "' And Date <= '" & Format(T_Date, R_Date) & _

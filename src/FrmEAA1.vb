@@ -15,7 +15,7 @@ Public Class FrmEAA1
     Dim STable As String
 
     Private Function Sql_Text(ByVal Value As Object) As String
-        If DatabaseType = 2 Then Return MySqlHelper.EscapeString(Convert.ToString(Value))
+        If DatabaseType = DatabaseTypes.MySql Then Return MySqlHelper.EscapeString(Convert.ToString(Value))
         Return Replace(Convert.ToString(Value), "'", "''")
     End Function
 
@@ -25,10 +25,10 @@ Public Class FrmEAA1
         If Mos.Text = "ساعات" Then S1 = S1 & " And ACC_B.Mos = 0"
         If Mos.Text = "أسبوعي" Then S1 = S1 & " And ACC_B.Mos = 1"
         If Mos.Text = "شهري" Then S1 = S1 & " And ACC_B.Mos = 2"
-        If SP.Text = "ملتحق" And DatabaseType = 0 Then S1 = S1 & " And ACC_B.SP = 'False'"
-        If SP.Text = "ملتحق" And DatabaseType <> 0 Then S1 = S1 & " And ACC_B.SP = False"
-        If SP.Text = "منقطع" And DatabaseType = 0 Then S1 = S1 & " And ACC_B.SP = 'True'"
-        If SP.Text = "منقطع" And DatabaseType <> 0 Then S1 = S1 & " And ACC_B.SP = True"
+        If SP.Text = "ملتحق" And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And ACC_B.SP = 'False'"
+        If SP.Text = "ملتحق" And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And ACC_B.SP = False"
+        If SP.Text = "منقطع" And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And ACC_B.SP = 'True'"
+        If SP.Text = "منقطع" And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And ACC_B.SP = True"
         If CheckBox2.Checked = True Then S1 = S1 & " And ACC_B.Rased <> 0"
         If CheckBox3.Checked = True Then S1 = S1 & " And ACC_B.SSelect = 'X'"
         If Is_SP = False Then S1 = S1 & " And ACC_B.Number = 0"
@@ -76,7 +76,7 @@ Public Class FrmEAA1
         Else
             P03.Enabled = False : P04.Enabled = False : P06.Enabled = False : P08.Enabled = False : P09.Enabled = False : P10.Enabled = False : P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -85,30 +85,30 @@ Public Class FrmEAA1
         Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
         Call Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الموظفين : " & (DG.Rows.Count)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(GDR("SMaden")), 0, GDR("SMaden")), Users_Digits) : GDR.Close()
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(GDR("SDaen")), 0, GDR("SDaen")), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(AccessDR("SMaden")), 0, AccessDR("SMaden")), Users_Digits) : AccessDR.Close()
                 AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(If(IsDBNull(AccessDR("SDaen")), 0, AccessDR("SDaen")), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(If(IsDBNull(MyDR("SMaden")), 0, MyDR("SMaden")), Users_Digits) : MyDR.Close()
                 MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
@@ -172,15 +172,15 @@ Public Class FrmEAA1
             For Each B As DataGridViewRow In DG.SelectedRows
                 PassGo = True
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = @CCode" : GSQLCmd.Parameters.Clear() : GSQLCmd.Parameters.AddWithValue("@CCode", Convert.ToString(DG.Item(1, B.Index).Value)) : GDR = GSQLCmd.ExecuteReader()
                         GDR.Read() : If GDR.HasRows Then PassGo = False
                         GDR.Close() : GSQLCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = ?" : AccessCmd.Parameters.Clear() : AccessCmd.Parameters.AddWithValue("?", Convert.ToString(DG.Item(1, B.Index).Value)) : AccessDR = AccessCmd.ExecuteReader()
                         AccessDR.Read() : If AccessDR.HasRows Then PassGo = False
                         AccessDR.Close() : AccessCmd.Parameters.Clear()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_E Where CCode = @CCode" : MySQLCmd.Parameters.Clear() : MySQLCmd.Parameters.AddWithValue("@CCode", Convert.ToString(DG.Item(1, B.Index).Value)) : MyDR = MySQLCmd.ExecuteReader()
                         MyDR.Read() : If MyDR.HasRows Then PassGo = False
                         MyDR.Close() : MySQLCmd.Parameters.Clear()
@@ -198,17 +198,17 @@ Public Class FrmEAA1
             Cursor = Cursors.Default : S_Enabled() : Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الموظفين : " & (DG.Rows.Count)
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(GDR("SMaden"), Users_Digits) : GDR.Close()
                     GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
                     GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(GDR("SDaen"), Users_Digits) : GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(AccessDR("SMaden"), Users_Digits) : AccessDR.Close()
                     AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "الأرصدة الدائنة : " & Math.Round(AccessDR("SDaen"), Users_Digits) : AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'"
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "الأرصدة المدينة : " & Math.Round(MyDR("SMaden"), Users_Digits) : MyDR.Close()
                     MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'"
@@ -266,13 +266,13 @@ Public Class FrmEAA1
         On Error Resume Next
         If DG.RowCount > 0 Then
             Dim FrmEAA2 As New FrmEAA2 : DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value : GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows = True Then tCode = GDR("Code")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows = True Then tCode = AccessDR("Code")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value : MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows = True Then tCode = MyDR("Code")
                 MyDR.Close()
             End If

@@ -279,21 +279,21 @@ Public Class FrmEAA2
         Next
 
         Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi & "]")
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And [CCode] = @CCode" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
             GDR = GSQLCmd.ExecuteReader
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & Format(FDate.Value, R_Date) & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And [CCode] = ?" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
             AccessDR = AccessCmd.ExecuteReader
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And CCode = @CCode" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
@@ -302,21 +302,21 @@ Public Class FrmEAA2
             MyDR.Close()
         End If
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE [CCode] = @CCode" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
             GDR = GSQLCmd.ExecuteReader
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE [CCode] = ?" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
             AccessDR = AccessCmd.ExecuteReader
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE CCode = @CCode" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
@@ -394,7 +394,7 @@ Public Class FrmEAA2
                         Create_Tables(TTi1, 2)
                     End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' No date filter here: every entry of the account in that period is
                         ' listed, using the same S3 filter as the current period.
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE [CCode] = @CCode" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
@@ -403,14 +403,14 @@ Public Class FrmEAA2
                         OldGDR = OldGSQLCmd.ExecuteReader
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE [CCode] = ?" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE CCode = @CCode" & S3 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMySQLCmd.Parameters.AddWithValue("@CCode", SCode.Text)
 
@@ -425,19 +425,19 @@ Public Class FrmEAA2
                     DT2.Clear()
                     TDataRc.Close()
                     I += 1
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.Parameters.Clear()
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read() : Db = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.Parameters.Clear()
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read() : Db = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.Parameters.Clear()
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader

@@ -24,14 +24,14 @@ Public Class FrmEAA3
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & _
                  "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & _
                  "# And #" & Format(TDate.Value, R_Date) & "#"
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & _
                  "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -40,15 +40,15 @@ Public Class FrmEAA3
                   "%' And [Customer] Like '%" & Sql_Str(Customer.Text) & _
                   "%' And [Shift] Like '%" & Sql_Str(Shift.Text) & "%'"
 
-        If Users_EmpChk(28) = False And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Users_EmpChk(28) = False And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If Users_EmpChk(28) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Users_EmpChk(28) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
 
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -127,7 +127,7 @@ Public Class FrmEAA3
             P09.Enabled = False
             P10.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -142,7 +142,7 @@ Public Class FrmEAA3
         DG.DataSource = Nothing
 
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & TSFilter & _
                                      " Order By [Date], [CCode]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -153,7 +153,7 @@ Public Class FrmEAA3
 
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Emp_A" & SWhere & TSFilter & _
                                         " Order By [Date], [CCode]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -163,7 +163,7 @@ Public Class FrmEAA3
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Emp_A" & SWhere & TSFilter & _
                                         " Order By Date, CCode", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -177,7 +177,7 @@ Public Class FrmEAA3
 
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select [CCode] From [Emp_A]" & SWhere & TSFilter & _
                                     " Group By [CCode]"
                 GDR = GSQLCmd.ExecuteReader
@@ -198,7 +198,7 @@ Public Class FrmEAA3
 
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [CCode] From [Emp_A]" & SWhere & TSFilter & _
                                       " Group By [CCode]"
                 AccessDR = AccessCmd.ExecuteReader
@@ -222,7 +222,7 @@ Public Class FrmEAA3
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select CCode From Emp_A" & SWhere & TSFilter & _
                                       " Group By CCode"
                 MyDR = MySQLCmd.ExecuteReader
@@ -329,7 +329,7 @@ Public Class FrmEAA3
             Close_Net()
 
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select [CCode] From [Emp_A]" & SWhere & TSFilter & _
                                         " Group By [CCode]"
                     GDR = GSQLCmd.ExecuteReader
@@ -350,7 +350,7 @@ Public Class FrmEAA3
 
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select [CCode] From [Emp_A]" & SWhere & TSFilter & _
                                           " Group By [CCode]"
                     AccessDR = AccessCmd.ExecuteReader
@@ -374,7 +374,7 @@ Public Class FrmEAA3
 
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select CCode From Emp_A" & SWhere & TSFilter & _
                                           " Group By CCode"
                     MyDR = MySQLCmd.ExecuteReader
@@ -617,17 +617,17 @@ Public Class FrmEAA3
                                             "'", " Where [Number] = " & T_NumRec)
                             Else
                                 tSColor1 = CardG_Color
-                                If DatabaseType = 0 Then
+                                If DatabaseType = DatabaseTypes.SQLServer Then
                                     Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Str(CardG_Code) & _
                                                     "' And [Date] = '" & Format(CardG_Date1, R_Date) & _
                                                     "' And [Hour2] = '' And [Hour1] <> '" & Sql_Str(tSColor1) & _
                                                     "'", "Emp_A", DS)
-                                ElseIf DatabaseType = 1 Then
+                                ElseIf DatabaseType = DatabaseTypes.Access Then
                                     Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Str(CardG_Code) & _
                                                     "' And [Date] = #" & Format(CardG_Date1, R_Date) & _
                                                     "# And [Hour2] = '' And [Hour1] <> '" & Sql_Str(tSColor1) & _
                                                     "'", "Emp_A", DS)
-                                ElseIf DatabaseType = 2 Then
+                                ElseIf DatabaseType = DatabaseTypes.MySql Then
                                     Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Str(CardG_Code) & _
                                                     "' And [Date] = '" & Format(CardG_Date1, R_Date) & _
                                                     "' And [Hour2] = '' And [Hour1] <> '" & Sql_Str(tSColor1) & _
@@ -669,17 +669,17 @@ Public Class FrmEAA3
                                             "'", " Where [Number] = " & T_NumRec)
                                 Else
 
-                                    If DatabaseType = 0 Then
+                                    If DatabaseType = DatabaseTypes.SQLServer Then
                                         Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Str(CardG_Code) & _
                                                         "' And [Date] = '" & Format(CardG_Date1, R_Date) & _
                                                         "' And ([Hour1] = '" & Sql_Str(tSColor1) & _
                                                         "' Or [Hour2] = '" & Sql_Str(tSColor1) & "')", "Emp_A", DS)
-                                    ElseIf DatabaseType = 1 Then
+                                    ElseIf DatabaseType = DatabaseTypes.Access Then
                                         Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Str(CardG_Code) & _
                                                         "' And [Date] = #" & Format(CardG_Date1, R_Date) & _
                                                         "# And ([Hour1] = '" & Sql_Str(tSColor1) & _
                                                         "' Or [Hour2] = '" & Sql_Str(tSColor1) & "')", "Emp_A", DS)
-                                    ElseIf DatabaseType = 2 Then
+                                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                                         Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Str(CardG_Code) & _
                                                         "' And [Date] = '" & Format(CardG_Date1, R_Date) & _
                                                         "' And ([Hour1] = '" & Sql_Str(tSColor1) & _

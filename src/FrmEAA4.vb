@@ -19,7 +19,7 @@ Public Class FrmEAA4
 
         ' The MySQL queries are written without brackets, so for that backend the clause is passed
         ' through Replace_MySql.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub S_Enabled()
@@ -50,21 +50,21 @@ Public Class FrmEAA4
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [Date], [Note] FROM Emp_B" & SWhere & " Order By [SYear], [SMonth], [SWeek]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [Date], [Note] FROM Emp_B" & SWhere & " Order By [SYear], [SMonth], [SWeek]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, SYear, SMonth, SWeek, SSum, Date, Note FROM Emp_B" & SWhere & " Order By SYear, SMonth, SWeek", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -93,7 +93,7 @@ Public Class FrmEAA4
         ' SUM over no rows returns NULL, which Math.Round cannot take, so the zero text is set
         ' directly when the grid is empty.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" & SWhere
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -101,13 +101,13 @@ Public Class FrmEAA4
                 ' places, so 1234.5678 with 2 digits shows 1234.57.
                 TSum.Text = "إجمالي المستحق : " & Math.Round(GDR("SMaden"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" & SWhere
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 TSum.Text = "إجمالي المستحق : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden From Emp_B" & SWhere
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -208,19 +208,19 @@ Public Class FrmEAA4
 
             ' After the deletes, the total is recomputed from the database.
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" & SWhere
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     TSum.Text = "إجمالي المستحق : " & Math.Round(GDR("SMaden"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" & SWhere
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     TSum.Text = "إجمالي المستحق : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden From Emp_B" & SWhere
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -18,7 +18,7 @@ Public Class FrmEAA5
         ' Only reached with Is_SP False, since Flex_Ref exits before calling this while Is_SP is
         ' False.
         If Is_SP = False Then S1 += " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
@@ -48,21 +48,21 @@ Public Class FrmEAA5
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [SPaid], [Date], [Note] FROM Emp_B" & SWhere & " Order By [SYear], [SMonth], [SWeek]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [SPaid], [Date], [Note] FROM Emp_B" & SWhere & " Order By [SYear], [SMonth], [SWeek]", MdlConnection.AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, SYear, SMonth, SWeek, SSum, SPaid, Date, Note FROM Emp_B" & SWhere & " Order By SYear, SMonth, SWeek", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -91,21 +91,21 @@ Public Class FrmEAA5
         If DG.RowCount > 0 Then
             ' Reuses the command object created by the matching branch above, with the same
             ' SWhere, so the totals cover exactly the listed rows.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
                 TSum.Text = "إجمالي المستحق : " & Math.Round(GDR("SMaden"), Users_Digits)
                 TPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
                 TSum.Text = "إجمالي المستحق : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 TPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden, Sum(SPaid) AS SDaen From Emp_B" & SWhere
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -201,21 +201,21 @@ Public Class FrmEAA5
             Close_Net()
             ' Same totals query as Flex_Ref, reusing that command object and SWhere.
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
                     TSum.Text = "إجمالي المستحق : " & Math.Round(GDR("SMaden"), Users_Digits)
                     TPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
                     TSum.Text = "إجمالي المستحق : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     TPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden, Sum(SPaid) AS SDaen From Emp_B" & SWhere
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()

@@ -14,7 +14,7 @@ Public Class FrmEAA6
         On Error Resume Next
         Dim SafeCode As String = SCode.Text
         Dim SafeName As String = SName.Text
-        If DatabaseType = 2 Then SafeCode = SafeCode.Replace("\", "\\") : SafeName = SafeName.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then SafeCode = SafeCode.Replace("\", "\\") : SafeName = SafeName.Replace("\", "\\")
         SafeCode = SafeCode.Replace("'", "''") : SafeName = SafeName.Replace("'", "''")
         S1 = " Where Emp_B.NoInv = 'سلفة' And Emp_C.CCode Like '%" & SafeCode & "%' And Emp_C.Customer Like '%" & SafeName & "%'"
         If SYear.Text <> "" Then
@@ -47,19 +47,19 @@ Public Class FrmEAA6
         DG.DataBindings.Clear()
         DG.DataMember = "" : DG.ClearSelection()
         DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT Emp_B.Number, Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_C.CCode, Emp_C.Customer, Emp_C.SPaid, Emp_B.Date, Emp_C.Note FROM Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere & " Order By Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_B.Date", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource() = DT
             GDR.Close() : Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT Emp_B.Number, Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_C.CCode, Emp_C.Customer, Emp_C.SPaid, Emp_B.Date, Emp_C.Note FROM Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere & " Order By Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_B.Date", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource() = DT
             AccessDR.Close() : Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Emp_B.Number, Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_C.CCode, Emp_C.Customer, Emp_C.SPaid, Emp_B.Date, Emp_C.Note FROM Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere & " Order By Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_B.Date", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -76,15 +76,15 @@ Public Class FrmEAA6
         DG.Columns(8).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         'Total Per Page:
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 TPaid.Text = "إجمالي السلف : " & Round(GDR("SMaden"), Users_Digits) : GDR.Close()
-            Else : If DatabaseType = 1 Then
+            Else : If DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     TPaid.Text = "إجمالي السلف : " & Round(AccessDR("SMaden"), Users_Digits) : AccessDR.Close()
-                Else : If DatabaseType = 2 Then
+                Else : If DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                         MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                         TPaid.Text = "إجمالي السلف : " & Round(MyDR("SMaden"), Users_Digits) : MyDR.Close()
@@ -154,15 +154,15 @@ Public Class FrmEAA6
             Call Close_Net()
             'Footer:
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     TPaid.Text = "إجمالي السلف : " & Round(GDR("SMaden"), Users_Digits) : GDR.Close()
-                Else : If DatabaseType = 1 Then
+                Else : If DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                         AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                         TPaid.Text = "إجمالي السلف : " & Round(AccessDR("SMaden"), Users_Digits) : AccessDR.Close()
-                    Else : If DatabaseType = 2 Then
+                    Else : If DatabaseType = DatabaseTypes.MySql Then
                             MySQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                             TPaid.Text = "إجمالي السلف : " & Round(MyDR("SMaden"), Users_Digits) : MyDR.Close()

@@ -51,7 +51,7 @@ Public Class FrmEAA7
             DG.DataSource = DT
             AccessDR.Close()
 
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Shift, Hour1, Hour2, Times, Hours, Rate1, Rate2 FROM Emp_S Order By Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader

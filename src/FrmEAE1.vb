@@ -19,7 +19,7 @@ Public Class FrmEAE1
         ' a backslash as an escape inside literals, so it is doubled there only; single quotes are
         ' doubled for every database.
         SqlText = S & ""
-        If DatabaseType = 2 Then SqlText = Replace(SqlText, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then SqlText = Replace(SqlText, "\", "\\")
         SqlText = Replace(SqlText, "'", "''")
     End Function
     '
@@ -36,10 +36,10 @@ Public Class FrmEAE1
         If Mos.Text = "Monthly" Then S1 &= " And ACC_B.Mos = 2"
         ' SQL Server (DatabaseType 0) compares the flag with the string 'False' or 'True'; the
         ' other databases take a bare boolean.
-        If SP.Text = "Joining" And DatabaseType = 0 Then S1 &= " And ACC_B.SP = 'False'"
-        If SP.Text = "Joining" And DatabaseType <> 0 Then S1 &= " And ACC_B.SP = False"
-        If SP.Text = "Leaving" And DatabaseType = 0 Then S1 &= " And ACC_B.SP = 'True'"
-        If SP.Text = "Leaving" And DatabaseType <> 0 Then S1 &= " And ACC_B.SP = True"
+        If SP.Text = "Joining" And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And ACC_B.SP = 'False'"
+        If SP.Text = "Joining" And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And ACC_B.SP = False"
+        If SP.Text = "Leaving" And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And ACC_B.SP = 'True'"
+        If SP.Text = "Leaving" And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And ACC_B.SP = True"
         If CheckBox2.Checked = True Then S1 &= " And ACC_B.Rased <> 0"
         If CheckBox3.Checked = True Then S1 &= " And ACC_B.SSelect = 'X'"
         If Is_SP = False Then S1 &= " And ACC_B.Number = 0"
@@ -127,7 +127,7 @@ Public Class FrmEAE1
             P11.Enabled = False
         End If
         ' Set after the If, so Customized Fields stays available even when the grid is empty.
-        P08.Enabled = Users_CheckL(0) 'Customized Fields
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) 'Customized Fields
     End Sub
     '
     Private Sub Flex_Ref() 'Refresh the table from the database
@@ -139,15 +139,15 @@ Public Class FrmEAE1
         Reading_Record(SWhere)
         ' The grid is unbound before DT is cleared and reloaded.
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' TSFilter is appended straight after SWhere, so it must be empty or begin with a
             ' conjunction.
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_B.Number, " & STable & " FROM ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " Order By ACC_B.Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
@@ -157,7 +157,7 @@ Public Class FrmEAE1
             TQty.Text = "Employees Total : " & DG.Rows.Count
             Maden.Text = "Debits Balance : 0" : Daen.Text = "Credits Balance : 0"
             'Debits Balance
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The sums reuse SWhere and TSFilter so the totals match the listed rows. The
                 ' SRased and SNoName literals must equal the stored text exactly. When nothing
                 ' matches, Sum returns NULL, Math.Round raises, and On Error Resume Next leaves
@@ -165,12 +165,12 @@ Public Class FrmEAE1
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits) : GDR.Close()
                 'Credits balance
                 GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(GDR.Item("SDaen"), Users_Digits) : GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 'Debits Balance
                 AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits) : AccessDR.Close()
                 'Credits balance
                 AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits) : AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 'Debits Balance
                 MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(MyDR.Item("SMaden"), Users_Digits) : MyDR.Close()
                 'Credits balance
@@ -243,17 +243,17 @@ Public Class FrmEAE1
             For Each TR In DG.SelectedRows
                 PassGo = True
                 If PassGo = True Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' Column 1 is read as the employee code. An employee with any ACC_E row
                         ' keeps PassGo False and is not deleted.
                         GSQLCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = '" & SqlText(DG.Item(1, TR.Index).Value) & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                         If GDR.HasRows = True Then PassGo = False
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM ACC_E Where [CCode] = '" & SqlText(DG.Item(1, TR.Index).Value) & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                         If AccessDR.HasRows = True Then PassGo = False
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_E Where CCode = '" & SqlText(DG.Item(1, TR.Index).Value) & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                         If MyDR.HasRows = True Then PassGo = False
                         MyDR.Close()
@@ -277,17 +277,17 @@ Public Class FrmEAE1
             ' keeps its rows minus the removed ones.
             If DG.RowCount > 0 Then
                 TQty.Text = "Employees Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     'Debits Balance
                     GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(GDR.Item("SMaden"), Users_Digits) : GDR.Close()
                     'Credits balance
                     GSQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'" : GDR = GSQLCmd.ExecuteReader : GDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(GDR.Item("SDaen"), Users_Digits) : GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     'Debits Balance
                     AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits) : AccessDR.Close()
                     'Credits balance
                     AccessCmd.CommandText = "Select Sum(ACC_B.Rased) AS SDaen From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'دائن' And ACC_B.SNoName = 'فرعي'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : Daen.Text = "Credits Balance : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits) : AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     'Debits Balance
                     MySQLCmd.CommandText = "Select Sum(ACC_B.Rased) AS SMaden From ACC_B INNER JOIN Employee ON ACC_B.Code = Employee.Code" & SWhere & TSFilter & " And ACC_B.SRased = 'مدين' And ACC_B.SNoName = 'فرعي'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : Maden.Text = "Debits Balance : " & Math.Round(MyDR.Item("SMaden"), Users_Digits) : MyDR.Close()
                     'Credits balance
@@ -357,17 +357,17 @@ Public Class FrmEAE1
         On Error Resume Next
         If DG.RowCount <= 0 Then Exit Sub
         Dim FT As New FrmEAE2 : DG.Focus()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The selected employee's code is passed to FrmEAE2 through tCode. When the number is
             ' not found, tCode keeps its previous value.
             GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value : GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows Then tCode = GDR.Item("Code")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & DG.Item(0, DG.CurrentRow.Index).Value : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows Then tCode = AccessDR.Item("Code")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & DG.Item(0, DG.CurrentRow.Index).Value : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows Then tCode = MyDR.Item("Code")
             MyDR.Close()

@@ -37,7 +37,7 @@ Public Class FrmEAE2
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 
@@ -295,21 +295,21 @@ Public Class FrmEAE2
 
         ' Date literals are # delimited for Access and quoted for SQL Server and MySQL. MySQL also
         ' takes no [ ] around names.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) _
                                      & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And [CCode] = '" _
                                       & SqlText(SCode.Text) & "'" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT2.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE E_Date >= #" & Format(FDate.Value, R_Date) _
                                          & "# And E_Date <= #" & Format(TDate.Value, R_Date) & "# And [CCode] = '" _
                                           & SqlText(SCode.Text) & "'" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT2.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE E_Date >= '" & Format(FDate.Value, R_Date) _
                                         & "' And E_Date <= '" & Format(TDate.Value, R_Date) & "' And CCode = '" _
                                          & SqlText(SCode.Text) & "'" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
@@ -320,19 +320,19 @@ Public Class FrmEAE2
 
         ' DT1 holds all of the account's entries under the same filter and in the same order as
         ' DT2. It is used only to work out the balance before the range.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE [CCode] = '" _
                                       & SqlText(SCode.Text) & "'" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT1.Load(GDR)
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE [CCode] = '" _
                                           & SqlText(SCode.Text) & "'" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT1.Load(AccessDR)
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE CCode = '" _
                                          & SqlText(SCode.Text) & "'" & S3 & " Order By E_Date, NumB, Number, Num", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
@@ -419,19 +419,19 @@ Public Class FrmEAE2
 
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd = New SqlCommand("Select * From ACC_D_E WHERE [CCode] = '" _
                                                   & SqlText(SCode.Text) & "'" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)
                         OldGDR = OldGSQLCmd.ExecuteReader()
                         DT2.Load(OldGDR)
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd = New OleDbCommand("Select * From ACC_D_E WHERE [CCode] = '" _
                                                       & SqlText(SCode.Text) & "'" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldAccessConnection)
                         OldAccessDR = OldAccessCmd.ExecuteReader()
                         DT2.Load(OldAccessDR)
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd = New MySqlCommand("Select * From ACC_D_E WHERE CCode = '" _
                                                      & SqlText(SCode.Text) & "'" & S3 & " Order By E_Date, NumB, Number, Num", OldMySQLConnection)
                         OldMyDR = OldMySQLCmd.ExecuteReader()
@@ -447,17 +447,17 @@ Public Class FrmEAE2
                     DT2.Clear()
                     TDataRc.Close()
                     Num += 1
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd.CommandText = "SELECT * FROM [Constants]"
                         OldGDR = OldGSQLCmd.ExecuteReader
                         OldGDR.Read() : Old_DB = OldGDR("SDataBase")
                         OldGDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         OldAccessCmd.CommandText = "SELECT * FROM [Constants]"
                         OldAccessDR = OldAccessCmd.ExecuteReader
                         OldAccessDR.Read() : Old_DB = OldAccessDR("SDataBase")
                         OldAccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         OldMySQLCmd.CommandText = "SELECT * FROM Constants"
                         OldMyDR = OldMySQLCmd.ExecuteReader
                         OldMyDR.Read() : Old_DB = OldMyDR("SDataBase")

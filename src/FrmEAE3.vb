@@ -8,27 +8,27 @@ Public Class FrmEAE3
     Dim Width_List As New ListBox, Field_List As New ListBox, Caption1_List As New ListBox, Caption2_List As New ListBox
     Dim TSFilter, SWhere, STable As String
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then Return Replace(Replace(S, "\", "\\"), "'", "''")
+        If DatabaseType = DatabaseTypes.MySql Then Return Replace(Replace(S, "\", "\\"), "'", "''")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] Between '" + Format(FDate.Value, R_Date) + "' And '" + Format(TDate.Value, R_Date) + "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" + Format(FDate.Value, R_Date) + "# And #" + Format(TDate.Value, R_Date) + "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" + Format(FDate.Value, R_Date) + "' And '" + Format(TDate.Value, R_Date) + "'"
         End If
         S1 = S1 + " And [CCode] Like '%" + Sql_Text(CCode.Text) + "%' And [Customer] Like '%" + Sql_Text(Customer.Text) + "%' And [Shift] Like '%" + Sql_Text(Shift.Text) + "%'"
-        If Not Users_EmpChk(28) And DatabaseType = 0 Then S1 = S1 + " And [Audit] = 'False'"
-        If Not Users_EmpChk(28) And DatabaseType <> 0 Then S1 = S1 + " And [Audit] = False"
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 + " And [Audit] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 = S1 + " And [Audit] = True"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 + " And [Audit] = 'False'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 + " And [Audit] = False"
+        If Not Users_EmpChk(28) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 + " And [Audit] = 'False'"
+        If Not Users_EmpChk(28) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 + " And [Audit] = False"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 + " And [Audit] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 + " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 + " And [Audit] = 'False'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 + " And [Audit] = False"
         If Is_SP = False Then S1 = S1 + " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -60,26 +60,26 @@ Public Class FrmEAE3
         Else
             P03.Enabled = False : P04.Enabled = False : P06.Enabled = False : P08.Enabled = False : P09.Enabled = False : P10.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
         Me.Cursor = Cursors.WaitCursor
         Reading_Record(SWhere)
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " + STable + " FROM Emp_A" + SWhere + TSFilter + " Order By [Date], [CCode]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " + STable + " FROM Emp_A" + SWhere + TSFilter + " Order By [Date], [CCode]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " + STable + " FROM Emp_A" + SWhere + TSFilter + " Order By Date, CCode", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select [CCode] From [Emp_A]" + SWhere + TSFilter + " Group By [CCode]"
                 GDR = GSQLCmd.ExecuteReader : DT1.Load(GDR) : GDR.Close() : TQty.Text = "Employees Total : " & DT1.Rows.Count : DT1.Clear()
                 GSQLCmd.CommandText = "Select Sum([Times]) AS STimes From [Emp_A]" + SWhere + TSFilter
@@ -87,7 +87,7 @@ Public Class FrmEAE3
                 Maden.Text = "Working Minutes : " & GDR("STimes")
                 Daen.Text = "Working Hours : " + Format(Math.Round(GDR("STimes") \ 60 + ((GDR("STimes") / 60) - Math.Truncate(GDR("STimes") / 60)) * 0.6, 2), "0.00")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [CCode] From [Emp_A]" + SWhere + TSFilter + " Group By [CCode]"
                 AccessDR = AccessCmd.ExecuteReader : DT1.Load(AccessDR) : AccessDR.Close() : TQty.Text = "Employees Total : " & DT1.Rows.Count : DT1.Clear()
                 AccessCmd.CommandText = "Select Sum([Times]) AS STimes From [Emp_A]" + SWhere + TSFilter
@@ -95,7 +95,7 @@ Public Class FrmEAE3
                 Maden.Text = "Working Minutes : " & AccessDR("STimes")
                 Daen.Text = "Working Hours : " + Format(Math.Round(AccessDR("STimes") \ 60 + ((AccessDR("STimes") / 60) - Math.Truncate(AccessDR("STimes") / 60)) * 0.6, 2), "0.00")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select CCode From Emp_A" + SWhere + TSFilter + " Group By CCode"
                 MyDR = MySQLCmd.ExecuteReader : DT1.Load(MyDR) : MyDR.Close() : TQty.Text = "Employees Total : " & DT1.Rows.Count : DT1.Clear()
                 MySQLCmd.CommandText = "Select Sum(Times) AS STimes From Emp_A" + SWhere + TSFilter
@@ -152,7 +152,7 @@ Public Class FrmEAE3
             Next
             Me.Cursor = Cursors.Default : S_Enabled() : Close_Net()
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select [CCode] From [Emp_A]" + SWhere + TSFilter + " Group By [CCode]"
                     GDR = GSQLCmd.ExecuteReader : DT1.Load(GDR) : GDR.Close() : TQty.Text = "Employees Total : " & DT1.Rows.Count : DT1.Clear()
                     GSQLCmd.CommandText = "Select Sum([Times]) AS STimes From [Emp_A]" + SWhere + TSFilter
@@ -160,7 +160,7 @@ Public Class FrmEAE3
                     Maden.Text = "Working Minutes : " & GDR("STimes")
                     Daen.Text = "Working Hours : " + Format(Math.Round(GDR("STimes") \ 60 + ((GDR("STimes") / 60) - Math.Truncate(GDR("STimes") / 60)) * 0.6, 2), "0.00")
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select [CCode] From [Emp_A]" + SWhere + TSFilter + " Group By [CCode]"
                     AccessDR = AccessCmd.ExecuteReader : DT1.Load(AccessDR) : AccessDR.Close() : TQty.Text = "Employees Total : " & DT1.Rows.Count : DT1.Clear()
                     AccessCmd.CommandText = "Select Sum([Times]) AS STimes From [Emp_A]" + SWhere + TSFilter
@@ -168,7 +168,7 @@ Public Class FrmEAE3
                     Maden.Text = "Working Minutes : " & AccessDR("STimes")
                     Daen.Text = "Working Hours : " + Format(Math.Round(AccessDR("STimes") \ 60 + ((AccessDR("STimes") / 60) - Math.Truncate(AccessDR("STimes") / 60)) * 0.6, 2), "0.00")
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select CCode From Emp_A" + SWhere + TSFilter + " Group By CCode"
                     MyDR = MySQLCmd.ExecuteReader : DT1.Load(MyDR) : MyDR.Close() : TQty.Text = "Employees Total : " & DT1.Rows.Count : DT1.Clear()
                     MySQLCmd.CommandText = "Select Sum(Times) AS STimes From Emp_A" + SWhere + TSFilter
@@ -305,11 +305,11 @@ Public Class FrmEAE3
                                 Data_UpDate("Emp_A", "[Hour1] = '" & Sql_Text(CardG_Color) & "', [Hour2] = '" & Sql_Text(CardG_Mensure) & "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & "', [Date] = '" & Format(CDate(CardG_Date1), S_Date) & "', [Shift] = '" & Sql_Text(MyShift) & "', [NCustomer] = " & tNumInv & ", [CCode] = '" & Sql_Text(CardG_Code) & "', [Customer] = '" & Sql_Text(CardG_Name) & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 MyNote = CardG_Color
-                                If DatabaseType = 0 Then
+                                If DatabaseType = DatabaseTypes.SQLServer Then
                                     Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Text(CardG_Code) & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And [Hour2] = '' And [Hour1] <> '" & Sql_Text(MyNote) & "'", "Emp_A", DS)
-                                ElseIf DatabaseType = 1 Then
+                                ElseIf DatabaseType = DatabaseTypes.Access Then
                                     Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Text(CardG_Code) & "' And [Date] = #" & Format(CardG_Date1, R_Date) & "# And [Hour2] = '' And [Hour1] <> '" & Sql_Text(MyNote) & "'", "Emp_A", DS)
-                                ElseIf DatabaseType = 2 Then
+                                ElseIf DatabaseType = DatabaseTypes.MySql Then
                                     Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Text(CardG_Code) & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And [Hour2] = '' And [Hour1] <> '" & Sql_Text(MyNote) & "'", "Emp_A", DS)
                                 End If
                                 If DS.Tables("Emp_A").Rows.Count > 0 Then
@@ -333,11 +333,11 @@ Public Class FrmEAE3
                                     CardG_RMoney = Format(Math.Round(CardG_Daen \ 60 + ((CardG_Daen / 60) - Math.Truncate(CardG_Daen / 60)) * 0.6, 2), "0.00")
                                     Data_UpDate("Emp_A", "[Hour2] = '" & Sql_Text(MyNote) & "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & "'", " Where [Number] = " & T_NumRec)
                                 Else
-                                    If DatabaseType = 0 Then
+                                    If DatabaseType = DatabaseTypes.SQLServer Then
                                         Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Text(CardG_Code) & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And ([Hour1] = '" & Sql_Text(MyNote) & "' Or [Hour2] = '" & Sql_Text(MyNote) & "')", "Emp_A", DS)
-                                    ElseIf DatabaseType = 1 Then
+                                    ElseIf DatabaseType = DatabaseTypes.Access Then
                                         Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Text(CardG_Code) & "' And [Date] = #" & Format(CardG_Date1, R_Date) & "# And ([Hour1] = '" & Sql_Text(MyNote) & "' Or [Hour2] = '" & Sql_Text(MyNote) & "')", "Emp_A", DS)
-                                    ElseIf DatabaseType = 2 Then
+                                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                                         Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & Sql_Text(CardG_Code) & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And ([Hour1] = '" & Sql_Text(MyNote) & "' Or [Hour2] = '" & Sql_Text(MyNote) & "')", "Emp_A", DS)
                                     End If
                                     If DS.Tables("Emp_A").Rows.Count = 0 Then

@@ -29,7 +29,7 @@ Public Class FrmEAE4
         End If
         ' The filter is written with bracketed names. MySQL needs them converted before it is
         ' appended to the MySQL query.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -67,21 +67,21 @@ Public Class FrmEAE4
         DT.Clear()
 
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [Date], [Note] FROM Emp_B" + SWhere + " Order By [SYear], [SMonth], [SWeek]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [Date], [Note] FROM Emp_B" + SWhere + " Order By [SYear], [SMonth], [SWeek]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, SYear, SMonth, SWeek, SSum, Date, Note FROM Emp_B" + SWhere + " Order By SYear, SMonth, SWeek", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -110,7 +110,7 @@ Public Class FrmEAE4
         ' The sum is only queried when rows exist. SUM over no rows gives NULL, which Math.Round
         ' cannot take, so the empty case shows 0 directly.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" + SWhere
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -118,13 +118,13 @@ Public Class FrmEAE4
                 ' 1234.57.
                 TSum.Text = "Total Wages : " & Math.Round(GDR("SMaden"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" + SWhere
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 TSum.Text = "Total Wages : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden From Emp_B" + SWhere
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -222,19 +222,19 @@ Public Class FrmEAE4
             Call Close_Net()
             ' The total is recomputed with the same filter after the deletions.
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" + SWhere
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     TSum.Text = "Total Wages : " & Math.Round(GDR("SMaden"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden From [Emp_B]" + SWhere
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     TSum.Text = "Total Wages : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden From Emp_B" + SWhere
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -18,7 +18,7 @@ Public Class FrmEAE5
         If SMonth.Text <> "" Then S1 = S1 & " And [SMonth] = " & SMonth.Text
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
         ' SWhere is also appended to the MySQL queries, so there it goes through Replace_MySql.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     ''' <summary>
     ''' P05 depends only on permission 43. The row actions also need at least one row in the grid.
@@ -49,21 +49,21 @@ Public Class FrmEAE5
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [SPaid], [Date], [Note] FROM Emp_B" & SWhere & " Order By [SYear], [SMonth], [SWeek]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [SYear], [SMonth], [SWeek], [SSum], [SPaid], [Date], [Note] FROM Emp_B" & SWhere & " Order By [SYear], [SMonth], [SWeek]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, SYear, SMonth, SWeek, SSum, SPaid, Date, Note FROM Emp_B" & SWhere & " Order By SYear, SMonth, SWeek", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -92,7 +92,7 @@ Public Class FrmEAE5
         ' Totals are queried only when rows exist, because SUM over no rows returns NULL, which
         ' Math.Round cannot take.
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' This uses the same SWhere as the listing, so the totals match the rows shown.
                 GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                 GDR = GSQLCmd.ExecuteReader
@@ -100,14 +100,14 @@ Public Class FrmEAE5
                 TSum.Text = "Total Wages : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                 TPaid.Text = "Total Paid : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 TSum.Text = "Total Wages : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                 TPaid.Text = "Total Paid : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden, Sum(SPaid) AS SDaen From Emp_B" & SWhere
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -210,21 +210,21 @@ Public Class FrmEAE5
             ' The grid is not reloaded. Totals are re-queried with the same SWhere, so reversed
             ' batches still count in the wages total, with 0 paid.
             If DG.RowCount > 0 Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     TSum.Text = "Total Wages : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                     TPaid.Text = "Total Paid : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SSum]) AS SMaden, Sum([SPaid]) AS SDaen From [Emp_B]" & SWhere
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     TSum.Text = "Total Wages : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                     TPaid.Text = "Total Paid : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SSum) AS SMaden, Sum(SPaid) AS SDaen From Emp_B" & SWhere
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

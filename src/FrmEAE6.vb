@@ -17,7 +17,7 @@ Public Class FrmEAE6
         ' (DatabaseType 2) backslashes are doubled too, because MySQL treats a backslash in a
         ' string literal as an escape character.
         Sql_Text = Replace(S, "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
     '*********************************************************************************
     Private Sub Reading_Record(ByRef S1 As String)
@@ -85,7 +85,7 @@ Public Class FrmEAE6
         DG.DataSource = Nothing
         DT.Clear()
         '***************************************************************************************
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' DatabaseType selects the provider: 0 uses SqlClient, 1 uses OleDb, 2 uses MySQL. All
             ' three run the same SELECT. Its column order fixes the grid column indexes below, and
             ' column 0 (Number) is the key read by delete and edit.
@@ -95,14 +95,14 @@ Public Class FrmEAE6
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT Emp_B.Number, Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_C.CCode, Emp_C.Customer, Emp_C.SPaid, Emp_B.Date, Emp_C.Note FROM Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere & " Order By Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_B.Date", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Emp_B.Number, Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_C.CCode, Emp_C.Customer, Emp_C.SPaid, Emp_B.Date, Emp_C.Note FROM Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere & " Order By Emp_B.SYear, Emp_B.SMonth, Emp_B.SWeek, Emp_B.Date", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -132,7 +132,7 @@ Public Class FrmEAE6
         DG.Columns(8).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         '******************************************************************************************
         If DG.RowCount > 0 Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Reuses the command with the same SWhere. Example: rows of 150.25 and 49.75 show
                 ' "Total Advances : 200" after rounding to Users_Digits places.
                 GSQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
@@ -140,13 +140,13 @@ Public Class FrmEAE6
                 GDR.Read()
                 TPaid.Text = "Total Advances : " & Math.Round(GDR("SMaden"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 TPaid.Text = "Total Advances : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -266,19 +266,19 @@ Public Class FrmEAE6
             '***********************************************************************
             If DG.RowCount > 0 Then
                 ' The total is recomputed with the unchanged SWhere, so it reflects the deletions.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     TPaid.Text = "Total Advances : " & Math.Round(GDR("SMaden"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     TPaid.Text = "Total Advances : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Emp_C.SPaid) AS SMaden From Emp_B INNER JOIN Emp_C ON Emp_B.Number = Emp_C.Number" & SWhere
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -22,19 +22,19 @@ Public Class FrmEAE7
         ' DT is reused between loads and has no primary key, so without this Clear each Load would
         ' append the rows again.
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [Shift], [Hour1], [Hour2], [Times], [Hours], [Rate1], [Rate2] FROM Emp_S Order By [Number]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             Me.DG.DataSource = DT
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [Shift], [Hour1], [Hour2], [Times], [Hours], [Rate1], [Rate2] FROM Emp_S Order By [Number]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             Me.DG.DataSource = DT
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, Shift, Hour1, Hour2, Times, Hours, Rate1, Rate2 FROM Emp_S Order By Number", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)

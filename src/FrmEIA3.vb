@@ -109,16 +109,16 @@ Public Class FrmEIA3
                         End If
                         'Kiem tra loai tang ca
                         Read_Shift(TShift, tTimes, tRate1, tRate2)
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             ' This finds the day's open record: one with no out time and an in
                             ' time different from this punch. A repeated punch at the same time
                             ' therefore does not close it.
                             Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And [Hour2] = '' And [Hour1] <> '" & SqlText(tStr) & "'", "Emp_A", DS)
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DatabaseTypes.Access Then
                             ' DatabaseType 1 wraps dates in # as Access SQL requires. The other
                             ' types use quotes.
                             Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = #" & Format(CardG_Date1, R_Date) & "# And [Hour2] = '' And [Hour1] <> '" & SqlText(tStr) & "'", "Emp_A", DS)
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And [Hour2] = '' And [Hour1] <> '" & SqlText(tStr) & "'", "Emp_A", DS)
                         End If
                         If DS.Tables("Emp_A").Rows.Count > 0 Then
@@ -158,14 +158,14 @@ Public Class FrmEIA3
                             CardG_RMoney = Format(Math.Round(CardG_Daen \ 60 + ((CardG_Daen / 60) - Math.Truncate((CardG_Daen / 60))) * 0.6, 2), "0.00")
                             Data_UpDate("Emp_A", "[Hour2] = '" & SqlText(tStr) & "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & "'", " Where [Number] = " & T_NumRec)
                         Else 'Nếu không có thì Add
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DatabaseTypes.SQLServer Then
                                 ' A new record is added only when this time is not already stored
                                 ' as an in or an out time. Re-importing the same file then adds no
                                 ' duplicates.
                                 Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And ([Hour1] = '" & SqlText(tStr) & "' Or [Hour2] = '" & SqlText(tStr) & "')", "Emp_A", DS)
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DatabaseTypes.Access Then
                                 Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = #" & Format(CardG_Date1, R_Date) & "# And ([Hour1] = '" & SqlText(tStr) & "' Or [Hour2] = '" & SqlText(tStr) & "')", "Emp_A", DS)
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DatabaseTypes.MySql Then
                                 Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format(CardG_Date1, R_Date) & "' And ([Hour1] = '" & SqlText(tStr) & "' Or [Hour2] = '" & SqlText(tStr) & "')", "Emp_A", DS)
                             End If
                             'Kiem tra Row rong

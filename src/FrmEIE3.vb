@@ -116,14 +116,14 @@ Public Class FrmEIE3
                         End If
                         tRateHour = 0 : tRate1 = 1 : tRate2 = 1
                         Read_Shift(tSday, tRateHour, tRate1, tRate2)
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             ' An open record has the same code and date, an empty Hour2 and a
                             ' different Hour1. This punch closes it. Type 1 needs # around the
                             ' date.
                             Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format$(CardG_Date1, R_Date) & "' And [Hour2] = '' And [Hour1] <> '" & Replace(tHour1, "'", "''") & "'", "Emp_A", DS)
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DatabaseTypes.Access Then
                             Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = #" & Format$(CardG_Date1, R_Date) & "# And [Hour2] = '' And [Hour1] <> '" & Replace(tHour1, "'", "''") & "'", "Emp_A", DS)
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format$(CardG_Date1, R_Date) & "' And [Hour2] = '' And [Hour1] <> '" & Replace(tHour1, "'", "''") & "'", "Emp_A", DS)
                         End If
                         If DS.Tables("Emp_A").Rows.Count > 0 Then
@@ -162,11 +162,11 @@ Public Class FrmEIE3
                         Else
                             ' A time already stored as Hour1 or Hour2 for that day is a duplicate
                             ' punch and is ignored.
-                            If DatabaseType = 0 Then
+                            If DatabaseType = DatabaseTypes.SQLServer Then
                                 Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format$(CardG_Date1, R_Date) & "' And ([Hour1] = '" & Replace(tHour1, "'", "''") & "' Or [Hour2] = '" & Replace(tHour1, "'", "''") & "')", "Emp_A", DS)
-                            ElseIf DatabaseType = 1 Then
+                            ElseIf DatabaseType = DatabaseTypes.Access Then
                                 Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = #" & Format$(CardG_Date1, R_Date) & "# And ([Hour1] = '" & Replace(tHour1, "'", "''") & "' Or [Hour2] = '" & Replace(tHour1, "'", "''") & "')", "Emp_A", DS)
-                            ElseIf DatabaseType = 2 Then
+                            ElseIf DatabaseType = DatabaseTypes.MySql Then
                                 Read_To_DataSet("SELECT * FROM Emp_A Where [CCode] = '" & CardG_Code & "' And [Date] = '" & Format$(CardG_Date1, R_Date) & "' And ([Hour1] = '" & Replace(tHour1, "'", "''") & "' Or [Hour2] = '" & Replace(tHour1, "'", "''") & "')", "Emp_A", DS)
                             End If
                             If DS.Tables("Emp_A").Rows.Count = 0 Then

@@ -15,7 +15,7 @@ Public Class FrmELA1
 
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -32,7 +32,7 @@ Public Class FrmELA1
             DG.Item(8, DG.CurrentRow.Index).Value = GDR("SSelect")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR("Allow")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -46,7 +46,7 @@ Public Class FrmELA1
             DG.Item(8, DG.CurrentRow.Index).Value = AccessDR("SSelect")
             DG.Item(9, DG.CurrentRow.Index).Value = AccessDR("Allow")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -88,7 +88,7 @@ Public Class FrmELA1
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' TSFilter and Mos are appended verbatim after the Allow condition. A non-empty value
             ' must therefore begin with a space and a connector such as And.
             GSQLCmd = New SqlCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone1], " & _
@@ -105,7 +105,7 @@ Public Class FrmELA1
             GSQLCmd.Parameters.Clear()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoName], [Rased], [RMoney], [SRased], [Phone1], " & _
                "[SSelect], [Allow] FROM ACC_B Where [Code] Like ? And [Name] Like ?" & _
                " And [Allow] = 1" & TSFilter & Mos & " Order By [Code]", AccessConnection)
@@ -120,7 +120,7 @@ Public Class FrmELA1
             AccessCmd.Parameters.Clear()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoName, Rased, RMoney, SRased, Phone1, SSelect, Allow " & _
            "FROM ACC_B Where Code Like @Code And Name Like @Name" & _
            " And Allow = 1" & TSFilter & Mos & " Order By Code", MySQLConnection)

@@ -18,7 +18,7 @@ Public Class FrmELE1
     ''' </summary>
     Private Sub Write_DG()
         On Error Resume Next        '1
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -32,7 +32,7 @@ Public Class FrmELE1
             DG.Item(8, DG.CurrentRow.Index).Value = GDR("SSelect")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR("Allow")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -46,7 +46,7 @@ Public Class FrmELE1
             DG.Item(8, DG.CurrentRow.Index).Value = AccessDR("SSelect")
             DG.Item(9, DG.CurrentRow.Index).Value = AccessDR("Allow")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -91,7 +91,7 @@ Public Class FrmELE1
         ' The grid is detached and the rows are cleared first, so DT.Load replaces the old rows
         ' rather than adding to them.
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' TSFilter and Mos are joined as plain text after "[Allow] = 1" and before Order By.
             ' Each must be empty or a fragment that continues the Where clause. An empty search
             ' box gives '%%', which matches every row.
@@ -104,7 +104,7 @@ Public Class FrmELE1
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [Code], [Name], [SNoNameE], [Rased], [RMoney], [SRasedE], [Phone1], [SSelect], [Allow] FROM ACC_B Where [Code] Like " & "'%' & ? & '%'" & " And [Name] Like " & "'%' & ? & '%'" & " And [Allow] = 1" & TSFilter & Mos & " Order By [Code]", AccessConnection)
             ' OleDb parameters are positional, so Code must be added before Name to match the two
             ' ? marks.
@@ -116,7 +116,7 @@ Public Class FrmELE1
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, Code, Name, SNoNameE, Rased, RMoney, SRasedE, Phone1, SSelect, Allow FROM ACC_B Where Code Like " & "CONCAT('%', @Code, '%')" & " And Name Like " & "CONCAT('%', @Name, '%')" & " And Allow = 1" & TSFilter & Mos & " Order By Code", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
             MySQLCmd.Parameters.AddWithValue("@Name", SName.Text)

@@ -29,7 +29,7 @@ Public Class FrmENA1
     Private Function SqlText(ByVal Value As String) As String
         ' MySQL treats a backslash in a string literal as an escape, so for DatabaseType 2
         ' backslashes are doubled as well as quotes. For example, a\b'c becomes a\\b''c.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
@@ -191,7 +191,7 @@ Public Class FrmENA1
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -206,7 +206,7 @@ Public Class FrmENA1
             End If
             GDR.Close()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -221,7 +221,7 @@ Public Class FrmENA1
                 End If
                 AccessDR.Close()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Number From ACC_B Where Code = '" & SqlText(SCode.Text) & "'"
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()

@@ -147,7 +147,7 @@ Public Class FrmENA3
         ' date. With 3 and a card dated the 10th, saving works through the 12th and is disabled
         ' from the 13th. A value of 0 or less turns the limit off. The lock is written into
         ' New_Edit(24), so it holds until CmdNew sets it back to True.
-        If Users_CheckL(0) = False And New_Edit(24) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(24) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim DDate As Date = SDate.Value
             DDate = DateAdd("D", Val(Users_ACC_T_Num3) - 1, DDate)
             If Now.Date > DDate Then

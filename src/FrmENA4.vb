@@ -817,7 +817,7 @@ Public Class FrmENA4
 
         On Error Resume Next
 
-        If Users_CheckL(0) = False And New_Edit(26) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(26) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim MajedDate As Date = SDate.Value
             MajedDate = DateAdd("D", Val(Users_ACC_T_Num3) - 1, MajedDate)
 
@@ -828,7 +828,7 @@ Public Class FrmENA4
 
         CmdSave.Enabled = New_Edit(26)
         CmdPrint.Enabled = Users_EmpChk(35)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         EditAC.Enabled = Users_EmpChk(2)
         MoveAC.Enabled = Users_EmpChk(11)
@@ -1015,7 +1015,7 @@ Public Class FrmENA4
                     DG.Rows.RemoveAt(0)
                 Next i
 
-                If DatabaseType <> 1 Then
+                If DatabaseType <> DatabaseTypes.Access Then
                     Read_To_DataSet("SELECT [CCode], [Customer], Sum([Times]) AS STimes, Sum([Times1]) AS STimes1, Sum([Times2]) AS STimes2 FROM [Emp_A] Where [Date] Between '" & Format(OptionsA.FDate.Value, R_Date) & "' And '" & Format(OptionsA.TDate.Value, R_Date) & "' Group By [CCode], [Customer] Order By [Customer]", "Emp_A", DS)
                 Else
                     Read_To_DataSet("SELECT [CCode], [Customer], Sum([Times]) AS STimes, Sum([Times1]) AS STimes1, Sum([Times2]) AS STimes2 FROM [Emp_A] Where [Date] Between #" & Format(OptionsA.FDate.Value, R_Date) & "# And #" & Format(OptionsA.TDate.Value, R_Date) & "# Group By [CCode], [Customer] Order By [Customer]", "Emp_A", DS)
@@ -1216,7 +1216,7 @@ Public Class FrmENA4
 
         If Not Code1.Text = "" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code1.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code1.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -1243,7 +1243,7 @@ Public Class FrmENA4
 
         If Not Code2.Text = "" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -1480,7 +1480,7 @@ Public Class FrmENA4
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -1488,7 +1488,7 @@ Public Class FrmENA4
                     T_NumRec = GDR("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -1496,7 +1496,7 @@ Public Class FrmENA4
                     T_NumRec = AccessDR("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Code = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -1551,7 +1551,7 @@ Public Class FrmENA4
     End Sub
     Private Function SqlText(ByVal Value As Object) As String
         Dim s As String = Convert.ToString(Value).Replace("'", "''")
-        If DatabaseType = 2 Then s = s.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then s = s.Replace("\", "\\")
         Return s
     End Function
 End Class

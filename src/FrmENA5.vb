@@ -19,7 +19,7 @@ Public Class FrmENA5
     Private Function SqlText(ByVal Value As Object) As String
         Dim S As String = ""
         If Value IsNot Nothing Then S = Value.ToString
-        If DatabaseType = 2 Then Return MySqlHelper.EscapeString(S)
+        If DatabaseType = DatabaseTypes.MySql Then Return MySqlHelper.EscapeString(S)
         Return S.Replace("'", "''")
     End Function
     Private Sub Auto_Size()
@@ -409,8 +409,8 @@ Public Class FrmENA5
     End Sub
     Private Sub Majed()
         On Error Resume Next
-        ' Users_CheckL(0) exempts the user from the edit window.
-        If Users_CheckL(0) = False And New_Edit(27) = True Then
+        ' Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) exempts the user from the edit window.
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(27) = True Then
             If Val(Users_ACC_T_Num3) > 0 Then
                 Dim R As Date = SDate.Value
                 ' The sheet stays editable for Users_ACC_T_Num3 days counting SDate itself. With 3
@@ -421,7 +421,7 @@ Public Class FrmENA5
         End If
         CmdSave.Enabled = New_Edit(27)
         CmdPrint.Enabled = Users_EmpChk(45)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_EmpChk(2)
         MoveAC.Enabled = Users_EmpChk(11)
         ' The voucher button stays disabled until a voucher exists.
@@ -582,7 +582,7 @@ Public Class FrmENA5
         If Code3.Text <> "" Then
             ' DatabaseType 0 compares NoName to the text 'False'; the other types compare it to a
             ' boolean.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -606,7 +606,7 @@ Public Class FrmENA5
     Private Sub Code2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code2.TextChanged
         On Error Resume Next
         If Code2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -736,19 +736,19 @@ Public Class FrmENA5
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             ' A right-click on a filled row leaves the employee's ACC_B Number in T_NumRec and its
             ' code in tCode before the menu items open their forms.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Code = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

@@ -229,21 +229,21 @@ Public Class FrmENA6
 
 #Region "Majed"
     ''' <summary>
-    ''' Locks saving once the advance is older than Users_ACC_T_Num3 days, unless Users_CheckL(0) is
+    ''' Locks saving once the advance is older than Users_ACC_T_Num3 days, unless Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) is
     ''' set. With 3 days and SDate on the 10th, T1 is the 12th, and from the 13th New_Edit(28)
     ''' becomes False.
     ''' </summary>
     Private Sub Majed()
         On Error Resume Next
         Dim T1 As Date
-        If Users_CheckL(0) = False And New_Edit(28) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(28) = True And Val(Users_ACC_T_Num3) > 0 Then
             T1 = SDate.Value
             T1 = DateAdd("D", Val(Users_ACC_T_Num3) - 1, T1)
             If Now.Date > T1 Then New_Edit(28) = False
         End If
         CmdSave.Enabled = New_Edit(28)
         CmdNew.Enabled = Users_EmpChk(53)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         MoveAC.Enabled = Users_CheckL(153)
         EditCustomer.Enabled = Users_EmpChk(2)
@@ -377,7 +377,7 @@ Public Class FrmENA6
     Private Sub Code3_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Code3.TextChanged
         On Error Resume Next
         If Code3.Text <> "" Then
-            If DatabaseType = 0 Then Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = 'False'", "ACC_A", DS) _
+            If DatabaseType = DatabaseTypes.SQLServer Then Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = 'False'", "ACC_A", DS) _
             Else Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = False", "ACC_A", DS)
             If DS.Tables("ACC_A").Rows.Count > 0 Then
                 NumCode3 = Val(DS.Tables("ACC_A").Rows(0).Item("Number").ToString)
@@ -395,7 +395,7 @@ Public Class FrmENA6
     Private Sub Code2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code2.TextChanged
         On Error Resume Next
         If Code2.Text <> "" Then
-            If DatabaseType = 0 Then Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS) _
+            If DatabaseType = DatabaseTypes.SQLServer Then Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS) _
             Else Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = False", "ACC_A", DS)
             If DS.Tables("ACC_A").Rows.Count > 0 Then
                 NumCode2 = Val(DS.Tables("ACC_A").Rows(0).Item("Number").ToString)

@@ -26,7 +26,7 @@ Public Class FrmENA7
         Hours.Text = ""
         Me.Text = "بطاقة الوردية / جديد"
         '*****************: Net :*****************
-        If DatabaseType = 0 Then '0-> Net , 1-> Access ,  2-> MySQL
+        If DatabaseType = DatabaseTypes.SQLServer Then '0-> Net , 1-> Access ,  2-> MySQL
             GSQLCmd.CommandText = "SELECT * FROM Emp_S Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader
             ' If no row matches, for example when NumRec is 0, the defaults set above stay in
@@ -45,7 +45,7 @@ Public Class FrmENA7
                 Me.Text = "بطاقة الوردية / " & GDR("UserName") & " - " & GDR("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             '***************: Access :*****************
             AccessCmd.CommandText = "SELECT * FROM Emp_S Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader
@@ -63,7 +63,7 @@ Public Class FrmENA7
                 Me.Text = "بطاقة الوردية / " & AccessDR("UserName") & " - " & AccessDR("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             '*****************: MySQL :*****************
             MySQLCmd.CommandText = "SELECT * FROM Emp_S Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader

@@ -14,7 +14,7 @@ Public Class FrmENE1
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         Value = Replace(Value, "'", "''")
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Value
     End Function
 
@@ -202,7 +202,7 @@ Public Class FrmENE1
     Private Sub Is_Older()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows = False Then
@@ -215,7 +215,7 @@ Public Class FrmENE1
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_B] Where [Code] = '" & SqlText(SCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows = False Then
@@ -228,7 +228,7 @@ Public Class FrmENE1
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From ACC_B Where Code = '" & SqlText(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows = False Then

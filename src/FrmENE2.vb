@@ -126,7 +126,7 @@ Public Class FrmENE2
             P10.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     'End Enabled
 

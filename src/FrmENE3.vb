@@ -99,11 +99,11 @@ Public Class FrmENE3
 
     Private Sub Majed()
         On Error Resume Next
-        ' The edit lock applies only when Users_CheckL(0) is False and Users_ACC_T_Num3 is above
+        ' The edit lock applies only when Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) is False and Users_ACC_T_Num3 is above
         ' 0. Save is disabled once today is later than SDate + (N - 1) days. For example, with N =
         ' 3 and a card dated the 1st, saving stops on the 4th. Once New_Edit(24) is False, it
         ' stays False until CmdNew sets it again.
-        If Users_CheckL(0) = False And New_Edit(24) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(24) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim DD As Date = SDate.Value
             DD = DateAdd("D", Val(Users_ACC_T_Num3) - 1, DD)
             If Now.Date > DD Then New_Edit(24) = False

@@ -711,17 +711,17 @@ Public Class FrmENE4
     End Sub
     Private Sub Majed()
         On Error Resume Next
-        ' Users without Users_CheckL(0) lose Save a fixed number of days after the sheet date,
+        ' Users without Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) lose Save a fixed number of days after the sheet date,
         ' counting that date as day 1. With SDate = 1 March and Users_ACC_T_Num3 = 3, the last
         ' editable day is 3 March.
-        If Users_CheckL(0) = False And New_Edit(26) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(26) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim MajedDate As Date
             MajedDate = SDate.Value
             MajedDate = DateAdd("D", Val(Users_ACC_T_Num3) - 1, MajedDate)
             If Now.Date > MajedDate Then New_Edit(26) = False
         End If
         CmdSave.Enabled = New_Edit(26) : CmdPrint.Enabled = Users_EmpChk(35)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_EmpChk(2) : MoveAC.Enabled = Users_EmpChk(11)
         ' The voucher button needs a voucher number, and Print needs a saved sheet.
         If NumQ = 0 Then CmdMaster.Enabled = False
@@ -858,7 +858,7 @@ Public Class FrmENE4
                     Next
                     ' SQL Server and MySQL compare dates as quoted text; Access uses #
                     ' delimiters (# starts a comment in MySQL).
-                    If DatabaseType <> 1 Then
+                    If DatabaseType <> DatabaseTypes.Access Then
                         Read_To_DataSet("SELECT [CCode], [Customer], Sum([Times]) AS STimes, Sum([Times1]) AS STimes1, Sum([Times2]) AS STimes2 " & _
                             "FROM [Emp_A] Where [Date] Between '" & Format(OptionsE.FDate.Value, R_Date) & "' And " & _
                             "'" & Format(OptionsE.TDate.Value, R_Date) & "' Group By [CCode], [Customer] Order By [Customer]", "Emp_A", DS)
@@ -1033,7 +1033,7 @@ Public Class FrmENE4
     Private Sub Code1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code1.TextChanged
         On Error Resume Next
         If Code1.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' DatabaseType 0 stores NoName as text 'False'; the others compare it with a
                 ' boolean.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code1.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
@@ -1054,7 +1054,7 @@ Public Class FrmENE4
     Private Sub Code2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code2.TextChanged
         On Error Resume Next
         If Code2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -1199,19 +1199,19 @@ Public Class FrmENE4
         If DG.Item(0, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The account number and code go into the shared T_NumRec and tCode, which the
                 ' context-menu forms read.
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Code = '" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")

@@ -427,7 +427,7 @@ Public Class FrmENE5
         ' Without right CheckL(0), editing closes Users_ACC_T_Num3 days after the payment date.
         ' Example: date on the 1st with 3 days gives a last day of the 3rd, so Save is disabled
         ' from the 4th. New_Edit(27) is cleared, so the lock stays for the session.
-        If Users_CheckL(0) = False And New_Edit(27) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(27) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim A As Date = SDate.Value
             A = DateAdd("D", Val(Users_ACC_T_Num3) - 1, A)
             If Now.Date > A Then
@@ -436,7 +436,7 @@ Public Class FrmENE5
         End If
         CmdSave.Enabled = New_Edit(27)
         CmdPrint.Enabled = Users_EmpChk(45)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_EmpChk(2)
         MoveAC.Enabled = Users_EmpChk(11)
         ' The voucher button needs an existing voucher, so it stays disabled until the first save.
@@ -498,7 +498,7 @@ Public Class FrmENE5
     ''' </summary>
     Private Function SqlText(ByVal Value As Object) As String
         Dim s As String = Convert.ToString(Value)
-        If DatabaseType = 2 Then s = s.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then s = s.Replace("\", "\\")
         Return s.Replace("'", "''")
     End Function
 #End Region
@@ -644,7 +644,7 @@ Public Class FrmENE5
         If Code3.Text <> "" Then
             ' With DatabaseType 0, NoName is compared as the text 'False'; with the other types it
             ' is compared as a boolean literal. Only accounts where NoName is false resolve.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -666,7 +666,7 @@ Public Class FrmENE5
     Private Sub Code2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code2.TextChanged
         On Error Resume Next
         If Code2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -814,7 +814,7 @@ Public Class FrmENE5
         If DG.Item(0, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The employee's ACC_B record number and code are left in T_NumRec and tCode for
                 ' the employee card and account forms opened from the menu.
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = " & "'" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
@@ -824,7 +824,7 @@ Public Class FrmENE5
                     T_NumRec = GDR.Item("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_B] Where [Code] = " & "'" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -832,7 +832,7 @@ Public Class FrmENE5
                     T_NumRec = AccessDR.Item("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_B Where Code = " & "'" & SqlText(DG.Item(0, DG.CurrentRow.Index).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()

@@ -225,14 +225,14 @@ Public Class FrmENE6
     ''' </summary>
     Private Sub Majed()
         On Error Resume Next
-        If Users_CheckL(0) = False And New_Edit(28) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(28) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim Da As DateTime = SDate.Value
             Da = DateAdd("D", Val(Users_ACC_T_Num3) - 1, Da)
             If Now.Date > Da Then New_Edit(28) = False
         End If
         CmdSave.Enabled = New_Edit(28)
         CmdNew.Enabled = Users_EmpChk(53)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         MoveAC.Enabled = Users_CheckL(153)
         EditCustomer.Enabled = Users_EmpChk(2)
@@ -365,7 +365,7 @@ Public Class FrmENE6
     Private Sub Code3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code3.TextChanged
         On Error Resume Next
         If Code3.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code3.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -388,7 +388,7 @@ Public Class FrmENE6
     Private Sub Code2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Code2.TextChanged
         On Error Resume Next
         If Code2.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(Code2.Text) & "' And [NoName] = False", "ACC_A", DS)

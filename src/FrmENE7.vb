@@ -19,7 +19,7 @@ Public Class FrmENE7
         Hour2.Value = SDate.Value & " 8:0"
         Hours.Text = ""
         Me.Text = "Shift Card / New"
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM Emp_S Where [Number] = " & NumRec
             GDR = GSQLCmd.ExecuteReader()
             GDR.Read()
@@ -36,7 +36,7 @@ Public Class FrmENE7
                 Me.Text = "Shift Card / " & GDR("UserName") & " - " & GDR("LastDate")
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM Emp_S Where [Number] = " & NumRec
             AccessDR = AccessCmd.ExecuteReader()
             AccessDR.Read()
@@ -53,7 +53,7 @@ Public Class FrmENE7
                 Me.Text = "Shift Card / " & AccessDR("UserName") & " - " & AccessDR("LastDate")
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Emp_S Where Number = " & NumRec
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -20,7 +20,7 @@ Public Class FrmExpA1
         DR.Read()
         tDatabaseType = DR.Item("SType")
         Try
-            If tDatabaseType = 0 Then '''''''''' SQL
+            If tDatabaseType = DatabaseTypes.SQLServer Then '''''''''' SQL
 
                 If DR.Item("OnLocalComputer") = True Then
                     tSrvrConnectionString = "Data Source=" & My.Computer.Name & ";Integrated Security=SSPI;"
@@ -39,7 +39,7 @@ Public Class FrmExpA1
 
                 S_Date = "MM/dd/yyyy"
 
-            ElseIf tDatabaseType = 1 Then  '''''''''' Access
+            ElseIf tDatabaseType = DatabaseTypes.Access Then  '''''''''' Access
 
                 tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DR.Item("ServerName") & ";")
                 tAccessConnection.Open()
@@ -47,7 +47,7 @@ Public Class FrmExpA1
 
                 S_Date = "dd/MM/yyyy"
 
-            ElseIf tDatabaseType = 2 Then  '''''''''' MySql
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then  '''''''''' MySql
 
                 If DR.Item("OnLocalComputer") = True Then
                     tSrvrConnectionString = "Server=localhost" & ";Port=3306" & ";User Id=" & DR.Item("UserName") & ";Pwd=" & DR.Item("UserPassword") & ";"
@@ -362,26 +362,26 @@ Public Class FrmExpA1
         MySQLConnection.Close()
         ExportError = ""
         On Error GoTo ExportFailed
-        If tDatabaseType = 0 Then '''''''''' SQL
+        If tDatabaseType = DatabaseTypes.SQLServer Then '''''''''' SQL
             tGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
             tGSQLConnection.Open()
-        ElseIf tDatabaseType = 1 Then  '''''''''' Access
+        ElseIf tDatabaseType = DatabaseTypes.Access Then  '''''''''' Access
             tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             tAccessConnection.Open()
-        ElseIf tDatabaseType = 2 Then  '''''''''' MySql
+        ElseIf tDatabaseType = DatabaseTypes.MySql Then  '''''''''' MySql
             tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
             tMySQLConnection.Open()
         End If
 
         ''''''''''''''''''''''''''''''''''''''''''''
         '''''''''' Second Database Server
-        If DatabaseType = 0 Then '''''''''' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then '''''''''' SQL
             GSQLConnection.ConnectionString = tSrvrConnectionString & "Initial Catalog=" & FileName.Text & ";"
             GSQLConnection.Open()
-        ElseIf DatabaseType = 1 Then  '''''''''' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then  '''''''''' Access
             AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & FileName.Text & ";")
             AccessConnection.Open()
-        ElseIf DatabaseType = 2 Then  '''''''''' MySql
+        ElseIf DatabaseType = DatabaseTypes.MySql Then  '''''''''' MySql
             MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";"
             MySQLConnection.Open()
         End If
@@ -390,7 +390,7 @@ Public Class FrmExpA1
 
 
             Label1.Text = "جاري تصدير جدول الحسابات"
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 tRead_To_DataSet("SELECT * FROM [ACC_A] Where Tools = '" & False & "'", "ACC_A", tDS)
             Else
                 tRead_To_DataSet("SELECT * FROM [ACC_A] Where Tools = " & False, "ACC_A", tDS)
@@ -423,7 +423,7 @@ Public Class FrmExpA1
 
 
             Label1.Text = "جاري تصدير جدول الزبائن"
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 tRead_To_DataSet("SELECT * FROM [ACC_B] Where SP = '" & False & "'", "ACC_B", tDS)
             Else
                 tRead_To_DataSet("SELECT * FROM [ACC_B] Where SP = " & False, "ACC_B", tDS)
@@ -511,7 +511,7 @@ Public Class FrmExpA1
 
 
             Label1.Text = "جاري تصدير جداول المواد"
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = '" & False & "' Order By [Code]", "Stock_A", tDS)
             Else
                 tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = " & False & " Order By [Code]", "Stock_A", tDS)
@@ -636,13 +636,13 @@ RestoreMain:
         tGSQLConnection.Close()
         tAccessConnection.Close()
         tMySQLConnection.Close()
-        If DatabaseType = 0 Then '''''''''' SQL
+        If DatabaseType = DatabaseTypes.SQLServer Then '''''''''' SQL
             GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
             GSQLConnection.Open()
-        ElseIf DatabaseType = 1 Then  '''''''''' Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then  '''''''''' Access
             AccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & DataName & ";")
             AccessConnection.Open()
-        ElseIf DatabaseType = 2 Then  '''''''''' MySql
+        ElseIf DatabaseType = DatabaseTypes.MySql Then  '''''''''' MySql
             MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
             MySQLConnection.Open()
         End If

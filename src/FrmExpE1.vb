@@ -29,7 +29,7 @@ Public Class FrmExpE1
 
         Try
             'SQL Server Database
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 If DR.Item("OnLocalComputer") Then
                     tSrvrConnectionString = "Data Source=" & My.Computer.Name & ";Integrated Security=SSPI;"
 
@@ -45,13 +45,13 @@ Public Class FrmExpE1
                 FileName.Text = DR.Item("ServerName")
                 S_Date = "MM/dd/yyyy"
                 'Access Database
-            ElseIf tDatabaseType = 1 Then
+            ElseIf tDatabaseType = DatabaseTypes.Access Then
                 tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DR.Item("ServerName") & ";")
                 tAccessConnection.Open()
                 FileName.Text = DR.Item("ServerName")
                 S_Date = "dd/MM/yyyy"
                 'MySQL Server Database
-            ElseIf tDatabaseType = 2 Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 If DR.Item("OnLocalComputer") Then
                     tSrvrConnectionString = "Server=localhost;Port=3306;User Id=" & DR.Item("UserName") & ";Pwd=" & DR.Item("UserPassword") & ";"
                 Else
@@ -314,29 +314,29 @@ Public Class FrmExpE1
             ExportError = ""
             On Error GoTo ExportFailed
 
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 tGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
                 tGSQLConnection.Open()
-            ElseIf tDatabaseType = 1 Then
+            ElseIf tDatabaseType = DatabaseTypes.Access Then
                 tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DataName & ";")
                 tAccessConnection.Open()
-            ElseIf tDatabaseType = 2 Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 tMySQLConnection.Open()
             End If
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLConnection.ConnectionString = tSrvrConnectionString & "Initial Catalog=" & FileName.Text & ";"
                 GSQLConnection.Open()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & FileName.Text & ";")
                 AccessConnection.Open()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";"
                 MySQLConnection.Open()
             End If
             If CheckBox1.Checked Then
                 Label1.Text = "Export Accounts Table ..."
-                If tDatabaseType = 0 Then
+                If tDatabaseType = DatabaseTypes.SQLServer Then
                     tRead_To_DataSet("SELECT * FROM [ACC_A] Where Tools = " & "'False'", "ACC_A", tDS)
                 Else
                     tRead_To_DataSet("SELECT * FROM [ACC_A] Where Tools = " & False, "ACC_A", tDS)
@@ -363,7 +363,7 @@ Public Class FrmExpE1
                 tData_UpDate("ACC_A", "[Tools] = " & tChange_To_String(True), "")
                 tDS.Clear()
                 Label1.Text = "Export Customers Table ..."
-                If tDatabaseType = 0 Then
+                If tDatabaseType = DatabaseTypes.SQLServer Then
                     tRead_To_DataSet("SELECT * FROM [ACC_B] Where SP = " & "'False'", "ACC_B", tDS)
                 Else
                     tRead_To_DataSet("SELECT * FROM [ACC_B] Where SP = " & False, "ACC_B", tDS)
@@ -437,7 +437,7 @@ Public Class FrmExpE1
                 Next
                 tDS.Clear()
                 Label1.Text = "Export Products Table ..."
-                If tDatabaseType = 0 Then
+                If tDatabaseType = DatabaseTypes.SQLServer Then
                     tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = " & "'False' Order By [Code]", "Stock_A", tDS)
                 Else
                     tRead_To_DataSet("SELECT * FROM [Stock_A] Where SP = " & False & " Order By [Code]", "Stock_A", tDS)
@@ -546,13 +546,13 @@ RestoreMain:
             tAccessConnection.Close()
             tMySQLConnection.Close()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & DataName & ";"
                 GSQLConnection.Open()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;" & "Data Source=" & DataName & ";")
                 AccessConnection.Open()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & DataName & ";"
                 MySQLConnection.Open()
             End If

@@ -59,13 +59,13 @@ Public Class FrmFilterA
                     ' or 2, and only type 2 leaves out the brackets. A change of table or column
                     ' has to go into all three. Each reader is closed before the shared command
                     ' runs again.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -95,38 +95,38 @@ Public Class FrmFilterA
                 ' Master Items ......................................................
             Case 3, 35
                 If Field_List.Text = "SGroup" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Mensure" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Ras")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Z]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Ras")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Z" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Ras")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
 
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -149,13 +149,13 @@ Public Class FrmFilterA
                 'Invoices Order&Service&Sale ............................................
             Case 7, 38, 39
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -189,13 +189,13 @@ Public Class FrmFilterA
                     List2.Items.Add("إيصال قبض") : List2.Items.Add("إيصال دفع")
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -212,13 +212,13 @@ Public Class FrmFilterA
                 'Checks
             Case 10, 55
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -244,13 +244,13 @@ Public Class FrmFilterA
                 ' Order Expenses ...............................................
             Case 12
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -268,13 +268,13 @@ Public Class FrmFilterA
             Case 13, 14
                 ' Rmoney choices come from the RMoney column of ACC_Y, not from Money.
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
@@ -295,13 +295,13 @@ Public Class FrmFilterA
             Case 15
                 ' E_Rmoney also lists ACC_Y.RMoney.
                 If Field_List.Text = "E_Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
@@ -321,37 +321,37 @@ Public Class FrmFilterA
                 ' Stock Items ......................................................
             Case 16
                 If Field_List.Text = "SGroup" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Stock" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Name")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Name")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Name")) : Loop : MyDR.Close()
                     End If
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -374,13 +374,13 @@ Public Class FrmFilterA
                 ' Stock Transfers (Arrival&Release&Add&Release Amn&Add Amn&POS) ...............................................
             Case 17, 48, 49
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
@@ -422,13 +422,13 @@ Public Class FrmFilterA
                 ' Offers....................................................
             Case 22
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -453,13 +453,13 @@ Public Class FrmFilterA
             Case 24
 
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -479,13 +479,13 @@ Public Class FrmFilterA
 
             Case 26, 27, 28, 29, 30, 31
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
@@ -508,13 +508,13 @@ Public Class FrmFilterA
                 'Cheques Oprations..........................
             Case 45
                 If Field_List.Text = "Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -538,13 +538,13 @@ Public Class FrmFilterA
                     List2.Items.Add("مدين") : List2.Items.Add("دائن")
                     Text1.Visible = False : Date1.Visible = False : List2.Visible = True : List2.Text = Value_List.Text
                 ElseIf Field_List.Text = "ACC_B.Money" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("Money")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("Money")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("Money")) : Loop : MyDR.Close()
                     End If
@@ -570,13 +570,13 @@ Public Class FrmFilterA
             Case 52
 
                 If Field_List.Text = "Rmoney" Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]" : GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR) : List2.Items.Add(GDR("RMoney")) : Loop : GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]" : AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR) : List2.Items.Add(AccessDR("RMoney")) : Loop : AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y" : MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR) : List2.Items.Add(MyDR("RMoney")) : Loop : MyDR.Close()
                     End If
@@ -615,7 +615,7 @@ Public Class FrmFilterA
         ' cleared so that they are refilled in step from the same rows.
         List1.Items.Clear() : Text1.Clear() : PassGo = False
         Field_List.Items.Clear() : Types_List.Items.Clear() : Value_List.Items.Clear() : Equality_List.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' T_NumRec picks the rows of the List table. Serial_Number fixes their order, which is
             ' the order the five lists share.
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]" : GDR = GSQLCmd.ExecuteReader
@@ -638,7 +638,7 @@ Public Class FrmFilterA
             Loop
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' Same load as above on the DatabaseType 1 command, so keep the three branches alike.
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]" : AccessDR = AccessCmd.ExecuteReader
             Do While Read_Row(AccessDR)
@@ -656,7 +656,7 @@ Public Class FrmFilterA
             Loop
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' Same load for DatabaseType 2, without brackets.
             MySQLCmd.CommandText = "SELECT * FROM List" & " Where Table_Number = " & T_NumRec & " Order By Serial_Number" : MyDR = MySQLCmd.ExecuteReader
             Do While Read_Row(MyDR)
@@ -752,25 +752,25 @@ Public Class FrmFilterA
                 ElseIf (T_NumRec = 7) And Field_List.Items(i) = "DueDate" Then
                     ' The due date is [PayTime] days after [Date], so PayTime 30 tests the day 30
                     ' days after [Date]. Each database type gets its own date function.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SFilter = SFilter & " And DateAdd(Day, [PayTime], [Date])"
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         SFilter = SFilter & " And DateAdd('d', [PayTime], [Date])"
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         SFilter = SFilter & " And Date_Add([Date], INTERVAL + [PayTime] DAY)"
                     End If
 
                     'Acc_D..............................
-                ElseIf (T_NumRec = 15) And Field_List.Items(i) = "Smaden" And DatabaseType = 1 Then
+                ElseIf (T_NumRec = 15) And Field_List.Items(i) = "Smaden" And DatabaseType = DatabaseTypes.Access Then
                     ' Type 1 uses IIf, and types 0 and 2 use CASE below. For [Code] 1 or 2, Smaden
                     ' is E_Daen and Sdaen is E_Maden; other codes give 0.
                     SFilter = SFilter & " And IIf ([Code] = 1 Or [Code] = 2, E_Daen, 0)"
-                ElseIf (T_NumRec = 15) And Field_List.Items(i) = "Sdaen" And DatabaseType = 1 Then
+                ElseIf (T_NumRec = 15) And Field_List.Items(i) = "Sdaen" And DatabaseType = DatabaseTypes.Access Then
                     SFilter = SFilter & " And IIf ([Code] = 1 Or [Code] = 2, E_Maden, 0)"
 
-                ElseIf (T_NumRec = 15) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Smaden" Then
+                ElseIf (T_NumRec = 15) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Smaden" Then
                     SFilter = SFilter & " And CASE [Code] WHEN 1 THEN E_Daen WHEN 2 THEN E_Daen ELSE 0 END"
-                ElseIf (T_NumRec = 15) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Sdaen" Then
+                ElseIf (T_NumRec = 15) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Sdaen" Then
                     SFilter = SFilter & " And CASE [Code] WHEN 1 THEN E_Maden WHEN 2 THEN E_Maden ELSE 0 END"
 
                     'Stock..............................
@@ -801,34 +801,34 @@ Public Class FrmFilterA
                     End If
 
                     '...........................................
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "Fqty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "Fqty" Then
                     ' Rows whose NoInv is 'أول المدة' are counted apart from in and out movements.
                     ' These type 1 IIf expressions and the CASE forms further down must give the
                     ' same numbers.
                     SFilter = SFilter & " And Sum(IIf ([NoInv] = 'أول المدة', [QtyIn], 0))"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SQtyIn" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SQtyIn" Then
                     SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [QtyIn], 0))"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SQtyOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SQtyOut" Then
                     SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0))"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SFQty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SFQty" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumIn1" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SumIn1" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumIn2" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SumIn2" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]), 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumIn3" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SumIn3" Then
                     If Users_Check(33) = True Then
                         ' SumIn3 is opening plus incoming minus outgoing net of returns. With SolM
                         ' 1: opening 50, incoming 30, and outgoing 20 with 5 returned give 50 + 30
@@ -837,7 +837,7 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0) + " & "IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] / [SolM], 0) - " & "IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = 1 And Field_List.Items(i) = "SumOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "SumOut" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [GG_Total] * [SolM], 0))"
                     Else
@@ -845,39 +845,39 @@ Public Class FrmFilterA
                     End If
 
                     '.............................................
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Fqty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Fqty" Then
                     ' CASE forms of the type 1 IIf expressions above, for DatabaseType 0 and 2.
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SQtyIn" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SQtyIn" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SQtyOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SQtyOut" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END)"
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SFQty" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SFQty" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumIn1" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SumIn1" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumIn2" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SumIn2" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]) ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
 
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumIn3" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SumIn3" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * [SolM] " & "ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END - " & "CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]) ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] " & "ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END - " & "CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "SumOut" Then
+                ElseIf (T_NumRec = 32 Or T_NumRec = 33 Or T_NumRec = 34 Or T_NumRec = 40) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "SumOut" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
@@ -893,7 +893,7 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum([G_SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And DatabaseType = 1 And Field_List.Items(i) = "Maden" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "Maden" Then
                     If Users_Check(33) = True Then
                         ' Maden sums the amounts of rows with incoming quantity, and Daen those of
                         ' rows with outgoing quantity.
@@ -901,7 +901,7 @@ Public Class FrmFilterA
                     Else
                         SFilter = SFilter & " And Sum(IIf([QtyIn] <> 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And DatabaseType = 1 And Field_List.Items(i) = "Daen" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "Daen" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([QtyOut] <> 0, [GG_Total] * [SolM], 0))"
                     Else
@@ -909,13 +909,13 @@ Public Class FrmFilterA
                     End If
 
                     '........................
-                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Maden" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Maden" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [QtyIn] <> 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [QtyIn] <> 0 THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Daen" Then
+                ElseIf (T_NumRec = 36 Or T_NumRec = 37) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Daen" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [QtyOut] <> 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
@@ -925,23 +925,23 @@ Public Class FrmFilterA
                 ElseIf (T_NumRec = 40) And Field_List.Items(i) = "Cnumber" Then
                     ' Counts [Number] over the grouped rows of report 40.
                     SFilter = SFilter & " And Count([Number])"
-                ElseIf T_NumRec = 41 And DatabaseType = 1 And Field_List.Items(i) = "Discount" And Checks(25) = True Then
+                ElseIf T_NumRec = 41 And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "Discount" And Checks(25) = True Then
                     ' Discount is [Rased] * [PayPer] / 100 while [Bak] is not negative. Otherwise
                     ' its absolute value is taken, and with Checks(25) set ABS(Bak) is added:
                     ' Rased 200, PayPer 5 and Bak -3 give 10 + 3 = 13.
                     SFilter = SFilter & " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100) + ABS(Bak))"
-                ElseIf T_NumRec = 41 And DatabaseType = 1 And Field_List.Items(i) = "Discount" And Checks(25) = False Then
+                ElseIf T_NumRec = 41 And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "Discount" And Checks(25) = False Then
                     SFilter = SFilter & " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100))"
-                ElseIf T_NumRec = 41 And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Discount" And Checks(25) = True Then
+                ElseIf T_NumRec = 41 And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Discount" And Checks(25) = True Then
                     SFilter = SFilter & " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) + ABS(Bak) END"
-                ElseIf T_NumRec = 41 And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(i) = "Discount" And Checks(25) = False Then
+                ElseIf T_NumRec = 41 And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(i) = "Discount" And Checks(25) = False Then
                     SFilter = SFilter & " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) END"
-                ElseIf T_NumRec = 42 And DatabaseType = 1 And Field_List.Items(i) = "Discount" Then
+                ElseIf T_NumRec = 42 And DatabaseType = DatabaseTypes.Access And Field_List.Items(i) = "Discount" Then
                     ' Discount is what remains of [Rased] after STable2.SPayment when the payment
                     ' is smaller, else the whole [Rased]. Rased 100 and SPayment 30 give 70, and
                     ' SPayment 120 gives 100.
                     SFilter = SFilter & " And IIf(STable2.SPayment < [Rased], [Rased] - STable2.SPayment, [Rased])"
-                ElseIf T_NumRec = 42 And DatabaseType <> 1 And Field_List.Items(i) = "Discount" Then
+                ElseIf T_NumRec = 42 And DatabaseType <> DatabaseTypes.Access And Field_List.Items(i) = "Discount" Then
                     SFilter = SFilter & " And CASE WHEN STable2.SPayment < [Rased] THEN [Rased] - STable2.SPayment ELSE [Rased] END"
 
                 ElseIf T_NumRec = 50 Then
@@ -962,19 +962,19 @@ Public Class FrmFilterA
                     Field = Val(Value_List.Items(i))
                 Else
                     'Date Values
-                    If (Types_List.Items(i) = "D") And (DatabaseType = 0 Or DatabaseType = 2) Then
+                    If (Types_List.Items(i) = "D") And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) Then
                         ' R_Date decides the date text for every database type, and only the
                         ' delimiters differ: quotes for 0 and 2, # for 1. This handler has no On
                         ' Error, so a value CDate cannot convert raises out of it.
                         Field = "'" & Format(CDate(Value_List.Items(i)), R_Date) & "'"
-                    ElseIf (Types_List.Items(i) = "D") And (DatabaseType = 1) Then
+                    ElseIf (Types_List.Items(i) = "D") And (DatabaseType = DatabaseTypes.Access) Then
                         Field = "#" & Format(CDate(Value_List.Items(i)), R_Date) & "#"
                         'Boolen Values
-                    ElseIf (Types_List.Items(i) = "B") And (DatabaseType = 0 Or DatabaseType = 2) Then
+                    ElseIf (Types_List.Items(i) = "B") And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) Then
                         ' Boolean values are quoted True or False for types 0 and 2 and left bare
                         ' for type 1. CBool of text that is not a boolean raises here.
                         Field = "'" & CBool(Value_List.Items(i)) & "'"
-                    ElseIf (Types_List.Items(i) = "B") And (DatabaseType = 1) Then
+                    ElseIf (Types_List.Items(i) = "B") And (DatabaseType = DatabaseTypes.Access) Then
                         Field = CBool(Value_List.Items(i))
                         'Like Values
                     ElseIf Equality_List.Items(i) = "يتضمن Like" Then
@@ -1007,7 +1007,7 @@ Public Class FrmFilterA
 
         ' Runs once, after every ticked row has been appended, so for DatabaseType 2 it sees the
         ' finished filter and not single conditions.
-        If DatabaseType = 2 Then SFilter = Replace_MySql(SFilter)
+        If DatabaseType = DatabaseTypes.MySql Then SFilter = Replace_MySql(SFilter)
         ' OK_Button has no DialogResult in the designer, so PassGo tells that the filter was
         ' applied. It is set True above and False in Load, and Cancel or the close box leave it
         ' False.
@@ -1022,7 +1022,7 @@ Public Class FrmFilterA
         Dim S As String = CStr(Value)
         ' For DatabaseType 2 a backslash is doubled too, since MySQL reads it as an escape in
         ' string literals by default; a\b becomes a\\b.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 

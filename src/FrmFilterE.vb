@@ -60,7 +60,7 @@ Public Class FrmFilterE
                 ElseIf Field_List.Text = ("Money") Then
                     ' DatabaseType 0, 1 and 2 choose GSQLCmd, AccessCmd and MySQLCmd. The MySQL
                     ' query leaves out the brackets around the table name.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         ' The choices are the Money column of every ACC_Y row in table order, with
                         ' duplicates kept.
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
@@ -69,14 +69,14 @@ Public Class FrmFilterE
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -154,21 +154,21 @@ Public Class FrmFilterE
                 ' Reports 103 and 135 read SGroup choices from the Name column of Stock_W and
                 ' Mensure choices from the Ras column of ACC_Z.
                 If Field_List.Text = ("SGroup") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -181,21 +181,21 @@ Public Class FrmFilterE
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = ("Mensure") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Ras"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Z]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Ras"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Z"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -208,21 +208,21 @@ Public Class FrmFilterE
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -271,21 +271,21 @@ Public Class FrmFilterE
                 End If
             Case 107, 138, 139
                 If Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -373,21 +373,21 @@ Public Class FrmFilterE
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -419,21 +419,21 @@ Public Class FrmFilterE
                 End If
             Case 110, 155
                 If Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -495,21 +495,21 @@ Public Class FrmFilterE
                 End If
             Case 112
                 If Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -544,21 +544,21 @@ Public Class FrmFilterE
                 ' The field is matched as Rmoney, but the choices come from the RMoney column of
                 ' ACC_Y.
                 If Field_List.Text = ("Rmoney") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -618,21 +618,21 @@ Public Class FrmFilterE
                 ' Report 115 uses E_-prefixed field names, so its money and date fields are
                 ' matched as E_Rmoney and E_Date.
                 If Field_List.Text = ("E_Rmoney") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -690,21 +690,21 @@ Public Class FrmFilterE
                 End If
             Case 116
                 If Field_List.Text = ("SGroup") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_W]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_W]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_W"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -718,21 +718,21 @@ Public Class FrmFilterE
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = ("Stock") Then
                     ' Report 116 also offers Stock choices from the Name column of Stock_V.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [Stock_V]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Name"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [Stock_V]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Name"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM Stock_V"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -745,21 +745,21 @@ Public Class FrmFilterE
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -808,21 +808,21 @@ Public Class FrmFilterE
                 End If
             Case 117, 148, 149
                 If Field_List.Text = ("Rmoney") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -896,21 +896,21 @@ Public Class FrmFilterE
                 End If
             Case 122
                 If Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -972,21 +972,21 @@ Public Class FrmFilterE
                 End If
             Case 124
                 If Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -1041,21 +1041,21 @@ Public Class FrmFilterE
             ' Reports 126 to 131 accept both the E-suffixed and plain names for NoInv and Ssend.
             Case 126, 127, 128, 129, 130, 131
                 If Field_List.Text = ("Rmoney") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -1116,21 +1116,21 @@ Public Class FrmFilterE
                 End If
             Case 145
                 If Field_List.Text = ("Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -1181,21 +1181,21 @@ Public Class FrmFilterE
                     List2.Visible = True
                     List2.Text = Value_List.Text
                 ElseIf Field_List.Text = ("ACC_B.Money") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("Money"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("Money"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -1241,21 +1241,21 @@ Public Class FrmFilterE
                 End If
             Case 152
                 If Field_List.Text = ("Rmoney") Then
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         GSQLCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         GDR = GSQLCmd.ExecuteReader
                         Do While Read_Row(GDR)
                             List2.Items.Add(GDR.Item("RMoney"))
                         Loop
                         GDR.Close()
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         AccessCmd.CommandText = "SELECT * FROM [ACC_Y]"
                         AccessDR = AccessCmd.ExecuteReader
                         Do While Read_Row(AccessDR)
                             List2.Items.Add(AccessDR.Item("RMoney"))
                         Loop
                         AccessDR.Close()
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_Y"
                         MyDR = MySQLCmd.ExecuteReader
                         Do While Read_Row(MyDR)
@@ -1354,7 +1354,7 @@ Public Class FrmFilterE
         Types_List.Items.Clear()
         Value_List.Items.Clear()
         Equality_List.Items.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' T_NumRec is a number and goes into the query unquoted. Serial_Number fixes the row
             ' order, and every list relies on that order.
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
@@ -1381,7 +1381,7 @@ Public Class FrmFilterE
                 Equality_List.Items.Add("equality =")
             Loop
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             Do While Read_Row(AccessDR)
@@ -1400,7 +1400,7 @@ Public Class FrmFilterE
                 Equality_List.Items.Add("equality =")
             Loop
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
             Do While Read_Row(MyDR)
@@ -1525,23 +1525,23 @@ Public Class FrmFilterE
                 ElseIf T_NumRec = 107 And Field_List.Items(I) = "DueDate" Then
                     ' The due date is Date plus PayTime days, written in each dialect's own date
                     ' function. Date with PayTime 30 compares as the day 30 days later.
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         SFilter = SFilter & " And DateAdd(Day, [PayTime], [Date])"
-                    ElseIf DatabaseType = 1 Then
+                    ElseIf DatabaseType = DatabaseTypes.Access Then
                         SFilter = SFilter & " And DateAdd('d', [PayTime], [Date])"
-                    ElseIf DatabaseType = 2 Then
+                    ElseIf DatabaseType = DatabaseTypes.MySql Then
                         SFilter = SFilter & " And Date_Add([Date], INTERVAL + [PayTime] DAY)"
                     End If
-                ElseIf (T_NumRec = 115 And DatabaseType = 1) And Field_List.Items(I) = "Smaden" Then
+                ElseIf (T_NumRec = 115 And DatabaseType = DatabaseTypes.Access) And Field_List.Items(I) = "Smaden" Then
                     ' For report 115, Smaden reads E_Daen and Sdaen reads E_Maden, and both take 0
                     ' unless Code is 1 or 2. The Access IIf forms and the CASE forms must keep the
                     ' same pairing.
                     SFilter = SFilter & " And IIf ([Code] = 1 Or [Code] = 2, E_Daen, 0)"
-                ElseIf (T_NumRec = 115 And DatabaseType = 1) And Field_List.Items(I) = "Sdaen" Then
+                ElseIf (T_NumRec = 115 And DatabaseType = DatabaseTypes.Access) And Field_List.Items(I) = "Sdaen" Then
                     SFilter = SFilter & " And IIf ([Code] = 1 Or [Code] = 2, E_Maden, 0)"
-                ElseIf (T_NumRec = 115 And (DatabaseType = 0 Or DatabaseType = 2)) And Field_List.Items(I) = "Smaden" Then
+                ElseIf (T_NumRec = 115 And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql)) And Field_List.Items(I) = "Smaden" Then
                     SFilter = SFilter & " And CASE [Code] WHEN 1 THEN E_Daen WHEN 2 THEN E_Daen ELSE 0 END"
-                ElseIf (T_NumRec = 115 And (DatabaseType = 0 Or DatabaseType = 2)) And Field_List.Items(I) = "Sdaen" Then
+                ElseIf (T_NumRec = 115 And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql)) And Field_List.Items(I) = "Sdaen" Then
                     SFilter = SFilter & " And CASE [Code] WHEN 1 THEN E_Maden WHEN 2 THEN E_Maden ELSE 0 END"
                 ElseIf (T_NumRec = 127 Or T_NumRec = 128) And Field_List.Items(I) = "SQtyIn" Then
                     ' These conditions compare aggregates, so the filter only fits where SQL
@@ -1571,37 +1571,37 @@ Public Class FrmFilterE
                     Else
                         SFilter = SFilter & " And Sum([G_SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "Fqty" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "Fqty" Then
                     ' Each of these fields has an Access branch written with IIf and a SQL
                     ' Server/MySQL branch written with CASE WHEN. Both must change together or the
                     ' two dialects filter on different numbers.
                     SFilter = SFilter & " And Sum(IIf ([NoInv] = 'أول المدة', [QtyIn], 0))"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SQtyIn" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SQtyIn" Then
                     ' SQtyIn takes QtyIn only from rows whose QtyOut is 0, and SQtyOut takes
                     ' QtyOut only where QtyIn is 0. A row with both non-zero lands in neither.
                     ' Rows (QtyIn 10, QtyOut 0) and (0, 4) give SQtyIn 10 and SQtyOut 4.
                     SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [QtyIn], 0))"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SQtyOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SQtyOut" Then
                     SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [QtyOut], 0))"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SFQty" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SFQty" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumIn1" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SumIn1" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumIn2" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SumIn2" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]), 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumIn3" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SumIn3" Then
                     If Users_Check(33) = True Then
                         ' SumIn3 is opening value plus inward value minus (outward value less
                         ' returns). With SolM 1 and no other rows: opening GG_Total 100, an inward
@@ -1611,37 +1611,37 @@ Public Class FrmFilterE
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] = 'أول المدة', [GG_Total] / [SolM], 0) + IIf([NoInv] <> 'أول المدة' And [QtyOut] = 0, [GG_Total] / [SolM], 0) - IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]), 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = 1 And Field_List.Items(I) = "SumOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "SumOut" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([NoInv] <> 'أول المدة' And [QtyIn] = 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Fqty" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "Fqty" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SQtyIn" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SQtyIn" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [QtyIn] ELSE 0 END)"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SQtyOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SQtyOut" Then
                     SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [QtyOut] ELSE 0 END)"
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SFQty" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SFQty" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumIn1" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SumIn1" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumIn2" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SumIn2" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] * [SolM]) - ([G_SolRet] * [SolM]) ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumIn3" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SumIn3" Then
                     If Users_Check(33) = True Then
                         ' Same SumIn3 sum as the Access form: opening 100, inward 50, outward 30
                         ' with 10 returned gives 130 when SolM is 1. Keep the three CASE terms in
@@ -1650,7 +1650,7 @@ Public Class FrmFilterE
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] = 'أول المدة' THEN [GG_Total] / [SolM] ELSE 0 END + CASE WHEN [NoInv] <> 'أول المدة' And [QtyOut] = 0 THEN [GG_Total] / [SolM] ELSE 0 END - CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN ([GG_Total] / [SolM]) - ([G_SolRet] / [SolM]) ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "SumOut" Then
+                ElseIf (T_NumRec = 132 Or T_NumRec = 133 Or T_NumRec = 134 Or T_NumRec = 140) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "SumOut" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [NoInv] <> 'أول المدة' And [QtyIn] = 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
@@ -1662,25 +1662,25 @@ Public Class FrmFilterE
                     Else
                         SFilter = SFilter & " And Sum([G_SolRet] / [SolM])"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And DatabaseType = 1 And Field_List.Items(I) = "Maden" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "Maden" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([QtyIn] <> 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([QtyIn] <> 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And DatabaseType = 1 And Field_List.Items(I) = "Daen" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And DatabaseType = DatabaseTypes.Access And Field_List.Items(I) = "Daen" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(IIf([QtyOut] <> 0, [GG_Total] * [SolM], 0))"
                     Else
                         SFilter = SFilter & " And Sum(IIf([QtyOut] <> 0, [GG_Total] / [SolM], 0))"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Maden" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "Maden" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [QtyIn] <> 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
                         SFilter = SFilter & " And Sum(CASE WHEN [QtyIn] <> 0 THEN [GG_Total] / [SolM] ELSE 0 END)"
                     End If
-                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And (DatabaseType = 0 Or DatabaseType = 2) And Field_List.Items(I) = "Daen" Then
+                ElseIf (T_NumRec = 136 Or T_NumRec = 137) And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) And Field_List.Items(I) = "Daen" Then
                     If Users_Check(33) = True Then
                         SFilter = SFilter & " And Sum(CASE WHEN [QtyOut] <> 0 THEN [GG_Total] * [SolM] ELSE 0 END)"
                     Else
@@ -1690,24 +1690,24 @@ Public Class FrmFilterE
                     ' Cnumber filters on how many Number values are in each group, so it has the
                     ' same HAVING-only rule as the Sum fields.
                     SFilter = SFilter & " And Count([Number])"
-                ElseIf (T_NumRec = 141 And DatabaseType = 1) And Field_List.Items(I) = "Discount" And Checks(25) Then
+                ElseIf (T_NumRec = 141 And DatabaseType = DatabaseTypes.Access) And Field_List.Items(I) = "Discount" And Checks(25) Then
                     ' Checks(25) adds ABS(Bak) to the discount only when Bak is negative. Rased
                     ' 1000, PayPer 5 and Bak -20 give 50 + 20 = 70 with the check set, and 50
                     ' without it; Bak of 0 or more always gives 50.
                     SFilter = SFilter & " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100) + ABS(Bak))"
-                ElseIf (T_NumRec = 141 And DatabaseType = 1) And Field_List.Items(I) = "Discount" And Not Checks(25) Then
+                ElseIf (T_NumRec = 141 And DatabaseType = DatabaseTypes.Access) And Field_List.Items(I) = "Discount" And Not Checks(25) Then
                     SFilter = SFilter & " And IIf([Bak] >= 0, [Rased] * [PayPer] / 100, ABS([Rased] * [PayPer] / 100))"
-                ElseIf (T_NumRec = 141 And (DatabaseType = 0 Or DatabaseType = 2)) And Field_List.Items(I) = "Discount" And Checks(25) Then
+                ElseIf (T_NumRec = 141 And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql)) And Field_List.Items(I) = "Discount" And Checks(25) Then
                     SFilter = SFilter & " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) + ABS(Bak) END"
-                ElseIf (T_NumRec = 141 And (DatabaseType = 0 Or DatabaseType = 2)) And Field_List.Items(I) = "Discount" And Not Checks(25) Then
+                ElseIf (T_NumRec = 141 And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql)) And Field_List.Items(I) = "Discount" And Not Checks(25) Then
                     SFilter = SFilter & " And CASE WHEN [Bak] >= 0 THEN [Rased] * [PayPer] / 100 ELSE ABS([Rased] * [PayPer] / 100) END"
-                ElseIf (T_NumRec = 142 And DatabaseType = 1) And Field_List.Items(I) = "Discount" Then
+                ElseIf (T_NumRec = 142 And DatabaseType = DatabaseTypes.Access) And Field_List.Items(I) = "Discount" Then
                     ' The discount is Rased less STable2.SPayment while the payment is below
                     ' Rased, otherwise the full Rased. Rased 300 with SPayment 100 gives 200;
                     ' SPayment 400 gives 300. STable2 must be a table or alias in the query this
                     ' filter joins.
                     SFilter = SFilter & " And IIf(STable2.SPayment < [Rased], [Rased] - STable2.SPayment, [Rased])"
-                ElseIf (T_NumRec = 142 And DatabaseType <> 1) And Field_List.Items(I) = "Discount" Then
+                ElseIf (T_NumRec = 142 And DatabaseType <> DatabaseTypes.Access) And Field_List.Items(I) = "Discount" Then
                     SFilter = SFilter & " And CASE WHEN STable2.SPayment < [Rased] THEN [Rased] - STable2.SPayment ELSE [Rased] END"
                 ElseIf T_NumRec = 150 Then
                     ' For report 150 the field names carry a table prefix, such as ACC_B.Money or
@@ -1725,18 +1725,18 @@ Public Class FrmFilterE
                     ' gives 12.5 and an empty value gives 0, so a numeric condition is always
                     ' complete.
                     D = Val(Value_List.Items(I))
-                ElseIf Types_List.Items(I) = ("D") And (DatabaseType = 0 Or DatabaseType = 2) Then
+                ElseIf Types_List.Items(I) = ("D") And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) Then
                     ' The value may be a Date object stored by Date1 or text typed into Text1.
                     ' CDate accepts both, and R_Date decides the text the database must parse.
                     D = "'" & Format(CDate(Value_List.Items(I)), R_Date) & "'"
-                ElseIf Types_List.Items(I) = ("D") And (DatabaseType = 1) Then
+                ElseIf Types_List.Items(I) = ("D") And (DatabaseType = DatabaseTypes.Access) Then
                     ' Access date literals are enclosed in # rather than quotes.
                     D = "#" & Format(CDate(Value_List.Items(I)), R_Date) & "#"
-                ElseIf Types_List.Items(I) = ("B") And (DatabaseType = 0 Or DatabaseType = 2) Then
+                ElseIf Types_List.Items(I) = ("B") And (DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql) Then
                     ' SQL Server and MySQL get the words True or False inside quotes. The Access
                     ' branch below leaves them bare, as Access SQL keywords.
                     D = "'" & CBool(Value_List.Items(I)) & "'"
-                ElseIf Types_List.Items(I) = ("B") And (DatabaseType = 1) Then
+                ElseIf Types_List.Items(I) = ("B") And (DatabaseType = DatabaseTypes.Access) Then
                     D = CBool(Value_List.Items(I))
                 Else
                     ' Only the Like operator adds % on both sides, so a value of pizza becomes
@@ -1773,7 +1773,7 @@ Public Class FrmFilterE
         ' Replace_MySql runs once, on the finished string, after every condition is built. The
         ' MySQL branches above still write bracketed names and must stay in the form this call
         ' expects.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SFilter = Replace_MySql(SFilter)
         End If
         ' OK_Button has no DialogResult, and closing a modal form this way reports Cancel. PassGo,

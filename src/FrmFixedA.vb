@@ -26,7 +26,7 @@ Public Class FrmFixedA
         List2.Items.Clear()
         List3.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read
@@ -40,7 +40,7 @@ Public Class FrmFixedA
             End While
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read
@@ -54,7 +54,7 @@ Public Class FrmFixedA
             End While
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read
@@ -80,7 +80,7 @@ Public Class FrmFixedA
         List2.Items.Clear()
         List3.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read
@@ -94,7 +94,7 @@ Public Class FrmFixedA
             End While
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read
@@ -108,7 +108,7 @@ Public Class FrmFixedA
             End While
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read

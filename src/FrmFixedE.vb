@@ -39,7 +39,7 @@ Public Class FrmFixedE
         List2.Items.Clear()
         List3.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read = True
@@ -53,7 +53,7 @@ Public Class FrmFixedE
             End While
             ' The reader is closed so the shared command and connection can run later commands.
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read = True
@@ -66,7 +66,7 @@ Public Class FrmFixedE
                 List3.Items.Add(AccessDR.Item("Field_Width"))
             End While
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read = True
@@ -94,7 +94,7 @@ Public Class FrmFixedE
         List2.Items.Clear()
         List3.Items.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             GDR = GSQLCmd.ExecuteReader
             While GDR.Read = True
@@ -108,7 +108,7 @@ Public Class FrmFixedE
             End While
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [List] Where [Table_Number] = " & T_NumRec & " Order By [Serial_Number]"
             AccessDR = AccessCmd.ExecuteReader
             While AccessDR.Read = True
@@ -121,7 +121,7 @@ Public Class FrmFixedE
                 List3.Items.Add(AccessDR.Item("Def_Field_Width"))
             End While
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM List Where Table_Number = " & T_NumRec & " Order By Serial_Number"
             MyDR = MySQLCmd.ExecuteReader
             While MyDR.Read = True

@@ -15,11 +15,11 @@ Public Class FrmImp1
         FrmMain.SaveFileDialog1.FileName = ""
         ' 0 is SQL Server, 1 is Access and 2 is MySQL. Any other value keeps whatever filter the
         ' shared dialog last had.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             FrmMain.SaveFileDialog1.Filter = "SQL Server Database Backup Files (*.BAK) | *.BAK"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             FrmMain.SaveFileDialog1.Filter = "Database Access Backup Files (*.BAK) | *.BAK"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             FrmMain.SaveFileDialog1.Filter = "MySQL Server Database Backup Files (*.BAK) | *.BAK"
         End If
         If FrmMain.SaveFileDialog1.ShowDialog(Me) = DialogResult.OK Then
@@ -42,11 +42,11 @@ Public Class FrmImp1
     Private Sub CmdRestore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRestore.Click
         Dim sErrguide As Boolean = False
         FrmMain.OpenFileDialog1.FileName = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             FrmMain.OpenFileDialog1.Filter = "SQL Server Database Backup Files (*.BAK) | *.BAK"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             FrmMain.OpenFileDialog1.Filter = "Database Access Backup Files (*.BAK) | *.BAK"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             FrmMain.OpenFileDialog1.Filter = "MySQL Server Database Backup Files (*.BAK) | *.BAK"
         End If
         If FrmMain.OpenFileDialog1.ShowDialog(Me) = DialogResult.OK Then
@@ -60,12 +60,12 @@ Public Class FrmImp1
                 MessageBox.Show(LMessage(10), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             ' Only a SQL Server restore ends the program. Other types just close this dialog.
-            If sErrguide = False And DatabaseType = 0 Then
+            If sErrguide = False And DatabaseType = DatabaseTypes.SQLServer Then
                 MessageBox.Show(LMessage(11), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' End stops the whole process at once. The connections are closed first, and the
                 ' program must be started again to reconnect after a SQL Server restore.
                 GSQLConnection.Close() : AccessConnection.Close() : MySQLConnection.Close() : End
-            ElseIf sErrguide = False And DatabaseType <> 0 Then
+            ElseIf sErrguide = False And DatabaseType <> DatabaseTypes.SQLServer Then
                 Me.Close()
             End If
         End If

@@ -18,7 +18,7 @@ Partial Public Class FrmImpA2
         ' the first ConnectionImport row is read.
         tDatabaseType = DR("SType")
         Try
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 ' OnLocalComputer is tested before OnComputerServer, so it wins when both are set.
                 If DR("OnLocalComputer") Then
                     tSrvrConnectionString = "Data Source=" & My.Computer.Name & ";Integrated Security=SSPI;"
@@ -38,7 +38,7 @@ Partial Public Class FrmImpA2
                 ' MySQL branches use the bare False literal.
                 tRead_To_DataSet("SELECT * FROM Stock_F Where [SP] = 'False' Order By [Date]", "Stock_F", tDS)
 
-            ElseIf tDatabaseType = 1 Then
+            ElseIf tDatabaseType = DatabaseTypes.Access Then
                 tAccessConnection = New Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=DB_PASSWORD_PLACEHOLDER;Data Source=" & DR("ServerName") & ";")
                 tAccessConnection.Open()
                 FileName.Text = DR("ServerName")
@@ -46,7 +46,7 @@ Partial Public Class FrmImpA2
 
                 tRead_To_DataSet("SELECT * FROM Stock_F Where [SP] = False Order By [Date]", "Stock_F", tDS)
 
-            ElseIf tDatabaseType = 2 Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
 
                 If DR("OnLocalComputer") Then
                     tSrvrConnectionString = "Server=localhost;Port=3306;User Id=" & DR("UserName") & ";Pwd=" & DR("UserPassword") & ";"

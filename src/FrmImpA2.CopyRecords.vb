@@ -610,7 +610,7 @@ Partial Public Class FrmImpA2
                 Data_UpDate("Emp_Users", gStr & "[U100] = " & Change_To_String(B1), " Where [Number] = " & NumRec)
             Case "Users"
                 'Users
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Dim B As Boolean = tDS.Tables(S).Rows(Y)("Code").ToString
                     gStr = "[Code] = " & Change_To_String(B) & ", "
                     For N As Integer = 1 To 169

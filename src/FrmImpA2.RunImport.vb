@@ -47,7 +47,7 @@ Partial Public Class FrmImpA2
                     Data_Delete("Stock_W", "")
                     Data_Delete("Phones", "")
                     Data_Delete("Employee", "")
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
                         AccessConnection.Close()
                         Dim LTrans As Object = CreateObject("JRO.JetEngine")
                         If File.Exists(Application.StartupPath & "\" & "Compact_db1.mdb") Then File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
@@ -75,20 +75,20 @@ Partial Public Class FrmImpA2
                 If FrmMain.OpenFileDialog1.FilterIndex < 3 Then
                     tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=MyPassowrd;Data Source=" & Dest_File & ";")
                     tAccessConnection.Open()
-                    tDatabaseType = 1
+                    tDatabaseType = DatabaseTypes.Access
                 Else
                     tSQLiteConnection.ConnectionString = "Data Source=" & Dest_File & ";Version=3;"
                     tSQLiteConnection.Open()
-                    tDatabaseType = 3
+                    tDatabaseType = DatabaseTypes.SQLite
                 End If
             Else
-                If tDatabaseType = 0 Then
+                If tDatabaseType = DatabaseTypes.SQLServer Then
                     tGSQLConnection.ConnectionString = tSrvrConnectionString & "Initial Catalog=" & FileName.Text & ";"
                     tGSQLConnection.Open()
-                ElseIf tDatabaseType = 1 Then
+                ElseIf tDatabaseType = DatabaseTypes.Access Then
                     tAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=MyPassowrd;Data Source=" & FileName.Text & ";")
                     tAccessConnection.Open()
-                ElseIf tDatabaseType = 2 Then
+                ElseIf tDatabaseType = DatabaseTypes.MySql Then
                     tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";"
                     tMySQLConnection.Open()
                 End If
@@ -98,16 +98,16 @@ Partial Public Class FrmImpA2
             '_____________ ACC
             Label1.Text = "جاري استيراد جدول الحسابات"
             If RadioButton1.Checked = True And Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Tools] = False Order By [Code]", "ACC_A", tDS)
-                ElseIf tDatabaseType = 2 Then
+                ElseIf tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Tools] = False Order By [Code]", "ACC_A", tDS)
                 Else
                     tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Tools] = 'False' Order By [Code]", "ACC_A", tDS)
                 End If
             Else
                 If RadioButton2.Checked = True And Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Code]", "ACC_A", tDS)
                     Else
                         tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Code]", "ACC_A", tDS)
@@ -140,9 +140,9 @@ Partial Public Class FrmImpA2
             '_____________ ACC_Cust
             Label1.Text = "جاري استيراد جدول الزبائن"
             If RadioButton1.Checked = True And Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False And Allow = 0 Order By [Code]", "ACC_B", tDS)
-                ElseIf tDatabaseType = 2 Then
+                ElseIf tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False And Allow = 0 Order By [Code]", "ACC_B", tDS)
                 Else
                     tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' And Allow = 0 Order By [Code]", "ACC_B", tDS)
@@ -150,7 +150,7 @@ Partial Public Class FrmImpA2
 
             Else
                 If RadioButton2.Checked = True And Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Allow = 0 Order By [Code]", "ACC_B", tDS)
                     Else
                         tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Allow = 0 Order By [Code]", "ACC_B", tDS)
@@ -183,7 +183,7 @@ Partial Public Class FrmImpA2
             '_____________ ACC_X (Tools)
             Label1.Text = "جاري استيراد جدول الطاولات"
             If Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_X Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "ACC_X", tDS)
                 Else
                     tRead_To_DataSet("Select * From ACC_X Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "ACC_X", tDS)
@@ -215,7 +215,7 @@ Partial Public Class FrmImpA2
             If RadioButton2.Checked = True Then
                 Label1.Text = "جاري استيراد جدول العملات"
                 If Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From ACC_Y Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "ACC_Y", tDS)
                     Else
                         tRead_To_DataSet("Select * From ACC_Y Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "ACC_Y", tDS)
@@ -246,7 +246,7 @@ Partial Public Class FrmImpA2
             '_____________ ACC_Z (Ras)
             Label1.Text = "جاري استيراد جدول الأقسام"
             If Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_Z Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "ACC_Z", tDS)
                 Else
                     tRead_To_DataSet("Select * From ACC_Z Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "ACC_Z", tDS)
@@ -278,7 +278,7 @@ Partial Public Class FrmImpA2
             If RadioButton2.Checked = True Then
                 Label1.Text = "جاري استيراد جدول الموظفين"
                 If Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Allow = 1 Order By [Code]", "ACC_B", tDS)
                     Else
                         tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Allow = 1 Order By [Code]", "ACC_B", tDS)
@@ -322,7 +322,7 @@ Partial Public Class FrmImpA2
             If RadioButton2.Checked = True And Check1.Checked = True Then
                 Label1.Text = "جاري استيراد الجداول الملحقة"
                 If Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From Employee Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Mos] > 0 Order By [Code]", "Employee", tDS)
                     Else
                         tRead_To_DataSet("Select * From Employee Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Mos] > 0 Order By [Code]", "Employee", tDS)
@@ -351,7 +351,7 @@ Partial Public Class FrmImpA2
                 tDS.Clear()
                 '___________________
                 If Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From Phones Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Phones", tDS)
                     Else
                         tRead_To_DataSet("Select * From Phones Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Phones", tDS)
@@ -383,7 +383,7 @@ Partial Public Class FrmImpA2
             ' Emp_A
             If RadioButton2.Checked = True Then
                 Label1.Text = "جاري استيراد جدول الدوام اليومي"
-                If Check2.Checked = True And tDatabaseType = 1 Then
+                If Check2.Checked = True And tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Emp_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Emp_A", tDS)
                 ElseIf Check2.Checked = True Then
                     tRead_To_DataSet("Select * From Emp_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Emp_A", tDS)
@@ -394,7 +394,7 @@ Partial Public Class FrmImpA2
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Emp_A").Rows.Count - 1
                     If Check2.Checked = True Then
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DatabaseTypes.Access Then
                             Read_To_DataSet("SELECT * FROM [Emp_A] Where [CCode] = '" & tDS.Tables("Emp_A").Rows(I).Item("CCode").ToString & "'" & " And [Date] = #" & Format(CDate(tDS.Tables("Emp_A").Rows(I).Item("Date").ToString), tR_Date) & "#", "Emp_A", DS)
                         Else
                             Read_To_DataSet("SELECT * FROM [Emp_A] Where [CCode] = '" & tDS.Tables("Emp_A").Rows(I).Item("CCode").ToString & "'" & " And [Date] = '" & Format(CDate(tDS.Tables("Emp_A").Rows(I).Item("Date").ToString), tR_Date) & "'", "Emp_A", DS)
@@ -415,7 +415,7 @@ Partial Public Class FrmImpA2
                 tDS.Clear()
                 '_____________ Emp_S (Shift)
                 Label1.Text = "جاري استيراد جدول الورديات"
-                If Check2.Checked = True And tDatabaseType = 1 Then
+                If Check2.Checked = True And tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Emp_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Emp_S", tDS)
                 ElseIf Check2.Checked = True Then
                     tRead_To_DataSet("Select * From Emp_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Emp_S", tDS)
@@ -443,7 +443,7 @@ Partial Public Class FrmImpA2
                 tDS.Clear()
                 '_____________ Emp_B
                 Label1.Text = "جاري استيراد جداول أجور الموظفين"
-                If Check2.Checked = True And tDatabaseType = 1 Then
+                If Check2.Checked = True And tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Emp_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Emp_B", tDS)
                 ElseIf Check2.Checked = True Then
                     tRead_To_DataSet("Select * From Emp_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Emp_B", tDS)
@@ -454,7 +454,7 @@ Partial Public Class FrmImpA2
                 Bar1.Value = 0
                 For I = 0 To tDS.Tables("Emp_B").Rows.Count - 1
                     If Check2.Checked = True Then
-                        If DatabaseType = 1 Then
+                        If DatabaseType = DatabaseTypes.Access Then
                             Read_To_DataSet("SELECT * FROM [Emp_B] Where [SMonth] = " & tDS.Tables("Emp_B").Rows(I).Item("SMonth").ToString & " And [SWeek] = " & tDS.Tables("Emp_B").Rows(I).Item("SWeek").ToString & " And [NoInv] = '" & tDS.Tables("Emp_B").Rows(I).Item("NoInv").ToString & "' And [Date] = #" & Format(CDate(tDS.Tables("Emp_B").Rows(I).Item("Date").ToString), tR_Date) & "#", "Emp_B", DS)
                         Else
                             Read_To_DataSet("SELECT * FROM [Emp_B] Where [SMonth] = " & tDS.Tables("Emp_B").Rows(I).Item("SMonth").ToString & " And [SWeek] = " & tDS.Tables("Emp_B").Rows(I).Item("SWeek").ToString & " And [NoInv] = '" & tDS.Tables("Emp_B").Rows(I).Item("NoInv").ToString & "' And [Date] = '" & Format(CDate(tDS.Tables("Emp_B").Rows(I).Item("Date").ToString), tR_Date) & "'", "Emp_B", DS)
@@ -594,16 +594,16 @@ Partial Public Class FrmImpA2
             '_____________ Stock_A
             Label1.Text = "جاري استيراد جداول المواد"
             If RadioButton1.Checked = True And Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False Order By [Code]", "Stock_A", tDS)
-                ElseIf tDatabaseType = 2 Then
+                ElseIf tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False Order By [Code]", "Stock_A", tDS)
                 Else
                     tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' Order By [Code]", "Stock_A", tDS)
                 End If
             Else
                 If RadioButton2.Checked = True And Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Code]", "Stock_A", tDS)
                     Else
                         tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Code]", "Stock_A", tDS)
@@ -655,7 +655,7 @@ Partial Public Class FrmImpA2
             '_____________ Stock_V (Stock)
             Label1.Text = "جاري استيراد جدول المستودعات"
             If Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Stock_V Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Stock_V", tDS)
                 Else
                     tRead_To_DataSet("Select * From Stock_V Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Stock_V", tDS)
@@ -685,7 +685,7 @@ Partial Public Class FrmImpA2
             '_____________ Stock_W (Work)
             Label1.Text = "جاري استيراد جدول المجموعات"
             If Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Stock_W Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Number]", "Stock_W", tDS)
                 Else
                     tRead_To_DataSet("Select * From Stock_W Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Number]", "Stock_W", tDS)
@@ -717,16 +717,16 @@ Partial Public Class FrmImpA2
             '_____________ ACC_S (Sales)
             Label1.Text = "جاري استيراد جدول تقارير المبيعات"
             If RadioButton1.Checked = True And Check2.Checked = True Then
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False Order By [Date], [Number]", "ACC_S", tDS)
-                ElseIf tDatabaseType = 2 Then
+                ElseIf tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False Order By [Date], [Number]", "ACC_S", tDS)
                 Else
                     tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' Order By [Date], [Number]", "ACC_S", tDS)
                 End If
             Else
                 If RadioButton2.Checked = True And Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "ACC_S", tDS)
                     Else
                         tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "ACC_S", tDS)
@@ -764,9 +764,9 @@ Partial Public Class FrmImpA2
             '_____________ Stock_F
             If RadioButton1.Checked = True Then
                 Label1.Text = "جاري استيراد جداول المبيعات"
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Stock_F Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F", tDS)
-                ElseIf tDatabaseType = 2 Then
+                ElseIf tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From Stock_F Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F", tDS)
                 Else
                     tRead_To_DataSet("Select * From Stock_F Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F", tDS)
@@ -777,9 +777,9 @@ Partial Public Class FrmImpA2
                 End With
             Else
                 Label1.Text = "جاري استيراد جداول فواتير المواد"
-                If Check2.Checked = True And tDatabaseType = 1 Then
+                If Check2.Checked = True And tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Stock_F", tDS)
-                ElseIf Check2.Checked = True And tDatabaseType = 2 Then
+                ElseIf Check2.Checked = True And tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_F", tDS)
                 ElseIf Check2.Checked = True Then
                     tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_F", tDS)
@@ -939,9 +939,9 @@ Partial Public Class FrmImpA2
             '_____________ Stock_L 
             If RadioButton2.Checked = True Then
                 Label1.Text = "جاري استيراد جداول الفواتير الموجزة"
-                If Check2.Checked = True And tDatabaseType = 1 Then
+                If Check2.Checked = True And tDatabaseType = DatabaseTypes.Access Then
                     tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Stock_L", tDS)
-                ElseIf Check2.Checked = True And tDatabaseType = 2 Then
+                ElseIf Check2.Checked = True And tDatabaseType = DatabaseTypes.MySql Then
                     tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_L", tDS)
                 ElseIf Check2.Checked = True Then
                     tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_L", tDS)
@@ -1002,7 +1002,7 @@ Partial Public Class FrmImpA2
             If RadioButton2.Checked = True Then
                 Label1.Text = "جاري استيراد جداول السندات والإيصالات"
                 If Check2.Checked = True Then
-                    If tDatabaseType = 1 Then
+                    If tDatabaseType = DatabaseTypes.Access Then
                         tRead_To_DataSet("Select * From ACC_D Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] <= 2 Order By [Date], [Number]", "ACC_D", tDS)
                     Else
                         tRead_To_DataSet("Select * From ACC_D Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] <= 2 Order By [Date], [Number]", "ACC_D", tDS)

@@ -188,9 +188,9 @@ Partial Public Class FrmImpA2
                 tDS.Tables("ACC_E").Rows(Y).Item("NumDoc") = t_NumInv
                 ' Only database types 1 and 3 write the new NumDoc back through an adapter. Other
                 ' types keep it in tDS only.
-                If tDatabaseType = 1 Then
+                If tDatabaseType = DatabaseTypes.Access Then
                     AAdapt.Update(tDS, "ACC_E")
-                ElseIf tDatabaseType = 3 Then
+                ElseIf tDatabaseType = DatabaseTypes.SQLite Then
                     LAdapt.Update(tDS, "ACC_E")
                 End If
             End If

@@ -12,7 +12,7 @@ Partial Public Class FrmImpE2
         ' SType selects the engine: 0 is SQL Server, 1 is Access, 2 is MySQL.
         tDatabaseType = DR("SType")
         Try
-            If tDatabaseType = 0 Then
+            If tDatabaseType = DatabaseTypes.SQLServer Then
                 If DR("OnLocalComputer") Then
                     tSrvrConnectionString = "Data Source=" & My.Computer.Name & ";Integrated Security=SSPI;"
                 Else
@@ -30,11 +30,11 @@ Partial Public Class FrmImpE2
                 ' T-SQL has no False literal, so SP is compared to the string 'False'. The Access
                 ' and MySQL queries use the bare keyword.
                 tRead_To_DataSet("SELECT * FROM Stock_F Where [SP] = 'False' Order By [Date]", "Stock_F", tDS)
-            ElseIf tDatabaseType = 1 Then
+            ElseIf tDatabaseType = DatabaseTypes.Access Then
                 tAccessConnection = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=DB_PASSWORD_PLACEHOLDER;Data Source=" & DR("ServerName") & ";")
                 tAccessConnection.Open() : FileName.Text = DR("ServerName") : R_Date = "MM/dd/yyyy"
                 tRead_To_DataSet("SELECT * FROM Stock_F Where [SP] = False Order By [Date]", "Stock_F", tDS)
-            ElseIf tDatabaseType = 2 Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 If DR("OnLocalComputer") Then
                     tSrvrConnectionString = "Server=localhost;Port=3306;User Id=" & DR("UserName") & ";Pwd=" & DR("UserPassword") & ";"
                 Else

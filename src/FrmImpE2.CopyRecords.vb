@@ -681,7 +681,7 @@ Partial Public Class FrmImpE2
                              , " Where [Number] = " & NumRec)
 
             Case "Users"
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ChBox = tDS.Tables("Users").Rows(Y).Item("Code").ToString
                     gStr = "[Code] = " & Change_To_String(ChBox) & ", "
                     For i = 1 To 169

@@ -103,7 +103,7 @@ Partial Public Class FrmImpE2
             ElseIf tDatabaseType = DatabaseTypes.Access Then
                 tAccessConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & FileName.Text & ";")
                 tAccessConnection.Open()
-            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tMySQLConnection.ConnectionString = tSrvrConnectionString & "Database=" & FileName.Text & ";"
                 tMySQLConnection.Open()
             End If
@@ -115,7 +115,7 @@ Partial Public Class FrmImpE2
         If RadioButton1.Checked And Check2.Checked Then
             If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Tools] = False Order By [Code]", "ACC_A")
-            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Tools] = False Order By [Code]", "ACC_A")
             Else
                 tRead_To_DataSet("Select * From ACC_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Tools] = 'False' Order By [Code]", "ACC_A")
@@ -156,7 +156,7 @@ Partial Public Class FrmImpE2
         If RadioButton1.Checked And Check2.Checked Then
             If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False And Allow = 0 Order By [Code]", "ACC_B")
-            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False And Allow = 0 Order By [Code]", "ACC_B")
             Else
                 tRead_To_DataSet("Select * From ACC_B Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' And Allow = 0 Order By [Code]", "ACC_B")
@@ -614,7 +614,7 @@ Partial Public Class FrmImpE2
         If RadioButton1.Checked And Check2.Checked Then
             If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False Order By [Code]", "Stock_A")
-            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False Order By [Code]", "Stock_A")
             Else
                 tRead_To_DataSet("Select * From Stock_A Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' Order By [Code]", "Stock_A")
@@ -744,7 +744,7 @@ Partial Public Class FrmImpE2
         If RadioButton1.Checked And Check2.Checked Then
             If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False Order By [Date], [Number]", "ACC_S")
-            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False Order By [Date], [Number]", "ACC_S")
             Else
                 tRead_To_DataSet("Select * From ACC_S Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' Order By [Date], [Number]", "ACC_S")
@@ -792,7 +792,7 @@ Partial Public Class FrmImpE2
 
             If tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_F Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [SP] = False And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F")
-            ElseIf tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From Stock_F Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = False And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F")
             Else
                 tRead_To_DataSet("Select * From Stock_F Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [SP] = 'False' And [CodeInv] >= 8 And SSendE <> 'Draft' Order By [Date], [Number]", "Stock_F")
@@ -806,7 +806,7 @@ Partial Public Class FrmImpE2
 
             If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Stock_F")
-            ElseIf Check2.Checked And tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf Check2.Checked And tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_F")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Stock_F Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_F")
@@ -975,7 +975,7 @@ Partial Public Class FrmImpE2
 
             If Check2.Checked And tDatabaseType = DatabaseTypes.Access Then
                 tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# Order By [Date], [Number]", "Stock_L")
-            ElseIf Check2.Checked And tDatabaseType = DatabaseTypes.MySQL Then
+            ElseIf Check2.Checked And tDatabaseType = DatabaseTypes.MySql Then
                 tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_L")
             ElseIf Check2.Checked Then
                 tRead_To_DataSet("Select * From Stock_L Where [LastDate] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' Order By [Date], [Number]", "Stock_L")

@@ -124,7 +124,7 @@ Partial Public Class FrmMain
                 dbe = CreateObject("JRO.JetEngine")
                 ' The main database is compacted only when DatabaseType is 1; Report.mdb and
                 ' Temp.mdb are compacted every time.
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     ' Closed for the same reason as dbTemp: the compact needs the file free.
                     AccessConnection.Close()
                     mainClosed = True

@@ -52,21 +52,21 @@ Partial Public Class FrmMain
                     ' compared.
                     If Get_Flash_Serial() = "" Then
                         TDs = New DataTable
-                        If DatabaseType = 0 Then
+                        If DatabaseType = DatabaseTypes.SQLServer Then
                             GDR = Nothing
                             GSQLCmd.CommandType = CommandType.Text
                             GSQLCmd.CommandText = "SELECT * FROM ACC_D"
                             GDR = GSQLCmd.ExecuteReader
                             TDs.Load(GDR)
                             GDR.Close()
-                        ElseIf DatabaseType = 1 Then
+                        ElseIf DatabaseType = DatabaseTypes.Access Then
                             AccessDR = Nothing
                             AccessCmd.CommandType = CommandType.Text
                             AccessCmd.CommandText = "SELECT * FROM ACC_D"
                             AccessDR = AccessCmd.ExecuteReader
                             TDs.Load(AccessDR)
                             AccessDR.Close()
-                        ElseIf DatabaseType = 2 Then
+                        ElseIf DatabaseType = DatabaseTypes.MySql Then
                             MyDR = Nothing
                             MySQLCmd.CommandType = CommandType.Text
                             MySQLCmd.CommandText = "SELECT * FROM ACC_D"
@@ -119,17 +119,17 @@ Partial Public Class FrmMain
 
         ' Panel_Open is cleared only for DatabaseType 0, 1 or 2. Any other type leaves it set.
         If Panel_Open = True And DataName <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM Panel", GSQLConnection)
                 Adapt.Fill(DS, "Panel")
                 Label1.Text = ""
                 Panel_Open = False
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM Panel", AccessConnection)
                 AAdapt.Fill(DS, "Panel")
                 Label1.Text = ""
                 Panel_Open = False
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Panel", MySQLConnection)
                 MAdapt.Fill(DS, "Panel")
                 Label1.Text = ""

@@ -120,14 +120,14 @@ Partial Public Class FrmMain
         MenuF4.Enabled = True
         MenuF5.Enabled = Users_CheckL(169)
         MenuF6.Enabled = Users_CheckL(169)
-        MenuF7.Enabled = Users_CheckL(0)
+        MenuF7.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         MenuF8.Enabled = Users_CheckL(169)
 
-        MenuF9.Enabled = Users_CheckL(0)
+        MenuF9.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         '*****************
         MenuC1.Enabled = Users_CheckL(167)
-        MenuC2.Enabled = Users_CheckL(0)
+        MenuC2.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         MenuC3.Enabled = Users_CheckL(135)
         MenuC4.Enabled = Users_CheckL(139)
         MenuC5.Enabled = Users_CheckL(147)
@@ -183,7 +183,7 @@ Partial Public Class FrmMain
         MenuE6.Enabled = Users_EmpChk(51)
         MenuE7.Enabled = Users_EmpChk(61)
 
-        MenuZ2.Enabled = Users_CheckL(0)
+        MenuZ2.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         MenuZ4.Enabled = True
         MenuZ6.Enabled = True
         MenuZ7.Enabled = True
@@ -220,13 +220,13 @@ Partial Public Class FrmMain
         ToolE4.Enabled = Users_EmpChk(31)
         ToolE5.Enabled = Users_EmpChk(41)
         '...................
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SP1.Text = "SQL Server 2012 - " & DataName
             SP7.Text = NameData
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SP1.Text = "Database Access - " & DataName
             SP7.Text = NameData
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SP1.Text = "MySQL Server - " & DataName
             SP7.Text = NameData
         End If

@@ -21,7 +21,7 @@ Partial Public Class FrmMain
             Dim frm As New FrmBNA3()
             ' DatabaseType selects the provider: 0 is SQL Server, 1 is Access through OLE DB and 2
             ' is MySQL. Any other value runs no query.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The NoInv literal is the stored opening-stock marker and must match exactly. The
                 ' English branch uses the same Arabic text, so this marker does not follow the UI
                 ' language.
@@ -30,11 +30,11 @@ Partial Public Class FrmMain
                 ' already open connection open.
                 Adapt.Fill(DS, "Stock_F")
                 Adapt.Dispose()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [NoInv] = 'أول المدة'", AccessConnection)
                 AAdapt.Fill(DS, "Stock_F")
                 AAdapt.Dispose()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' MySQL does not accept bracketed identifiers, so this query drops them. Keep the
                 ' three queries in step when the filter changes.
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where NoInv = 'أول المدة'", MySQLConnection)
@@ -66,15 +66,15 @@ Partial Public Class FrmMain
             ' Same steps as the Arabic branch, but with FrmBNE3. A change to the lookup has to be
             ' made in both branches.
             Dim frm As New FrmBNE3()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Adapt = New SqlDataAdapter("SELECT * FROM [Stock_F] Where [NoInv] = 'أول المدة'", GSQLConnection)
                 Adapt.Fill(DS, "Stock_F")
                 Adapt.Dispose()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AAdapt = New OleDbDataAdapter("SELECT * FROM [Stock_F] Where [NoInv] = 'أول المدة'", AccessConnection)
                 AAdapt.Fill(DS, "Stock_F")
                 AAdapt.Dispose()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MAdapt = New MySqlDataAdapter("SELECT * FROM Stock_F Where NoInv = 'أول المدة'", MySQLConnection)
                 MAdapt.Fill(DS, "Stock_F")
                 MAdapt.Dispose()

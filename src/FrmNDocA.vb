@@ -15,16 +15,16 @@ Public Class FrmNDocA
         ' re-enable it.
         OK_Button.Enabled = False
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             CmdEdit.Enabled = False
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             CmdFolder.Enabled = False
         End If
 
         ' Non-Access types store a bare database name in DataName, so it is shown as is.
-        If DatabaseType <> 1 Then
+        If DatabaseType <> DatabaseTypes.Access Then
             SFile.Text = DataName
         Else
             SFile.Text = ""
@@ -72,7 +72,7 @@ Public Class FrmNDocA
 
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             FrmMain.OpenFileDialog1.Filter = "SQL Server Files (*.MDF) | *.MDF"
             FrmMain.OpenFileDialog1.FileName = ""
             FrmMain.OpenFileDialog1.Title = LMessage(5)
@@ -89,7 +89,7 @@ Public Class FrmNDocA
                 Folder.Text = UCase(Mid(FrmMain.OpenFileDialog1.FileName, 1, FrmMain.OpenFileDialog1.FileName.Length - FrmMain.OpenFileDialog1.SafeFileName.Length))
             End If
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"
             FrmMain.OpenFileDialog1.FileName = ""
             FrmMain.OpenFileDialog1.Title = LMessage(5)
@@ -125,7 +125,7 @@ Public Class FrmNDocA
 
         '-----------------------------------------------------------------------------------------------------
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The file-existence check covers only types 0 and 1. Type 2 relies only on the
             ' connection test below.
             If Dir$(Folder.Text & SFile.Text & ".MDF") <> "" Then
@@ -133,7 +133,7 @@ Public Class FrmNDocA
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Dir$(Folder.Text & SFile.Text & ".DAT") <> "" Then
                 MsgBox(LMessage(26), MsgBoxStyle.Exclamation, STitle)
                 Me.Cursor = Cursors.Default
@@ -159,7 +159,7 @@ Public Class FrmNDocA
 
             '-----------------------------------------------------------------------------------------------------
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 If CreateDatabase(SFile.Text, Folder.Text) = True Then
                     PassGo = False
@@ -198,7 +198,7 @@ Public Class FrmNDocA
 
                 End If
                 '-----------------------------------------------------------------------------------------------------
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' The current file must be closed before JRO can compact it into the new copy.
                 AccessConnection.Close()
 
@@ -283,7 +283,7 @@ Public Class FrmNDocA
                 Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 If CreateDatabase(SFile.Text, Folder.Text) = True Then
                     PassGo = False

@@ -14,9 +14,9 @@ Public Class FrmNDocE
         ' Setting SName.Text above fires the TextChanged check, so OK is disabled again here and
         ' re-enabled only by the SFile assignment below when both boxes hold text.
         OK_Button.Enabled = False
-        If DatabaseType = 2 Then CmdEdit.Enabled = False
-        If DatabaseType = 2 Then CmdFolder.Enabled = False
-        If DatabaseType <> 1 Then
+        If DatabaseType = DatabaseTypes.MySql Then CmdEdit.Enabled = False
+        If DatabaseType = DatabaseTypes.MySql Then CmdFolder.Enabled = False
+        If DatabaseType <> DatabaseTypes.Access Then
             SFile.Text = DataName
         Else
             SFile.Text = ""
@@ -48,7 +48,7 @@ Public Class FrmNDocE
 
     Private Sub CmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdEdit.Click
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             FrmMain.OpenFileDialog1.Filter = "SQL Server Files (*.MDF) | *.MDF"
             FrmMain.OpenFileDialog1.FileName = ""
             FrmMain.OpenFileDialog1.Title = LMessage(5)
@@ -60,7 +60,7 @@ Public Class FrmNDocE
             ' backslash because only the file name is cut from the full path.
             SFile.Text = UCase(Mid(FrmMain.OpenFileDialog1.SafeFileName, 1, Len(FrmMain.OpenFileDialog1.SafeFileName) - 4))
             Folder.Text = UCase(Mid(FrmMain.OpenFileDialog1.FileName, 1, FrmMain.OpenFileDialog1.FileName.Length - FrmMain.OpenFileDialog1.SafeFileName.Length))
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"
             FrmMain.OpenFileDialog1.FileName = ""
             FrmMain.OpenFileDialog1.Title = LMessage(5)
@@ -85,13 +85,13 @@ Public Class FrmNDocE
         On Error GoTo ErrNew
         Dim DataN As String = DataName
         Me.Cursor = Cursors.WaitCursor
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             If Dir(Folder.Text & SFile.Text & ".MDF") <> "" Then
                 MsgBox(LMessage(26), MsgBoxStyle.Exclamation, STitle)
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Dir(Folder.Text & SFile.Text & ".DAT") <> "" Then
                 MsgBox(LMessage(26), MsgBoxStyle.Exclamation, STitle)
                 Me.Cursor = Cursors.Default
@@ -111,7 +111,7 @@ Public Class FrmNDocE
 
         If MsgBox(LMessage(27), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If CreateDatabase(SFile.Text, Folder.Text) Then
                     PassGo = False
                     ' Only GeneralConnection can set PassGo inside this loop, so it ends only once
@@ -138,7 +138,7 @@ Public Class FrmNDocE
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' The current file is closed so CompactDatabase can read it; compacting writes a
                 ' copy to the new .DAT, which is then emptied below.
                 AccessConnection.Close()
@@ -206,7 +206,7 @@ Public Class FrmNDocE
                 GeneralConnection(DataName, False)
                 Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If CreateDatabase(SFile.Text, Folder.Text) Then
                     PassGo = False
                     Do Until PassGo

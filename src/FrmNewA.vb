@@ -13,19 +13,19 @@ Public Class FrmNewA
         OK_Button.Enabled = False
         DataName = ""
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             CmdEdit.Enabled = False
         Else
             CmdEdit.Enabled = True
         End If
 
-        If DatabaseType = 1 Then
+        If DatabaseType = DatabaseTypes.Access Then
             CmdEdit1.Enabled = False
         Else
             CmdEdit1.Enabled = True
         End If
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             CmdFolder.Enabled = False
         Else
             CmdFolder.Enabled = True
@@ -95,9 +95,9 @@ Public Class FrmNewA
     End Sub
     Private Sub CmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdEdit.Click
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             FrmMain.OpenFileDialog1.Filter = "SQL Server Files (*.MDF) | *.MDF"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"
         End If
 
@@ -127,7 +127,7 @@ Public Class FrmNewA
 
             Dim RefExcel
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S_Date = "MM/dd/yyyy"
                 GeneralConnection(SFile.Text, False)
                 If Not PassGo Then
@@ -169,7 +169,7 @@ Public Class FrmNewA
                 Cmd.Parameters.Clear()
                 Cn.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 S_Date = "dd/MM/yyyy"
 
                 If Not System.IO.File.Exists(Folder.Text & SFile.Text & ".DAT") Then
@@ -199,7 +199,7 @@ Public Class FrmNewA
                 Cmd.Parameters.Clear()
                 Cn.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 S_Date = "yyyy-MM-dd"
                 GeneralConnection(SFile.Text, False)
                 If Not PassGo Then

@@ -28,9 +28,9 @@ Public Class FrmNewE
 
         DataName = ""
 
-        If DatabaseType = 2 Then CmdEdit.Enabled = False Else CmdEdit.Enabled = True
-        If DatabaseType = 1 Then CmdEdit1.Enabled = False Else CmdEdit1.Enabled = True
-        If DatabaseType = 2 Then CmdFolder.Enabled = False Else CmdFolder.Enabled = True
+        If DatabaseType = DatabaseTypes.MySql Then CmdEdit.Enabled = False Else CmdEdit.Enabled = True
+        If DatabaseType = DatabaseTypes.Access Then CmdEdit1.Enabled = False Else CmdEdit1.Enabled = True
+        If DatabaseType = DatabaseTypes.MySql Then CmdFolder.Enabled = False Else CmdFolder.Enabled = True
 
         PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
         DataRc = New OleDbDataAdapter("Select * From [ACC_YE] Order By [Money]", Cn)
@@ -102,8 +102,8 @@ Public Class FrmNewE
     End Sub
     Private Sub CmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdEdit.Click
         On Error Resume Next
-        If DatabaseType = 0 Then FrmMain.OpenFileDialog1.Filter = "SQL Server Files (*.MDF) | *.MDF"
-        If DatabaseType = 1 Then FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"
+        If DatabaseType = DatabaseTypes.SQLServer Then FrmMain.OpenFileDialog1.Filter = "SQL Server Files (*.MDF) | *.MDF"
+        If DatabaseType = DatabaseTypes.Access Then FrmMain.OpenFileDialog1.Filter = "Database Access Files (*.DAT) | *.DAT"
         FrmMain.OpenFileDialog1.FileName = ""
         FrmMain.OpenFileDialog1.Title = LMessage(5)
         FrmMain.OpenFileDialog1.InitialDirectory = Application.StartupPath & "\Data"
@@ -132,7 +132,7 @@ Public Class FrmNewE
 
         Me.Cursor = Cursors.WaitCursor
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             '$Create a database SQL Server
 
             S_Date = "MM/dd/yyyy"
@@ -165,7 +165,7 @@ Public Class FrmNewE
             Cmd.ExecuteNonQuery()
             Cn.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             '$Create a database Access
             S_Date = "dd/MM/yyyy"
             If Not System.IO.File.Exists(Folder.Text & SFile.Text & ".DAT") Then
@@ -191,7 +191,7 @@ Public Class FrmNewE
             Cmd.ExecuteNonQuery()
             Cn.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             '$Create a My Sql 
             S_Date = "yyyy-MM-dd"
 

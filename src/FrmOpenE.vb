@@ -52,7 +52,7 @@ Public Class FrmOpenE
 
         DG.Focus()
         ' Type 1 is the Access option, which has no server to configure.
-        If DatabaseType = 1 Then
+        If DatabaseType = DatabaseTypes.Access Then
             CmdServer.Visible = False
         Else
             CmdServer.Visible = True
@@ -71,21 +71,21 @@ Public Class FrmOpenE
         If PassGo Then
             If Get_Flash_Serial() = "" Then
                 DataX = New DataTable
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GDR = Nothing
                     GSQLCmd.CommandType = CommandType.Text
                     GSQLCmd.CommandText = "SELECT * FROM ACC_D"
                     GDR = GSQLCmd.ExecuteReader
                     DataX.Load(GDR)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessDR = Nothing
                     AccessCmd.CommandType = CommandType.Text
                     AccessCmd.CommandText = "SELECT * FROM ACC_D"
                     AccessDR = AccessCmd.ExecuteReader
                     DataX.Load(AccessDR)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MyDR = Nothing
                     MySQLCmd.CommandType = CommandType.Text
                     MySQLCmd.CommandText = "SELECT * FROM ACC_D"
@@ -137,11 +137,11 @@ Public Class FrmOpenE
         End If
     End Sub
     Private Sub FrmOpenE_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Option1.Checked = True
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Option2.Checked = True
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Option3.Checked = True
         End If
         Call Ref_Flex()
@@ -206,7 +206,7 @@ Public Class FrmOpenE
         On Error Resume Next
         ' Server types pick a database name from FrmLServer, and Access picks a .DAT file. Either
         ' name is stored in upper case.
-        If DatabaseType = 0 Or DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
             If FrmLServer.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 DataName = UCase(FrmLServer.List1.Text)
                 PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
@@ -272,11 +272,11 @@ Public Class FrmOpenE
         ' This runs for both the option being cleared and the one being set. DatabaseType comes
         ' from whichever option is checked now.
         If Option1.Checked Then
-            DatabaseType = 0
+            DatabaseType = DatabaseTypes.SQLServer
         ElseIf Option2.Checked Then
-            DatabaseType = 1
+            DatabaseType = DatabaseTypes.Access
         ElseIf Option3.Checked Then
-            DatabaseType = 2
+            DatabaseType = DatabaseTypes.MySql
         End If
         PassGo = Open_DatabaseAccess(Cn, Application.StartupPath & "\DataBase.Mdb")
         Cmd.Connection = Cn

@@ -5,7 +5,7 @@ Public Class FrmPassA
         Dim I As Long, d As Byte = 0
         Dim Found As Boolean = False, Allowed As Boolean = False
         Cursor = Cursors.WaitCursor
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = Nothing
             GSQLCmd.CommandType = CommandType.Text
             GSQLCmd.CommandText = "SELECT * FROM Users WHERE UserName = @UserName And Password = @Password"
@@ -43,7 +43,7 @@ Public Class FrmPassA
             R_Date = "MM/dd/yyyy"
             Users_Number = GDR("Number")
             Users_UserName = GDR("UserName")
-            Users_CheckL(0) = GDR("Code")
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = GDR("Code")
             For I = 1 To 169
                 Users_CheckL(I) = GDR("U" & Convert.ToString(I))
                 If (I = 007 Or I = 019 Or I = 026 Or I = 036 Or I = 046 Or I = 056 Or _
@@ -66,7 +66,7 @@ Public Class FrmPassA
                 Users_EmpChk(I) = GDR("U" & Convert.ToString(I))
             Next I
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR = Nothing
             AccessCmd.CommandType = CommandType.Text
             AccessCmd.CommandText = "SELECT * FROM Users WHERE UserName = ? And Password = ?"
@@ -104,7 +104,7 @@ Public Class FrmPassA
             R_Date = "MM/dd/yyyy"
             Users_Number = AccessDR("Number")
             Users_UserName = AccessDR("UserName")
-            Users_CheckL(0) = AccessDR("Code")
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = AccessDR("Code")
             For I = 1 To 169
                 Users_CheckL(I) = AccessDR("U" & Convert.ToString(I))
                 If (I = 007 Or I = 019 Or I = 026 Or I = 036 Or I = 046 Or I = 056 Or _
@@ -127,7 +127,7 @@ Public Class FrmPassA
                 Users_EmpChk(I) = AccessDR("U" & Convert.ToString(I))
             Next I
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = Nothing
             MySQLCmd.CommandType = CommandType.Text
             MySQLCmd.CommandText = "SELECT * FROM Users WHERE UserName = @UserName And Password = @Password"
@@ -165,7 +165,7 @@ Public Class FrmPassA
             R_Date = "yyyy-MM-dd"
             Users_Number = MyDR("Number")
             Users_UserName = MyDR("UserName")
-            Users_CheckL(0) = MyDR("Code")
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = MyDR("Code")
             For I = 1 To 169
                 Users_CheckL(I) = MyDR("U" & Convert.ToString(I))
                 If (I = 007 Or I = 019 Or I = 026 Or I = 036 Or I = 046 Or I = 056 Or _
@@ -212,7 +212,7 @@ LoginFailed:
     Private Sub FrmPassA_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         CmbUserName.Items.Clear()
         TxtPassword.Text = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = Nothing
             GSQLCmd.CommandType = CommandType.Text
             GSQLCmd.CommandText = "SELECT * FROM Users"
@@ -221,7 +221,7 @@ LoginFailed:
                 CmbUserName.Items.Add(GDR("UserName"))
             End While
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessDR = Nothing
             AccessCmd.CommandType = CommandType.Text
             AccessCmd.CommandText = "SELECT * FROM Users"
@@ -230,7 +230,7 @@ LoginFailed:
                 CmbUserName.Items.Add(AccessDR("UserName"))
             End While
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = Nothing
             MySQLCmd.CommandType = CommandType.Text
             MySQLCmd.CommandText = "SELECT * FROM Users"

@@ -10,7 +10,7 @@ Public Class FrmPassE
         Dim Allowed As Boolean = False
         Cursor = Cursors.WaitCursor
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GDR = Nothing
             GSQLCmd.CommandType = CommandType.Text
@@ -52,7 +52,7 @@ Public Class FrmPassE
 
             Users_Number = GDR("Number")
             Users_UserName = GDR("UserName")
-            Users_CheckL(0) = CBool(GDR("Code"))
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = CBool(GDR("Code"))
 
 
             For i = 1 To 169
@@ -73,7 +73,7 @@ Public Class FrmPassE
             Next
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             '_____________________________________________________________________________________
 
             AccessDR = Nothing
@@ -116,7 +116,7 @@ Public Class FrmPassE
 
             Users_Number = AccessDR("Number")
             Users_UserName = AccessDR("UserName")
-            Users_CheckL(0) = CBool(AccessDR("Code"))
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = CBool(AccessDR("Code"))
 
             For i = 1 To 169
                 Users_CheckL(i) = CBool(AccessDR("U" & Convert.ToString(i)))
@@ -136,7 +136,7 @@ Public Class FrmPassE
             Next
             AccessDR.Close()
             '_____________________________________________________________________________________
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = Nothing
 
             MySQLCmd.CommandType = CommandType.Text
@@ -178,7 +178,7 @@ Public Class FrmPassE
 
             Users_Number = MyDR("Number")
             Users_UserName = MyDR("UserName")
-            Users_CheckL(0) = CBool(MyDR("Code"))
+            Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = CBool(MyDR("Code"))
 
             For i = 1 To 169
                 Users_CheckL(i) = CBool(MyDR("U" & Convert.ToString(i)))
@@ -229,7 +229,7 @@ Public Class FrmPassE
         CmbUserName.Items.Clear()
         TxtPassword.Text = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GDR = Nothing
             GSQLCmd.CommandType = CommandType.Text
             GSQLCmd.CommandText = "SELECT * FROM Users"
@@ -239,7 +239,7 @@ Public Class FrmPassE
             End While
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             '_____________________________________________________________________________________
             AccessDR = Nothing
             AccessCmd.CommandType = CommandType.Text
@@ -250,7 +250,7 @@ Public Class FrmPassE
             End While
             AccessDR.Close()
             '_____________________________________________________________________________________
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MyDR = Nothing
             MySQLCmd.CommandType = CommandType.Text
             MySQLCmd.CommandText = "SELECT * FROM Users"

@@ -18,39 +18,39 @@ Public Class FrmQAA1
         ' Type 0 quotes dates and compares booleans to 'True'/'False' strings, type 1 wraps dates
         ' in # and uses bare booleans, and type 2 quotes dates and is then passed through
         ' Replace_MySql.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] = 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 0"
         End If
         S1 = S1 & SSP(2)
         ' When Users_CheckL(27) and (28) are both False, Send must be both False and True, so the
         ' list is always empty.
-        If Users_CheckL(27) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(27) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(28) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(28) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If Users_CheckL(30) = False And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Users_CheckL(30) = False And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If Users_CheckL(27) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(27) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(28) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(28) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(30) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Users_CheckL(30) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If CheckBox3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
         ' Val reads only leading digits, so "12a" filters on 12, while empty or non-numeric text
         ' gives 0 and drops the filter.
         If Val(NumB.Text) <> 0 Then S1 = S1 & " And [NumB] = " & Val(NumB.Text)
         ' Load sets Is_SP True before its first refresh, so this clause applies only to refreshes
         ' that run while Is_SP is still False.
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     ''' <summary>
     ''' P05 depends only on Users_CheckL(23); P02, P03 and P04 also need at least one listed row.
@@ -59,7 +59,7 @@ Public Class FrmQAA1
         On Error Resume Next
         P05.Enabled = Users_CheckL(23)
         If DG.RowCount > 0 Then
-            P02.Enabled = Users_CheckL(0)
+            P02.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(24)
             P04.Enabled = Users_CheckL(22)
         Else
@@ -80,7 +80,7 @@ Public Class FrmQAA1
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT " & _
                                      "[Number], " & _
                                      "[NumB], " & _
@@ -102,7 +102,7 @@ Public Class FrmQAA1
             ' same connection.
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT " & _
                                      "[Number], " & _
                                      "[NumB], " & _
@@ -122,7 +122,7 @@ Public Class FrmQAA1
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT " & _
                                      "Number, " & _
                                      "NumB, " & _
@@ -169,7 +169,7 @@ Public Class FrmQAA1
         ' totals query.
         If DG.RowCount > 0 Then
             TQty.Text = "عدد السندات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Users_Check(33) picks multiplying or dividing by SolM. For Maden 100 and SolM
                 ' 1500 this gives 150000 or about 0.0667.
                 If Users_Check(33) = True Then
@@ -183,7 +183,7 @@ Public Class FrmQAA1
                 TMaden.Text = "مجموع مدين : " & Math.Round(GDR("SMaden"), Users_Digits)
                 TDaen.Text = "مجموع دائن : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                 Else
@@ -194,7 +194,7 @@ Public Class FrmQAA1
                 TMaden.Text = "مجموع مدين : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 TDaen.Text = "مجموع دائن : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                 Else
@@ -301,7 +301,7 @@ Public Class FrmQAA1
             ' grid count drops as rows are removed.
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد السندات : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) = True Then
                         GSQLCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -312,7 +312,7 @@ Public Class FrmQAA1
                     TMaden.Text = "مجموع مدين : " & Math.Round(GDR("SMaden"), Users_Digits)
                     TDaen.Text = "مجموع دائن : " & Math.Round(GDR("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) = True Then
                         AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -323,7 +323,7 @@ Public Class FrmQAA1
                     TMaden.Text = "مجموع مدين : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     TDaen.Text = "مجموع دائن : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) = True Then
                         MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                     Else

@@ -21,11 +21,11 @@ Public Class FrmQAA2
        On Error Resume Next
         ' DatabaseType 0 and 2 quote dates, 1 wraps them in #. Booleans are compared as
         ' 'True'/'False' text only for type 0.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 1"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] = 1"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 1"
         End If
 
@@ -33,29 +33,29 @@ Public Class FrmQAA2
 
         ' Without right 27 only [Send] = False rows show, and without right 28 only [Send] = True
         ' rows. Lacking both leaves the list empty.
-        If Not Users_CheckL(27) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_CheckL(27) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Not Users_CheckL(28) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_CheckL(28) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(27) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(27) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(28) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(28) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
         ' Without right 30, audited vouchers are hidden no matter what CheckBox4 says.
-        If Not Users_CheckL(30) And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Not Users_CheckL(30) And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If Not Users_CheckL(30) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Not Users_CheckL(30) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
 
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = True"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
 
         ' Val reads leading digits only. Blank, non-numeric or "0" adds no voucher-number filter,
         ' and "12abc" filters on 12.
@@ -64,7 +64,7 @@ Public Class FrmQAA2
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
         ' Runs after every clause is appended so the whole clause is converted for MySQL.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -76,7 +76,7 @@ Public Class FrmQAA2
        On Error Resume Next
         P05.Enabled = Users_CheckL(23)
         If DG.RowCount > 0 Then
-            P02.Enabled = Users_CheckL(0)
+            P02.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(24)
             P04.Enabled = Users_CheckL(22)
         Else
@@ -104,7 +104,7 @@ Public Class FrmQAA2
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The column order here must match the indexes used below. Column 0 (Number) is hidden
             ' but is the key read by delete and open.
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumRec], [Maden], [Daen], [Money], [SolM], [Date], [SSend], [SP] FROM ACC_D" & SWhere & " Order By [Date], [NumB]", GSQLConnection)
@@ -113,14 +113,14 @@ Public Class FrmQAA2
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumRec], [Maden], [Daen], [Money], [SolM], [Date], [SSend], [SP] FROM ACC_D" & SWhere & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, NumB, NumRec, Maden, Daen, Money, SolM, Date, SSend, SP FROM ACC_D" & SWhere & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -152,7 +152,7 @@ Public Class FrmQAA2
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد السندات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Right 33 multiplies by SolM, otherwise it divides. For Maden 100 and SolM 1500
                 ' that gives 150000 or about 0.0667, rounded to Users_Digits.
                 If Users_Check(33) Then
@@ -167,7 +167,7 @@ Public Class FrmQAA2
                 TMaden.Text = "مجموع المقبوضات : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                 TDaen.Text = "مجموع المدفوعات : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                 Else
@@ -178,7 +178,7 @@ Public Class FrmQAA2
                 TMaden.Text = "مجموع المقبوضات : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                 TDaen.Text = "مجموع المدفوعات : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                 Else
@@ -319,7 +319,7 @@ Public Class FrmQAA2
             ' reloaded.
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد السندات : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -330,7 +330,7 @@ Public Class FrmQAA2
                     TMaden.Text = "مجموع المقبوضات : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                     TDaen.Text = "مجموع المدفوعات : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -341,7 +341,7 @@ Public Class FrmQAA2
                     TMaden.Text = "مجموع المقبوضات : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                     TDaen.Text = "مجموع المدفوعات : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) Then
                         MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                     Else

@@ -16,21 +16,21 @@ Public Class FrmQAA3
         S = Replace(S, "'", "''")
         ' For MySQL a backslash is also escaped, because it starts an escape sequence inside
         ' string literals there.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Only the date delimiters differ by database: # for DatabaseType 1, quotes otherwise.
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 2"
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] = 2"
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 2"
                 End If
             End If
@@ -50,68 +50,68 @@ Public Class FrmQAA3
 
         ' Bit columns are compared as the strings 'True'/'False' for DatabaseType 0 and as boolean
         ' literals for the others.
-        If Not Users_CheckL(37) And DatabaseType = 0 Then
+        If Not Users_CheckL(37) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'False'"
         End If
 
         ' If permissions 37 and 38 are both denied, both Send conditions apply and no row can
         ' match. CheckBox1 with CheckBox2, or CheckBox3 with CheckBox4, behave the same way.
-        If Not Users_CheckL(37) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(37) And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = False"
         End If
 
-        If Not Users_CheckL(38) And DatabaseType = 0 Then
+        If Not Users_CheckL(38) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'True'"
         End If
 
-        If Not Users_CheckL(38) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(38) And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = True"
         End If
 
-        If Not Users_CheckL(40) And DatabaseType = 0 Then
+        If Not Users_CheckL(40) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = 'False'"
         End If
 
-        If Not Users_CheckL(40) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(40) And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = False"
         End If
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'True'"
         End If
 
-        If CheckBox1.Checked And Not DatabaseType = 0 Then
+        If CheckBox1.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = 'False'"
         End If
 
-        If CheckBox2.Checked And Not DatabaseType = 0 Then
+        If CheckBox2.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Send] = False"
         End If
 
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = 'True'"
         End If
 
-        If CheckBox3.Checked And Not DatabaseType = 0 Then
+        If CheckBox3.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = True"
         End If
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = 'False'"
         End If
 
-        If CheckBox4.Checked And Not DatabaseType = 0 Then
+        If CheckBox4.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [Audit] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [SP] = 'True'"
         End If
 
-        If CheckBox5.Checked And Not DatabaseType = 0 Then
+        If CheckBox5.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And [SP] = True"
         End If
 
@@ -120,7 +120,7 @@ Public Class FrmQAA3
         End If
 
         ' Runs last so it sees the whole clause, including SSP(3) and the permission conditions.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -210,7 +210,7 @@ Public Class FrmQAA3
             P06.Enabled = Users_CheckL(35)
             P09.Enabled = Users_CheckL(35)
             P10.Enabled = Users_CheckL(35)
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         Else
             P03.Enabled = False
             P04.Enabled = False
@@ -222,7 +222,7 @@ Public Class FrmQAA3
         End If
 
         ' P08 follows permission 0 whether or not the grid has rows.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         ' Runs after the grants above so that an empty NoInv overrides them. Adding and
         ' renumbering both need a selected NoInv.
@@ -250,7 +250,7 @@ Public Class FrmQAA3
 
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM ACC_D_E" & SWhere & TSFilter & _
                                                " Order By [Date], [NumB]", GSQLConnection)
@@ -263,7 +263,7 @@ Public Class FrmQAA3
 
         Else
 
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM ACC_D_E" & SWhere & TSFilter & _
                                                " Order By [Date], [NumB]", AccessConnection)
@@ -276,7 +276,7 @@ Public Class FrmQAA3
 
             Else
 
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
 
                     MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM ACC_D_E" & SWhere & TSFilter & _
                                                " Order By Date, NumB", MySQLConnection)
@@ -299,7 +299,7 @@ Public Class FrmQAA3
 
             TQty.Text = "عدد الإيصالات : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 If Users_Check(33) Then
                     ' The reader from the list query was closed above; the same command object can
@@ -321,7 +321,7 @@ Public Class FrmQAA3
 
             Else
 
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
 
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D_E]" & _
@@ -339,7 +339,7 @@ Public Class FrmQAA3
 
                 Else
 
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DatabaseTypes.MySql Then
 
                         If Users_Check(33) Then
                             MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D_E" & _
@@ -464,7 +464,7 @@ Public Class FrmQAA3
 
                 TQty.Text = "عدد الإيصالات : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
 
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D_E]" & _
@@ -482,7 +482,7 @@ Public Class FrmQAA3
 
                 Else
 
-                    If DatabaseType = 1 Then
+                    If DatabaseType = DatabaseTypes.Access Then
 
                         If Users_Check(33) Then
                             AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D_E]" & _
@@ -500,7 +500,7 @@ Public Class FrmQAA3
 
                     Else
 
-                        If DatabaseType = 2 Then
+                        If DatabaseType = DatabaseTypes.MySql Then
 
                             If Users_Check(33) Then
                                 MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D_E" & _

@@ -35,7 +35,7 @@ Public Class FrmQAA4
     Private Function Sql_Text(ByVal S As String) As String
         ' MySQL string literals treat a backslash as an escape, so it is doubled there first. On
         ' MySQL a\b becomes a\\b, and O'Neil becomes O''Neil on all three.
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -45,13 +45,13 @@ Public Class FrmQAA4
     Private Sub Reading_Record(ByRef SS As String)
         On Error Resume Next
         Dim I As Integer, J As Integer
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Dates are quoted for SQL Server and MySQL but wrapped in # for Access. All three use
             ' the R_Date format.
             SS = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
         ' Every unchecked entry in either list excludes that NoInv value. List2 also holds
@@ -84,7 +84,7 @@ Public Class FrmQAA4
         ' Is_SP is False only while the form is loading.
         If Is_SP = False Then SS = SS & " And [Number] = 0"
         ' Runs last so it sees the finished clause, including the SSP(2) case.
-        If DatabaseType = 2 Then SS = Replace_MySql(SS)
+        If DatabaseType = DatabaseTypes.MySql Then SS = Replace_MySql(SS)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -148,8 +148,8 @@ Public Class FrmQAA4
             P10.Enabled = False
             P11.Enabled = False
         End If
-        ' P08 depends only on Users_CheckL(0), whatever the row count.
-        P08.Enabled = Users_CheckL(0)
+        ' P08 depends only on Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), whatever the row count.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     '=============================================
     Private Sub Flex_Ref()
@@ -163,7 +163,7 @@ Public Class FrmQAA4
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The row order is E_Date, NumB, Number, Num. Number and Num wrap the STable columns,
             ' which keeps the key columns in the positions Get_Fields gives them.
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM ACC_D_E" & SWhere & TSFilter & " Order By [E_Date], [NumB], [Number], [Num]",
@@ -173,7 +173,7 @@ Public Class FrmQAA4
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM ACC_D_E" & SWhere & TSFilter & " Order By [E_Date], [NumB], [Number], [Num]",
                                                                                                     AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -181,7 +181,7 @@ Public Class FrmQAA4
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM ACC_D_E" & SWhere & TSFilter & " Order By E_Date, NumB, Number, Num",
                                                                                                 MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -195,7 +195,7 @@ Public Class FrmQAA4
         ' Totals are queried only when rows exist. Otherwise all three labels are set to zero.
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الحركات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Users_Check(33) decides whether amounts are multiplied or divided by E_SolM.
                 ' Rows with Code 1 or 2 also add their E_Daen to the debit total and their E_Maden
                 ' to the credit total. Example with E_SolM 2, multiplying: a Code 1 row with
@@ -211,7 +211,7 @@ Public Class FrmQAA4
                 Maden.Text = "مجموع مدين : " & Math.Round(GDR("SMaden"), Users_Digits)
                 Daen.Text = "مجموع دائن : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(([E_Maden] * [E_SolM]) + (IIf ([Code] = 1 Or [Code] = 2, E_Daen, 0) * [E_SolM])) AS SMaden, Sum(([E_Daen] * [E_SolM]) + (IIf ([Code] = 1 Or [Code] = 2, E_Maden, 0) * [E_SolM])) AS SDaen From ACC_D_E" & SWhere & TSFilter
                 Else
@@ -221,7 +221,7 @@ Public Class FrmQAA4
                 Maden.Text = "مجموع مدين : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 Daen.Text = "مجموع دائن : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum((E_Maden * E_SolM) + (CASE Code WHEN 1 THEN E_Daen WHEN 2 THEN E_Daen ELSE 0 END * E_SolM)) AS SMaden, Sum((E_Daen * E_SolM) + (CASE Code WHEN 1 THEN E_Maden WHEN 2 THEN E_Maden ELSE 0 END * E_SolM)) AS SDaen From ACC_D_E" & SWhere & TSFilter
                 Else
@@ -444,17 +444,17 @@ Public Class FrmQAA4
         DG.Focus()
         ' The opened form may edit only when P04 itself is enabled.
         New_Edit(0) = P04.Enabled : GSearch(0) = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If GDR.HasRows = True Then T_NumRec = GDR("NumCode")
             GDR.Close() : Is_Save(0) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows = True Then T_NumRec = AccessDR("NumCode")
             AccessDR.Close() : Is_Save(0) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows = True Then T_NumRec = MyDR("NumCode")
@@ -494,17 +494,17 @@ Public Class FrmQAA4
         If DG.RowCount > 0 Then
             Dim AAA2_F As New FrmAAA2
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows = True Then tCode = GDR("E_Code")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows = True Then tCode = AccessDR("E_Code")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows = True Then tCode = MyDR("E_Code")
@@ -549,19 +549,19 @@ Public Class FrmQAA4
     ''' </summary>
     Private Sub Open_Form()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             ' In a single-line If, both statements after Then depend on HasRows. When nothing is
             ' found, tNumInv and T_NumRec keep their previous values.
             If GDR.HasRows = True Then tNumInv = GDR("Code") : T_NumRec = GDR("NumInv")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows = True Then tNumInv = AccessDR("Code") : T_NumRec = AccessDR("NumInv")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If MyDR.HasRows = True Then tNumInv = MyDR("Code") : T_NumRec = MyDR("NumInv")
@@ -600,14 +600,14 @@ Public Class FrmQAA4
                 If Users_Check(10) = True Then SNA2_F.Show(Me) Else SNA2_F.ShowDialog(Me)
             Case 9
                 Dim ShDS As New DataSet, GDA As New SqlDataAdapter, ADA As New OleDbDataAdapter, MDA As New MySqlDataAdapter
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' T_NumRec still holds NumInv here.
                     GDA = New SqlDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, GSQLConnection)
                     GDA.Fill(ShDS, "Stock_L")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     ADA = New OleDbDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, AccessConnection)
                     ADA.Fill(ShDS, "Stock_L")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MDA = New MySqlDataAdapter("SELECT * FROM Stock_L Where Number = " & T_NumRec, MySQLConnection)
                     MDA.Fill(ShDS, "Stock_L")
                 End If

@@ -13,13 +13,13 @@ Public Class FrmQAE1
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
         '=================================================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Between includes both end dates. Type 0 and type 2 quote dates and booleans as
             ' strings; type 1 uses # around dates and bare True/False.
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] = 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 0"
         End If
         ' Every condition in this method is appended after the SSP(2) text.
@@ -27,23 +27,23 @@ Public Class FrmQAE1
         ' These permission checks combine with AND. If both 27 and 28 are False, both [Send] =
         ' False and [Send] = True are added and no row matches. CheckBox1 with CheckBox2, and
         ' CheckBox4 with CheckBox5, work the same way.
-        If Users_CheckL(27) = False And DatabaseType = 0 Then S1 += " And [Send] = 'False'"
-        If Users_CheckL(27) = False And DatabaseType <> 0 Then S1 += " And [Send] = False"
-        If Users_CheckL(28) = False And DatabaseType = 0 Then S1 += " And [Send] = 'True'"
-        If Users_CheckL(28) = False And DatabaseType <> 0 Then S1 += " And [Send] = True"
-        If Users_CheckL(30) = False And DatabaseType = 0 Then S1 += " And [Audit] = 'False'"
-        If Users_CheckL(30) = False And DatabaseType <> 0 Then S1 += " And [Audit] = False"
+        If Users_CheckL(27) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Send] = 'False'"
+        If Users_CheckL(27) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Send] = False"
+        If Users_CheckL(28) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Send] = 'True'"
+        If Users_CheckL(28) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Send] = True"
+        If Users_CheckL(30) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Audit] = 'False'"
+        If Users_CheckL(30) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Audit] = False"
         '==================================================
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 += " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 += " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 += " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 += " And [Send] = False"
-        If CheckBox3.Checked = True And DatabaseType = 0 Then S1 += " And [SP] = 'True'"
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then S1 += " And [SP] = True"
-        If CheckBox4.Checked = True And DatabaseType = 0 Then S1 += " And [Audit] = 'True'"
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then S1 += " And [Audit] = True"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 += " And [Audit] = 'False'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 += " And [Audit] = False"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Send] = False"
+        If CheckBox3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [SP] = 'True'"
+        If CheckBox3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [SP] = True"
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Audit] = 'True'"
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Audit] = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 += " And [Audit] = 'False'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 += " And [Audit] = False"
         ' Val reads only the leading number. "12abc" filters on NumB = 12, while "", "abc" or "0"
         ' add no document-number filter.
         If Val(NumB.Text) Then S1 += " And [NumB] = " & CStr(Val(NumB.Text))
@@ -52,7 +52,7 @@ Public Class FrmQAE1
         If Is_SP = False Then S1 += " And [Number] = 0"
         ' DatabaseType 2 builds the same bracketed text as type 0, and the whole clause goes
         ' through Replace_MySql last. Any new condition must be added before this call.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
@@ -61,7 +61,7 @@ Public Class FrmQAE1
         P05.Enabled = Users_CheckL(23)
         '==============================================
         If DG.RowCount Then
-            P02.Enabled = Users_CheckL(0)
+            P02.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(24)
             P04.Enabled = Users_CheckL(22)
         Else
@@ -84,7 +84,7 @@ Public Class FrmQAE1
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumRec], [Maden], [Daen], [Money], [SolM], [Date], [SSendE], [SP] " & _
                                      "FROM ACC_D" & SWhere & " Order By [Date], [NumB]", GSQLConnection)
@@ -94,7 +94,7 @@ Public Class FrmQAE1
             GDR.Close()
             S_Enabled()
             '==================================================================
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumRec], [Maden], [Daen], [Money], [SolM], [Date], [SSendE], [SP] " & _
                                                "FROM ACC_D" & SWhere & " Order By [Date], [NumB]", AccessConnection)
@@ -104,7 +104,7 @@ Public Class FrmQAE1
             AccessDR.Close()
             S_Enabled()
             '==================================================================
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             MySQLCmd = New MySqlCommand("SELECT Number, NumB, NumRec, Maden, Daen, Money, SolM, Date, SSendE, SP " & _
                                         "FROM ACC_D" & SWhere & " Order By Date, NumB", MySQLConnection)
@@ -143,7 +143,7 @@ Public Class FrmQAE1
 
         If DG.RowCount Then
             TQty.Text = "Voucher Total : " & CStr(DG.Rows.Count)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Users_Check(33) multiplies each amount by SolM; otherwise amounts are divided by
                 ' it. For example, Maden 100 with SolM 4 totals 400 in the first case and 25 in
                 ' the second, then is rounded to Users_Digits places.
@@ -159,7 +159,7 @@ Public Class FrmQAE1
                 TMaden.Text = "Debits Total : " & Math.Round(GDR("SMaden"), Users_Digits)
                 TDaen.Text = "Credits Total : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                 Else
@@ -170,7 +170,7 @@ Public Class FrmQAE1
                 TMaden.Text = "Debits Total : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 TDaen.Text = "Credits Total : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                 Else
@@ -284,7 +284,7 @@ Public Class FrmQAE1
             ' the grid.
             If DG.RowCount Then
                 TQty.Text = "Voucher Total : " & CStr(DG.Rows.Count)
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -295,7 +295,7 @@ Public Class FrmQAE1
                     TMaden.Text = "Debits Total : " & Math.Round(GDR("SMaden"), Users_Digits)
                     TDaen.Text = "Credits Total : " & Math.Round(GDR("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -306,7 +306,7 @@ Public Class FrmQAE1
                     TMaden.Text = "Debits Total : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     TDaen.Text = "Credits Total : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) Then
                         MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                     Else

@@ -8,14 +8,14 @@ Public Class FrmQAE2
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' DatabaseType 0 and 2 take the dates as quoted strings, while 1 wraps them in #
             ' delimiters. All three formats come from R_Date, so it must match what each engine
             ' parses. Only Code = 1 rows are listed.
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 1"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] = 1"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 1"
         End If
 
@@ -24,29 +24,29 @@ Public Class FrmQAE2
         ' Every filter below is joined with And. A user lacking both right 27 and right 28 gets
         ' [Send] = False And [Send] = True, which matches no row. Ticking CheckBox1 with
         ' CheckBox2, or CheckBox4 with CheckBox5, likewise yields an empty list.
-        If Not Users_CheckL(27) And DatabaseType = 0 Then S1 &= " And [Send] = 'False'"
-        If Not Users_CheckL(27) And DatabaseType <> 0 Then S1 &= " And [Send] = False"
+        If Not Users_CheckL(27) And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Send] = 'False'"
+        If Not Users_CheckL(27) And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Send] = False"
 
-        If Not Users_CheckL(28) And DatabaseType = 0 Then S1 &= " And [Send] = 'True'"
-        If Not Users_CheckL(28) And DatabaseType <> 0 Then S1 &= " And [Send] = True"
+        If Not Users_CheckL(28) And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Send] = 'True'"
+        If Not Users_CheckL(28) And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Send] = True"
 
-        If Not Users_CheckL(30) And DatabaseType = 0 Then S1 &= " And [Audit] = 'False'"
-        If Not Users_CheckL(30) And DatabaseType <> 0 Then S1 &= " And [Audit] = False"
+        If Not Users_CheckL(30) And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Audit] = 'False'"
+        If Not Users_CheckL(30) And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Audit] = False"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 &= " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 &= " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Send] = True"
 
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 &= " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 &= " And [Send] = False"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Send] = False"
 
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 &= " And [SP] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 &= " And [SP] = True"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [SP] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [SP] = True"
 
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 &= " And [Audit] = 'True'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 &= " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Audit] = 'True'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Audit] = True"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 &= " And [Audit] = 'False'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 &= " And [Audit] = False"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And [Audit] = 'False'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And [Audit] = False"
 
         ' Val turns a blank or non-numeric box into 0, which adds no filter. Document number 0
         ' therefore can't be searched for.
@@ -55,13 +55,13 @@ Public Class FrmQAE2
         ' In the shown code Is_SP is False only inside Load, up to the point where it is set True.
         If Is_SP = False Then S1 &= " And [Number] = 0"
         ' Replace_MySql runs last so that every clause appended above goes through it.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub S_Enabled()
         On Error Resume Next
         P05.Enabled = Users_CheckL(23)
         If DG.RowCount > 0 Then
-            P02.Enabled = Users_CheckL(0)
+            P02.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(24)
             P04.Enabled = Users_CheckL(22)
         Else : P02.Enabled = False : P03.Enabled = False : P04.Enabled = False
@@ -86,7 +86,7 @@ Public Class FrmQAE2
 
         ' Column order in each SELECT fixes the grid indexes used below. Column 0 (Number) is
         ' hidden, and delete and open read it as the voucher key.
-        If DatabaseType = 0 Then ' MsSql
+        If DatabaseType = DatabaseTypes.SQLServer Then ' MsSql
             GSQLCmd = New SqlClient.SqlCommand("SELECT " & _
                                                "[Number], [NumB], [NumRec], [Maden], [Daen], [Money], [SolM], [Date], " & _
                                                "[SSendE], [SP] FROM ACC_D" & SWhere & " Order By [Date], [NumB]", GSQLConnection)
@@ -96,7 +96,7 @@ Public Class FrmQAE2
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then ' MS Access
+        ElseIf DatabaseType = DatabaseTypes.Access Then ' MS Access
             AccessCmd = New OleDb.OleDbCommand("SELECT " & _
                                                "[Number], [NumB], [NumRec], [Maden], [Daen], [Money], [SolM], [Date], " & _
                                                "[SSendE], [SP] FROM ACC_D" & SWhere & " Order By [Date], [NumB]", AccessConnection)
@@ -106,7 +106,7 @@ Public Class FrmQAE2
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then ' My SQL
+        ElseIf DatabaseType = DatabaseTypes.MySql Then ' My SQL
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & _
                                                "Number, NumB, NumRec, Maden, Daen, Money, SolM, Date, " & _
                                                "SSendE, SP FROM ACC_D" & SWhere & " Order By Date, NumB", MySQLConnection)
@@ -143,7 +143,7 @@ Public Class FrmQAE2
         ' Sum off an empty set.
         If DG.RowCount > 0 Then
             TQty.Text = "Voucher Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then ' MsSql
+            If DatabaseType = DatabaseTypes.SQLServer Then ' MsSql
                 ' Right 33 picks multiply or divide by the rate column. For example, Maden 100
                 ' with SolM 4 totals 400 or 25.
                 If Users_Check(33) Then
@@ -157,7 +157,7 @@ Public Class FrmQAE2
                 TDaen.Text = "Cash Outflows Total : " & Math.Round(GDR("SDaen"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then ' MS Access
+            ElseIf DatabaseType = DatabaseTypes.Access Then ' MS Access
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                 Else
@@ -169,7 +169,7 @@ Public Class FrmQAE2
                 TDaen.Text = "Cash Outflows Total : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then ' My SQL
+            ElseIf DatabaseType = DatabaseTypes.MySql Then ' My SQL
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                 Else
@@ -292,7 +292,7 @@ Renumber_Stop:
             ' Totals are re-queried with the command objects left by the last Flex_Ref.
             If DG.RowCount > 0 Then
                 TQty.Text = "Voucher Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then ' MsSql
+                If DatabaseType = DatabaseTypes.SQLServer Then ' MsSql
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -304,7 +304,7 @@ Renumber_Stop:
                     TDaen.Text = "Cash Outflows Total : " & Math.Round(GDR("SDaen"), Users_Digits)
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then ' MS Access
+                ElseIf DatabaseType = DatabaseTypes.Access Then ' MS Access
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D]" & SWhere
                     Else
@@ -316,7 +316,7 @@ Renumber_Stop:
                     TDaen.Text = "Cash Outflows Total : " & Math.Round(AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then ' My SQL
+                ElseIf DatabaseType = DatabaseTypes.MySql Then ' My SQL
                     If Users_Check(33) Then
                         MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D" & SWhere
                     Else

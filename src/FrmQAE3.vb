@@ -17,7 +17,7 @@ Public Class FrmQAE3
     ''' MySQL treats a backslash in a string literal as an escape.
     ''' </summary>
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -27,13 +27,13 @@ Public Class FrmQAE3
     ''' </summary>
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' SQL Server takes the date as a quoted string; Access (type 1) needs # delimiters.
             ' Both use the R_Date format.
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 2"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And [Code] = 2"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And [Code] = 2"
         End If
         S1 = S1 & " And E_Code Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [CodeD] Like '%" & SqlText(CodeD.Text) _
@@ -46,56 +46,56 @@ Public Class FrmQAE3
         S1 = S1 & SSP(3)
         ' SQL Server compares the bit column with the quoted words 'True' and 'False'; the other
         ' databases take bare True and False.
-        If Users_CheckL(37) = False And DatabaseType = 0 Then
+        If Users_CheckL(37) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If Users_CheckL(37) = False And DatabaseType <> 0 Then
+        If Users_CheckL(37) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
         ' If a user lacks both permission 37 and 38, both Send conditions are added and no row can
         ' match.
-        If Users_CheckL(38) = False And DatabaseType = 0 Then
+        If Users_CheckL(38) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If Users_CheckL(38) = False And DatabaseType <> 0 Then
+        If Users_CheckL(38) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If Users_CheckL(40) = False And DatabaseType = 0 Then
+        If Users_CheckL(40) = False And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If Users_CheckL(40) = False And DatabaseType <> 0 Then
+        If Users_CheckL(40) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = False"
         End If
         ' Checking CheckBox1 and CheckBox2 together, or CheckBox3 and CheckBox4 together, adds
         ' opposite conditions and empties the list.
-        If CheckBox1.Checked = True And DatabaseType = 0 Then
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox2.Checked = True And DatabaseType = 0 Then
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If CheckBox3.Checked = True And DatabaseType = 0 Then
+        If CheckBox3.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked = True And DatabaseType <> 0 Then
+        If CheckBox3.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = True"
         End If
-        If CheckBox4.Checked = True And DatabaseType = 0 Then
+        If CheckBox4.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked = True And DatabaseType <> 0 Then
+        If CheckBox4.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = False"
         End If
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
         ' Is_SP stays False only while the form loads, so any query run then gets only rows whose
@@ -104,7 +104,7 @@ Public Class FrmQAE3
             S1 = S1 & " And [Number] = 0"
         End If
         ' Runs last so the conversion sees the whole clause, permission tests included.
-        If DatabaseType = 2 Then ' MYSQL
+        If DatabaseType = DatabaseTypes.MySql Then ' MYSQL
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -176,7 +176,7 @@ Public Class FrmQAE3
             P06.Enabled = Users_CheckL(35)
             P09.Enabled = Users_CheckL(35)
             P10.Enabled = Users_CheckL(35)
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         Else
             P03.Enabled = False
             P04.Enabled = False
@@ -187,7 +187,7 @@ Public Class FrmQAE3
             P11.Enabled = False
         End If
         ' Set after the If, so P08 follows permission 0 even when the list is empty.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         ' With no voucher book chosen, add and renumber stay off, whatever was set above.
         If NoInv.Text = "" Then
             P05.Enabled = False
@@ -208,7 +208,7 @@ Public Class FrmQAE3
         ' The grid is unbound before DT is cleared and refilled.
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM ACC_D_E" & SWhere & TSFilter & " Order By [Date], [NumB]", _
                                          GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -216,7 +216,7 @@ Public Class FrmQAE3
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM ACC_D_E" & SWhere & TSFilter & " Order By [Date], [NumB]", _
                                          AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -224,7 +224,7 @@ Public Class FrmQAE3
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM ACC_D_E" & SWhere & TSFilter & " Order By Date, NumB", _
                                         MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -238,7 +238,7 @@ Public Class FrmQAE3
         ' sum.
         If DG.RowCount > 0 Then
             TQty.Text = "Receipts Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Permission 33 decides whether amounts are multiplied or divided by SolM.
                 ' Example: Maden 100 with SolM 4 gives 400 or 25.
                 If Users_Check(33) = True Then
@@ -251,7 +251,7 @@ Public Class FrmQAE3
                 Maden.Text = "Receivable Total : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                 Daen.Text = "Payable Total : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D_E]" & SWhere & TSFilter
                 Else
@@ -262,7 +262,7 @@ Public Class FrmQAE3
                 Maden.Text = "Receivable Total : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                 Daen.Text = "Payable Total : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D_E" & SWhere & TSFilter
                 Else
@@ -348,7 +348,7 @@ Public Class FrmQAE3
             ' Totals are read again from the database, not summed from the remaining grid rows.
             If DG.RowCount > 0 Then
                 TQty.Text = "Receipts Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) = True Then
                         GSQLCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D_E]" & SWhere & TSFilter
                     Else
@@ -359,7 +359,7 @@ Public Class FrmQAE3
                     Maden.Text = "Receivable Total : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                     Daen.Text = "Payable Total : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) = True Then
                         AccessCmd.CommandText = "Select Sum([Maden] * [SolM]) AS SMaden, Sum([Daen] * [SolM]) AS SDaen From [ACC_D_E]" & SWhere & TSFilter
                     Else
@@ -370,7 +370,7 @@ Public Class FrmQAE3
                     Maden.Text = "Receivable Total : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                     Daen.Text = "Payable Total : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) = True Then
                         MySQLCmd.CommandText = "Select Sum(Maden * SolM) AS SMaden, Sum(Daen * SolM) AS SDaen From ACC_D_E" & SWhere & TSFilter
                     Else

@@ -46,7 +46,7 @@ Public Class FrmQAE4
 
     Private Function Sql_Param(ByVal S As String) As String
         Filter_Values.Add("%" & S & "%")
-        If DatabaseType = 1 Then Return "?"
+        If DatabaseType = DatabaseTypes.Access Then Return "?"
         Return "@F" & (Filter_Values.Count - 1)
     End Function
 
@@ -60,13 +60,13 @@ Public Class FrmQAE4
         ' would run past the values bound for this query.
         Filter_Values.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' SQL Server and MySQL take the dates as quoted strings and Access as # literals.
             ' R_Date sets the text form in all three.
             SS = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SS = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SS = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -112,7 +112,7 @@ Public Class FrmQAE4
         End If
 
         ' This runs last so the conversion sees every clause added above.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SS = Replace_MySql(SS)
         End If
     End Sub
@@ -201,8 +201,8 @@ Public Class FrmQAE4
             P11.Enabled = False
         End If
 
-        ' This runs after the If, so P08 follows Users_CheckL(0) even when the grid is empty.
-        P08.Enabled = Users_CheckL(0)
+        ' This runs after the If, so P08 follows Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) even when the grid is empty.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -219,7 +219,7 @@ Public Class FrmQAE4
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & ", [Num] FROM ACC_D_E" & SWhere & TSFilter & " Order By [E_Date], [NumB], [Number], [Num]", GSQLConnection)
 
             For P As Integer = 0 To Filter_Values.Count - 1
@@ -236,7 +236,7 @@ Public Class FrmQAE4
             GDR.Close()
 
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & ", [Num] FROM ACC_D_E" & SWhere & TSFilter & " Order By [E_Date], [NumB], [Number], [Num]", AccessConnection)
 
             For P As Integer = 0 To Filter_Values.Count - 1
@@ -253,7 +253,7 @@ Public Class FrmQAE4
             AccessDR.Close()
 
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & ", Num FROM ACC_D_E" & SWhere & TSFilter & " Order By E_Date, NumB, Number, Num", MySQLConnection)
 
             For P As Integer = 0 To Filter_Values.Count - 1
@@ -278,7 +278,7 @@ Public Class FrmQAE4
         If DG.RowCount > 0 Then
             TQty.Text = "Movement Total : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then
                     ' For Code 1 or 2 a row counts on both sides: SMaden adds E_Daen and SDaen
                     ' adds E_Maden. With Users_Check(33) on, amounts are multiplied by E_SolM;
@@ -298,7 +298,7 @@ Public Class FrmQAE4
                 Daen.Text = "Credits Total : " & Math.Round(GDR.Item("SDaen"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(([E_Maden] * [E_SolM]) + (IIf ([Code] = 1 Or [Code] = 2, E_Daen, 0) * [E_SolM])) AS SMaden, Sum(([E_Daen] * [E_SolM]) + (IIf ([Code] = 1 Or [Code] = 2, E_Maden, 0) * [E_SolM])) AS SDaen From ACC_D_E" & SWhere & TSFilter
                 Else
@@ -313,7 +313,7 @@ Public Class FrmQAE4
                 Daen.Text = "Credits Total : " & Math.Round(AccessDR.Item("SDaen"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum((E_Maden * E_SolM) + (CASE Code WHEN 1 THEN E_Daen WHEN 2 THEN E_Daen ELSE 0 END * E_SolM)) AS SMaden, Sum((E_Daen * E_SolM) + (CASE Code WHEN 1 THEN E_Maden WHEN 2 THEN E_Maden ELSE 0 END * E_SolM)) AS SDaen From ACC_D_E" & SWhere & TSFilter
                 Else
@@ -338,11 +338,11 @@ Public Class FrmQAE4
         ' The filter parameters are cleared only here, after the totals query. That query reuses
         ' the same command and the same WHERE text, so its placeholders need the values bound for
         ' the row query.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
         End If
 
@@ -586,7 +586,7 @@ Public Class FrmQAE4
         New_Edit(0) = P04.Enabled
         GSearch(0) = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Number and Num come from the first and last grid columns through Val, so a
             ' non-numeric cell becomes 0.
             GSQLCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
@@ -599,7 +599,7 @@ Public Class FrmQAE4
             End If
             GDR.Close()
             Is_Save(0) = False
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader
 
@@ -609,7 +609,7 @@ Public Class FrmQAE4
             End If
             AccessDR.Close()
             Is_Save(0) = False
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader
 
@@ -662,7 +662,7 @@ Public Class FrmQAE4
         If DG.RowCount > 0 Then
             Dim Vo_Fm As New FrmAAE2
             DG.Focus()
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -670,7 +670,7 @@ Public Class FrmQAE4
                     tCode = GDR.Item("E_Code")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -678,7 +678,7 @@ Public Class FrmQAE4
                     tCode = AccessDR.Item("E_Code")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -732,7 +732,7 @@ Public Class FrmQAE4
     Private Sub Open_Form()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             GDR = GSQLCmd.ExecuteReader
 
@@ -746,7 +746,7 @@ Public Class FrmQAE4
             End If
 
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_D_E] Where [Number] = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And [Num] = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             AccessDR = AccessCmd.ExecuteReader
 
@@ -758,7 +758,7 @@ Public Class FrmQAE4
             End If
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_D_E Where Number = " & Val(DG.Item(0, DG.CurrentRow.Index).Value) & " And Num = " & Val(DG.Item(DG.ColumnCount - 1, DG.CurrentRow.Index).Value)
             MyDR = MySQLCmd.ExecuteReader
 
@@ -844,13 +844,13 @@ Public Class FrmQAE4
                 Dim AccessDa As New OleDbDataAdapter
                 Dim GDM As New MySqlDataAdapter
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GDa = New SqlDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, GSQLConnection)
                     GDa.Fill(GDs, "Stock_L")
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessDa = New OleDbDataAdapter("SELECT * FROM [Stock_L] Where [Number] = " & T_NumRec, AccessConnection)
                     AccessDa.Fill(GDs, "Stock_L")
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     GDM = New MySqlDataAdapter("SELECT * FROM Stock_L Where Number = " & T_NumRec, MySQLConnection)
                     GDM.Fill(GDs, "Stock_L")
                 End If

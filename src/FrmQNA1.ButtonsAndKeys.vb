@@ -384,7 +384,7 @@ NxtCC5:         Next CC
             ' then searches the grid for it.
             If Val(SFind) <> 0 Then
                 ' DatabaseType picks which shared command and reader run the same lookup.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [NumB] = " & Val(SFind)
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -397,7 +397,7 @@ NxtCC5:         Next CC
                     Else
                         GDR.Close()
                     End If
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [NumB] = " & Val(SFind)
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -408,7 +408,7 @@ NxtCC5:         Next CC
                     Else
                         AccessDR.Close()
                     End If
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Number From ACC_D Where NumB = " & Val(SFind)
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -130,7 +130,7 @@ Partial Public Class FrmQNA1
             ' items. If no ACC_A row matches, T_NumRec stays 0.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" turns a Nothing cell into an empty string, so the parameter always
@@ -143,7 +143,7 @@ Partial Public Class FrmQNA1
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")
@@ -154,7 +154,7 @@ Partial Public Class FrmQNA1
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' This branch runs the same query but writes the names without square brackets.
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()

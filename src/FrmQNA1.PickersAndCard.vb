@@ -336,7 +336,7 @@ Partial Public Class FrmQNA1
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 0 And [NumRec] = @NumRec"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumRec", SNumRec.Text)
@@ -351,7 +351,7 @@ Partial Public Class FrmQNA1
                 Ok = False
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' OleDb binds parameters by position, so the ? takes the value added below whatever
             ' name it is given.
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 0 And [NumRec] = ?"
@@ -368,7 +368,7 @@ Partial Public Class FrmQNA1
                 Ok = False
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 0 And NumRec = @NumRec"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumRec", SNumRec.Text)

@@ -308,7 +308,7 @@ SS_Save_Error:
 #End Region
 
     Private Sub Majed()
-        If Not Users_CheckL(0) And New_Edit(10) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(10) And Val(Users_ACC_T_Num3) > 0 Then
             Dim D As Date
             D = SDate.Value
             ' The edit window counts the voucher date as day one: with 3 days, editing ends after
@@ -321,7 +321,7 @@ SS_Save_Error:
         CmdNew.Enabled = Users_CheckL(23)
         CmdPrint.Enabled = Users_CheckL(25)
 
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         ' A nonzero BCode hides Save and turns editing off whatever the rights or period allow.
         If BCode <> 0 Then

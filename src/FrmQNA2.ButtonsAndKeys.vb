@@ -319,7 +319,7 @@ Partial Public Class FrmQNA2
             ' The NoName test is written as a quoted string when DatabaseType is 0 and as a
             ' boolean literal otherwise. Single quotes in the code are doubled to keep the SQL
             ' literal intact.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CodeD.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CodeD.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)

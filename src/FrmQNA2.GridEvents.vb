@@ -56,7 +56,7 @@ Partial Public Class FrmQNA2
             ' The menu opens before the lookup, and T_NumRec and tCode are set afterwards.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG(2, DG.CurrentRow.Index).Value))
@@ -68,7 +68,7 @@ Partial Public Class FrmQNA2
                     T_NumRec = GDR("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG(2, DG.CurrentRow.Index).Value))
@@ -80,7 +80,7 @@ Partial Public Class FrmQNA2
                 End If
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG(2, DG.CurrentRow.Index).Value))

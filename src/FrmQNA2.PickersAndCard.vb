@@ -299,7 +299,7 @@ Partial Public Class FrmQNA2
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 1 And [NumRec] = '" & Replace(SNumRec.Text, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -313,7 +313,7 @@ Partial Public Class FrmQNA2
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 1 And [NumRec] = '" & Replace(SNumRec.Text, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -327,7 +327,7 @@ Partial Public Class FrmQNA2
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL treats a backslash as an escape in string literals, so backslashes are doubled
             ' before quotes are doubled; otherwise a trailing backslash in the number would
             ' swallow the closing quote.

@@ -210,13 +210,13 @@ S_Save_Err:
    End Sub
    Private Sub Majed()
       On Error Resume Next : Dim DT1 As Date
-      If Not Users_CheckL(0) And New_Edit(11) And Val(Users_ACC_T_Num3) > 0 Then
+      If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(11) And Val(Users_ACC_T_Num3) > 0 Then
          DT1 = SDate.Value
          DT1 = DateAdd("D", Val(Users_ACC_T_Num3) - 1, DT1)
          If Now.Date > DT1 Then New_Edit(11) = False
       End If
         CmdNew.Enabled = Users_CheckL(23) : CmdPrint.Enabled = Users_CheckL(25)
-        CmdMaster.Enabled = Users_CheckL(0) : CmdSave.Enabled = New_Edit(11)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) : CmdSave.Enabled = New_Edit(11)
         EditAC.Enabled = Users_CheckL(2) : MoveAC.Enabled = Users_CheckL(153)
         Balance.Visible = Users_CheckL(6)
       If NumRec = 0 Then CmdPrint.Enabled = False : CmdMaster.Enabled = False

@@ -18,7 +18,7 @@ Public Class FrmQNA3
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 
@@ -134,7 +134,7 @@ Public Class FrmQNA3
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = @NoInv And [NumRec] = @NumRec"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -158,7 +158,7 @@ Public Class FrmQNA3
             GSQLCmd.Parameters.Clear()
 
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = ? And [NumRec] = ?"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -180,7 +180,7 @@ Public Class FrmQNA3
                 AccessCmd.Parameters.Clear()
 
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 2 And NoInv = @NoInv And NumRec = @NumRec"
                     MySQLCmd.Parameters.Clear()
                     MySQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -455,7 +455,7 @@ Public Class FrmQNA3
     ''' </summary>
     Private Sub Majed()
         On Error Resume Next
-        If Users_CheckL(0) = False And New_Edit(12) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(12) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim ADate As Date
             ADate = SDate.Value
             ADate = DateAdd("D", Val(Users_ACC_T_Num3) - 1, ADate)
@@ -465,7 +465,7 @@ Public Class FrmQNA3
         End If
         CmdNew.Enabled = Users_CheckL(33)
         CmdPrint.Enabled = Users_CheckL(35)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         CmdSave.Enabled = New_Edit(12)
 
         Label12.Visible = Users_CheckL(6)
@@ -712,7 +712,7 @@ Public Class FrmQNA3
     Private Sub CodeD_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CodeD.TextChanged
         On Error Resume Next
         If CodeD.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CodeD.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CodeD.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -737,7 +737,7 @@ Public Class FrmQNA3
     Private Sub SCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SCode.TextChanged
         On Error Resume Next
         If SCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -766,7 +766,7 @@ Public Class FrmQNA3
     Private Sub CCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CCode.TextChanged
         On Error Resume Next
         If CCode.Text <> "" Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)

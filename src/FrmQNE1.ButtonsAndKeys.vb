@@ -376,7 +376,7 @@ Partial Public Class FrmQNE1
             ' next F11 search text.
             SFind = InputBox("Enter the Journal Voucher Number ...", STitle, SFind)
             If Val(SFind) = 0 Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The voucher is found by its displayed number NumB to get its record Number. When
                 ' nothing matches, the voucher on screen stays as it is.
                 GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [NumB] = " & Val(SFind)
@@ -390,7 +390,7 @@ Partial Public Class FrmQNE1
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [NumB] = " & Val(SFind)
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -401,7 +401,7 @@ Partial Public Class FrmQNE1
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' MySQL does not accept bracketed names, so this statement uses plain identifiers.
                 MySQLCmd.CommandText = "Select Number From ACC_D Where NumB = " & Val(SFind)
                 MyDR = MySQLCmd.ExecuteReader

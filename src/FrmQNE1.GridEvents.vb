@@ -141,7 +141,7 @@ Partial Public Class FrmQNE1
             ' actions.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" turns a Nothing cell value into an empty string.
@@ -154,7 +154,7 @@ Partial Public Class FrmQNE1
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' OLE DB matches parameters by position, not name, so the order of adds must
                 ' follow the question marks.
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
@@ -167,7 +167,7 @@ Partial Public Class FrmQNE1
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG.Item(2, DG.CurrentRow.Index).Value & "")

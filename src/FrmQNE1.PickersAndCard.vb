@@ -148,14 +148,14 @@ Partial Public Class FrmQNE1
     ''' cleared on both sides because the command object is shared.
     ''' </summary>
     Private Sub Read_ACC_Y_To_DataSet(ByVal Money As String)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = @Money"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Money", Money)
             Dim DA As New SqlDataAdapter(GSQLCmd)
             DA.Fill(DS, "ACC_Y")
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' Access matches the positional ? by order, not by name, so parameters must be added
             ' in the order the placeholders appear.
             AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = ?"
@@ -164,7 +164,7 @@ Partial Public Class FrmQNE1
             Dim DA As New OleDbDataAdapter(AccessCmd)
             DA.Fill(DS, "ACC_Y")
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = @Money"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@Money", Money)
@@ -282,7 +282,7 @@ Partial Public Class FrmQNE1
     End Sub
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 0 And [NumRec] = @NumRec"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumRec", SNumRec.Text)
@@ -302,7 +302,7 @@ Partial Public Class FrmQNE1
             ' The reader is closed before the shared command is used again.
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 0 And [NumRec] = ?"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumRec", SNumRec.Text)
@@ -319,7 +319,7 @@ Partial Public Class FrmQNE1
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From ACC_D Where Code = 0 And NumRec = @NumRec"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumRec", SNumRec.Text)

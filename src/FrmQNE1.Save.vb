@@ -252,7 +252,7 @@ SS_Save_Error:
         ' For users without right 0, editing stays open for Users_ACC_T_Num3 days counting the
         ' voucher date. With 3 and a date of the 1st, the voucher is editable through the 3rd and
         ' locked from the 4th.
-        If Users_CheckL(0) = False And New_Edit(10) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(10) = True And Val(Users_ACC_T_Num3) > 0 Then
             D1 = SDate.Value
             D1 = DateAdd("D", Val(Users_ACC_T_Num3) - 1, D1)
             D2 = Now
@@ -261,7 +261,7 @@ SS_Save_Error:
         End If
         CmdNew.Enabled = Users_CheckL(23)
         CmdPrint.Enabled = Users_CheckL(25)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         ' A nonzero BCode hides Save, shows the master button and always disables editing.
         If BCode <> 0 Then
             CmdMaster.Visible = True

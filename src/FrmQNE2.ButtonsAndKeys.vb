@@ -347,7 +347,7 @@ Partial Public Class FrmQNE2
             ' With DatabaseType 0, NoName is compared to the quoted text 'False'; other database
             ' types get the unquoted boolean literal. Single quotes in the code are doubled so
             ' they stay inside the string literal.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & CodeD.Text.Replace("'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & CodeD.Text.Replace("'", "''") & "' And [NoName] = False", "ACC_A", DS)

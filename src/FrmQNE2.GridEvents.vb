@@ -75,7 +75,7 @@ Partial Public Class FrmQNE2
             T_NumRec = 0
             ' DatabaseType picks the command and reader used. 0 and 2 bind @Code by name, and 1
             ' uses the OleDb command.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(2, DG.CurrentRow.Index).Value))
@@ -90,7 +90,7 @@ Partial Public Class FrmQNE2
                 ' The shared command's parameters are cleared after use, so @Code is not left on
                 ' it for the next query.
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' OleDb matches parameters by position, not by name, so the single ? takes the
                 ' code value whatever name is given to it.
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
@@ -103,7 +103,7 @@ Partial Public Class FrmQNE2
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG.Item(2, DG.CurrentRow.Index).Value))

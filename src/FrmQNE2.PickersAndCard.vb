@@ -519,7 +519,7 @@ Partial Public Class FrmQNE2
 
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 1 And [NumRec] = @NumRec"
 
@@ -557,7 +557,7 @@ Partial Public Class FrmQNE2
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 1 And [NumRec] = @NumRec"
 
@@ -591,7 +591,7 @@ Partial Public Class FrmQNE2
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             ' Same query as the other branches, but without square brackets, which MySQL does not
             ' accept around identifiers.

@@ -290,7 +290,7 @@ Partial Public Class FrmQNE2
         ' For users without permission 0, editing is switched off once today is past the voucher
         ' date plus Users_ACC_T_Num3 minus one days. For a voucher dated the 1st with a value of
         ' 3, the 3rd is the last day it can be saved.
-        If Users_CheckL(0) = False And New_Edit(11) And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(11) And Val(Users_ACC_T_Num3) > 0 Then
             Dim the_date As Date
             the_date = SDate.Value
             the_date = DateAdd("D", Val(Users_ACC_T_Num3) - 1, the_date)
@@ -300,7 +300,7 @@ Partial Public Class FrmQNE2
         End If
         CmdNew.Enabled = Users_CheckL(23)
         CmdPrint.Enabled = Users_CheckL(25)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         CmdSave.Enabled = New_Edit(11)
 
         EditAC.Enabled = Users_CheckL(2)

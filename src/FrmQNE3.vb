@@ -170,7 +170,7 @@ Public Class FrmQNE3
 
         ' The three branches run the same query through different connections, and the MySQL text
         ' omits the brackets. Keep them in step.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             '----------------------------------------------
 
@@ -190,7 +190,7 @@ Public Class FrmQNE3
             End If
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd.CommandText = "Select [Number] From [ACC_D] Where [Code] = 2 And [NoInv] = '" & SqlStr(NoInv.Text) & "' And [NumRec] = '" & SqlStr(SNumRec.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
@@ -208,7 +208,7 @@ Public Class FrmQNE3
             End If
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             '----------------------------------------------
 
@@ -517,7 +517,7 @@ Public Class FrmQNE3
 
         '-----------------------------------------------
 
-        If Not Users_CheckL(0) And New_Edit(12) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(12) = True And Val(Users_ACC_T_Num3) > 0 Then
 
             '-----------------------------------------------
 
@@ -539,7 +539,7 @@ Public Class FrmQNE3
 
         CmdNew.Enabled = Users_CheckL(33)
         CmdPrint.Enabled = Users_CheckL(35)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         CmdSave.Enabled = New_Edit(12)
 
         Label12.Visible = Users_CheckL(6)
@@ -910,7 +910,7 @@ Public Class FrmQNE3
 
         If CodeD.Text <> "" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' DatabaseType 0 compares NoName with the text 'False', and the others compare
                 ' with a boolean. Only accounts with NoName false are found.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlStr(CodeD.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
@@ -955,7 +955,7 @@ Public Class FrmQNE3
 
         If SCode.Text <> "" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlStr(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlStr(SCode.Text) & "' And [NoName] = False", "ACC_A", DS)
@@ -997,7 +997,7 @@ Public Class FrmQNE3
 
         If CCode.Text <> "" Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlStr(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)

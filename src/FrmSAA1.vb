@@ -20,19 +20,19 @@ Public Class FrmSAA1
     Private STable As String
 
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) &
                  "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) &
                  "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) &
                 "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -58,7 +58,7 @@ Public Class FrmSAA1
         End If
 
         If Not (Users_CheckL(56) Or Users_CheckL(66) Or Users_CheckL(76)) Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [SP] = 'False'"
             Else
                 S1 = S1 & " And [SP] = False"
@@ -66,7 +66,7 @@ Public Class FrmSAA1
         End If
 
         If Not Users_CheckL(57) Or Not Users_CheckL(67) Or Not Users_CheckL(77) Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Send] = 'False'"
             Else
                 S1 = S1 & " And [Send] = False"
@@ -74,40 +74,40 @@ Public Class FrmSAA1
         End If
 
         If Not Users_CheckL(58) Or Not Users_CheckL(68) Or Not Users_CheckL(78) Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Send] = 'True'"
             Else
                 S1 = S1 & " And [Send] = True"
             End If
         End If
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
-        ElseIf CheckBox1.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
-        ElseIf CheckBox2.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'True'"
-        ElseIf CheckBox3.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = True"
         End If
 
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'False'"
-        ElseIf CheckBox4.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
-        ElseIf CheckBox5.Checked And DatabaseType <> 0 Then
+        ElseIf CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -119,7 +119,7 @@ Public Class FrmSAA1
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -178,7 +178,7 @@ Public Class FrmSAA1
         On Error Resume Next
         P05.Enabled = Users_CheckL(53) Or Users_CheckL(63) Or Users_CheckL(73)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(54) Or Users_CheckL(64) Or Users_CheckL(74)
             P04.Enabled = Users_CheckL(52) Or Users_CheckL(62) Or Users_CheckL(72)
             P06.Enabled = Users_CheckL(55) Or Users_CheckL(65) Or Users_CheckL(75)
@@ -190,7 +190,7 @@ Public Class FrmSAA1
             P09.Enabled = False : P10.Enabled = False : P11.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
     End Sub
@@ -208,7 +208,7 @@ Public Class FrmSAA1
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
@@ -217,7 +217,7 @@ Public Class FrmSAA1
             DG.DataSource = DT
             GDR.Close() : Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
@@ -225,7 +225,7 @@ Public Class FrmSAA1
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close() : Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
 
@@ -239,7 +239,7 @@ Public Class FrmSAA1
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & CStr(DG.Rows.Count)
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -249,7 +249,7 @@ Public Class FrmSAA1
                 SBalance.Text = "إجمالي المتبقي : " & CStr(Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits))
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
@@ -260,7 +260,7 @@ Public Class FrmSAA1
                 SBalance.Text = "إجمالي المتبقي : " & CStr(Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits))
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
 
@@ -365,7 +365,7 @@ Public Class FrmSAA1
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الفواتير : " & CStr(DG.Rows.Count)
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -375,7 +375,7 @@ Public Class FrmSAA1
                     SBalance.Text = "إجمالي المتبقي : " & CStr(Math.Round(GDR.Item("STotal") - GDR.Item("SSolPay"), Users_Digits))
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolPay]) AS SSolPay From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -385,7 +385,7 @@ Public Class FrmSAA1
                     SBalance.Text = "إجمالي المتبقي : " & CStr(Math.Round(AccessDR.Item("STotal") - AccessDR.Item("SSolPay"), Users_Digits))
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
 
                     MyDR = MySQLCmd.ExecuteReader

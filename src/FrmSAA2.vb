@@ -25,7 +25,7 @@ Public Class FrmSAA2
     Private Function Sql_Text(ByVal S As String) As String
 
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
 
     End Function
@@ -33,11 +33,11 @@ Public Class FrmSAA2
 
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -63,51 +63,51 @@ Public Class FrmSAA2
             S1 = S1 & " And [CodeInv] >= 8 And [CodeInv] <= 10"
         End If
 
-        If Not Users_CheckL(107) And DatabaseType = 0 Then
+        If Not Users_CheckL(107) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If Not Users_CheckL(107) And DatabaseType <> 0 Then
+        If Not Users_CheckL(107) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If Not Users_CheckL(108) And DatabaseType = 0 Then
+        If Not Users_CheckL(108) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If Not Users_CheckL(108) And DatabaseType <> 0 Then
+        If Not Users_CheckL(108) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If CheckBox1.Checked And DatabaseType <> 0 Then
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If CheckBox2.Checked And DatabaseType <> 0 Then
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
-        If CheckBox3.Checked And DatabaseType = 1 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.Access Then
             S1 = S1 & " And [FPay] = #" & Format(FPay.Value, R_Date) & "#"
         End If
 
-        If CheckBox3.Checked And DatabaseType <> 1 Then
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.Access Then
             S1 = S1 & " And [FPay] = '" & Format(FPay.Value, R_Date) & "'"
         End If
 
-        If CheckBox4.Checked And DatabaseType = 1 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.Access Then
             S1 = S1 & " And [FPay] <> #" & Format(FPay.Value, R_Date) & "#"
         End If
 
-        If CheckBox4.Checked And DatabaseType <> 1 Then
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.Access Then
             S1 = S1 & " And [FPay] <> '" & Format(FPay.Value, R_Date) & "'"
         End If
 
@@ -137,7 +137,7 @@ Public Class FrmSAA2
 
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
 
     End Sub
     Private Sub Get_Fields()
@@ -218,8 +218,8 @@ Public Class FrmSAA2
             P06.Enabled = Users_CheckL(105)
             P09.Enabled = Users_CheckL(105)
             P12.Enabled = Users_CheckL(105)
-            P10.Enabled = Users_CheckL(0)
-            P11.Enabled = Users_CheckL(0)
+            P10.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         Else
             P03.Enabled = False
             P04.Enabled = False
@@ -231,7 +231,7 @@ Public Class FrmSAA2
             P12.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         If CodeInv.Text = "" Then P05.Enabled = False
         If CodeInv.Text = "" Then P10.Enabled = False
 
@@ -258,7 +258,7 @@ Public Class FrmSAA2
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(5) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             GDR = GSQLCmd.ExecuteReader
@@ -267,7 +267,7 @@ Public Class FrmSAA2
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(5) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             AccessDR = AccessCmd.ExecuteReader
@@ -276,7 +276,7 @@ Public Class FrmSAA2
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(5) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader()
@@ -307,7 +307,7 @@ Public Class FrmSAA2
             TCheck = 0
             TSolNet = 0
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = S1
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -316,7 +316,7 @@ Public Class FrmSAA2
                 TCheck = Math.Round(GDR!SDebit, Users_Digits)
                 TSolNet = Math.Round(GDR!STotal, Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = S1
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -325,7 +325,7 @@ Public Class FrmSAA2
                 TCheck = Math.Round(AccessDR!SDebit, Users_Digits)
                 TSolNet = Math.Round(AccessDR!STotal, Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = S1
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -500,7 +500,7 @@ Public Class FrmSAA2
                 CheckTotal = 0
                 TSTotal = 0
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = S1
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -509,7 +509,7 @@ Public Class FrmSAA2
                     CheckTotal = Math.Round(GDR!SDebit, Users_Digits)
                     TSTotal = Math.Round(GDR!STotal, Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = S1
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -518,7 +518,7 @@ Public Class FrmSAA2
                     CheckTotal = Math.Round(AccessDR!SDebit, Users_Digits)
                     TSTotal = Math.Round(AccessDR!STotal, Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = S1
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -17,31 +17,31 @@ Public Class FrmSAA3
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [CodeInv] = 6 And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%'" & SSP(8)
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & NoInv.Text & "'"
-        If Users_CheckL(87) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(87) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(88) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(88) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If Users_CheckL(90) = False And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Users_CheckL(90) = False And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If Users_CheckL(87) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(87) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(88) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(88) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(90) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Users_CheckL(90) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
         '---------------------------------------------------
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
         '---------------------------------------------------
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -96,7 +96,7 @@ Public Class FrmSAA3
 
         P05.Enabled = Users_CheckL(83)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(84)
             P04.Enabled = Users_CheckL(82)
             P06.Enabled = Users_CheckL(85)
@@ -111,7 +111,7 @@ Public Class FrmSAA3
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
     End Sub
@@ -128,7 +128,7 @@ Public Class FrmSAA3
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -136,7 +136,7 @@ Public Class FrmSAA3
             GDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -144,7 +144,7 @@ Public Class FrmSAA3
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -157,21 +157,21 @@ Public Class FrmSAA3
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البطاقات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 STotal1.Text = "إجمالي البطاقات (1) : " & Math.Round(GDR("STotal1"), Users_Digits)
                 STotal2.Text = "إجمالي البطاقات (2) : " & Math.Round(GDR("STotal2"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 STotal1.Text = "إجمالي البطاقات (1) : " & Math.Round(AccessDR("STotal1"), Users_Digits)
                 STotal2.Text = "إجمالي البطاقات (2) : " & Math.Round(AccessDR("STotal2"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal1, Sum(SolNet) AS STotal2 From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -298,21 +298,21 @@ Public Class FrmSAA3
         Close_Net()
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البطاقات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 STotal1.Text = "إجمالي البطاقات (1) : " & Math.Round(GDR("STotal1"), Users_Digits)
                 STotal2.Text = "إجمالي البطاقات (2) : " & Math.Round(GDR("STotal2"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 STotal1.Text = "إجمالي البطاقات (1) : " & Math.Round(AccessDR("STotal1"), Users_Digits)
                 STotal2.Text = "إجمالي البطاقات (2) : " & Math.Round(AccessDR("STotal2"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal1, Sum(SolNet) AS STotal2 From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -17,43 +17,43 @@ Public Class FrmSAA4
         On Error Resume Next
         Dim SNote As String = Note.Text
         Dim SNumInv As String = NumInv.Text
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             SNote = Replace(SNote, "\", "\\")
             SNumInv = Replace(SNumInv, "\", "\\")
         End If
         SNote = Replace(SNote, "'", "''")
         SNumInv = Replace(SNumInv, "'", "''")
         '=================
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [CodeInv] = 7 And [Note] Like '%" & SNote & "%' And [NumInv] Like '%" & SNumInv & "%'" & SSP(9)
         '=================
-        If Users_CheckL(97) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(97) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(97) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(97) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
         '=================
-        If Users_CheckL(98) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(98) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(98) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(98) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
         '=================
-        If Users_CheckL(100) = False And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Users_CheckL(100) = False And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If Users_CheckL(100) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Users_CheckL(100) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
         '=================
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
         '=================
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
         '=================
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
         '=================
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
         '=================
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -112,7 +112,7 @@ Public Class FrmSAA4
         Me.P05.Enabled = Users_CheckL(93)
         '=================
         If DG.RowCount > 0 Then
-            Me.P11.Enabled = Users_CheckL(0)
+            Me.P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             Me.P03.Enabled = Users_CheckL(94)
             Me.P04.Enabled = Users_CheckL(92)
             Me.P06.Enabled = Users_CheckL(95)
@@ -127,7 +127,7 @@ Public Class FrmSAA4
             Me.P10.Enabled = False
             Me.P11.Enabled = False
         End If
-        Me.P08.Enabled = Users_CheckL(0)
+        Me.P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -140,21 +140,21 @@ Public Class FrmSAA4
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -168,19 +168,19 @@ Public Class FrmSAA4
         '=================
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البطاقات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 STotal.Text = "إجمالي البطاقات : " & Math.Round(GDR("STotal"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 STotal.Text = "إجمالي البطاقات : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -248,19 +248,19 @@ Public Class FrmSAA4
         Call Close_Net()
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البطاقات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 STotal.Text = "إجمالي البطاقات : " & Math.Round(GDR("STotal"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 STotal.Text = "إجمالي البطاقات : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -9,17 +9,17 @@ Public Class FrmSAA5
     Dim STable As String
 
     Private Function SqlText(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & SqlText(SCode.Text) & "%' And [Name] Like '%" & SqlText(SName.Text) & "%' And [Note] Like '%" & _
@@ -27,17 +27,17 @@ Public Class FrmSAA5
                                           SqlText(Customer.Text) & "%' And [SalesMan] Like '%" & SqlText(SalesMan.Text) & "%' And [NumInv] Like '%" & _
                                           SqlText(NumInv.Text) & "%' And [CodeInv] = 4" & SSP(11)
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & SqlText(NoInv.Text) & "'"
-        If Not Users_CheckL(118) And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Not Users_CheckL(118) And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If Not Users_CheckL(118) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Not Users_CheckL(118) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = True"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
         'SP
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -97,7 +97,7 @@ Public Class FrmSAA5
         On Error Resume Next
         P05.Enabled = Users_CheckL(113)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(114)
             P04.Enabled = Users_CheckL(112)
             P06.Enabled = Users_CheckL(115)
@@ -112,7 +112,7 @@ Public Class FrmSAA5
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         If NoInv.Text = "" Then P05.Enabled = False
     End Sub
 
@@ -127,21 +127,21 @@ Public Class FrmSAA5
         DG.DataSource = Nothing
         DT.Clear()
         DT.Columns.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New System.Data.OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -152,19 +152,19 @@ Public Class FrmSAA5
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد البطاقات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 STotal.Text = "إجمالي البطاقات : " & Math.Round(GDR("STotal"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 STotal.Text = "إجمالي البطاقات : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -244,19 +244,19 @@ Public Class FrmSAA5
             Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد البطاقات : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     STotal.Text = "إجمالي البطاقات : " & Math.Round(GDR("STotal"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     STotal.Text = "إجمالي البطاقات : " & Math.Round(AccessDR("STotal"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -11,30 +11,30 @@ Public Class FrmSAA6
     Dim TSFilter, SWhere, STable As String
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'" Else If DatabaseType = 1 Then S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#" Else If DatabaseType = 2 Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        If DatabaseType = DatabaseTypes.SQLServer Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'" Else If DatabaseType = DatabaseTypes.Access Then S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#" Else If DatabaseType = DatabaseTypes.MySql Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%' And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [CCode] Like '%" & Replace(CCode.Text, "'", "''") & "%' And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%' And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%' And [NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%'" & SSP(12)
         If F = 0 Then S1 = S1 & " And ([NoInv] = 'مبيعات' or [NoInv] = 'مر.مبيعات' or [NoInv] = 'مبيعات نقدية' or [NoInv] = 'مر.مبيعات نقدية')"
         If F = 1 Then S1 = S1 & " And ([NoInv] = 'مشتريات' or [NoInv] = 'مر.مشتريات')"
         If F = 2 Then S1 = S1 & " And ([NoInv] = 'عرض سعر')"
         If F = 3 Then S1 = S1 & " And ([NoInv] = 'طلب شراء')"
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & Replace(NoInv.Text, "'", "''") & "'"
-        If Users_CheckL(127) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(127) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(128) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(128) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If Users_CheckL(130) = False And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Users_CheckL(130) = False And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(127) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(127) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(128) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(128) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(130) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Users_CheckL(130) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
         If CheckBox3.Checked = True Then S1 = S1 & " And [SolNet] = [SolD]"
         If CheckBox4.Checked = True Then S1 = S1 & " And [SolNet] <> [SolD]"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
         S1 = S1 & " And [NoInv] <> 'فاتورة شراء' And [NoInv] <> 'فاتورة مصروف' And [NoInv] <> 'مرتجع شراء'"
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -76,7 +76,7 @@ Public Class FrmSAA6
         On Error Resume Next
         P05.Enabled = Users_CheckL(123)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(124)
             P04.Enabled = Users_CheckL(122)
             P06.Enabled = Users_CheckL(125)
@@ -85,7 +85,7 @@ Public Class FrmSAA6
         Else
             P03.Enabled = False : P04.Enabled = False : P06.Enabled = False : P08.Enabled = False : P09.Enabled = False : P10.Enabled = False : P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
     End Sub
@@ -99,21 +99,21 @@ Public Class FrmSAA6
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear() : Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        Else If DatabaseType = 1 Then
+        Else If DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        Else If DatabaseType = 2 Then
+        Else If DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -125,21 +125,21 @@ Public Class FrmSAA6
         Flex_Size_Caption(DG, Field_List, Caption2_List, Width_List)
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 STotal.Text = "إجمالي الفواتير : " & Math.Round(GDR("STotal"), Users_Digits)
                 SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SSolPay"), Users_Digits)
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                 GDR.Close()
-            Else If DatabaseType = 1 Then
+            Else If DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 STotal.Text = "إجمالي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
-            Else If DatabaseType = 2 Then
+            Else If DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 STotal.Text = "إجمالي الفواتير : " & Math.Round(MyDR("STotal"), Users_Digits)
@@ -225,21 +225,21 @@ Public Class FrmSAA6
             Close_Net()
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     STotal.Text = "إجمالي الفواتير : " & Math.Round(GDR("STotal"), Users_Digits)
                     SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SSolPay"), Users_Digits)
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                     GDR.Close()
-                Else If DatabaseType = 1 Then
+                Else If DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     STotal.Text = "إجمالي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
                     SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
-                Else If DatabaseType = 2 Then
+                Else If DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     STotal.Text = "إجمالي الفواتير : " & Math.Round(MyDR("STotal"), Users_Digits)

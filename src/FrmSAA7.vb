@@ -14,9 +14,9 @@ Public Class FrmSAA7
 
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        If DatabaseType = 1 Then S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        If DatabaseType = 2 Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        If DatabaseType = DatabaseTypes.SQLServer Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
+        If DatabaseType = DatabaseTypes.Access Then S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
+        If DatabaseType = DatabaseTypes.MySql Then S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
 
         S1 = S1 & " And [Code] Like '%" & Replace(SCode.Text, "'", "''") & "%' And [Name] Like '%" & Replace(SName.Text, "'", "''") & "%'" & " And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [Customer] Like '%" & Replace(Customer.Text, "'", "''") & "%' And [SalesMan] Like '%" & Replace(SalesMan.Text, "'", "''") & "%' And [NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%'" & SSP(12)
 
@@ -25,27 +25,27 @@ Public Class FrmSAA7
         If F = 2 Then S1 = S1 & " And ([NoInv] = 'فاتورة مصروف')"
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInv] = '" & NoInv.Text & "'"
 
-        If Users_CheckL(127) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(127) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Users_CheckL(128) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(128) = False And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(127) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(127) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(128) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(128) = False And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
         If CheckBox3.Checked = True Then S1 = S1 & " And [Total] <= [SolD]"
         If CheckBox4.Checked = True Then S1 = S1 & " And [Total] > [SolD]"
 
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
 
         S1 = S1 & " And ([NoInv] = 'فاتورة شراء' Or [NoInv] = 'فاتورة مصروف' Or [NoInv] = 'مرتجع شراء')"
 
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -119,7 +119,7 @@ Public Class FrmSAA7
         P12.Enabled = Users_CheckL(123)
 
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(124)
             P04.Enabled = Users_CheckL(122)
             P06.Enabled = Users_CheckL(125)
@@ -134,7 +134,7 @@ Public Class FrmSAA7
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
@@ -155,7 +155,7 @@ Public Class FrmSAA7
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
@@ -163,7 +163,7 @@ Public Class FrmSAA7
             GDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
@@ -171,7 +171,7 @@ Public Class FrmSAA7
             AccessDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -185,7 +185,7 @@ Public Class FrmSAA7
 
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader()
                 GDR.Read()
@@ -193,7 +193,7 @@ Public Class FrmSAA7
                 SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SSolPay"), Users_Digits)
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader()
                 AccessDR.Read()
@@ -201,7 +201,7 @@ Public Class FrmSAA7
                 SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
                 MyDR.Read()
@@ -322,7 +322,7 @@ Public Class FrmSAA7
 
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الفواتير : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader()
                     GDR.Read()
@@ -330,7 +330,7 @@ Public Class FrmSAA7
                     SPaid.Text = "إجمالي المسدد : " & Math.Round(GDR("SSolPay"), Users_Digits)
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader()
                     AccessDR.Read()
@@ -338,7 +338,7 @@ Public Class FrmSAA7
                     SPaid.Text = "إجمالي المسدد : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                     SBalance.Text = "إجمالي المتبقي : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Total) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()
                     MyDR.Read()

@@ -36,7 +36,7 @@ Public Class FrmSAE1
         ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & _
             "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
             "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -124,7 +124,7 @@ Public Class FrmSAE1
         If Is_SP = False Then S1 &= " And [Number] = 0"
 
         ' The clause is written with bracketed names and passed through Replace_MySql for MySQL.
-        If DatabaseType = DatabaseTypes.MySQL Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -132,7 +132,7 @@ Public Class FrmSAE1
     'also doubles backslashes
     Private Function Sql_Text(ByVal S As String) As String
         If S Is Nothing Then Return ""
-        If DatabaseType = DatabaseTypes.MySQL Then Return S.Replace("\", "\\").Replace("'", "''")
+        If DatabaseType = DatabaseTypes.MySql Then Return S.Replace("\", "\\").Replace("'", "''")
         Return S.Replace("'", "''")
     End Function
 
@@ -204,7 +204,7 @@ Public Class FrmSAE1
         P05.Enabled = Users_CheckL(50 + 3) Or Users_CheckL(60 + 3) _
         Or Users_CheckL(70 + 3)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(50 + 4) Or Users_CheckL(60 + 4) _
             Or Users_CheckL(70 + 4)
             P04.Enabled = Users_CheckL(50 + 2) Or Users_CheckL(60 + 2) _
@@ -224,8 +224,8 @@ Public Class FrmSAE1
             P10.Enabled = False
             P11.Enabled = False
         End If
-        ' Set after the If, so P08 depends only on Users_CheckL(0), even with an empty grid.
-        P08.Enabled = Users_CheckL(0)
+        ' Set after the If, so P08 depends only on Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), even with an empty grid.
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         ' With no invoice type chosen, adding and renumbering stay disabled, since both depend on
         ' NoInv.Text.
@@ -277,7 +277,7 @@ Public Class FrmSAE1
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & _
             STable & " FROM Stock_F" & SWhere & TSFilter & _
             " Order By Date, NumB", MySQLConnection)
@@ -322,7 +322,7 @@ Public Class FrmSAE1
 
                 AccessDR.Close()
 
-            ElseIf DatabaseType = DatabaseTypes.MySQL Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, " & _
                 "Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader()
@@ -525,7 +525,7 @@ Public Class FrmSAE1
 
                     AccessDR.Close()
 
-                ElseIf DatabaseType = DatabaseTypes.MySQL Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, " & _
                     "Sum(SolPay) AS SSolPay From Stock_F" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader()

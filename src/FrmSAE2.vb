@@ -16,11 +16,11 @@ Public Class FrmSAE2
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -34,23 +34,23 @@ Public Class FrmSAE2
 
         If CodeInv.SelectedIndex = 0 Then S1 = S1 & " And [CodeInv] >= 8 And [CodeInv] <= 10"
 
-        If Not Users_CheckL(107) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_CheckL(107) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(107) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(107) And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If Not Users_CheckL(108) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_CheckL(108) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(108) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(108) And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox3.Checked And DatabaseType = 1 Then S1 = S1 & " And [FPay] = #" & Format(FPay.Value, R_Date) & "#"
-        If CheckBox3.Checked And DatabaseType <> 1 Then S1 = S1 & " And [FPay] = '" & Format(FPay.Value, R_Date) & "'"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.Access Then S1 = S1 & " And [FPay] = #" & Format(FPay.Value, R_Date) & "#"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.Access Then S1 = S1 & " And [FPay] = '" & Format(FPay.Value, R_Date) & "'"
 
-        If CheckBox4.Checked And DatabaseType = 1 Then S1 = S1 & " And [FPay] <> #" & Format(FPay.Value, R_Date) & "#"
-        If CheckBox4.Checked And DatabaseType <> 1 Then S1 = S1 & " And [FPay] <> '" & Format(FPay.Value, R_Date) & "'"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.Access Then S1 = S1 & " And [FPay] <> #" & Format(FPay.Value, R_Date) & "#"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.Access Then S1 = S1 & " And [FPay] <> '" & Format(FPay.Value, R_Date) & "'"
 
         If Not CheckBox6.Checked And CheckBox7.Checked And CheckBox8.Checked Then
             S1 = S1 & " And ([SolPay] - [SolD] <> 0 Or [SolNet] - [SolPay] <> 0)"
@@ -68,7 +68,7 @@ Public Class FrmSAE2
 
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Sub Get_Fields()
@@ -148,8 +148,8 @@ Public Class FrmSAE2
             P09.Enabled = Users_CheckL(105)
             P12.Enabled = Users_CheckL(105)
 
-            P10.Enabled = Users_CheckL(0)
-            P11.Enabled = Users_CheckL(0)
+            P10.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         Else
             P03.Enabled = False
             P04.Enabled = False
@@ -162,7 +162,7 @@ Public Class FrmSAE2
             P11.Enabled = False
             P12.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         If CodeInv.Text = "" Then P05.Enabled = False
         If CodeInv.Text = "" Then P10.Enabled = False
@@ -184,7 +184,7 @@ Public Class FrmSAE2
         DT.Clear()
 
         On Error GoTo Flex_Err
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(5) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             GDR = GSQLCmd.ExecuteReader
@@ -194,7 +194,7 @@ Public Class FrmSAE2
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(5) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
             AccessDR = AccessCmd.ExecuteReader
@@ -204,7 +204,7 @@ Public Class FrmSAE2
             AccessDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(5) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
             MyDR = MySQLCmd.ExecuteReader
@@ -233,7 +233,7 @@ Flex_Next:
             Dim TP As Double = 0
             Dim TD As Double = 0
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = S1
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -243,7 +243,7 @@ Flex_Next:
                 TT = Math.Round(GDR.Item("STotal"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = S1
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -253,7 +253,7 @@ Flex_Next:
                 TT = Math.Round(AccessDR.Item("STotal"), Users_Digits)
                 AccessDR.Close()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = S1
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -296,9 +296,9 @@ Flex_Err:
         Resume Flex_Fail
 Flex_Fail:
         On Error Resume Next
-        If DatabaseType = 0 Then GDR.Close()
-        If DatabaseType = 1 Then AccessDR.Close()
-        If DatabaseType = 2 Then MyDR.Close()
+        If DatabaseType = DatabaseTypes.SQLServer Then GDR.Close()
+        If DatabaseType = DatabaseTypes.Access Then AccessDR.Close()
+        If DatabaseType = DatabaseTypes.MySql Then MyDR.Close()
         S_Enabled()
         GoTo Flex_Next
     End Sub
@@ -401,7 +401,7 @@ Flex_Fail:
                 Dim TP As Double = 0
                 Dim TD As Double = 0
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = S1
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -411,7 +411,7 @@ Flex_Fail:
                     TT = Math.Round(GDR.Item("STotal"), Users_Digits)
                     GDR.Close()
 
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = S1
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -421,7 +421,7 @@ Flex_Fail:
                     TT = Math.Round(AccessDR.Item("STotal"), Users_Digits)
                     AccessDR.Close()
 
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = S1
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

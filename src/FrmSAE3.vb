@@ -17,39 +17,39 @@ Public Class FrmSAE3
     Private Sub Reading_Record(ByRef S1 As String) 'Begin Sub Reading_Record = ok......
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
         S1 = S1 & " And [CodeInv] = 6 And [Note] Like '%" & Replace(Note.Text, "'", "''") & "%' And [NumInv] Like '%" & Replace(NumInv.Text, "'", "''") & "%'" & SSP(8)
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInvE] = '" & NoInv.Text & "'"
 
-        If Users_CheckL(87) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Users_CheckL(87) = False And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If Users_CheckL(87) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Users_CheckL(87) = False And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If Users_CheckL(88) = False And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Users_CheckL(88) = False And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If Users_CheckL(88) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Users_CheckL(88) = False And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If Users_CheckL(90) = False And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If Users_CheckL(90) = False And Not DatabaseType = 0 Then S1 = S1 & " And [Audit] = False"
+        If Users_CheckL(90) = False And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If Users_CheckL(90) = False And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
 
 
-        If CheckBox1.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked = True And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked = True And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked = True And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked = True And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked = True And Not DatabaseType = 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked = True And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
 
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub ' End Sub Reading_Record = ok ..................................................................
 
     Private Sub Get_Fields() 'Begin Sub Get_Fields.............................................................
@@ -94,7 +94,7 @@ Public Class FrmSAE3
         P05.Enabled = Users_CheckL(83)
 
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(84)
             P04.Enabled = Users_CheckL(82)
             P06.Enabled = Users_CheckL(85)
@@ -104,7 +104,7 @@ Public Class FrmSAE3
             P03.Enabled = False : P04.Enabled = False : P06.Enabled = False : P08.Enabled = False : P09.Enabled = False : P10.Enabled = False : P11.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
@@ -121,13 +121,13 @@ Public Class FrmSAE3
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear() : Err.Clear()
 
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close() : S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader : DT.Load(MyDR) : DG.DataSource = DT : MyDR.Close() : S_Enabled()
         End If
@@ -138,17 +138,17 @@ Public Class FrmSAE3
 
         If DG.RowCount > 0 Then
             TQty.Text = "Cards Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 STotal1.Text = "Total Amount (1) : " & Math.Round(GDR("STotal1"), Users_Digits)
                 STotal2.Text = "Total Amount (2) : " & Math.Round(GDR("STotal2"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 STotal1.Text = "Total Amount (1) : " & Math.Round(AccessDR("STotal1"), Users_Digits)
                 STotal2.Text = "Total Amount (2) : " & Math.Round(AccessDR("STotal2"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal1, Sum(SolNet) AS STotal2 From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 STotal1.Text = "Total Amount (1) : " & Math.Round(MyDR("STotal1"), Users_Digits)
                 STotal2.Text = "Total Amount (2) : " & Math.Round(MyDR("STotal2"), Users_Digits)
@@ -253,17 +253,17 @@ Public Class FrmSAE3
 
             If DG.RowCount > 0 Then
                 TQty.Text = "Cards Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                     STotal1.Text = "Total Amount (1) : " & Math.Round(GDR("STotal1"), Users_Digits)
                     STotal2.Text = "Total Amount (2) : " & Math.Round(GDR("STotal2"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([Total]) AS STotal1, Sum([SolNet]) AS STotal2 From [Stock_F]" & SWhere & TSFilter : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                     STotal1.Text = "Total Amount (1) : " & Math.Round(AccessDR("STotal1"), Users_Digits)
                     STotal2.Text = "Total Amount (2) : " & Math.Round(AccessDR("STotal2"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Total) AS STotal1, Sum(SolNet) AS STotal2 From Stock_F" & SWhere & TSFilter : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                     STotal1.Text = "Total Amount (1) : " & Math.Round(MyDR("STotal1"), Users_Digits)
                     STotal2.Text = "Total Amount (2) : " & Math.Round(MyDR("STotal2"), Users_Digits)

@@ -90,7 +90,7 @@ Public Class FrmSAE4
         On Error Resume Next
         P05.Enabled = Users_CheckL(93)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(94)
             P04.Enabled = Users_CheckL(92)
             P06.Enabled = Users_CheckL(95)
@@ -105,7 +105,7 @@ Public Class FrmSAE4
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next

@@ -36,37 +36,37 @@ Public Class FrmSAE5
         End If
         ' SQL Server (type 0) compares Audit and SP with quoted 'True'/'False'. The other types
         ' use bare boolean literals.
-        If Not Users_CheckL(118) And DatabaseType = 0 Then
+        If Not Users_CheckL(118) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 += " And [Audit] = 'False'"
         End If
-        If Not Users_CheckL(118) And DatabaseType <> 0 Then
+        If Not Users_CheckL(118) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 += " And [Audit] = False"
         End If
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 += " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked And DatabaseType <> 0 Then
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 += " And [Audit] = True"
         End If
 
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 += " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked And DatabaseType <> 0 Then
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 += " And [Audit] = False"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 += " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 += " And [SP] = True"
         End If
         If Is_SP = False Then
             S1 += " And [Number] = 0"
         End If
         ' Runs after every condition is appended, so the whole clause is converted.
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -79,7 +79,7 @@ Public Class FrmSAE5
         If S Is Nothing Then
             Return ""
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S = Replace(S, "\", "\\")
         End If
         Return Replace(S, "'", "''")
@@ -146,7 +146,7 @@ Public Class FrmSAE5
         On Error Resume Next
         P05.Enabled = Users_CheckL(113)
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(114)
             P04.Enabled = Users_CheckL(112)
             P06.Enabled = Users_CheckL(115)
@@ -161,7 +161,7 @@ Public Class FrmSAE5
             P10.Enabled = False
             P11.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         ' New documents take tNoInv from NoInv, so adding needs a type selected.
         If NoInv.Text = "" Then
             P05.Enabled = False

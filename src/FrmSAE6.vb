@@ -24,7 +24,7 @@ Public Class FrmSAE6
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -101,7 +101,7 @@ Public Class FrmSAE6
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = DatabaseTypes.MySQL Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
 
@@ -162,7 +162,7 @@ Public Class FrmSAE6
         P05.Enabled = Users_CheckL(123)
 
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(124)
             P04.Enabled = Users_CheckL(122)
 
@@ -179,7 +179,7 @@ Public Class FrmSAE6
             P11.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
 
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
@@ -215,7 +215,7 @@ Public Class FrmSAE6
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -248,7 +248,7 @@ Public Class FrmSAE6
                 SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                 SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = DatabaseTypes.MySQL Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -384,7 +384,7 @@ Public Class FrmSAE6
                     SPaid.Text = "Total Paid : " & Math.Round(AccessDR("SSolPay"), Users_Digits)
                     SBalance.Text = "Total Balance : " & Math.Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = DatabaseTypes.MySQL Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -26,11 +26,11 @@ Public Class FrmSAE7
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
         '......................
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -42,29 +42,29 @@ Public Class FrmSAE7
         '
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInvE] = '" & NoInv.Text.Replace("'", "''") & "'"
         '
-        If Not Users_CheckL(127) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_CheckL(127) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(127) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(127) And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
         '
-        If Not Users_CheckL(128) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_CheckL(128) And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(128) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(128) And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
         '
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
         '
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
         '
         If CheckBox3.Checked Then S1 = S1 & " And [Total] <= [SolD]"
         If CheckBox4.Checked Then S1 = S1 & " And [Total] > [SolD]"
         '
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And Not DatabaseType = 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
         '
         S1 = S1 & " And ([NoInvE] = 'Expenses Invoice' Or [NoInvE] = 'Purchase Return' Or [NoInvE] = 'Purchase Invoice')"
         '
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
         '
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     '*****************************************************************************
     Private Sub Get_Fields()
@@ -134,7 +134,7 @@ Public Class FrmSAE7
         P12.Enabled = Users_CheckL(123)
         '
         If DG.RowCount > 0 Then
-            P11.Enabled = Users_CheckL(0)
+            P11.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
             P03.Enabled = Users_CheckL(124)
             P04.Enabled = Users_CheckL(122)
             P06.Enabled = Users_CheckL(125)
@@ -150,7 +150,7 @@ Public Class FrmSAE7
             P11.Enabled = False
         End If
         '
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         '
         If NoInv.Text = "" Then P05.Enabled = False
         If NoInv.Text = "" Then P11.Enabled = False
@@ -171,21 +171,21 @@ Public Class FrmSAE7
         DG.DataSource = Nothing
         DT.Clear()
         '
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -199,7 +199,7 @@ Public Class FrmSAE7
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
             '
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -208,7 +208,7 @@ Public Class FrmSAE7
                 SBalance.Text = "Total Balance : " & Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                 GDR.Close()
                 '
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -217,7 +217,7 @@ Public Class FrmSAE7
                 SBalance.Text = "Total Balance : " & Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                 AccessDR.Close()
                 '
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Sum(Total) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()
@@ -338,7 +338,7 @@ Public Class FrmSAE7
             If DG.RowCount > 0 Then
                 TQty.Text = "Invoices Total : " & DG.Rows.Count
                 '
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSQLCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
@@ -347,7 +347,7 @@ Public Class FrmSAE7
                     SBalance.Text = "Total Balance : " & Round(GDR("STotal") - GDR("SSolPay"), Users_Digits)
                     GDR.Close()
                     '
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     AccessCmd.CommandText = "Select Sum([Total]) AS STotal, Sum([SolD]) AS SSolPay From [Stock_L]" & SWhere & TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
@@ -356,7 +356,7 @@ Public Class FrmSAE7
                     SBalance.Text = "Total Balance : " & Round(AccessDR("STotal") - AccessDR("SSolPay"), Users_Digits)
                     AccessDR.Close()
                     '
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySQLCmd.CommandText = "Select Sum(Total) AS STotal, Sum(SolD) AS SSolPay From Stock_L" & SWhere & TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

@@ -11,11 +11,11 @@ Public Class FrmSLA1
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -27,56 +27,56 @@ Public Class FrmSLA1
         If Users_CheckL(51) = False Then S1 = S1 & " And [CodeInv] <> 1"
         If Users_CheckL(61) = False Then S1 = S1 & " And [CodeInv] <> 0"
         If Users_CheckL(56) = False Or Users_CheckL(66) = False Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [SP] = 'False'"
             Else
                 S1 = S1 & " And [SP] = False"
             End If
         End If
         If Users_CheckL(57) = False Or Users_CheckL(67) = False Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Send] = 'False'"
             Else
                 S1 = S1 & " And [Send] = False"
             End If
         End If
         If Users_CheckL(58) = False Or Users_CheckL(68) = False Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Send] = 'True'"
             Else
                 S1 = S1 & " And [Send] = True"
             End If
         End If
         If CheckBox1.Checked = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Send] = 'True'"
             Else
                 S1 = S1 & " And [Send] = True"
             End If
         End If
         If CheckBox2.Checked = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Send] = 'False'"
             Else
                 S1 = S1 & " And [Send] = False"
             End If
         End If
         If CheckBox3.Checked = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Audit] = 'True'"
             Else
                 S1 = S1 & " And [Audit] = True"
             End If
         End If
         If CheckBox4.Checked = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [Audit] = 'False'"
             Else
                 S1 = S1 & " And [Audit] = False"
             End If
         End If
         If CheckBox5.Checked = True Then
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 S1 = S1 & " And [SP] = 'True'"
             Else
                 S1 = S1 & " And [SP] = True"
@@ -86,18 +86,18 @@ Public Class FrmSLA1
             S1 = S1 & " And [SolNet] <> [SolPay]"
         End If
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then Return MySqlHelper.EscapeString(S)
+        If DatabaseType = DatabaseTypes.MySql Then Return MySqlHelper.EscapeString(S)
         Return Replace(S, "'", "''")
     End Function
 
     Private Sub Write_DG()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
 
@@ -114,7 +114,7 @@ Public Class FrmSLA1
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
 
@@ -131,7 +131,7 @@ Public Class FrmSLA1
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
 
@@ -177,7 +177,7 @@ Public Class FrmSLA1
         DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSend] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
@@ -187,7 +187,7 @@ Public Class FrmSLA1
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSend] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
@@ -197,7 +197,7 @@ Public Class FrmSLA1
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, NumB, NumInv, NoInv, Name, Customer, SolNet, Round(SolNet - SolPay, " & Users_Digits & ") AS Balance, Date, SSend FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"
 

@@ -23,7 +23,7 @@ Public Class FrmSLA6
     ''' </summary>
     Private Function SqlText(ByVal S As String) As String
         SqlText = Replace(S, "'", "''")
-        If DatabaseType = 2 Then SqlText = Replace(SqlText, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then SqlText = Replace(SqlText, "\", "\\")
     End Function
 
     ''' <summary>
@@ -33,14 +33,14 @@ Public Class FrmSLA6
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
                          "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' DatabaseType 1 marks date literals with # instead of quotes.
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & _
                                        "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
                          "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -55,31 +55,31 @@ Public Class FrmSLA6
         ' DatabaseType 0 compares Send with the text 'True'/'False'; the other types compare it
         ' with a boolean. If a user lacks both 127 and 128, both Send conditions are added and no
         ' row matches.
-        If Not Users_CheckL(127) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_CheckL(127) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If Not Users_CheckL(128) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_CheckL(128) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(127) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(127) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(128) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(128) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
         ' CheckBox1 is checked by default. If it and CheckBox2 are both checked, the list is
         ' empty.
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
         ' CheckBox3 keeps rows with no balance left and CheckBox4 keeps rows with a balance.
         ' CheckBox4 is checked by default, and checking both gives an empty list.
         If CheckBox3.Checked Then S1 = S1 & " And [SolNet] <= [SolD]"
         If CheckBox4.Checked Then S1 = S1 & " And [SolNet] > [SolD]"
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
 
         S1 = S1 & " And ([NoInv] <> 'فاتورة شراء' And [NoInv] <> 'فاتورة مصروف' And [NoInv] <> 'مرتجع شراء')"
 
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
 
         ' Must stay last so the conversion sees every clause added above.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
 
     End Sub
 
@@ -90,7 +90,7 @@ Public Class FrmSLA6
     Private Sub Write_DG()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_L] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -108,7 +108,7 @@ Public Class FrmSLA6
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_L] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -124,7 +124,7 @@ Public Class FrmSLA6
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_L Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -179,7 +179,7 @@ Public Class FrmSLA6
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & CStr(Users_Digits) & ") AS Balance, [Date], [SSend] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -188,7 +188,7 @@ Public Class FrmSLA6
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & CStr(Users_Digits) & ") AS Balance, [Date], [SSend] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -197,7 +197,7 @@ Public Class FrmSLA6
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, NumB, NumInv, NoInv, Name, Note, SolNet, Round(SolNet - SolD, " & CStr(Users_Digits) & ") AS Balance, Date, SSend FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)

@@ -12,17 +12,17 @@ Public Class FrmSLA7
     Private TSFilter As String
     Private SWhere As String
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -32,31 +32,31 @@ Public Class FrmSLA7
             S1 = S1 & " And [NoInv] = '" & Sql_Text(NoInv.Text) & "'"
         End If
 
-        If Not Users_CheckL(127) And DatabaseType = 0 Then
+        If Not Users_CheckL(127) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If Not Users_CheckL(127) And DatabaseType <> 0 Then
+        If Not Users_CheckL(127) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If Not Users_CheckL(128) And DatabaseType = 0 Then
+        If Not Users_CheckL(128) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If Not Users_CheckL(128) And DatabaseType <> 0 Then
+        If Not Users_CheckL(128) And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
 
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked And DatabaseType <> 0 Then
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
 
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked And DatabaseType <> 0 Then
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
 
@@ -68,11 +68,11 @@ Public Class FrmSLA7
             S1 = S1 & " And [SolNet] > [SolD]"
         End If
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
 
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
 
@@ -82,11 +82,11 @@ Public Class FrmSLA7
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Write_DG()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_L] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -102,7 +102,7 @@ Public Class FrmSLA7
             DG.Item(9, DG.CurrentRow.Index).Value = GDR.Item("SSend")
 
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_L] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -118,7 +118,7 @@ Public Class FrmSLA7
             DG.Item(9, DG.CurrentRow.Index).Value = AccessDR.Item("SSend")
 
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_L Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -168,7 +168,7 @@ Public Class FrmSLA7
         DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & Users_Digits & ") AS Balance, [Date], [SSend] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -176,7 +176,7 @@ Public Class FrmSLA7
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInv], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " & Users_Digits & ") AS Balance, [Date], [SSend] FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -184,7 +184,7 @@ Public Class FrmSLA7
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, NumB, NumInv, NoInv, Name, Note, SolNet, Round(SolNet - SolD, " & Users_Digits & ") AS Balance, Date, SSend FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
 
             MyDR = MySQLCmd.ExecuteReader

@@ -14,11 +14,11 @@ Public Class FrmSLE1
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
@@ -30,42 +30,42 @@ Public Class FrmSLE1
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInvE] = '" & Sql_Text(NoInv.Text) & "'"
         If Not Users_CheckL(51) Then S1 = S1 & " And [CodeInv] <> " & 1
         If Not Users_CheckL(61) Then S1 = S1 & " And [CodeInv] <> " & 0
-        If (Not Users_CheckL(56) Or Not Users_CheckL(66)) And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'False'"
-        If (Not Users_CheckL(56) Or Not Users_CheckL(66)) And DatabaseType <> 0 Then S1 = S1 & " And [SP] = False"
-        If (Not Users_CheckL(57) Or Not Users_CheckL(67)) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If (Not Users_CheckL(57) Or Not Users_CheckL(67)) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
-        If (Not Users_CheckL(58) Or Not Users_CheckL(68)) And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If (Not Users_CheckL(58) Or Not Users_CheckL(68)) And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If (Not Users_CheckL(56) Or Not Users_CheckL(66)) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'False'"
+        If (Not Users_CheckL(56) Or Not Users_CheckL(66)) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = False"
+        If (Not Users_CheckL(57) Or Not Users_CheckL(67)) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If (Not Users_CheckL(57) Or Not Users_CheckL(67)) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
+        If (Not Users_CheckL(58) Or Not Users_CheckL(68)) And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If (Not Users_CheckL(58) Or Not Users_CheckL(68)) And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked And DatabaseType = 0 Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Send] = False"
 
-        If CheckBox3.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = True"
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = True"
 
-        If CheckBox4.Checked And DatabaseType = 0 Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And DatabaseType <> 0 Then S1 = S1 & " And [Audit] = False"
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [Audit] = False"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And [SP] = True"
 
         If CheckBox6.Checked Then S1 = S1 & " And [SolNet] <> [SolPay]"
 
         If Is_SP = False Then S1 = S1 & " And [Number] = 0"
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     Private Sub Write_DG()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -81,7 +81,7 @@ Public Class FrmSLE1
             DG.Item(8, DG.CurrentRow.Index).Value = GDR.Item("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = GDR.Item("SSendE")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Stock_F] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -96,7 +96,7 @@ Public Class FrmSLE1
             DG.Item(8, DG.CurrentRow.Index).Value = AccessDR.Item("Date")
             DG.Item(9, DG.CurrentRow.Index).Value = AccessDR.Item("SSendE")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Stock_F Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -136,19 +136,19 @@ Public Class FrmSLE1
         DG.DataBindings.Clear() : DG.DataMember = "" : DG.ClearSelection() : DG.DataSource = Nothing : DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_F" & _
                     SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
             GDR = GSQLCmd.ExecuteReader : DT.Load(GDR) : DG.DataSource = DT : GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Customer], [SolNet], Round([SolNet] - [SolPay], " & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_F" & _
                     SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             GSearch(3) = "SELECT [Number] FROM Stock_F" & SWhere & TSFilter & " Order By [Date], [NumB]"
 
             AccessDR = AccessCmd.ExecuteReader : DT.Load(AccessDR) : DG.DataSource = DT : AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, NumB, NumInv, NoInvE, Name, Customer, SolNet, Round(SolNet - SolPay, " & Users_Digits & ") AS Balance, Date, SSendE FROM Stock_F" & _
                     SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             GSearch(3) = "SELECT Number FROM Stock_F" & SWhere & TSFilter & " Order By Date, NumB"

@@ -14,17 +14,17 @@ Public Class FrmSLE6
     '--------------------------------------------------------------
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        Dim Q As Func(Of String, String) = Function(T As String) If(DatabaseType = 2, T.Replace("\", "\\"), T).Replace("'", "''")
+        Dim Q As Func(Of String, String) = Function(T As String) If(DatabaseType = DatabaseTypes.MySql, T.Replace("\", "\\"), T).Replace("'", "''")
         '------------------------------------------------
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "'" _
                     & " And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             'MS Access                
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & "#" _
                     & " And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             'MySql
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & "'" _
                     & " And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
@@ -41,42 +41,42 @@ Public Class FrmSLE6
         If NoInv.Text <> "" Then S1 = S1 & " And [NoInvE] = '" & NoInv.Text & "'"
 
         '-----------------------------------
-        If Users_CheckL(127) = False And DatabaseType = 0 Then
+        If Users_CheckL(127) = False And DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If Users_CheckL(127) = False And DatabaseType <> 0 Then
+        If Users_CheckL(127) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             'MS Access, MySql
             S1 = S1 & " And [Send] = False"
         End If
         '------------------------------------
-        If Users_CheckL(128) = False And DatabaseType = 0 Then
+        If Users_CheckL(128) = False And DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If Users_CheckL(128) = False And DatabaseType <> 0 Then
+        If Users_CheckL(128) = False And DatabaseType <> DatabaseTypes.SQLServer Then
             'MS Access, MySql
             S1 = S1 & " And [Send] = True"
         End If
         '-----------------------------------------
-        If CheckBox1.Checked = True And DatabaseType = 0 Then
+        If CheckBox1.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             S1 = S1 & " And [Send] = 'True'"
         End If
 
-        If CheckBox1.Checked = True And DatabaseType <> 0 Then
+        If CheckBox1.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             'MS Access, MySql
             S1 = S1 & " And [Send] = True"
         End If
         '-----------------------------------------
-        If CheckBox2.Checked = True And DatabaseType = 0 Then
+        If CheckBox2.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             S1 = S1 & " And [Send] = 'False'"
         End If
 
-        If CheckBox2.Checked = True And DatabaseType <> 0 Then
+        If CheckBox2.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             'MS Access, MySql
             S1 = S1 & " And [Send] = False"
         End If
@@ -85,12 +85,12 @@ Public Class FrmSLE6
         '-----------------------------------
         If CheckBox4.Checked = True Then S1 = S1 & " And [SolNet] > [SolD]"
         '-----------------------------------
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             S1 = S1 & " And [SP] = 'True'"
         End If
 
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             'MS Access, MySql
             S1 = S1 & " And [SP] = True"
         End If
@@ -102,13 +102,13 @@ Public Class FrmSLE6
             S1 = S1 & " And [Number] = 0"
         End If
 
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     '-----------------------------------------------------------
     Private Sub Write_DG()
         On Error Resume Next
         Ni = Val(DG.Item(0, DG.CurrentRow.Index).Value)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             GSQLCmd.CommandText = "SELECT * FROM [Stock_L] Where [Number] = " & Ni
             GDR = GSQLCmd.ExecuteReader
@@ -124,7 +124,7 @@ Public Class FrmSLE6
             DG.Item(9, DG.CurrentRow.Index).Value = GDR.Item("SSendE")
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             'MS Access
             AccessCmd.CommandText = "SELECT * FROM [Stock_L] Where [Number] = " & Ni
             AccessDR = AccessCmd.ExecuteReader
@@ -140,7 +140,7 @@ Public Class FrmSLE6
             DG.Item(9, DG.CurrentRow.Index).Value = AccessDR.Item("SSendE")
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             'MySql
             MySQLCmd.CommandText = "SELECT * FROM Stock_L Where Number = " & Ni
             MyDR = MySQLCmd.ExecuteReader
@@ -186,7 +186,7 @@ Public Class FrmSLE6
         '------------------------------------------
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             'SQL Server
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " _
                                                & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_L" _
@@ -198,7 +198,7 @@ Public Class FrmSLE6
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             'MS Access           
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], [NumB], [NumInv], [NoInvE], [Name], [Note], [SolNet], Round([SolNet] - [SolD], " _
                                                & Users_Digits & ") AS Balance, [Date], [SSendE] FROM Stock_L" _
@@ -210,7 +210,7 @@ Public Class FrmSLE6
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             'MySql
             MySQLCmd = New MySqlCommand("SELECT Number, NumB, NumInv, NoInvE, Name, Note, SolNet, Round(SolNet - SolD, " _
                                         & Users_Digits & ") AS Balance, Date, SSendE FROM Stock_L" _

@@ -792,7 +792,7 @@ Public Class FrmSMA7
         On Error Resume Next
         If E_Code.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = False", "ACC_A", DS)
@@ -815,7 +815,7 @@ Public Class FrmSMA7
         If E_Name.Text <> "" And E_Code.Text = "" Then
             Dim DS As New DataSet
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = False", "ACC_A", DS)
@@ -1050,21 +1050,21 @@ Public Class FrmSMA7
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows = True Then
                     T_NumRec = CInt(GDR.Item("Number"))
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows = True Then
                     T_NumRec = CInt(AccessDR.Item("Number"))
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows = True Then

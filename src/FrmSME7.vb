@@ -713,7 +713,7 @@ Public Class FrmSME7
         On Error Resume Next
         If E_Code.Text <> "" Then  'Code
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = False", "ACC_A", DS)
@@ -733,7 +733,7 @@ Public Class FrmSME7
         On Error Resume Next
         If E_Name.Text <> "" And E_Code.Text = "" Then  'Name
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = 'False'", "ACC_A", DS)
             Else
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = False", "ACC_A", DS)
@@ -950,19 +950,19 @@ Public Class FrmSME7
         If DG.Item(0 + 1, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 Call GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 Call AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, DG.CurrentRow.Index).Value & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -16,9 +16,9 @@ Partial Public Class FrmSNA1
                         ' so empty or non-numeric input becomes 0. All other columns go through
                         ' Check_Wafa.
                         If Col = 8 Or (Col >= 10 And Col <= 14) Then
-                            If Users_EmpChk(94) And Col = 8 And Not Users_CheckL(0) And (NoInv.Text = "مبيعات" Or NoInv.Text = "مبيعات نقدية" Or NoInv.Text = "إخراج" Or NoInv.Text = "إخراج أمانات") Then
+                            If Users_EmpChk(94) And Col = 8 And Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And (NoInv.Text = "مبيعات" Or NoInv.Text = "مبيعات نقدية" Or NoInv.Text = "إخراج" Or NoInv.Text = "إخراج أمانات") Then
                                 ' Column 18 holds the stock balance, which Read_Balance fills when
-                                ' Users_CheckL(16) is set. If the quantity is too high, the editor
+                                ' Users_CheckL(Enum_CheckL.Balance_Stock) is set. If the quantity is too high, the editor
                                 ' text reverts to the cell's old value, so the write below keeps
                                 ' the old quantity.
                                 If Val(Text1.Text) > .Item(18, Row).Value Then
@@ -31,7 +31,7 @@ Partial Public Class FrmSNA1
                             ' Editing column 10, 12 or 13 re-checks the unit price in column 12
                             ' against the item's minimum. The minimum comes from Sale01 or Sale11,
                             ' depending on whether Type1 or Type2 matches the unit in column 9.
-                            If Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13) And Not Users_CheckL(0) And (NoInv.Text = "مبيعات" Or NoInv.Text = "مبيعات نقدية") Then
+                            If Users_Check(Enum_Check.Warning_Lower_Price) And (Col = 10 Or Col = 12 Or Col = 13) And Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And (NoInv.Text = "مبيعات" Or NoInv.Text = "مبيعات نقدية") Then
                                 ' التأكد من سعر البيع المسموح
                                 Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(Convert.ToString(.Item(2, Row).Value), "'", "''") & "'", "Stock_A", DS)
                                 If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -295,7 +295,7 @@ Partial Public Class FrmSNA1
                     ' Get_UPrice needs columns 2 and 9 set above. Read_Balance also needs column
                     ' 0.
                     DG1.Item(12, Row).Value = Get_UPrice(DG1.Item(2, Row).Value, SCode.Text, DG1.Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    If Users_CheckL(16) Then DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
                     DG1.Item(19, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("NameE").ToString
                     DG1.Item(20, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("GNum").ToString
                     Call Sum_Qty(DG1.CurrentCell.ColumnIndex, Row)
@@ -337,7 +337,7 @@ Partial Public Class FrmSNA1
                             DG1.Item(11, Row).Value = DS.Tables("Stock_A").Rows(0)("VAT").ToString
                         End If
                         DG1.Item(12, Row).Value = Get_UPrice(DG1.Item(2, Row).Value, SCode.Text, DG1.Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) Then DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) Then DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
                         DG1.Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
                         DG1.Item(20, Row).Value = DS.Tables("Stock_A").Rows(0)("GNum").ToString
                         Call Sum_Qty(DG1.CurrentCell.ColumnIndex, Row)

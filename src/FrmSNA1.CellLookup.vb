@@ -18,7 +18,7 @@ Partial Public Class FrmSNA1
                         ' The store is kept only if it exists in Stock_V. When it changes, the
                         ' balance is re-read for the new store.
                         .Item(0, Row).Value = TextValue
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                     End If
@@ -75,9 +75,9 @@ Partial Public Class FrmSNA1
                         ' Moving this above the unit assignment would price the previous unit.
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
                         ' The balance needs the store (column 0), the code (column 2) and the unit
-                        ' (column 9) already filled. It is read only when Users_CheckL(16) is
+                        ' (column 9) already filled. It is read only when Users_CheckL(Enum_CheckL.Balance_Stock) is
                         ' True.
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
@@ -122,7 +122,7 @@ Partial Public Class FrmSNA1
                         End If
 
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
@@ -189,7 +189,7 @@ Partial Public Class FrmSNA1
                         End If
 
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
@@ -220,7 +220,7 @@ Partial Public Class FrmSNA1
                             End If
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         Sum_Qty(Col, Row)
                     End If
                     DS.Clear()

@@ -174,7 +174,7 @@ Partial Public Class FrmSNA1
         If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
 
-        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
 
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
         End If
@@ -211,7 +211,7 @@ Partial Public Class FrmSNA1
         If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
 
-        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
 
             Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
         End If
@@ -241,7 +241,7 @@ Partial Public Class FrmSNA1
         If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
 
-        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
 
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
         End If
@@ -272,7 +272,7 @@ Partial Public Class FrmSNA1
         If DatabaseType = DatabaseTypes.SQLServer Then
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
 
-        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
 
             Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
         End If
@@ -481,7 +481,7 @@ Partial Public Class FrmSNA1
 
                 End If
 
-            ElseIf DatabaseType = DatabaseTypes.MySQL Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 ' MySQL reads backslash as an escape inside string literals, so backslashes are
                 ' doubled as well as quotes.

@@ -189,7 +189,7 @@ Partial Public Class FrmSNA1
             ' DatabaseType picks one of three shared command and reader pairs, and 2 is the
             ' MySQL one. Any other value skips the lookup but still sets tCode and tGroup.
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" turns an empty cell (Nothing) into an empty string for the
@@ -203,7 +203,7 @@ Partial Public Class FrmSNA1
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' The ? placeholder binds by position, so the name passed to AddWithValue is
                 ' not what matches it.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -216,7 +216,7 @@ Partial Public Class FrmSNA1
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value & "")
@@ -372,7 +372,7 @@ Partial Public Class FrmSNA1
             MoveCustomer.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value & "")
@@ -383,7 +383,7 @@ Partial Public Class FrmSNA1
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value & "")
@@ -394,7 +394,7 @@ Partial Public Class FrmSNA1
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value & "")

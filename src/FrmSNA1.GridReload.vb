@@ -44,9 +44,9 @@ Partial Public Class FrmSNA1
                     ' empty.
                     .Item(16, I1).Value = Format(CDate(DS.Tables("Stock_G").Rows(I1).Item("Date1").ToString), "yyyy/MM/dd")
                     .Item(17, I1).Value = Format(CDate(DS.Tables("Stock_G").Rows(I1).Item("Date2").ToString), "yyyy/MM/dd")
-                    ' The balance column is filled only when Users_CheckL(16) is True; otherwise
+                    ' The balance column is filled only when Users_CheckL(Enum_CheckL.Balance_Stock) is True; otherwise
                     ' column 18 stays blank.
-                    If Users_CheckL(16) = True Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                         ' The balance is looked up by the item's code, store and type (columns 2,
                         ' 0 and 9).
                         .Item(18, I1).Value = Read_Balance(.Item(2, I1).Value, .Item(0, I1).Value, .Item(9, I1).Value)

@@ -151,7 +151,7 @@ Partial Public Class FrmSNA1
 
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             ' CodeInv 0 shares one number range with every CodeInv of 8 or more, so any of those
@@ -175,7 +175,7 @@ Partial Public Class FrmSNA1
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             If CodeInv = 0 Then
@@ -197,7 +197,7 @@ Partial Public Class FrmSNA1
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
             If CodeInv = 0 Then

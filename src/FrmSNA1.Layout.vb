@@ -134,7 +134,7 @@ Partial Public Class FrmSNA1
                 ' missing or its stored width is 0.
                 If Users_Check(17) = False Or Width_List.Items(14) = 0 Then .Columns(14).Visible = False
                 If Users_Check(16) = False Then .Columns(15).Visible = False
-                If Users_CheckL(16) = False Then .Columns(18).Visible = False
+                If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then .Columns(18).Visible = False
                 If Users_Check(27) = False Then .Columns(19).Visible = False
                 ' These columns are hidden whatever the user's permissions.
                 .Columns(5).Visible = False

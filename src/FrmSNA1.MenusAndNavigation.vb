@@ -143,12 +143,12 @@ Partial Public Class FrmSNA1
                 ' Each filter is added when any one of its three permissions is missing; when
                 ' DatabaseType is 0 the boolean is written as a quoted literal, otherwise as a
                 ' bare one.
-                If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = 'False'"
-                If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False) And Not DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And SP = False"
-                If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'False'"
-                If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False) And Not DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = False"
-                If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False) And DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = 'True'"
-                If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False) And Not DatabaseType = 0 Then GSearch(3) = GSearch(3) & " And Send = True"
+                If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False) And DatabaseType = DatabaseTypes.SQLServer Then GSearch(3) = GSearch(3) & " And SP = 'False'"
+                If (Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False) And Not DatabaseType = DatabaseTypes.SQLServer Then GSearch(3) = GSearch(3) & " And SP = False"
+                If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False) And DatabaseType = DatabaseTypes.SQLServer Then GSearch(3) = GSearch(3) & " And Send = 'False'"
+                If (Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False) And Not DatabaseType = DatabaseTypes.SQLServer Then GSearch(3) = GSearch(3) & " And Send = False"
+                If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False) And DatabaseType = DatabaseTypes.SQLServer Then GSearch(3) = GSearch(3) & " And Send = 'True'"
+                If (Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False) And Not DatabaseType = DatabaseTypes.SQLServer Then GSearch(3) = GSearch(3) & " And Send = True"
                 GSearch(3) = GSearch(3) & " Order By Date, NumB"
             End If
             Read_To_DataSet(GSearch(3), "Stock_F", DS)

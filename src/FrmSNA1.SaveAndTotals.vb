@@ -75,7 +75,7 @@ Partial Public Class FrmSNA1
         On Error Resume Next
         ' Users without permission 0 may edit only for Users_ACC_T_Num3 days, counting the invoice
         ' date. For example, an invoice dated the 1st with 3 days can be edited until the 3rd.
-        If Users_CheckL(0) = False And New_Edit(9) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(9) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim NumD As Date
             Dim SInv As Date
             SInv = SDate.Value
@@ -102,7 +102,7 @@ Partial Public Class FrmSNA1
         End If
         CmdExp.Enabled = True
         CmdImage.Enabled = True
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         Edit_E.Enabled = Users_CheckL(12)
         Move_E.Enabled = Users_CheckL(161)

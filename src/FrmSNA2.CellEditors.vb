@@ -17,10 +17,10 @@ Partial Public Class FrmSNA2
                     If Col = 8 Or (Col >= 10 And Col <= 14) Then
 
                         ' The stock check applies only to quantity (column 8), only when
-                        ' Users_EmpChk(94) and Users_CheckL(16) are set and Users_CheckL(0) is not.
-                        If Users_EmpChk(94) And Col = 8 And Not Users_CheckL(0) And Users_CheckL(16) Then
+                        ' Users_EmpChk(94) and Users_CheckL(Enum_CheckL.Balance_Stock) are set and Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) is not.
+                        If Users_EmpChk(94) And Col = 8 And Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And Users_CheckL(Enum_CheckL.Balance_Stock) Then
                             ' Column 18 holds the stock balance, which lookups fill only when
-                            ' Users_CheckL(16) is set. Without it there is no balance to compare
+                            ' Users_CheckL(Enum_CheckL.Balance_Stock) is set. Without it there is no balance to compare
                             ' with.
                             If Val(Text1.Text) > .Item(18, Row).Value Then
                                 MsgBox("الكمية المطلوبة أكثر من الكمية المتوفرة في المستودع", MsgBoxStyle.Exclamation, STitle)
@@ -37,8 +37,8 @@ Partial Public Class FrmSNA2
                         Call Sum_Qty(Col, Row)
 
                         ' Editing column 10, 12 or 13 rechecks the unit price against the stock
-                        ' minimum, unless Users_CheckL(0) is set.
-                        If (Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13)) And Not Users_CheckL(0) Then
+                        ' minimum, unless Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) is set.
+                        If (Users_Check(Enum_Check.Warning_Lower_Price) And (Col = 10 Or Col = 12 Or Col = 13)) And Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) Then
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(Convert.ToString(.Item(2, Row).Value), "'", "''") & "'", "Stock_A", DS)
                             If DS.Tables("Stock_A").Rows.Count > 0 Then
                                 Dim bMin1 As Boolean = False
@@ -330,7 +330,7 @@ Partial Public Class FrmSNA2
                             .Item(11, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("VAT").ToString
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("NameE").ToString
                         .Item(20, Row).Value = DS.Tables("Stock_A").Rows(n - 1).Item("GNum").ToString
 
@@ -381,7 +381,7 @@ Partial Public Class FrmSNA2
                                 .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0).Item("VAT").ToString
                             End If
                             .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                            If Users_CheckL(16) Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                            If Users_CheckL(Enum_CheckL.Balance_Stock) Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                             .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString
                             .Item(20, Row).Value = DS.Tables("Stock_A").Rows(0).Item("GNum").ToString
 

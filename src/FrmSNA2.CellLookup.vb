@@ -22,7 +22,7 @@ Partial Public Class FrmSNA2
                     Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlText & "'", "Stock_V", DS)
                     If DS.Tables("Stock_V").Rows.Count > 0 Then
                         .Item(0, Row).Value = TextValue
-                        If Users_CheckL(16) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                     End If
                     ' Rows(0) and the row counts read whatever is in DS, so DS is emptied after
                     ' every lookup.
@@ -76,7 +76,7 @@ Partial Public Class FrmSNA2
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
                         ' The balance depends on columns 0, 2 and 9, so it is read only after all
                         ' three are filled.
-                        If Users_CheckL(16) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
                         .Item(20, Row).Value = DS.Tables("Stock_A").Rows(0)("GNum").ToString
                         ' Runs after every cell is filled so the totals see the finished row.
@@ -109,7 +109,7 @@ Partial Public Class FrmSNA2
                         .Item(10, Row).Value = DS.Tables("Stock_A").Rows(0)("NH").ToString
                         If Users_ACC_T_VAT <> 0 Then .Item(11, Row).Value = Users_ACC_T_VAT Else .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0)("VAT").ToString
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
                         .Item(20, Row).Value = DS.Tables("Stock_A").Rows(0)("GNum").ToString
                         Sum_Qty(Col, Row)
@@ -160,7 +160,7 @@ Partial Public Class FrmSNA2
                         .Item(10, Row).Value = DS.Tables("Stock_A").Rows(0)("NH").ToString
                         If Users_ACC_T_VAT <> 0 Then .Item(11, Row).Value = Users_ACC_T_VAT Else .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0)("VAT").ToString
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0)("NameE").ToString
                         .Item(20, Row).Value = DS.Tables("Stock_A").Rows(0)("GNum").ToString
                         Sum_Qty(Col, Row)
@@ -188,7 +188,7 @@ Partial Public Class FrmSNA2
                         ' Changing the unit changes the price and the balance, so both are read
                         ' again before the totals.
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         Sum_Qty(Col, Row)
                     End If
                     DS.Clear()

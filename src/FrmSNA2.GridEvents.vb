@@ -181,7 +181,7 @@ Partial Public Class FrmSNA2
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
             '/////// Search Inventory ID
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command object is shared, so its parameters are cleared before and after
                 ' use. Otherwise a leftover @Code would collide.
@@ -196,7 +196,7 @@ Partial Public Class FrmSNA2
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
@@ -207,7 +207,7 @@ Partial Public Class FrmSNA2
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' MySQL does not accept the bracket quoting used for the other two back ends.
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
@@ -352,7 +352,7 @@ Partial Public Class FrmSNA2
             MoveCustomer.Visible = False
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
             '/////// Search Account ID
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -363,7 +363,7 @@ Partial Public Class FrmSNA2
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -374,7 +374,7 @@ Partial Public Class FrmSNA2
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))

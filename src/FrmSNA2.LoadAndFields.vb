@@ -90,11 +90,11 @@ SkipC:
         On Error Resume Next
         If SCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Type 0 matches NoName as the text 'False'. Types 1 and 2 match it as a boolean.
                 ' Single quotes in the code are doubled.
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
             End If
             ' Only the first matching account is used. With no match, the name is cleared and
@@ -122,9 +122,9 @@ SkipC:
         ' turn fills the rest through SCode_TextChanged.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -141,9 +141,9 @@ SkipC:
         On Error Resume Next
         If CCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
@@ -168,9 +168,9 @@ SkipC:
         On Error Resume Next
         If Customer.Text <> "" And CCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
@@ -279,7 +279,7 @@ SkipC:
         ' The previous number is offered as the default.
         SFind = InputBox("... أدخل رقم الفاتورة", STitle, SFind)
         If SFind <> "" Then
-            If DatabaseType = 0 Then ' SQLSERVER
+            If DatabaseType = DatabaseTypes.SQLServer Then ' SQLSERVER
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -293,7 +293,7 @@ SkipC:
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & Replace(SFind, "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -304,7 +304,7 @@ SkipC:
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 ' MySQL takes no square brackets around names, so this query is written without
                 ' them.
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & Replace(SFind, "'", "''") & "'"

@@ -256,7 +256,7 @@ Partial Public Class FrmSNA2
             Ok = True
             Exit Sub
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -268,7 +268,7 @@ Partial Public Class FrmSNA2
             GDR.Close()
             ' The command object is shared, so its parameters are cleared after each use.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = @NumInv"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -278,7 +278,7 @@ Partial Public Class FrmSNA2
             Ok = (AccessDR.HasRows = False) OrElse (AccessDR("Number") = NumRec)
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             With MySQLCmd
                 ' Same query without bracket quoting, which MySQL does not accept.
                 .CommandText = "Select Number from Stock_F Where (CodeInv = 0 Or CodeInv >= 8) And NumInv = @NumInv"

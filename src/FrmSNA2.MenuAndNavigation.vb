@@ -139,10 +139,10 @@ Private Sub FillDataSetAndView()
         GSearch(5) = "SELECT Number FROM Stock_F Where NoInv = 'نقاط البيع'"
         ' DatabaseType 0 compares Send as quoted text ('False'/'True'). Other database types
         ' compare it as a boolean literal.
-        If Users_CheckL(107) = False And DatabaseType = 0 Then GSearch(5) = GSearch(5) & " And Send = 'False'"
-        If Users_CheckL(107) = False And DatabaseType <> 0 Then GSearch(5) = GSearch(5) & " And Send = False"
-        If Users_CheckL(108) = False And DatabaseType = 0 Then GSearch(5) = GSearch(5) & " And Send = 'True'"
-        If Users_CheckL(108) = False And DatabaseType <> 0 Then GSearch(5) = GSearch(5) & " And Send = True"
+        If Users_CheckL(107) = False And DatabaseType = DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = 'False'"
+        If Users_CheckL(107) = False And DatabaseType <> DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = False"
+        If Users_CheckL(108) = False And DatabaseType = DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = 'True'"
+        If Users_CheckL(108) = False And DatabaseType <> DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = True"
         ' This ordering is the navigation order: first/previous/next/last walk invoices by Date,
         ' then NumB.
         GSearch(5) = GSearch(5) & " Order By Date, NumB"

@@ -125,7 +125,7 @@ Partial Public Class FrmSNA2
                 ' allowed to see it.
                 If Not Users_Check(17) Or Width_List.Items(14) = 0 Then .Columns(14).Visible = False
                 If Not Users_Check(16) Then .Columns(15).Visible = False
-                If Not Users_CheckL(16) Then .Columns(18).Visible = False
+                If Not Users_CheckL(Enum_CheckL.Balance_Stock) Then .Columns(18).Visible = False
                 If Not Users_Check(27) Then .Columns(19).Visible = False
                 ' These columns are always hidden, but Ref still fills them with values.
                 .Columns(5).Visible = False : .Columns(6).Visible = False : .Columns(7).Visible = False : .Columns(16).Visible = False : .Columns(17).Visible = False
@@ -204,7 +204,7 @@ Partial Public Class FrmSNA2
                     .Item(17, X).Value = Format(CDate(DS.Tables("Stock_G").Rows(X)("Date2").ToString), "yyyy/MM/dd")
 
                     ' The balance is looked up only for users who may see column 18.
-                    If Users_CheckL(16) Then .Item(18, X).Value = Read_Balance(.Item(2, X).Value, .Item(0, X).Value, .Item(9, X).Value)
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then .Item(18, X).Value = Read_Balance(.Item(2, X).Value, .Item(0, X).Value, .Item(9, X).Value)
                     Call Read_NameE(.Item(2, X).Value, .Item(19, X).Value, .Item(20, X).Value)
 
                 Next

@@ -84,7 +84,7 @@ Partial Public Class FrmSNA2
 
     Private Sub Majed()
         On Error Resume Next
-        If Users_CheckL(0) = False And New_Edit(18) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(18) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim d As Date = SDate.Value
             ' The edit window covers the invoice date plus N-1 days. With N = 3 and a date of the
             ' 1st, saving is disabled from the 4th on.
@@ -97,7 +97,7 @@ Partial Public Class FrmSNA2
         Audit.Enabled = Users_CheckL(110)
         CmdNew.Enabled = Users_CheckL(103)
         CmdPrint.Enabled = Users_CheckL(105)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         Edit_E.Enabled = Users_CheckL(12)
         Move_E.Enabled = Users_CheckL(161)

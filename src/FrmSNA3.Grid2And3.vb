@@ -155,7 +155,7 @@ Partial Public Class FrmSNA3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = Nothing
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command object is shared. Parameters are cleared before and after use so
                 ' another caller never inherits @Code.
@@ -173,7 +173,7 @@ Partial Public Class FrmSNA3
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' OLE DB matches parameters by position, not by name, so the single ? takes the
                 ' one value added below.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -187,7 +187,7 @@ Partial Public Class FrmSNA3
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -408,7 +408,7 @@ Partial Public Class FrmSNA3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = Nothing
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG3.Item(2, DG3.CurrentRow.Index).Value))
@@ -420,7 +420,7 @@ Partial Public Class FrmSNA3
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG3.Item(2, DG3.CurrentRow.Index).Value))
@@ -432,7 +432,7 @@ Partial Public Class FrmSNA3
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG3.Item(2, DG3.CurrentRow.Index).Value))

@@ -261,7 +261,7 @@ Partial Public Class FrmSNA3
         Err.Clear()
 
         ' 0 is SQL Server, 1 Access, 2 MySQL; each branch must apply the same Ok rules.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = @NoInv And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -282,7 +282,7 @@ Partial Public Class FrmSNA3
             GDR.Close()
             ' Parameters are cleared so the shared command carries none into its next query.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' OLE DB parameters are positional, so values must be added in the same order as the ?
             ' marks.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = ? And [NumInv] = ?"
@@ -302,7 +302,7 @@ Partial Public Class FrmSNA3
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)

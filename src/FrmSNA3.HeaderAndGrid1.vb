@@ -236,7 +236,7 @@ Partial Public Class FrmSNA3
             ' The menu is shown first and the lookup runs after, so the menu handlers read
             ' T_NumRec as it is once this lookup finishes. The command objects are shared, so
             ' parameters are cleared before and after each use.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))
@@ -249,7 +249,7 @@ Partial Public Class FrmSNA3
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' OleDb binds "?" placeholders by position, so the name "@Code" here has no
                 ' effect; only the order of Add calls matters.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -262,7 +262,7 @@ Partial Public Class FrmSNA3
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG1.Item(2, DG1.CurrentRow.Index).Value))

@@ -71,9 +71,9 @@ Partial Public Class FrmSNA3
         On Error Resume Next
         Dim D1 As Date
         Dim D2 As Date
-        ' A limit of zero or less means no date limit. Users passing Users_CheckL(0) are never
+        ' A limit of zero or less means no date limit. Users passing Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) are never
         ' limited.
-        If Not Users_CheckL(0) And New_Edit(15) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(15) And Val(Users_ACC_T_Num3) > 0 Then
             D1 = SDate.Value
             ' For example, with SDate on the 10th and a limit of 3, D2 is the 12th. Saving stays
             ' enabled through the 12th and is turned off from the 13th.

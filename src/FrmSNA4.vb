@@ -23,7 +23,7 @@ Public Class FrmSNA4
         ' For DatabaseType 2 backslashes are doubled as well, because MySQL treats a backslash
         ' inside a string literal as an escape. Single quotes are then doubled for every backend,
         ' so O'Neil becomes O''Neil. Nothing gives an empty string.
-        If DatabaseType = 2 Then S = S.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = S.Replace("\", "\\")
         Return S.Replace("'", "''")
     End Function
     Private Sub Auto_Size()
@@ -479,7 +479,7 @@ Public Class FrmSNA4
     End Sub
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Card numbers must be unique among transfer cards only (NoInv = 'مناقلة'). Ok is True
             ' when no card has the number or when the only row read back is this card. Only the
             ' first row returned is checked.
@@ -495,7 +495,7 @@ Public Class FrmSNA4
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'مناقلة' And [NumInv] = '" & SqlText(NumInv.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If AccessDR.HasRows = False Then
@@ -508,7 +508,7 @@ Public Class FrmSNA4
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' This MySQL query has no brackets around names, unlike the other two branches.
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInv = 'مناقلة' And NumInv = '" & SqlText(NumInv.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
@@ -659,10 +659,10 @@ Public Class FrmSNA4
     End Sub
     Private Sub Majed()
         On Error Resume Next
-        If Users_CheckL(0) = False And New_Edit(16) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(16) = True And Val(Users_ACC_T_Num3) > 0 Then
             ' With a limit of N days, editing closes N − 1 days after the card date. For a card
             ' dated the 10th and N = 3, A is the 12th, so Save is disabled from the 13th. Users
-            ' with Users_CheckL(0) are exempt.
+            ' with Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) are exempt.
             Dim A As Date : A = SDate.Value : A = DateAdd("D", Val(Users_ACC_T_Num3) - 1, A)
             If Now().Date > A Then New_Edit(16) = False
         End If
@@ -1054,19 +1054,19 @@ Public Class FrmSNA4
         If DG(2, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(DG(2, DG.CurrentRow.Index).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader() : GDR.Read()
                 ' T_NumRec, tCode and tGroup pass the item to the forms opened by Edit_E and
                 ' Move_E.
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(DG(2, DG.CurrentRow.Index).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader() : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & SqlText(DG(2, DG.CurrentRow.Index).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader() : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")

@@ -236,7 +236,7 @@ Partial Public Class FrmSNA5
             T_NumRec = 0
             ' DatabaseType picks the connection: 0 uses GSQLCmd, 1 uses AccessCmd and 2 uses
             ' MySQLCmd. MySQL gets the query without square brackets.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' The command objects are shared, so parameters are cleared both before and after
                 ' use. Otherwise a leftover @Code would be sent twice.
                 GSQLCmd.Parameters.Clear()
@@ -249,7 +249,7 @@ Partial Public Class FrmSNA5
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.Parameters.Clear()
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))
@@ -258,7 +258,7 @@ Partial Public Class FrmSNA5
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG.Item(2, hitRow).Value))

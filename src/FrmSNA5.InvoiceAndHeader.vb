@@ -147,9 +147,9 @@ Partial Public Class FrmSNA5
             Dim DSS As New DataSet
             ' DatabaseType 0 compares NoName with the text 'False', while types 1 and 2 compare it
             ' with a boolean literal.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DSS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DSS)
             End If
             If DSS.Tables("ACC_A").Rows.Count > 0 Then
@@ -176,9 +176,9 @@ Partial Public Class FrmSNA5
         ' lookup, which fills SName again, and that no longer triggers this lookup.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DSS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DSS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DSS)
             End If
             If DSS.Tables("ACC_A").Rows.Count > 0 Then
@@ -193,9 +193,9 @@ Partial Public Class FrmSNA5
         On Error Resume Next
         If CCode.Text <> "" Then
             Dim DSS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DSS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DSS)
             End If
             If DSS.Tables("ACC_B").Rows.Count > 0 Then
@@ -221,9 +221,9 @@ Partial Public Class FrmSNA5
         ' empty.
         If Customer.Text <> "" And CCode.Text = "" Then
             Dim DSS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DSS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DSS)
             End If
             If DSS.Tables("ACC_B").Rows.Count > 0 Then

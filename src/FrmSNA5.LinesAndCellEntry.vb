@@ -70,7 +70,7 @@ Partial Public Class FrmSNA5
                 Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_V", DS)
                 If DS.Tables("Stock_V").Rows.Count > 0 Then
                     .Item(0, Row).Value = TextValue
-                    If Users_CheckL(16) Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then
                         .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value,
                                                             .Item(0, Row).Value,
                                                             .Item(9, Row).Value)
@@ -130,7 +130,7 @@ Partial Public Class FrmSNA5
                     ' passed to Get_UPrice.
                     .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text,
                                                       .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    If Users_CheckL(16) Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then
                         .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value,
                                                             .Item(0, Row).Value,
                                                             .Item(9, Row).Value)
@@ -175,7 +175,7 @@ Partial Public Class FrmSNA5
                     End If
                     .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text,
                                                       .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    If Users_CheckL(16) Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then
                         .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value,
                                                             .Item(0, Row).Value,
                                                             .Item(9, Row).Value)
@@ -243,7 +243,7 @@ Partial Public Class FrmSNA5
                     End If
                     .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text,
                                                       .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    If Users_CheckL(16) Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then
                         .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value,
                                                             .Item(0, Row).Value,
                                                             .Item(9, Row).Value)
@@ -274,7 +274,7 @@ Partial Public Class FrmSNA5
                     ' Changing the unit refetches the price and balance for that unit.
                     .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text,
                                                       .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    If Users_CheckL(16) Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then
                         .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value,
                                                             .Item(0, Row).Value,
                                                             .Item(9, Row).Value)
@@ -311,8 +311,8 @@ Partial Public Class FrmSNA5
                     ' The minimum-price check runs only for the quotation type in NoInv, only when
                     ' columns 10, 12 or 13 are edited, and only under those two permission flags.
                     ' It reads column 12 after Sum_Qty has run.
-                    If Users_Check(18) And (Col = 10 Or Col = 12 Or Col = 13) _
-                        And Not Users_CheckL(0) And NoInv.Text = "عرض سعر" Then
+                    If Users_Check(Enum_Check.Warning_Lower_Price) And (Col = 10 Or Col = 12 Or Col = 13) _
+                        And Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And NoInv.Text = "عرض سعر" Then
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count > 0 Then
                             ' Only the unit that matches Type1 is checked against Sale01, and only

@@ -289,7 +289,7 @@ Partial Public Class FrmSNA5
     Private Sub Is_Older()
         On Error Resume Next
         ' DatabaseType selects the command object: 0 for GSQLCmd, 1 for AccessCmd, 2 for MySQLCmd.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -304,7 +304,7 @@ Partial Public Class FrmSNA5
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' This command uses a positional ? placeholder, so the parameter name is ignored and
             ' only the order binds it.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = ?"
@@ -321,7 +321,7 @@ Partial Public Class FrmSNA5
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' MySQL takes no square-bracket quoting, so names are written bare.
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 4 And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()

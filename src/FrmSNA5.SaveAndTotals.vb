@@ -253,7 +253,7 @@ SaveError:
         ' This applies the edit time limit to users without permission 0. The last editable day is
         ' SDate plus N-1 days: with N = 3, a document dated day 1 can be saved through day 3.
         ' New_Edit(17) is only ever cleared here.
-        If Not Users_CheckL(0) And New_Edit(17) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(17) And Val(Users_ACC_T_Num3) > 0 Then
 
             Dim D1 As Date
 

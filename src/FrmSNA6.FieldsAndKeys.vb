@@ -74,11 +74,11 @@ NMJ7:             Next C1 : R2 = 0
             Dim DS As New DataSet
             ' DatabaseType 0 compares NoName as the text 'False', while 1 and 2 compare it as a
             ' boolean. Any other value runs no query, so DS has no ACC_A table.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Apostrophes are doubled so that a code containing one stays inside the string
                 ' literal.
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables.Contains("ACC_A") AndAlso DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -104,9 +104,9 @@ NMJ7:             Next C1 : R2 = 0
         ' name and the salesman from the code.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -122,9 +122,9 @@ NMJ7:             Next C1 : R2 = 0
         On Error Resume Next
         If CCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables.Contains("ACC_B") AndAlso DS.Tables("ACC_B").Rows.Count > 0 Then
@@ -147,9 +147,9 @@ NMJ7:             Next C1 : R2 = 0
         ' only place Allow gets set.
         If Customer.Text <> "" And CCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & Replace(Customer.Text, "'", "''") & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then

@@ -338,7 +338,7 @@ Partial Public Class FrmSNA6
     Private Sub Is_Older()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             With GSQLCmd
                 .CommandText = "Select [Number] from [Stock_L] Where [NoInv] = @NoInv And [NumInv] = @NumInv"
                 .Parameters.Clear()
@@ -361,7 +361,7 @@ Partial Public Class FrmSNA6
                 GDR.Close()
                 .Parameters.Clear()
             End With
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             With AccessCmd
                 ' OleDb binds "?" placeholders by position, so the two parameters must be added in
                 ' this order; their names are ignored.
@@ -385,7 +385,7 @@ Partial Public Class FrmSNA6
                 AccessDR.Close()
                 .Parameters.Clear()
             End With
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             With MySQLCmd
                 .CommandText = "Select Number from Stock_L Where NoInv = @NoInv And NumInv = @NumInv"
                 .Parameters.Clear()

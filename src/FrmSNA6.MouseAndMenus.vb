@@ -60,7 +60,7 @@ Partial Public Class FrmSNA6
             ' still fills T_NumRec and tCode before any menu item can be clicked.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -72,7 +72,7 @@ Partial Public Class FrmSNA6
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' OleDb binds parameters by position to each ?, so the "@Code" name is not used
                 ' for matching.
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
@@ -85,7 +85,7 @@ Partial Public Class FrmSNA6
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG2.Item(2, DG2.CurrentRow.Index).Value))

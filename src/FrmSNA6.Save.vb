@@ -240,7 +240,7 @@ SaveError:
         ' Edit time limit for users without right 0. Users_ACC_T_Num3 days count the invoice date
         ' as day 1. For example, with 3 days and an invoice dated the 1st, saving stays enabled
         ' through the 3rd and is disabled from the 4th.
-        If Users_CheckL(0) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim NewDate As Date = SDate.Value
             NewDate = DateAdd("D", Val(Users_ACC_T_Num3) - 1, NewDate)
             If Now.Date > NewDate Then New_Edit(13) = False
@@ -251,7 +251,7 @@ SaveError:
         CmdNew.Enabled = Users_CheckL(123)
         CmdPrint.Enabled = Users_CheckL(125)
         SP.Visible = Users_CheckL(126)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         MoveAC.Enabled = Users_CheckL(153)
         EditCustomer.Enabled = Users_CheckL(2)

@@ -102,7 +102,7 @@ Public Class FrmSNA7
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
             GSQLCmd.CommandText = "Select [Number] from [Stock_L] Where [NoInv] = @NoInv And [NumInv] = @NumInv"
             GSQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -120,7 +120,7 @@ Public Class FrmSNA7
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] from [Stock_L] Where [NoInv] = ? And [NumInv] = ?"
             AccessCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -138,7 +138,7 @@ Public Class FrmSNA7
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
             MySQLCmd.CommandText = "Select Number from Stock_L Where NoInv = @NoInv And NumInv = @NumInv"
             MySQLCmd.Parameters.AddWithValue("@NoInv", NoInv.Text)
@@ -164,7 +164,7 @@ Public Class FrmSNA7
     ''' quotes doubled.
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             Return MySqlHelper.EscapeString(Value)
         End If
         Return Replace(Value, "'", "''")
@@ -404,7 +404,7 @@ Public Class FrmSNA7
         ' Users without permission 0 lose the save button once the date window has passed. With a
         ' window of 3 days and an invoice dated the 1st, saving is allowed through the 3rd and
         ' disabled from the 4th. A window of 0 or less means no limit.
-        If Users_CheckL(0) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim Nd1 As Date = SDate.Value
             Nd1 = DateAdd("D", Val(Users_ACC_T_Num3) - 1, Nd1)
             If Now.Date > Nd1 Then
@@ -415,7 +415,7 @@ Public Class FrmSNA7
         Button1.Enabled = True
         CmdSave.Enabled = New_Edit(13)
         CmdNew.Enabled = Users_CheckL(123)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         MoveAC.Enabled = Users_CheckL(153)
 
@@ -657,11 +657,11 @@ Public Class FrmSNA7
         On Error Resume Next
         If SCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Type 0 stores NoName as text, so it is compared with 'False'; types 1 and 2 use
                 ' a boolean literal. Only accounts with NoName False are matched.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count() > 0 Then
@@ -684,9 +684,9 @@ Public Class FrmSNA7
         ' code lookup, which reloads the name.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count() > 0 Then
@@ -703,9 +703,9 @@ Public Class FrmSNA7
         On Error Resume Next
         If E_Code.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(E_Code.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(E_Code.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count() > 0 Then
@@ -726,9 +726,9 @@ Public Class FrmSNA7
         On Error Resume Next
         If E_Name.Text <> "" And E_Code.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(E_Name.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(E_Name.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count() > 0 Then

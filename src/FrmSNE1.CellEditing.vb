@@ -19,8 +19,8 @@ Partial Public Class FrmSNE1
                 ' not a number becomes 0. All other columns go to Check_Wafa.
                 If Col = 8 Or (Col >= 10 And Col <= 14) Then
                     ' The stock limit applies only to column 8, only when Users_EmpChk(94) is set
-                    ' and Users_CheckL(0) is not, and only for invoice kinds that take goods out.
-                    If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(0) = False Then
+                    ' and Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) is not, and only for invoice kinds that take goods out.
+                    If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False Then
                         If (NoInv.Text = "Sales" Or NoInv.Text = "Cash Sales" Or NoInv.Text = "Products Out" Or NoInv.Text = "Secretariats Out") Then
                             If Val(Text1.Text) > O.Item(18, Row).Value Then
                                 MsgBox("The required quantity is more than available in warehouse", MsgBoxStyle.Exclamation, STitle)
@@ -32,7 +32,7 @@ Partial Public Class FrmSNE1
                     Sum_Qty(Col, Row)
                     ' The price check runs only after quantity or price columns 10, 12 or 13
                     ' change, and only for sales invoices.
-                    If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
+                    If Users_Check(Enum_Check.Warning_Lower_Price) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False Then
                         If NoInv.Text = "Sales" Or NoInv.Text = "Cash Sales" Then
                             ' Doubling single quotes keeps an item code that contains an
                             ' apostrophe inside the SQL string literal.
@@ -302,9 +302,9 @@ Partial Public Class FrmSNE1
                         DG1.Item(11, Row).Value = DS.Tables("Stock_A").Rows(i - 1).Item("VAT").ToString
                     End If
                     DG1.Item(12, Row).Value = Get_UPrice(DG1.Item(2, Row).Value, SCode.Text, DG1.Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    ' The balance in column 18 is read only when Users_CheckL(16) is set, and this
+                    ' The balance in column 18 is read only when Users_CheckL(Enum_CheckL.Balance_Stock) is set, and this
                     ' is the figure the quantity check compares against.
-                    If Users_CheckL(16) = True Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                         DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
                     End If
                     DG1.Item(19, Row).Value = DS.Tables("Stock_A").Rows(i - 1).Item("NameE").ToString
@@ -351,7 +351,7 @@ Partial Public Class FrmSNE1
                             DG1.Item(11, Row).Value = DS.Tables("Stock_A").Rows(0).Item("VAT").ToString
                         End If
                         DG1.Item(12, Row).Value = Get_UPrice(DG1.Item(2, Row).Value, SCode.Text, DG1.Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
                         End If
                         DG1.Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString

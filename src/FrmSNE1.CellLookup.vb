@@ -33,7 +33,7 @@ Partial Public Class FrmSNE1
                     Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & Replace(TextValue, "'", "''") & "'", "Stock_V", DS)
                     If DS.Tables("Stock_V").Rows.Count > 0 Then
                         .Item(0, Row).Value = TextValue
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             ' Read_Balance takes the code, column 0 and the type. It is recomputed
                             ' whenever any of these three changes.
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
@@ -94,7 +94,7 @@ Partial Public Class FrmSNE1
                         ' The price must be read after columns 2 and 9 are set, because Get_UPrice
                         ' takes the code and the type from the row.
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("NameE").ToString
@@ -139,7 +139,7 @@ Partial Public Class FrmSNE1
                             .Item(11, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("VAT").ToString
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("NameE").ToString
@@ -202,7 +202,7 @@ Partial Public Class FrmSNE1
                             .Item(11, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("VAT").ToString
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows.Item(0).Item("NameE").ToString
@@ -231,7 +231,7 @@ Partial Public Class FrmSNE1
                             End If
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         Sum_Qty(Col, Row)

@@ -5,7 +5,7 @@ Partial Public Class FrmSNE1
         ' MySQL treats a backslash in a string literal as an escape, so for DatabaseType 2
         ' backslashes are doubled before quotes are doubled. Every value placed inside quotes in
         ' the SQL below goes through here.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
@@ -110,9 +110,9 @@ NexCol:
             Dim DS As New DataSet
             ' DatabaseType 0 compares NoName with the text 'False'. Types 1 and 2 use the boolean
             ' literal.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             ' Only the first matching account is used. If no account is found, NumCode is reset to
@@ -145,9 +145,9 @@ NexCol:
         ' the code lookup for the remaining fields.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -163,9 +163,9 @@ NexCol:
         On Error Resume Next
         If CCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
@@ -191,9 +191,9 @@ NexCol:
         ' CCode then triggers the code lookup.
         If Customer.Text <> "" And CCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & SqlText(Customer.Text) & "' And [NoName] = 'False'", "ACC_B", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & SqlText(Customer.Text) & "' And [NoName] = False", "ACC_B", DS)
             End If
             If DS.Tables("ACC_B").Rows.Count > 0 Then
@@ -312,7 +312,7 @@ NexCol:
             ' becomes the grid search text.
             SFind = InputBox("Enter invoice no. ...", STitle, SFind)
             If SFind = 0 Then Exit Sub
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & SqlText(SFind) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 ' Only the first row with this invoice number is read.
@@ -325,7 +325,7 @@ NexCol:
                 Else
                     GDR.Close()
                 End If
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & SqlText(SFind) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -335,7 +335,7 @@ NexCol:
                 Else
                     AccessDR.Close()
                 End If
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & SqlText(SFind) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -177,7 +177,7 @@ Partial Public Class FrmSNE1
             ' DatabaseType picks the command object: 0 GSQLCmd, 1 AccessCmd, 2 MySQLCmd. The MySQL
             ' text has no square brackets because MySQL does not accept them as identifier quotes.
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command objects are shared, so parameters are cleared before use and again
                 ' after the reader closes.
@@ -189,7 +189,7 @@ Partial Public Class FrmSNE1
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
@@ -198,7 +198,7 @@ Partial Public Class FrmSNE1
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, hitRow).Value)
@@ -348,7 +348,7 @@ Partial Public Class FrmSNE1
             MoveCustomer.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value)
@@ -357,7 +357,7 @@ Partial Public Class FrmSNE1
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value)
@@ -366,7 +366,7 @@ Partial Public Class FrmSNE1
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, hitRow).Value)

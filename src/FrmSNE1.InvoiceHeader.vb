@@ -110,7 +110,7 @@ Partial Public Class FrmSNE1
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.Parameters.Clear()
             If CodeInv = 0 Then
                 ' CodeInv 0 shares one number range with every CodeInv of 8 or more.
@@ -128,7 +128,7 @@ Partial Public Class FrmSNE1
             GDR.Close()
             ' Clearing stops @NumInv from carrying over to the next user of the shared command.
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
             If CodeInv = 0 Then
                 AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = ?"
@@ -144,7 +144,7 @@ Partial Public Class FrmSNE1
             Loop
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
             If CodeInv = 0 Then
                 MySQLCmd.CommandText = "Select Number from Stock_F Where (CodeInv = 0 Or CodeInv >= 8) And NumInv = @NumInv"

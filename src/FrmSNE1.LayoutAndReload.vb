@@ -136,9 +136,9 @@ Partial Public Class FrmSNE1
                 ' Column 14 is also hidden when its configured width is 0.
                 If Users_Check(17) = False Or Width_List.Items(14) = 0 Then .Columns(14).Visible = False
                 If Users_Check(16) = False Then .Columns(15).Visible = False
-                ' This uses the same Users_CheckL(16) test that decides whether Ref fills the
+                ' This uses the same Users_CheckL(Enum_CheckL.Balance_Stock) test that decides whether Ref fills the
                 ' balance in column 18.
-                If Users_CheckL(16) = False Then .Columns(18).Visible = False
+                If Users_CheckL(Enum_CheckL.Balance_Stock) = False Then .Columns(18).Visible = False
                 If Users_Check(27) = False Then .Columns(19).Visible = False
                 ' Columns 5, 6, 7, 16 and 17 (serial, measure, color and both dates) are hidden
                 ' for every user.
@@ -238,7 +238,7 @@ Partial Public Class FrmSNE1
                     .Item(16, X).Value = Format(CDate(DS.Tables("Stock_G").Rows(X).Item("Date1").ToString), "dd/MM/yyyy")
                     .Item(17, X).Value = Format(CDate(DS.Tables("Stock_G").Rows(X).Item("Date2").ToString), "dd/MM/yyyy")
                     ' The balance is read only when column 18 is allowed to be visible.
-                    If Users_CheckL(16) = True Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                         .Item(18, X).Value = Read_Balance(.Item(2, X).Value, .Item(0, X).Value, .Item(9, X).Value)
                     End If
                     Call Read_NameE(.Item(2, X).Value, .Item(19, X).Value, .Item(20, X).Value)

@@ -163,21 +163,21 @@ Partial Public Class FrmSNE1
             If Users_CheckL(56) = False Or Users_CheckL(66) = False Or Users_CheckL(76) = False Then
                 ' DatabaseType 0 compares against a quoted 'False'. Other types use a bare
                 ' boolean.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSearch(3) = GSearch(3) & " And SP = 'False'"
                 Else
                     GSearch(3) = GSearch(3) & " And SP = False"
                 End If
             End If
             If Users_CheckL(57) = False Or Users_CheckL(67) = False Or Users_CheckL(77) = False Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSearch(3) = GSearch(3) & " And Send = 'False'"
                 Else
                     GSearch(3) = GSearch(3) & " And Send = False"
                 End If
             End If
             If Users_CheckL(58) = False Or Users_CheckL(68) = False Or Users_CheckL(78) = False Then
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     GSearch(3) = GSearch(3) & " And Send = 'True'"
                 Else
                     GSearch(3) = GSearch(3) & " And Send = True"

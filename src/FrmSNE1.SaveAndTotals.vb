@@ -115,7 +115,7 @@ Partial Public Class FrmSNE1
     Private Sub Majed()
         On Error Resume Next
         '----------------------------------------
-        If Not (Users_CheckL(0)) And New_Edit(9) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not (Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)) And New_Edit(9) And Val(Users_ACC_T_Num3) > 0 Then
             Dim Date1 As DateTime = SDate.Value
             Date1 = DateAdd("D", Val(Users_ACC_T_Num3) - 1, Date1)
             If Not (Now.Date <= Date1) Then
@@ -151,7 +151,7 @@ Partial Public Class FrmSNE1
         '------------------------------
         CmdExp.Enabled = True
         CmdImage.Enabled = True
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         Edit_E.Enabled = Users_CheckL(12)
         Move_E.Enabled = Users_CheckL(161)

@@ -249,7 +249,7 @@ SaveFailed:
     Private Sub Infor_Stock(ByVal R As Integer)
         On Error Resume Next
         Dim SInfo As String = DG1.Item(2, R).Value & " - " & DG1.Item(3, R).Value & vbCrLf & "Warehouse: " & DG1.Item(0, R).Value
-        If Users_CheckL(16) Then
+        If Users_CheckL(Enum_CheckL.Balance_Stock) Then
             SInfo = SInfo & vbCrLf & "Balance: " & Read_Balance(DG1.Item(2, R).Value, DG1.Item(0, R).Value, DG1.Item(9, R).Value) & " " & DG1.Item(9, R).Value
         End If
         DG1.Item(2, R).ToolTipText = SInfo
@@ -293,13 +293,13 @@ SaveFailed:
     ''' Adds the rows of SQL to DS.Tables(STable), as Read_To_DataSet does.
     ''' </summary>
     Private Sub Read_Sql(ByVal SQL As String, ByVal STable As String, ByVal ParamArray Values() As Object)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim DA As New SqlClient.SqlDataAdapter(CType(Sql_Command(SQL, Values), SqlClient.SqlCommand))
             DA.Fill(DS, STable)
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Dim DA As New OleDb.OleDbDataAdapter(CType(Sql_Command(SQL, Values), OleDb.OleDbCommand))
             DA.Fill(DS, STable)
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(CType(Sql_Command(SQL, Values), MySql.Data.MySqlClient.MySqlCommand))
             DA.Fill(DS, STable)
         End If

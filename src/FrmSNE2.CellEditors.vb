@@ -18,7 +18,7 @@ Partial Public Class FrmSNE2
                     ' Columns 8 and 10 to 14 are stored as numbers through Val, so text that is
                     ' not numeric becomes 0. All other columns are passed to Check_Wafa.
                     If Col = 8 Or (Col >= 10 And Col <= 14) Then
-                        If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(0) = False And Users_CheckL(16) = True Then
+                        If Users_EmpChk(94) = True And Col = 8 And Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             If Val(Text1.Text) > .Item(18, Row).Value Then
                                 MsgBox("The required quantity is more than available in warehouse", MsgBoxStyle.Exclamation, STitle)
                                 ' When the quantity exceeds the warehouse balance in column 18,
@@ -30,7 +30,7 @@ Partial Public Class FrmSNE2
 
                         .Item(Col, Row).Value = Val(Text1.Text)
                         Sum_Qty(Col, Row)
-                        If Users_Check(18) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(0) = False Then
+                        If Users_Check(Enum_Check.Warning_Lower_Price) = True And (Col = 10 Or Col = 12 Or Col = 13) And Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False Then
                             ' The item code from column 2 has its quotes doubled before being
                             ' placed in the SQL text.
                             Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, Row).Value & "", "'", "''") & "'", "Stock_A", DS)
@@ -394,8 +394,8 @@ Partial Public Class FrmSNE2
                     DG1.Item(11, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("VAT").ToString
                 End If
                 DG1.Item(12, Row).Value = Get_UPrice(DG1.Item(2, Row).Value, SCode.Text, DG1.Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                If Users_CheckL(16) = True Then
-                    ' The balance in column 18 is filled only when Users_CheckL(16) is set. The
+                If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
+                    ' The balance in column 18 is filled only when Users_CheckL(Enum_CheckL.Balance_Stock) is set. The
                     ' quantity check in PSetCellValue compares against this column.
                     DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
                 End If
@@ -446,7 +446,7 @@ Partial Public Class FrmSNE2
                         DG1.Item(11, Row).Value = DS.Tables("Stock_A").Rows(0).Item("VAT").ToString
                     End If
                     DG1.Item(12, Row).Value = Get_UPrice(DG1.Item(2, Row).Value, SCode.Text, DG1.Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                    If Users_CheckL(16) = True Then
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                         DG1.Item(18, Row).Value = Read_Balance(DG1.Item(2, Row).Value, DG1.Item(0, Row).Value, DG1.Item(9, Row).Value)
                     End If
                     DG1.Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString

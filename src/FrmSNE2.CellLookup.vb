@@ -20,10 +20,10 @@ Partial Public Class FrmSNE2
                     Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlValue & "'", "Stock_V", DS)
                     If DS.Tables("Stock_V").Rows.Count > 0 Then
                         .Item(0, Row).Value = TextValue
-                        ' Column 18 is filled only when Users_CheckL(16) is True. The balance
+                        ' Column 18 is filled only when Users_CheckL(Enum_CheckL.Balance_Stock) is True. The balance
                         ' depends on columns 2, 0 and 9, so it is read again whenever one of them
                         ' changes.
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                     End If
@@ -77,7 +77,7 @@ Partial Public Class FrmSNE2
                         ' The price depends on the code and type written just above, so it must
                         ' stay after them.
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString
@@ -117,7 +117,7 @@ Partial Public Class FrmSNE2
                             .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0).Item("VAT").ToString
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString
@@ -174,7 +174,7 @@ Partial Public Class FrmSNE2
                             .Item(11, Row).Value = DS.Tables("Stock_A").Rows(0).Item("VAT").ToString
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         .Item(19, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameE").ToString
@@ -201,7 +201,7 @@ Partial Public Class FrmSNE2
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                         End If
                         .Item(12, Row).Value = Get_UPrice(.Item(2, Row).Value, SCode.Text, .Item(9, Row).Value, TSale.Text, Val(SolM.Text), SMoney.Text, True)
-                        If Users_CheckL(16) = True Then
+                        If Users_CheckL(Enum_CheckL.Balance_Stock) = True Then
                             .Item(18, Row).Value = Read_Balance(.Item(2, Row).Value, .Item(0, Row).Value, .Item(9, Row).Value)
                         End If
                         Call Sum_Qty(Col, Row)

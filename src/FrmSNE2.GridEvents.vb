@@ -206,7 +206,7 @@ Partial Public Class FrmSNE2
             ' DatabaseType picks the connection. Types 0 and 1 quote names with square brackets;
             ' type 2 (MySQL) uses plain names, since MySQL does not accept bracket quoting.
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' & "" turns an empty cell (Nothing) into "", so the parameter is never Nothing.
@@ -218,7 +218,7 @@ Partial Public Class FrmSNE2
                 If GDR.HasRows = True Then T_NumRec = GDR("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value & "")
@@ -227,7 +227,7 @@ Partial Public Class FrmSNE2
                 If AccessDR.HasRows = True Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG1.Item(2, DG1.CurrentRow.Index).Value & "")
@@ -386,7 +386,7 @@ Partial Public Class FrmSNE2
             EditCustomer.Visible = False
             MoveCustomer.Visible = False
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")
@@ -395,7 +395,7 @@ Partial Public Class FrmSNE2
                 If GDR.HasRows = True Then T_NumRec = GDR("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")
@@ -404,7 +404,7 @@ Partial Public Class FrmSNE2
                 If AccessDR.HasRows = True Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")

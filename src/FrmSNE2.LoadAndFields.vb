@@ -23,7 +23,7 @@ Partial Public Class FrmSNE2
     Private Function SqlText(ByVal Value As String) As String
         ' Backslashes are doubled only for type 2, the backend that uses the MySQL command
         ' objects. Single quotes are doubled for every backend.
-        If DatabaseType = 2 Then Value = Replace(Value, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Replace(Value, "\", "\\")
         Return Replace(Value, "'", "''")
     End Function
 
@@ -116,12 +116,12 @@ Partial Public Class FrmSNE2
         On Error Resume Next
         If SCode.Text <> "" Then
             Dim DSC As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Type 0 compares NoName with the string 'False'. Types 1 and 2 compare it with
                 ' the boolean literal False.
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DSC)
             End If
-            If DatabaseType = 1 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = False", "ACC_A", DSC)
             End If
             If DSC.Tables("ACC_A").Rows.Count > 0 Then
@@ -144,10 +144,10 @@ Partial Public Class FrmSNE2
         ' non-empty, so this handler does not run again.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DSC As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = 'False'", "ACC_A", DSC)
             End If
-            If DatabaseType = 1 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = False", "ACC_A", DSC)
             End If
 
@@ -164,10 +164,10 @@ Partial Public Class FrmSNE2
         On Error Resume Next
         If CCode.Text <> "" Then
             Dim DSC As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = 'False'", "ACC_B", DSC)
             End If
-            If DatabaseType = 1 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(CCode.Text) & "' And [NoName] = False", "ACC_B", DSC)
             End If
             If DSC.Tables("ACC_B").Rows.Count > 0 Then
@@ -192,10 +192,10 @@ Partial Public Class FrmSNE2
         ' sets Allow itself.
         If Customer.Text <> "" And CCode.Text = "" Then
             Dim DSC As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & SqlText(Customer.Text) & "' And [NoName] = 'False'", "ACC_B", DSC)
             End If
-            If DatabaseType = 1 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = '" & SqlText(Customer.Text) & "' And [NoName] = False", "ACC_B", DSC)
             End If
             If DSC.Tables("ACC_B").Rows.Count > 0 Then
@@ -303,7 +303,7 @@ Partial Public Class FrmSNE2
             ' entered here becomes the next search text.
             If SFind = "" Then Exit Sub
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & SqlText(SFind) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 ' Read runs before HasRows. Only the first matching row's Number is used, and the
@@ -319,7 +319,7 @@ Partial Public Class FrmSNE2
                 Exit Sub
             End If
 
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "Select [Number] From [Stock_F] Where [NumInv] = '" & SqlText(SFind) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -332,7 +332,7 @@ Partial Public Class FrmSNE2
                 Exit Sub
             End If
 
-            If DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "Select Number From Stock_F Where NumInv = '" & SqlText(SFind) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -232,7 +232,7 @@ Partial Public Class FrmSNE2
     Private Sub Is_Older()
         On Error Resume Next
         If Users_Check(6) = True Then Ok = True : Exit Sub
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Only rows with CodeInv 0 or 8 and above count as sales, so other documents may share
             ' the number.
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = @NumInv"
@@ -245,7 +245,7 @@ Partial Public Class FrmSNE2
             Ok = (GDR.HasRows = False) OrElse (GDR.Item("Number") = NumRec)
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' OleDb binds parameters by position, so the placeholder is ? and the name given is
             ' not used.
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And [NumInv] = ?"
@@ -257,7 +257,7 @@ Partial Public Class FrmSNE2
             Ok = (AccessDR.HasRows = False) OrElse (AccessDR.Item("Number") = NumRec)
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number from Stock_F Where (CodeInv = 0 Or CodeInv >= 8) And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)

@@ -145,10 +145,10 @@ Partial Public Class FrmSNE2
             GSearch(5) = "SELECT Number FROM Stock_F Where NoInv = 'نقاط البيع'"
             ' DatabaseType 0 compares Send against a quoted string, any other type against a bare
             ' boolean literal.
-            If Users_CheckL(107) = False And DatabaseType = 0 Then GSearch(5) = GSearch(5) & " And Send = 'False'"
-            If Users_CheckL(107) = False And DatabaseType <> 0 Then GSearch(5) = GSearch(5) & " And Send = False"
-            If Users_CheckL(108) = False And DatabaseType = 0 Then GSearch(5) = GSearch(5) & " And Send = 'True'"
-            If Users_CheckL(108) = False And DatabaseType <> 0 Then GSearch(5) = GSearch(5) & " And Send = True"
+            If Users_CheckL(107) = False And DatabaseType = DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = 'False'"
+            If Users_CheckL(107) = False And DatabaseType <> DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = False"
+            If Users_CheckL(108) = False And DatabaseType = DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = 'True'"
+            If Users_CheckL(108) = False And DatabaseType <> DatabaseTypes.SQLServer Then GSearch(5) = GSearch(5) & " And Send = True"
             ' Ordering by Date then NumB fixes the browse order shown by ShowPosition.
             GSearch(5) = GSearch(5) & " Order By Date, NumB"
         End If

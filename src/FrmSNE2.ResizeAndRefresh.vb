@@ -145,7 +145,7 @@ Partial Public Class FrmSNE2
 
             ' Column 18 is guarded by Users_CheckL, not Users_Check. Ref fills it only under the
             ' same check.
-            If Not Users_CheckL(16) Then DG1.Columns(18).Visible = False
+            If Not Users_CheckL(Enum_CheckL.Balance_Stock) Then DG1.Columns(18).Visible = False
 
             If Not Users_Check(27) Then DG1.Columns(19).Visible = False
 
@@ -265,7 +265,7 @@ Partial Public Class FrmSNE2
                     DG1.Item(17, I1).Value = Format(CDate(DS.Tables("Stock_G").Rows(I1).Item("Date2").ToString), "dd/MM/yyyy")
 
                     ' The balance is looked up only when column 18 can be shown.
-                    If Users_CheckL(16) Then DG1.Item(18, I1).Value = Read_Balance(DG1.Item(2, I1).Value, DG1.Item(0, I1).Value, DG1.Item(9, I1).Value)
+                    If Users_CheckL(Enum_CheckL.Balance_Stock) Then DG1.Item(18, I1).Value = Read_Balance(DG1.Item(2, I1).Value, DG1.Item(0, I1).Value, DG1.Item(9, I1).Value)
 
                     Call Read_NameE(DG1.Item(2, I1).Value, DG1.Item(19, I1).Value, DG1.Item(20, I1).Value)
 

@@ -60,7 +60,7 @@ Partial Public Class FrmSNE2
         On Error Resume Next
         Dim Da As Date
         ' Users with right 0 are exempt from the edit period.
-        If Users_CheckL(0) = False And _
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And _
             New_Edit(18) = True And Val(Users_ACC_T_Num3) > 0 Then
             Da = SDate.Value
             ' Editing is allowed for Num3 days counting the entry date, e.g. entered on day 1 with
@@ -72,7 +72,7 @@ Partial Public Class FrmSNE2
         Audit.Enabled = Users_CheckL(110)
         CmdNew.Enabled = Users_CheckL(103)
         CmdPrint.Enabled = Users_CheckL(105)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         Edit_E.Enabled = Users_CheckL(12)
         Move_E.Enabled = Users_CheckL(161)

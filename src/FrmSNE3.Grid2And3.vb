@@ -144,7 +144,7 @@ Partial Public Class FrmSNE3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = Nothing
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Convert.ToString turns a Nothing cell value into a string, so the parameter
@@ -162,7 +162,7 @@ Partial Public Class FrmSNE3
                 ' that other code opens on it.
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' This placeholder is a positional "?", so the name given to the parameter is not
                 ' matched against it.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -175,7 +175,7 @@ Partial Public Class FrmSNE3
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG2.Item(2, DG2.CurrentRow.Index).Value))
@@ -358,7 +358,7 @@ Partial Public Class FrmSNE3
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = Nothing
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG3.Item(2, DG3.CurrentRow.Index).Value))
@@ -369,7 +369,7 @@ Partial Public Class FrmSNE3
                 End If
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
                 AccessCmd.Parameters.Clear()
                 AccessCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG3.Item(2, DG3.CurrentRow.Index).Value))
@@ -380,7 +380,7 @@ Partial Public Class FrmSNE3
                 End If
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", Convert.ToString(DG3.Item(2, DG3.CurrentRow.Index).Value))

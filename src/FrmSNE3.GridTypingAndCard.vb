@@ -167,7 +167,7 @@ Partial Public Class FrmSNE3
     Private Sub Is_Older()
         On Error Resume Next
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' The shared command is cleared before and after use, so no parameters are carried
             ' over from other queries.
             GSQLCmd.Parameters.Clear()
@@ -191,7 +191,7 @@ Partial Public Class FrmSNE3
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.Parameters.Clear()
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInvE] = @NoInvE And [NumInv] = @NumInv"
             ' Parameters are added in the order they appear in the SQL. Keep that order for
@@ -211,7 +211,7 @@ Partial Public Class FrmSNE3
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.Parameters.Clear()
             ' MySQL does not accept square-bracket names, so they are left out here.
             MySQLCmd.CommandText = "Select Number from Stock_F Where NoInvE = @NoInvE And NumInv = @NumInv"

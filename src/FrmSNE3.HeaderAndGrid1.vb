@@ -244,7 +244,7 @@ Partial Public Class FrmSNE3
             T_NumRec = Nothing
             ' DatabaseType picks the provider: 0 SQL Server, 1 Access, 2 MySQL. The commands are
             ' shared, so their parameters are cleared before and after each use.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 GSQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))
@@ -253,7 +253,7 @@ Partial Public Class FrmSNE3
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' The Access query uses a positional ? placeholder, so only the parameter's order
                 ' matters, not its name.
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = ?"
@@ -263,7 +263,7 @@ Partial Public Class FrmSNE3
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()
                 MySQLCmd.Parameters.AddWithValue("@Code", CStr(DG1(2, DG1.CurrentRow.Index).Value))

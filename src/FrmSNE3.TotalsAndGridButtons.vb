@@ -85,7 +85,7 @@ Partial Public Class FrmSNE3
         ' Users without right 0 who have a day limit lose editing once today is past the entry
         ' date plus the limit minus one. For example, with a limit of 3 and an entry dated day 10,
         ' editing is allowed through day 12 and blocked from day 13.
-        If Not Users_CheckL(0) And New_Edit(15) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(15) And Val(Users_ACC_T_Num3) > 0 Then
             Dim SD As Date = SDate.Value
             SD = DateAdd("D", Val(Users_ACC_T_Num3) - 1, SD)
 

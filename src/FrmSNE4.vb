@@ -590,7 +590,7 @@ Public Class FrmSNE4
     End Sub
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'مناقلة' And [NumInv] = '" & SqlText(NumInv.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -604,7 +604,7 @@ Public Class FrmSNE4
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [NoInv] = 'مناقلة' And [NumInv] = '" & SqlText(NumInv.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -618,7 +618,7 @@ Public Class FrmSNE4
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' Same check as the branches above, written without square brackets because MySQL does
             ' not accept bracketed names.
             MySqlcmd.CommandText = "Select Number from Stock_F Where NoInv = 'مناقلة' And NumInv = '" & SqlText(NumInv.Text) & "'"
@@ -818,10 +818,10 @@ Public Class FrmSNE4
     End Sub
     Private Sub Majed()
         On Error Resume Next
-        ' This is a day limit on editing. Unless Users_CheckL(0) holds, a card older than
+        ' This is a day limit on editing. Unless Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) holds, a card older than
         ' Users_ACC_T_Num3 days cannot be saved. With a limit of 3 and a card dated the 1st, D is
         ' the 3rd, so from the 4th on Save is disabled.
-        If Not Users_CheckL(0) And New_Edit(16) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(16) And Val(Users_ACC_T_Num3) > 0 Then
             Dim D As Date = SDate.Value
             D = DateAdd("D", Val(Users_ACC_T_Num3) - 1, D)
             ' New_Edit(16) stays False until CmdNew sets it back, so the lock also holds after the
@@ -1310,19 +1310,19 @@ Public Class FrmSNE4
             ' The menu stays open without blocking, and the product lookup below sets T_NumRec,
             ' tCode and tGroup for the Product Card and Statement items.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(DG.Item(2, DG.CurrentRow.Index).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = '" & SqlText(DG.Item(2, DG.CurrentRow.Index).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = '" & SqlText(DG.Item(2, DG.CurrentRow.Index).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -287,7 +287,7 @@ Partial Public Class FrmSNE5
 
             ' ContextMenuStrip.Show returns without waiting, so this lookup runs while the menu is
             ' open. It fills T_NumRec before an item editor or movement report can be picked.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 GSQLCmd.CommandText = "SELECT * FROM [Stock_A] Where [Code] = @Code"
                 ' The command object is shared, so parameters are cleared before and after use.
@@ -305,7 +305,7 @@ Partial Public Class FrmSNE5
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 ' OleDb binds parameters by position, not by name, so this command must keep
                 ' exactly one parameter. Its name is ignored.
@@ -321,7 +321,7 @@ Partial Public Class FrmSNE5
                 AccessDR.Close()
                 AccessCmd.Parameters.Clear()
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLCmd.CommandText = "SELECT * FROM Stock_A Where Code = @Code"
                 MySQLCmd.Parameters.Clear()

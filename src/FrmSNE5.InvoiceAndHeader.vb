@@ -163,9 +163,9 @@ Partial Public Class FrmSNE5
             Dim RDataSet As New DataSet
             ' DatabaseType 0 compares NoName with the text 'False'. Types 1 and 2 compare it with
             ' the boolean literal.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = " & "'" & Replace(SCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", RDataSet)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = " & "'" & Replace(SCode.Text, "'", "''") & "' And [NoName] = False", "ACC_A", RDataSet)
             End If
             If RDataSet.Tables("ACC_A").Rows.Count > 0 Then
@@ -192,9 +192,9 @@ Partial Public Class FrmSNE5
         ' SCode_TextChanged, which reloads SName from the same record.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim RDataSet As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = " & "'" & Replace(SName.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_A", RDataSet)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = " & "'" & Replace(SName.Text, "'", "''") & "' And [NoName] = False", "ACC_A", RDataSet)
             End If
             If RDataSet.Tables("ACC_A").Rows.Count > 0 Then
@@ -210,9 +210,9 @@ Partial Public Class FrmSNE5
         On Error Resume Next
         If CCode.Text <> "" Then
             Dim RDataSet As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = " & "'" & Replace(CCode.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", RDataSet)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = " & "'" & Replace(CCode.Text, "'", "''") & "' And [NoName] = False", "ACC_B", RDataSet)
             End If
             If RDataSet.Tables("ACC_B").Rows.Count > 0 Then
@@ -239,9 +239,9 @@ Partial Public Class FrmSNE5
         ' CCode re-runs the code lookup.
         If Customer.Text <> "" And CCode.Text = "" Then
             Dim RDataSet As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = " & "'" & Replace(Customer.Text, "'", "''") & "' And [NoName] = 'False'", "ACC_B", RDataSet)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Call Read_To_DataSet("SELECT * FROM [ACC_B] Where [Name] = " & "'" & Replace(Customer.Text, "'", "''") & "' And [NoName] = False", "ACC_B", RDataSet)
             End If
             If RDataSet.Tables("ACC_B").Rows.Count > 0 Then

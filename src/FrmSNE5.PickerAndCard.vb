@@ -288,7 +288,7 @@ Partial Public Class FrmSNE5
     ''' </summary>
     Private Sub Is_Older()
         'On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Kind 4 matches the "4" passed to Read_NumB_Stock_F in Fill_Card when a new
             ' number is issued.
             GSQLCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = @NumInv"
@@ -309,7 +309,7 @@ Partial Public Class FrmSNE5
             ' command can be used again.
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_F] Where [CodeInv] = 4 And [NumInv] = @NumInv"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@NumInv", NumInv.Text)
@@ -326,7 +326,7 @@ Partial Public Class FrmSNE5
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             ' The same query without brackets, since MySQL does not quote names with [ ].
             MySQLCmd.CommandText = "Select Number from Stock_F Where CodeInv = 4 And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()

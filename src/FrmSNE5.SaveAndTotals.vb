@@ -130,7 +130,7 @@ SaveError:
     End Function
 
     Private Sub Majed()
-        If Not Users_CheckL(0) And New_Edit(17) And Val(Users_ACC_T_Num3) > 0 Then
+        If Not Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) And New_Edit(17) And Val(Users_ACC_T_Num3) > 0 Then
             Dim SDDate As Date
             SDDate = SDate.Value
             ' This sets the edit window. With a limit of 3 days and an order date D, the last

@@ -387,7 +387,7 @@ Partial Public Class FrmSNE6
 
         ' The three branches run the same query: 0 through SqlClient with named @ parameters, 1
         ' through OleDb, 2 through MySQL Connector. They must be changed together.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_L] Where [NoInvE] = @NoInvE And [NumInv] = @NumInv"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@NoInvE", NoInv.Text)
@@ -413,7 +413,7 @@ Partial Public Class FrmSNE6
             GDR.Close()
             GSQLCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             ' OleDb binds parameters by position, not by name, so these two AddWithValue calls
             ' must stay in the same order as the two ? marks; the names given are ignored.
@@ -437,7 +437,7 @@ Partial Public Class FrmSNE6
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number from Stock_L Where NoInvE = @NoInvE And NumInv = @NumInv"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@NoInvE", NoInv.Text)

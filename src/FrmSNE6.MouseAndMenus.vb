@@ -56,7 +56,7 @@ Partial Public Class FrmSNE6
             ' below are set before any menu item's Click handler can run.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             T_NumRec = 0
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = @Code"
                 GSQLCmd.Parameters.Clear()
                 ' Appending "" turns a Nothing cell value into an empty string before it is bound.
@@ -69,7 +69,7 @@ Partial Public Class FrmSNE6
                 GDR.Close()
                 GSQLCmd.Parameters.Clear()
             Else
-                If DatabaseType = 1 Then
+                If DatabaseType = DatabaseTypes.Access Then
                     ' OleDb binds "?" placeholders by position, so the name given in AddWithValue
                     ' is not used for matching.
                     AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = ?"
@@ -81,7 +81,7 @@ Partial Public Class FrmSNE6
                     AccessDR.Close()
                     AccessCmd.Parameters.Clear()
                 Else
-                    If DatabaseType = 2 Then
+                    If DatabaseType = DatabaseTypes.MySql Then
                         MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = @Code"
                         MySQLCmd.Parameters.Clear()
                         MySQLCmd.Parameters.AddWithValue("@Code", DG2.Item(2, DG2.CurrentRow.Index).Value & "")

@@ -263,7 +263,7 @@ SaveError:
         ' Users without right 0 lose Save once today passes SDate plus Users_ACC_T_Num3 minus
         ' one days. With 3 and SDate on the 10th, the 12th is the last day Save stays enabled.
         ' New_Edit(13) is only set False here, so a later call never turns Save back on.
-        If Users_CheckL(0) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim D As Date = SDate.Value
             D = DateAdd("D", Val(Users_ACC_T_Num3) - 1, D)
             If Now.Date > D Then New_Edit(13) = False
@@ -273,7 +273,7 @@ SaveError:
         CmdNew.Enabled = Users_CheckL(123)
         CmdPrint.Enabled = Users_CheckL(125)
         SP.Visible = Users_CheckL(126)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         MoveAC.Enabled = Users_CheckL(153)
         EditCustomer.Enabled = Users_CheckL(2)

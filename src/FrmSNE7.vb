@@ -87,7 +87,7 @@ Public Class FrmSNE7
     ''' </summary>
     Private Function SqlText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
     ''' <summary>
@@ -96,17 +96,17 @@ Public Class FrmSNE7
     ''' </summary>
     Private Sub Is_Older()
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] from [Stock_L] Where [NoInvE] = '" & SqlText(NoInv.Text) & "' And [NumInv] = '" & SqlText(NumInv.Text) & "'"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Not GDR.HasRows Then Ok = True Else If GDR.Item("Number") = NumRec Then Ok = True Else If GDR.Item("Number") <> NumRec Then Ok = False
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] from [Stock_L] Where [NoInvE] = '" & SqlText(NoInv.Text) & "' And [NumInv] = '" & SqlText(NumInv.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Not AccessDR.HasRows Then Ok = True Else If AccessDR.Item("Number") = NumRec Then Ok = True Else If AccessDR.Item("Number") <> NumRec Then Ok = False
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number from Stock_L Where NoInvE = '" & SqlText(NoInv.Text) & "' And NumInv = '" & SqlText(NumInv.Text) & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then Ok = True Else If MyDR.Item("Number") = NumRec Then Ok = True Else If MyDR.Item("Number") <> NumRec Then Ok = False
             MyDR.Close()
@@ -242,14 +242,14 @@ Public Class FrmSNE7
     ''' </summary>
     Private Sub Majed()
         On Error Resume Next
-        If Users_CheckL(0) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
+        If Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False And New_Edit(13) = True And Val(Users_ACC_T_Num3) > 0 Then
             Dim D As Date = SDate.Value : D = DateAdd("D", Val(Users_ACC_T_Num3) - 1, D)
             If Now.Date > D Then New_Edit(13) = False
         End If
         Button1.Enabled = True
         CmdSave.Enabled = New_Edit(13)
         CmdNew.Enabled = Users_CheckL(123)
-        CmdMaster.Enabled = Users_CheckL(0)
+        CmdMaster.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
         EditAC.Enabled = Users_CheckL(2)
         MoveAC.Enabled = Users_CheckL(153)
         ' The voucher and photo buttons need records that already exist.
@@ -404,9 +404,9 @@ Public Class FrmSNE7
         On Error Resume Next
         If SCode.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(SCode.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -428,9 +428,9 @@ Public Class FrmSNE7
         ' lookup.
         If SName.Text <> "" And SCode.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(SName.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -446,9 +446,9 @@ Public Class FrmSNE7
         On Error Resume Next
         If E_Code.Text <> "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(E_Code.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(E_Code.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -468,9 +468,9 @@ Public Class FrmSNE7
         On Error Resume Next
         If E_Name.Text <> "" And E_Code.Text = "" Then
             Dim DS As New DataSet
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(E_Name.Text) & "' And [NoName] = 'False'", "ACC_A", DS)
-            ElseIf DatabaseType = 1 Or DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & SqlText(E_Name.Text) & "' And [NoName] = False", "ACC_A", DS)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then

@@ -18,7 +18,7 @@ Public Class FrmSPA1
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
     ''' <summary>
@@ -29,11 +29,11 @@ Public Class FrmSPA1
         On Error Resume Next
         ' Date literal syntax depends on the provider: quoted for SQL Server (0) and MySQL (2),
         ' #-delimited for Access (1). R_Date must give a format the active engine can parse.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
 
@@ -56,10 +56,10 @@ Public Class FrmSPA1
         S1 &= " And (Stock_F.NoInv = 'مبيعات' Or Stock_F.NoInv = 'مشتريات' Or Stock_F.NoInv = 'مر.مبيعات' Or Stock_F.NoInv = 'مر.مشتريات')"
         ' SQL Server (0) compares SP with the string 'True', while Access and MySQL use a boolean
         ' literal.
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And Stock_F.SP = 'True'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And Stock_F.SP = True"
         End If
         ' Is_SP is False only while Load is still running, so only calls made before Load finishes
@@ -149,7 +149,7 @@ Public Class FrmSPA1
         DG.DataSource = Nothing
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Column order in this SELECT fixes the grid indices used below and elsewhere. Column
             ' 0 (ACC_D_E.Number) is hidden and serves as the record key for delete and edit.
             GSQLCmd = New SqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Code, Stock_F.Name," & _
@@ -160,7 +160,7 @@ Public Class FrmSPA1
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Code, Stock_F.Name," & _
                                          " ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date" & _
                                          " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
@@ -169,7 +169,7 @@ Public Class FrmSPA1
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInv, Stock_F.Code, Stock_F.Name," & _
                                         " ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date" & _
                                         " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
@@ -206,7 +206,7 @@ Public Class FrmSPA1
         ' This totals block is repeated in P03_Click, so change both together.
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الدفعات : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Users_Check(33) decides whether amounts are multiplied or divided by SolM before
                 ' summing.
                 If Users_Check(33) = True Then
@@ -223,7 +223,7 @@ Public Class FrmSPA1
                 ' Net total is received minus paid. Example: SMaden 500 and SDaen 200 give 300.
                 Total.Text = "المبلغ الإجمالي : " & Math.Round((GDR.Item("SMaden") - GDR.Item("SDaen")), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                 Else
@@ -235,7 +235,7 @@ Public Class FrmSPA1
                 TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                 Total.Text = "المبلغ الإجمالي : " & Math.Round((AccessDR.Item("SMaden") - AccessDR.Item("SDaen")), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                 Else
@@ -323,7 +323,7 @@ Public Class FrmSPA1
             ' filters of that refresh, not edits made since.
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الدفعات : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) = True Then
                         GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                     Else
@@ -335,7 +335,7 @@ Public Class FrmSPA1
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round((GDR.Item("SMaden") - GDR.Item("SDaen")), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) = True Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                     Else
@@ -347,7 +347,7 @@ Public Class FrmSPA1
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round((AccessDR.Item("SMaden") - AccessDR.Item("SDaen")), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) = True Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
                     Else
@@ -432,11 +432,11 @@ Public Class FrmSPA1
         ' applied.
         Dim SWhere1 As String = ""
         Dim SWhere2 As String = ""
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             SWhere1 = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             SWhere1 = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             SWhere1 = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
         SWhere1 &= " And E_Code Like '%" & Sql_Text(SCode.Text) & "%' And Name Like '%" & Sql_Text(SName.Text) & "%' And CodeD Like '%" & Sql_Text(CodeD.Text) & "%' And NameD Like '%" & Sql_Text(NameD.Text) & "%' And E_Note Like '%" & Sql_Text(Note.Text) & "%' And Note Like '%" & Sql_Text(Note.Text) & "%' And Type = 0 And NumDoc <> 0 And Code = 2"
@@ -450,10 +450,10 @@ Public Class FrmSPA1
         End Select
         SWhere2 = " Where NoInv Like '%" & Sql_Text(NoInv.Text) & "%' And NumInv Like '%" & Sql_Text(SNumDoc.Text) & "%'"
         SWhere2 &= " And (NoInv = 'مبيعات' Or NoInv = 'مشتريات' Or NoInv = 'مر.مبيعات' Or NoInv = 'مر.مشتريات')"
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             SWhere2 &= " And SP = 'True'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             SWhere2 &= " And SP = True"
         End If
         Call Read_To_DataSet("SELECT * FROM [ACC_D_E]" & SWhere1, "ACC_D_E", DS)

@@ -17,7 +17,7 @@ Public Class FrmSPA6
         ' it''s. MySQL also reads a backslash inside a string as an escape, so for DatabaseType 2
         ' a\b becomes a\\b as well.
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
     ''' <summary>
@@ -27,14 +27,14 @@ Public Class FrmSPA6
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             ' This engine takes date literals between # signs, where the other two take quoted
             ' strings. Both bounds come from R_Date, so the pickers must hold values that format
             ' as the engine expects.
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
 
@@ -65,8 +65,8 @@ Public Class FrmSPA6
 
         ' On SQL Server SP is compared with the string 'True'. The other engines take the boolean
         ' literal.
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And Stock_L.SP = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And Stock_L.SP = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And Stock_L.SP = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And Stock_L.SP = True"
         ' Added only while Is_SP is False. Load sets Is_SP to True before its first refresh.
         If Not Is_SP Then S1 = S1 & " And ACC_D_E.Number = 0"
 
@@ -156,7 +156,7 @@ Public Class FrmSPA6
         DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' SWhere filters on Stock_L columns, so the INNER JOIN must stay. The column order
             ' fixes the indexes used below. Column 0, Number, is the key that edit and delete
             ' read.
@@ -167,7 +167,7 @@ Public Class FrmSPA6
             GDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -175,7 +175,7 @@ Public Class FrmSPA6
             AccessDR.Close()
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -218,7 +218,7 @@ Public Class FrmSPA6
             '-----------
             'على حسب المدفوع في الجدول
             '-----------
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Users_Check(33) decides whether amounts are multiplied or divided by SolM.
                 ' Example: Maden 100 with SolM 4 sums as 400 or as 25.
                 If Users_Check(33) Then
@@ -240,7 +240,7 @@ Public Class FrmSPA6
 #Enable Warning BC42016 ' Conversion from Object to String
                 '-----------
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 Else
@@ -258,7 +258,7 @@ Public Class FrmSPA6
 #Enable Warning BC42016 ' Conversion from Object to String
                 '-----------
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 Else
@@ -374,7 +374,7 @@ Public Class FrmSPA6
                 '----------
                 'على حسب المدفوع في الجدول
                 '----------
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     Else
@@ -388,7 +388,7 @@ Public Class FrmSPA6
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(GDR("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round(GDR("SMaden") - GDR("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     Else
@@ -402,7 +402,7 @@ Public Class FrmSPA6
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round(AccessDR("SMaden") - AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     Else
@@ -501,11 +501,11 @@ Public Class FrmSPA6
 
         Dim S$ = "", S1$ = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
 
@@ -528,8 +528,8 @@ Public Class FrmSPA6
         S1 = " Where NoInv Like '%" & Sql_Text(NoInv.Text) & "%' And NumInv Like '%" & Sql_Text(SNumDoc.Text) & "%'"
         S1 = S1 & " And (NoInv <> 'فاتورة شراء' And NoInv <> 'فاتورة مصروف' And NoInv <> 'مرتجع شراء')"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then S1 = S1 & " And SP = 'True'"
-        If CheckBox5.Checked And DatabaseType <> 0 Then S1 = S1 & " And SP = True"
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then S1 = S1 & " And SP = 'True'"
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then S1 = S1 & " And SP = True"
 
         Call Read_To_DataSet("SELECT * FROM [ACC_D_E]" & S, "ACC_D_E", DS)
         Call Read_To_DataSet("SELECT * FROM [Stock_L]" & S1, "Stock_L", DS)

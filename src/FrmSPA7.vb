@@ -15,7 +15,7 @@ Public Class FrmSPA7
     ''' treats backslash as an escape, so backslashes are doubled there as well as quotes.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
     ''' <summary>
@@ -26,11 +26,11 @@ Public Class FrmSPA7
     ''' </summary>
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where ACC_D_E.E_Date Between " & "'" & Format(FDate.Value, R_Date) & "' And " & "'" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where ACC_D_E.E_Date Between " & "#" & Format(FDate.Value, R_Date) & "# And " & "#" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where ACC_D_E.E_Date Between " & "'" & Format(FDate.Value, R_Date) & "' And " & "'" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
 
@@ -50,12 +50,12 @@ Public Class FrmSPA7
         S1 = S1 & " And (Stock_L.NoInv = 'فاتورة شراء' Or " & _
                   "Stock_L.NoInv = 'فاتورة مصروف' Or Stock_L.NoInv = 'مرتجع شراء')"
         '--------------------------------------------------------
-        If CheckBox5.Checked = True And DatabaseType = 0 Then
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then
             ' SQL Server compares SP with the string 'True', and the other databases take a
             ' boolean literal.
             S1 = S1 & " And Stock_L.SP = 'True'"
         End If
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 = S1 & " And Stock_L.SP = True"
         End If
         '--------------------------------------------------------
@@ -147,7 +147,7 @@ Public Class FrmSPA7
         DG.ClearSelection()
         DG.DataSource = Nothing
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, Stock_L.CCode," & _
                                 " ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & _
                                 SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
@@ -159,7 +159,7 @@ Public Class FrmSPA7
             ' here.
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, Stock_L.CCode," & _
                                 " ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & _
                                 SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
@@ -168,7 +168,7 @@ Public Class FrmSPA7
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInv, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, Stock_L.CCode," & _
                                 " ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & _
                                 SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
@@ -208,7 +208,7 @@ Public Class FrmSPA7
         If DG.RowCount > 0 Then
             TQty.Text = "عدد الدفعات : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) = True Then
                     ' The totals reuse SWhere from the listing query, so they always cover exactly
                     ' the rows in the grid. Users_Check(33) chooses whether each row is multiplied
@@ -226,7 +226,7 @@ Public Class FrmSPA7
                 TotalIn.Text = "إجمالي المقبوض : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                 Total.Text = "المبلغ الإجمالي : " & Math.Round(GDR.Item("SDaen") - GDR.Item("SMaden"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * " & _
                    "ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -240,7 +240,7 @@ Public Class FrmSPA7
                 TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                 Total.Text = "المبلغ الإجمالي : " & Math.Round(AccessDR.Item("SDaen") - AccessDR.Item("SMaden"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * " & _
                    "ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -334,7 +334,7 @@ Public Class FrmSPA7
             If DG.RowCount > 0 Then
                 TQty.Text = "عدد الدفعات : " & DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) = True Then
                         GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * " & _
                        "ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -348,7 +348,7 @@ Public Class FrmSPA7
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(GDR.Item("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round(GDR.Item("SDaen") - GDR.Item("SMaden"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) = True Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * " & _
                        "ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -362,7 +362,7 @@ Public Class FrmSPA7
                     TotalIn.Text = "إجمالي المقبوض : " & Math.Round(AccessDR.Item("SMaden"), Users_Digits)
                     Total.Text = "المبلغ الإجمالي : " & Math.Round(AccessDR.Item("SDaen") - AccessDR.Item("SMaden"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) = True Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * " & _
                        "ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -447,11 +447,11 @@ Public Class FrmSPA7
         On Error Resume Next
         Dim WhereACC_D_E As String = "", WhereStock_L As String = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             WhereACC_D_E = " Where E_Date Between " & "'" & Format(FDate.Value, R_Date) & "' And " & "'" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             WhereACC_D_E = " Where E_Date Between " & "#" & Format(FDate.Value, R_Date) & "# And " & "#" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             WhereACC_D_E = " Where E_Date Between " & "'" & Format(FDate.Value, R_Date) & "' And " & "'" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
 
@@ -469,8 +469,8 @@ Public Class FrmSPA7
         WhereStock_L = WhereStock_L & " And (NoInv = 'فاتورة شراء' Or " & _
                   "NoInv = 'فاتورة مصروف' Or NoInv = 'مرتجع شراء')"
         '----------------------------------------------------------
-        If CheckBox5.Checked = True And DatabaseType = 0 Then WhereStock_L = WhereStock_L & " And SP = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then WhereStock_L = WhereStock_L & " And SP = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then WhereStock_L = WhereStock_L & " And SP = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then WhereStock_L = WhereStock_L & " And SP = True"
         '----------------------------------------------------------
         Read_To_DataSet("SELECT * FROM [ACC_D_E]" & WhereACC_D_E, "ACC_D_E", DS)
         Read_To_DataSet("SELECT * FROM [Stock_L]" & WhereStock_L, "Stock_L", DS)

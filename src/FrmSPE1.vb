@@ -3,13 +3,13 @@ Public Class FrmSPE1
     Dim Xi As Integer
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Access (type 1) delimits dates with #, and types 0 and 2 use quoted strings. Both
             ' bounds are inclusive.
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
         ' Single quotes are doubled so typed text stays inside the literal. An empty box gives
@@ -32,10 +32,10 @@ Public Class FrmSPE1
 
         ' Type 0 compares SP with the string 'True', and the other database types compare it with
         ' a boolean.
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 &= " And Stock_F.SP = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S1 &= " And Stock_F.SP = True"
         End If
 
@@ -124,7 +124,7 @@ Public Class FrmSPE1
         DG.DataSource = Nothing
 
         DT.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date" & _
                                                 " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -132,7 +132,7 @@ Public Class FrmSPE1
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date" & _
                                                 " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -140,7 +140,7 @@ Public Class FrmSPE1
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_D_E.Number, Stock_F.NumInv, Stock_F.NoInvE, Stock_F.Code, Stock_F.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date" & _
                                                 " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
@@ -177,7 +177,7 @@ Public Class FrmSPE1
         ' With no rows, the totals are set to zero without querying.
         If DG.RowCount > 0 Then
             TQty.Text = "Payments Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     ' With Users_Check(33), amounts are multiplied by SolM, otherwise divided by
                     ' it. Maden 100 with SolM 2 gives 200 or 50. SMaden is shown as In and SDaen
@@ -197,7 +197,7 @@ Public Class FrmSPE1
                 TotalIn.Text = "Total In : " & Math.Round(GDR("SMaden"), Users_Digits)
                 Total.Text = "Total Amount : " & Math.Round(GDR("SMaden") - GDR("SDaen"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                           " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -211,7 +211,7 @@ Public Class FrmSPE1
                 TotalIn.Text = "Total In : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 Total.Text = "Total Amount : " & Math.Round(AccessDR("SMaden") - AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                           " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -307,7 +307,7 @@ Public Class FrmSPE1
             ' what remains in the database.
             If DG.RowCount > 0 Then
                 TQty.Text = "Payments Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) Then
                         GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                               " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -322,7 +322,7 @@ Public Class FrmSPE1
                     TotalIn.Text = "Total In : " & Math.Round(GDR("SMaden"), Users_Digits)
                     Total.Text = "Total Amount : " & Math.Round(GDR("SMaden") - GDR("SDaen"), Users_Digits)
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                               " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -336,7 +336,7 @@ Public Class FrmSPE1
                     TotalIn.Text = "Total In : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     Total.Text = "Total Amount : " & Math.Round(AccessDR("SMaden") - AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen" & _
                                               " FROM ACC_D_E INNER JOIN Stock_F ON ACC_D_E.NumDoc = Stock_F.Number" & SWhere
@@ -426,11 +426,11 @@ Public Class FrmSPE1
         Dim S_ACC_D_E As String = ""
         Dim S_Stock_F As String = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S_ACC_D_E = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S_ACC_D_E = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S_ACC_D_E = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
 
@@ -448,10 +448,10 @@ Public Class FrmSPE1
 
         S_Stock_F &= " And (NoInv = 'مبيعات' Or NoInv = 'مشتريات' Or NoInv = 'مر.مبيعات' Or NoInv = 'مر.مشتريات')"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S_Stock_F &= " And SP = 'True'"
         End If
-        If CheckBox5.Checked And DatabaseType <> 0 Then
+        If CheckBox5.Checked And DatabaseType <> DatabaseTypes.SQLServer Then
             S_Stock_F &= " And SP = True"
         End If
         Call Read_To_DataSet("SELECT * FROM [ACC_D_E]" & S_ACC_D_E, "ACC_D_E", DS)

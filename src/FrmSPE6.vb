@@ -25,7 +25,7 @@ Public Class FrmSPE6
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return S
     End Function
 
@@ -35,11 +35,11 @@ Public Class FrmSPE6
     ''' </summary>
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
 
@@ -63,8 +63,8 @@ Public Class FrmSPE6
 
         ' On DatabaseType 0, SP is compared with the string 'True'; the other databases take a
         ' boolean literal.
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S1 &= " And Stock_L.SP = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S1 &= " And Stock_L.SP = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S1 &= " And Stock_L.SP = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S1 &= " And Stock_L.SP = True"
 
         If Is_SP = False Then S1 &= " And ACC_D_E.Number = 0"
     End Sub
@@ -146,7 +146,7 @@ Public Class FrmSPE6
         DT.Clear()
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Gsqlcmd = New SqlClient.SqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
             Gdr = Gsqlcmd.ExecuteReader()
             DT.Load(Gdr)
@@ -155,7 +155,7 @@ Public Class FrmSPE6
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
@@ -164,7 +164,7 @@ Public Class FrmSPE6
             If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
             S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, ACC_D_E.NameD, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -204,7 +204,7 @@ Public Class FrmSPE6
         ' sums as 400 or 25. Total is SMaden minus SDaen, rounded to Users_Digits.
         If DG.RowCount > 0 Then
             TQty.Text = "Payments Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 If Users_Check(33) = True Then
                     Gsqlcmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -218,7 +218,7 @@ Public Class FrmSPE6
                 TotalIn.Text = "Total In : " & Math.Round(Gdr("SMaden"), Users_Digits)
                 Total.Text = "Total Amount : " & Math.Round(Gdr("SMaden") - Gdr("SDaen"), Users_Digits)
                 Gdr.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 If Users_Check(33) = True Then
                     AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -232,7 +232,7 @@ Public Class FrmSPE6
                 TotalIn.Text = "Total In : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                 Total.Text = "Total Amount : " & Math.Round(AccessDR("SMaden") - AccessDR("SDaen"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 If Users_Check(33) = True Then
                     MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -325,7 +325,7 @@ Public Class FrmSPE6
             ' its remaining rows and position.
             If DG.RowCount > 0 Then
                 TQty.Text = "Payments Total : " & DG.Rows.Count
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
 
                     If Users_Check(33) = True Then
                         Gsqlcmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -339,7 +339,7 @@ Public Class FrmSPE6
                     TotalIn.Text = "Total In : " & Math.Round(Gdr("SMaden"), Users_Digits)
                     Total.Text = "Total Amount : " & Math.Round(Gdr("SMaden") - Gdr("SDaen"), Users_Digits)
                     Gdr.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
 
                     If Users_Check(33) = True Then
                         AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -353,7 +353,7 @@ Public Class FrmSPE6
                     TotalIn.Text = "Total In : " & Math.Round(AccessDR("SMaden"), Users_Digits)
                     Total.Text = "Total Amount : " & Math.Round(AccessDR("SMaden") - AccessDR("SDaen"), Users_Digits)
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                     If Users_Check(33) = True Then
                         MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
@@ -441,11 +441,11 @@ Public Class FrmSPE6
         Dim S_Where As String = ""
         Dim S_Where1 As String = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S_Where = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S_Where = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S_Where = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
 
@@ -462,8 +462,8 @@ Public Class FrmSPE6
         S_Where1 = " Where NoInv Like '%" & Sql_Text(NoInv.Text) & "%' And NumInv Like '%" & Sql_Text(SNumDoc.Text) & "%'"
         S_Where1 &= " And (NoInv <> 'فاتورة شراء' And NoInv <> 'فاتورة مصروف' And NoInv <> 'مرتجع شراء')"
 
-        If CheckBox5.Checked = True And DatabaseType = 0 Then S_Where1 &= " And SP = 'True'"
-        If CheckBox5.Checked = True And DatabaseType <> 0 Then S_Where1 &= " And SP = True"
+        If CheckBox5.Checked = True And DatabaseType = DatabaseTypes.SQLServer Then S_Where1 &= " And SP = 'True'"
+        If CheckBox5.Checked = True And DatabaseType <> DatabaseTypes.SQLServer Then S_Where1 &= " And SP = True"
 
         Call Read_To_DataSet("SELECT * FROM [ACC_D_E]" & S_Where & "", "ACC_D_E", DS)
         Call Read_To_DataSet("SELECT * FROM [Stock_L]" & S_Where1 & "", "Stock_L", DS)

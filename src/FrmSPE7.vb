@@ -17,7 +17,7 @@ Public Class FrmSPE7
     ''' doubled first: a\b becomes a\\b.
     ''' </summary>
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -29,11 +29,11 @@ Public Class FrmSPE7
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where ACC_D_E.E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And ACC_D_E.Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where ACC_D_E.E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And ACC_D_E.Amount <> 0"
         End If
 
@@ -46,11 +46,11 @@ Public Class FrmSPE7
         S1 = S1 & " And (Stock_L.NoInv = 'فاتورة شراء' Or Stock_L.NoInv = 'فاتورة مصروف' Or Stock_L.NoInv = 'مرتجع شراء')"
 
         ' SQL Server compares SP with the string 'True'. The other backends use a boolean literal.
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And Stock_L.SP = 'True'"
         End If
 
-        If CheckBox5.Checked And Not DatabaseType = 0 Then
+        If CheckBox5.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And Stock_L.SP = True"
         End If
 
@@ -148,7 +148,7 @@ Public Class FrmSPE7
 
         DT.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, Stock_L.CCode, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
             DT.Load(GDR)
@@ -159,7 +159,7 @@ Public Class FrmSPE7
 
             Call S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, Stock_L.CCode, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
@@ -170,7 +170,7 @@ Public Class FrmSPE7
 
             Call S_Enabled()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT ACC_D_E.Number, Stock_L.NumInv, Stock_L.NoInvE, Stock_L.Code, Stock_L.Name, ACC_D_E.Amount, Stock_L.CCode, ACC_D_E.E_Note, ACC_D_E.Note, ACC_D_E.E_Date FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere & " Order By ACC_D_E.E_Date, ACC_D_E.NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -218,7 +218,7 @@ Public Class FrmSPE7
             ' The totals reuse the command object from the list query with only CommandText
             ' changed. The same SWhere is used, so the totals cover exactly the listed filter.
             ' With permission 33, Maden 100 and SolM 2 give 200; without it they give 50.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 If Not Users_Check(33) Then GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden / ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen / ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 GDR = GSQLCmd.ExecuteReader
@@ -232,7 +232,7 @@ Public Class FrmSPE7
                 Me.Total.Text = "Total Amount : " & Math.Round(GDR.Item("SDaen") - GDR.Item("SMaden"), Users_Digits)
 
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 If Not Users_Check(33) Then AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden / ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen / ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 AccessDR = AccessCmd.ExecuteReader
@@ -244,7 +244,7 @@ Public Class FrmSPE7
                 Me.Total.Text = "Total Amount : " & Math.Round(AccessDR.Item("SDaen") - AccessDR.Item("SMaden"), Users_Digits)
 
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 If Not Users_Check(33) Then MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden / ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen / ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                 MyDR = MySQLCmd.ExecuteReader
@@ -353,7 +353,7 @@ Public Class FrmSPE7
             If Me.DG.RowCount > 0 Then
                 Me.TQty.Text = "Payments Total : " & Me.DG.Rows.Count
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     If Users_Check(33) Then GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     If Not Users_Check(33) Then GSQLCmd.CommandText = "Select Sum(ACC_D_E.Maden / ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen / ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     GDR = GSQLCmd.ExecuteReader
@@ -365,7 +365,7 @@ Public Class FrmSPE7
                     Me.Total.Text = "Total Amount : " & Math.Round(GDR.Item("SDaen") - GDR.Item("SMaden"), Users_Digits)
 
                     GDR.Close()
-                ElseIf DatabaseType = 1 Then
+                ElseIf DatabaseType = DatabaseTypes.Access Then
                     If Users_Check(33) Then AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     If Not Users_Check(33) Then AccessCmd.CommandText = "Select Sum(ACC_D_E.Maden / ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen / ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     AccessDR = AccessCmd.ExecuteReader
@@ -377,7 +377,7 @@ Public Class FrmSPE7
                     Me.Total.Text = "Total Amount : " & Math.Round(AccessDR.Item("SDaen") - AccessDR.Item("SMaden"), Users_Digits)
 
                     AccessDR.Close()
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     If Users_Check(33) Then MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden * ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen * ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     If Not Users_Check(33) Then MySQLCmd.CommandText = "Select Sum(ACC_D_E.Maden / ACC_D_E.SolM) AS SMaden, Sum(ACC_D_E.Daen / ACC_D_E.SolM) AS SDaen FROM ACC_D_E INNER JOIN Stock_L ON ACC_D_E.NumDoc = Stock_L.Number" & SWhere
                     MyDR = MySQLCmd.ExecuteReader
@@ -475,11 +475,11 @@ Public Class FrmSPE7
 
         Dim S1 As String = "", S2 As String = ""
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where E_Date Between #" & Format(FDate.Value, R_Date) & "# And #" & Format(TDate.Value, R_Date) & "# And Amount <> 0"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where E_Date Between '" & Format(FDate.Value, R_Date) & "' And '" & Format(TDate.Value, R_Date) & "' And Amount <> 0"
         End If
 
@@ -488,11 +488,11 @@ Public Class FrmSPE7
 
         S2 = S2 & " And (NoInv = 'فاتورة شراء' Or NoInv = 'فاتورة مصروف' Or NoInv = 'مرتجع شراء')"
 
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S2 = S2 & " And SP = 'True'"
         End If
 
-        If CheckBox5.Checked And Not DatabaseType = 0 Then
+        If CheckBox5.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S2 = S2 & " And SP = True"
         End If
 

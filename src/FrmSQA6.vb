@@ -427,7 +427,7 @@ Public Class FrmSQA6
                 End Select
                 ' The NoName test is written with a quoted 'False' when DatabaseType is 0 and a
                 ' bare False for the other backends.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & BY & "' And [NoName] = 'False'", "ACC_A", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & BY & "' And [NoName] = False", "ACC_A", DS)
@@ -583,7 +583,7 @@ Public Class FrmSQA6
                         Case "مبيعات", "مر.مشتريات"
                             SNoInv = "إيصال قبض"
                     End Select
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & BY & "' And [NoName] = 'False'", "ACC_A", DS)
                     Else
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & BY & "' And [NoName] = False", "ACC_A", DS)
@@ -1015,17 +1015,17 @@ Public Class FrmSQA6
             ' The account's Number goes into T_NumRec and its code into tCode for the two context
             ' menu items. Each backend uses its own command object, and MySQL is written without
             ' brackets.
-            If DatabaseType = 0 Then 'SQL
+            If DatabaseType = DatabaseTypes.SQLServer Then 'SQL
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then 'Access
+            ElseIf DatabaseType = DatabaseTypes.Access Then 'Access
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then 'My SQL
+            ElseIf DatabaseType = DatabaseTypes.MySql Then 'My SQL
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR("Number")

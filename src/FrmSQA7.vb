@@ -532,7 +532,7 @@ Public Class FrmSQA7
                         SNoInv = "إيصال قبض"
                 End Select
                 '-------------------------------
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' The boolean literal for NoName differs by DatabaseType: quoted text for 0,
                     ' bare False otherwise. A missing or main pay account gives PayNumCode 0.
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & PayCode & "' And [NoName] = 'False'", "ACC_A", DS)
@@ -723,7 +723,7 @@ Public Class FrmSQA7
                             SNoInv = "إيصال قبض"
                     End Select
                     '-------------------------------
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & PayCode & "' And [NoName] = 'False'", "ACC_A", DS)
                     Else
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & PayCode & "' And [NoName] = False", "ACC_A", DS)
@@ -1199,7 +1199,7 @@ Public Class FrmSQA7
             ' T_NumRec keeps its previous value. A blank row gets no menu.
             PopMnu.Show(MousePosition.X, MousePosition.Y)
             'Update Code A
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CStr(DG.Item(1, DG.CurrentRow.Index).Value), "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -1207,7 +1207,7 @@ Public Class FrmSQA7
                     T_NumRec = GDR.Item("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CStr(DG.Item(1, DG.CurrentRow.Index).Value), "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -1215,7 +1215,7 @@ Public Class FrmSQA7
                     T_NumRec = AccessDR.Item("Number")
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Replace(CStr(DG.Item(1, DG.CurrentRow.Index).Value), "'", "''") & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

@@ -337,7 +337,7 @@ Public Class FrmSQE1
                     Case "مبيعات", "مر.مشتريات"
                         SNoInv = "إيصال قبض"
                 End Select
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SCode & "' And [NoName] = 'False'", "ACC_A", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SCode & "' And [NoName] = False", "ACC_A", DS)
@@ -420,7 +420,7 @@ Public Class FrmSQE1
                         Case "مبيعات", "مر.مشتريات"
                             SNoInv = "إيصال قبض"
                     End Select
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SCode & "' And [NoName] = 'False'", "ACC_A", DS)
                     Else
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SCode & "' And [NoName] = False", "ACC_A", DS)
@@ -713,15 +713,15 @@ Public Class FrmSQE1
         If DG.Item(1, HitRow).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'" : GDR = GSQLCmd.ExecuteReader : GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & DG.Item(1, HitRow).Value & "'" : AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & DG.Item(1, HitRow).Value & "'" : MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
                 If MyDR.HasRows Then T_NumRec = MyDR.Item("Number")
                 MyDR.Close()

@@ -521,7 +521,7 @@ Public Class FrmSQE6
                 ' DatabaseType 0 compares NoName with the text 'False', and the other backends
                 ' with a boolean literal. NumCodeD stays 0 when the posting account is not found
                 ' or is a main account.
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CodeD) & "' And [NoName] = 'False'", "ACC_A", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CodeD) & "' And [NoName] = False", "ACC_A", DS)
@@ -693,7 +693,7 @@ Public Class FrmSQE6
                         Case "مبيعات", "مر.مشتريات"
                             SNoInv = "إيصال قبض"
                     End Select
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CodeD) & "' And [NoName] = 'False'", "ACC_A", DS)
                     Else
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(CodeD) & "' And [NoName] = False", "ACC_A", DS)
@@ -1152,7 +1152,7 @@ Public Class FrmSQE6
         ' account card and statement forms.
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(Control.MousePosition.X, Control.MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
@@ -1160,7 +1160,7 @@ Public Class FrmSQE6
                     T_NumRec = GDR.Item("Number")
                 End If
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
@@ -1168,7 +1168,7 @@ Public Class FrmSQE6
                     T_NumRec = (AccessDR.Item("Number"))
                 End If
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & SqlText(DG.Item(1, HitRow).Value) & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

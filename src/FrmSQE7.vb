@@ -447,7 +447,7 @@ Public Class FrmSQE7
 
                 End Select
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CdNo, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
                 Else
                     Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CdNo, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
@@ -608,7 +608,7 @@ Public Class FrmSQE7
 
                     End Select
 
-                    If DatabaseType = 0 Then
+                    If DatabaseType = DatabaseTypes.SQLServer Then
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CdNo, "'", "''") & "' And [NoName] = 'False'", "ACC_A", DS)
                     Else
                         Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & Replace(CdNo, "'", "''") & "' And [NoName] = False", "ACC_A", DS)
@@ -1037,19 +1037,19 @@ Public Class FrmSQE7
         If DG.Item(1, DG.CurrentRow.Index).Value = "" Then Exit Sub
         If e.Button = Windows.Forms.MouseButtons.Right Then
             PopMnu.Show(MousePosition.X, MousePosition.Y)
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Replace(DG.Item(1, DG.CurrentRow.Index).Value, "'", "''") & "'"
                 GDR = GSQLCmd.ExecuteReader
                 GDR.Read()
                 If GDR.HasRows Then T_NumRec = GDR.Item("Number")
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Code] = '" & Replace(DG.Item(1, DG.CurrentRow.Index).Value, "'", "''") & "'"
                 AccessDR = AccessCmd.ExecuteReader
                 AccessDR.Read()
                 If AccessDR.HasRows Then T_NumRec = AccessDR.Item("Number")
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Code = '" & Replace(DG.Item(1, DG.CurrentRow.Index).Value, "'", "''") & "'"
                 MyDR = MySQLCmd.ExecuteReader
                 MyDR.Read()

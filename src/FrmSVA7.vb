@@ -18,12 +18,12 @@ Public Class FrmSVA7
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
         'Access علامات تحديد البيانات لقواعد
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format$(FDate.Value, R_Date) & "' And [Date] <= '" & Format$(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format$(FDate.Value, R_Date) & "# And [Date] <= #" & Format$(TDate.Value, R_Date) & "#"
             'MySQl علامات تحديد البيانات لقاعدة
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format$(FDate.Value, R_Date) & "' And [Date] <= '" & Format$(TDate.Value, R_Date) & "'"
         End If
 
@@ -36,35 +36,35 @@ Public Class FrmSVA7
 
         'قراءة الفواتير المرفوعة إلكترونيا 
         '--------------------------------------------------------------
-        If Not Users_CheckL(127) And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'False'"
-        If Not Users_CheckL(127) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
+        If Not Users_CheckL(127) And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'False'"
+        If Not Users_CheckL(127) And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = False"
 
-        If Not Users_CheckL(128) And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'True'"
-        If Not Users_CheckL(128) And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+        If Not Users_CheckL(128) And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'True'"
+        If Not Users_CheckL(128) And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox1.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'True'"
-        If CheckBox1.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = True"
+        If CheckBox1.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'True'"
+        If CheckBox1.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = True"
 
-        If CheckBox2.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Send] = 'False'"
-        If CheckBox2.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Send] = False"
+        If CheckBox2.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = 'False'"
+        If CheckBox2.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Send] = False"
         '--------------------------------------------------------------------------------
 
-        If CheckBox3.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Audit] = 'True'"
-        If CheckBox3.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = True"
+        If CheckBox3.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = 'True'"
+        If CheckBox3.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = True"
 
-        If CheckBox4.Checked And (DatabaseType = 0) Then S1 = S1 & " And [Audit] = 'False'"
-        If CheckBox4.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [Audit] = False"
+        If CheckBox4.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = 'False'"
+        If CheckBox4.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [Audit] = False"
 
-        If CheckBox5.Checked And (DatabaseType = 0) Then S1 = S1 & " And [SP] = 'True'"
-        If CheckBox5.Checked And Not (DatabaseType = 0) Then S1 = S1 & " And [SP] = True"
+        If CheckBox5.Checked And (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [SP] = 'True'"
+        If CheckBox5.Checked And Not (DatabaseType = DatabaseTypes.SQLServer) Then S1 = S1 & " And [SP] = True"
 
         S1 = S1 & " And ([NoInv] = 'فاتورة شراء' Or [NoInv] = 'فاتورة مصروف' Or [NoInv] = 'مرتجع شراء')"
         If Not Is_SP Then S1 = S1 & " And [Number] = 0"
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     Private Function Sql_Text(ByVal S As String) As String
-        If DatabaseType = 2 Then S = Replace(S, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then S = Replace(S, "\", "\\")
         Return Replace(S, "'", "''")
     End Function
 
@@ -148,7 +148,7 @@ Public Class FrmSVA7
             P10.Enabled = False
         End If
 
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -164,7 +164,7 @@ Public Class FrmSVA7
         Err.Clear()
 
         'Access تهيئة طلب مجموعة السجلات لقواعد
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader()
             DT.Load(GDR)
@@ -172,14 +172,14 @@ Public Class FrmSVA7
             GDR.Close()
             S_Enabled()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader()
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader()
             DT.Load(MyDR)
@@ -195,7 +195,7 @@ Public Class FrmSVA7
 
             TQty.Text = "عدد الفواتير : " & DG.Rows.Count
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolH] * [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
@@ -210,7 +210,7 @@ Public Class FrmSVA7
                 MVAT.Text = "إجمالي الضريبة : " & Math.Round(GDR("SMVAT"), Users_Digits)
                 GDR.Close()
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolH] * [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
@@ -224,7 +224,7 @@ Public Class FrmSVA7
                 STotal.Text = "صافي الفواتير : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 MVAT.Text = "إجمالي الضريبة : " & Math.Round(AccessDR("SMVAT"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(SolH * SolM) AS SMVAT From Stock_L" & SWhere & TSFilter

@@ -20,17 +20,17 @@ Public Class FrmSVE7
     Dim SWhere, STable As String
     Private Function Sql_Text(ByVal S As String) As String
         Sql_Text = Replace(S, "'", "''")
-        If DatabaseType = 2 Then Sql_Text = Replace(Sql_Text, "\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Sql_Text = Replace(Sql_Text, "\", "\\")
     End Function
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
                     "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [Date] >= #" & Format(FDate.Value, R_Date) & _
                     "# And [Date] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [Date] >= '" & Format(FDate.Value, R_Date) & _
                     "' And [Date] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
@@ -46,53 +46,53 @@ Public Class FrmSVE7
         If NoInv.Text <> "" Then
             S1 = S1 & " And [NoInvE] = '" & Sql_Text(NoInv.Text) & "'"
         End If
-        If Not Users_CheckL(127) And DatabaseType = 0 Then
+        If Not Users_CheckL(127) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If Not Users_CheckL(127) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(127) And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If Not Users_CheckL(128) And DatabaseType = 0 Then
+        If Not Users_CheckL(128) And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If Not Users_CheckL(128) And Not DatabaseType = 0 Then
+        If Not Users_CheckL(128) And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox1.Checked And DatabaseType = 0 Then
+        If CheckBox1.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'True'"
         End If
-        If CheckBox1.Checked And Not DatabaseType = 0 Then
+        If CheckBox1.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = True"
         End If
-        If CheckBox2.Checked And DatabaseType = 0 Then
+        If CheckBox2.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = 'False'"
         End If
-        If CheckBox2.Checked And Not DatabaseType = 0 Then
+        If CheckBox2.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Send] = False"
         End If
-        If CheckBox3.Checked And DatabaseType = 0 Then
+        If CheckBox3.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'True'"
         End If
-        If CheckBox3.Checked And Not DatabaseType = 0 Then
+        If CheckBox3.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = True"
         End If
-        If CheckBox4.Checked And DatabaseType = 0 Then
+        If CheckBox4.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = 'False'"
         End If
-        If CheckBox4.Checked And Not DatabaseType = 0 Then
+        If CheckBox4.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [Audit] = False"
         End If
-        If CheckBox5.Checked And DatabaseType = 0 Then
+        If CheckBox5.Checked And DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = 'True'"
         End If
-        If CheckBox5.Checked And Not DatabaseType = 0 Then
+        If CheckBox5.Checked And Not DatabaseType = DatabaseTypes.SQLServer Then
             S1 = S1 & " And [SP] = True"
         End If
         S1 = S1 & " And ([NoInvE] = 'Expenses Invoice' Or [NoInvE] = 'Purchase Return' Or [NoInvE] = 'Purchase Invoice')"
         If Not Is_SP Then
             S1 = S1 & " And " & "[Number] = " & 0
         End If
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -151,7 +151,7 @@ Public Class FrmSVE7
             P09.Enabled = False
             P10.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -164,7 +164,7 @@ Public Class FrmSVE7
         DG.DataSource = Nothing
         DT.Clear()
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", GSQLConnection)
 
             GDR = GSQLCmd.ExecuteReader
@@ -172,14 +172,14 @@ Public Class FrmSVE7
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By [Date], [NumB]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
             DT.Load(AccessDR)
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Stock_L" & SWhere & TSFilter & " Order By Date, NumB", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader
             DT.Load(MyDR)
@@ -192,7 +192,7 @@ Public Class FrmSVE7
 
         If DG.RowCount > 0 Then
             TQty.Text = "Invoices Total : " & DG.Rows.Count
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 If Users_Check(33) Then
                     GSQLCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolH] * [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
                 Else
@@ -203,7 +203,7 @@ Public Class FrmSVE7
                 STotal.Text = "Total Amount : " & Math.Round(GDR("STotal"), Users_Digits)
                 MVAT.Text = "VAT Amount : " & Math.Round(GDR("SMVAT"), Users_Digits)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 If Users_Check(33) Then
                     AccessCmd.CommandText = "Select Sum([SolNet] * [SolM]) AS STotal, Sum([SolH] * [SolM]) AS SMVAT From [Stock_L]" & SWhere & TSFilter
                 Else
@@ -214,7 +214,7 @@ Public Class FrmSVE7
                 STotal.Text = "Total Amount : " & Math.Round(AccessDR("STotal"), Users_Digits)
                 MVAT.Text = "VAT Amount : " & Math.Round(AccessDR("SMVAT"), Users_Digits)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 If Users_Check(33) Then
                     MySQLCmd.CommandText = "Select Sum(SolNet * SolM) AS STotal, Sum(SolH * SolM) AS SMVAT From Stock_L" & SWhere & TSFilter
                 Else

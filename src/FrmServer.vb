@@ -15,7 +15,7 @@ Public Class FrmServer
         ' The globals above are set first so the connection string reflects the dialog's values.
         Read_SrvrConnectionString()
         Try
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' ADO.NET connections reject a ConnectionString change while open, so the
                 ' connection is closed first.
                 GSQLConnection.Close()

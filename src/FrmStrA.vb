@@ -172,19 +172,19 @@ Public Class FrmStrA
             ' DatabaseType 0 is SQL Server, 1 is Access and 2 is MySQL. The MySQL text drops the
             ' square brackets, which MySQL does not accept. Any other value loads nothing, and the
             ' loop below does not run.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Only entries whose SSend equals the posted marker are replayed. They are sorted
                 ' by Date, Number, Num so balances build up in date order.
                 GSQLCmd = New SqlCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader()
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT * From ACC_D_E WHERE SSend = 'مرحل' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader()
                 DT1.Load(MyDR)
@@ -243,19 +243,19 @@ Public Class FrmStrA
             Call Data_UpDate("Stock_F", "SolRet = 0", "")
             Call Data_UpDate("Stock_G", "SolRet = 0", "")
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' CodeInv 4 rows and rows with the fixed NoInv marker are left out of the replay.
                 ' CodeInv values not listed in the Select Case are read but skipped.
                 GSQLCmd = New SqlCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader()
                 DT2.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT2.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT * From Stock_F_G WHERE CodeInv <> 4 And NoInv <> 'نموذج صنع' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader()
                 DT2.Load(MyDR)
@@ -337,19 +337,19 @@ Public Class FrmStrA
             Call Data_UpDate("ACC_B", "[Rased] = [FRased], [SRased] = '', [SRasedE] = '', [Maden] = 0, [Daen] = 0", " Where [Allow] = 1")
             Call Data_UpDate("Emp_C", "[Rased1] = 0, [Rased2] = 0", "")
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' Only posted entries with Code above 10 are replayed. These rebuild ACC_B
                 ' balances for rows with Allow = 1, which were reset above.
                 GSQLCmd = New SqlCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' And [Code] > 10 Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader()
                 DT3.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' And [Code] > 10 Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader()
                 DT3.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT * From ACC_D_E WHERE SSend = 'مرحل' And Code > 10 Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader()
                 DT3.Load(MyDR)

@@ -166,17 +166,17 @@ Public Class FrmStrE
 
             ' DatabaseType 0 uses SQL Server, 1 uses OleDb and 2 uses MySQL, which takes no
             ' bracketed names. Any other value loads no rows, and the loop below does nothing.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT1.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT1.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT * From ACC_D_E WHERE SSend = 'مرحل' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT1.Load(MyDR)
@@ -234,19 +234,19 @@ Public Class FrmStrE
             Call Data_UpDate("Stock_F", "SolRet = 0", "")
             Call Data_UpDate("Stock_G", "SolRet = 0", "")
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' CodeInv 4 rows and rows carrying the fixed NoInv marker are excluded from the
                 ' replay.
                 GSQLCmd = New SqlCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT2.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT * From Stock_F_G WHERE [CodeInv] <> 4 And [NoInv] <> 'نموذج صنع' Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT2.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT * From Stock_F_G WHERE CodeInv <> 4 And NoInv <> 'نموذج صنع' Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT2.Load(MyDR)
@@ -317,17 +317,17 @@ Public Class FrmStrE
             Call Data_UpDate("ACC_B", "[Rased] = [FRased], [SRased] = '', [SRasedE] = '', [Maden] = 0, [Daen] = 0", " Where [Allow] = 1")
             Call Data_UpDate("Emp_C", "[Rased1] = 0, [Rased2] = 0", "")
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 GSQLCmd = New SqlCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' And [Code] > 10 Order By [Date], [Number], [Num]", GSQLConnection)
                 GDR = GSQLCmd.ExecuteReader
                 DT3.Load(GDR)
                 GDR.Close()
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 AccessCmd = New OleDbCommand("SELECT * From ACC_D_E WHERE [SSend] = 'مرحل' And [Code] > 10 Order By [Date], [Number], [Num]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
                 DT3.Load(AccessDR)
                 AccessDR.Close()
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySQLCmd = New MySqlCommand("SELECT * From ACC_D_E WHERE SSend = 'مرحل' And Code > 10 Order By Date, Number, Num", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
                 DT3.Load(MyDR)

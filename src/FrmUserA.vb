@@ -21,7 +21,7 @@ Public Class FrmUserA
         List_Id.Items.Clear()
 
         ' 0 is SQL Server, 1 Access, 2 MySQL; any other value leaves both lists empty.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = ("SELECT * FROM Users")
             Err.Clear()
             GDR = GSQLCmd.ExecuteReader
@@ -33,7 +33,7 @@ Public Class FrmUserA
             End If
             GDR.Close()
         Else
-            If DatabaseType = 1 Then
+            If DatabaseType = DatabaseTypes.Access Then
                 AccessCmd.CommandText = ("SELECT * FROM Users")
                 Err.Clear()
                 AccessDR = AccessCmd.ExecuteReader
@@ -45,7 +45,7 @@ Public Class FrmUserA
                 End If
                 AccessDR.Close()
             Else
-                If DatabaseType = 2 Then
+                If DatabaseType = DatabaseTypes.MySql Then
 
                     MySQLCmd.CommandText = ("SELECT * FROM Users")
                     Err.Clear()

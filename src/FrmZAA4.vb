@@ -29,7 +29,7 @@ Public Class FrmZAA4
              " And [Job] Like @Job" & _
              " And [Mark] Like @Mark"
         ' MySQL gets its own rewrite of this text through Replace_MySql.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
 
     ''' <summary>
@@ -122,7 +122,7 @@ Public Class FrmZAA4
             P09.Enabled = False
         End If
         ' This runs after the If, so P08 follows the user check even when the grid is empty.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -145,7 +145,7 @@ Public Class FrmZAA4
         ' TSFilter sits between the WHERE clause and Order By, so it must be empty or a fragment
         ' that continues the WHERE clause.
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             '-------------------------------------------
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & _
                                      " FROM Phones" & SWhere & TSFilter & _
@@ -157,7 +157,7 @@ Public Class FrmZAA4
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             '----------------------------------
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & _
                                          " FROM Phones" & SWhere & TSFilter & _
@@ -169,7 +169,7 @@ Public Class FrmZAA4
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             '------------------------------------------
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & _
                                         " FROM Phones" & SWhere & TSFilter & _

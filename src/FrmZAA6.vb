@@ -18,7 +18,7 @@ Public Class FrmZAA6
     '======================================================
     Private Function Esc_Text(ByVal S As String) As String
         S = Replace(S, "'", "''")
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S = Replace(S, "\", "\\")
         End If
         Return S
@@ -27,20 +27,20 @@ Public Class FrmZAA6
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
         ' Personal Data
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [" & SS_Date & "] >= '" & Format(FDate.Value, R_Date) & _
                  "' And [" & SS_Date & "] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [" & SS_Date & "] >= #" & Format(FDate.Value, R_Date) & _
                  "# And [" & SS_Date & "] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [" & SS_Date & "] >= '" & Format(FDate.Value, R_Date) & _
                 "' And [" & SS_Date & "] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
         S1 = S1 & " And [Code] Like '%" & Esc_Text(SCode.Text) & "%' And [NameA] Like '%" & _
            Esc_Text(NameA.Text) & "%' And [NameE] Like '" & Esc_Text(NameE.Text) & "%' And [JobType] Like '" & _
            Esc_Text(JobType.Text) & "%' And [Mos] = 1"
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -100,7 +100,7 @@ Public Class FrmZAA6
             P08.Enabled = False
             P09.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     '======================================================
     Private Sub Flex_Ref()
@@ -117,7 +117,7 @@ Public Class FrmZAA6
         DT.Clear()
         DT = New DataTable
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & _
                                                TSFilter & " Order By [" & SS_Date & "], [Code]", GSQLConnection)
             GDR = GSQLCmd.ExecuteReader
@@ -125,7 +125,7 @@ Public Class FrmZAA6
             DG.DataSource = DT
             GDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & _
                                                TSFilter & " Order By [" & SS_Date & "], [Code]", AccessConnection)
             AccessDR = AccessCmd.ExecuteReader
@@ -133,7 +133,7 @@ Public Class FrmZAA6
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Employee" & SWhere & _
                                                TSFilter & " Order By " & SS_Date & ", Code", MySQLConnection)
             MyDR = MySQLCmd.ExecuteReader

@@ -15,13 +15,13 @@ Partial Public Class FrmZAA7
         On Error Resume Next
         Dim P1 As String = "@SCode"
         Dim P2 As String = "@NameA"
-        If DatabaseType = 1 Then
+        If DatabaseType = DatabaseTypes.Access Then
             P1 = "?"
             P2 = "?"
         End If
         S1 = " Where  [Code] Like " & P1 & " And [NameA] Like " & _
             P2 & " And [Mos] = 2"
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -77,7 +77,7 @@ Partial Public Class FrmZAA7
             P08.Enabled = False
             P09.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
 
     Private Sub Flex_Ref()
@@ -94,7 +94,7 @@ Partial Public Class FrmZAA7
         DT.Clear()
         DT = New DataTable
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " & STable & " FROM Employee" _
             & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")
@@ -105,7 +105,7 @@ Partial Public Class FrmZAA7
             GDR.Close()
             S_Enabled()
             '------------------------------
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Employee" _
                      & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("?", "%" & SCode.Text & "%")
@@ -116,7 +116,7 @@ Partial Public Class FrmZAA7
             AccessDR.Close()
             S_Enabled()
             '------------------------------
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable _
                     & " FROM Employee" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@SCode", "%" & SCode.Text & "%")

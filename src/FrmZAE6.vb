@@ -14,15 +14,15 @@ Public Class FrmZAE6
     Dim SWhere As String, STable As String, SS_Date As String
     Private Sub Reading_Record(ByRef S1 As String)
         On Error Resume Next
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             S1 = " Where [" & SS_Date & "] >= '" & Format(FDate.Value, R_Date) & "' And [" & SS_Date & "] <= '" & Format(TDate.Value, R_Date) & "'"
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             S1 = " Where [" & SS_Date & "] >= #" & Format(FDate.Value, R_Date) & "# And [" & SS_Date & "] <= #" & Format(TDate.Value, R_Date) & "#"
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             S1 = " Where [" & SS_Date & "] >= '" & Format(FDate.Value, R_Date) & "' And [" & SS_Date & "] <= '" & Format(TDate.Value, R_Date) & "'"
         End If
 
-        If DatabaseType = 1 Then
+        If DatabaseType = DatabaseTypes.Access Then
             ' OleDb placeholders are positional, so the parameters in Flex_Ref must be added in
             ' this order: Code, NameA, NameE, JobType. Only rows with Mos = 1 are listed.
             S1 &= " And [Code] Like ? And [NameA] Like ? And [NameE] Like ? And [JobType] Like ? And [Mos] = 1"
@@ -31,7 +31,7 @@ Public Class FrmZAE6
         End If
 
         ' Called after the whole clause is built so it gets both the date and the LIKE parts.
-        If DatabaseType = 2 Then S1 = Replace_MySql(S1)
+        If DatabaseType = DatabaseTypes.MySql Then S1 = Replace_MySql(S1)
     End Sub
     Private Sub Get_Fields()
         On Error Resume Next
@@ -93,7 +93,7 @@ Public Class FrmZAE6
             P09.Enabled = False
         End If
         ' Runs after both branches, so P08 follows the user right even when the grid is empty.
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -108,7 +108,7 @@ Public Class FrmZAE6
         DT.Clear()
         DT = New DataTable
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             ' Number must stay the first selected column: Get_Fields gives it width 0, and delete
             ' and edit read its value from cell 0.
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & TSFilter & " Order By [" & SS_Date & "], [Code]", GSQLConnection)
@@ -123,7 +123,7 @@ Public Class FrmZAE6
             DG.DataSource = DT
             GDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDbCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & TSFilter & " Order By [" & SS_Date & "], [Code]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@PCode", "%" & SCode.Text & "%")
             AccessCmd.Parameters.AddWithValue("@PNameA", "%" & NameA.Text & "%")
@@ -134,7 +134,7 @@ Public Class FrmZAE6
             DG.DataSource = DT
             AccessDR.Close()
             Call S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySqlCommand("SELECT Number, " & STable & " FROM Employee" & SWhere & TSFilter & " Order By " & SS_Date & ", Code", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@PCode", "%" & SCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@PNameA", "%" & NameA.Text & "%")

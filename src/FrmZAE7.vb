@@ -11,7 +11,7 @@ Public Class FrmZAE7
 
         S1 = " Where  [Code] Like @Code And [NameA] Like @NameA And [Mos] = 2"
 
-        If DatabaseType = 2 Then
+        If DatabaseType = DatabaseTypes.MySql Then
             S1 = Replace_MySql(S1)
         End If
     End Sub
@@ -58,7 +58,7 @@ Public Class FrmZAE7
             P03.Enabled = False : P04.Enabled = False : P06.Enabled = False
             P08.Enabled = False : P09.Enabled = False
         End If
-        P08.Enabled = Users_CheckL(0)
+        P08.Enabled = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice)
     End Sub
     Private Sub Flex_Ref()
         On Error Resume Next
@@ -77,7 +77,7 @@ Public Class FrmZAE7
         DT = New DataTable
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd = New SqlCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & TSFilter & " Order By [Code]", GSQLConnection)
             GSQLCmd.Parameters.AddWithValue("@Code", "%" & SCode.Text & "%")
@@ -88,7 +88,7 @@ Public Class FrmZAE7
             GDR.Close()
 
             S_Enabled()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " & STable & " FROM Employee" & SWhere & TSFilter & " Order By [Code]", AccessConnection)
             AccessCmd.Parameters.AddWithValue("@Code", "%" & SCode.Text & "%")
             AccessCmd.Parameters.AddWithValue("@NameA", "%" & NameA.Text & "%")
@@ -97,7 +97,7 @@ Public Class FrmZAE7
             DG.DataSource = DT
             AccessDR.Close()
             S_Enabled()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " & STable & " FROM Employee" & SWhere & TSFilter & " Order By Code", MySQLConnection)
             MySQLCmd.Parameters.AddWithValue("@Code", "%" & SCode.Text & "%")
             MySQLCmd.Parameters.AddWithValue("@NameA", "%" & NameA.Text & "%")

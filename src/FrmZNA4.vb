@@ -87,7 +87,7 @@ Public Class FrmZNA4
     ''' DatabaseType 2 each backslash is doubled as well, for example C:\a becomes C:\\a.
     ''' </summary>
     Private Function Sql_Text(ByVal Value As String) As String
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
 
@@ -99,7 +99,7 @@ Public Class FrmZNA4
     Private Sub Is_Older()
         On Error Resume Next
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [Phones] Where [FirstName] = '" & Sql_Text(FirstName.Text) & "' And [LastName] = '" & Sql_Text(LastName.Text) & "' And [Father] = '" & Sql_Text(Father.Text) & "' And [Code] = '" & Sql_Text(SCode.Text) & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -113,7 +113,7 @@ Public Class FrmZNA4
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Phones] Where [FirstName] = '" & Sql_Text(FirstName.Text) & "' And [LastName] = '" & Sql_Text(LastName.Text) & "' And [Father] = '" & Sql_Text(Father.Text) & "' And [Code] = '" & Sql_Text(SCode.Text) & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -127,7 +127,7 @@ Public Class FrmZNA4
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Phones Where FirstName = '" & Sql_Text(FirstName.Text) & "' And LastName = '" & Sql_Text(LastName.Text) & "' And Father = '" & Sql_Text(Father.Text) & "' And Code = '" & Sql_Text(SCode.Text) & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

@@ -59,7 +59,7 @@ Public Class FrmZNA6
         ' DatabaseType 0, 1 and 2 select the connection to query.
         On Error Resume Next
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [Employee] Where [Code] = @Code And [Mos] = 1"
             GSQLCmd.Parameters.Clear()
             GSQLCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -78,7 +78,7 @@ Public Class FrmZNA6
             End If
             GDR.Close()
             GSQLCmd.Parameters.Clear()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Employee] Where [Code] = @Code And [Mos] = 1"
             AccessCmd.Parameters.Clear()
             AccessCmd.Parameters.AddWithValue("@Code", SCode.Text)
@@ -95,7 +95,7 @@ Public Class FrmZNA6
             End If
             AccessDR.Close()
             AccessCmd.Parameters.Clear()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Employee Where Code = @Code And Mos = 1"
             MySQLCmd.Parameters.Clear()
             MySQLCmd.Parameters.AddWithValue("@Code", SCode.Text)

@@ -41,7 +41,7 @@ Public Class FrmZNA7
         Err.Clear()
         ' Each branch sets Ok the same way, through the command and reader of whichever database
         ' DatabaseType selects.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             ' A code is taken only when an Employee row with Mos = 2 already holds it. Only the
             ' first matching row is read, and a match on the record being edited (NumRec) still
@@ -62,7 +62,7 @@ Public Class FrmZNA7
             End If
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Employee] Where [Code] = '" & Replace(SCode.Text, "'", "''") & "' And [Mos] = 2"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -79,7 +79,7 @@ Public Class FrmZNA7
             End If
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Employee Where Code = '" & Replace(SCode.Text, "'", "''") & "' And Mos = 2"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

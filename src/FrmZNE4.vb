@@ -12,7 +12,7 @@ Public Class FrmZNE4
     Private Function Sql_Text(ByVal Value As String) As String
         ' MySQL reads a backslash inside a quoted literal as an escape, so on DatabaseType 2 it is
         ' doubled first: C:\a becomes C:\\a.
-        If DatabaseType = 2 Then Value = Value.Replace("\", "\\")
+        If DatabaseType = DatabaseTypes.MySql Then Value = Value.Replace("\", "\\")
         Return Value.Replace("'", "''")
     End Function
     ''' <summary>
@@ -116,7 +116,7 @@ Public Class FrmZNE4
         On Error Resume Next
         Err.Clear()
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
 
             GSQLCmd.CommandText = "Select [Number] From [Phones] Where [FirstName] = '" & Sql_Text(FirstName.Text) & "' " & _
                                   "And [LastName] = '" & Sql_Text(LastName.Text) & "' And [Father] = '" & Sql_Text(Father.Text) & "' And [Code] = '" & Sql_Text(SCode.Text) & "'"
@@ -138,7 +138,7 @@ Public Class FrmZNE4
 
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd.CommandText = "Select [Number] From [Phones] Where [FirstName] = '" & Sql_Text(FirstName.Text) & "' " & _
                                   "And [LastName] = '" & Sql_Text(LastName.Text) & "' And [Father] = '" & Sql_Text(Father.Text) & "' And [Code] = '" & Sql_Text(SCode.Text) & "'"
@@ -158,7 +158,7 @@ Public Class FrmZNE4
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             ' MySQL does not accept square-bracket identifiers, so this branch leaves the names
             ' unquoted.

@@ -41,7 +41,7 @@ Public Class FrmZNE6
     Private Sub Is_Older()
         On Error Resume Next
         Err.Clear()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [Employee] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [Mos] = 1"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Not GDR.HasRows Then
@@ -52,7 +52,7 @@ Public Class FrmZNE6
                 Ok = False
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Employee] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [Mos] = 1"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Not AccessDR.HasRows Then
@@ -63,7 +63,7 @@ Public Class FrmZNE6
                 Ok = False
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Employee Where Code = '" & SCode.Text.Replace("'", "''") & "' And Mos = 1"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then

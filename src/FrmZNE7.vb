@@ -36,7 +36,7 @@ Public Class FrmZNE7
         Err.Clear()
         ' Only the first matching row is read. The code counts as free when no asset row (Mos = 2)
         ' uses it, or when that row is the record being edited.
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "Select [Number] From [Employee] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [Mos] = 2"
             GDR = GSQLCmd.ExecuteReader : GDR.Read()
             If Not GDR.HasRows Then
@@ -49,7 +49,7 @@ Public Class FrmZNE7
                 End If
             End If
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "Select [Number] From [Employee] Where [Code] = '" & SCode.Text.Replace("'", "''") & "' And [Mos] = 2"
             AccessDR = AccessCmd.ExecuteReader : AccessDR.Read()
             If Not AccessDR.HasRows Then
@@ -62,7 +62,7 @@ Public Class FrmZNE7
                 End If
             End If
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "Select Number From Employee Where Code = '" & SCode.Text.Replace("'", "''") & "' And Mos = 2"
             MyDR = MySQLCmd.ExecuteReader : MyDR.Read()
             If Not MyDR.HasRows Then

@@ -434,9 +434,9 @@ Module MdlConnection
 
         If LocalComputer = True Then
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 SrvrConnectionString = "Data Source=" & My.Computer.Name & ";" & "Integrated Security=SSPI;"
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 SrvrConnectionString = "Server=localhost;Port=3306;" & "User Id=" & ServerUserName & ";Pwd=" & ServerUserPassword & ";"
             End If
 
@@ -444,18 +444,18 @@ Module MdlConnection
 
             If ServerByIPAddress = True Then
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
 
                     SrvrConnectionString = "Data Source=" & ServerIPAddress & ";Network Library=DBMSSOCN;" & "User Id=" & ServerUserName & ";Password=" & ServerUserPassword & ";"
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     SrvrConnectionString = "Server=" & ServerIPAddress & ";" & "Port=3306;User Id=" & ServerUserName & ";Pwd=" & ServerUserPassword & ";"
                 End If
             ElseIf ServerByName = True Then
 
-                If DatabaseType = 0 Then
+                If DatabaseType = DatabaseTypes.SQLServer Then
                     ' A server reached by name is always addressed as its SQLExpress instance.
                     SrvrConnectionString = "Data Source=" & ServerName & "\SQLExpress;" & "Integrated Security=SSPI;" & "User Id=" & ServerUserName & ";Password=" & ServerUserPassword & ";"
-                ElseIf DatabaseType = 2 Then
+                ElseIf DatabaseType = DatabaseTypes.MySql Then
                     SrvrConnectionString = "Server=" & ServerName & ";" & "Port=3306;User Id=" & ServerUserName & ";Pwd=" & ServerUserPassword & ";"
                 End If
             End If
@@ -531,7 +531,7 @@ Module MdlConnection
             AccessConnection.Close()
             MySQLConnection.Close()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 GSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & GStr & ";"
                 GSQLConnection.Open()
@@ -553,7 +553,7 @@ Module MdlConnection
                     GDR.Close()
                 End If
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 ' The Access connection is a new object each time, so AccessCmd has to be pointed
                 ' at it again below. The SQL Server and MySQL objects are reused, and their
@@ -577,7 +577,7 @@ Module MdlConnection
                     AccessDR.Close()
                 End If
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 MySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & GStr & ";"
                 MySQLConnection.Open()
@@ -618,7 +618,7 @@ Module MdlConnection
             OldAccessConnection.Close()
             OldMySQLConnection.Close()
 
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
 
                 OldGSQLConnection.ConnectionString = SrvrConnectionString & "Initial Catalog=" & GStr & ";"
                 OldGSQLConnection.Open()
@@ -638,7 +638,7 @@ Module MdlConnection
                     OldGDR.Close()
                 End If
 
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
 
                 OldAccessConnection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:DataBase Password=YOUR_DB_PASSWORD;Data Source=" & GStr & ";")
                 OldAccessConnection.Open()
@@ -659,7 +659,7 @@ Module MdlConnection
                     OldAccessDR.Close()
                 End If
 
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
 
                 OldMySQLConnection.ConnectionString = SrvrConnectionString & "Database=" & GStr & ";"
                 OldMySQLConnection.Open()
@@ -701,7 +701,7 @@ Module MdlConnection
 
         Dim sSQL As String = ""
         GetConnection()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim sqlCmd As SqlCommand
             Dim sqlConn As New SqlConnection(SrvrConnectionString & "Initial Catalog=Master;")
             ' "]" is doubled inside bracketed names and "'" inside file paths, so names containing
@@ -726,7 +726,7 @@ Module MdlConnection
                 CreateDatabase = False
             End Try
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
 
             Dim MyCmd As MySql.Data.MySqlClient.MySqlCommand
             Dim MyConn As New MySql.Data.MySqlClient.MySqlConnection(SrvrConnectionString & "Database=mysql;")
@@ -836,7 +836,7 @@ L0:     Open_DatabaseAccess = False
     Public Sub Open_Net()
         On Error Resume Next
         Dim AA1 As Boolean = True
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Users]"
             Do While AA1 = True
                 GDR = GSQLCmd.ExecuteReader
@@ -847,7 +847,7 @@ L0:     Open_DatabaseAccess = False
             ' SQL Server gets the flag as the string 'True', while Access and MySQL get a boolean
             ' literal.
             Data_UpDate("Users", "[Net] = 'True'", "")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [Users]"
             Do While AA1 = True
                 AccessDR = AccessCmd.ExecuteReader
@@ -856,7 +856,7 @@ L0:     Open_DatabaseAccess = False
                 AccessDR.Close()
             Loop
             Data_UpDate("Users", "[Net] = True", "")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Users"
             Do While AA1 = True
                 MyDR = MySQLCmd.ExecuteReader
@@ -869,11 +869,11 @@ L0:     Open_DatabaseAccess = False
     End Sub
 
     Public Sub Close_Net()
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Data_UpDate("Users", "[Net] = 'False'", "")
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Data_UpDate("Users", "[Net] = False", "")
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Data_UpDate("Users", "[Net] = False", "")
         End If
     End Sub
@@ -885,21 +885,21 @@ L0:     Open_DatabaseAccess = False
     Public Sub Get_Money(ByVal SMoney As String, ByVal SMoney1 As String)
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(SMoney, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             Users_RmzMoney = GDR("RMoney")
             Users_SolM = GDR("SolM")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(SMoney, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             Users_RmzMoney = AccessDR("RMoney")
             Users_SolM = AccessDR("SolM")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = '" & Replace(Replace(SMoney, "\", "\\"), "'", "''") & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -907,21 +907,21 @@ L0:     Open_DatabaseAccess = False
             Users_SolM = MyDR("SolM")
             MyDR.Close()
         End If
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(SMoney1, "'", "''") & "'"
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
             Users_RmzMoney1 = GDR("RMoney")
             Users_SolM1 = GDR("SolM")
             GDR.Close()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_Y] Where [Money] = '" & Replace(SMoney1, "'", "''") & "'"
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
             Users_RmzMoney1 = AccessDR("RMoney")
             Users_SolM1 = AccessDR("SolM")
             AccessDR.Close()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_Y Where Money = '" & Replace(Replace(SMoney1, "\", "\\"), "'", "''") & "'"
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -940,7 +940,7 @@ L0:     Open_DatabaseAccess = False
     ''' stored default. Amount goes into the SQL unquoted, so it must hold numeric text.
     ''' </summary>
     Sub Read_ACC_T(ByVal Number As Integer, ByRef Num As Integer, ByRef Note As String, ByRef NumDoc As String, ByRef Amount As String)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [ACC_T] Where [Number] = " & Number
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -964,7 +964,7 @@ L0:     Open_DatabaseAccess = False
             End If
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             AccessCmd.CommandText = "SELECT * FROM [ACC_T] Where [Number] = " & Number
             AccessDR = AccessCmd.ExecuteReader
             AccessDR.Read()
@@ -984,7 +984,7 @@ L0:     Open_DatabaseAccess = False
             End If
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM ACC_T Where Number = " & Number
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()
@@ -1018,7 +1018,7 @@ L0:     Open_DatabaseAccess = False
     Sub Read_Constants()
         On Error Resume Next
 
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             GSQLCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & Users_Number
             GDR = GSQLCmd.ExecuteReader
             GDR.Read()
@@ -1121,7 +1121,7 @@ L0:     Open_DatabaseAccess = False
             Users_Text20 = GDR("Text20")
             GDR.Close()
 
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
 
             AccessCmd.CommandText = "SELECT * FROM [Constants] Where [Number] = " & Users_Number
             AccessDR = AccessCmd.ExecuteReader
@@ -1223,7 +1223,7 @@ L0:     Open_DatabaseAccess = False
 
             AccessDR.Close()
 
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             MySQLCmd.CommandText = "SELECT * FROM Constants Where Number = " & Users_Number
             MyDR = MySQLCmd.ExecuteReader
             MyDR.Read()

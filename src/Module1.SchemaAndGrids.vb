@@ -101,13 +101,13 @@ Partial Module Module1
     ''' Runs one statement on the open company database.
     ''' </summary>
     Private Sub Execute_Data(ByVal SQL As String)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim C As New System.Data.SqlClient.SqlCommand(SQL, GSQLConnection)
             C.ExecuteNonQuery()
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Dim C As New System.Data.OleDb.OleDbCommand(SQL, AccessConnection)
             C.ExecuteNonQuery()
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Dim C As New MySql.Data.MySqlClient.MySqlCommand(SQL, MySQLConnection)
             C.ExecuteNonQuery()
         End If
@@ -166,7 +166,7 @@ Partial Module Module1
             Caption2_List.Items.Add(Row("Field_Caption2").ToString)
             Width_List.Items.Add(Row("Field_Width").ToString)
             If STable <> "" Then STable = STable & ", "
-            If DatabaseType = 2 Or P > 0 Then
+            If DatabaseType = DatabaseTypes.MySql Or P > 0 Then
                 STable = STable & Row("Field_Name").ToString
             Else
                 STable = STable & "[" & Replace(Row("Field_Name").ToString, ".", "].[") & "]"

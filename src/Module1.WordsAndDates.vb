@@ -3,7 +3,7 @@ Partial Module Module1
 #Region "Rights"
     ''' <summary>
     ''' Names for indexes of Users_Check. Warning_Lower_Price is the option that FrmSNA1 and
-    ''' FrmSNA2 test as Users_Check(18) before raising a price to the buy-price floor.
+    ''' FrmSNA2 test as Users_Check(Enum_Check.Warning_Lower_Price) before raising a price to the buy-price floor.
     ''' </summary>
     Public Enum Enum_Check
         Warning_Lower_Price = 18

@@ -27,13 +27,13 @@ Partial Module Module1
     ''' Adds the rows of SQL to table STable of DS through the connection of DatabaseType.
     ''' </summary>
     Private Sub Fill_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet, ByVal SConn As SqlClient.SqlConnection, ByVal AConn As OleDb.OleDbConnection, ByVal MConn As MySql.Data.MySqlClient.MySqlConnection)
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Dim DA As New SqlClient.SqlDataAdapter(SQL, SConn)
             DA.Fill(DS, STable)
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             Dim DA As New OleDb.OleDbDataAdapter(SQL, AConn)
             DA.Fill(DS, STable)
-        ElseIf DatabaseType = 2 Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), MConn)
             DA.Fill(DS, STable)
         End If
@@ -44,16 +44,16 @@ Partial Module Module1
     ''' 2 MySQL, 3 SQLite, on the t... connections.
     ''' </summary>
     Public Sub tRead_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
-        If tDatabaseType = 0 Then
+        If tDatabaseType = DatabaseTypes.SQLServer Then
             Dim DA As New SqlClient.SqlDataAdapter(SQL, tGSQLConnection)
             DA.Fill(DS, STable)
-        ElseIf tDatabaseType = 1 Then
+        ElseIf tDatabaseType = DatabaseTypes.Access Then
             Dim DA As New OleDb.OleDbDataAdapter(SQL, tAccessConnection)
             DA.Fill(DS, STable)
-        ElseIf tDatabaseType = 2 Then
+        ElseIf tDatabaseType = DatabaseTypes.MySql Then
             Dim DA As New MySql.Data.MySqlClient.MySqlDataAdapter(Replace_MySql(SQL), tMySQLConnection)
             DA.Fill(DS, STable)
-        ElseIf tDatabaseType = 3 Then
+        ElseIf tDatabaseType = DatabaseTypes.SQLite Then
             Dim DA As New SQLite.SQLiteDataAdapter(SQL, tSQLiteConnection)
             DA.Fill(DS, STable)
         End If
@@ -65,16 +65,16 @@ Partial Module Module1
     ''' Runs a statement that returns no rows on the import / export database.
     ''' </summary>
     Private Sub Run_tData_Sql(ByVal SQL As String)
-        If tDatabaseType = 0 Then
+        If tDatabaseType = DatabaseTypes.SQLServer Then
             Dim SCmd As New SqlClient.SqlCommand(SQL, tGSQLConnection)
             SCmd.ExecuteNonQuery()
-        ElseIf tDatabaseType = 1 Then
+        ElseIf tDatabaseType = DatabaseTypes.Access Then
             Dim ACmd As New OleDb.OleDbCommand(SQL, tAccessConnection)
             ACmd.ExecuteNonQuery()
-        ElseIf tDatabaseType = 2 Then
+        ElseIf tDatabaseType = DatabaseTypes.MySql Then
             Dim MCmd As New MySql.Data.MySqlClient.MySqlCommand(Replace_MySql(SQL), tMySQLConnection)
             MCmd.ExecuteNonQuery()
-        ElseIf tDatabaseType = 3 Then
+        ElseIf tDatabaseType = DatabaseTypes.SQLite Then
             Dim LCmd As New SQLite.SQLiteCommand(SQL, tSQLiteConnection)
             LCmd.ExecuteNonQuery()
         End If
@@ -136,7 +136,7 @@ Partial Module Module1
 
         ' A table of flags only (Emp_Users): every column takes its default, through DEFAULT VALUES
         ' in SQL Server and on the Jet stand-in (SQLite), through () VALUES () in MySQL.
-        If SFields = "" AndAlso DatabaseType <> 2 Then
+        If SFields = "" AndAlso DatabaseType <> DatabaseTypes.MySql Then
             Data_Command("INSERT INTO [" & STable & "] DEFAULT VALUES").ExecuteNonQuery()
         Else
             Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", Values.ToArray).ExecuteNonQuery()
@@ -151,9 +151,9 @@ Partial Module Module1
     ''' </summary>
     Public Function Data_Command(ByVal SQL As String, ByVal ParamArray Values() As Object) As Object
         Dim Cmd As Object
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Cmd = New SqlClient.SqlCommand(SQL, GSQLConnection)
-        ElseIf DatabaseType = 1 Then
+        ElseIf DatabaseType = DatabaseTypes.Access Then
             If Values.Length > 0 Then SQL = System.Text.RegularExpressions.Regex.Replace(SQL, "@P[0-9]+", "?")
             Cmd = New OleDb.OleDbCommand(SQL, AccessConnection)
         Else
@@ -187,7 +187,7 @@ Partial Module Module1
     ''' with 'True' and 'False', Access and MySQL take True and False bare.
     ''' </summary>
     Public Function Change_To_String(ByVal B As Boolean) As String
-        If DatabaseType = 0 Then
+        If DatabaseType = DatabaseTypes.SQLServer Then
             Return "'" & B.ToString & "'"
         Else
             Return B.ToString
@@ -231,7 +231,7 @@ Partial Module Module1
     ''' form, as the import screens write it for them.
     ''' </summary>
     Public Function tChange_To_String(ByVal B As Boolean) As String
-        If tDatabaseType = 1 Or tDatabaseType = 2 Then
+        If tDatabaseType = DatabaseTypes.Access Or tDatabaseType = DatabaseTypes.MySql Then
             Return B.ToString
         Else
             Return "'" & B.ToString & "'"

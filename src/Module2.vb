@@ -264,27 +264,27 @@ Module Module2
         ' The counter runs per day, payment type and invoice group. DatabaseType 0 or 2 quotes the
         ' date as text, and 1 wraps it in # as an Access date literal. Both use the R_Date format.
         If NoInv = "0" Or NoInv = "8" Or NoInv = "9" Or NoInv = "10" Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([CodeInv] = 0 Or [CodeInv] >= 8) And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
             End If
         ElseIf NoInv = "1" Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 1 And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 1 And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
             End If
         ElseIf NoInv = "2" Then
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 2 And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where [CodeInv] = 2 And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
             End If
         Else
-            If DatabaseType = 0 Or DatabaseType = 2 Then
+            If DatabaseType = DatabaseTypes.SQLServer Or DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([NoInv] = '" & SqlText(NoInv) & "' Or [NoInvE] = '" & SqlText(NoInv) & "') And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = '" & Format(SDate, R_Date) & "' Order by [PayTime], [Number]", "Stock_F", DS)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 Read_To_DataSet("Select [PayTime] From [Stock_F] Where ([NoInv] = '" & SqlText(NoInv) & "' Or [NoInvE] = '" & SqlText(NoInv) & "') And ([TPay] = '" & SqlText(TPay) & "' Or [TPayE] = '" & SqlText(TPay) & "') And [Date] = #" & Format(SDate, R_Date) & "# Order by [PayTime], [Number]", "Stock_F", DS)
             End If
         End If

@@ -185,8 +185,8 @@ Partial Module Module4
             ' Called only after every counter above is final, so the stored values match.
             UpDate_Stock_A_B(BCode, Stock, Mensure)
             ' Only the non-U balances are checked. NoPec must equal the stored text exactly, and
-            ' Users_Check(18) must also pass.
-            If (Stock_A_NumNow1 < 0 Or Stock_A_NumNow2 < 0) And DS.Tables("Stock_A").Rows(0).Item("NoPec").ToString = "مخزنية" And Users_Check(18) Then
+            ' Users_Check(Enum_Check.Warning_Lower_Price) must also pass.
+            If (Stock_A_NumNow1 < 0 Or Stock_A_NumNow2 < 0) And DS.Tables("Stock_A").Rows(0).Item("NoPec").ToString = "مخزنية" And Users_Check(Enum_Check.Warning_Lower_Price) Then
                 PassGo = True
             Else
                 PassGo = False

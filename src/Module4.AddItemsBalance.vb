@@ -343,7 +343,7 @@ Partial Module Module4
             UpDate_Stock_A_B(BCode, Stock, Mensure)
             ' PassGo is True only when a posted balance in either unit is below zero, the item's
             ' NoPec matches this label, and user setting 18 is on. Otherwise it is False.
-            If (Stock_A_NumNow1 < 0 Or Stock_A_NumNow2 < 0) And DS.Tables("Stock_A").Rows(0).Item("NoPec").ToString = "مخزنية" And Users_Check(18) = True Then PassGo = True Else PassGo = False
+            If (Stock_A_NumNow1 < 0 Or Stock_A_NumNow2 < 0) And DS.Tables("Stock_A").Rows(0).Item("NoPec").ToString = "مخزنية" And Users_Check(Enum_Check.Warning_Lower_Price) = True Then PassGo = True Else PassGo = False
         End If
         ' Clears every table in DS, including Stock_A, so the next call reads the item afresh.
         DS.Clear()

@@ -124,19 +124,19 @@ Partial Module Module4
             ' The same query in three SQL dialects chosen by DatabaseType; only the date-add
             ' function and the date literal delimiters differ. Any other DatabaseType runs no
             ' query.
-            If DatabaseType = 0 Then
+            If DatabaseType = DatabaseTypes.SQLServer Then
                 ' An invoice counts when SolPay is below SolNet and Date plus PayTime days is
                 ' before today: dated day 1 with PayTime 30, it counts from day 32.
                 Read_To_DataSet("Select * FROM Stock_F WHERE ([NoInv] = '" & NoInv & "' Or " & _
                     "[NoInvE] = '" & NoInv & "') And [Code] = '" & Replace(SCode, "'", "''") & "' And " & _
                     "[SolPay] < [SolNet] And DateAdd(D, [PayTime], [Date]) < '" & _
                     Format(Now.Date, R_Date) & "'", "Stock_F", DS)
-            ElseIf DatabaseType = 1 Then
+            ElseIf DatabaseType = DatabaseTypes.Access Then
                 Read_To_DataSet("Select * FROM Stock_F WHERE ([NoInv] = '" & NoInv & "' Or " & _
                     "[NoInvE] = '" & NoInv & "') And [Code] = '" & Replace(SCode, "'", "''") & "' And " & _
                     "[SolPay] < [SolNet] And DateAdd('d', [PayTime], [Date]) < #" & _
                     Format(Now.Date, R_Date) & "#", "Stock_F", DS)
-            ElseIf DatabaseType = 2 Then
+            ElseIf DatabaseType = DatabaseTypes.MySql Then
                 Read_To_DataSet("Select * FROM Stock_F WHERE ([NoInv] = '" & NoInv & "' Or " & _
                     "[NoInvE] = '" & NoInv & "') And [Code] = '" & Replace(SCode, "'", "''") & "' And " & _
                     "[SolPay] < [SolNet] And DATE_ADD(Date, INTERVAL PayTime DAY) < '" & _

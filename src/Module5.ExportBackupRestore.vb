@@ -268,7 +268,7 @@ ExportFailed:
     Private Function Safe_Datafile(ByVal SFile As String) As String
         On Error Resume Next
         Dim i As Integer, i1 As Integer, i2 As Integer
-        If DatabaseType = 1 Then
+        If DatabaseType = DatabaseTypes.Access Then
             Safe_Datafile = ""
             ' If there is no backslash, i1 stays 0. Mid then fails at position 0, the error is
             ' skipped, and copying starts from position 1.
@@ -341,7 +341,7 @@ ExportFailed:
                 GeneralConnection(DataName, False)
                 Database_BackUp = True
             End Try
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Try
                 Using cmd As New MySql.Data.MySqlClient.MySqlCommand
                     Using mb As New MySql.Data.MySqlClient.MySqlBackup(cmd)
@@ -415,7 +415,7 @@ ExportFailed:
                 GeneralConnection(DataName, False)
                 Database_Restore = True
             End Try
-        ElseIf DatabaseType = DatabaseTypes.MySQL Then
+        ElseIf DatabaseType = DatabaseTypes.MySql Then
             Try
                 Using cmd As New MySql.Data.MySqlClient.MySqlCommand
                     Using mb As New MySql.Data.MySqlClient.MySqlBackup(cmd)

@@ -229,16 +229,16 @@ Public Class PosTests
     End Sub
 
     ''' <summary>
-    ''' A sale's quantity with the stock check on (Users_EmpChk(94), Users_CheckL(0) off) and the
-    ''' balance not loaded (Users_CheckL(16) off) stays as typed: there is no balance to refuse it
+    ''' A sale's quantity with the stock check on (Users_EmpChk(94), Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) off) and the
+    ''' balance not loaded (Users_CheckL(Enum_CheckL.Balance_Stock) off) stays as typed: there is no balance to refuse it
     ''' against.
     ''' </summary>
     <Fact>
     Public Sub I2_Quantity_Stays_With_The_Stock_Check_And_No_Balance()
         Login()
-        Dim Chk = Users_EmpChk(94), Free = Users_CheckL(0), Bal = Users_CheckL(16)
+        Dim Chk = Users_EmpChk(94), Free = Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice), Bal = Users_CheckL(Enum_CheckL.Balance_Stock)
         Dim Qty As Object = Nothing
-        Users_EmpChk(94) = True : Users_CheckL(0) = False : Users_CheckL(16) = False
+        Users_EmpChk(94) = True : Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = False : Users_CheckL(Enum_CheckL.Balance_Stock) = False
         Try
             Ui.When(Of FrmSAE2)(Sub(F)
                                     F.CodeInv.SelectedIndex = 1
@@ -256,7 +256,7 @@ Public Class PosTests
                                 End Sub)
             Ui.Click(Ui.Start().MenuI2)
         Finally
-            Users_EmpChk(94) = Chk : Users_CheckL(0) = Free : Users_CheckL(16) = Bal
+            Users_EmpChk(94) = Chk : Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) = Free : Users_CheckL(Enum_CheckL.Balance_Stock) = Bal
         End Try
         Assert.Equal(3.0, CDbl(Qty))
         Assert.DoesNotContain("The required quantity is more than available in warehouse", Ui.Messages)
