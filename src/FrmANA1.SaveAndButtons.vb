@@ -141,7 +141,7 @@ SaveFailed:
         Ok = True
         If CmdSave.Enabled And MdlConnection.Users_Check(0) Then
             ' T_NumRec is reused here to hold the Yes/No/Cancel answer.
-            MdlConnection.T_NumRec = CInt(MsgBox(MdlConnection.LMessage(18), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, MdlConnection.STitle))
+            MdlConnection.T_NumRec = MsgBox(MdlConnection.LMessage(18), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, MdlConnection.STitle)
             If MdlConnection.T_NumRec = MsgBoxResult.Cancel Then Exit Sub
             ' If the user answers No, the card is cleared without saving. If they answer Yes and
             ' the save fails, Ok stays False and the current record is kept.
@@ -186,7 +186,7 @@ SaveFailed:
 
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click
         If CmdSave.Enabled And MdlConnection.Users_Check(3) Then
-            MdlConnection.T_NumRec = CInt(MsgBox(MdlConnection.LMessage(17), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, MdlConnection.STitle))
+            MdlConnection.T_NumRec = MsgBox(MdlConnection.LMessage(17), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, MdlConnection.STitle)
             If MdlConnection.T_NumRec = MsgBoxResult.Cancel Then Exit Sub
             ' The form closes only if the chosen save did not clear Ok.
             Ok = True : Me.Cursor = Cursors.WaitCursor : If MdlConnection.T_NumRec = MsgBoxResult.Yes Then S_Save()

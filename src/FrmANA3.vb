@@ -104,10 +104,10 @@ Public Class FrmANA3
                 DataRc.Fill(DataSet2, TableName)
             End If
 
-            Maden.Text = "مجموع مدين : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString), CInt(Users_Digits))
-            Daen.Text = "مجموع دائن : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString), CInt(Users_Digits))
-            RMaden.Text = "رصيد مدين : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SRMaden").ToString), CInt(Users_Digits))
-            RDaen.Text = "رصيد دائن : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SRDaen").ToString), CInt(Users_Digits))
+            Maden.Text = "مجموع مدين : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SMaden").ToString), Users_Digits)
+            Daen.Text = "مجموع دائن : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SDaen").ToString), Users_Digits)
+            RMaden.Text = "رصيد مدين : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SRMaden").ToString), Users_Digits)
+            RDaen.Text = "رصيد دائن : " & Math.Round(Val(DataSet2.Tables(TableName).Rows(0).Item("SRDaen").ToString), Users_Digits)
 
             DataSet2.Clear()
         Else

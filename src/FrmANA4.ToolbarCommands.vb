@@ -57,16 +57,16 @@ Partial Public Class FrmANA4
             ' Val gives 0 for an empty or non-numeric first cell, so such a row opens nothing.
             If T_NumRec = 0 Then Exit Sub
             If DatabaseType = DatabaseTypes.SQLServer Then
-                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & CStr(T_NumRec)
+                GSQLCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & T_NumRec
                 ' When no account has this number, tCode keeps its previous value.
                 GDR = GSQLCmd.ExecuteReader : GDR.Read() : If GDR.HasRows = True Then tCode = GDR("Code")
                 GDR.Close()
             ElseIf DatabaseType = DatabaseTypes.Access Then
-                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & CStr(T_NumRec)
+                AccessCmd.CommandText = "SELECT * FROM [ACC_A] Where [Number] = " & T_NumRec
                 AccessDR = AccessCmd.ExecuteReader : AccessDR.Read() : If AccessDR.HasRows = True Then tCode = AccessDR("Code")
                 AccessDR.Close()
             ElseIf DatabaseType = DatabaseTypes.MySql Then
-                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & CStr(T_NumRec)
+                MySQLCmd.CommandText = "SELECT * FROM ACC_A Where Number = " & T_NumRec
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows = True Then tCode = MyDR("Code")
                 MyDR.Close()
             End If

@@ -256,7 +256,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_A").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_A")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_A")
                     Bar1.Maximum = DataSet.Tables("ACC_A").Rows.Count
                 End If
 
@@ -308,7 +308,7 @@ Partial Public Class FrmANA4
                     ", [SSelect] = '" & DataSet.Tables("ACC_A").Rows(J).Item("SSelect").ToString & _
                     "', [UserName] = '" & DataSet.Tables("ACC_A").Rows(J).Item("UserName").ToString & _
                     "', [LastDate] = '" & Format(CDate(DataSet.Tables("ACC_A").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -323,7 +323,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_B").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_B Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_B")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_B")
                     Bar1.Maximum = DataSet.Tables("ACC_B").Rows.Count
                 End If
 
@@ -362,7 +362,7 @@ Partial Public Class FrmANA4
                     ", [SSelect] = '" & DataSet.Tables("ACC_B").Rows(J).Item("SSelect").ToString & _
                     "', [UserName] = '" & DataSet.Tables("ACC_B").Rows(J).Item("UserName").ToString & _
                     "', [LastDate] = '" & Format(CDate(DataSet.Tables("ACC_B").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -377,7 +377,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_X").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_X Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_X")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_X")
                     Bar1.Maximum = DataSet.Tables("ACC_X").Rows.Count
                 End If
 
@@ -386,7 +386,7 @@ Partial Public Class FrmANA4
                     Data_UpDate("ACC_X", "[Note] = '" & DataSet.Tables("ACC_X").Rows(J).Item("Note").ToString & _
                                             "', [UserName] = '" & DataSet.Tables("ACC_X").Rows(J).Item("UserName").ToString & _
                                             "', [LastDate] = '" & Format(CDate(DataSet.Tables("ACC_X").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -401,7 +401,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_Y").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Y Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_Y")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_Y")
                     Bar1.Maximum = DataSet.Tables("ACC_Y").Rows.Count
                 End If
 
@@ -415,7 +415,7 @@ Partial Public Class FrmANA4
                                             ", [SolO] = " & DataSet.Tables("ACC_Y").Rows(J).Item("SolO").ToString & _
                                             ", [UserName] = '" & DataSet.Tables("ACC_Y").Rows(J).Item("UserName").ToString & _
                                             "', [LastDate] = '" & Format(CDate(DataSet.Tables("ACC_Y").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -430,7 +430,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_Z").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Z Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_Z")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_Z")
                     Bar1.Maximum = DataSet.Tables("ACC_Z").Rows.Count
                 End If
 
@@ -439,7 +439,7 @@ Partial Public Class FrmANA4
                     Data_UpDate("ACC_Z", "[Ras] = '" & DataSet.Tables("ACC_Z").Rows(J).Item("Ras").ToString & _
                                             "', [UserName] = '" & DataSet.Tables("ACC_Z").Rows(J).Item("UserName").ToString & _
                                             "', [LastDate] = '" & Format(CDate(DataSet.Tables("ACC_Z").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -454,7 +454,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Emp_S").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Emp_S Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Emp_S")
+                    MySqlDataAdapter.Fill(DataSet, "Emp_S")
                     Bar1.Maximum = DataSet.Tables("Emp_S").Rows.Count
                 End If
 
@@ -470,7 +470,7 @@ Partial Public Class FrmANA4
                                             ", [Note] = '" & DataSet.Tables("Emp_S").Rows(J).Item("Note").ToString & _
                                             "', [UserName] = '" & DataSet.Tables("Emp_S").Rows(J).Item("UserName").ToString & _
                                             "', [LastDate] = '" & Format(CDate(DataSet.Tables("Emp_S").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -485,7 +485,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Users").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Users Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Users")
+                    MySqlDataAdapter.Fill(DataSet, "Users")
                     Bar1.Maximum = DataSet.Tables("Users").Rows.Count
                 End If
 
@@ -502,7 +502,7 @@ Partial Public Class FrmANA4
                                             "', [PassWord] = '" & DataSet.Tables("Users").Rows(J).Item("PassWord").ToString & _
                                             "', [Code] = " & Change_To_String(CBool(DataSet.Tables("Users").Rows(J).Item("Code").ToString)) & _
                                             ", " & gStr & "[U169] = " & Change_To_String(CBool(DataSet.Tables("Users").Rows(J).Item("U169").ToString)), _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
 
                     '------
                     If DatabaseType = DatabaseTypes.SQLServer Then
@@ -510,7 +510,7 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSet, "Constants")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Constants")
+                        MySqlDataAdapter.Fill(DataSet, "Constants")
                     End If
 
                     '------
@@ -563,7 +563,7 @@ Partial Public Class FrmANA4
                                 "', [Title3] = '" & DataSet.Tables("Constants").Rows(0).Item("Title3").ToString & _
                                 "', [SDataBase] = '" & DataSet.Tables("Constants").Rows(0).Item("SDataBase").ToString & _
                                 "', [UserName] = '" & DataSet.Tables("Constants").Rows(0).Item("UserName").ToString & "'", _
-                                     " Where [Number] = " & CStr(T_NumRec))
+                                     " Where [Number] = " & T_NumRec)
 
                     '------
                     If DatabaseType = DatabaseTypes.SQLServer Then
@@ -571,11 +571,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code1").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode1] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -584,11 +584,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code2").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode2] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -597,11 +597,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code3").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode3] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -610,11 +610,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code4").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode4] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -623,11 +623,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code5").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode5] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -636,11 +636,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code6").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode6] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -649,11 +649,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code7").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode7] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -662,11 +662,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code8").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode8] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -675,11 +675,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code9").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode9] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -688,11 +688,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code10").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode10] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -701,11 +701,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code11").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode11] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -714,11 +714,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code12").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode12] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -727,11 +727,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code13").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode13] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -740,11 +740,11 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & DataSet.Tables("Constants").Rows(0).Item("Code14").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                         Data_UpDate("Constants", "[NumCode14] = " & DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString, _
-                                                        " Where [Number] = " & CStr(T_NumRec))
+                                                        " Where [Number] = " & T_NumRec)
                     End If
                     DataSetX.Clear()
 
@@ -756,7 +756,7 @@ Partial Public Class FrmANA4
                         T_NumRec = Add_Rec_Empty(6, "Others")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Others Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Others")
+                        MySqlDataAdapter.Fill(DataSet, "Others")
                         T_NumRec = Add_Rec_Empty(6, "Others")
                     End If
                     Data_UpDate("Others", "[Text01] = '" & DataSet.Tables("Others").Rows(0).Item("Text01").ToString & _
@@ -779,7 +779,7 @@ Partial Public Class FrmANA4
                                             "', [Text18] = '" & DataSet.Tables("Others").Rows(0).Item("Text18").ToString & _
                                             "', [Text19] = '" & DataSet.Tables("Others").Rows(0).Item("Text19").ToString & _
                                             "', [Text20] = '" & DataSet.Tables("Others").Rows(0).Item("Text20").ToString & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
 
                     '------
                     DataSet.Tables("Others").Clear()
@@ -789,7 +789,7 @@ Partial Public Class FrmANA4
                         T_NumRec = Add_Rec_Empty(15, "Emp_Users")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Emp_Users Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Emp_Users")
+                        MySqlDataAdapter.Fill(DataSet, "Emp_Users")
                         T_NumRec = Add_Rec_Empty(15, "Emp_Users")
                     End If
 
@@ -798,7 +798,7 @@ Partial Public Class FrmANA4
                         gStr = gStr & "[U" & Trim(Str(p)) & "] = " & Change_To_String(CBool(DataSet.Tables("Emp_Users").Rows(0).Item("U" & Trim(Str(p))).ToString)) & ", "
                     Next
                     Data_UpDate("Emp_Users", gStr & "[U100] = " & Change_To_String(CBool(DataSet.Tables("Emp_Users").Rows(0).Item("U100").ToString)), _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     DataSet.Tables("Emp_Users").Clear()
 
                     '------
@@ -814,7 +814,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("ACC_T").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_T Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_T")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_T")
                     Bar1.Maximum = DataSet.Tables("ACC_T").Rows.Count
                 End If
 
@@ -840,7 +840,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("List").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM List", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "List")
+                    MySqlDataAdapter.Fill(DataSet, "List")
                     Bar1.Maximum = DataSet.Tables("List").Rows.Count
                 End If
 
@@ -866,7 +866,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Panel").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Panel", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Panel")
+                    MySqlDataAdapter.Fill(DataSet, "Panel")
                     Bar1.Maximum = DataSet.Tables("Panel").Rows.Count
                 End If
 
@@ -892,7 +892,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Phones").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Phones", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Phones")
+                    MySqlDataAdapter.Fill(DataSet, "Phones")
                     Bar1.Maximum = DataSet.Tables("Phones").Rows.Count
                 End If
 
@@ -941,7 +941,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Employee").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Employee", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Employee")
+                    MySqlDataAdapter.Fill(DataSet, "Employee")
                     Bar1.Maximum = DataSet.Tables("Employee").Rows.Count
                 End If
 
@@ -993,7 +993,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Stock_V").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_V Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_V")
+                    MySqlDataAdapter.Fill(DataSet, "Stock_V")
                     Bar1.Maximum = DataSet.Tables("Stock_V").Rows.Count
                 End If
 
@@ -1006,7 +1006,7 @@ Partial Public Class FrmANA4
                                             "', [Note] = '" & DataSet.Tables("Stock_V").Rows(J).Item("Note").ToString & _
                                             "', [UserName] = '" & DataSet.Tables("Stock_V").Rows(J).Item("UserName").ToString & _
                                             "', [LastDate] = '" & Format(CDate(DataSet.Tables("Stock_V").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
 
                     Application.DoEvents()
                     Bar1.Value = J + 1
@@ -1022,7 +1022,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Stock_W").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_W Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_W")
+                    MySqlDataAdapter.Fill(DataSet, "Stock_W")
                     Bar1.Maximum = DataSet.Tables("Stock_W").Rows.Count
                 End If
 
@@ -1035,7 +1035,7 @@ Partial Public Class FrmANA4
                                             "', [Note] = '" & DataSet.Tables("Stock_W").Rows(J).Item("Note").ToString & _
                                             "', [UserName] = '" & DataSet.Tables("Stock_W").Rows(J).Item("UserName").ToString & _
                                             "', [LastDate] = '" & Format(CDate(DataSet.Tables("Stock_W").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
                     Application.DoEvents()
                     Bar1.Value = J + 1
                 Next
@@ -1052,7 +1052,7 @@ Partial Public Class FrmANA4
                     Bar1.Maximum = DataSet.Tables("Stock_A").Rows.Count
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A Order By Number", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
+                    MySqlDataAdapter.Fill(DataSet, "Stock_A")
                     Bar1.Maximum = DataSet.Tables("Stock_A").Rows.Count
                 End If
 
@@ -1065,7 +1065,7 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSetX, "Stock_W")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_W Where Code = '" & DataSet.Tables("Stock_A").Rows(J).Item("GCode").ToString & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "Stock_W")
+                        MySqlDataAdapter.Fill(DataSetX, "Stock_W")
                     End If
                     If DataSetX.Tables("Stock_W").Rows.Count > 0 Then
                         tNumInv = DataSetX.Tables("Stock_W").Rows(0).Item("Number").ToString
@@ -1157,7 +1157,7 @@ Partial Public Class FrmANA4
                     ", [SSelect] = '" & DataSet.Tables("Stock_A").Rows(J).Item("SSelect").ToString & _
                     "', [UserName] = '" & DataSet.Tables("Stock_A").Rows(J).Item("UserName").ToString & _
                     "', [LastDate] = '" & Format(CDate(DataSet.Tables("Stock_A").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
-                                 " Where [Number] = " & CStr(T_NumRec))
+                                 " Where [Number] = " & T_NumRec)
 
                     '---------------------------
                     If DatabaseType = DatabaseTypes.SQLServer Then
@@ -1165,13 +1165,13 @@ Partial Public Class FrmANA4
                         SqlDataAdapter.Fill(DataSet, "Stock_C")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_C Where Number = " & DataSet.Tables("Stock_A").Rows(J).Item("Number").ToString, MySQLConnection_Old)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_C")
+                        MySqlDataAdapter.Fill(DataSet, "Stock_C")
                     End If
 
                     Quote_Text(DataSet.Tables("Stock_C"))
                     For Q = 0 To DataSet.Tables("Stock_C").Rows.Count - 1
                         Data_Insert("Stock_C", "[Number], [NumCode], [Code], [Name], [Mensure], [Color], [Type], [Qty], [TPrice], [UPrice], [Total]", _
-                            CStr(T_NumRec) & ", " & _
+                            T_NumRec & ", " & _
                             DataSet.Tables("Stock_C").Rows(Q).Item("NumCode").ToString & ", '" & _
                             DataSet.Tables("Stock_C").Rows(Q).Item("Code").ToString & "', '" & _
                             DataSet.Tables("Stock_C").Rows(Q).Item("Name").ToString & "', '" & _
@@ -1202,7 +1202,7 @@ Partial Public Class FrmANA4
                     SqlDataAdapter.Fill(DataSet, "Stock_D")
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_D Where NumInv <> 0 And CodeA <> '' And CodeB <> '' Order By NumInv", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_D")
+                    MySqlDataAdapter.Fill(DataSet, "Stock_D")
                 End If
                 Bar1.Maximum = DataSet.Tables("Stock_D").Rows.Count
 
@@ -1438,7 +1438,7 @@ Partial Public Class FrmANA4
                 AccessDataAdapter.Fill(DataSet, "Stock_F")
             ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_F Where NoInv = 'نموذج صنع' Or NoInv = 'إدخال أمانات' Or NoInv = 'إخراج أمانات' Order By Number", MySQLConnection_Old)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_F")
+                MySqlDataAdapter.Fill(DataSet, "Stock_F")
             End If
 
             Bar1.Maximum = DataSet.Tables("Stock_F").Rows.Count
@@ -1458,7 +1458,7 @@ Partial Public Class FrmANA4
                                         ", [NumInv] = '" & DataSet.Tables("Stock_F").Rows(J).Item("NumInv").ToString & _
                                         "', [NumOrder] = '" & DataSet.Tables("Stock_F").Rows(J).Item("NumOrder").ToString & _
                                         "', [Date] = '" & Format(CDate(DataSet.Tables("Stock_F").Rows(J).Item("Date").ToString), S_Date) & _
-                                        "', [NumRec] = " & CStr(T_NumRec) & _
+                                        "', [NumRec] = " & T_NumRec & _
                                         ", [CodeInv] = " & DataSet.Tables("Stock_F").Rows(J).Item("CodeInv").ToString & _
                                         ", [NoInv] = '" & DataSet.Tables("Stock_F").Rows(J).Item("NoInv").ToString & _
                                         "', [NoInvE] = '" & DataSet.Tables("Stock_F").Rows(J).Item("NoInvE").ToString & _
@@ -1509,7 +1509,7 @@ Partial Public Class FrmANA4
                     AccessDataAdapter.Fill(DataSet, "Stock_G")
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_G Where Number = " & DataSet.Tables("Stock_F").Rows(J).Item("Number").ToString & " Order By Num", MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_G")
+                    MySqlDataAdapter.Fill(DataSet, "Stock_G")
                 End If
 
                 For K = 0 To DataSet.Tables("Stock_G").Rows.Count - 1
@@ -1521,7 +1521,7 @@ Partial Public Class FrmANA4
                                 SCG_Total = Math.Round( _
                                     (Val(DataSet.Tables("Stock_G").Rows(K).Item("Total").ToString) * (Val(DataSet.Tables("Stock_F").Rows(J).Item("SolOther").ToString) - Val(DataSet.Tables("Stock_F").Rows(J).Item("SolH").ToString))) _
                                     / Val(DataSet.Tables("Stock_F").Rows(J).Item("Total").ToString), _
-                                CInt(Users_Digits))
+                                Users_Digits)
                             Else
                                 SCG_Total = 0
                             End If
@@ -1593,7 +1593,7 @@ Partial Public Class FrmANA4
                     AccessDataAdapter.Fill(DataSet, "ACC_D")
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_D Where Number = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_D")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_D")
                 End If
 
                 If DataSet.Tables("ACC_D").Rows.Count > 0 Then
@@ -1618,7 +1618,7 @@ Partial Public Class FrmANA4
                     "', [SSendE] = '" & DataSet.Tables("ACC_D").Rows(0).Item("SSendE").ToString & _
                     "', [UserName] = '" & DataSet.Tables("ACC_D").Rows(0).Item("UserName").ToString & _
                     "', [LastDate] = '" & Format(CDate(DataSet.Tables("ACC_D").Rows(0).Item("LastDate").ToString), S_Date) & "'", _
-                                        " Where [Number] = " & CStr(T_NumRec))
+                                        " Where [Number] = " & T_NumRec)
                 End If
 
                 DataSet.Tables("ACC_D").Clear()
@@ -1631,12 +1631,12 @@ Partial Public Class FrmANA4
                     AccessDataAdapter.Fill(DataSet, "ACC_E")
                 ElseIf DatabaseType = DatabaseTypes.MySql Then
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_E Where Number = " & DataSet.Tables("Stock_F").Rows(J).Item("NumRec").ToString, MySQLConnection_Old)
-                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_E")
+                    MySqlDataAdapter.Fill(DataSet, "ACC_E")
                 End If
 
                 For K = 0 To DataSet.Tables("ACC_E").Rows.Count - 1
                     Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
-                                CStr(T_NumRec) & ", " & _
+                                T_NumRec & ", " & _
                                 DataSet.Tables("ACC_E").Rows(K).Item("Num").ToString & ", '" & _
                                 DataSet.Tables("ACC_E").Rows(K).Item("Money").ToString & "', '" & _
                                 DataSet.Tables("ACC_E").Rows(K).Item("RMoney").ToString & "', " & _
@@ -1677,7 +1677,7 @@ Partial Public Class FrmANA4
                 AccessDataAdapter.Fill(DataSetX, "ACC_A")
             ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code2 & "'", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                MySqlDataAdapter.Fill(DataSetX, "ACC_A")
             End If
 
             If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
@@ -1688,7 +1688,7 @@ Partial Public Class FrmANA4
             Else
                 SCodeA = ""
                 tCodeR = ""
-                SCodeB = CStr(0)
+                SCodeB = "0"
                 SNameA = ""
             End If
             DataSetX.Clear()
@@ -1702,7 +1702,7 @@ Partial Public Class FrmANA4
                 AccessDataAdapter.Fill(DataSetX, "ACC_A")
             ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code3 & "'", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                MySqlDataAdapter.Fill(DataSetX, "ACC_A")
             End If
 
             If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
@@ -1711,7 +1711,7 @@ Partial Public Class FrmANA4
                 SNumR = DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString
             Else
                 SDateA = ""
-                SNumR = CStr(0)
+                SNumR = "0"
                 SNameR = ""
             End If
             DataSetX.Clear()
@@ -1725,7 +1725,7 @@ Partial Public Class FrmANA4
                 AccessDataAdapter.Fill(DataSetX, "ACC_A")
             ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                MySqlDataAdapter.Fill(DataSetX, "ACC_A")
             End If
 
             If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
@@ -1734,7 +1734,7 @@ Partial Public Class FrmANA4
                 SCodeR = DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString
             Else
                 Z3 = ""
-                SCodeR = CStr(0)
+                SCodeR = "0"
                 SNameB = ""
             End If
             DataSetX.Clear()
@@ -1772,7 +1772,7 @@ Partial Public Class FrmANA4
                         Else
                             MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & .Item(4, j).Value & "'", MySQLConnection)
                         End If
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
 
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
@@ -1781,14 +1781,14 @@ Partial Public Class FrmANA4
                         CardG_Daen = Val(.Item(2, j).Value.ToString)
 
                         If DataSetX.Tables("ACC_A").Rows(0).Item("Code").ToString = tCodeR Then
-                            SumJ = Math.Round(CardG_Maden - CardG_Daen, CInt(Users_Digits))
+                            SumJ = Math.Round(CardG_Maden - CardG_Daen, Users_Digits)
                         End If
 
                         If DataSetX.Tables("ACC_A").Rows(0).Item("Code").ToString = Z3 Then
                             If CardG_Daen > 0 Then
-                                CardG_Daen = Math.Round(CardG_Daen - SumJ, CInt(Users_Digits))
+                                CardG_Daen = Math.Round(CardG_Daen - SumJ, Users_Digits)
                             Else
-                                CardG_Maden = Math.Round(CardG_Maden + SumJ, CInt(Users_Digits))
+                                CardG_Maden = Math.Round(CardG_Maden + SumJ, Users_Digits)
                             End If
                             Ok = True
                         End If
@@ -1817,7 +1817,7 @@ Partial Public Class FrmANA4
                                     Else
                                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Y Where Money = '" & Users_Money & "'", MySQLConnection)
                                     End If
-                                    DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_Y")
+                                    MySqlDataAdapter.Fill(DataSetX, "ACC_Y")
                                 End If
 
                                 SolM = DataSetX.Tables("ACC_Y").Rows(0).Item("SolM").ToString
@@ -1838,7 +1838,7 @@ Partial Public Class FrmANA4
                             End If
 
                             Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
-                                      CStr(T_NumRec) & ", " & _
+                                      T_NumRec & ", " & _
                                       CStr(NumP) & ", '" & _
                                       TMoney & "', '" & _
                                       RMoney & "', " & _
@@ -1848,7 +1848,7 @@ Partial Public Class FrmANA4
                                       DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
                                       CStr(CardG_Maden) & ", " & _
                                       CStr(CardG_Daen) & ", 'رصيد مدور', " & _
-                                      Change_To_String(CBool(False)) & ", " & _
+                                      Change_To_String(False) & ", " & _
                                        "'', 0, '', 0, 0, 0, '', '', '" & _
                                       Format(Now.Date, S_Date) & "'")
                             NumP += 1
@@ -1870,7 +1870,7 @@ Partial Public Class FrmANA4
                         AccessDataAdapter.Fill(DataSetX, "ACC_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A Where Code = '" & Users_Code13 & "'", MySQLConnection)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_A")
+                        MySqlDataAdapter.Fill(DataSetX, "ACC_A")
                     End If
 
                     If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
@@ -1893,7 +1893,7 @@ Partial Public Class FrmANA4
                                 AccessDataAdapter.Fill(DataSetX, "ACC_Y")
                             ElseIf DatabaseType = DatabaseTypes.MySql Then
                                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_Y Where Money = '" & DataSetX.Tables("ACC_A").Rows(0).Item("Money").ToString & "'", MySQLConnection)
-                                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSetX, "ACC_Y")
+                                MySqlDataAdapter.Fill(DataSetX, "ACC_Y")
 
                             End If
 
@@ -1915,7 +1915,7 @@ Partial Public Class FrmANA4
                         End If
 
                         Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
-                                  CStr(T_NumRec) & ", " & _
+                                  T_NumRec & ", " & _
                                   CStr(NumP) & ", '" & _
                                   TMoney & "', '" & _
                                   RMoney & "', " & _
@@ -1925,7 +1925,7 @@ Partial Public Class FrmANA4
                                   DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
                                   CStr(CardG_Maden) & ", " & _
                                   CStr(CardG_Daen) & ", 'رصيد مدور', " & _
-                                  Change_To_String(CBool(False)) & ", '', 0, '', 0, 0, 0, '', '', '" & _
+                                  Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & _
                                   Format(Now.Date, S_Date) & "'")
 
                         NumP += 1
@@ -1947,7 +1947,7 @@ Partial Public Class FrmANA4
             End If
 
             Data_UpDate("ACC_D", "[NumB] = 1, [NumRec] = 'قيد افتتاحي', [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & SolM & ", [Send] = " & Change_To_String(True) & ", [SSend] = 'مرحل', [SSendE] = 'Confirm'", _
-                        " Where [Number] = " & CStr(T_NumRec))
+                        " Where [Number] = " & T_NumRec)
             Application.DoEvents()
 
             ToolText.Text = "جاري إنشاء جرد بضاعة أول المدة"
@@ -1974,7 +1974,7 @@ Partial Public Class FrmANA4
                 CardG_Color = DataTable.Rows(j).Item("SColor").ToString
                 CardG_SolM = CDbl(DataTable.Rows(j).Item("SNumCode").ToString)
                 CardG_Mensure = DataTable.Rows(j).Item("SMensure").ToString
-                CardG_Qty = Math.Round(Val(DataTable.Rows(j).Item("QtyNow").ToString), CInt(Users_Digits))
+                CardG_Qty = Math.Round(Val(DataTable.Rows(j).Item("QtyNow").ToString), Users_Digits)
 
                 If Y = True Then
 
@@ -1986,17 +1986,17 @@ Partial Public Class FrmANA4
                         AccessDataAdapter.Fill(DataSet, "Stock_A")
                     ElseIf DatabaseType = DatabaseTypes.MySql Then
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A Where Code = '" & CardG_Code & "'", MySQLConnection_Old)
-                        DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
+                        MySqlDataAdapter.Fill(DataSet, "Stock_A")
                     End If
 
                     If CardG_Type = DataSet.Tables("Stock_A").Rows(0).Item("Type1").ToString Then
                         YF = ABalance / Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString)
                         CardG_Qty += YF
-                        CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                        CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                     ElseIf CardG_Type = DataSet.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                         YF = ABalance * Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString)
                         CardG_Qty += YF
-                        CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                        CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                     End If
                     Y = False
                     DataSet.Tables("Stock_A").Clear()
@@ -2014,7 +2014,7 @@ Partial Public Class FrmANA4
                             AccessDataAdapter.Fill(DataSet, "Stock_A")
                         ElseIf DatabaseType = DatabaseTypes.MySql Then
                             MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A Where Code = '" & CardG_Code & "'", MySQLConnection_Old)
-                            DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
+                            MySqlDataAdapter.Fill(DataSet, "Stock_A")
                         End If
 
                         If CardG_Qty > 0 And CDbl(DataTable.Rows(j + 1).Item("QtyNow").ToString) < 0 Then
@@ -2025,7 +2025,7 @@ Partial Public Class FrmANA4
                                 If Not YF = 0 Then ABalance += 1
                                 If CardG_Qty >= ABalance Then
                                     CardG_Qty -= ABalance
-                                    CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                                    CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                                 Else
                                     ABalance = CardG_Qty
                                     CardG_Qty = 0
@@ -2035,13 +2035,13 @@ Partial Public Class FrmANA4
                                 YF = Math.Abs(Val(DataTable.Rows(j + 1).Item("QtyNow").ToString)) * Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString)
                                 If CardG_Qty >= YF Then
                                     CardG_Qty -= YF
-                                    CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                                    CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                                     ABalance = YF
                                 Else
-                                    YF = Math.Round(CardG_Qty \ Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), CInt(Users_Digits))
-                                    ABalance = Math.Round(YF * Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), CInt(Users_Digits))
+                                    YF = Math.Round(CardG_Qty \ Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), Users_Digits)
+                                    ABalance = Math.Round(YF * Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), Users_Digits)
                                     CardG_Qty -= ABalance
-                                    CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                                    CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                                 End If
                                 Y = True
                             End If
@@ -2053,9 +2053,9 @@ Partial Public Class FrmANA4
                                     YF = Math.Abs(CardG_Qty)
                                     CardG_Qty = 0
                                 Else
-                                    YF = Math.Round(Val(DataTable.Rows(j + 1).Item("QtyNow").ToString) \ Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), CInt(Users_Digits))
+                                    YF = Math.Round(Val(DataTable.Rows(j + 1).Item("QtyNow").ToString) \ Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString), Users_Digits)
                                     CardG_Qty += YF
-                                    CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                                    CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                                 End If
                                 ABalance = -YF
                                 Y = True
@@ -2069,7 +2069,7 @@ Partial Public Class FrmANA4
                                     YF = Val(DataTable.Rows(j + 1).Item("QtyNow").ToString) * Val(DataSet.Tables("Stock_A").Rows(0).Item("NumType").ToString)
                                 End If
                                 CardG_Qty += YF
-                                CardG_Qty = Math.Round(CardG_Qty, CInt(Users_Digits))
+                                CardG_Qty = Math.Round(CardG_Qty, Users_Digits)
                                 ABalance = -YF
                                 Y = True
                             End If
@@ -2086,11 +2086,11 @@ Partial Public Class FrmANA4
                 CardG_Total = 0
 
                 If TSale = "حسب الفواتير" Then
-                    CardG_Total = Math.Round(Val(DataTable.Rows(j).Item("SUPrice").ToString), CInt(Users_Digits))
-                    CardG_UPrice = Math.Round(CardG_Total / CardG_Qty, CInt(Users_Digits))
+                    CardG_Total = Math.Round(Val(DataTable.Rows(j).Item("SUPrice").ToString), Users_Digits)
+                    CardG_UPrice = Math.Round(CardG_Total / CardG_Qty, Users_Digits)
                 Else
-                    CardG_UPrice = Math.Round(Val(DataTable.Rows(j).Item("SUPrice").ToString), CInt(Users_Digits))
-                    CardG_Total = Math.Round(CardG_UPrice * CardG_Qty, CInt(Users_Digits))
+                    CardG_UPrice = Math.Round(Val(DataTable.Rows(j).Item("SUPrice").ToString), Users_Digits)
+                    CardG_Total = Math.Round(CardG_UPrice * CardG_Qty, Users_Digits)
                 End If
 
                 Call Add_Items_Balance("أول المدة", TMoney1, SolM1, 0, True, _
@@ -2110,7 +2110,7 @@ Partial Public Class FrmANA4
                             CStr(CardG_Qty) & ", " & _
                             CStr(CardG_UPrice) & ", " & _
                             CStr(CardG_Total) & ", 0, 0, " & _
-                            Change_To_String(CBool(False)))
+                            Change_To_String(False))
                 NumP += 1
                 Bar1.Value = j + 1
                 Application.DoEvents()
@@ -2120,7 +2120,7 @@ Partial Public Class FrmANA4
 
             '--------------
             Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
-                  CStr(T_NumRec) & ", 1, '" & _
+                  T_NumRec & ", 1, '" & _
                   TMoney & "', '" & _
                   RMoney & "', " & _
                   CStr(SolM) & ", " & _
@@ -2128,7 +2128,7 @@ Partial Public Class FrmANA4
                   SCodeA & "', '" & _
                   SNameA & "', " & _
                   CStr(SumJ) & ", 0, '" & "جرد كمية أول المدة رقم 1', " & _
-                  Change_To_String(CBool(False)) & ", " & _
+                  Change_To_String(False) & ", " & _
                   "'', 0, '', 0, 0, 0, '', '', '" & _
                   CardG_Note & "'")
 
@@ -2136,7 +2136,7 @@ Partial Public Class FrmANA4
 
             '--------------
             Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
-                  CStr(T_NumRec) & ", 2, '" & _
+                  T_NumRec & ", 2, '" & _
                   TMoney & "', '" & _
                   RMoney & "', " & _
                   CStr(SolM) & ", " & _
@@ -2144,17 +2144,17 @@ Partial Public Class FrmANA4
                   Z3 & "', '" & _
                   SNameB & "', " & _
                   CStr(SumJ) & ", 0, '" & "جرد كمية أول المدة رقم 1', " & _
-                  Change_To_String(CBool(False)) & ", " & _
+                  Change_To_String(False) & ", " & _
                   "'', 0, '', 0, 0, 0, '', '', '" & _
                   CardG_Note & "'")
             Call Make_HR(SumJ, SolM, TMoney, False, Z3, T_NumRec, Now.Date)
 
             '--------------
-            Data_UpDate("ACC_D", "[NumB] = 2, [Code] = 10, [NoInv] = 'أول المدة', [NoInvE] = 'Opening Inventory', [NumRec] = '1', [NumInv] = " & tNumInv & ", [Maden] = " & CStr(SumJ) & ", [Daen] = " & CStr(SumJ) & ", [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & CStr(SolM) & ", [Send] = " & Change_To_String(CBool(True)) & ", [SSend] = 'مرحل', [SSendE] = '" & To_English("مرحل") & "'", _
-                        " Where [Number] = " & CStr(T_NumRec))
+            Data_UpDate("ACC_D", "[NumB] = 2, [Code] = 10, [NoInv] = 'أول المدة', [NoInvE] = 'Opening Inventory', [NumRec] = '1', [NumInv] = " & tNumInv & ", [Maden] = " & CStr(SumJ) & ", [Daen] = " & CStr(SumJ) & ", [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & CStr(SolM) & ", [Send] = " & Change_To_String(True) & ", [SSend] = 'مرحل', [SSendE] = '" & To_English("مرحل") & "'", _
+                        " Where [Number] = " & T_NumRec)
 
-            Data_UpDate("Stock_F", "[NumB] = 1, [CodeInv] = 5, [NoInv] = 'أول المدة', [NoInvE] = 'Opening Inventory', [NumInv] = '1', [NumRec] = " & CStr(T_NumRec) & ", [Total] = " & CStr(SumJ) & ", [SolNet] = " & CStr(SumJ) & ", [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & CStr(SolM) & ", [NumCode] = " & SCodeB & ", [Code] = '" & SCodeA & "', [Name] = '" & SNameA & "', [TSale] = '" & TSale & "', [TSaleE] = '" & To_English(TSale) & "', " & _
-                        "[Send] = " & Change_To_String(CBool(True)) & ", [SSend] = 'مرحل', [SSendE] = '" & To_English("مرحل") & "'", _
+            Data_UpDate("Stock_F", "[NumB] = 1, [CodeInv] = 5, [NoInv] = 'أول المدة', [NoInvE] = 'Opening Inventory', [NumInv] = '1', [NumRec] = " & T_NumRec & ", [Total] = " & CStr(SumJ) & ", [SolNet] = " & CStr(SumJ) & ", [Money] = '" & TMoney & "', [RMoney] = '" & RMoney & "', [SolM] = " & CStr(SolM) & ", [NumCode] = " & SCodeB & ", [Code] = '" & SCodeA & "', [Name] = '" & SNameA & "', [TSale] = '" & TSale & "', [TSaleE] = '" & To_English(TSale) & "', " & _
+                        "[Send] = " & Change_To_String(True) & ", [SSend] = 'مرحل', [SSendE] = '" & To_English("مرحل") & "'", _
                         " Where [Number] = " & CStr(tNumInv))
 
             '---------------------------------------------
@@ -2175,10 +2175,10 @@ Partial Public Class FrmANA4
                 AccessDataAdapter.Fill(DataSet, "ACC_B")
             ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_A", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_A")
+                MySqlDataAdapter.Fill(DataSet, "ACC_A")
 
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM ACC_B", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "ACC_B")
+                MySqlDataAdapter.Fill(DataSet, "ACC_B")
             End If
 
 
@@ -2188,25 +2188,25 @@ Partial Public Class FrmANA4
             For J = 0 To DataSet.Tables("ACC_A").Rows.Count - 1
                 tCode = DataSet.Tables("ACC_A").Rows(J).Item("Code").ToString
                 T_NumRec = CInt(DataSet.Tables("ACC_A").Rows(J).Item("Number").ToString)
-                Data_UpDate("ACC_E", "[NumCode] = " & CStr(T_NumRec), " Where [Code] = '" & tCode & "'")
-                Data_UpDate("ACC_K", "[NumCode1] = " & CStr(T_NumRec), " Where [Code1] = '" & tCode & "'")
-                Data_UpDate("ACC_K", "[NumCode2] = " & CStr(T_NumRec), " Where [Code2] = '" & tCode & "'")
-                Data_UpDate("ACC_K", "[NumCode3] = " & CStr(T_NumRec), " Where [Code3] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode1] = " & CStr(T_NumRec), " Where [Code1] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode2] = " & CStr(T_NumRec), " Where [Code2] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode3] = " & CStr(T_NumRec), " Where [Code3] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode4] = " & CStr(T_NumRec), " Where [Code4] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode5] = " & CStr(T_NumRec), " Where [Code5] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode6] = " & CStr(T_NumRec), " Where [Code6] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode7] = " & CStr(T_NumRec), " Where [Code7] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode8] = " & CStr(T_NumRec), " Where [Code8] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode9] = " & CStr(T_NumRec), " Where [Code9] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode10] = " & CStr(T_NumRec), " Where [Code10] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode11] = " & CStr(T_NumRec), " Where [Code11] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode12] = " & CStr(T_NumRec), " Where [Code12] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode13] = " & CStr(T_NumRec), " Where [Code13] = '" & tCode & "'")
-                Data_UpDate("Constants", "[NumCode14] = " & CStr(T_NumRec), " Where [Code14] = '" & tCode & "'")
-                Data_UpDate("Stock_F", "[NumCode] = " & CStr(T_NumRec), " Where [Code] = '" & tCode & "'")
+                Data_UpDate("ACC_E", "[NumCode] = " & T_NumRec, " Where [Code] = '" & tCode & "'")
+                Data_UpDate("ACC_K", "[NumCode1] = " & T_NumRec, " Where [Code1] = '" & tCode & "'")
+                Data_UpDate("ACC_K", "[NumCode2] = " & T_NumRec, " Where [Code2] = '" & tCode & "'")
+                Data_UpDate("ACC_K", "[NumCode3] = " & T_NumRec, " Where [Code3] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode1] = " & T_NumRec, " Where [Code1] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode2] = " & T_NumRec, " Where [Code2] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode3] = " & T_NumRec, " Where [Code3] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode4] = " & T_NumRec, " Where [Code4] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode5] = " & T_NumRec, " Where [Code5] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode6] = " & T_NumRec, " Where [Code6] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode7] = " & T_NumRec, " Where [Code7] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode8] = " & T_NumRec, " Where [Code8] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode9] = " & T_NumRec, " Where [Code9] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode10] = " & T_NumRec, " Where [Code10] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode11] = " & T_NumRec, " Where [Code11] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode12] = " & T_NumRec, " Where [Code12] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode13] = " & T_NumRec, " Where [Code13] = '" & tCode & "'")
+                Data_UpDate("Constants", "[NumCode14] = " & T_NumRec, " Where [Code14] = '" & tCode & "'")
+                Data_UpDate("Stock_F", "[NumCode] = " & T_NumRec, " Where [Code] = '" & tCode & "'")
 
                 Bar1.Value = J + 1
                 Application.DoEvents()
@@ -2219,9 +2219,9 @@ Partial Public Class FrmANA4
             For J = 0 To DataSet.Tables("ACC_B").Rows.Count - 1
                 tCode = DataSet.Tables("ACC_B").Rows(J).Item("Code").ToString
                 T_NumRec = CInt(DataSet.Tables("ACC_B").Rows(J).Item("Number").ToString)
-                Data_UpDate("ACC_E", "[NCustomer] = " & CStr(T_NumRec), " Where [CCode] = '" & tCode & "'")
-                Data_UpDate("ACC_K", "[NCustomer] = " & CStr(T_NumRec), " Where [CCode] = '" & tCode & "'")
-                Data_UpDate("Stock_F", "[NCustomer] = " & CStr(T_NumRec), " Where [CCode] = '" & tCode & "'")
+                Data_UpDate("ACC_E", "[NCustomer] = " & T_NumRec, " Where [CCode] = '" & tCode & "'")
+                Data_UpDate("ACC_K", "[NCustomer] = " & T_NumRec, " Where [CCode] = '" & tCode & "'")
+                Data_UpDate("Stock_F", "[NCustomer] = " & T_NumRec, " Where [CCode] = '" & tCode & "'")
                 Bar1.Value = J + 1
                 Application.DoEvents()
             Next
@@ -2245,10 +2245,10 @@ Partial Public Class FrmANA4
                 AccessDataAdapter.Fill(DataSet, "Stock_W")
             ElseIf DatabaseType = DatabaseTypes.MySql Then
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_A", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_A")
+                MySqlDataAdapter.Fill(DataSet, "Stock_A")
 
                 MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_W", MySQLConnection)
-                DirectCast(MySqlDataAdapter, MySqlDataAdapter).Fill(DataSet, "Stock_W")
+                MySqlDataAdapter.Fill(DataSet, "Stock_W")
             End If
 
             '------------------
@@ -2257,9 +2257,9 @@ Partial Public Class FrmANA4
             For J = 0 To DataSet.Tables("Stock_A").Rows.Count - 1
                 tCode = DataSet.Tables("Stock_A").Rows(J).Item("Code").ToString
                 T_NumRec = CInt(DataSet.Tables("Stock_A").Rows(J).Item("Number").ToString)
-                Data_UpDate("Stock_A", "[NumG] = " & CStr(T_NumRec), " Where [CodeG] = '" & tCode & "'")
-                Data_UpDate("Stock_C", "[NumCode] = " & CStr(T_NumRec), " Where [Code] = '" & tCode & "'")
-                Data_UpDate("Stock_G", "[NumCode] = " & CStr(T_NumRec), " Where [Code] = '" & tCode & "'")
+                Data_UpDate("Stock_A", "[NumG] = " & T_NumRec, " Where [CodeG] = '" & tCode & "'")
+                Data_UpDate("Stock_C", "[NumCode] = " & T_NumRec, " Where [Code] = '" & tCode & "'")
+                Data_UpDate("Stock_G", "[NumCode] = " & T_NumRec, " Where [Code] = '" & tCode & "'")
                 Bar1.Value = J + 1
                 Application.DoEvents()
             Next
@@ -2271,7 +2271,7 @@ Partial Public Class FrmANA4
             For J = 0 To DataSet.Tables("Stock_W").Rows.Count - 1
                 tCode = DataSet.Tables("Stock_W").Rows(J).Item("Code").ToString
                 T_NumRec = CInt(DataSet.Tables("Stock_W").Rows(J).Item("Number").ToString)
-                Data_UpDate("Stock_A", "[GNum] = " & CStr(T_NumRec), " Where [GCode] = '" & tCode & "'")
+                Data_UpDate("Stock_A", "[GNum] = " & T_NumRec, " Where [GCode] = '" & tCode & "'")
                 Bar1.Value = J + 1
                 Application.DoEvents()
             Next

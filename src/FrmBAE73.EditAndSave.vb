@@ -379,7 +379,7 @@ Partial Public Class FrmBAE73
 
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
         On Error GoTo SaveError
-        If MsgBox(LMessage(31), CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), STitle) = MsgBoxResult.Yes Then
+        If MsgBox(LMessage(31), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
             Open_Net()
             If NumInv.Text <> "" Then

@@ -346,13 +346,13 @@ Public Class FrmSAA1
             For Each R As DataGridViewRow In DG.SelectedRows
                 T_NumRec = CInt(DG(0, R.Index).Value)
                 tNumInv = 0
-                Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & CStr(T_NumRec), "Stock_F", DS)
+                Call Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
                 tNumInv = CInt(DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString)
 
                 Call RemoveItemsAndAccountsBalance(T_NumRec, tNumInv, 0, 0)
                 If tNumInv <> 0 Then Call Data_Delete("ACC_D", " Where [Number] = " & CStr(tNumInv))
-                Call Data_Delete("Stock_F", " Where [Number] = " & CStr(T_NumRec))
-                Call Data_Delete("Stock_I", " Where [Number] = " & CStr(T_NumRec))
+                Call Data_Delete("Stock_F", " Where [Number] = " & T_NumRec)
+                Call Data_Delete("Stock_I", " Where [Number] = " & T_NumRec)
                 If tNumInv <> 0 Then Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & CStr(tNumInv))
 
                 Call RemoveVouchersBalance(T_NumRec, 0)
@@ -528,7 +528,7 @@ Public Class FrmSAA1
                     Call Data_UpDate("ACC_E", "[SNumDoc] = '" & SqlText(S1) & "'", " Where [NumDoc] = " & DS.Tables("Stock_F").Rows(ix).Item("Number").ToString & " And [Type] = 1")
                 End If
                 T_NumRec = CInt(DS.Tables("Stock_F").Rows(ix).Item("Number").ToString)
-                Call Data_UpDate("Stock_F", "[NumB] = " & CStr(z) & ", [NumInv] = '" & SqlText(S1) & "', [NumRec] = " & CStr(tNumInv), " Where [Number] = " & CStr(T_NumRec))
+                Call Data_UpDate("Stock_F", "[NumB] = " & CStr(z) & ", [NumInv] = '" & SqlText(S1) & "', [NumRec] = " & CStr(tNumInv), " Where [Number] = " & T_NumRec)
                 DS.Tables("ACC_D").Clear() : Application.DoEvents() : z += 1
             Next
             DS.Clear() : Call Flex_Ref() : Call Close_Net()

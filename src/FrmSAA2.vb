@@ -456,7 +456,7 @@ Public Class FrmSAA2
                 T_NumRec = DG(0, DRow.Index).Value
                 Err.Clear()
 
-                Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & CStr(T_NumRec), "Stock_F", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_F] Where [Number] = " & T_NumRec, "Stock_F", DS)
                 If DS.Tables("Stock_F") Is Nothing OrElse DS.Tables("Stock_F").Rows.Count = 0 Then Continue For
 
                 tNumInv = DS.Tables("Stock_F").Rows(0).Item("NumRec").ToString

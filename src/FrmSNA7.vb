@@ -248,7 +248,7 @@ Public Class FrmSNA7
         If NoInv.Text = "فاتورة شراء" Then
             If Val(Discount.Text) = 0 Then
                 NumP = 1
-                Add_Rec(Math.Round(Val(Total.Text) - Val(SolH.Text), CInt(Users_Digits)), E_Code.Text, E_Name.Text, E_NumCode, True)
+                Add_Rec(Math.Round(Val(Total.Text) - Val(SolH.Text), Users_Digits), E_Code.Text, E_Name.Text, E_NumCode, True)
             Else
                 NumP = 1
                 Add_Rec(Val(Total.Text), E_Code.Text, E_Name.Text, E_NumCode, True)
@@ -268,7 +268,7 @@ Public Class FrmSNA7
             End If
             If Val(Discount.Text) = 0 Then
                 NumP = 3
-                Add_Rec(Math.Round(Val(Total.Text) - Val(SolH.Text), CInt(Users_Digits)), E_Code.Text, E_Name.Text, E_NumCode, False)
+                Add_Rec(Math.Round(Val(Total.Text) - Val(SolH.Text), Users_Digits), E_Code.Text, E_Name.Text, E_NumCode, False)
             Else
                 NumP = 3
                 Add_Rec(Val(Total.Text), E_Code.Text, E_Name.Text, E_NumCode, False)
@@ -276,7 +276,7 @@ Public Class FrmSNA7
         ElseIf NoInv.Text = "فاتورة مصروف" Then
             If Val(Discount.Text) = 0 Then
                 NumP = 1
-                Add_Rec(Math.Round(Val(Total.Text) - Val(SolH.Text), CInt(Users_Digits)), E_Code.Text, E_Name.Text, E_NumCode, True)
+                Add_Rec(Math.Round(Val(Total.Text) - Val(SolH.Text), Users_Digits), E_Code.Text, E_Name.Text, E_NumCode, True)
             Else
                 NumP = 1
                 Add_Rec(Val(Total.Text), E_Code.Text, E_Name.Text, E_NumCode, True)
@@ -641,16 +641,16 @@ Public Class FrmSNA7
             SolNet.Text = Val(Total.Text)
         Else
             If sender Is Total Then
-                SolH.Text = Math.Round(Val(Total.Text) * Val(Discount.Text) / 100, CInt(Users_Digits))
+                SolH.Text = Math.Round(Val(Total.Text) * Val(Discount.Text) / 100, Users_Digits)
             End If
-            SolNet.Text = Math.Round(Val(Total.Text) + Val(SolH.Text), CInt(Users_Digits))
+            SolNet.Text = Math.Round(Val(Total.Text) + Val(SolH.Text), Users_Digits)
         End If
     End Sub
 
     Private Sub Discount_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Discount.TextChanged
         ' Total 200 at 5% gives SolH 10. This change fires Total_TextChanged through SolH, which
         ' sets SolNet to 210.
-        SolH.Text = Math.Round(Val(Total.Text) * Val(Discount.Text) / 100, CInt(Users_Digits))
+        SolH.Text = Math.Round(Val(Total.Text) * Val(Discount.Text) / 100, Users_Digits)
     End Sub
 
     Private Sub SCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SCode.TextChanged

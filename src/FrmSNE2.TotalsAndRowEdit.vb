@@ -34,11 +34,11 @@ Partial Public Class FrmSNE2
                     If Audit.Checked Then
                         ' Audit checked means column 13 is net of VAT, so VAT is added on top: 200
                         ' at 15% gives 30.
-                        DG1.Item(14, I).Value = Math.Round(Val(DG1.Item(13, I).Value) * Val(DG1.Item(11, I).Value) / 100, CInt(Users_Digits))
+                        DG1.Item(14, I).Value = Math.Round(Val(DG1.Item(13, I).Value) * Val(DG1.Item(11, I).Value) / 100, Users_Digits)
                     Else
                         ' Otherwise column 13 already includes VAT and the VAT part is extracted:
                         ' 230 - 230 / 1.15 = 30.
-                        DG1.Item(14, I).Value = Math.Round(Val(DG1.Item(13, I).Value) - (Val(DG1.Item(13, I).Value) / (1 + Val(DG1.Item(11, I).Value) / 100)), CInt(Users_Digits))
+                        DG1.Item(14, I).Value = Math.Round(Val(DG1.Item(13, I).Value) - (Val(DG1.Item(13, I).Value) / (1 + Val(DG1.Item(11, I).Value) / 100)), Users_Digits)
 
                     End If
                     MVAT += Val(DG1.Item(14, I).Value)
@@ -56,12 +56,12 @@ Partial Public Class FrmSNE2
 
                     DG1.Rows(I).HeaderCell.Value = (I + 1).ToString
                 Next
-                Total.Text = Math.Round(Val(Total.Text), CInt(Users_Digits))
-                SumNum.Text = Math.Round(Val(SumNum.Text), CInt(Users_Digits))
+                Total.Text = Math.Round(Val(Total.Text), Users_Digits)
+                SumNum.Text = Math.Round(Val(SumNum.Text), Users_Digits)
                 ' A zero Discount leaves SolH as typed, so a fixed discount amount survives
                 ' recalculation.
                 If Not Val(Discount.Text) = 0 Then
-                    SolH.Text = Math.Round(Disc, CInt(Users_Digits))
+                    SolH.Text = Math.Round(Disc, Users_Digits)
                 End If
 
                 ' If no invoice type matches, MVAT stays the unrounded sum of the line VAT.
@@ -69,15 +69,15 @@ Partial Public Class FrmSNE2
                     If Users_Check(26) Then
                         ' This applies a flat rate to the discounted total and ignores the
                         ' per-line VAT.
-                        MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount1)) / 100, CInt(Users_Digits))
+                        MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount1)) / 100, Users_Digits)
                     Else
                         If (Not Val(SolH.Text) = 0) And (Not Val(Total.Text) = 0) Then
                             ' The line VAT is scaled by the share left after the discount: Total
                             ' 1000, SolH 100, MVAT 150 gives 135. The guard avoids dividing by a
                             ' zero Total.
-                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), CInt(Users_Digits))
+                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), Users_Digits)
                         Else
-                            MVAT = Math.Round(MVAT, CInt(Users_Digits))
+                            MVAT = Math.Round(MVAT, Users_Digits)
 
                         End If
                     End If
@@ -94,7 +94,7 @@ Partial Public Class FrmSNE2
                             If Users_ACC_T_NumDoc2.IndexOf("%") = -1 Then
                                 VatTotal1 = Val(Users_ACC_T_NumDoc2)
                             Else
-                                VatTotal1 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc2.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                VatTotal1 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc2.Replace("%", ""))) / 100, Users_Digits)
                             End If
                         End If
                         If (Not Users_ACC_T_Note3 = "") And (Not Users_ACC_T_NumDoc3 = "") Then
@@ -102,7 +102,7 @@ Partial Public Class FrmSNE2
                                 VatTotal2 = Val(Users_ACC_T_NumDoc3)
 
                             Else
-                                VatTotal2 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc3.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                VatTotal2 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc3.Replace("%", ""))) / 100, Users_Digits)
 
                             End If
                         End If
@@ -111,12 +111,12 @@ Partial Public Class FrmSNE2
                                 VatTotal3 = Val(Users_ACC_T_NumDoc4)
 
                             Else
-                                VatTotal3 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                VatTotal3 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, Users_Digits)
 
                             End If
                         End If
 
-                        MVAT = Math.Round(MVAT + VatTotal1 + VatTotal2 + VatTotal3, CInt(Users_Digits))
+                        MVAT = Math.Round(MVAT + VatTotal1 + VatTotal2 + VatTotal3, Users_Digits)
                     Else
                         MVAT = 0
                     End If
@@ -126,23 +126,23 @@ Partial Public Class FrmSNE2
                     ' extra charges. Otherwise it uses the same rules as type 0.
                     If Users_ACC_T_Note5 = "" Then
                         If Users_Check(7) Then
-                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount5)) / 100, CInt(Users_Digits))
+                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount5)) / 100, Users_Digits)
                         Else
                             If (Not Val(SolH.Text) = 0) And (Not Val(Total.Text) = 0) Then
-                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), CInt(Users_Digits))
+                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), Users_Digits)
                             Else
-                                MVAT = Math.Round(MVAT, CInt(Users_Digits))
+                                MVAT = Math.Round(MVAT, Users_Digits)
 
                             End If
                         End If
                     Else
                         If Users_Check(26) Then
-                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount1)) / 100, CInt(Users_Digits))
+                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount1)) / 100, Users_Digits)
                         Else
                             If (Not Val(SolH.Text) = 0) And (Not Val(Total.Text) = 0) Then
-                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), CInt(Users_Digits))
+                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), Users_Digits)
                             Else
-                                MVAT = Math.Round(MVAT, CInt(Users_Digits))
+                                MVAT = Math.Round(MVAT, Users_Digits)
 
                             End If
                         End If
@@ -155,7 +155,7 @@ Partial Public Class FrmSNE2
                                 If Users_ACC_T_NumDoc2.IndexOf("%") = -1 Then
                                     VatTotal1 = Val(Users_ACC_T_NumDoc2)
                                 Else
-                                    VatTotal1 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc2.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                    VatTotal1 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc2.Replace("%", ""))) / 100, Users_Digits)
                                 End If
                             End If
                             If (Not Users_ACC_T_Note3 = "") And (Not Users_ACC_T_NumDoc3 = "") Then
@@ -163,7 +163,7 @@ Partial Public Class FrmSNE2
                                     VatTotal2 = Val(Users_ACC_T_NumDoc3)
 
                                 Else
-                                    VatTotal2 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc3.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                    VatTotal2 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc3.Replace("%", ""))) / 100, Users_Digits)
 
                                 End If
                             End If
@@ -172,12 +172,12 @@ Partial Public Class FrmSNE2
                                     VatTotal3 = Val(Users_ACC_T_NumDoc4)
 
                                 Else
-                                    VatTotal3 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                    VatTotal3 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, Users_Digits)
 
                                 End If
                             End If
 
-                            MVAT = Math.Round(MVAT + VatTotal1 + VatTotal2 + VatTotal3, CInt(Users_Digits))
+                            MVAT = Math.Round(MVAT + VatTotal1 + VatTotal2 + VatTotal3, Users_Digits)
                         Else
                             MVAT = 0
                         End If
@@ -190,23 +190,23 @@ Partial Public Class FrmSNE2
                     ' Otherwise it uses the same rules as type 0.
                     If Users_ACC_T_Note6 = "" Then
                         If Users_Check(5) Then
-                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount6)) / 100, CInt(Users_Digits))
+                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount6)) / 100, Users_Digits)
                         Else
                             If (Not Val(SolH.Text) = 0) And (Not Val(Total.Text) = 0) Then
-                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), CInt(Users_Digits))
+                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), Users_Digits)
                             Else
-                                MVAT = Math.Round(MVAT, CInt(Users_Digits))
+                                MVAT = Math.Round(MVAT, Users_Digits)
 
                             End If
                         End If
                     Else
                         If Users_Check(26) Then
-                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount1)) / 100, CInt(Users_Digits))
+                            MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_Amount1)) / 100, Users_Digits)
                         Else
                             If (Not Val(SolH.Text) = 0) And (Not Val(Total.Text) = 0) Then
-                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), CInt(Users_Digits))
+                                MVAT = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * MVAT) / Val(Total.Text), Users_Digits)
                             Else
-                                MVAT = Math.Round(MVAT, CInt(Users_Digits))
+                                MVAT = Math.Round(MVAT, Users_Digits)
 
                             End If
                         End If
@@ -220,7 +220,7 @@ Partial Public Class FrmSNE2
                                 If Users_ACC_T_NumDoc2.IndexOf("%") = -1 Then
                                     VatTotal1 = Val(Users_ACC_T_NumDoc2)
                                 Else
-                                    VatTotal1 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc2.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                    VatTotal1 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc2.Replace("%", ""))) / 100, Users_Digits)
                                 End If
                             End If
                             If (Not Users_ACC_T_Note3 = "") And (Not Users_ACC_T_NumDoc3 = "") Then
@@ -228,7 +228,7 @@ Partial Public Class FrmSNE2
                                     VatTotal2 = Val(Users_ACC_T_NumDoc3)
 
                                 Else
-                                    VatTotal2 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc3.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                    VatTotal2 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc3.Replace("%", ""))) / 100, Users_Digits)
 
                                 End If
                             End If
@@ -237,12 +237,12 @@ Partial Public Class FrmSNE2
                                     VatTotal3 = Val(Users_ACC_T_NumDoc4)
 
                                 Else
-                                    VatTotal3 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, CInt(Users_Digits))
+                                    VatTotal3 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, Users_Digits)
 
                                 End If
                             End If
 
-                            MVAT = Math.Round(MVAT + VatTotal1 + VatTotal2 + VatTotal3, CInt(Users_Digits))
+                            MVAT = Math.Round(MVAT + VatTotal1 + VatTotal2 + VatTotal3, Users_Digits)
                         Else
                             MVAT = 0
                         End If
@@ -254,9 +254,9 @@ Partial Public Class FrmSNE2
                 ' Without Audit the prices already include VAT, so MVAT is not added again. For
                 ' example, 1150 - 50 + 10 gives 1110.
                 If Not Audit.Checked Then
-                    SolNet.Text = Math.Round(Val(Total.Text) - Val(SolH.Text) + Val(SolOther.Text), CInt(Users_Digits))
+                    SolNet.Text = Math.Round(Val(Total.Text) - Val(SolH.Text) + Val(SolOther.Text), Users_Digits)
                 Else
-                    SolNet.Text = Math.Round(Val(Total.Text) + MVAT - Val(SolH.Text) + Val(SolOther.Text), CInt(Users_Digits))
+                    SolNet.Text = Math.Round(Val(Total.Text) + MVAT - Val(SolH.Text) + Val(SolOther.Text), Users_Digits)
                 End If
                 Ins_To_Flex2(Sam)
             End If
@@ -298,21 +298,21 @@ Partial Public Class FrmSNE2
                     End If
                 Next
                 If Users_Check(33) Then
-                    Maden.Text = Math.Round(Val(Maden.Text) / Val(SolM.Text), CInt(Users_Digits))
-                    Daen.Text = Math.Round(Val(Daen.Text) / Val(SolM.Text), CInt(Users_Digits))
+                    Maden.Text = Math.Round(Val(Maden.Text) / Val(SolM.Text), Users_Digits)
+                    Daen.Text = Math.Round(Val(Daen.Text) / Val(SolM.Text), Users_Digits)
                 Else
-                    Maden.Text = Math.Round(Val(Maden.Text) * Val(SolM.Text), CInt(Users_Digits))
-                    Daen.Text = Math.Round(Val(Daen.Text) * Val(SolM.Text), CInt(Users_Digits))
+                    Maden.Text = Math.Round(Val(Maden.Text) * Val(SolM.Text), Users_Digits)
+                    Daen.Text = Math.Round(Val(Daen.Text) * Val(SolM.Text), Users_Digits)
                 End If
                 ' Betwen is the absolute difference, so it does not show which side is larger.
-                Betwen.Text = Math.Round(Math.Abs(Val(Maden.Text) - Val(Daen.Text)), CInt(Users_Digits))
+                Betwen.Text = Math.Round(Math.Abs(Val(Maden.Text) - Val(Daen.Text)), Users_Digits)
             End If
         End If
         ' PDebit = SolNet - (PCash + PCredit): 1110 - (500 + 300) gives 310. It goes negative when
         ' overpaid.
-        SolPay = Math.Round(Val(PCash.Text) + Val(PCredit.Text), CInt(Users_Digits))
+        SolPay = Math.Round(Val(PCash.Text) + Val(PCredit.Text), Users_Digits)
         dano = True
-        PDebit.Text = Math.Round(Val(SolNet.Text) - SolPay, CInt(Users_Digits))
+        PDebit.Text = Math.Round(Val(SolNet.Text) - SolPay, Users_Digits)
     End Sub
 #End Region 'Fuction Out
 #Region "Event Button"

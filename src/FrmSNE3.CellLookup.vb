@@ -176,7 +176,7 @@ Partial Public Class FrmSNE3
                     ' Val reads the leading number and stops at the star. The part after the first
                     ' star gives the second factor. With Users_Digits = 2, "1.25*3" gives 3.75,
                     ' "2*3*4" gives 6 (only two factors count), and "*5" gives 0.
-                    .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), CInt(Users_Digits))
+                    .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), Users_Digits)
                 Else
                     ' This also covers empty text, so clearing a cell always just stores "". It
                     ' also covers a name or serial typed on a row that already has a code: the
@@ -303,7 +303,7 @@ Partial Public Class FrmSNE3
                     DS.Clear()
                 ElseIf Col = 12 And TextValue <> "" And TextValue.IndexOf("*") <> -1 And Val(.Item(8, Row).Value) = 0 Then
                     .Item(Col, Row).Value = TextValue
-                    .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), CInt(Users_Digits))
+                    .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), Users_Digits)
                 Else
                     .Item(Col, Row).Value = TextValue
                 End If
@@ -408,7 +408,7 @@ Partial Public Class FrmSNE3
                     DS.Clear()
                 ElseIf Col = 12 And TextValue <> "" And TextValue.IndexOf("*") <> -1 And Val(.Item(8, Row).Value) = 0 Then
                     .Item(Col, Row).Value = TextValue
-                    .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), CInt(Users_Digits))
+                    .Item(8, Row).Value = Math.Round(Val(TextValue) * Val(TextValue.Remove(0, TextValue.IndexOf("*") + 1)), Users_Digits)
                 Else
                     .Item(Col, Row).Value = TextValue
                 End If

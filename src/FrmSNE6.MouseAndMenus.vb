@@ -101,7 +101,7 @@ Partial Public Class FrmSNE6
                  Note.KeyPress, RMoney.KeyPress, ACombo1.KeyPress, CCode.KeyPress, NumInv.KeyPress, Customer.KeyPress, _
                    SalesMan.KeyPress
         ' Only the apostrophe is swallowed. Every other key reaches the text box.
-        If e.KeyChar = CChar("'") Then
+        If e.KeyChar = "'"c Then
             e.Handled = True
         End If
     End Sub

@@ -353,7 +353,7 @@ Partial Public Class FrmSNE6
                  ", [Text01], [Text02], [Text03], [Text04], [Text05], [Text06], [Text07], [Text08], [Text09], [Text10]", _
                 "'', '" & Format(Now.Date, S_Date) & "', '" & Format(Now.Date, S_Date) & _
                             "', '', '', '', '', '', '" & Syd1.Replace("'", "''") & "', '', '', '', '', '', '', '', '', ''")
-        Read_To_DataSet("SELECT * FROM ACC_A Where [Number] = " & CStr(NumCode), "ACC_A", DS)
+        Read_To_DataSet("SELECT * FROM ACC_A Where [Number] = " & NumCode, "ACC_A", DS)
         Read_To_DataSet("SELECT * FROM ACC_B Where [Number] = " & CStr(NCustomer), "ACC_B", DS)
         Read_To_DataSet("SELECT * FROM Stock_L_M Where [Number] = " & CStr(NumRec), "Stock_L_M", DS)
         Read_To_DataSet("SELECT * FROM [Save]", "Save", DS)

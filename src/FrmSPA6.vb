@@ -328,7 +328,7 @@ Public Class FrmSPA6
         ' Confirmation is asked only when Users_Check(1) is set. 6 is the Yes result, so without
         ' the check the delete goes ahead directly.
         If Users_Check(1) Then
-            T_NumRec = CInt(MsgBox(LMessage(6), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, STitle))
+            T_NumRec = MsgBox(LMessage(6), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, STitle)
         Else
             T_NumRec = 6
         End If
