@@ -183,6 +183,41 @@ Public Class Accounts2Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Balance conformity (P10) flags the statement's rows, and a statement that leaves out the
+    ''' conformed rows (Check16) lists them no more.
+    ''' </summary>
+    <Fact>
+    Public Sub A2_Balance_Conformity_Leaves_Its_Rows_Out_Of_The_Next_Statement()
+        FilesTests.Open_Company("admin", "secret")
+        Post_Receipt(0, "102", "601", 45)
+        Dim Lines As New List(Of String)
+        For Each Conform In {True, False}
+            Ui.When(Of FrmAAE2)(Sub(F)
+                                    F.SCode.Text = "102"
+                                    F.Check16.Checked = Not Conform
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmANE2)(Sub(F)
+                                    Try
+                                        Dim Col = F.DG.Columns.Cast(Of DataGridViewColumn)().First(Function(C) C.DataPropertyName = "NumRec").Index
+                                        Lines.Add(String.Join("|", F.DG.Rows.Cast(Of DataGridViewRow)().Select(Function(R) CStr(R.Cells(Col).Value))))
+                                        If Conform Then
+                                            Ui.Answers.Enqueue(DialogResult.Yes)
+                                            F.P10.PerformClick()
+                                        End If
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA2)
+        Next
+        ' The receipt's row has its voucher's number; the opening balance row that may stand for it has 0.
+        Assert.Contains(Lines(0).Split("|"c), Function(N) Val(N) <> 0)
+        Assert.DoesNotContain(Lines(1).Split("|"c), Function(N) Val(N) <> 0)
+    End Sub
+
     <Fact>
     Public Sub A2_Arabic_Account_Statement_Lists_The_Movements()
         FilesTests.Open_Company("admin", "secret")
