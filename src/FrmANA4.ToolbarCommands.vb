@@ -70,9 +70,9 @@ Partial Public Class FrmANA4
                 MyDR = MySQLCmd.ExecuteReader : MyDR.Read() : If MyDR.HasRows = True Then tCode = MyDR("Code")
                 MyDR.Close()
             End If
-            Dim FrmAAA22 As New FrmAAA2
+            Dim tFrm As New FrmAAA2
             ' Users_Check(10) picks a modeless window; otherwise the form is modal.
-            If Users_Check(10) = True Then FrmAAA22.Show(Me) Else FrmAAA22.ShowDialog(Me)
+            If Users_Check(10) = True Then tFrm.Show(Me) Else tFrm.ShowDialog(Me)
         End If
     End Sub
 
@@ -87,8 +87,8 @@ Partial Public Class FrmANA4
             New_Edit(0) = P04.Enabled : Is_Save(0) = False
             If T_NumRec = 0 Then Exit Sub
 
-            Dim FrmANA111 As New FrmANA1
-            If Users_Check(10) = True Then FrmANA111.Show(Me) Else FrmANA111.ShowDialog(Me)
+            Dim Frm As New FrmANA1
+            If Users_Check(10) = True Then Frm.Show(Me) Else Frm.ShowDialog(Me)
             If Is_Save(0) = True Then Flex_Ref()
 
         End If

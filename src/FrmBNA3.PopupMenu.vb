@@ -3,14 +3,14 @@ Partial Public Class FrmBNA3
 
     Private Sub EditAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditAC.Click
         On Error Resume Next
-        Dim FrmANA1_Load As New FrmANA1
+        Dim Frm As New FrmANA1
         tCodeR = ""
         Is_Save(0) = False
         New_Edit(0) = Users_CheckL(2)
         GSearch(0) = ""
         ' With Users_Check(10) set, the form opens as an owned window; otherwise it blocks this
         ' screen until closed.
-        If Users_Check(10) Then FrmANA1_Load.Show(Me) Else FrmANA1_Load.ShowDialog(Me)
+        If Users_Check(10) Then Frm.Show(Me) Else Frm.ShowDialog(Me)
     End Sub
     Private Sub MoveAC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveAC.Click
         Dim xObjeto As New FrmAAA2

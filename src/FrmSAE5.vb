@@ -19,11 +19,11 @@ Public Class FrmSAE5
         '* Are you sure for any change *
         On Error Resume Next
         Select Case DatabaseType
-            Case 0
+            Case DatabaseTypes.SQLServer
                 S1 = " Where [Date] >= '" + Format(FDate.Value, R_Date) + "' And [Date] <= '" + Format(TDate.Value, R_Date) + "'"
-            Case 1
+            Case DatabaseTypes.Access
                 S1 = " Where [Date] >= #" + Format(FDate.Value, R_Date) + "# And [Date] <= #" + Format(TDate.Value, R_Date) + "#"
-            Case 2
+            Case DatabaseTypes.MySql
                 S1 = " Where [Date] >= '" + Format(FDate.Value, R_Date) + "' And [Date] <= '" + Format(TDate.Value, R_Date) + "'"
         End Select
         S1 += " And [Code] Like '%" + Sql_Text(SCode.Text) + "%' And [Name] Like '%" +
@@ -187,7 +187,7 @@ Public Class FrmSAE5
         DT.Clear()
         DT.Columns.Clear()
         Select Case DatabaseType
-            Case 0
+            Case DatabaseTypes.SQLServer
                 GSQLCmd = New SqlClient.SqlCommand("SELECT [Number], " + STable +
                                       " FROM Stock_F" + SWhere + TSFilter + " Order By [Date], [NumB]", GSQLConnection)
                 ' The total query below reuses this command and connection, so each reader is
@@ -197,7 +197,7 @@ Public Class FrmSAE5
                 DG.DataSource = DT
                 GDR.Close()
                 S_Enabled()
-            Case 1
+            Case DatabaseTypes.Access
                 AccessCmd = New OleDb.OleDbCommand("SELECT [Number], " + STable +
                                " FROM Stock_F" + SWhere + TSFilter + " Order By [Date], [NumB]", AccessConnection)
                 AccessDR = AccessCmd.ExecuteReader
@@ -205,7 +205,7 @@ Public Class FrmSAE5
                 DG.DataSource = DT
                 AccessDR.Close()
                 S_Enabled()
-            Case 2
+            Case DatabaseTypes.MySql
                 MySQLCmd = New MySql.Data.MySqlClient.MySqlCommand("SELECT Number, " + STable +
                        " FROM Stock_F" + SWhere + TSFilter + " Order By Date, NumB", MySQLConnection)
                 MyDR = MySQLCmd.ExecuteReader
@@ -218,7 +218,7 @@ Public Class FrmSAE5
         If DG.RowCount > 0 Then
             TQty.Text = "Cards Total : " & DG.Rows.Count
             Select Case DatabaseType
-                Case 0
+                Case DatabaseTypes.SQLServer
                     ' The total uses the same SWhere and TSFilter as the list, so it always
                     ' matches the rows shown. It only runs when there are rows, because SUM over
                     ' no rows returns NULL and Math.Round cannot take that. Example: 1234.5678
@@ -228,13 +228,13 @@ Public Class FrmSAE5
                     GDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(GDR!STotal, Users_Digits)
                     GDR.Close()
-                Case 1
+                Case DatabaseTypes.Access
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" + SWhere + TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(AccessDR!STotal, Users_Digits)
                     AccessDR.Close()
-                Case 2
+                Case DatabaseTypes.MySql
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal From Stock_F" + SWhere + TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()
@@ -329,19 +329,19 @@ Public Class FrmSAE5
         If DG.RowCount > 0 Then
             TQty.Text = "Cards Total : " & DG.Rows.Count
             Select Case DatabaseType
-                Case 0
+                Case DatabaseTypes.SQLServer
                     GSQLCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" + SWhere + TSFilter
                     GDR = GSQLCmd.ExecuteReader
                     GDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(GDR!STotal, Users_Digits)
                     GDR.Close()
-                Case 1
+                Case DatabaseTypes.Access
                     AccessCmd.CommandText = "Select Sum([SolNet]) AS STotal From [Stock_F]" + SWhere + TSFilter
                     AccessDR = AccessCmd.ExecuteReader
                     AccessDR.Read()
                     STotal.Text = "Total Amount : " & Math.Round(AccessDR!STotal, Users_Digits)
                     AccessDR.Close()
-                Case 2
+                Case DatabaseTypes.MySql
                     MySQLCmd.CommandText = "Select Sum(SolNet) AS STotal From Stock_F" + SWhere + TSFilter
                     MyDR = MySQLCmd.ExecuteReader
                     MyDR.Read()

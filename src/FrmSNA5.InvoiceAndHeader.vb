@@ -12,7 +12,7 @@ Partial Public Class FrmSNA5
             S_Save(True)
             If Ok Then
                 Call Open_Net()
-                Dim FrmSNA As FrmSNA1
+                Dim F5 As FrmSNA1
                 ' NumL numbers the invoice lines from 1 and goes up once per written row. NumP
                 ' holds the voucher number read below, and that value is stored as NumB in ACC_D.
                 NumP = 1
@@ -69,8 +69,8 @@ Partial Public Class FrmSNA5
                 Call Data_UpDate("Stock_F", "[NumB] = " & FoFo & ", [Date] = '" & Format(SDate.Value, S_Date) & "', [NumInv] = '" & FoFo & "', [NumOrder] = '" & Replace(NumInv.Text, "'", "''") & "', [NumRec] = " & tNumInv & ", [CodeInv] = " & NInv & ", [NoInv] = '" & tNoInv & "', [NoInvE] = '" & To_English(tNoInv) & "', [Total] = " & Val(Total.Text) & ", [SolNet] = " & Val(SolNet.Text) & ", [SolH] = " & Val(SolH.Text) & ", [MVAT] = " & MVAT & ", [Discount] = " & Val(Discount.Text) & ", [Money] = '" & SqlText(SMoney.Text) & "', [RMoney] = '" & SqlText(RMoney.Text) & "', [SolM] = " & Val(SolM.Text) & ", [NumCode] = " & NumCode & ", [Code] = '" & Replace(SCode.Text, "'", "''") & "', [Name] = '" & Replace(SName.Text, "'", "''") & "', [NCustomer] = " & NCustomer & ", [CCode] = '" & Replace(CCode.Text, "'", "''") & "', [Customer] = '" & Replace(Customer.Text, "'", "''") & "', [TSale] = '" & SqlText(TSale.Text) & "', [TSaleE] = '" & SqlText(To_English(TSale.Text)) & "', [TPay] = '" & SqlText(TPay.Text) & "', [TPayE] = '" & SqlText(To_English(TPay.Text)) & "', [PayTime] = " & Val(PayTime.Text) & ", [Note] = '" & Replace(Note.Text, "'", "''") & "', [SalesMan] = '" & Replace(SalesMan.Text, "'", "''") & "', [Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & T_NumRec & "")
                 Call Close_Net()
                 Cursor = Cursors.Default
-                FrmSNA = New FrmSNA1
-                If Users_Check(10) = True Then FrmSNA.Show(Me) Else FrmSNA.ShowDialog(Me)
+                F5 = New FrmSNA1
+                If Users_Check(10) = True Then F5.Show(Me) Else F5.ShowDialog(Me)
             End If
             ' The cursor is reset here as well, for the path where the save left Ok false.
             Cursor = Cursors.Default
@@ -264,13 +264,13 @@ Partial Public Class FrmSNA5
         If e.KeyCode = Keys.Enter Then
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 And Users_CheckL(1) Then
-            Dim FrmSNA As New FrmALA1
+            Dim F5 As New FrmALA1
             tCode = SCode.Text
             tName = SName.Text
-            i = FrmSNA.ShowDialog(Me)
+            i = F5.ShowDialog(Me)
             ' Dialog results 1 and 6 are OK and Yes. Column 1 of the chosen row becomes the code,
             ' which starts the lookup by code.
-            If i = 1 Or i = 6 Then SCode.Text = FrmSNA.DG.Item(1, FrmSNA.DG.CurrentRow.Index).Value
+            If i = 1 Or i = 6 Then SCode.Text = F5.DG.Item(1, F5.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub SName_KeyDown(sender As Object, e As KeyEventArgs) Handles SName.KeyDown
@@ -280,11 +280,11 @@ Partial Public Class FrmSNA5
         If e.KeyCode = Keys.Enter And NumCode <> 0 Then
             SendKeys.Send("{TAB}")
         ElseIf (e.KeyCode = Keys.F4 Or (e.KeyCode = Keys.Enter And NumCode = 0)) And Users_CheckL(1) Then
-            Dim FrmSNA As New FrmALA1
+            Dim F5 As New FrmALA1
             tCode = SCode.Text
             tName = SName.Text
-            i = FrmSNA.ShowDialog(Me)
-            If i = 1 Or i = 6 Then SCode.Text = FrmSNA.DG.Item(1, FrmSNA.DG.CurrentRow.Index).Value
+            i = F5.ShowDialog(Me)
+            If i = 1 Or i = 6 Then SCode.Text = F5.DG.Item(1, F5.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub CCode_KeyDown(sender As Object, e As KeyEventArgs) Handles CCode.KeyDown
@@ -292,11 +292,11 @@ Partial Public Class FrmSNA5
         If e.KeyCode = Keys.Enter Then
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 And Users_CheckL(1) Then
-            Dim FrmSNA As New FrmALA5
+            Dim F5 As New FrmALA5
             tCode = CCode.Text
             tName = Customer.Text
-            i = FrmSNA.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = FrmSNA.DG.Item(1, FrmSNA.DG.CurrentRow.Index).Value
+            i = F5.ShowDialog(Me)
+            If i = 1 Or i = 6 Then CCode.Text = F5.DG.Item(1, F5.DG.CurrentRow.Index).Value
         End If
     End Sub
     Private Sub Customer_KeyDown(sender As Object, e As KeyEventArgs) Handles Customer.KeyDown
@@ -304,11 +304,11 @@ Partial Public Class FrmSNA5
         If e.KeyCode = Keys.Enter Then
             SendKeys.Send("{TAB}")
         ElseIf e.KeyCode = Keys.F4 And Users_CheckL(1) Then
-            Dim FrmSNA As New FrmALA5
+            Dim F5 As New FrmALA5
             tCode = CCode.Text
             tName = Customer.Text
-            i = FrmSNA.ShowDialog(Me)
-            If i = 1 Or i = 6 Then CCode.Text = FrmSNA.DG.Item(1, FrmSNA.DG.CurrentRow.Index).Value
+            i = F5.ShowDialog(Me)
+            If i = 1 Or i = 6 Then CCode.Text = F5.DG.Item(1, F5.DG.CurrentRow.Index).Value
         End If
     End Sub
 End Class

@@ -424,15 +424,15 @@ Partial Public Class FrmSNA6
 
     Private Sub CmdMaster_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdMaster.Click
         On Error Resume Next
-        Dim TfrmTester9 As New FrmQNA1
+        Dim Frm As New FrmQNA1
         T_NumRec = NumQ
         New_Edit(10) = Users_CheckL(22)
 
         ' Users_Check(10) decides whether the form opens modeless or modal.
         If Users_Check(10) Then
-            TfrmTester9.Show(Me)
+            Frm.Show(Me)
         Else
-            TfrmTester9.ShowDialog(Me)
+            Frm.ShowDialog(Me)
         End If
     End Sub
 
