@@ -290,7 +290,9 @@ Partial Public Class FrmMain
         Dim FF As ADODB.Recordset
         FF = New ADODB.Recordset
         Open_Rec(dbTemp, FF, "Select * From [Temp]")
-        Do While FF.EOF = False
+        ' The state is checked first: under Resume Next, an EOF that fails on an unopened recordset
+        ' would resume into the body, and the loop would never end.
+        Do While FF.State = ADODB.ObjectStateEnum.adStateOpen AndAlso FF.EOF = False
             ' Each row of [Temp] names a table to drop.
             dbTemp.Execute("Drop table [" & FF.Fields("Number").Value & "]")
             FF.MoveNext()
