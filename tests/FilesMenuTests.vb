@@ -206,11 +206,14 @@ Public Class FilesMenuTests
             Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
                  "VALUES (0, 'E" & N & "', 'Emp " & N & "', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
         Next
+        ' An employee with an empty Mos and Salary is copied too.
+        Exec("UPDATE Employee SET Mos = NULL, Salary = NULL WHERE Code = 'E901'")
         Dim Db = IO.Path.Combine(Dir, "copy.db")
         FileAnswer(Main.SaveFileDialog1, Db)
         Ui.Click(Main.MenuF8)
         Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
         Assert.Equal(Accounts, SQLiteCount(Db, "ACC_A"))
+        Assert.Equal(CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Employee")), SQLiteCount(Db, "Employee"))
         ' Import from the file, the rows of a date range: an account deleted since comes back, and
         ' the second of two employees as itself.
         Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
