@@ -145,6 +145,8 @@ LoadError:
     End Sub
 
     Private Sub List1_MouseDoubleClick(sender As Object, e As Windows.Forms.MouseEventArgs) Handles List1.MouseDoubleClick
+        ' After a failed load OK is disabled, and the double-click takes no price either.
+        If Not OK_Button.Enabled Then Exit Sub
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

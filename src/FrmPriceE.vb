@@ -125,6 +125,7 @@ LoadError:
     ''' A double-click confirms the highlighted price just as OK does.
     ''' </summary>
     Private Sub List1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles List1.MouseDoubleClick
+        If Not OK_Button.Enabled Then Exit Sub
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

@@ -734,4 +734,41 @@ Public Class InvoicesTests
         Assert.Equal("Eat in Price = 2", Prices(0))
     End Sub
 
+    ''' <summary>I12: a product priced in a currency with no rate gives a price list that fails to load; a double-click on the emptied list takes no price of 0.</summary>
+    <Fact>
+    Public Sub I12_Price_List_That_Fails_Takes_No_Price()
+        Login()
+        Sql("INSERT INTO ACC_Y (Money, RMoney, PMoney, SolM, SolN, SolO) VALUES ('EUR', 'EUR', 'Cent', NULL, 1, 100)")
+        Sql("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Type2, NumType, Money, Sale01, Sale11) VALUES ('592', 'Soup', 'Soup', 'Drinks', 'Piece', 'Box', 10, 'EUR', 8, 8)")
+        Dim Price As Double = -1
+        Ui.Messages.Clear()
+        Ui.When(Of FrmSAE1)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F)
+                                Try
+                                    Type(F, 2, 0, "592")
+                                    Type(F, 12, 0, "9")
+                                    F.DG1.CurrentCell = F.DG1.Item(12, 0)
+                                    Raise(F, "DG1_KeyDown", F.DG1, New KeyEventArgs(Keys.F4))
+                                    Price = Val(F.DG1.Item(12, 0).Value)
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmPriceE)(Sub(F)
+                                  Raise(F, "List1_MouseDoubleClick", F.List1, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+                                  If F.Visible Then F.Cancel_Button.PerformClick()
+                              End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI12)
+        Finally
+            Sql("DELETE FROM Stock_A WHERE Code = '592'")
+            Sql("DELETE FROM ACC_Y WHERE Money = 'EUR'")
+        End Try
+        Assert.NotEmpty(Ui.Messages)
+        Assert.Equal(9.0, Price)
+    End Sub
+
 End Class
