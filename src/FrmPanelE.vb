@@ -186,7 +186,7 @@ Public Class FrmPanelE
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = Now.Date
                     Else
-                        TDate.Value = DG.Item(Col, Row).Value
+                        TDate.Value = DateTime.ParseExact(CStr(DG.Item(Col, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                     End If
                 ElseIf Col = 3 Then
                     Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
@@ -206,7 +206,7 @@ Public Class FrmPanelE
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = Now.Date
                     Else
-                        TDate.Value = DG.Item(Col, Row).Value
+                        TDate.Value = DateTime.ParseExact(CStr(DG.Item(Col, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                     End If
                 ElseIf Col = 3 Then
                     Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = "" : Send(SendKeys_Text(KeyCode))
@@ -349,7 +349,7 @@ Public Class FrmPanelE
                 If DG.Item(2, DG.CurrentRow.Index).Value = "" Then
                     TDate.Value = Now.Date
                 Else
-                    TDate.Value = DG.Item(2, DG.CurrentRow.Index).Value
+                    TDate.Value = DateTime.ParseExact(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
                 End If
             ElseIf e.KeyCode = Windows.Forms.Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
                 Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(3, DG.CurrentRow.Index).Value
@@ -377,7 +377,7 @@ Public Class FrmPanelE
             If DG.Item(2, DG.CurrentRow.Index).Value = "" Then
                 TDate.Value = Now.Date
             Else
-                TDate.Value = DG.Item(2, DG.CurrentRow.Index).Value
+                TDate.Value = DateTime.ParseExact(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
             Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(3, DG.CurrentRow.Index).Value

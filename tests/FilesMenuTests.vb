@@ -454,4 +454,34 @@ Public Class FilesMenuTests
         Exec("DELETE FROM Panel")
     End Sub
 
+    ''' <summary>A reminder's date opens its picker on that day where the regional order puts the month first.</summary>
+    <Fact>
+    Public Sub Reminder_Date_Opens_On_Its_Day_With_Month_First_Dates()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start(), Failed As Exception = Nothing, Shown As Date
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Exec("DELETE FROM Panel")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', '2026-05-13')")
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Ui.When(Of FrmPanelE)(Sub(F)
+                                  Try
+                                      F.DG.CurrentCell = F.DG.Item(2, 0)
+                                      AccountsTests.Raise(F, "DG_CellDoubleClick", F.DG, New DataGridViewCellEventArgs(2, 0))
+                                      Shown = F.TDate.Value.Date
+                                  Catch X As Exception
+                                      Failed = X
+                                  Finally
+                                      F.Close()
+                                  End Try
+                              End Sub)
+        Try
+            GetType(FrmMain).GetMethod("Panel1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.Label1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Exec("DELETE FROM Panel")
+        End Try
+        Assert.Null(Failed)
+        Assert.Equal(New Date(2026, 5, 13), Shown)
+    End Sub
+
 End Class
