@@ -258,17 +258,21 @@ Partial Module Module1
 
 #Region "Report"
     ''' <summary>
-    ''' The same statements on Report\Report.mdb, through OleCmd on ReportCon, which the caller
-    ''' opens and closes.
+    ''' The same statements on Report\Report.mdb, on ReportCon, which the caller opens and closes:
+    ''' through OleCmd, and the insert through a command of its own that binds Values, if any, to
+    ''' the "?" of SValues in order.
     ''' </summary>
     Public Sub Data_Report_Delete(ByVal STable As String, ByVal SWhere As String)
         OleCmd.CommandText = "DELETE FROM [" & STable & "]" & SWhere
         OleCmd.ExecuteNonQuery()
     End Sub
 
-    Public Sub Data_Report_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
-        OleCmd.CommandText = "INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")"
-        OleCmd.ExecuteNonQuery()
+    Public Sub Data_Report_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String, ByVal ParamArray Values() As Object)
+        Dim Cmd As New OleDb.OleDbCommand("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", ReportCon)
+        For Each V As Object In Values
+            Cmd.Parameters.AddWithValue("?", V)
+        Next
+        Cmd.ExecuteNonQuery()
     End Sub
 
     Public Sub Data_Report_UpDate(ByVal STable As String, ByVal SSet As String, ByVal SWhere As String)

@@ -107,6 +107,46 @@ Public Class Pos3Tests
         Assert.Equal("60 101:60-0", Sql("SELECT CONCAT(D.Daen + 0, ' ', E.Code, ':', E.Maden + 0, '-', E.Daen + 0) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher'"))
     End Sub
 
+    ''' <summary>I4 in Arabic printed for a company whose title holds an apostrophe: the report shows it.</summary>
+    <Fact>
+    Public Sub Arabic_Transfer_Printed_Under_A_Title_With_An_Apostrophe()
+        PosTests.Login()
+        Ui.Add(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, "Stock_V", "Kitchen")
+        Dim Title = Users_Title1
+        Users_Title1 = "O'Brien's Diner"
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA4)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNA4)(Sub(F)
+                                    Try
+                                        PosTests.Type(F.DG, F.Text1, 2, 0, "P1")
+                                        PosTests.Type(F.DG, F.Text1, 8, 0, "1")
+                                        PosTests.Type(F.DG, F.ACombo1, 10, 0, "Kitchen")
+                                        F.CmdSave.PerformClick()
+                                        F.CmdPrint.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmRepA)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI4)
+        Finally
+            xLang = 1
+            Users_Title1 = Title
+        End Try
+        Assert.Empty(Ui.Messages)
+        Dim Report = Application.OpenForms.OfType(Of FrmReport)().Single()
+        Try
+            Dim Page = Report.CrystalReportViewer1.Controls(0).Controls.OfType(Of TabPage)().Single(Function(T) T.Text = "Constants")
+            Assert.Equal("O'Brien's Diner", CStr(DirectCast(Page.Controls.OfType(Of DataGridView)().Single().DataSource, DataTable).Rows(0)("Title1")))
+        Finally
+            Report.Close()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' I72 two purchase returns, confirmed at the question; I74 lists them beside the other kinds and
     ''' edits one from the list: its journal follows the new amount.
