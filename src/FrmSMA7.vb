@@ -112,7 +112,7 @@ Public Class FrmSMA7
                 End If
                 DS.Clear()
             ElseIf Col = 2 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & TextValue & "%'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like @P0", "ACC_A", DS, "%" & TextValue & "%")
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("الحساب الذي أدخلته مرفوض ، لأنه حساب رئيسي", vbExclamation, STitle)
@@ -135,7 +135,7 @@ Public Class FrmSMA7
                 End If
                 DS.Clear()
             ElseIf Col = 3 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = '" & TextValue & "'", "Stock_L", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = @P0", "Stock_L", DS, TextValue)
                 If DS.Tables("Stock_L").Rows.Count > 0 Then
                     If MsgBox("رقم الفاتورة المدخل موجود مسبقاً !" & vbCr & "هل تريد إضافة حرف له ؟", MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
                         j = 64
@@ -143,7 +143,7 @@ Public Class FrmSMA7
                         Do While Ok = True
                             DS.Clear()
                             j += CByte(1)
-                            Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = '" & TextValue & Chr(j) & "'", "Stock_L", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = @P0", "Stock_L", DS, TextValue & Chr(j))
                             If DS.Tables("Stock_L").Rows.Count = 0 Then
                                 Ok = False
                             End If
@@ -156,7 +156,7 @@ Public Class FrmSMA7
                 End If
                 DS.Clear()
             ElseIf Col = 10 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & TextValue & "'", "ACC_Y", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, TextValue)
                 If DS.Tables("ACC_Y").Rows.Count > 0 Then
                     .Item(10, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("Money").ToString
                     .Item(11, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
@@ -443,9 +443,9 @@ Public Class FrmSMA7
     Private Sub Add_Rec(ByVal Amount As Double, ByVal SCode As String, ByVal SName As String, ByVal NumCode As Integer, ByVal TF As Boolean)
         On Error Resume Next
         If TF Then
-            Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", "" & NumQ & ", " & NumP & ", '" & CardG_Money & "', '" & CardG_RMoney & "', " & CardG_SolM & ", " & NumCode & ", '" & SCode & "', '" & SName & "', " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'")
+            Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", "" & NumQ & ", " & NumP & ", @P0, @P1, " & CardG_SolM & ", " & NumCode & ", @P2, @P3, " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'", CardG_Money, CardG_RMoney, SCode, SName)
         Else
-            Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", "" & NumQ & ", " & NumP & ", '" & CardG_Money & "', '" & CardG_RMoney & "', " & CardG_SolM & ", " & NumCode & ", '" & SCode & "', '" & SName & "', " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'")
+            Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", "" & NumQ & ", " & NumP & ", @P0, @P1, " & CardG_SolM & ", " & NumCode & ", @P2, @P3, " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'", CardG_Money, CardG_RMoney, SCode, SName)
         End If
 
         If Send Then
@@ -583,29 +583,29 @@ Public Class FrmSMA7
 
                     If Send Then dd = "مرحل" Else dd = "غير مرحل"
 
-                    Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", " & _
+                    Data_Command("UPDATE [ACC_D] SET [NumB] = " & ACC_D_NumB & ", " & _
                                          "[Date] = '" & Format(CardG_Date1, S_Date) & "', " & _
-                                         "[NumRec] = '" & .Item(3, j).Value & "', " & _
+                                         "[NumRec] = @P0, " & _
                                          "[NumInv] = " & NumRec & ", [Code] = 9, " & _
                                          "[NoInv] = '" & SNoInv & "', " & _
                                          "[NoInvE] = '" & To_English(SNoInv) & "', " & _
                                          "[Maden] = " & Val(.Item(9, j).Value) & ", " & _
                                          "[Daen] = " & Val(.Item(9, j).Value) & ", " & _
-                                         "[Money] = '" & CardG_Money & "', " & _
-                                         "[RMoney] = '" & CardG_RMoney & "', " & _
+                                         "[Money] = @P1, " & _
+                                         "[RMoney] = @P2, " & _
                                          "[SolM] = " & CardG_SolM & ", " & _
-                                         "[Note] = '" & .Item(12, j).Value & "', " & _
+                                         "[Note] = @P3, " & _
                                          "[SP] = " & Change_To_String(A) & ", " & _
                                          "[Send] = " & Change_To_String(Send) & ", " & _
                                          "[SSend] = '" & dd & "', " & _
                                          "[SSendE] = '" & To_English(dd) & "', " & _
-                                         "[UserName] = '" & Users_UserName & "', " & _
-                                         "[LastDate] = '" & Format(Now.Date, S_Date) & "'" _
-                                         , " Where [Number] = " & NumQ)
+                                         "[UserName] = @P4, " & _
+                                         "[LastDate] = '" & Format(Now.Date, S_Date) & "'" & _
+                                         " Where [Number] = " & NumQ, .Item(3, j).Value & "", CardG_Money, CardG_RMoney, .Item(12, j).Value & "", Users_UserName).ExecuteNonQuery()
 
-                    Data_UpDate("Stock_L", "[NumB] = " & NumB & ", " & _
+                    Data_Command("UPDATE [Stock_L] SET [NumB] = " & NumB & ", " & _
                                            "[Date] = '" & Format(CardG_Date1, S_Date) & "', " & _
-                                           "[NumInv] = '" & .Item(3, j).Value & "', " & _
+                                           "[NumInv] = @P0, " & _
                                            "[NumRec] = " & NumQ & ", " & _
                                            "[NoInv] = '" & SNoInv & "', " & _
                                            "[NoInvE] = '" & To_English(SNoInv) & "', " & _
@@ -613,24 +613,24 @@ Public Class FrmSMA7
                                            "[SolH] = " & Val(.Item(8, j).Value) & ", " & _
                                            "[Discount] = " & Val(.Item(7, j).Value) & ", " & _
                                            "[Total] = " & Val(.Item(6, j).Value) & ", " & _
-                                           "[Money] = '" & CardG_Money & "', " & _
-                                           "[RMoney] = '" & CardG_RMoney & "', " & _
+                                           "[Money] = @P1, " & _
+                                           "[RMoney] = @P2, " & _
                                            "[SolM] = " & CardG_SolM & ", " & _
                                            "[NumCode] = " & Val(.Item(17, j).Value) & ", " & _
-                                           "[Code] = '" & .Item(1, j).Value & "', " & _
-                                           "[Name] = '" & .Item(2, j).Value & "', " & _
-                                           "[CCode] = '" & .Item(13, j).Value & "', " & _
-                                           "[Customer] = '" & .Item(4, j).Value & "', " & _
-                                           "[Note] = '" & .Item(12, j).Value & "', " & _
-                                           "[SalesMan] = '" & .Item(5, j).Value & "', " & _
+                                           "[Code] = @P3, " & _
+                                           "[Name] = @P4, " & _
+                                           "[CCode] = @P5, " & _
+                                           "[Customer] = @P6, " & _
+                                           "[Note] = @P7, " & _
+                                           "[SalesMan] = @P8, " & _
                                            "[SP] = " & Change_To_String(A) & ", " & _
                                            "[Send] = " & Change_To_String(Send) & ", " & _
                                            "[Audit] = " & Change_To_String(AuditX) & ", " & _
                                            "[SSend] = '" & dd & "', " & _
                                            "[SSendE] = '" & To_English(dd) & "', " & _
-                                           "[UserName] = '" & Users_UserName & "', " & _
-                                           "[LastDate] = '" & Format(Now.Date, S_Date) & "'" _
-                                           , " Where [Number] = " & NumRec)
+                                           "[UserName] = @P9, " & _
+                                           "[LastDate] = '" & Format(Now.Date, S_Date) & "'" & _
+                                           " Where [Number] = " & NumRec, .Item(3, j).Value & "", CardG_Money, CardG_RMoney, .Item(1, j).Value & "", .Item(2, j).Value & "", .Item(13, j).Value & "", .Item(4, j).Value & "", .Item(12, j).Value & "", .Item(5, j).Value & "", Users_UserName).ExecuteNonQuery()
                 End If
             Next
         End With
@@ -793,9 +793,9 @@ Public Class FrmSMA7
         If E_Code.Text <> "" Then
             Dim DS As New DataSet
             If DatabaseType = DatabaseTypes.SQLServer Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = 'False'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = @P0 And [NoName] = 'False'", "ACC_A", DS, E_Code.Text)
             Else
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = False", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = @P0 And [NoName] = False", "ACC_A", DS, E_Code.Text)
             End If
 
             If DS.Tables("ACC_A").Rows.Count > 0 Then
@@ -816,9 +816,9 @@ Public Class FrmSMA7
             Dim DS As New DataSet
 
             If DatabaseType = DatabaseTypes.SQLServer Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = 'False'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = @P0 And [NoName] = 'False'", "ACC_A", DS, E_Name.Text)
             Else
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = False", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = @P0 And [NoName] = False", "ACC_A", DS, E_Name.Text)
             End If
 
             If DS.Tables("ACC_A").Rows.Count > 0 Then

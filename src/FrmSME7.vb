@@ -105,7 +105,7 @@ Public Class FrmSME7
                 End If
                 DS.Clear()
             ElseIf Col = 2 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like '%" & TextValue & "%'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] like @P0", "ACC_A", DS, "%" & TextValue & "%")
                 If DS.Tables("ACC_A").Rows.Count = 1 Then
                     If DS.Tables("ACC_A").Rows(0).Item("NoName").ToString Then
                         MsgBox("The account you entered is unacceptable, because it is a main account", MsgBoxStyle.Exclamation, STitle)
@@ -127,7 +127,7 @@ Public Class FrmSME7
                 End If
                 DS.Clear()
             ElseIf Col = 3 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = '" & TextValue & "'", "Stock_L", DS)
+                Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = @P0", "Stock_L", DS, TextValue)
                 If DS.Tables("Stock_L").Rows.Count > 0 Then
                     If MsgBox("The Invoice No. Was Type Earlier !" & vbCr & "Add A Character For It ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) = MsgBoxResult.Yes Then
                         NumBB = 64
@@ -135,7 +135,7 @@ Public Class FrmSME7
                         While LExit
                             DS.Clear()
                             NumBB += 1
-                            Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = '" & TextValue & Chr(NumBB) & "'", "Stock_L", DS)
+                            Read_To_DataSet("SELECT * FROM [Stock_L] Where [NumInv] = @P0", "Stock_L", DS, TextValue & Chr(NumBB))
                             If DS.Tables("Stock_L").Rows.Count = 0 Then
                                 LExit = False
                             End If
@@ -149,7 +149,7 @@ Public Class FrmSME7
                 End If
                 DS.Clear()
             ElseIf Col = 10 And TextValue <> "" Then
-                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & TextValue & "'", "ACC_Y", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = @P0", "ACC_Y", DS, TextValue)
                 If DS.Tables("ACC_Y").Rows.Count > 0 Then
                     .Item(10, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("Money").ToString
                     .Item(11, Row).Value = DS.Tables("ACC_Y").Rows(0).Item("SolM").ToString
@@ -439,12 +439,12 @@ Public Class FrmSME7
     Private Sub Add_Rec(ByVal Amount As Double, ByVal SCode As String, ByVal SName As String, ByVal NumCode As Integer, ByVal TF As Boolean)
         On Error Resume Next
         If TF Then
-            Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & NumP & ", '" & CardG_Money & "', '" & CardG_RMoney & "', " & CardG_SolM & ", " & NumCode & ", '" & SCode & "', '" & SName & "', " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'")
+            Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & NumP & ", @P0, @P1, " & CardG_SolM & ", " & NumCode & ", @P2, @P3, " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'", CardG_Money, CardG_RMoney, SCode, SName)
             If Send Then
                 If Make_HR(Amount, CardG_SolM, CardG_Money, True, SCode, NumQ, CardG_Date1) < 0 Then MsgBox("The account " & SCode & " - " & SName & " exceeded credit limit", MsgBoxStyle.Exclamation, STitle)
             End If
         Else
-            Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & NumP & ", '" & CardG_Money & "', '" & CardG_RMoney & "', " & CardG_SolM & ", " & NumCode & ", '" & SCode & "', '" & SName & "', " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'")
+            Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & NumP & ", @P0, @P1, " & CardG_SolM & ", " & NumCode & ", @P2, @P3, " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'", CardG_Money, CardG_RMoney, SCode, SName)
             If Send Then
                 If Make_HR(Amount, CardG_SolM, CardG_Money, False, SCode, NumQ, CardG_Date1) < 0 Then MsgBox("The account " & SCode & " - " & SName & " exceeded credit limit", MsgBoxStyle.Exclamation, STitle)
             End If
@@ -558,8 +558,8 @@ Public Class FrmSME7
                     Else
                         SSend = "غير مرحل"
                     End If
-                    Call Data_UpDate("ACC_D", "[NumB] = " & ACC_D_NumB & ", " & "[Date] = '" & Format(CardG_Date1, S_Date) & "', " & "[NumRec] = '" & .Item(3, I).Value & "', " & "[NumInv] = " & NumRec & ", [Code] = 9, " & "[NoInvE] = '" & SNoInv & "', " & "[NoInv] = '" & To_Arabic(SNoInv) & "', " & "[Maden] = " & Val(.Item(9, I).Value) & ", " & "[Daen] = " & Val(.Item(9, I).Value) & ", " & "[Money] = '" & CardG_Money & "', " & "[RMoney] = '" & CardG_RMoney & "', " & "[SolM] = " & CardG_SolM & ", " & "[Note] = '" & .Item(12, I).Value & "', " & "[SP] = " & Change_To_String(SP) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
-                    Call Data_UpDate("Stock_L", "[NumB] = " & NumB & ", " & "[Date] = '" & Format(CardG_Date1, S_Date) & "', " & "[NumInv] = '" & .Item(3, I).Value & "', " & "[NumRec] = " & NumQ & ", " & "[NoInvE] = '" & SNoInv & "', " & "[NoInv] = '" & To_Arabic(SNoInv) & "', " & "[SolNet] = " & Val(.Item(9, I).Value) & ", " & "[SolH] = " & Val(.Item(8, I).Value) & ", " & "[Discount] = " & Val(.Item(7, I).Value) & ", " & "[Total] = " & Val(.Item(6, I).Value) & ", " & "[Money] = '" & CardG_Money & "', " & "[RMoney] = '" & CardG_RMoney & "', " & "[SolM] = " & CardG_SolM & ", " & "[NumCode] = " & Val(.Item(17, I).Value) & ", " & "[Code] = '" & .Item(1, I).Value & "', " & "[Name] = '" & .Item(2, I).Value & "', " & "[CCode] = '" & .Item(13, I).Value & "', " & "[Customer] = '" & .Item(4, I).Value & "', " & "[Note] = '" & .Item(12, I).Value & "', " & "[SalesMan] = '" & .Item(5, I).Value & "', " & "[SP] = " & Change_To_String(SP) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[Audit] = " & Change_To_String(SAudit) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
+                    Data_Command("UPDATE [ACC_D] SET [NumB] = " & ACC_D_NumB & ", " & "[Date] = '" & Format(CardG_Date1, S_Date) & "', " & "[NumRec] = @P0, " & "[NumInv] = " & NumRec & ", [Code] = 9, " & "[NoInvE] = '" & SNoInv & "', " & "[NoInv] = '" & To_Arabic(SNoInv) & "', " & "[Maden] = " & Val(.Item(9, I).Value) & ", " & "[Daen] = " & Val(.Item(9, I).Value) & ", " & "[Money] = @P1, " & "[RMoney] = @P2, " & "[SolM] = " & CardG_SolM & ", " & "[Note] = @P3, " & "[SP] = " & Change_To_String(SP) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = @P4, " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'" & " Where [Number] = " & NumQ, .Item(3, I).Value & "", CardG_Money, CardG_RMoney, .Item(12, I).Value & "", Users_UserName).ExecuteNonQuery()
+                    Data_Command("UPDATE [Stock_L] SET [NumB] = " & NumB & ", " & "[Date] = '" & Format(CardG_Date1, S_Date) & "', " & "[NumInv] = @P0, " & "[NumRec] = " & NumQ & ", " & "[NoInvE] = '" & SNoInv & "', " & "[NoInv] = '" & To_Arabic(SNoInv) & "', " & "[SolNet] = " & Val(.Item(9, I).Value) & ", " & "[SolH] = " & Val(.Item(8, I).Value) & ", " & "[Discount] = " & Val(.Item(7, I).Value) & ", " & "[Total] = " & Val(.Item(6, I).Value) & ", " & "[Money] = @P1, " & "[RMoney] = @P2, " & "[SolM] = " & CardG_SolM & ", " & "[NumCode] = " & Val(.Item(17, I).Value) & ", " & "[Code] = @P3, " & "[Name] = @P4, " & "[CCode] = @P5, " & "[Customer] = @P6, " & "[Note] = @P7, " & "[SalesMan] = @P8, " & "[SP] = " & Change_To_String(SP) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[Audit] = " & Change_To_String(SAudit) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = @P9, " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'" & " Where [Number] = " & NumRec, .Item(3, I).Value & "", CardG_Money, CardG_RMoney, .Item(1, I).Value & "", .Item(2, I).Value & "", .Item(13, I).Value & "", .Item(4, I).Value & "", .Item(12, I).Value & "", .Item(5, I).Value & "", Users_UserName).ExecuteNonQuery()
                 End If
             Next
         End With
@@ -714,9 +714,9 @@ Public Class FrmSME7
         If E_Code.Text <> "" Then  'Code
             Dim DS As New DataSet
             If DatabaseType = DatabaseTypes.SQLServer Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = 'False'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = @P0 And [NoName] = 'False'", "ACC_A", DS, E_Code.Text)
             Else
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = '" & E_Code.Text & "' And [NoName] = False", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Code] = @P0 And [NoName] = False", "ACC_A", DS, E_Code.Text)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
                 E_Name.Text = DS.Tables("ACC_A").Rows(0).Item("Name").ToString
@@ -734,9 +734,9 @@ Public Class FrmSME7
         If E_Name.Text <> "" And E_Code.Text = "" Then  'Name
             Dim DS As New DataSet
             If DatabaseType = DatabaseTypes.SQLServer Then
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = 'False'", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = @P0 And [NoName] = 'False'", "ACC_A", DS, E_Name.Text)
             Else
-                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = '" & E_Name.Text & "' And [NoName] = False", "ACC_A", DS)
+                Read_To_DataSet("SELECT * FROM [ACC_A] Where [Name] = @P0 And [NoName] = False", "ACC_A", DS, E_Name.Text)
             End If
             If DS.Tables("ACC_A").Rows.Count > 0 Then
                 E_NumCode = DS.Tables("ACC_A").Rows(0).Item("Number").ToString

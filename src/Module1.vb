@@ -10,10 +10,19 @@ Partial Module Module1
 #Region "Read"
     ''' <summary>
     ''' Runs SQL on the current database and adds its rows to table STable of DS. Rows already in
-    ''' that table stay, so callers clear it after use.
+    ''' that table stay, so callers clear it after use. Values, if any, are bound to @P0, @P1 ...
+    ''' as Data_Command binds them.
     ''' </summary>
-    Public Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
-        Fill_DataSet(SQL, STable, DS, GSQLConnection, AccessConnection, MySQLConnection)
+    Public Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet, ByVal ParamArray Values() As Object)
+        If Values.Length = 0 Then
+            Fill_DataSet(SQL, STable, DS, GSQLConnection, AccessConnection, MySQLConnection)
+        Else
+            Dim DA As Object = New MySql.Data.MySqlClient.MySqlDataAdapter
+            If DatabaseType = DatabaseTypes.SQLServer Then DA = New SqlClient.SqlDataAdapter
+            If DatabaseType = DatabaseTypes.Access Then DA = New OleDb.OleDbDataAdapter
+            DA.SelectCommand = Data_Command(SQL, Values)
+            DA.Fill(DS, STable)
+        End If
     End Sub
 
     ''' <summary>
@@ -88,10 +97,11 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' INSERT INTO STable (SFields) VALUES (SValues), both lists written out by the caller.
+    ''' INSERT INTO STable (SFields) VALUES (SValues), both lists written out by the caller; Values,
+    ''' if any, are bound to the @P0, @P1 ... of SValues.
     ''' </summary>
-    Public Sub Data_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
-        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")").ExecuteNonQuery()
+    Public Sub Data_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String, ByVal ParamArray Values() As Object)
+        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", Values).ExecuteNonQuery()
     End Sub
 
     ''' <summary>

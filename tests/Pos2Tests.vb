@@ -135,6 +135,47 @@ Public Class Pos2Tests
         Assert.Equal("2", Sql("SELECT COUNT(DISTINCT D.NumB) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher' AND E.SNumDoc IN ('K1', 'K2')"))
     End Sub
 
+    ''' <summary>
+    ''' I71 in either language: the supplier O'Brien found by the name pasted into its cell, with a
+    ''' note that holds an apostrophe; the invoice and its journal are saved with both.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I71_Supplier_And_Note_With_An_Apostrophe(ByVal Lang As Byte)
+        PosTests.Login()
+        FilesTests.Scalar("INSERT INTO ACC_A (Code, Name, CodeR, Money) SELECT '20101', 'O''Brien', '201', Money FROM ACC_A WHERE Code = '101' AND NOT EXISTS (SELECT * FROM ACC_A WHERE Code = '20101')")
+        Dim Inv = "Q" & Lang
+        Dim Card = Sub(F As Form, DG As DataGridView, Text1 As TextBox, Save As Button)
+                       Try
+                           PosTests.Type(DG, Text1, 2, 0, "O'Brien")
+                           PosTests.Type(DG, Text1, 3, 0, Inv)
+                           PosTests.Type(DG, Text1, 6, 0, "20")
+                           PosTests.Type(DG, Text1, 12, 0, "O'Brien's crates")
+                           Save.PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA7)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSMA7)(Sub(F) Card(F, F.DG, F.Text1, F.CmdSave))
+            Else
+                Ui.When(Of FrmSAE7)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSME7)(Sub(F) Card(F, F.DG, F.Text1, F.CmdSave))
+            End If
+            Ui.Click(Ui.Start().MenuI71)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal("20101|O'Brien|O'Brien's crates|20", Sql("SELECT CONCAT_WS('|', Code, Name, Note, Total + 0) FROM Stock_L WHERE NumInv = '" & Inv & "'"))
+        Assert.Equal("402:20-0 20101:0-20", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Num SEPARATOR ' ') FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_L WHERE NumInv = '" & Inv & "')"))
+    End Sub
+
     <Fact>
     Public Sub I73_Arabic_Expenses_Save_Then_Edit()
         PosTests.Login()
