@@ -10,10 +10,19 @@ Partial Module Module1
 #Region "Read"
     ''' <summary>
     ''' Runs SQL on the current database and adds its rows to table STable of DS. Rows already in
-    ''' that table stay, so callers clear it after use.
+    ''' that table stay, so callers clear it after use. Values, if any, are bound to @P0, @P1 ...
+    ''' as Data_Command binds them.
     ''' </summary>
-    Public Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet)
-        Fill_DataSet(SQL, STable, DS, GSQLConnection, AccessConnection, MySQLConnection)
+    Public Sub Read_To_DataSet(ByVal SQL As String, ByVal STable As String, ByVal DS As DataSet, ByVal ParamArray Values() As Object)
+        If Values.Length = 0 Then
+            Fill_DataSet(SQL, STable, DS, GSQLConnection, AccessConnection, MySQLConnection)
+        Else
+            Dim DA As Object = New MySql.Data.MySqlClient.MySqlDataAdapter
+            If DatabaseType = DatabaseTypes.SQLServer Then DA = New SqlClient.SqlDataAdapter
+            If DatabaseType = DatabaseTypes.Access Then DA = New OleDb.OleDbDataAdapter
+            DA.SelectCommand = Data_Command(SQL, Values)
+            DA.Fill(DS, STable)
+        End If
     End Sub
 
     ''' <summary>
@@ -88,10 +97,11 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' INSERT INTO STable (SFields) VALUES (SValues), both lists written out by the caller.
+    ''' INSERT INTO STable (SFields) VALUES (SValues), both lists written out by the caller; Values,
+    ''' if any, are bound to the @P0, @P1 ... of SValues.
     ''' </summary>
-    Public Sub Data_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
-        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")").ExecuteNonQuery()
+    Public Sub Data_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String, ByVal ParamArray Values() As Object)
+        Data_Command("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", Values).ExecuteNonQuery()
     End Sub
 
     ''' <summary>
@@ -258,17 +268,21 @@ Partial Module Module1
 
 #Region "Report"
     ''' <summary>
-    ''' The same statements on Report\Report.mdb, through OleCmd on ReportCon, which the caller
-    ''' opens and closes.
+    ''' The same statements on Report\Report.mdb, on ReportCon, which the caller opens and closes:
+    ''' through OleCmd, and the insert through a command of its own that binds Values, if any, to
+    ''' the "?" of SValues in order.
     ''' </summary>
     Public Sub Data_Report_Delete(ByVal STable As String, ByVal SWhere As String)
         OleCmd.CommandText = "DELETE FROM [" & STable & "]" & SWhere
         OleCmd.ExecuteNonQuery()
     End Sub
 
-    Public Sub Data_Report_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String)
-        OleCmd.CommandText = "INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")"
-        OleCmd.ExecuteNonQuery()
+    Public Sub Data_Report_Insert(ByVal STable As String, ByVal SFields As String, ByVal SValues As String, ByVal ParamArray Values() As Object)
+        Dim Cmd As New OleDb.OleDbCommand("INSERT INTO [" & STable & "] (" & SFields & ") VALUES (" & SValues & ")", ReportCon)
+        For Each V As Object In Values
+            Cmd.Parameters.AddWithValue("?", V)
+        Next
+        Cmd.ExecuteNonQuery()
     End Sub
 
     Public Sub Data_Report_UpDate(ByVal STable As String, ByVal SSet As String, ByVal SWhere As String)
