@@ -105,8 +105,8 @@ Write_Ref:
         S1 = ""
         If SGroup.Text <> "" Then S1 = " And SGroup = '" & SqlText(SGroup.Text) & "'"
 
-        ' With permission 19, only rows whose Style is empty are listed.
-        If Users_CheckL(19) Then
+        ' While Style is ticked, only rows whose Style is empty (not cancelled) are listed.
+        If Style.Checked Then
             S1 = S1 & " And Style = ''"
         End If
         If DatabaseType = DatabaseTypes.SQLServer Then

@@ -83,7 +83,7 @@ Write_Ref:
         If SGroup.Text <> "" Then
             S1 = " And SGroup = '" & Sql_Text(SGroup.Text) & "'"
         End If
-        If Users_CheckL(19) Then
+        If Style.Checked Then
             S1 = S1 & " And Style = ''"
         End If
         If DatabaseType = DatabaseTypes.SQLServer Then

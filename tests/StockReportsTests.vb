@@ -106,6 +106,36 @@ Public Class StockReportsTests
         Next
     End Sub
 
+    ''' <summary>B41's product lookup (F4 on the code) lists a cancelled product only while its "available only" box is unticked.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub B41_Lookup_Lists_Cancelled_Products_When_Unticked(ByVal Lang As Byte)
+        Opening_Stock()
+        FilesTests.Scalar("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Style) SELECT '309', 'Old Cola', 'Old Cola', 'Drinks', 'X' FROM DUAL WHERE NOT EXISTS (SELECT * FROM Stock_A WHERE Code = '309')")
+        Dim Listed As New List(Of Boolean)
+        Dim Look As Action(Of Form) = Sub(L)
+                                          Dim Has = Function() CType(L.Controls.Find("DG", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(1).Value) = "309")
+                                          Try
+                                              Listed.Add(Has())
+                                              CType(L.Controls.Find("Style", True)(0), CheckBox).Checked = False
+                                              Listed.Add(Has())
+                                          Finally
+                                              L.Close()
+                                          End Try
+                                      End Sub
+        Dim Lookup As Action(Of Form) = Sub(F)
+                                            Raise(F, "F_Code_KeyDown", F.Controls.Find("F_Code", True)(0), New KeyEventArgs(Keys.F4))
+                                            F.Close()
+                                        End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then Ui.When(Of FrmBAA41)(Lookup) : Ui.When(Of FrmBLA1)(Look) Else Ui.When(Of FrmBAE41)(Lookup) : Ui.When(Of FrmBLE1)(Look)
+            Ui.Click(Ui.Start().MenuB41)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal({False, True}, Listed)
+    End Sub
+
     <Fact>
     Public Sub B49_Unticking_A_Document_Type_Refreshes_The_Totals()
         Opening_Stock()
