@@ -7,7 +7,10 @@ Partial Public Class FrmANA4
 
     Private Sub P03_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P03.Click
 
-        On Error Resume Next
+        ' A failing step is passed over as before, but Copy_Err keeps the first error, to show it in
+        ' place of the success message.
+        On Error GoTo Copy_Err
+        Dim sErr As String = ""
 
         PassGo = True
 
@@ -2304,9 +2307,13 @@ Partial Public Class FrmANA4
             ToolText.Text = ""
             Bar1.Visible = False
 
-            MessageBox.Show(LMessage(29), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If sErr = "" Then MessageBox.Show(LMessage(29), STitle, MessageBoxButtons.OK, MessageBoxIcon.Information) Else MsgBox(sErr, MsgBoxStyle.Critical, STitle)
 
         End If
+        Exit Sub
+Copy_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
     ''' <summary>
