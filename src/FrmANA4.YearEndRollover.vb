@@ -1685,7 +1685,7 @@ Partial Public Class FrmANA4
 
             If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                 SCodeA = DataSetX.Tables("ACC_A").Rows(0).Item("Code").ToString
-                SNameA = DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString
+                SNameA = Replace(DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString, "'", "''")
                 tCodeR = DataSetX.Tables("ACC_A").Rows(0).Item("CodeR").ToString
                 SCodeB = DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString
             Else
@@ -1733,7 +1733,7 @@ Partial Public Class FrmANA4
 
             If DataSetX.Tables("ACC_A").Rows.Count > 0 Then
                 Z3 = DataSetX.Tables("ACC_A").Rows(0).Item("Code").ToString
-                SNameB = DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString
+                SNameB = Replace(DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString, "'", "''")
                 SCodeR = DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString
             Else
                 Z3 = ""
@@ -1848,7 +1848,7 @@ Partial Public Class FrmANA4
                                       CStr(SolM) & ", " & _
                                       DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString & ", '" & _
                                       DataSetX.Tables("ACC_A").Rows(0).Item("Code").ToString & "', '" & _
-                                      DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
+                                      Replace(DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString, "'", "''") & "', " & _
                                       CStr(CardG_Maden) & ", " & _
                                       CStr(CardG_Daen) & ", 'رصيد مدور', " & _
                                       Change_To_String(False) & ", " & _
@@ -1925,7 +1925,7 @@ Partial Public Class FrmANA4
                                   CStr(SolM) & ", " & _
                                   DataSetX.Tables("ACC_A").Rows(0).Item("Number").ToString & ", '" & _
                                   DataSetX.Tables("ACC_A").Rows(0).Item("Code").ToString & "', '" & _
-                                  DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString & "', " & _
+                                  Replace(DataSetX.Tables("ACC_A").Rows(0).Item("Name").ToString, "'", "''") & "', " & _
                                   CStr(CardG_Maden) & ", " & _
                                   CStr(CardG_Daen) & ", 'رصيد مدور', " & _
                                   Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & _

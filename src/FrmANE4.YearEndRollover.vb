@@ -1175,7 +1175,7 @@ Partial Public Class FrmANE4
         End If
         If DS2.Tables("ACC_A").Rows.Count > 0 Then
             TCode1 = DS2.Tables("ACC_A").Rows(0)("Code").ToString
-            TName = DS2.Tables("ACC_A").Rows(0)("Name").ToString
+            TName = Replace(DS2.Tables("ACC_A").Rows(0)("Name").ToString, "'", "''")
             tCodeR = DS2.Tables("ACC_A").Rows(0)("CodeR").ToString
             TNumAcc = DS2.Tables("ACC_A").Rows(0)("Number").ToString
         Else
@@ -1217,7 +1217,7 @@ Partial Public Class FrmANE4
         End If
         If DS2.Tables("ACC_A").Rows.Count > 0 Then
             TCodeC = DS2.Tables("ACC_A").Rows(0)("Code").ToString
-            TName13 = DS2.Tables("ACC_A").Rows(0)("Name").ToString
+            TName13 = Replace(DS2.Tables("ACC_A").Rows(0)("Name").ToString, "'", "''")
             TNumAcc13 = DS2.Tables("ACC_A").Rows(0)("Number").ToString
         Else
             TCodeC = ""
@@ -1270,7 +1270,7 @@ Partial Public Class FrmANE4
                             SolM = SolM1 : TMoney = TMoney1 : RMoney = RMoney1
                         End If
                         If CardG_Maden <> 0 Then Make_HR(CardG_Maden, SolM, TMoney, True, DS2.Tables("ACC_A").Rows(0)("Code").ToString, T_NumRec, Now.Date) Else Make_HR(CardG_Daen, SolM, TMoney, False, DS2.Tables("ACC_A").Rows(0)("Code").ToString, T_NumRec, Now.Date)
-                        Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", T_NumRec & ", " & NumP & ", '" & TMoney & "', '" & RMoney & "', " & SolM & ", " & DS2.Tables("ACC_A").Rows(0)("Number").ToString & ", '" & DS2.Tables("ACC_A").Rows(0)("Code").ToString & "', '" & DS2.Tables("ACC_A").Rows(0)("Name").ToString & "', " & CardG_Maden & ", " & CardG_Daen & ", '" & "Open Balance" & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(Now.Date, S_Date) & "'")
+                        Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", T_NumRec & ", " & NumP & ", '" & TMoney & "', '" & RMoney & "', " & SolM & ", " & DS2.Tables("ACC_A").Rows(0)("Number").ToString & ", '" & DS2.Tables("ACC_A").Rows(0)("Code").ToString & "', '" & Replace(DS2.Tables("ACC_A").Rows(0)("Name").ToString, "'", "''") & "', " & CardG_Maden & ", " & CardG_Daen & ", '" & "Open Balance" & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(Now.Date, S_Date) & "'")
                         NumP += 1
                     End If
                 End If
@@ -1306,7 +1306,7 @@ Partial Public Class FrmANE4
                         SolM = SolM1 : TMoney = TMoney1 : RMoney = RMoney1
                     End If
                     If CardG_Maden <> 0 Then Make_HR(CardG_Maden, SolM, TMoney, True, DS2.Tables("ACC_A").Rows(0)("Code").ToString, T_NumRec, Now.Date) Else Make_HR(CardG_Daen, SolM, TMoney, False, DS2.Tables("ACC_A").Rows(0)("Code").ToString, T_NumRec, Now.Date)
-                    Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", T_NumRec & ", " & NumP & ", '" & TMoney & "', '" & RMoney & "', " & SolM & ", " & DS2.Tables("ACC_A").Rows(0)("Number").ToString & ", '" & DS2.Tables("ACC_A").Rows(0)("Code").ToString & "', '" & DS2.Tables("ACC_A").Rows(0)("Name").ToString & "', " & CardG_Maden & ", " & CardG_Daen & ", '" & "Open Balance" & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(Now.Date, S_Date) & "'")
+                    Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", T_NumRec & ", " & NumP & ", '" & TMoney & "', '" & RMoney & "', " & SolM & ", " & DS2.Tables("ACC_A").Rows(0)("Number").ToString & ", '" & DS2.Tables("ACC_A").Rows(0)("Code").ToString & "', '" & Replace(DS2.Tables("ACC_A").Rows(0)("Name").ToString, "'", "''") & "', " & CardG_Maden & ", " & CardG_Daen & ", '" & "Open Balance" & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(Now.Date, S_Date) & "'")
                     NumP += 1
                 End If
                 DS2.Clear()

@@ -19,24 +19,27 @@ Public Class Accounts4Tests
     Public Sub A4_Rotation_Makes_Next_Years_Database_Opening_With_The_Closing_Balances()
         FilesTests.Open_Company("admin", "secret")
         Accounts2Tests.Post_Receipt(0, "101", "404", 120)
-        ' An account whose name holds a quote, as a user types it, goes over too.
-        Ui.When(Of FrmAAE1)(Sub(F)
-                                Try
-                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "601").Cells(1)
-                                    F.P05.PerformClick()
-                                Finally
-                                    F.Close()
-                                End Try
-                            End Sub)
-        Ui.When(Of FrmANE1)(Sub(F)
-                                Try
-                                    F.SName.Text = "O'Neil Supplies"
-                                    F.CmdSave.PerformClick()
-                                Finally
-                                    F.Close()
-                                End Try
-                            End Sub)
-        Ui.Click(Ui.Start().MenuA1)
+        ' Names that hold a quote, as a user types them, go over too: an account added beside 601,
+        ' and the cash box renamed, whose balance opens next year's voucher.
+        For Each Edit In {False, True}
+            Ui.When(Of FrmAAE1)(Sub(F)
+                                    Try
+                                        F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = If(Edit, "101", "601")).Cells(1)
+                                        If Edit Then F.P04.PerformClick() Else F.P05.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmANE1)(Sub(F)
+                                    Try
+                                        F.SName.Text = If(Edit, "O'Neil Cash", "O'Neil Supplies")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA1)
+        Next
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
