@@ -636,6 +636,7 @@ Partial Public Class FrmImpA2
                 Data_UpDate("Users", gStr & "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                              "[PassWord] = '" & tDS.Tables(S).Rows(Y)("PassWord").ToString.Replace("'", "''") & "'", " Where [Number] = " & NumRec)
         End Select
+        If Err.Number <> 0 And Import_Err = "" Then Import_Err = Err.Description
 
     End Sub
 

@@ -7,9 +7,14 @@ Imports System.IO
 Imports System.Data.SQLite
 Partial Public Class FrmImpA2
     Inherits System.Windows.Forms.Form
+    ' The first error of an import: a step that fails is passed over, and this is shown at the end
+    ' in place of the success message.
+    Private Import_Err As String = ""
+
 #Region " كود الزر النهائي إستيراد البيانات "
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         On Error Resume Next
+        Import_Err = ""
         Dim Dest_File As String = Dest_FileName()
         If MsgBox(LMessage(16), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
@@ -93,6 +98,7 @@ Partial Public Class FrmImpA2
                     tMySQLConnection.Open()
                 End If
             End If
+            If Err.Number <> 0 Then Import_Err = Err.Description
             Dim I As Integer, II As Integer, III As Integer
             tData_UpDate("ACC_E", "[NumInv] = 0", "")
             '_____________ ACC
@@ -1029,7 +1035,7 @@ Partial Public Class FrmImpA2
             tGSQLConnection.Close() : tMySQLConnection.Close() : tSQLiteConnection.Close() : tAccessConnection.Close()
             If Ext = False Then File.Delete(Dest_File)
             Me.Cursor = Cursors.Default
-            MessageBox.Show("تمت عملية الإستيراد بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Import_Err = "" Then MessageBox.Show("تمت عملية الإستيراد بنجاح", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information) Else MsgBox(Import_Err, MsgBoxStyle.Critical, STitle)
             CmdEdit.Enabled = True : CmdServer.Enabled = True : CmdOk.Enabled = True : CmdCancel.Enabled = True
             Me.Close()
         End If

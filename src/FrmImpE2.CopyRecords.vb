@@ -718,6 +718,7 @@ Partial Public Class FrmImpE2
                                , " Where [Number] = " & NumRec)
 
         End Select
+        If Err.Number <> 0 And Import_Err = "" Then Import_Err = Err.Description
     End Sub
 
     Private Function Date_Or_Null(ByVal V As String) As String

@@ -12,8 +12,13 @@ Partial Public Class FrmImpE2
         Module1.tRead_To_DataSet(SQL, STable, If(D, tDS))
     End Sub
 
+    ' The first error of an import: a step that fails is passed over, and this is shown at the end
+    ' in place of the success message.
+    Private Import_Err As String = ""
+
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         On Error Resume Next
+        Import_Err = ""
         Dim tDest_FileName As String = Dest_FileName()
 
         If MsgBox(LMessage(16), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) <> MsgBoxResult.Yes Then Exit Sub
@@ -108,6 +113,7 @@ Partial Public Class FrmImpE2
                 tMySQLConnection.Open()
             End If
         End If
+        If Err.Number <> 0 Then Import_Err = Err.Description
         '================================================================================ Accounts Table
         tData_UpDate("ACC_E", "[NumInv] = 0")
         Label1.Text = "Import Accounts Table ..."
@@ -1068,7 +1074,7 @@ Partial Public Class FrmImpE2
         If Not Ext Then File.Delete(tDest_FileName)
 
         Cursor = Cursors.Default
-        MessageBox.Show("The import process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If Import_Err = "" Then MessageBox.Show("The import process was successful", STitle, MessageBoxButtons.OK, MessageBoxIcon.Information) Else MsgBox(Import_Err, MsgBoxStyle.Critical, STitle)
         CmdEdit.Enabled = True
         CmdServer.Enabled = True
         CmdOk.Enabled = True
