@@ -201,6 +201,7 @@ Public Class FilesMenuTests
         Dim Main = Ui.Start()
         Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
         Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
+        Exec("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) VALUES ('1002', 'Joe''s Store', '', 'admin', NOW())")
         For Each N In {"901", "902"}
             Exec("INSERT INTO ACC_B (Code, Name, Allow, LastDate) VALUES ('E" & N & "', 'Emp " & N & "', 1, NOW())")
             Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
@@ -212,9 +213,11 @@ Public Class FilesMenuTests
         Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
         Assert.Equal(Accounts, SQLiteCount(Db, "ACC_A"))
         ' Import from the file, the rows of a date range: an account deleted since comes back, and
-        ' the second of two employees as itself.
+        ' the second of two employees as itself. It tells of success only if a warehouse whose name
+        ' holds a quote comes over whole.
         Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
         Exec("DELETE FROM Employee WHERE Code = 'E902'")
+        Ui.Messages.Clear()
         Ui.When(Of FrmImpE2)(Sub(F)
                                  F.RadioButton2.Checked = True
                                  F.FDate.Value = Today.AddYears(-1)
@@ -227,6 +230,9 @@ Public Class FilesMenuTests
         Ui.Click(Main.MenuF7)
         Assert.Equal(Accounts, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")))
         Assert.Equal("Emp 902", FilesTests.Scalar("SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E902'") & "")
+        Dim Stores = FilesTests.Scalar("SELECT GROUP_CONCAT(Name ORDER BY Number SEPARATOR '|') FROM Stock_V")
+        Assert.True(Stores = "Warehouse|Joe's Store" OrElse Ui.Messages.Last() <> "The import process was successful", Stores)
+        Exec("DELETE FROM Stock_V WHERE Code <> '1001'")
         Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
         Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
         ' The company database still opens after the import.
