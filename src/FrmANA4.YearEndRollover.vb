@@ -383,6 +383,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "ACC_X")
                     Bar1.Maximum = DataSet.Tables("ACC_X").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("ACC_X"))
 
                 For J = 0 To DataSet.Tables("ACC_X").Rows.Count - 1
                     T_NumRec = Add_Rec_Empty(18, "ACC_X")
@@ -407,6 +408,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "ACC_Y")
                     Bar1.Maximum = DataSet.Tables("ACC_Y").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("ACC_Y"))
 
                 For J = 0 To DataSet.Tables("ACC_Y").Rows.Count - 1
                     T_NumRec = Add_Rec_Empty(16, "ACC_Y")
@@ -436,6 +438,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "ACC_Z")
                     Bar1.Maximum = DataSet.Tables("ACC_Z").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("ACC_Z"))
 
                 For J = 0 To DataSet.Tables("ACC_Z").Rows.Count - 1
                     T_NumRec = Add_Rec_Empty(9, "ACC_Z")
@@ -460,6 +463,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Emp_S")
                     Bar1.Maximum = DataSet.Tables("Emp_S").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Emp_S"))
 
                 For J = 0 To DataSet.Tables("Emp_S").Rows.Count - 1
                     T_NumRec = Add_Rec_Empty(11, "Emp_S")
@@ -491,6 +495,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Users")
                     Bar1.Maximum = DataSet.Tables("Users").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Users"))
 
                 For J = 0 To DataSet.Tables("Users").Rows.Count - 1
 
@@ -515,6 +520,7 @@ Partial Public Class FrmANA4
                         MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Constants Where Number = " & DataSet.Tables("Users").Rows(J).Item("Number").ToString, MySQLConnection_Old)
                         MySqlDataAdapter.Fill(DataSet, "Constants")
                     End If
+                    Quote_Text(DataSet.Tables("Constants"))
 
                     '------
                     T_NumRec = Add_Rec_Empty(4, "Constants")
@@ -762,6 +768,7 @@ Partial Public Class FrmANA4
                         MySqlDataAdapter.Fill(DataSet, "Others")
                         T_NumRec = Add_Rec_Empty(6, "Others")
                     End If
+                    Quote_Text(DataSet.Tables("Others"))
                     Data_UpDate("Others", "[Text01] = '" & DataSet.Tables("Others").Rows(0).Item("Text01").ToString & _
                                             "', [Text02] = '" & DataSet.Tables("Others").Rows(0).Item("Text02").ToString & _
                                             "', [Text03] = '" & DataSet.Tables("Others").Rows(0).Item("Text03").ToString & _
@@ -820,6 +827,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "ACC_T")
                     Bar1.Maximum = DataSet.Tables("ACC_T").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("ACC_T"))
 
                 For J = 0 To DataSet.Tables("ACC_T").Rows.Count - 1
                     Data_Insert("ACC_T", "[Number], [Num], [NumK], [NumDoc], [Amount], [Note]", _
@@ -846,6 +854,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "List")
                     Bar1.Maximum = DataSet.Tables("List").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("List"))
 
                 For J = 0 To DataSet.Tables("List").Rows.Count - 1
                     Data_Insert("List", "[Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]", _
@@ -872,6 +881,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Panel")
                     Bar1.Maximum = DataSet.Tables("Panel").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Panel"))
 
                 For J = 0 To DataSet.Tables("Panel").Rows.Count - 1
                     Data_Insert("Panel", "[SDesc], [Type], [Alert], [SAlert], [Date]", _
@@ -898,6 +908,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Phones")
                     Bar1.Maximum = DataSet.Tables("Phones").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Phones"))
 
                 For J = 0 To DataSet.Tables("Phones").Rows.Count - 1
                     Data_Insert("Phones", "[Code], [FirstName], [LastName], [Father], [Mother], [Palce], [Birthday], [DateBegin], [DateEnd], [Nationality], [Phone1], [Phone2], [Phone3], [Fax], [EMail], [Web], [Addr1], [Addr2], [Addr3], [Addr4], [Addr5], [Addr6], [Job], [Mark], [ByName], [Note], [UserName], [LastDate]", _
@@ -947,6 +958,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Employee")
                     Bar1.Maximum = DataSet.Tables("Employee").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Employee"))
 
                 For J = 0 To DataSet.Tables("Employee").Rows.Count - 1
                     Data_Insert("Employee", "[Mos], [Code], [NameA], [NameE], [Salary], [JobType], [Nationality], [PassportNo], [IDNumber], [ResidentFileNo], [JoiningDate], [LeavingDate], [PassportIssueDate], [PassportExpiryDate], [ResidentIssueDate], [ResidentExpiryDate], [IDIssueDate], [IDExpiryDate], [Notes], [Text01], [Text02], [Text03], [Text04], [Text05], [Text06], [Text07], [Text08], [Text09], [Text10], [UserName], [LastDate]", _
@@ -999,6 +1011,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Stock_V")
                     Bar1.Maximum = DataSet.Tables("Stock_V").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Stock_V"))
 
                 For J = 0 To DataSet.Tables("Stock_V").Rows.Count - 1
 
@@ -1028,6 +1041,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter.Fill(DataSet, "Stock_W")
                     Bar1.Maximum = DataSet.Tables("Stock_W").Rows.Count
                 End If
+                Quote_Text(DataSet.Tables("Stock_W"))
 
                 For J = 0 To DataSet.Tables("Stock_W").Rows.Count - 1
 
@@ -1207,6 +1221,7 @@ Partial Public Class FrmANA4
                     MySqlDataAdapter = New MySqlDataAdapter("SELECT * FROM Stock_D Where NumInv <> 0 And CodeA <> '' And CodeB <> '' Order By NumInv", MySQLConnection_Old)
                     MySqlDataAdapter.Fill(DataSet, "Stock_D")
                 End If
+                Quote_Text(DataSet.Tables("Stock_D"))
                 Bar1.Maximum = DataSet.Tables("Stock_D").Rows.Count
 
                 For J = 0 To DataSet.Tables("Stock_D").Rows.Count - 1

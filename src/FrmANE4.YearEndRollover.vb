@@ -274,6 +274,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "ACC_X")
                 Bar1.Maximum = DS.Tables("ACC_X").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("ACC_X"))
             For Lc3 = 0 To DS.Tables("ACC_X").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(18, "ACC_X")
                 Call Data_UpDate("ACC_X", "[Note] = '" & DS.Tables("ACC_X").Rows(Lc3)("Note").ToString & _
@@ -294,6 +295,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "ACC_Y")
                 Bar1.Maximum = DS.Tables("ACC_Y").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("ACC_Y"))
             For Lc4 = 0 To DS.Tables("ACC_Y").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(16, "ACC_Y")
                 Call Data_UpDate("ACC_Y", "[Money] = '" & DS.Tables("ACC_Y").Rows(Lc4)("Money").ToString & _
@@ -319,6 +321,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "ACC_Z")
                 Bar1.Maximum = DS.Tables("ACC_Z").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("ACC_Z"))
             For Lc5 = 0 To DS.Tables("ACC_Z").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(9, "ACC_Z")
                 Call Data_UpDate("ACC_Z", "[Ras] = '" & DS.Tables("ACC_Z").Rows(Lc5)("Ras").ToString & _
@@ -339,6 +342,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Emp_S")
                 Bar1.Maximum = DS.Tables("Emp_S").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Emp_S"))
             For Lc6 = 0 To DS.Tables("Emp_S").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(11, "Emp_S")
                 Call Data_UpDate("Emp_S", "[Shift] = '" & DS.Tables("Emp_S").Rows(Lc6)("Shift").ToString & _
@@ -366,6 +370,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Users")
                 Bar1.Maximum = DS.Tables("Users").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Users"))
             For Lc7 = 0 To DS.Tables("Users").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(2, "Users")
                 gStr = ""
@@ -383,6 +388,7 @@ Partial Public Class FrmANE4
                     daaccA = New MySQLDataAdapter("SELECT * FROM Constants Where Number = " & DS.Tables("Users").Rows(Lc7)("Number").ToString, oldMySQLConnection)
                     daaccA.Fill(DS, "Constants")
                 End If
+                Call Quote_Text(DS.Tables("Constants"))
                 T_NumRec = Add_Rec_Empty(4, "Constants")
                 gStr = "" : For Lc = 0 To 39
                     gStr = gStr & "[Check" & Trim(Str(Lc)) & "] = " & Change_To_String(DS.Tables("Constants").Rows(0)("Check" & Trim(Str(Lc))).ToString) & ", "
@@ -564,6 +570,7 @@ Partial Public Class FrmANE4
                     daaccA.Fill(DS, "Others")
                     T_NumRec = Add_Rec_Empty(6, "Others")
                 End If
+                Call Quote_Text(DS.Tables("Others"))
                 Call Data_UpDate("Others", "[Text01] = '" & DS.Tables("Others").Rows(0)("Text01").ToString & _
                                  "', [Text02] = '" & DS.Tables("Others").Rows(0)("Text02").ToString & _
                                  "', [Text03] = '" & DS.Tables("Others").Rows(0)("Text03").ToString & _
@@ -613,6 +620,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "ACC_T")
                 Bar1.Maximum = DS.Tables("ACC_T").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("ACC_T"))
             For Lc = 0 To DS.Tables("ACC_T").Rows.Count - 1
                 Call Data_Insert("ACC_T", "[Number], [Num], [NumK], [NumDoc], [Amount], [Note]", DS.Tables("ACC_T").Rows(Lc)("Number").ToString & ", " & _
                                  DS.Tables("ACC_T").Rows(Lc)("Num").ToString & ", " & _
@@ -634,6 +642,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "List")
                 Bar1.Maximum = DS.Tables("List").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("List"))
             For Lc8 = 0 To DS.Tables("List").Rows.Count - 1
                 Call Data_Insert("List", "[Table_Number], [Serial_Number], [Field_Name], [Field_Caption1], [Field_Caption2], [Field_Width], [Def_Field_Caption2], [Def_Field_Width], [Field_Type]", DS.Tables("List").Rows(Lc8)("Table_Number").ToString & ", " & _
                                  DS.Tables("List").Rows(Lc8)("Serial_Number").ToString & ", '" & _
@@ -656,6 +665,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Panel")
                 Bar1.Maximum = DS.Tables("Panel").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Panel"))
             For Lc8 = 0 To DS.Tables("Panel").Rows.Count - 1
                 Call Data_Insert("Panel", "[SDesc], [Type], [Alert], [SAlert], [Date]", "'" & _
                                  DS.Tables("Panel").Rows(Lc8)("SDesc").ToString & "', '" & _
@@ -677,6 +687,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Phones")
                 Bar1.Maximum = DS.Tables("Phones").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Phones"))
             For Lc9 = 0 To DS.Tables("Phones").Rows.Count - 1
                 Call Data_Insert("Phones", "[Code], [FirstName], [LastName], [Father], [Mother], [Palce], [Birthday], [DateBegin], [DateEnd], [Nationality], [Phone1], [Phone2], [Phone3], [Fax], [EMail], [Web], [Addr1], [Addr2], [Addr3], [Addr4], [Addr5], [Addr6], [Job], [Mark], [ByName], [Note], [UserName], [LastDate]", "'" & _
                                  DS.Tables("Phones").Rows(Lc9)("Code").ToString & "', '" & _
@@ -721,6 +732,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Employee")
                 Bar1.Maximum = DS.Tables("Employee").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Employee"))
             For Lc10 = 0 To DS.Tables("Employee").Rows.Count - 1
                 Call Data_Insert("Employee", "[Mos], [Code], [NameA], [NameE], [Salary], " & _
                     "[JobType], [Nationality], [PassportNo], [IDNumber], [ResidentFileNo], " & _
@@ -773,6 +785,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Stock_V")
                 Bar1.Maximum = DS.Tables("Stock_V").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Stock_V"))
             For Lc11 = 0 To DS.Tables("Stock_V").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
                 Call Data_UpDate("Stock_V", "[Code] = '" & DS.Tables("Stock_V").Rows(Lc11)("Code").ToString & _
@@ -795,6 +808,7 @@ Partial Public Class FrmANE4
                 daaccA.Fill(DS, "Stock_W")
                 Bar1.Maximum = DS.Tables("Stock_W").Rows.Count
             End If
+            Call Quote_Text(DS.Tables("Stock_W"))
             For Lc12 = 0 To DS.Tables("Stock_W").Rows.Count - 1
                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
                 Call Data_UpDate("Stock_W", "[Code] = '" & DS.Tables("Stock_W").Rows(Lc12)("Code").ToString & _
@@ -933,6 +947,7 @@ Partial Public Class FrmANE4
                 daaccA = New MySQLDataAdapter("SELECT * FROM Stock_D Where NumInv <> 0 And CodeA <> '' And CodeB <> '' Order By NumInv", oldMySQLConnection)
                 daaccA.Fill(DS, "Stock_D")
             End If
+            Call Quote_Text(DS.Tables("Stock_D"))
             Bar1.Maximum = DS.Tables("Stock_D").Rows.Count
             For Lc14 = 0 To DS.Tables("Stock_D").Rows.Count - 1
                 Call Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], [Money], [SolM], [Type]", "0, '" & DS.Tables("Stock_D").Rows(Lc14)("CodeA").ToString & "', '" & DS.Tables("Stock_D").Rows(Lc14)("CodeB").ToString & "', '" & Format(CDate(DS.Tables("Stock_D").Rows(Lc14)("Date").ToString), S_Date) & "', " & DS.Tables("Stock_D").Rows(Lc14)("UPrice").ToString & ", '" & DS.Tables("Stock_D").Rows(Lc14)("Money").ToString & "', " & DS.Tables("Stock_D").Rows(Lc14)("SolM").ToString & ", '" & DS.Tables("Stock_D").Rows(Lc14)("Type").ToString & "'")

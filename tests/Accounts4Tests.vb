@@ -20,7 +20,7 @@ Public Class Accounts4Tests
         FilesTests.Open_Company("admin", "secret")
         Accounts2Tests.Post_Receipt(0, "101", "404", 120)
         ' Names that hold a quote, as a user types them, go over too: an account added beside 601,
-        ' and the cash box renamed, whose balance opens next year's voucher.
+        ' the cash box renamed, whose balance opens next year's voucher, and the warehouse.
         For Each Edit In {False, True}
             Ui.When(Of FrmAAE1)(Sub(F)
                                     Try
@@ -40,6 +40,7 @@ Public Class Accounts4Tests
                                 End Sub)
             Ui.Click(Ui.Start().MenuA1)
         Next
+        Call Scalar(FilesTests.Company, "UPDATE Stock_V SET Name = 'Joe''s Store'")
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
@@ -74,6 +75,7 @@ Public Class Accounts4Tests
             Assert.Equal(Cash, Scalar(NextYear, "SELECT ROUND(Maden - Daen) FROM ACC_A WHERE Code = '101'"))
             Assert.Matches("^([1-9]\d*)/\1$", Scalar(NextYear, "SELECT CONCAT(ROUND(SUM(Maden)), '/', ROUND(SUM(Daen))) FROM ACC_E WHERE Note = 'Open Balance'"))
             Assert.Equal("6:2", Scalar(NextYear, "SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'O''Neil Supplies'"))
+            Assert.Equal("Joe's Store", Scalar(NextYear, "SELECT GROUP_CONCAT(Name) FROM Stock_V"))
             ' Open Database lists it.
             Dim Listed As Boolean
             Ui.When(Of FrmOpenE)(Sub(F) Listed = F.DG.Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(2).Value) = NextYear))
