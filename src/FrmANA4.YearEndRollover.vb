@@ -962,11 +962,11 @@ Partial Public Class FrmANA4
 
                 For J = 0 To DataSet.Tables("Employee").Rows.Count - 1
                     Data_Insert("Employee", "[Mos], [Code], [NameA], [NameE], [Salary], [JobType], [Nationality], [PassportNo], [IDNumber], [ResidentFileNo], [JoiningDate], [LeavingDate], [PassportIssueDate], [PassportExpiryDate], [ResidentIssueDate], [ResidentExpiryDate], [IDIssueDate], [IDExpiryDate], [Notes], [Text01], [Text02], [Text03], [Text04], [Text05], [Text06], [Text07], [Text08], [Text09], [Text10], [UserName], [LastDate]", _
-                                DataSet.Tables("Employee").Rows(J).Item("Mos").ToString & ", '" & _
+                                Val(DataSet.Tables("Employee").Rows(J).Item("Mos").ToString) & ", '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("Code").ToString & "', '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("NameA").ToString & "', '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("NameE").ToString & "', " & _
-                                DataSet.Tables("Employee").Rows(J).Item("Salary").ToString & ", '" & _
+                                Val(DataSet.Tables("Employee").Rows(J).Item("Salary").ToString) & ", '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("JobType").ToString & "', '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("Nationality").ToString & "', '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("PassportNo").ToString & "', '" & _

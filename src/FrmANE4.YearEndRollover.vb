@@ -740,11 +740,11 @@ Partial Public Class FrmANE4
                     "[ResidentIssueDate], [ResidentExpiryDate], [IDIssueDate], [IDExpiryDate], " & _
                     "[Notes], [Text01], [Text02], [Text03], [Text04], [Text05], " & _
                     "[Text06], [Text07], [Text08], [Text09], [Text10], [UserName], [LastDate]", _
-                    DS.Tables("Employee").Rows(Lc10)("Mos").ToString & ", '" & _
+                    Val(DS.Tables("Employee").Rows(Lc10)("Mos").ToString) & ", '" & _
                     DS.Tables("Employee").Rows(Lc10)("Code").ToString & "', '" & _
                     DS.Tables("Employee").Rows(Lc10)("NameA").ToString & "', '" & _
                     DS.Tables("Employee").Rows(Lc10)("NameE").ToString & "', " & _
-                    DS.Tables("Employee").Rows(Lc10)("Salary").ToString & ", '" & _
+                    Val(DS.Tables("Employee").Rows(Lc10)("Salary").ToString) & ", '" & _
                     DS.Tables("Employee").Rows(Lc10)("JobType").ToString & "', '" & _
                     DS.Tables("Employee").Rows(Lc10)("Nationality").ToString & "', '" & _
                     DS.Tables("Employee").Rows(Lc10)("PassportNo").ToString & "', '" & _

@@ -278,11 +278,11 @@ Partial Public Class FrmImpA2
                              "[LastDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("LastDate").ToString), S_Date) & "'", " Where [Number] = " & NumRec)
             Case "Employee"
                 'Employee
-                Data_UpDate("Employee", "[Mos] = " & tDS.Tables(S).Rows(Y)("Mos").ToString & ", " & _
+                Data_UpDate("Employee", "[Mos] = " & Val(tDS.Tables(S).Rows(Y)("Mos").ToString) & ", " & _
                              "[Code] = '" & tDS.Tables(S).Rows(Y)("Code").ToString & "', " & _
                              "[NameA] = '" & tDS.Tables(S).Rows(Y)("NameA").ToString & "', " & _
                              "[NameE] = '" & tDS.Tables(S).Rows(Y)("NameE").ToString & "', " & _
-                             "[Salary] = " & tDS.Tables(S).Rows(Y)("Salary").ToString & ", " & _
+                             "[Salary] = " & Val(tDS.Tables(S).Rows(Y)("Salary").ToString) & ", " & _
                              "[JobType] = '" & tDS.Tables(S).Rows(Y)("JobType").ToString & "', " & _
                              "[Nationality] = '" & tDS.Tables(S).Rows(Y)("Nationality").ToString & "', " & _
                              "[PassportNo] = '" & tDS.Tables(S).Rows(Y)("PassportNo").ToString & "', " & _

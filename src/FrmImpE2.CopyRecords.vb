@@ -318,11 +318,11 @@ Partial Public Class FrmImpE2
 
             Case "Employee" 'employee
                 Data_UpDate("Employee" _
-                            , "[Mos] = " & tDS.Tables("Employee").Rows(Y).Item("Mos").ToString & "" _
+                            , "[Mos] = " & Val(tDS.Tables("Employee").Rows(Y).Item("Mos").ToString) & "" _
                             & ", [Code] = '" & tDS.Tables("Employee").Rows(Y).Item("Code").ToString & "'" _
                             & ", [NameA] = '" & tDS.Tables("Employee").Rows(Y).Item("NameA").ToString & "'" _
                             & ", [NameE] = '" & tDS.Tables("Employee").Rows(Y).Item("NameE").ToString & "'" _
-                            & ", [Salary] = " & tDS.Tables("Employee").Rows(Y).Item("Salary").ToString & "" _
+                            & ", [Salary] = " & Val(tDS.Tables("Employee").Rows(Y).Item("Salary").ToString) & "" _
                             & ", [JobType] = '" & tDS.Tables("Employee").Rows(Y).Item("JobType").ToString & "'" _
                             & ", [Nationality] = '" & tDS.Tables("Employee").Rows(Y).Item("Nationality").ToString & "'" _
                             & ", [PassportNo] = '" & tDS.Tables("Employee").Rows(Y).Item("PassportNo").ToString & "'" _
