@@ -19,24 +19,28 @@ Public Class Accounts4Tests
     Public Sub A4_Rotation_Makes_Next_Years_Database_Opening_With_The_Closing_Balances()
         FilesTests.Open_Company("admin", "secret")
         Accounts2Tests.Post_Receipt(0, "101", "404", 120)
-        ' An account whose name holds a quote, as a user types it, goes over too.
-        Ui.When(Of FrmAAE1)(Sub(F)
-                                Try
-                                    F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = "601").Cells(1)
-                                    F.P05.PerformClick()
-                                Finally
-                                    F.Close()
-                                End Try
-                            End Sub)
-        Ui.When(Of FrmANE1)(Sub(F)
-                                Try
-                                    F.SName.Text = "O'Neil Supplies"
-                                    F.CmdSave.PerformClick()
-                                Finally
-                                    F.Close()
-                                End Try
-                            End Sub)
-        Ui.Click(Ui.Start().MenuA1)
+        ' Names that hold a quote, as a user types them, go over too: an account added beside 601,
+        ' the cash box renamed, whose balance opens next year's voucher, and the warehouse.
+        For Each Edit In {False, True}
+            Ui.When(Of FrmAAE1)(Sub(F)
+                                    Try
+                                        F.DG.CurrentCell = F.DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) CStr(R.Cells(1).Value) = If(Edit, "101", "601")).Cells(1)
+                                        If Edit Then F.P04.PerformClick() Else F.P05.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.When(Of FrmANE1)(Sub(F)
+                                    Try
+                                        F.SName.Text = If(Edit, "O'Neil Cash", "O'Neil Supplies")
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuA1)
+        Next
+        Call Scalar(FilesTests.Company, "UPDATE Stock_V SET Name = 'Joe''s Store'")
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
@@ -71,6 +75,7 @@ Public Class Accounts4Tests
             Assert.Equal(Cash, Scalar(NextYear, "SELECT ROUND(Maden - Daen) FROM ACC_A WHERE Code = '101'"))
             Assert.Matches("^([1-9]\d*)/\1$", Scalar(NextYear, "SELECT CONCAT(ROUND(SUM(Maden)), '/', ROUND(SUM(Daen))) FROM ACC_E WHERE Note = 'Open Balance'"))
             Assert.Equal("6:2", Scalar(NextYear, "SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'O''Neil Supplies'"))
+            Assert.Equal("Joe's Store", Scalar(NextYear, "SELECT GROUP_CONCAT(Name) FROM Stock_V"))
             ' Open Database lists it.
             Dim Listed As Boolean
             Ui.When(Of FrmOpenE)(Sub(F) Listed = F.DG.Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(2).Value) = NextYear))

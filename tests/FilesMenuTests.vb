@@ -201,20 +201,26 @@ Public Class FilesMenuTests
         Dim Main = Ui.Start()
         Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
         Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
+        Exec("INSERT INTO Stock_V (Code, Name, Note, UserName, LastDate) VALUES ('1002', 'Joe''s Store', '', 'admin', NOW())")
         For Each N In {"901", "902"}
             Exec("INSERT INTO ACC_B (Code, Name, Allow, LastDate) VALUES ('E" & N & "', 'Emp " & N & "', 1, NOW())")
             Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
                  "VALUES (0, 'E" & N & "', 'Emp " & N & "', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
         Next
+        ' An employee with an empty Mos and Salary is copied too.
+        Exec("UPDATE Employee SET Mos = NULL, Salary = NULL WHERE Code = 'E901'")
         Dim Db = IO.Path.Combine(Dir, "copy.db")
         FileAnswer(Main.SaveFileDialog1, Db)
         Ui.Click(Main.MenuF8)
         Dim Accounts = CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A"))
         Assert.Equal(Accounts, SQLiteCount(Db, "ACC_A"))
+        Assert.Equal(CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Employee")), SQLiteCount(Db, "Employee"))
         ' Import from the file, the rows of a date range: an account deleted since comes back, and
-        ' the second of two employees as itself.
+        ' the second of two employees as itself. It tells of success only if a warehouse whose name
+        ' holds a quote comes over whole.
         Exec("DELETE FROM ACC_A WHERE Number = (SELECT MAX(Number) FROM (SELECT Number FROM ACC_A) X)")
         Exec("DELETE FROM Employee WHERE Code = 'E902'")
+        Ui.Messages.Clear()
         Ui.When(Of FrmImpE2)(Sub(F)
                                  F.RadioButton2.Checked = True
                                  F.FDate.Value = Today.AddYears(-1)
@@ -227,6 +233,9 @@ Public Class FilesMenuTests
         Ui.Click(Main.MenuF7)
         Assert.Equal(Accounts, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM ACC_A")))
         Assert.Equal("Emp 902", FilesTests.Scalar("SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E902'") & "")
+        Dim Stores = FilesTests.Scalar("SELECT GROUP_CONCAT(Name ORDER BY Number SEPARATOR '|') FROM Stock_V")
+        Assert.True(Stores = "Warehouse|Joe's Store" OrElse Ui.Messages.Last() <> "The import process was successful", Stores)
+        Exec("DELETE FROM Stock_V WHERE Code <> '1001'")
         Exec("DELETE FROM ACC_B WHERE Code IN ('E901', 'E902')")
         Exec("DELETE FROM Employee WHERE Code IN ('E901', 'E902')")
         ' The company database still opens after the import.
@@ -452,6 +461,36 @@ Public Class FilesMenuTests
         Assert.Empty(Ui.Messages)
         Assert.Equal(Today, CDate(FilesTests.Scalar("SELECT Date FROM Panel")))
         Exec("DELETE FROM Panel")
+    End Sub
+
+    ''' <summary>A reminder's date opens its picker on that day where the regional order puts the month first.</summary>
+    <Fact>
+    Public Sub Reminder_Date_Opens_On_Its_Day_With_Month_First_Dates()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Main = Ui.Start(), Failed As Exception = Nothing, Shown As Date
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Exec("DELETE FROM Panel")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', '2026-05-13')")
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Ui.When(Of FrmPanelE)(Sub(F)
+                                  Try
+                                      F.DG.CurrentCell = F.DG.Item(2, 0)
+                                      AccountsTests.Raise(F, "DG_CellDoubleClick", F.DG, New DataGridViewCellEventArgs(2, 0))
+                                      Shown = F.TDate.Value.Date
+                                  Catch X As Exception
+                                      Failed = X
+                                  Finally
+                                      F.Close()
+                                  End Try
+                              End Sub)
+        Try
+            GetType(FrmMain).GetMethod("Panel1_MouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main.Label1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Exec("DELETE FROM Panel")
+        End Try
+        Assert.Null(Failed)
+        Assert.Equal(New Date(2026, 5, 13), Shown)
     End Sub
 
 End Class
