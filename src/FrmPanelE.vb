@@ -186,7 +186,7 @@ Public Class FrmPanelE
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = Now.Date
                     Else
-                        TDate.Value = DateTime.ParseExact(CStr(DG.Item(Col, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+                        TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                     End If
                 ElseIf Col = 3 Then
                     Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(Col, Row).Value
@@ -206,7 +206,7 @@ Public Class FrmPanelE
                     If DG.Item(Col, Row).Value = "" Then
                         TDate.Value = Now.Date
                     Else
-                        TDate.Value = DateTime.ParseExact(CStr(DG.Item(Col, Row).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+                        TDate.Value = Cell_Date(DG.Item(Col, Row).Value)
                     End If
                 ElseIf Col = 3 Then
                     Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = "" : Send(SendKeys_Text(KeyCode))
@@ -216,6 +216,12 @@ Public Class FrmPanelE
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' The date a grid cell holds, written dd/MM/yyyy whatever the machine's date order.
+    ''' </summary>
+    Private Function Cell_Date(ByVal V As Object) As Date
+        Return DateTime.ParseExact(CStr(V), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+    End Function
     ''' <summary>
     ''' Deletes every Panel row, then inserts each grid row that has a description. Rows with an
     ''' empty description are dropped, and row order follows the grid.
@@ -237,7 +243,7 @@ Public Class FrmPanelE
                     ' is written unquoted as the Val of the cell.
                     Data_Insert("Panel", "[SDesc], [Type], [Alert], [SAlert], [Date]", _
                                 "'" & Replace(.Item(0, i).Value, "'", "''") & "', '" & Replace(.Item(1, i).Value, "'", "''") & "', " & Val(.Item(4, i).Value) & ", '" & Replace(.Item(3, i).Value, "'", "''") & "', '" & _
-                                Format(DateTime.ParseExact(CStr(.Item(2, i).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date) & "'")
+                                Format(Cell_Date(.Item(2, i).Value), S_Date) & "'")
                 End If
             Next i
         End With
@@ -349,7 +355,7 @@ Public Class FrmPanelE
                 If DG.Item(2, DG.CurrentRow.Index).Value = "" Then
                     TDate.Value = Now.Date
                 Else
-                    TDate.Value = DateTime.ParseExact(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+                    TDate.Value = Cell_Date(DG.Item(2, DG.CurrentRow.Index).Value)
                 End If
             ElseIf e.KeyCode = Windows.Forms.Keys.F4 And DG.CurrentCell.ColumnIndex = 3 Then
                 Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(3, DG.CurrentRow.Index).Value
@@ -377,7 +383,7 @@ Public Class FrmPanelE
             If DG.Item(2, DG.CurrentRow.Index).Value = "" Then
                 TDate.Value = Now.Date
             Else
-                TDate.Value = DateTime.ParseExact(CStr(DG.Item(2, DG.CurrentRow.Index).Value), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+                TDate.Value = Cell_Date(DG.Item(2, DG.CurrentRow.Index).Value)
             End If
         ElseIf DG.CurrentCell.ColumnIndex = 3 Then
             Read_SAlert(ACombo1) : Activation_Item(1) : ACombo1.Text = DG.Item(3, DG.CurrentRow.Index).Value
