@@ -2,8 +2,10 @@ Partial Public Class FrmSNA3
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        ' Errors do not stop the save. Any statement that fails is skipped and the next one runs.
-        On Error Resume Next
+        ' Errors do not stop the save: a statement that fails is skipped and the next one runs. The
+        ' first error is kept and raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Cursor = Cursors.WaitCursor
         Dim ii As Integer, Stx As String, Total As Double, x As Integer
         Dim STx1 As String
@@ -270,6 +272,12 @@ Partial Public Class FrmSNA3
         Call Majed()
         Cursor = Cursors.Default
         Text = "تجميع وتفكيك المواد / " & Users_UserName & " - " & NumB
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
     ''' <summary>

@@ -6,7 +6,10 @@ Partial Public Class FrmSNE3
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        ' Errors do not stop the save: a statement that fails is skipped and the next one runs. The
+        ' first error is kept and raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Me.Cursor = Cursors.WaitCursor
 
         Dim I As Integer
@@ -292,6 +295,12 @@ Partial Public Class FrmSNE3
 
         Me.Cursor = Cursors.Default
         Me.Text = "Collection & Dismantling / " & Users_UserName & " - " & NumB
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
 End Class
