@@ -9,8 +9,8 @@ Partial Public Class FrmSNA3
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
         ' If a statement fails, the method leaves through the handler at the end, which clears
-        ' DS. A failed lookup or conversion therefore stops the method, and the row can end up
-        ' only partly filled.
+        ' DS and shows the error. A failed lookup therefore stops the method, and the row can
+        ' end up only partly filled.
         On Error GoTo Check_Wafa_Error
         ' Single quotes are doubled so the typed text can sit inside the quoted SQL literals
         ' below, e.g. O'Neil becomes O''Neil.
@@ -63,10 +63,10 @@ Partial Public Class FrmSNA3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        ' DefType's text is used as a Boolean, so it must hold "True"/"False" or a
-                        ' number. True selects Type1 and Serial1, otherwise Type2 and Serial2. The
-                        ' type and serial always come from the same pair.
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        ' DefType's text is used as a Boolean, an empty one as False. True selects
+                        ' Type1 and Serial1, otherwise Type2 and Serial2. The type and serial always
+                        ' come from the same pair.
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -105,7 +105,7 @@ Partial Public Class FrmSNA3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -146,7 +146,7 @@ Partial Public Class FrmSNA3
                             ' This is reached when the database matched but the typed text equals
                             ' neither stored serial with VB "=" (for example a case difference).
                             ' The row then falls back to the DefType pair.
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                             Else
@@ -178,7 +178,7 @@ Partial Public Class FrmSNA3
                         If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
@@ -241,7 +241,7 @@ Partial Public Class FrmSNA3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -267,7 +267,7 @@ Partial Public Class FrmSNA3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -298,7 +298,7 @@ Partial Public Class FrmSNA3
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                             Else
@@ -322,7 +322,7 @@ Partial Public Class FrmSNA3
                         If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
@@ -374,7 +374,7 @@ Partial Public Class FrmSNA3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -398,7 +398,7 @@ Partial Public Class FrmSNA3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -429,7 +429,7 @@ Partial Public Class FrmSNA3
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                             Else
@@ -455,7 +455,7 @@ Partial Public Class FrmSNA3
                         If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
@@ -480,6 +480,7 @@ Partial Public Class FrmSNA3
         Exit Sub
 Check_Wafa_Error:
         DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
 
 End Class

@@ -14,8 +14,8 @@ Partial Public Class FrmSNE3
     ''' </summary>
     Private Sub Check_Wafa(ByVal Index As Integer, ByVal TextValue As String, ByVal Col As Integer, ByVal Row As Integer)
         ' A statement that raises an error ends the method through the handler at the end, which
-        ' clears DS. A failed lookup or conversion can therefore leave a row only partly filled,
-        ' with no message shown.
+        ' clears DS and shows the error. A failed lookup can therefore leave a row only partly
+        ' filled.
         On Error GoTo Check_Wafa_Error
         ' Doubling single quotes lets the typed text sit inside a SQL string literal. For example,
         ' Chef's becomes Chef''s.
@@ -59,9 +59,9 @@ Partial Public Class FrmSNE3
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
                         ' DefType is read as text and converted to Boolean. "True" or a non-zero
-                        ' number selects Type1 and Serial1; anything else that converts selects
+                        ' number selects Type1 and Serial1; anything else, an empty one too, selects
                         ' Type2 and Serial2.
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -97,7 +97,7 @@ Partial Public Class FrmSNE3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -134,7 +134,7 @@ Partial Public Class FrmSNE3
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                             Else
@@ -160,7 +160,7 @@ Partial Public Class FrmSNE3
                         If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
@@ -213,7 +213,7 @@ Partial Public Class FrmSNE3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -238,7 +238,7 @@ Partial Public Class FrmSNE3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -268,7 +268,7 @@ Partial Public Class FrmSNE3
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                             Else
@@ -291,7 +291,7 @@ Partial Public Class FrmSNE3
                         If TextValue = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                             .Item(9, Row).Value = TextValue
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             Else
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
@@ -336,7 +336,7 @@ Partial Public Class FrmSNE3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -359,7 +359,7 @@ Partial Public Class FrmSNE3
                         .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                         .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                         .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -389,7 +389,7 @@ Partial Public Class FrmSNE3
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString
                         Else
-                            If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                                 .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                                 .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                             Else
@@ -417,6 +417,7 @@ Partial Public Class FrmSNE3
         Exit Sub
 Check_Wafa_Error:
         DS.Clear()
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, STitle)
     End Sub
 
 End Class
