@@ -365,4 +365,85 @@ Public Class Pos2Tests
         Assert.Equal(Val(Totals(0)) & " " & Val(Totals(1)), Sql("SELECT GROUP_CONCAT(NumNow1 + 0 ORDER BY Code SEPARATOR ' ') FROM Stock_A WHERE Code IN ('P1', 'P2')"))
     End Sub
 
+    ''' <summary>
+    ''' I3 in either language: a product whose DefType is empty, as a row that never set it holds,
+    ''' takes its second unit when its code is typed, with the rest of its line.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I3_Product_With_An_Empty_DefType_Takes_Its_Second_Unit(ByVal Lang As Byte)
+        PosTests.Login()
+        Dim Line As String = ""
+        Dim Card = Sub(F As Form, DG1 As DataGridView, Text1 As TextBox)
+                       Try
+                           PosTests.Type(DG1, Text1, 2, 0, "P2")
+                           Line = DG1(9, 0).Value & " " & DG1(8, 0).Value
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        FilesTests.Scalar("UPDATE Stock_A SET DefType = NULL WHERE Code = 'P2'")
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA3)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNA3)(Sub(F) Card(F, F.DG1, F.Text1))
+            Else
+                Ui.When(Of FrmSAE3)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNE3)(Sub(F) Card(F, F.DG1, F.Text1))
+            End If
+            Ui.Click(Ui.Start().MenuI3)
+        Finally
+            xLang = 1
+            FilesTests.Scalar("UPDATE Stock_A SET DefType = 1 WHERE Code = 'P2'")
+        End Try
+        Assert.Equal("Box 1", Line)
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+    ''' <summary>
+    ''' I3 in either language, saved again after another workstation deleted it from the list: the
+    ''' save tells of its failure instead of passing for done.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I3_Saved_Again_After_A_Delete_Elsewhere_Tells_Of_It(ByVal Lang As Byte)
+        PosTests.Login()
+        Dim Card = Sub(F As Form, DG1 As DataGridView, Text1 As TextBox, Save As Button)
+                       Try
+                           PosTests.Type(DG1, Text1, 2, 0, "P1")
+                           Save.PerformClick()
+                           Dim N = Sql("SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 6")
+                           FilesTests.Scalar("DELETE FROM Stock_G WHERE Number = " & N)
+                           FilesTests.Scalar("DELETE FROM Stock_F WHERE Number = " & N)
+                           Ui.Messages.Clear()
+                           Save.PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        xLang = Lang
+        Ui.Checks(True, 12)
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA3)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNA3)(Sub(F) Card(F, F.DG1, F.Text1, F.CmdSave))
+            Else
+                Ui.When(Of FrmSAE3)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNE3)(Sub(F) Card(F, F.DG1, F.Text1, F.CmdSave))
+            End If
+            Ui.Click(Ui.Start().MenuI3)
+        Finally
+            Ui.Checks(False, 12)
+            xLang = 1
+        End Try
+        Assert.Single(Ui.Messages)
+    End Sub
+
 End Class
