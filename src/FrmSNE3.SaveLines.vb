@@ -49,27 +49,27 @@ Partial Public Class FrmSNE3
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             Call DS.Tables("Stock_A").Clear()
-                            Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlStr(.Item(0, I).Value) & "'", "Stock_V", DS)
                             If DS.Tables("Stock_V").Rows.Count = 0 Then
                                 vDate1 = Read_SCode_Stock("Stock_V")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                                Call Data_UpDate("Stock_V", "[Code] = '" & vDate1 & "', [Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                Call Data_UpDate("Stock_V", "[Code] = '" & vDate1 & "', [Name] = '" & SqlStr(.Item(0, I).Value) & "'", " Where [Number] = " & T_NumRec)
                             End If
                             Call DS.Tables("Stock_V").Clear()
-                            Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlStr(.Item(1, I).Value) & "'", "Stock_W", DS)
                             If DS.Tables("Stock_W").Rows.Count = 0 Then
                                 vDate1 = Read_SCode_Stock("Stock_W")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                                Call Data_UpDate("Stock_W", "[Code] = '" & vDate1 & "', [Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                Call Data_UpDate("Stock_W", "[Code] = '" & vDate1 & "', [Name] = '" & SqlStr(.Item(1, I).Value) & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 vDate1 = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                                 T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
                             End If
                             Call DS.Tables("Stock_W").Clear()
                             tNumInv = Add_Rec_Empty(1, "Stock_A")
-                            Call Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & "[NameA] = '" & .Item(3, I).Value & "', " & "[SGroup] = '" & .Item(1, I).Value & "', " & "[Mensure] = '" & .Item(6, I).Value & "', " & "[Color] = '" & .Item(7, I).Value & "', " & "[Money] = '" & Users_Money & "', " & "[RMoney] = '" & Users_RmzMoney & "', " & "[Type1] = '" & .Item(9, I).Value & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                            Call Data_UpDate("Stock_A", "[Code] = '" & SqlStr(.Item(2, I).Value) & "', " & "[NameA] = '" & SqlStr(.Item(3, I).Value) & "', " & "[SGroup] = '" & SqlStr(.Item(1, I).Value) & "', " & "[Mensure] = '" & SqlStr(.Item(6, I).Value) & "', " & "[Color] = '" & SqlStr(.Item(7, I).Value) & "', " & "[Money] = '" & Users_Money & "', " & "[RMoney] = '" & Users_RmzMoney & "', " & "[Type1] = '" & SqlStr(.Item(9, I).Value) & "', " & "[Serial1] = '" & SqlStr(.Item(4, I).Value) & "'", " Where [Number] = " & tNumInv)
 
-                            Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, I).Value) & "'", "Stock_A", DS)
                         End If
 
                         vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
@@ -86,16 +86,16 @@ Partial Public Class FrmSNE3
                             End If
                             Call Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], " & "[Code], [Name], [Serial], [BarCode], " & "[Note], [Mensure], [Color], [Date1], [Date2], " & "[Type], [TypeE], " & "[Discount], [VAT], [Qty], [UPrice], [Total], " & "[TVAT], [SolRet], [Gather]", _
                                              NumRec & ", " & NumP & ", '" & _
-                                             .Item(0, I).Value & "', '" & _
-                                             .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                             .Item(2, I).Value & "', '" & _
-                                             .Item(3, I).Value & "', '" & _
-                                             .Item(5, I).Value & "', '" & _
-                                             .Item(4, I).Value & "', '" & _
-                                             .Item(12, I).Value & "', '" & _
-                                             .Item(6, I).Value & "', '" & _
-                                             .Item(7, I).Value & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
-                                             .Item(9, I).Value & "', 'X', " & _
+                                             SqlStr(.Item(0, I).Value) & "', '" & _
+                                             SqlStr(.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
+                                             SqlStr(.Item(2, I).Value) & "', '" & _
+                                             SqlStr(.Item(3, I).Value) & "', '" & _
+                                             SqlStr(.Item(5, I).Value) & "', '" & _
+                                             SqlStr(.Item(4, I).Value) & "', '" & _
+                                             SqlStr(.Item(12, I).Value) & "', '" & _
+                                             SqlStr(.Item(6, I).Value) & "', '" & _
+                                             SqlStr(.Item(7, I).Value) & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
+                                             SqlStr(.Item(9, I).Value) & "', 'X', " & _
                                              0 & ", " & _
                                              0 & ", " & _
                                              Val(.Item(8, I).Value) & ", " & _
@@ -109,16 +109,16 @@ Partial Public Class FrmSNE3
 
                         Call Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], " & "[Code], [Name], [Serial], [BarCode], " & "[Note], [Mensure], [Color], [Date1], [Date2], " & "[Type], [TypeE], " & "[Discount], [VAT], [Qty], [UPrice], [Total], " & "[TVAT], [SolRet], [Gather]", _
                                          NumRec & ", " & NumP & ", '" & _
-                                         .Item(0, I).Value & "', '" & _
-                                         .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                         .Item(2, I).Value & "', '" & _
-                                         .Item(3, I).Value & "', '" & _
-                                         .Item(5, I).Value & "', '" & _
-                                         .Item(4, I).Value & "', '" & _
-                                         .Item(12, I).Value & "', '" & _
-                                         .Item(6, I).Value & "', '" & _
-                                         .Item(7, I).Value & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
-                                         .Item(9, I).Value & "', '', " & _
+                                         SqlStr(.Item(0, I).Value) & "', '" & _
+                                         SqlStr(.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
+                                         SqlStr(.Item(2, I).Value) & "', '" & _
+                                         SqlStr(.Item(3, I).Value) & "', '" & _
+                                         SqlStr(.Item(5, I).Value) & "', '" & _
+                                         SqlStr(.Item(4, I).Value) & "', '" & _
+                                         SqlStr(.Item(12, I).Value) & "', '" & _
+                                         SqlStr(.Item(6, I).Value) & "', '" & _
+                                         SqlStr(.Item(7, I).Value) & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
+                                         SqlStr(.Item(9, I).Value) & "', '', " & _
                                          0 & ", " & _
                                          0 & ", " & _
                                          Val(.Item(8, I).Value) & ", " & _
@@ -139,27 +139,27 @@ Partial Public Class FrmSNE3
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             Call DS.Tables("Stock_A").Clear()
-                            Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlStr(.Item(0, I).Value) & "'", "Stock_V", DS)
                             If DS.Tables("Stock_V").Rows.Count = 0 Then
                                 vDate1 = Read_SCode_Stock("Stock_V")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                                Call Data_UpDate("Stock_V", "[Code] = '" & vDate1 & "', [Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                Call Data_UpDate("Stock_V", "[Code] = '" & vDate1 & "', [Name] = '" & SqlStr(.Item(0, I).Value) & "'", " Where [Number] = " & T_NumRec)
                             End If
                             Call DS.Tables("Stock_V").Clear()
-                            Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlStr(.Item(1, I).Value) & "'", "Stock_W", DS)
                             If DS.Tables("Stock_W").Rows.Count = 0 Then
                                 vDate1 = Read_SCode_Stock("Stock_W")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                                Call Data_UpDate("Stock_W", "[Code] = '" & vDate1 & "', [Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                Call Data_UpDate("Stock_W", "[Code] = '" & vDate1 & "', [Name] = '" & SqlStr(.Item(1, I).Value) & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 vDate1 = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                                 T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
                             End If
                             Call DS.Tables("Stock_W").Clear()
                             tNumInv = Add_Rec_Empty(1, "Stock_A")
-                            Call Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & "[NameA] = '" & .Item(3, I).Value & "', " & "[SGroup] = '" & .Item(1, I).Value & "', " & "[Mensure] = '" & .Item(6, I).Value & "', " & "[Color] = '" & .Item(7, I).Value & "', " & "[Money] = '" & Users_Money & "', " & "[RMoney] = '" & Users_RmzMoney & "', " & "[Type1] = '" & .Item(9, I).Value & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                            Call Data_UpDate("Stock_A", "[Code] = '" & SqlStr(.Item(2, I).Value) & "', " & "[NameA] = '" & SqlStr(.Item(3, I).Value) & "', " & "[SGroup] = '" & SqlStr(.Item(1, I).Value) & "', " & "[Mensure] = '" & SqlStr(.Item(6, I).Value) & "', " & "[Color] = '" & SqlStr(.Item(7, I).Value) & "', " & "[Money] = '" & Users_Money & "', " & "[RMoney] = '" & Users_RmzMoney & "', " & "[Type1] = '" & SqlStr(.Item(9, I).Value) & "', " & "[Serial1] = '" & SqlStr(.Item(4, I).Value) & "'", " Where [Number] = " & tNumInv)
 
-                            Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, I).Value) & "'", "Stock_A", DS)
                         End If
 
                         vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
@@ -177,16 +177,16 @@ Partial Public Class FrmSNE3
 
                         Call Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], " & "[Code], [Name], [Serial], [BarCode], " & "[Note], [Mensure], [Color], [Date1], [Date2], " & "[Type], [TypeE], " & "[Discount], [VAT], [Qty], [UPrice], [Total], " & "[TVAT], [SolRet], [Gather]", _
                                          NumRec & ", " & NumP & ", '" & _
-                                         .Item(0, I).Value & "', '" & _
-                                         .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                         .Item(2, I).Value & "', '" & _
-                                         .Item(3, I).Value & "', '" & _
-                                         .Item(5, I).Value & "', '" & _
-                                         .Item(4, I).Value & "', '" & _
-                                         .Item(12, I).Value & "', '" & _
-                                         .Item(6, I).Value & "', '" & _
-                                         .Item(7, I).Value & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
-                                         .Item(9, I).Value & "', '', " & _
+                                         SqlStr(.Item(0, I).Value) & "', '" & _
+                                         SqlStr(.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
+                                         SqlStr(.Item(2, I).Value) & "', '" & _
+                                         SqlStr(.Item(3, I).Value) & "', '" & _
+                                         SqlStr(.Item(5, I).Value) & "', '" & _
+                                         SqlStr(.Item(4, I).Value) & "', '" & _
+                                         SqlStr(.Item(12, I).Value) & "', '" & _
+                                         SqlStr(.Item(6, I).Value) & "', '" & _
+                                         SqlStr(.Item(7, I).Value) & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
+                                         SqlStr(.Item(9, I).Value) & "', '', " & _
                                          0 & ", " & _
                                          1 & ", " & _
                                          Val(.Item(8, I).Value) & ", " & _
@@ -208,27 +208,27 @@ Partial Public Class FrmSNE3
                         Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(.Item(2, I).Value, "'", "''") & "'", "Stock_A", DS)
                         If DS.Tables("Stock_A").Rows.Count = 0 Then
                             Call DS.Tables("Stock_A").Clear()
-                            Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & .Item(0, I).Value & "'", "Stock_V", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_V] Where [Name] = '" & SqlStr(.Item(0, I).Value) & "'", "Stock_V", DS)
                             If DS.Tables("Stock_V").Rows.Count = 0 Then
                                 vDate1 = Read_SCode_Stock("Stock_V")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_V")
-                                Call Data_UpDate("Stock_V", "[Code] = '" & vDate1 & "', [Name] = '" & .Item(0, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                Call Data_UpDate("Stock_V", "[Code] = '" & vDate1 & "', [Name] = '" & SqlStr(.Item(0, I).Value) & "'", " Where [Number] = " & T_NumRec)
                             End If
                             Call DS.Tables("Stock_V").Clear()
-                            Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & .Item(1, I).Value & "'", "Stock_W", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_W] Where [Name] = '" & SqlStr(.Item(1, I).Value) & "'", "Stock_W", DS)
                             If DS.Tables("Stock_W").Rows.Count = 0 Then
                                 vDate1 = Read_SCode_Stock("Stock_W")
                                 T_NumRec = Add_Rec_Empty(17, "Stock_W")
-                                Call Data_UpDate("Stock_W", "[Code] = '" & vDate1 & "', [Name] = '" & .Item(1, I).Value & "'", " Where [Number] = " & T_NumRec)
+                                Call Data_UpDate("Stock_W", "[Code] = '" & vDate1 & "', [Name] = '" & SqlStr(.Item(1, I).Value) & "'", " Where [Number] = " & T_NumRec)
                             Else
                                 vDate1 = DS.Tables("Stock_W").Rows(0).Item("Code").ToString
                                 T_NumRec = DS.Tables("Stock_W").Rows(0).Item("Number").ToString
                             End If
                             Call DS.Tables("Stock_W").Clear()
                             tNumInv = Add_Rec_Empty(1, "Stock_A")
-                            Call Data_UpDate("Stock_A", "[Code] = '" & .Item(2, I).Value & "', " & "[NameA] = '" & .Item(3, I).Value & "', " & "[SGroup] = '" & .Item(1, I).Value & "', " & "[Mensure] = '" & .Item(6, I).Value & "', " & "[Color] = '" & .Item(7, I).Value & "', " & "[Money] = '" & Users_Money & "', " & "[RMoney] = '" & Users_RmzMoney & "', " & "[Type1] = '" & .Item(9, I).Value & "', " & "[Serial1] = '" & .Item(4, I).Value & "'", " Where [Number] = " & tNumInv)
+                            Call Data_UpDate("Stock_A", "[Code] = '" & SqlStr(.Item(2, I).Value) & "', " & "[NameA] = '" & SqlStr(.Item(3, I).Value) & "', " & "[SGroup] = '" & SqlStr(.Item(1, I).Value) & "', " & "[Mensure] = '" & SqlStr(.Item(6, I).Value) & "', " & "[Color] = '" & SqlStr(.Item(7, I).Value) & "', " & "[Money] = '" & Users_Money & "', " & "[RMoney] = '" & Users_RmzMoney & "', " & "[Type1] = '" & SqlStr(.Item(9, I).Value) & "', " & "[Serial1] = '" & SqlStr(.Item(4, I).Value) & "'", " Where [Number] = " & tNumInv)
 
-                            Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & .Item(2, I).Value & "'", "Stock_A", DS)
+                            Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, I).Value) & "'", "Stock_A", DS)
                         End If
 
                         vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(CDate(.Item(13, I).Value), S_Date)
@@ -240,16 +240,16 @@ Partial Public Class FrmSNE3
 
                         Call Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], " & "[Code], [Name], [Serial], [BarCode], " & "[Note], [Mensure], [Color], [Date1], [Date2], " & "[Type], [TypeE], " & "[Discount], [VAT], [Qty], [UPrice], [Total], " & "[TVAT], [SolRet], [Gather]", _
                                          NumRec & ", " & NumP & ", '" & _
-                                         .Item(0, I).Value & "', '" & _
-                                         .Item(1, I).Value & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
-                                         .Item(2, I).Value & "', '" & _
-                                         .Item(3, I).Value & "', '" & _
-                                         .Item(5, I).Value & "', '" & _
-                                         .Item(4, I).Value & "', '" & _
-                                         .Item(12, I).Value & "', '" & _
-                                         .Item(6, I).Value & "', '" & _
-                                         .Item(7, I).Value & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
-                                         .Item(9, I).Value & "', '', " & _
+                                         SqlStr(.Item(0, I).Value) & "', '" & _
+                                         SqlStr(.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0).Item("Number").ToString & ", '" & _
+                                         SqlStr(.Item(2, I).Value) & "', '" & _
+                                         SqlStr(.Item(3, I).Value) & "', '" & _
+                                         SqlStr(.Item(5, I).Value) & "', '" & _
+                                         SqlStr(.Item(4, I).Value) & "', '" & _
+                                         SqlStr(.Item(12, I).Value) & "', '" & _
+                                         SqlStr(.Item(6, I).Value) & "', '" & _
+                                         SqlStr(.Item(7, I).Value) & "', '" & vDate1 & "', '" & vDate2 & "', '" & _
+                                         SqlStr(.Item(9, I).Value) & "', '', " & _
                                          0 & ", " & _
                                          2 & ", " & _
                                          Val(.Item(8, I).Value) & ", " & _
@@ -272,14 +272,14 @@ Partial Public Class FrmSNE3
         Call Data_UpDate("Stock_F", "[NumB] = " & NumB & ", " & _
                                                        "[CodeInv] = 6, " & _
                                                        "[Date] = '" & Format(SDate.Value, S_Date) & "', " & _
-                                                       "[NumInv] = '" & NumInv.Text & "', " & _
+                                                       "[NumInv] = '" & SqlStr(NumInv.Text) & "', " & _
                                                        "[NoInvE] = '" & NoInv.Text & "', " & _
                                                        "[NoInv] = '" & To_Arabic(NoInv.Text) & "', " & _
                                                        "[Total] = " & Val(Total1.Text) & ", " & _
                                                        "[SolNet] = " & Val(Total2.Text) & ", " & _
                                                        "[SolOther] = " & Val(SolOther.Text) & ", " & _
-                                                       "[TSaleE] = '" & TSale.Text & "', " & _
-                                                       "[TSale] = '" & To_Arabic(TSale.Text) & "', " & _
+                                                       "[TSaleE] = '" & SqlStr(TSale.Text) & "', " & _
+                                                       "[TSale] = '" & SqlStr(To_Arabic(TSale.Text)) & "', " & _
                                                        "[Note] = '" & Replace(Note.Text, "'", "''") & "', " & _
                                                        "[Audit] = " & Change_To_String(Audit.Checked) & ", " & _
                                                        "[SP] = " & Change_To_String(SP.Checked) & ", " & _
@@ -302,5 +302,13 @@ Save_Err:
         If sErr = "" Then sErr = Err.Description
         Resume Next
     End Sub
+
+    ''' <summary>
+    ''' Doubles single quotes so the value can sit inside a single-quoted SQL literal. Nothing and
+    ''' DBNull become an empty string.
+    ''' </summary>
+    Private Function SqlStr(ByVal Value As Object) As String
+        Return Convert.ToString(Value).Replace("'", "''")
+    End Function
 
 End Class

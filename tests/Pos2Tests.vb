@@ -404,6 +404,33 @@ Public Class Pos2Tests
         Assert.Empty(Ui.Messages)
     End Sub
 
+    ''' <summary>I3 in English: a product whose name holds an apostrophe is saved with its line.</summary>
+    <Fact>
+    Public Sub I3_Product_Named_With_An_Apostrophe_Keeps_Its_Line()
+        PosTests.Login()
+        StockTests.Products("Meals", "P4", "Cook's Rice", "6")
+        Ui.Checks(True, 12)
+        Ui.When(Of FrmSAE3)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE3)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG1, F.Text1, 2, 0, "P4")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Try
+            Ui.Click(Ui.Start().MenuI3)
+        Finally
+            Ui.Checks(False, 12)
+        End Try
+        Assert.Empty(Ui.Messages)
+        Assert.Equal("P4 Cook's Rice", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ' ', Name)) FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 6)"))
+    End Sub
+
     ''' <summary>
     ''' I3 in either language, saved again after another workstation deleted it from the list: the
     ''' save tells of its failure instead of passing for done.
