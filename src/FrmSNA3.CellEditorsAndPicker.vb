@@ -230,8 +230,8 @@ Partial Public Class FrmSNA3
                         DG1.Item(2, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Code").ToString
                         DG1.Item(3, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("NameA").ToString
                         ' The DefType text is converted to Boolean. "True" takes Type1 and
-                        ' Serial1, and "False" takes Type2 and Serial2.
-                        If DS.Tables("Stock_A").Rows(iROW - 1)("DefType").ToString Then
+                        ' Serial1, and "False" or an empty one takes Type2 and Serial2.
+                        If Field_Bool(DS.Tables("Stock_A").Rows(iROW - 1)("DefType").ToString) Then
                             DG1.Item(9, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Type1").ToString
                             DG1.Item(4, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Serial1").ToString
                         Else
@@ -264,7 +264,7 @@ Partial Public Class FrmSNA3
                         DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("SGroup").ToString
                         DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Code").ToString
                         DG2.Item(3, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(iROW - 1)("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(iROW - 1)("DefType").ToString) Then
                             DG2.Item(9, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Type1").ToString
                             DG2.Item(4, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Serial1").ToString
                         Else
@@ -290,7 +290,7 @@ Partial Public Class FrmSNA3
                         DG3.Item(1, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("SGroup").ToString
                         DG3.Item(2, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Code").ToString
                         DG3.Item(3, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("NameA").ToString
-                        If DS.Tables("Stock_A").Rows(iROW - 1)("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(iROW - 1)("DefType").ToString) Then
                             DG3.Item(9, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Type1").ToString
                             DG3.Item(4, Row).Value = DS.Tables("Stock_A").Rows(iROW - 1)("Serial1").ToString
                         Else
@@ -344,7 +344,7 @@ Partial Public Class FrmSNA3
                             DG1.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                             DG1.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                             DG1.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
-                            If DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                                 DG1.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                                 DG1.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                             Else
@@ -370,7 +370,7 @@ Partial Public Class FrmSNA3
                             DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                             DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                             DG2.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
-                            If DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                                 DG2.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                                 DG2.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                             Else
@@ -395,7 +395,7 @@ Partial Public Class FrmSNA3
                             DG3.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                             DG3.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                             DG3.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
-                            If DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                            If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                                 DG3.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                                 DG3.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                             Else

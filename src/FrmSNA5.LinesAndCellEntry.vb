@@ -104,8 +104,8 @@ Partial Public Class FrmSNA5
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                     .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
                     ' DefType picks which unit and serial pair becomes the row's default:
-                    ' Type1/Serial1 when true, Type2/Serial2 when false.
-                    If CBool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
+                    ' Type1/Serial1 when true, Type2/Serial2 when false or empty.
+                    If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                     Else
@@ -155,7 +155,7 @@ Partial Public Class FrmSNA5
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString
                     .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
-                    If CBool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
+                    If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                     Else
@@ -222,7 +222,7 @@ Partial Public Class FrmSNA5
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial2").ToString
                     Else
-                        If CBool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                             .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString
                         Else
@@ -265,7 +265,7 @@ Partial Public Class FrmSNA5
                         Or TextValue = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString Then
                         .Item(9, Row).Value = TextValue
                     Else
-                        If CBool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString
                         Else
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type2").ToString

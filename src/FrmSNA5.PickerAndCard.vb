@@ -31,7 +31,7 @@ Partial Public Class FrmSNA5
                 DG.Item(3, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("NameA").ToString
                 ' DefType picks which type and serial pair goes into columns 9 and 4. The unit
                 ' price and the balance are then looked up with that type.
-                If CBool(DS.Tables("Stock_A").Rows(j - 1)("DefType").ToString) = True Then
+                If Field_Bool(DS.Tables("Stock_A").Rows(j - 1)("DefType").ToString) = True Then
                     DG.Item(9, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("Type1").ToString
                     DG.Item(4, Row).Value = DS.Tables("Stock_A").Rows(j - 1)("Serial1").ToString
                 Else
@@ -85,7 +85,7 @@ Partial Public Class FrmSNA5
                     DG.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                     DG.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                     DG.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
-                    If CBool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
+                    If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
                         DG.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                         DG.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                     Else

@@ -286,8 +286,8 @@ Partial Public Class FrmSNE3
                         DG1.Item(2, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Code").ToString()
                         DG1.Item(3, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("NameA").ToString()
                         ' DefType is converted from its string form to Boolean. True takes Type1
-                        ' and Serial1; False takes Type2 and Serial2.
-                        If DS.Tables("Stock_A").Rows(j - 1).Item("DefType").ToString() Then
+                        ' and Serial1; False, or an empty one, takes Type2 and Serial2.
+                        If Field_Bool(DS.Tables("Stock_A").Rows(j - 1).Item("DefType").ToString()) Then
                             DG1.Item(9, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Type1").ToString()
                             DG1.Item(4, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Serial1").ToString()
                         Else
@@ -317,7 +317,7 @@ Partial Public Class FrmSNE3
                         DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("SGroup").ToString()
                         DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Code").ToString()
                         DG2.Item(3, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("NameA").ToString()
-                        If DS.Tables("Stock_A").Rows(j - 1).Item("DefType").ToString() Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(j - 1).Item("DefType").ToString()) Then
                             DG2.Item(9, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Type1").ToString()
                             DG2.Item(4, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Serial1").ToString()
                         Else
@@ -340,7 +340,7 @@ Partial Public Class FrmSNE3
                         DG3.Item(1, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("SGroup").ToString()
                         DG3.Item(2, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Code").ToString()
                         DG3.Item(3, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("NameA").ToString()
-                        If DS.Tables("Stock_A").Rows(j - 1).Item("DefType").ToString() Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(j - 1).Item("DefType").ToString()) Then
                             DG3.Item(9, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Type1").ToString()
                             DG3.Item(4, Row).Value = DS.Tables("Stock_A").Rows(j - 1).Item("Serial1").ToString()
                         Else
@@ -392,7 +392,7 @@ Partial Public Class FrmSNE3
                                 DG1.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString()
                                 DG1.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString()
                                 DG1.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString()
-                                If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString() Then
+                                If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString()) Then
                                     DG1.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString()
                                     DG1.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString()
                                 Else
@@ -417,7 +417,7 @@ Partial Public Class FrmSNE3
                                 DG2.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString()
                                 DG2.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString()
                                 DG2.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString()
-                                If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString() Then
+                                If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString()) Then
                                     DG2.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString()
                                     DG2.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString()
                                 Else
@@ -440,7 +440,7 @@ Partial Public Class FrmSNE3
                                 DG3.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0).Item("SGroup").ToString()
                                 DG3.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Code").ToString()
                                 DG3.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString()
-                                If DS.Tables("Stock_A").Rows(0).Item("DefType").ToString() Then
+                                If Field_Bool(DS.Tables("Stock_A").Rows(0).Item("DefType").ToString()) Then
                                     DG3.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Type1").ToString()
                                     DG3.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0).Item("Serial1").ToString()
                                 Else

@@ -116,10 +116,8 @@ Partial Public Class FrmSNE5
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                     .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
                     ' DefType is read as text and converted to Boolean. True selects the Type1
-                    ' unit and Serial1, False selects Type2 and Serial2. A value that cannot
-                    ' convert raises an error that On Error Resume Next skips, so neither branch's
-                    ' values are written.
-                    If DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                    ' unit and Serial1, False or an empty one selects Type2 and Serial2.
+                    If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                     Else
@@ -165,7 +163,7 @@ Partial Public Class FrmSNE5
                     .Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                     .Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                     .Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
-                    If DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                    If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                     Else
@@ -223,7 +221,7 @@ Partial Public Class FrmSNE5
                     ElseIf TextValue = DS.Tables("Stock_A").Rows(0)("Serial2").ToString Then
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial2").ToString
-                    ElseIf DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                    ElseIf Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                         .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                         .Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                     Else
@@ -264,7 +262,7 @@ Partial Public Class FrmSNE5
                     If TextValue = DS.Tables("Stock_A").Rows(0)("Type1").ToString Or TextValue = DS.Tables("Stock_A").Rows(0)("Type2").ToString Then
                         .Item(9, Row).Value = TextValue
                     Else
-                        If DS.Tables("Stock_A").Rows(0)("DefType").ToString Then
+                        If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) Then
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                         Else
                             .Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type2").ToString

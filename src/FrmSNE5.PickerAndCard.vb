@@ -24,7 +24,7 @@ Partial Public Class FrmSNE5
                 DG.Item(3, Row).Value = DS.Tables("Stock_A").Rows(n - 1)("NameA").ToString
                 ' DefType picks which type and serial pair fills the row: Type1/Serial1 or
                 ' Type2/Serial2.
-                If DS.Tables("Stock_A").Rows(n - 1)("DefType").ToString = True Then
+                If Field_Bool(DS.Tables("Stock_A").Rows(n - 1)("DefType").ToString) = True Then
                     DG.Item(9, Row).Value = DS.Tables("Stock_A").Rows(n - 1)("Type1").ToString
                     DG.Item(4, Row).Value = DS.Tables("Stock_A").Rows(n - 1)("Serial1").ToString
                 Else
@@ -77,7 +77,7 @@ Partial Public Class FrmSNE5
                     DG.Item(1, Row).Value = DS.Tables("Stock_A").Rows(0)("SGroup").ToString
                     DG.Item(2, Row).Value = DS.Tables("Stock_A").Rows(0)("Code").ToString
                     DG.Item(3, Row).Value = DS.Tables("Stock_A").Rows(0)("NameA").ToString
-                    If DS.Tables("Stock_A").Rows(0)("DefType").ToString = True Then
+                    If Field_Bool(DS.Tables("Stock_A").Rows(0)("DefType").ToString) = True Then
                         DG.Item(9, Row).Value = DS.Tables("Stock_A").Rows(0)("Type1").ToString
                         DG.Item(4, Row).Value = DS.Tables("Stock_A").Rows(0)("Serial1").ToString
                     Else

@@ -157,6 +157,41 @@ Public Class PosTests
         Assert.Equal("P1", Picked)
     End Sub
 
+    ''' <summary>I5 in either language: a product whose DefType is empty takes its second unit when its code is typed.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I5_Product_With_An_Empty_DefType_Takes_Its_Second_Unit(ByVal Lang As Byte)
+        Login()
+        Dim Unit As String = ""
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Card = Sub(F As Form, DG As DataGridView, Text1 As TextBox)
+                       Try
+                           Type(DG, Text1, 2, 0, "P2")
+                           Unit = DG(9, 0).Value
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        FilesTests.Scalar("UPDATE Stock_A SET DefType = NULL WHERE Code = 'P2'")
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA5)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNA5)(Sub(F) Card(F, F.DG, F.Text1))
+            Else
+                Ui.When(Of FrmSAE5)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNE5)(Sub(F) Card(F, F.DG, F.Text1))
+            End If
+            Ui.Click(Ui.Start().MenuI5)
+        Finally
+            xLang = 1
+            FilesTests.Scalar("UPDATE Stock_A SET DefType = 1 WHERE Code = 'P2'")
+        End Try
+        Assert.Equal("Box", Unit)
+    End Sub
+
     <Fact>
     Public Sub I5_Quote_Saves_Its_Lines()
         Login()
