@@ -63,11 +63,12 @@ Public Class FrmENA3
             NCustomer = CInt(DS.Tables("Emp_A").Rows(0)("NCustomer").ToString)
             Audit.Checked = DS.Tables("Emp_A").Rows(0)("Audit").ToString
             SDate.Value = DS.Tables("Emp_A").Rows(0)("Date").ToString
+            Me.Shift.Text = DS.Tables("Emp_A").Rows(0)("Shift").ToString
+            ' Each assignment here fires handlers that recompute the fields below it. The check-in
+            ' and check-out times follow the shift, whose handler sets its own, and Times, Hours and
+            ' the split values are assigned last, so the stored figures win.
             Me.Hour1.Value = CStr(SDate.Value) + " " + DS.Tables("Emp_A").Rows(0)("Hour1").ToString
             Me.Hour2.Value = CStr(SDate.Value) + " " + DS.Tables("Emp_A").Rows(0)("Hour2").ToString
-            Me.Shift.Text = DS.Tables("Emp_A").Rows(0)("Shift").ToString
-            ' Each assignment here fires handlers that recompute the fields below it. Times, Hours
-            ' and the split values are assigned last so the stored figures win.
             Me.Times.Text = DS.Tables("Emp_A").Rows(0)("Times").ToString
             Me.Hours.Text = DS.Tables("Emp_A").Rows(0)("Hours").ToString
             Times1.Text = DS.Tables("Emp_A").Rows(0)("Times1").ToString

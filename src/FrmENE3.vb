@@ -35,17 +35,18 @@ Public Class FrmENE3
         Audit.Checked = False
         Read_To_DataSet("SELECT * FROM [Emp_A] Where [Number] = " & NumRec, "Emp_A", DS)
         If DS.Tables("Emp_A").Rows.Count > 0 Then
-            ' Each assignment here raises change events that recompute fields. The stored Shift,
-            ' Times, Times1, Times2 and hour texts are assigned after CCode, SDate, Hour1 and
-            ' Hour2, so the saved values override anything recomputed.
+            ' Each assignment here raises change events that recompute fields. The stored Hour1 and
+            ' Hour2 are assigned after CCode, SDate and Shift (whose handler sets the shift's times),
+            ' and Times, Times1, Times2 and the hour texts after them, so the saved values override
+            ' anything recomputed.
             CCode.Text = DS.Tables("Emp_A").Rows(0).Item("CCode").ToString
             Customer.Text = DS.Tables("Emp_A").Rows(0).Item("Customer").ToString
             NCustomer = DS.Tables("Emp_A").Rows(0).Item("NCustomer").ToString
             Audit.Checked = DS.Tables("Emp_A").Rows(0).Item("Audit").ToString
             SDate.Value = DS.Tables("Emp_A").Rows(0).Item("Date").ToString
+            Shift.Text = DS.Tables("Emp_A").Rows(0).Item("Shift").ToString
             Hour1.Value = SDate.Value & " " & DS.Tables("Emp_A").Rows(0).Item("Hour1").ToString
             Hour2.Value = SDate.Value & " " & DS.Tables("Emp_A").Rows(0).Item("Hour2").ToString
-            Shift.Text = DS.Tables("Emp_A").Rows(0).Item("Shift").ToString
             Times.Text = DS.Tables("Emp_A").Rows(0).Item("Times").ToString
             Hours.Text = DS.Tables("Emp_A").Rows(0).Item("Hours").ToString
             Times1.Text = DS.Tables("Emp_A").Rows(0).Item("Times1").ToString

@@ -92,6 +92,44 @@ Public Class EmployeesTests
         Assert.Contains("You may not save, without the employee name", Ui.Messages)
     End Sub
 
+    ''' <summary>
+    ''' E3: Omar's card of today, on the Morning shift (8:00-16:00) that none of his week days names,
+    ''' opened from the list and saved again keeps its stored 17:00 out.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub E3_Reopened_Card_Keeps_Its_Times(ByVal Lang As Byte)
+        Staff()
+        Dim Card = N("SELECT Number FROM Emp_A WHERE CCode = '2' AND Date = CURDATE()")
+        Dim Open = Sub(DG As DataGridView, Edit As ToolStripButton)
+                       For Each R As DataGridViewRow In DG.Rows
+                           If Val(R.Cells(0).Value & "") = Card Then DG.CurrentCell = R.Cells(1)
+                       Next
+                       Edit.PerformClick()
+                   End Sub
+        Dim Save As Action(Of Form) = Sub(C)
+                                          CType(C.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                                          C.Close()
+                                      End Sub
+        MdlConnection.xLang = Lang
+        Try
+            If Lang = 1 Then
+                Ui.When(Of FrmEAE3)(Sub(L)
+                                        Open(L.DG, L.P04) : L.Close()
+                                    End Sub)
+                Ui.When(Of FrmENE3)(Save)
+            Else
+                Ui.When(Of FrmEAA3)(Sub(L)
+                                        Open(L.DG, L.P04) : L.Close()
+                                    End Sub)
+                Ui.When(Of FrmENA3)(Save)
+            End If
+            Ui.Click(Ui.Start().MenuE3)
+        Finally
+            MdlConnection.xLang = 1
+        End Try
+        Assert.Equal("8:0 17:0", FilesTests.Scalar("SELECT CONCAT(Hour1, ' ', Hour2) FROM Emp_A WHERE Number = " & Card))
+    End Sub
+
     Private Shared Ali As Double
 
     ''' <summary>
