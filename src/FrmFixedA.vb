@@ -9,6 +9,8 @@ Public Class FrmFixedA
         For I = 0 To List1.Items.Count - 1
             ' A width of 0 marks a column as hidden. The load treats any width above 0 as checked.
             If List1.GetItemChecked(I) = False Then List3.Items.Item(I) = 0
+            ' A checked column with no width (hidden until now) takes its default width.
+            If List1.GetItemChecked(I) = True And Val(List3.Items.Item(I) & "") <= 0 Then List3.Items.Item(I) = Val(Data_Command("SELECT [Def_Field_Width] FROM [List] Where [Table_Number] = @P0 And [Serial_Number] = @P1", T_NumRec, I + 1).ExecuteScalar() & "")
             Data_UpDate("List", "Field_Caption2 = '" & Replace(List2.Items.Item(I) & "", "'", "''") & "', Field_Width = " & List3.Items.Item(I), " Where [Table_Number] = " & T_NumRec & " And [Serial_Number] = " & I + 1)
         Next
         Close_Net()

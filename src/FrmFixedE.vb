@@ -16,6 +16,9 @@ Public Class FrmFixedE
                 ' unchecked. The width typed for it is overwritten here.
                 If List1.GetItemChecked(I) = False Then
                     List3.Items(I) = 0
+                ElseIf Val(List3.Items(I) & "") <= 0 Then
+                    ' A checked column with no width (hidden until now) takes its default width.
+                    List3.Items(I) = Val(Data_Command("SELECT [Def_Field_Width] FROM [List] Where [Table_Number] = @P0 And [Serial_Number] = @P1", T_NumRec, I + 1).ExecuteScalar() & "")
                 End If
                 ' Quotes are doubled for the SQL literal. The width goes in unquoted, so List3
                 ' must hold a number. Item 0 updates Serial_Number 1.

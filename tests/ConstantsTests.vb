@@ -414,4 +414,24 @@ Public Class ConstantsTests
         Assert.Equal("False True True", Shown)
     End Sub
 
+    ''' <summary>A hidden column (width 0) checked again with no width typed shows at its default width.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub List_Column_Checked_Again_Shows(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Dim Check As Func(Of Boolean, Action(Of Form)) = Function(Show) Sub(F)
+                                                                           M(F, "List1").SelectedIndex = 1 ' Code R
+                                                                           M(F, "List1").SetItemChecked(1, Show)
+                                                                           M(F, "CmdOk").PerformClick()
+                                                                       End Sub
+        If Lang = 0 Then Ui.When(Of FrmFixedA)(Check(False)) : Ui.When(Of FrmFixedA)(Check(True)) Else Ui.When(Of FrmFixedE)(Check(False)) : Ui.When(Of FrmFixedE)(Check(True))
+        Dim Shown As String = ""
+        Accounts(Lang, Sub(F)
+                           Dim DG As DataGridView = M(F, "DG")
+                           M(F, "P08").PerformClick()
+                           M(F, "P08").PerformClick()
+                           Shown = DG.Columns("CodeR").Visible & " " & DG.Columns("CodeR").Width
+                       End Sub)
+        Assert.Equal("True " & If(Lang = 0, 118, 116), Shown)
+    End Sub
+
 End Class
