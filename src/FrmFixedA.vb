@@ -143,7 +143,7 @@ Public Class FrmFixedA
 
     Private Sub Field_Width_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Field_Width.TextChanged
         ' Val reads leading digits and gives 0 otherwise; "120px" gives 120 and "" gives 0. A
-        ' checked column saved with width 0 loads unchecked next time.
+        ' checked column left at 0 is saved at its default width.
         List3.Items.Item(List3.SelectedIndex) = Val(Field_Width.Text)
     End Sub
 

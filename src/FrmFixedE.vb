@@ -157,8 +157,8 @@ Public Class FrmFixedE
     End Sub
 
     Private Sub Field_Width_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Field_Width.TextChanged
-        ' Val gives 0 for empty or "-" text, so a cleared box saves width 0, which loads back
-        ' unchecked.
+        ' Val gives 0 for empty or "-" text. A checked column left at 0 is saved at its default
+        ' width.
         List3.Items(List3.SelectedIndex) = Val(Field_Width.Text)
     End Sub
 
