@@ -314,6 +314,7 @@ Public Class FrmBNA2
 
             Close_Net()
             Me.Cursor = Cursors.Default
+            If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Else
             ' Tells the callers that the user declined, so the form stays open.
             Ok = False

@@ -179,6 +179,7 @@ Public Class FrmBNE2
             Data_UpDate("Stock_F", "[NumB] = " & NumInv & ", [NumInv] = '" & t_NumInv & "', [CodeInv] = 2, [NoInv] = 'إخراج', [NoInvE] = 'Products Out'" & ", [Total] = " & tSol & ", [SolNet] = " & tSol & ", [Money] = '" & Users_Money1 & "', [RMoney] = '" & Users_RmzMoney1 & "', [SolM] = " & Users_SolM1 & ", [TSale] = '" & Users_PurPrice & "', [TSaleE] = '" & To_English(Users_PurPrice) & "'", " Where [Number] = " & T_NumRec)
             Close_Net()
             Me.Cursor = Cursors.Default
+            If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
         Else
             Ok = False
         End If

@@ -76,6 +76,64 @@ Public Class StockReportsTests
         Assert.Equal("2 Piece Warehouse", CStr(FilesTests.Scalar("SELECT CONCAT_WS(' ', Qty + 0, Type, Stock) FROM Stock_F_G WHERE NoInv = 'إخراج' AND G_Code = '301'")))
     End Sub
 
+    ''' <summary>
+    ''' B2's adjustment of a product whose code was changed meanwhile (its card is on the row's menu)
+    ''' is told and keeps the form open; saved again once the code is back, it goes through.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub B2_Adjustment_Of_A_Product_Whose_Code_Changed_Is_Told(ByVal Lang As Byte)
+        Opening_Stock()
+        Ui.Messages.Clear()
+        Dim Voucher As Boolean
+        Dim List = Sub(F As Form, SCode As TextBox, Option6 As RadioButton, Check4 As CheckBox, P12 As ToolStripItem)
+                       SCode.Text = "301"
+                       Option6.Checked = True
+                       Check4.Checked = False
+                       P12.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Count = Sub(F As Form, DG As DataGridView, Text1 As TextBox, Save As Button)
+                        Try
+                            DG.CurrentCell = DG.Item(8, 0)
+                            Raise(F, "DG_KeyDown", DG, New KeyEventArgs(Keys.F2))
+                            Text1.Text = "8"
+                            Raise(F, "Text1_KeyDown", Text1, New KeyEventArgs(Keys.Enter))
+                            FilesTests.Scalar("UPDATE Stock_A SET Code = '301X' WHERE Code = '301'")
+                            Try
+                                Save.PerformClick()
+                            Finally
+                                FilesTests.Scalar("UPDATE Stock_A SET Code = '301' WHERE Code = '301X'")
+                            End Try
+                            Save.PerformClick()
+                        Finally
+                            F.Close()
+                        End Try
+                    End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmBAA2)(Sub(F) List(F, F.SCode, F.Option6, F.Check4, F.P12))
+                Ui.When(Of FrmBNA2)(Sub(F) Count(F, F.DG, F.Text1, F.CmdSave))
+                Ui.When(Of FrmSNA1)(Sub(F)
+                                        Voucher = True
+                                        F.Close()
+                                    End Sub)
+            Else
+                Ui.When(Of FrmBAE2)(Sub(F) List(F, F.SCode, F.Option6, F.Check4, F.P12))
+                Ui.When(Of FrmBNE2)(Sub(F) Count(F, F.DG, F.Text1, F.CmdSave))
+                Ui.When(Of FrmSNE1)(Sub(F)
+                                        Voucher = True
+                                        F.Close()
+                                    End Sub)
+            End If
+            Ui.Click(Ui.Start().MenuB2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal({LMessage(25), "There is no row at position 0.", LMessage(25)}, Ui.Messages)
+        Assert.True(Voucher)
+    End Sub
+
     ''' <summary>Narrows a report to product Cola, refreshes it and gives its status line.</summary>
     Private Shared Function Cola(ByVal F As Form, ByVal BName As TextBox, ByVal Refresh As ToolStripItem, ByVal Totals As StatusStrip) As String
         Try
