@@ -134,7 +134,7 @@ Public Class FrmSEA4
 
         Close_Net()
         Me.Cursor = Cursors.Default
-
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
 
     Private Sub Majed()

@@ -129,7 +129,7 @@ Public Class FrmSEE4
 
         Call Close_Net()
         Me.Cursor = Cursors.Default
-
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '*****************************************************************************************************
     Private Sub Majed()

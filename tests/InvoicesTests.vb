@@ -119,6 +119,57 @@ Public Class InvoicesTests
         Assert.Empty(Ui.Messages)
     End Sub
 
+    ''' <summary>I12's images of a saved invoice: a photo whose file name, its caption, is too long to store is told on save.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I12_Image_Whose_Caption_Does_Not_Fit_Is_Told(ByVal Lang As Byte)
+        Login()
+        Ui.Messages.Clear()
+        Dim Card = Sub(F As Form, SCode As TextBox, Save As Button, Image As Button)
+                       Try
+                           SCode.Text = "101"
+                           Type(F, 2, 0, "501")
+                           Type(F, 8, 0, "1")
+                           Type(F, 12, 0, "3")
+                           Save.PerformClick()
+                           Image.PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        ' As the photo button fills a row: the file name, and the same as its caption.
+        Dim Photo = Sub(F As Form, DG As DataGridView, Save As Button)
+                        Try
+                            DG.Item(0, 0).Value = New String("x"c, 120) & ".jpg"
+                            DG.Item(1, 0).Value = DG.Item(0, 0).Value
+                            Save.PerformClick()
+                        Finally
+                            F.Close()
+                        End Try
+                    End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA1)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmSNA1)(Sub(F) Card(F, F.SCode, F.CmdSave, F.CmdImage))
+                Ui.When(Of FrmSEA4)(Sub(F) Photo(F, F.DG, F.CmdSave))
+            Else
+                Ui.When(Of FrmSAE1)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmSNE1)(Sub(F) Card(F, F.SCode, F.CmdSave, F.CmdImage))
+                Ui.When(Of FrmSEE4)(Sub(F) Photo(F, F.DG, F.CmdSave))
+            End If
+            Ui.Click(Ui.Start().MenuI12)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal({"Data too long for column 'SDesc' at row 1"}, Ui.Messages)
+    End Sub
+
     ''' <summary>I12: the line menu of a line whose product has no card, right-clicked after a line of 501, holds no product to edit.</summary>
     <Fact>
     Public Sub I12_Line_Menu_Of_A_Product_Without_A_Card_Edits_No_Earlier_Product()
