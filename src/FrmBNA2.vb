@@ -356,7 +356,7 @@ Public Class FrmBNA2
             End If
 
             ' Preset so that answering No closes without saving. If the user declines S_Save's own
-            ' confirmation, Ok becomes False and the form stays open.
+            ' confirmation or the save fails, Ok becomes False and the form stays open.
             Ok = True
             Me.Cursor = Cursors.WaitCursor
             If A = vbYes Then S_Save()

@@ -194,7 +194,7 @@ Public Class FrmBNE2
 
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
         ' S_Save sets Ok, so the voucher form opens and this screen closes only after a confirmed
-        ' save.
+        ' save that went through.
         S_Save() : If Ok = True Then
             Dim FrmSNE1_Dg As New FrmSNE1 : tNoInv = "Products Out"
             New_Edit(9) = CmdSave.Enabled : Call FrmSNE1_Dg.ShowDialog(Me) : Me.Close()
@@ -212,7 +212,7 @@ Public Class FrmBNE2
             Ok = True : Me.Cursor = Cursors.WaitCursor
             If i = 6 Then S_Save()
             Me.Cursor = Cursors.Default
-            ' If S_Save is declined it sets Ok to False, which keeps the form open. Choosing No
+            ' If S_Save is declined or fails it sets Ok to False, which keeps the form open. Choosing No
             ' leaves Ok True and closes without saving.
             If Ok = True Then Me.Close()
         Else

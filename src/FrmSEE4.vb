@@ -205,7 +205,8 @@ Public Class FrmSEE4
 
             WXD = MsgBox(LMessage(17), MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel, STitle)
 
-            ' Cancel keeps the form open. Any other answer closes it, and only Yes saves first.
+            ' Cancel keeps the form open. Any other answer closes it, and only Yes saves first (a
+            ' failed save keeps it open).
             If WXD = vbCancel Then
                 Exit Sub
             Else
