@@ -210,7 +210,8 @@ Public Class FrmSEA1
     Private Sub CmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExit.Click
         Dim Y As Integer
         ' The save prompt appears only when saving is allowed and Users_Check(3) is set. Cancel
-        ' keeps the form open, Yes saves and then closes, and No closes without saving.
+        ' keeps the form open, Yes saves and then closes (unless the save fails), and No closes
+        ' without saving.
         If CmdSave.Enabled = True And Users_Check(3) = True Then
             Y = MsgBox(LMessage(17), MsgBoxStyle.Question + vbYesNoCancel, STitle)
             If Y = vbCancel Then Exit Sub

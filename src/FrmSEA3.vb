@@ -247,7 +247,7 @@ Public Class FrmSEA3
             If Acc = vbCancel Then Exit Sub
             Ok = True
             Me.Cursor = Cursors.WaitCursor '
-            ' Yes saves and then closes; No closes without saving.
+            ' Yes saves and then closes, unless the save fails; No closes without saving.
             If Acc = vbYes Then Call S_Save()
             Me.Cursor = Cursors.Default '
             If Ok Then Me.Close()

@@ -192,8 +192,8 @@ Public Class FrmSEE3
     End Sub
     Private Sub CmdExit_Click(ByVal Sender As System.Object, ByVal E As System.EventArgs) Handles CmdExit.Click
         If CmdSave.Enabled And Users_Check(3) Then
-            ' 35 is Yes/No/Cancel with a question icon. 6 means Yes (save then close), 7 means No
-            ' (close without saving), 2 means Cancel (stay open).
+            ' 35 is Yes/No/Cancel with a question icon. 6 means Yes (save, then close unless it
+            ' failed), 7 means No (close without saving), 2 means Cancel (stay open).
             Dim A As Integer = MsgBox(LMessage(17), 35, STitle)
             If A = 2 Then Exit Sub
             Ok = True : Me.Cursor = Cursors.WaitCursor
