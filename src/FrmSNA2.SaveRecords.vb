@@ -2,7 +2,10 @@ Partial Public Class FrmSNA2
     Inherits Form
 
     Private Sub SS_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error
+        ' is raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Me.Cursor = Cursors.WaitCursor
         Dim SCodeA As String, SCodeQ As String
         Dim X2 As String = ""
@@ -292,6 +295,12 @@ Partial Public Class FrmSNA2
         Call Majed()
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة نقاط البيع / " & Users_UserName & " - " & NumB
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
     Private Function SqlText(ByVal V As Object) As String

@@ -3,8 +3,10 @@ Partial Public Class FrmSNE2
 
     Private Sub SS_Save()
         ' Any failing statement is skipped and execution continues with the next one. The save
-        ' never stops part way, and the cursor is still reset at the end.
-        On Error Resume Next
+        ' never stops part way, and the cursor is still reset at the end. The first error is
+        ' raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Cursor = Cursors.WaitCursor
         Dim S_Stock_V As String = ""
         Dim S_Stock_W As String = ""
@@ -392,6 +394,12 @@ Partial Public Class FrmSNE2
         Call Majed()
         Cursor = Cursors.Default
         Text = "Point of Sale / " & Users_UserName & " - " & NumB
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
     ''' <summary>

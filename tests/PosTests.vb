@@ -228,6 +228,44 @@ Public Class PosTests
         Assert.Equal("1", CStr(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_D WHERE CodeB = 'P3' AND NumInv = (SELECT Number" & Inv & ")")))
     End Sub
 
+    ''' <summary>I2: a sale the database will not take whole (a typed customer name longer than its column) says so instead of passing as saved, in both languages.</summary>
+    <Fact>
+    Public Sub I2_A_Save_The_Database_Refuses_Is_Reported()
+        Login()
+        StockTests.Products("Meals", "P9", "Tea", "3")
+        Dim Sell = Sub(F As Form, DG1 As DataGridView, Text1 As Control)
+                       Try
+                           Type(DG1, Text1, 2, 0, "P9")
+                           F.Controls.Find("SCode", True)(0).Text = "101"
+                           F.Controls.Find("Customer", True)(0).Text = New String("x"c, 150)
+                           F.Controls.Find("PCash", True)(0).Text = "3"
+                           CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 1
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE2)(Sub(F) Sell(F, F.DG1, F.Text1))
+        Ui.Click(Ui.Start().MenuI2)
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 1
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNA2)(Sub(F) Sell(F, F.DG1, F.Text1))
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(2, Ui.Messages.Where(Function(M) M.Contains("too long")).Count())
+    End Sub
+
     ''' <summary>
     ''' A sale's quantity with the stock check on (Users_EmpChk(94), Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) off) and the
     ''' balance not loaded (Users_CheckL(Enum_CheckL.Balance_Stock) off) stays as typed: there is no balance to refuse it
