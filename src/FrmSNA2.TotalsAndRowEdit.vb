@@ -91,8 +91,8 @@ Partial Public Class FrmSNA2
                                 V7 = Math.Round(((Val(Total.Text) - Val(SolH.Text)) * Val(Users_ACC_T_NumDoc4.Replace("%", ""))) / 100, Users_Digits)
                             End If
                         End If
-                        ' The extra charges are folded into MVAT, so they flow into the net
-                        ' through the same term as the tax.
+                        ' The extra charges are folded into MVAT, so they go where the tax goes:
+                        ' on top of the net with Audit, inside the prices (and the net) without it.
                         MVAT = Math.Round(MVAT + V5 + V6 + V7, Users_Digits)
                     Else
                         MVAT = 0
