@@ -135,7 +135,7 @@ Partial Public Class FrmSNA2
                                      Change_To_String(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString))
 
                     If Val(.Item(12, I).Value) <> 0 Then Call Data_Insert("Stock_D", "[NumInv], [CodeA], [CodeB], [Date], [UPrice], " & _
-                                    "[Money], [SolM], [Type]", NumRec & ", '" & SCode.Text & "', '" & _
+                                    "[Money], [SolM], [Type]", NumRec & ", '" & SqlText(SCode.Text) & "', '" & _
                                     SqlText(.Item(2, I).Value) & "', '" & Format(SDate.Value, S_Date) & "', " & Val(.Item(12, I).Value) & ", '" & _
                                     SMoney.Text & "', " & Val(SolM.Text) & ", '" & SqlText(.Item(9, I).Value) & "'")
                     DS.Tables("Stock_A").Clear()
@@ -182,7 +182,7 @@ Partial Public Class FrmSNA2
                                              Val(.Item(0, I).Value) & ", " & Val(.Item(1, I).Value) & ", '" & _
                                              SqlText(.Item(4, I).Value) & "', " & Change_To_String(False) & ", 'فواتير مواد', " & _
                                              Val(.Item(10, I).Value) & ", '" & SqlText(.Item(5, I).Value) & "', " & _
-                                             Val(.Item(9, I).Value) & ", 0, " & NCustomer & ", '" & CCode.Text & "', '" & _
+                                             Val(.Item(9, I).Value) & ", 0, " & NCustomer & ", '" & SqlText(CCode.Text) & "', '" & _
                                              SqlText(Customer.Text) & "', '" & Format(SDate.Value, S_Date) & "'")
                         Else
                             Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], " & _
@@ -234,7 +234,7 @@ Partial Public Class FrmSNA2
         End If
         Call Data_UpDate("ACC_D", "[Code] = 8, [NumB] = " & ACC_D_NumB & ", " & _
                          "[Date] = '" & Format(SDate.Value, S_Date) & "', " & _
-                         "[NumRec] = '" & NumInv.Text & "', " & _
+                         "[NumRec] = '" & SqlText(NumInv.Text) & "', " & _
                          "[NumInv] = " & NumRec & ", " & _
                          "[NoInv] = '" & "نقاط البيع" & "', " & _
                          "[NoInvE] = '" & "POS Cash" & "', " & _
@@ -248,12 +248,12 @@ Partial Public Class FrmSNA2
                          "[Send] = " & Change_To_String(Send) & ", " & _
                          "[SSend] = '" & X2 & "', " & _
                          "[SSendE] = '" & To_English(X2) & "', " & _
-                         "[UserName] = '" & Users_UserName & "', " & _
+                         "[UserName] = '" & SqlText(Users_UserName) & "', " & _
                          "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumQ)
         Call Data_UpDate("Stock_F", "[NumB] = " & NumB & ", " & _
                          "[Payment] = " & Payment & ", " & _
                          "[Date] = '" & Format(SDate.Value, S_Date) & "', " & _
-                         "[NumInv] = '" & NumInv.Text & "', " & _
+                         "[NumInv] = '" & SqlText(NumInv.Text) & "', " & _
                          "[NumOrder] = '" & Now.Hour & ":" & Now.Minute & "', " & _
                          "[NumRec] = " & NumQ & ", " & _
                          "[CodeInv] = " & CodeInv & ", " & _
@@ -273,10 +273,10 @@ Partial Public Class FrmSNA2
                          "[RMoney] = '" & RMoney.Text & "', " & _
                          "[SolM] = " & Val(SolM.Text) & ", " & _
                          "[NumCode] = " & NumCode & ", " & _
-                         "[Code] = '" & SCode.Text & "', " & _
+                         "[Code] = '" & SqlText(SCode.Text) & "', " & _
                          "[Name] = '" & SqlText(SName.Text) & "', " & _
                          "[NCustomer] = " & NCustomer & ", " & _
-                         "[CCode] = '" & CCode.Text & "', " & _
+                         "[CCode] = '" & SqlText(CCode.Text) & "', " & _
                          "[Customer] = '" & SqlText(Customer.Text) & "', " & _
                          "[TSale] = '" & TSale.Text & "', " & _
                          "[TSaleE] = '" & To_English(TSale.Text) & "', " & _
@@ -289,7 +289,7 @@ Partial Public Class FrmSNA2
                          "[Send] = " & Change_To_String(Send) & ", " & _
                          "[SSend] = '" & X2 & "', " & _
                          "[SSendE] = '" & To_English(X2) & "', " & _
-                         "[UserName] = '" & Users_UserName & "', " & _
+                         "[UserName] = '" & SqlText(Users_UserName) & "', " & _
                          "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
 
         Call Majed()

@@ -266,6 +266,35 @@ Public Class PosTests
         Assert.Equal(2, Ui.Messages.Where(Function(M) M.Contains("too long")).Count())
     End Sub
 
+    ''' <summary>I2, Arabic: a takeaway sale keeps a typed invoice number that holds a quote.</summary>
+    <Fact>
+    Public Sub I2_Arabic_Sale_Keeps_An_Invoice_Number_With_A_Quote()
+        Login()
+        StockTests.Products("Meals", "P9", "Tea", "3")
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 2
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNA2)(Sub(F)
+                                    Try
+                                        Type(F.DG1, F.Text1, 2, 0, "P9")
+                                        F.SCode.Text = "101"
+                                        F.NumInv.Text = "T'7"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_F WHERE NumInv = 'T''7'")))
+    End Sub
+
     ''' <summary>
     ''' A sale's quantity with the stock check on (Users_EmpChk(94), Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) off) and the
     ''' balance not loaded (Users_CheckL(Enum_CheckL.Balance_Stock) off) stays as typed: there is no balance to refuse it
