@@ -308,6 +308,7 @@ Public Class FrmQAA2
                 ' Linked stock rows are found by [UPrice] equal to the voucher Number, with
                 ' [NumInv] = 0 and an empty [CodeA].
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG.Item(0, Row.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 DG.Rows.RemoveAt(Row.Index)
                 Application.DoEvents()
 

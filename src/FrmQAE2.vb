@@ -282,6 +282,7 @@ Renumber_Stop:
                 ' Stock lines linked to a voucher carry its Number in UPrice, with NumInv 0 and an
                 ' empty CodeA.
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG(0, Row.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 DG.Rows.RemoveAt(Row.Index)
                 Application.DoEvents()
             Next

@@ -347,9 +347,12 @@ Public Class FrmSPA6
 
 
                 'قم بحذف الحركة من الجدول 
+                Err.Clear()
                 Call Data_Delete("ACC_D", " Where [Number] = " & DG(0, MyRow.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 '--- حذف السجلات التي تعود لهذه الفاتورة 
                 Call Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG(0, MyRow.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 '---
                 'قم بحذف السطر من DataGridView
                 DG.Rows.RemoveAt(MyRow.Index)

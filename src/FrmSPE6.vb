@@ -304,14 +304,15 @@ Public Class FrmSPE6
             Open_Net()
             ' For each selected row, the balance is removed first, then the ACC_D entry, then the
             ' Stock_D lines whose UPrice holds the same number. The row then leaves the grid
-            ' without a full reload.
+            ' without a full reload. A failed delete stops there with its message, and its row stays.
             Is_Del = True
             For Each RoWX As DataGridViewRow In DG.SelectedRows
                 RemoveMasterVouchersBalance(DG(0, RoWX.Index).Value)
-
+                Err.Clear()
                 Data_Delete("ACC_D", " Where [Number] = " & DG(0, RoWX.Index).Value)
-
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
                 Data_Delete("Stock_D", " Where [NumInv] = 0 And [CodeA] = '' And [UPrice] = " & DG(0, RoWX.Index).Value)
+                If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Exit For
 
                 DG.Rows.RemoveAt(RoWX.Index)
                 My.Application.DoEvents()

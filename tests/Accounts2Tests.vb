@@ -52,6 +52,45 @@ Public Class Accounts2Tests
     End Sub
 
     <Fact>
+    Public Sub Q2_Cash_Voucher_Whose_Stock_Lines_Cannot_Be_Deleted_Stays_Listed_With_The_Error()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Dim Listed(1) As Integer
+        Ui.When(Of FrmQAE2)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmQNE2)(Sub(F)
+                                Try
+                                    F.CodeD.Text = "101"
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 2, 0, "601")
+                                    AccountsTests.Type_Cell(F, F.DG, F.Text1, 1, 0, "15")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuQ2)
+        ' The stock lines' table out of reach, as a lost connection leaves it, so their delete fails.
+        FilesTests.Scalar("RENAME TABLE Stock_D TO Stock_D_Away")
+        Try
+            Ui.When(Of FrmQAE2)(Sub(F)
+                                    Listed(0) = F.DG.RowCount
+                                    F.DG.ClearSelection()
+                                    F.DG.Rows(F.DG.RowCount - 1).Selected = True
+                                    F.P03.PerformClick()
+                                    Listed(1) = F.DG.RowCount
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuQ2)
+        Finally
+            FilesTests.Scalar("RENAME TABLE Stock_D_Away TO Stock_D")
+        End Try
+        Assert.Contains(Ui.Messages, Function(M) M.Contains("Stock_D"))
+        Assert.Equal(Listed(0), Listed(1))
+    End Sub
+
+    <Fact>
     Public Sub Q3_Receipt_Needs_Account_Posts_And_Edit_Reposts()
         FilesTests.Open_Company("admin", "secret")
         Ui.Messages.Clear()

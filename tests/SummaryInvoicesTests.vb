@@ -260,6 +260,45 @@ Public Class SummaryInvoicesTests
         Assert.Equal(Before, After)
     End Sub
 
+    ''' <summary>I67: a payment whose voucher cannot be deleted (here a trigger refuses it) stays listed, and the error is shown.</summary>
+    <Fact>
+    Public Sub I67_Payment_Whose_Voucher_Delete_Fails_Stays_Listed_With_The_Error()
+        Login()
+        Dim Listed As Integer
+        Enter_Invoice(Ui.Start().MenuI61, "1041", "P9", Sub(F) Lines(F, {"Lunch", "2", "10"}))
+        Ui.When(Of FrmSPE6)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSQE6)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 3, 0, "P9")
+                                    PosTests.Type(F.DG, F.Text1, 5, 0, "5")
+                                    F.DG.CurrentCell = F.DG(11, 0)
+                                    AccountsTests.Raise(F, "DG_KeyDown", F.DG, New KeyEventArgs(Keys.Enter))
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI67)
+        Sql("CREATE TRIGGER ACC_D_Kept BEFORE DELETE ON ACC_D FOR EACH ROW SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'ACC_D is locked'")
+        Try
+            Ui.When(Of FrmSPE6)(Sub(F)
+                                    F.SNumDoc.Text = "P9"
+                                    F.P07.PerformClick()
+                                    F.DG.Rows(0).Selected = True
+                                    F.P03.PerformClick()
+                                    Listed = F.DG.RowCount
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI67)
+        Finally
+            Sql("DROP TRIGGER ACC_D_Kept")
+        End Try
+        Assert.Contains("ACC_D is locked", Ui.Messages)
+        Assert.Equal(1, Listed)
+    End Sub
+
     <Fact>
     Public Sub I62_Arabic_Purchases_Summary_Invoice_Asks_To_Confirm_Then_Posts()
         Login()
