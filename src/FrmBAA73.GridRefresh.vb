@@ -9,7 +9,9 @@ Partial Public Class FrmBAA73
     ''' amount, 3 VAT or code, 4 payment label, 5 service code, 6 payment number.
     ''' </summary>
     Private Sub Ref()
-        On Error Resume Next
+        ' Any runtime error, a failed query or conversion, is reported and the grid is then
+        ' emptied, so no partly filled grid is totalled.
+        On Error GoTo Ref_Err
         Dim I As Integer, Y As Integer
         Dim Chk As Boolean, Flag As Boolean
         Dim Check_Zero As String, Zero_Pay As String, NS As String, C_NS As Integer, NRw2 As Integer, NRw3 As Integer
@@ -206,7 +208,6 @@ Partial Public Class FrmBAA73
                         Chk = False
                     End If
                     If Chk Then
-                        On Error GoTo Ref_Err
                         Tot_Hsm = 0 : Tot_VAT = 0 : Tot_ExVAT = 0
                         ' One totals query per run. SolH is the discount, MVAT the tax, SolOther
                         ' the extras. SolD is the part paid in cash, SolPay - SolD the part paid
@@ -603,7 +604,6 @@ Partial Public Class FrmBAA73
                             End If
                             MyDR.Close()
                         End If
-                        On Error Resume Next
                     End If
                 End With
             Next

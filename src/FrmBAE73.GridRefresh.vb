@@ -12,10 +12,9 @@ Partial Public Class FrmBAE73
     ''' Column 5 is the service code "08", "09" or "10", and column 6 the payment code 0, 1 or 2.
     ''' </summary>
     Private Sub Ref()
-        ' Any runtime error skips to the next statement and the method keeps going. A failed query
-        ' or conversion therefore leaves a partly filled grid, and S_Enabled and SumNumbers still
-        ' run. Only a failure in a block's totals is reported, and the grid is then emptied.
-        On Error Resume Next
+        ' Any runtime error, a failed query or conversion, is reported and the grid is then
+        ' emptied, so no partly filled grid is totalled.
+        On Error GoTo Ref_Err
         Dim i As Integer
         Dim pp As String
         Dim Line As Integer
@@ -305,7 +304,6 @@ Partial Public Class FrmBAE73
                     End If
 
                     If Is_Find = True Then
-                        On Error GoTo Ref_Err
                         Val1 = 0
                         Val2 = 0
                         Val3 = 0
@@ -841,7 +839,6 @@ Partial Public Class FrmBAE73
                                 End If
                             End If
                         End If
-                        On Error Resume Next
                     End If
                     '
                     '======= Next ===========

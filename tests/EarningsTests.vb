@@ -139,6 +139,31 @@ Public Class EarningsTests
         Assert.Equal("1 29", T(3))
     End Sub
 
+    <Fact>
+    Public Sub B73_Z_Report_That_Cannot_Read_A_Category_Shows_The_Error_And_No_Lines()
+        Sale()
+        Dim Day = CDate(FilesTests.Scalar("SELECT MAX(Date) FROM Stock_F"))
+        Dim Rows As Integer = -1
+        Ui.Messages.Clear()
+        ' The day totalled afresh (no saved report picked) with the categories' table out of reach,
+        ' as a lost connection leaves it.
+        Ui.When(Of FrmBAE73)(Sub(F)
+                                 Try
+                                     F.SDate.Value = Day
+                                     F.NumInv.Text = ""
+                                     FilesTests.Scalar("RENAME TABLE Stock_W TO Stock_W_Away")
+                                     F.P07.PerformClick()
+                                     Rows = F.DG.RowCount
+                                 Finally
+                                     FilesTests.Scalar("RENAME TABLE Stock_W_Away TO Stock_W")
+                                     F.Close()
+                                 End Try
+                             End Sub)
+        Ui.Click(Ui.Start().MenuB73)
+        Assert.Contains(Ui.Messages, Function(M) M.Contains("Stock_W"))
+        Assert.Equal(0, Rows)
+    End Sub
+
     ''' <summary>Edits the Z report's first note with F2, as a user does, and gives the VAT total.</summary>
     Private Shared Function Note_VAT(ByVal F As Form, ByVal Text As String) As String
         Dim DG = CType(F.Controls.Find("DG", True)(0), DataGridView), Text1 = F.Controls.Find("Text1", True)(0)
