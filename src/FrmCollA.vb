@@ -17,6 +17,8 @@ Public Class FrmCollA
     '*************************************************
     Dim D_Maden, D_Daen As Double
     Dim F_Total, F_SolNet, F_SolH, F_SolOther, F_SolD As Double, F_SolPay, F_SolRet, F_MVAT, F_PayTime, F_Payment As Double
+    ' The run's first error: it ends the run and is shown at the end.
+    Dim Coll_Err As String = ""
     '*************************************************
     Private Function SqlText(ByVal Value As String) As String
         ' MySQL strings are escaped with MySqlHelper.EscapeString, while the other providers
@@ -27,9 +29,9 @@ Public Class FrmCollA
     '*************************************************
     '*************************************************
     Private Function Collecting(ByVal i As Integer) As Boolean
-        ' With On Error Resume Next, a failing query or a missing row skips only that statement
-        ' and the merge goes on. True can be returned even when some steps failed.
-        On Error Resume Next
+        ' A failing statement stops the merge before the invoice being absorbed is deleted, and
+        ' Coll_Err keeps its error. True can be returned when an earlier invoice was absorbed.
+        On Error GoTo Collecting_Err
         Collecting = False
         Dim Sql As String
         ' The condition excludes the target's own Number. Date, SP and Send are appended per
@@ -196,10 +198,14 @@ Public Class FrmCollA
         ' All DS1 tables are emptied so that the next call's fills do not append to this call's
         ' rows.
         DS1.Clear()
+        Exit Function
+Collecting_Err:
+        Coll_Err = Err.Description
+        DS1.Clear()
     End Function
     '*************************************************
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo CmdOk_Err
         If MsgBox(LMessage(34), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor : Open_Net()
             ' Both buttons stay disabled while running. DoEvents processes clicks, and a second
@@ -220,7 +226,7 @@ Public Class FrmCollA
             ' The designer's Maximum of 1000 is replaced by the actual invoice count.
             Bar1.Maximum = j : i = 0
             ' If the range is empty, j is 0 and the loop body never runs.
-            Do Until i > j - 1
+            Do Until i > j - 1 Or Coll_Err <> ""
                 If DatabaseType = DatabaseTypes.SQLServer Then
                     Adapt = New SqlDataAdapter("SELECT * FROM [ACC_D] Where [Number] = " & DS.Tables("Stock_F").Rows(i)("NumRec").ToString, GSQLConnection)
                     Adapt.Fill(DS, "ACC_D")
@@ -308,8 +314,13 @@ Public Class FrmCollA
             ' PassGo is set False on load and becomes True only after a confirmed run finishes.
             ' Cancel leaves it False.
             PassGo = True : CmdOk.Enabled = True
+            If Coll_Err <> "" Then MsgBox(Coll_Err, MsgBoxStyle.Critical, STitle)
             CmdCancel.Enabled = True : Me.Close()
         End If
+        Exit Sub
+CmdOk_Err:
+        If Coll_Err = "" Then Coll_Err = Err.Description
+        Resume Next
     End Sub
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
         Me.Close()

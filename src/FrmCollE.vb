@@ -24,9 +24,13 @@ Public Class FrmCollE
     Dim F_MVAT As Double
     Dim F_PayTime As Double
     Dim F_Payment As Double
+    ' The run's first error: it ends the run and is shown at the end.
+    Dim Coll_Err As String = ""
 
     Private Function Collecting(ByVal i As Integer) As Boolean
-        On Error Resume Next
+        ' A failing statement stops the merge before the invoice being absorbed is deleted, and
+        ' Coll_Err keeps its error.
+        On Error GoTo Collecting_Err
         Collecting = False
         Dim str As String = " Where [CodeInv] = " & CodeInv & _
                             " And [Number] <> " & DS.Tables("Stock_F").Rows(i)("Number").ToString & _
@@ -224,10 +228,14 @@ Public Class FrmCollE
             Application.DoEvents()
         Next
         DS1.Clear()
+        Exit Function
+Collecting_Err:
+        Coll_Err = Err.Description
+        DS1.Clear()
     End Function
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo CmdOk_Err
         If MsgBox(LMessage(34), vbQuestion + vbYesNo, STitle) = vbNo Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         Open_Net()
@@ -263,7 +271,7 @@ Public Class FrmCollE
         Dim RC As Integer = DS.Tables("Stock_F").Rows.Count
         Bar1.Maximum = RC
         Dim i As Integer = 0
-        While i <= RC - 1
+        While i <= RC - 1 And Coll_Err = ""
             'ACC_D
             If DatabaseType = DatabaseTypes.SQLServer Then
                 Adapt = New SqlClient.SqlDataAdapter("SELECT * FROM [ACC_D]" & _
@@ -378,7 +386,12 @@ Public Class FrmCollE
         PassGo = True
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
+        If Coll_Err <> "" Then MsgBox(Coll_Err, MsgBoxStyle.Critical, STitle)
         Me.Close()
+        Exit Sub
+CmdOk_Err:
+        If Coll_Err = "" Then Coll_Err = Err.Description
+        Resume Next
     End Sub
 
     Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click

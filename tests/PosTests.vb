@@ -229,6 +229,52 @@ Public Class PosTests
     End Sub
 
     ''' <summary>
+    ''' I2 collecting (FrmCollE) of two takeaway sales whose lines cannot be moved (here a trigger refuses the
+    ''' update): the error is shown, and no sale loses its lines.
+    ''' </summary>
+    <Fact>
+    Public Sub I2_Collecting_That_Cannot_Move_A_Line_Shows_The_Error_And_Keeps_The_Lines()
+        Login()
+        StockTests.Products("Meals", "P3", "Soup", "7", "P4", "Tea", "2")
+        Dim Lines = "SELECT COUNT(*) FROM Stock_G WHERE Number IN (SELECT Number FROM Stock_F WHERE CodeInv = 9)"
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 2
+                                F.P05.PerformClick() : F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        For Each Sale In {"P3 7", "P4 2"}
+            Dim S = Sale.Split(" "c)
+            Ui.When(Of FrmSNE2)(Sub(F)
+                                    Try
+                                        Type(F.DG1, F.Text1, 2, 0, S(0))
+                                        F.SCode.Text = "101"
+                                        F.PCash.Text = S(1)
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+        Next
+        Ui.Click(Ui.Start().MenuI2)
+        Dim Before = CStr(FilesTests.Scalar(Lines))
+        FilesTests.Scalar("CREATE TRIGGER Stock_G_Kept BEFORE UPDATE ON Stock_G FOR EACH ROW SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Stock_G is locked'")
+        Try
+            Ui.When(Of FrmSAE2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 2
+                                    F.P07.PerformClick()
+                                    F.P10.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmCollE)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            FilesTests.Scalar("DROP TRIGGER Stock_G_Kept")
+        End Try
+        Assert.Contains("Stock_G is locked", Ui.Messages)
+        Assert.Equal(Before, CStr(FilesTests.Scalar(Lines)))
+    End Sub
+
+    ''' <summary>
     ''' A sale's quantity with the stock check on (Users_EmpChk(94), Users_CheckL(Enum_CheckL.Can_Sell_Price_Less_BuyPrice) off) and the
     ''' balance not loaded (Users_CheckL(Enum_CheckL.Balance_Stock) off) stays as typed: there is no balance to refuse it
     ''' against.
