@@ -4,8 +4,9 @@ Partial Module Module4
     Public Sub Remove_Moving_Items(ByVal Send As Boolean, ByVal BCode As String, _
     ByVal FStock As String, ByVal TStock As String, ByVal Mensure As String, ByVal SColor As String, _
     ByVal SType As String, ByVal Qty As Double)
-        ' Failing statements are skipped silently, so no error ever reaches the caller.
-        On Error Resume Next
+        ' An error stops the reversal before anything further is saved: DS is cleared and the
+        ' error is passed on to the caller.
+        On Error GoTo Moving_Failed
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS) '- Read the selected Item
         If DS.Tables("Stock_A").Rows.Count > 0 Then
             Read_Stock_A()
@@ -110,6 +111,11 @@ Partial Module Module4
             UpDate_Stock_A_B(BCode, TStock, Mensure)
         End If
         DS.Clear()
+        Exit Sub
+Moving_Failed:
+        Dim MovingError As Exception = Err.GetException()
+        DS.Clear()
+        Throw MovingError
     End Sub
 
     ''' <summary>

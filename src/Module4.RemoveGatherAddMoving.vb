@@ -134,7 +134,9 @@ Partial Module Module4
     Public Sub Add_Moving_Items(ByVal Send As Boolean, ByVal BCode As String, ByVal FStock As String, ByVal TStock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double)
 
         ' إكمال في المستودع
-        On Error Resume Next
+        ' An error stops the move before anything further is saved: DS is cleared and the error
+        ' is passed on to the caller.
+        On Error GoTo Moving_Failed
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         If DS.Tables("Stock_A").Rows.Count > 0 Then
 
@@ -247,6 +249,10 @@ Partial Module Module4
         End If
         ' Empties the shared DS for the next call.
         DS.Clear()
-
+        Exit Sub
+Moving_Failed:
+        Dim MovingError As Exception = Err.GetException()
+        DS.Clear()
+        Throw MovingError
     End Sub
 End Module

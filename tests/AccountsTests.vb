@@ -152,6 +152,38 @@ Public Class AccountsTests
         Assert.Equal(Posted, Accounts2Tests.Net("101", "301", "3"))
     End Sub
 
+    ''' <summary>Z2's rebuild of the balances shows the error of a transfer whose move it cannot save (here a trigger refuses it).</summary>
+    <Fact>
+    Public Sub Z2_Rebuild_Shows_The_Error_Of_A_Transfer_It_Cannot_Save()
+        PosTests.Login()
+        Ui.Add(Of FrmCAE6, FrmCNE6)(Ui.Start().MenuC6, "Stock_V", "Kitchen")
+        Ui.When(Of FrmSAE4)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE4)(Sub(F)
+                                Try
+                                    PosTests.Type(F.DG, F.Text1, 2, 0, "P1")
+                                    PosTests.Type(F.DG, F.ACombo1, 10, 0, "Kitchen")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI4)
+        FilesTests.Scalar("CREATE TRIGGER Stock_B_Kept BEFORE UPDATE ON Stock_B FOR EACH ROW IF NEW.Stock = 'Kitchen' And NEW.UNumIn1 <> 0 THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Stock_B is locked'; END IF")
+        Try
+            Ui.When(Of FrmStrE)(Sub(F)
+                                    F.CmdOk.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.Click(Ui.Start().MenuZ2)
+        Finally
+            FilesTests.Scalar("DROP TRIGGER Stock_B_Kept")
+        End Try
+        Assert.Contains("Stock_B is locked", Ui.Messages)
+    End Sub
+
     <Fact>
     Public Sub Q1_Arabic_Voucher_Saves()
         FilesTests.Open_Company("admin", "secret")
