@@ -2,11 +2,11 @@ Partial Module Module4
     ''' <summary>
     ''' Reverses one stock movement of item BCode: CodeInv 0 undoes a write-off, 1 undoes a purchase
     ''' and 2 undoes a unit conversion. The U-prefixed totals always change, but the others change
-    ''' only when Send is True. Errors are skipped by On Error Resume Next, so later steps still
-    ''' run.
+    ''' only when Send is True. An error stops the reversal before anything further is saved: DS
+    ''' is cleared and the error is passed on to the caller.
     ''' </summary>
     Public Sub Remove_Balance_Items(ByVal CodeInv As Byte, TTotal2 As Double, SolOther As Double, ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal Money As String, ByVal SolM As Double, NumInv As Integer)
-        On Error Resume Next
+        On Error GoTo Remove_Failed
         Dim Totalo As Double
         Totalo = 0
         ' Quotes in the code are doubled to keep the SQL literal intact. If no item row is found,
@@ -123,5 +123,10 @@ Partial Module Module4
             UpDate_Stock_A_B(BCode, Stock, Mensure)
         End If
         DS.Clear()
+        Exit Sub
+Remove_Failed:
+        Dim RemoveError As Exception = Err.GetException()
+        DS.Clear()
+        Throw RemoveError
     End Sub
 End Module

@@ -13,7 +13,9 @@ Partial Module Module4
     Public Sub Remove_Gather_Items(ByVal Send As Boolean, ByVal BCode As String, ByVal Stock As String, ByVal Mensure As String, ByVal SColor As String, ByVal SType As String, ByVal Qty As Double, ByVal Total As Double, ByVal Gather As Boolean, ByVal Money As String, ByVal SolM As Double, ByVal NumInv As Integer)
 
         ' حذف من المخزن 
-        On Error Resume Next
+        ' An error stops the reversal before anything further is saved: DS is cleared and the
+        ' error is passed on to the caller.
+        On Error GoTo Remove_Failed
         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & Replace(BCode, "'", "''") & "'", "Stock_A", DS)
         ' An unknown code changes nothing; only DS is cleared.
         If DS.Tables("Stock_A").Rows.Count > 0 Then
@@ -122,7 +124,11 @@ Partial Module Module4
         End If
         ' DS is module level and shared across calls, so its tables are emptied before leaving.
         DS.Clear()
-
+        Exit Sub
+Remove_Failed:
+        Dim RemoveError As Exception = Err.GetException()
+        DS.Clear()
+        Throw RemoveError
     End Sub
 
     ''' <summary>
