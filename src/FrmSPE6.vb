@@ -304,7 +304,8 @@ Public Class FrmSPE6
             Open_Net()
             ' For each selected row, the balance is removed first, then the ACC_D entry, then the
             ' Stock_D lines whose UPrice holds the same number. The row then leaves the grid
-            ' without a full reload. A failed delete stops there with its message, and its row stays.
+            ' without a full reload. A failed delete stops there with its message, and its row
+            ' stays.
             Is_Del = True
             For Each RoWX As DataGridViewRow In DG.SelectedRows
                 RemoveMasterVouchersBalance(DG(0, RoWX.Index).Value)
