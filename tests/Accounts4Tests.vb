@@ -41,6 +41,9 @@ Public Class Accounts4Tests
             Ui.Click(Ui.Start().MenuA1)
         Next
         Call Scalar(FilesTests.Company, "UPDATE Stock_V SET Name = 'Joe''s Store'")
+        ' An employee with no leaving date goes over too.
+        Call Scalar(FilesTests.Company, "INSERT INTO Employee (Mos, Code, NameE, JoiningDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
+                    "VALUES (0, 'E903', 'Emp 903', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
@@ -76,12 +79,14 @@ Public Class Accounts4Tests
             Assert.Matches("^([1-9]\d*)/\1$", Scalar(NextYear, "SELECT CONCAT(ROUND(SUM(Maden)), '/', ROUND(SUM(Daen))) FROM ACC_E WHERE Note = 'Open Balance'"))
             Assert.Equal("6:2", Scalar(NextYear, "SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'O''Neil Supplies'"))
             Assert.Equal("Joe's Store", Scalar(NextYear, "SELECT GROUP_CONCAT(Name) FROM Stock_V"))
+            Assert.Equal("Emp 903", Scalar(NextYear, "SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E903' AND LeavingDate IS NULL"))
             ' Open Database lists it.
             Dim Listed As Boolean
             Ui.When(Of FrmOpenE)(Sub(F) Listed = F.DG.Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(2).Value) = NextYear))
             FilesTests.Open_Company("admin", "secret")
             Assert.True(Listed)
         Finally
+            Call Scalar(FilesTests.Company, "DELETE FROM Employee WHERE Code = 'E903'")
             Using C As New MySqlConnection(Server)
                 C.Open()
                 Call New MySqlCommand("DROP DATABASE IF EXISTS " & NextYear, C).ExecuteNonQuery()

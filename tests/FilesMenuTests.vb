@@ -207,8 +207,9 @@ Public Class FilesMenuTests
             Exec("INSERT INTO Employee (Mos, Code, NameE, JoiningDate, LeavingDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
                  "VALUES (0, 'E" & N & "', 'Emp " & N & "', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
         Next
-        ' An employee with an empty Mos and Salary is copied too.
+        ' An employee with an empty Mos and Salary is copied too, and employees with no leaving date.
         Exec("UPDATE Employee SET Mos = NULL, Salary = NULL WHERE Code = 'E901'")
+        Exec("UPDATE Employee SET LeavingDate = NULL WHERE Code IN ('E901', 'E902')")
         Dim Db = IO.Path.Combine(Dir, "copy.db")
         FileAnswer(Main.SaveFileDialog1, Db)
         Ui.Click(Main.MenuF8)
