@@ -163,8 +163,8 @@ Public Class FrmNDocA
 
                 If CreateDatabase(SFile.Text, Folder.Text) = True Then
                     PassGo = False
-                    ' Retries until GeneralConnection sets PassGo True for the new database. There
-                    ' is no attempt limit.
+                    ' Retries until GeneralConnection sets PassGo True for the new database, or the
+                    ' user answers Cancel.
                     Do While PassGo = False
                         GeneralConnection(SFile.Text)
                         If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
@@ -212,7 +212,9 @@ Public Class FrmNDocA
                 PassGo = False
                 Do While PassGo = False
                     GeneralConnection(Folder.Text & SFile.Text & ".DAT")
+                    If Not PassGo AndAlso MsgBox("تعذر الاتصال بقاعدة البيانات", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                 Loop
+                If Not PassGo Then GeneralConnection(DataName) : Me.Cursor = Cursors.Default : Exit Sub
 
                 ' These tables are emptied completely.
                 Data_Delete("Emp_B", "")

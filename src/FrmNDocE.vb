@@ -114,8 +114,8 @@ Public Class FrmNDocE
             If DatabaseType = DatabaseTypes.SQLServer Then
                 If CreateDatabase(SFile.Text, Folder.Text) Then
                     PassGo = False
-                    ' Only GeneralConnection can set PassGo inside this loop, so it ends only once
-                    ' the new database accepts a connection.
+                    ' The loop ends once the new database accepts a connection, or when the user
+                    ' answers Cancel.
                     Do Until PassGo
                         GeneralConnection(SFile.Text, False)
                         If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
@@ -153,7 +153,9 @@ Public Class FrmNDocE
                 PassGo = False
                 Do Until PassGo
                     GeneralConnection(Folder.Text & SFile.Text & ".DAT", False)
+                    If Not PassGo AndAlso MsgBox("Cannot connect to the database.", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, STitle) = MsgBoxResult.Cancel Then Exit Do
                 Loop
+                If Not PassGo Then GeneralConnection(DataName, False) : Me.Cursor = Cursors.Default : Exit Sub
                 Data_Delete("Emp_B", "")
                 Data_Delete("Emp_C", "")
                 Data_Delete("ACC_D", "")
