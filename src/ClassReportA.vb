@@ -127,6 +127,7 @@ Public Class ClassReportA
             End If
 
         Catch ex As Exception
+            ReportCon.Close()
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, STitle)
 
         End Try

@@ -52,7 +52,7 @@ Public Class ClassReportE
                     Str2 &= CStr(mdlConnection.Users_Check(i)) & ", "
                 Next
                 ' ReportCon stays open across the delete, insert, update and fill, and is closed
-                ' only after the fill.
+                ' after the fill, or in the Catch when one of them fails.
                 mdlConnection.ReportCon.Open()
                 Data_Report_Delete("Constants", "")
                 ' Values pair with columns by position only, so a new column needs its value at
@@ -148,6 +148,7 @@ Public Class ClassReportE
             End If
             Exit Sub
         Catch ex1 As Exception
+            mdlConnection.ReportCon.Close()
             MsgBox(ex1.Message, MsgBoxStyle.Exclamation, mdlConnection.STitle)
             Exit Sub
         Finally
