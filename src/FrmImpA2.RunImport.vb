@@ -13,8 +13,9 @@ Partial Public Class FrmImpA2
 
 #Region " كود الزر النهائي إستيراد البيانات "
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo Import_Fail
         Import_Err = ""
+        Dim Last_Err As Integer
         Dim Dest_File As String = Dest_FileName()
         If MsgBox(LMessage(16), MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.Yes Then
             Me.Cursor = Cursors.WaitCursor
@@ -56,12 +57,12 @@ Partial Public Class FrmImpA2
                         AccessConnection.Close()
                         Dim LTrans As Object = CreateObject("JRO.JetEngine")
                         If File.Exists(Application.StartupPath & "\" & "Compact_db1.mdb") Then File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
-                        Err.Clear()
+                        Last_Err = 0
                         LTrans.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\" & "Compact_db1.mdb")
-                        If Err.Number = 0 And File.Exists(Application.StartupPath & "\" & "Compact_db1.mdb") Then
+                        If Last_Err = 0 And File.Exists(Application.StartupPath & "\" & "Compact_db1.mdb") Then
                             File.Delete(DataName)
                             LTrans.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\" & "Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
-                            If Err.Number = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
+                            If Last_Err = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\" & "Compact_db1.mdb")
                         End If
                         GeneralConnection(DataName, False)
                     End If
@@ -98,7 +99,6 @@ Partial Public Class FrmImpA2
                     tMySQLConnection.Open()
                 End If
             End If
-            If Err.Number <> 0 Then Import_Err = Err.Description
             Dim I As Integer, II As Integer, III As Integer
             tData_UpDate("ACC_E", "[NumInv] = 0", "")
             '_____________ ACC
@@ -814,9 +814,9 @@ Partial Public Class FrmImpA2
                             End If
                             DS.Tables("ACC_D").Clear()
                         End If
-                        Err.Clear()
+                        Last_Err = 0
                         Add_Remove_Stock_F(True, 0)
-                        If Err.Number <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
+                        If Last_Err <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
                         Data_Delete("Stock_I", " Where [Number] = " & t_NumInv)
                     End If
                     DS.Tables("Stock_F").Clear()
@@ -1039,6 +1039,11 @@ Partial Public Class FrmImpA2
             CmdEdit.Enabled = True : CmdServer.Enabled = True : CmdOk.Enabled = True : CmdCancel.Enabled = True
             Me.Close()
         End If
+        Exit Sub
+Import_Fail:
+        If Import_Err = "" Then Import_Err = Err.Description
+        Last_Err = Err.Number
+        Resume Next
     End Sub
 #End Region
 End Class

@@ -17,8 +17,9 @@ Partial Public Class FrmImpE2
     Private Import_Err As String = ""
 
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo Import_Fail
         Import_Err = ""
+        Dim Last_Err As Integer
         Dim tDest_FileName As String = Dest_FileName()
 
         If MsgBox(LMessage(16), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) <> MsgBoxResult.Yes Then Exit Sub
@@ -67,12 +68,12 @@ Partial Public Class FrmImpE2
                     Dim Jet
                     Jet = CreateObject("JRO.JetEngine")
                     If File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
-                    Err.Clear()
+                    Last_Err = 0
                     Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb")
-                    If Err.Number = 0 And File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then
+                    If Last_Err = 0 And File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then
                         File.Delete(DataName)
                         Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
-                        If Err.Number = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
+                        If Last_Err = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
                     End If
                     GeneralConnection(DataName, False)
                 End If
@@ -113,7 +114,6 @@ Partial Public Class FrmImpE2
                 tMySQLConnection.Open()
             End If
         End If
-        If Err.Number <> 0 Then Import_Err = Err.Description
         '================================================================================ Accounts Table
         tData_UpDate("ACC_E", "[NumInv] = 0")
         Label1.Text = "Import Accounts Table ..."
@@ -841,9 +841,9 @@ Partial Public Class FrmImpE2
                         If DS.Tables("ACC_D").Rows.Count = 0 Then NumQ = Add_Rec_Empty(12, "ACC_D")
                         DS.Tables("ACC_D").Clear()
                     End If
-                    Err.Clear()
+                    Last_Err = 0
                     Add_Remove_Stock_F(True, 0)
-                    If Err.Number <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
+                    If Last_Err <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
                     Data_Delete("Stock_I", " Where [Number] = " & t_NumInv)
                 End If
                 DS.Tables("Stock_F").Clear()
@@ -1080,6 +1080,11 @@ Partial Public Class FrmImpE2
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
         Close()
+        Exit Sub
+Import_Fail:
+        If Import_Err = "" Then Import_Err = Err.Description
+        Last_Err = Err.Number
+        Resume Next
     End Sub
 
 End Class
