@@ -878,6 +878,8 @@ Partial Public Class FrmImpA2
                         End If
                     Next II
                     tRead_To_DataSet("Select * From Stock_G Where [Number] = " & tDS.Tables("Stock_F").Rows(I).Item("Number").ToString & " And [TypeE] = '' Order By [Num]", "Stock_G", tDS)
+                    ' The same lines in DS too, where Add_To_Data reads a line's Stock_D row.
+                    tRead_To_DataSet("Select * From Stock_G Where [Number] = " & tDS.Tables("Stock_F").Rows(I).Item("Number").ToString & " And [TypeE] = '' Order By [Num]", "Stock_G", DS)
                     For II = 0 To tDS.Tables("Stock_G").Rows.Count - 1
                         Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = " & "'" & tDS.Tables("Stock_G").Rows(II).Item("Code").ToString & "'", "Stock_A", DS)
                         If CBool(DS.Tables("Stock_A").Rows(0).Item("Gather").ToString) Then
@@ -904,6 +906,7 @@ Partial Public Class FrmImpA2
                         NumP = NumP + 1
                     Next II
                     tDS.Tables("Stock_G").Clear()
+                    DS.Tables("Stock_G").Clear()
                     tData_UpDate("Stock_F", "[SP] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(I).Item("Number").ToString)
                     ' Data_Delete Invoice AFtEr Ready == > 21 = Set
                     If Users_Check(21) = True Then

@@ -907,6 +907,8 @@ Partial Public Class FrmImpE2
                 Next
 
                 tRead_To_DataSet("Select * From Stock_G Where [Number] = " & tDS.Tables("Stock_F").Rows(i).Item("Number").ToString() & " And [TypeE] = '' Order By [Num]", "Stock_G")
+                ' The same lines in DS too, where Add_To_Data reads a line's Stock_D row.
+                tRead_To_DataSet("Select * From Stock_G Where [Number] = " & tDS.Tables("Stock_F").Rows(i).Item("Number").ToString() & " And [TypeE] = '' Order By [Num]", "Stock_G", DS)
                 For j = 0 To tDS.Tables("Stock_G").Rows.Count - 1
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_G").Rows(j).Item("Code").ToString() & "'", "Stock_A")
                     If DS.Tables("Stock_A").Rows(0).Item("Gather").ToString() Then
@@ -933,6 +935,7 @@ Partial Public Class FrmImpE2
                     NumP += 1
                 Next
                 tDS.Tables("Stock_G").Clear()
+                DS.Tables("Stock_G").Clear()
 
                 tData_UpDate("Stock_F", "[SP] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(i).Item("Number").ToString())
                 If Users_Check(21) = True Then
