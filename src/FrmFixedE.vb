@@ -16,6 +16,9 @@ Public Class FrmFixedE
                 ' unchecked. The width typed for it is overwritten here.
                 If List1.GetItemChecked(I) = False Then
                     List3.Items(I) = 0
+                ElseIf Val(List3.Items(I) & "") <= 0 Then
+                    ' A checked column with no width (hidden until now) takes its default width.
+                    List3.Items(I) = Val(Data_Command("SELECT [Def_Field_Width] FROM [List] Where [Table_Number] = @P0 And [Serial_Number] = @P1", T_NumRec, I + 1).ExecuteScalar() & "")
                 End If
                 ' Quotes are doubled for the SQL literal. The width goes in unquoted, so List3
                 ' must hold a number. Item 0 updates Serial_Number 1.
@@ -154,8 +157,8 @@ Public Class FrmFixedE
     End Sub
 
     Private Sub Field_Width_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Field_Width.TextChanged
-        ' Val gives 0 for empty or "-" text, so a cleared box saves width 0, which loads back
-        ' unchecked.
+        ' Val gives 0 for empty or "-" text. A checked column left at 0 is saved at its default
+        ' width.
         List3.Items(List3.SelectedIndex) = Val(Field_Width.Text)
     End Sub
 

@@ -17,8 +17,9 @@ Partial Public Class FrmImpE2
     Private Import_Err As String = ""
 
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
-        On Error Resume Next
+        On Error GoTo Import_Fail
         Import_Err = ""
+        Dim Last_Err As Integer
         Dim tDest_FileName As String = Dest_FileName()
 
         If MsgBox(LMessage(16), MsgBoxStyle.YesNo + MsgBoxStyle.Question, STitle) <> MsgBoxResult.Yes Then Exit Sub
@@ -67,12 +68,12 @@ Partial Public Class FrmImpE2
                     Dim Jet
                     Jet = CreateObject("JRO.JetEngine")
                     If File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
-                    Err.Clear()
+                    Last_Err = 0
                     Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb")
-                    If Err.Number = 0 And File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then
+                    If Last_Err = 0 And File.Exists(Application.StartupPath & "\Compact_db1.mdb") Then
                         File.Delete(DataName)
                         Jet.CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Compact_db1.mdb", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataName)
-                        If Err.Number = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
+                        If Last_Err = 0 And File.Exists(DataName) Then File.Delete(Application.StartupPath & "\Compact_db1.mdb")
                     End If
                     GeneralConnection(DataName, False)
                 End If
@@ -113,7 +114,6 @@ Partial Public Class FrmImpE2
                 tMySQLConnection.Open()
             End If
         End If
-        If Err.Number <> 0 Then Import_Err = Err.Description
         '================================================================================ Accounts Table
         tData_UpDate("ACC_E", "[NumInv] = 0")
         Label1.Text = "Import Accounts Table ..."
@@ -841,9 +841,9 @@ Partial Public Class FrmImpE2
                         If DS.Tables("ACC_D").Rows.Count = 0 Then NumQ = Add_Rec_Empty(12, "ACC_D")
                         DS.Tables("ACC_D").Clear()
                     End If
-                    Err.Clear()
+                    Last_Err = 0
                     Add_Remove_Stock_F(True, 0)
-                    If Err.Number <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
+                    If Last_Err <> 0 Then DS.Tables("Stock_F").Clear() : Continue For
                     Data_Delete("Stock_I", " Where [Number] = " & t_NumInv)
                 End If
                 DS.Tables("Stock_F").Clear()
@@ -907,6 +907,8 @@ Partial Public Class FrmImpE2
                 Next
 
                 tRead_To_DataSet("Select * From Stock_G Where [Number] = " & tDS.Tables("Stock_F").Rows(i).Item("Number").ToString() & " And [TypeE] = '' Order By [Num]", "Stock_G")
+                ' The same lines in DS too, where Add_To_Data reads a line's Stock_D row.
+                tRead_To_DataSet("Select * From Stock_G Where [Number] = " & tDS.Tables("Stock_F").Rows(i).Item("Number").ToString() & " And [TypeE] = '' Order By [Num]", "Stock_G", DS)
                 For j = 0 To tDS.Tables("Stock_G").Rows.Count - 1
                     Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & tDS.Tables("Stock_G").Rows(j).Item("Code").ToString() & "'", "Stock_A")
                     If DS.Tables("Stock_A").Rows(0).Item("Gather").ToString() Then
@@ -933,6 +935,7 @@ Partial Public Class FrmImpE2
                     NumP += 1
                 Next
                 tDS.Tables("Stock_G").Clear()
+                DS.Tables("Stock_G").Clear()
 
                 tData_UpDate("Stock_F", "[SP] = " & tChange_To_String(True), " Where [Number] = " & tDS.Tables("Stock_F").Rows(i).Item("Number").ToString())
                 If Users_Check(21) = True Then
@@ -1080,6 +1083,11 @@ Partial Public Class FrmImpE2
         CmdOk.Enabled = True
         CmdCancel.Enabled = True
         Close()
+        Exit Sub
+Import_Fail:
+        If Import_Err = "" Then Import_Err = Err.Description
+        Last_Err = Err.Number
+        Resume Next
     End Sub
 
 End Class

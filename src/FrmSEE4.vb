@@ -129,7 +129,7 @@ Public Class FrmSEE4
 
         Call Close_Net()
         Me.Cursor = Cursors.Default
-
+        If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
     End Sub
     '*****************************************************************************************************
     Private Sub Majed()
@@ -205,7 +205,8 @@ Public Class FrmSEE4
 
             WXD = MsgBox(LMessage(17), MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel, STitle)
 
-            ' Cancel keeps the form open. Any other answer closes it, and only Yes saves first.
+            ' Cancel keeps the form open. Any other answer closes it, and only Yes saves first (a
+            ' failed save keeps it open).
             If WXD = vbCancel Then
                 Exit Sub
             Else

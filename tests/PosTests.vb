@@ -157,6 +157,41 @@ Public Class PosTests
         Assert.Equal("P1", Picked)
     End Sub
 
+    ''' <summary>I5 in either language: a product whose DefType is empty takes its second unit when its code is typed.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I5_Product_With_An_Empty_DefType_Takes_Its_Second_Unit(ByVal Lang As Byte)
+        Login()
+        Dim Unit As String = ""
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Card = Sub(F As Form, DG As DataGridView, Text1 As TextBox)
+                       Try
+                           Type(DG, Text1, 2, 0, "P2")
+                           Unit = DG(9, 0).Value
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        FilesTests.Scalar("UPDATE Stock_A SET DefType = NULL WHERE Code = 'P2'")
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA5)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNA5)(Sub(F) Card(F, F.DG, F.Text1))
+            Else
+                Ui.When(Of FrmSAE5)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNE5)(Sub(F) Card(F, F.DG, F.Text1))
+            End If
+            Ui.Click(Ui.Start().MenuI5)
+        Finally
+            xLang = 1
+            FilesTests.Scalar("UPDATE Stock_A SET DefType = 1 WHERE Code = 'P2'")
+        End Try
+        Assert.Equal("Box", Unit)
+    End Sub
+
     <Fact>
     Public Sub I5_Quote_Saves_Its_Lines()
         Login()
@@ -226,6 +261,119 @@ Public Class PosTests
         Assert.Equal("1", CStr(FilesTests.Scalar("SELECT COUNT(*)" & Inv)))
         Assert.Equal("0", CStr(FilesTests.Scalar("SELECT Maden - (SELECT SUM(Maden) FROM ACC_E WHERE Number = D.Number) + 0 FROM ACC_D D WHERE Number = (SELECT NumRec" & Inv & ")")))
         Assert.Equal("1", CStr(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_D WHERE CodeB = 'P3' AND NumInv = (SELECT Number" & Inv & ")")))
+    End Sub
+
+    ''' <summary>I2: a sale the database will not take whole (a typed customer name longer than its column) says so instead of passing as saved, in both languages.</summary>
+    <Fact>
+    Public Sub I2_A_Save_The_Database_Refuses_Is_Reported()
+        Login()
+        StockTests.Products("Meals", "P9", "Tea", "3")
+        Dim Sell = Sub(F As Form, DG1 As DataGridView, Text1 As Control)
+                       Try
+                           Type(DG1, Text1, 2, 0, "P9")
+                           F.Controls.Find("SCode", True)(0).Text = "101"
+                           F.Controls.Find("Customer", True)(0).Text = New String("x"c, 150)
+                           F.Controls.Find("PCash", True)(0).Text = "3"
+                           CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 1
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE2)(Sub(F) Sell(F, F.DG1, F.Text1))
+        Ui.Click(Ui.Start().MenuI2)
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 1
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNA2)(Sub(F) Sell(F, F.DG1, F.Text1))
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(2, Ui.Messages.Where(Function(M) M.Contains("too long")).Count())
+    End Sub
+
+    ''' <summary>I2, Arabic: a takeaway sale keeps a typed invoice number that holds a quote.</summary>
+    <Fact>
+    Public Sub I2_Arabic_Sale_Keeps_An_Invoice_Number_With_A_Quote()
+        Login()
+        StockTests.Products("Meals", "P9", "Tea", "3")
+        xLang = 0
+        Try
+            Ui.When(Of FrmSAA2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 2
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNA2)(Sub(F)
+                                    Try
+                                        Type(F.DG1, F.Text1, 2, 0, "P9")
+                                        F.SCode.Text = "101"
+                                        F.NumInv.Text = "T'7"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Equal(1L, CLng(FilesTests.Scalar("SELECT COUNT(*) FROM Stock_F WHERE NumInv = 'T''7'")))
+    End Sub
+
+    ''' <summary>
+    ''' I2 collecting (FrmCollE) of two takeaway sales whose lines cannot be moved (here a trigger refuses the
+    ''' update): the error is shown, and no sale loses its lines.
+    ''' </summary>
+    <Fact>
+    Public Sub I2_Collecting_That_Cannot_Move_A_Line_Shows_The_Error_And_Keeps_The_Lines()
+        Login()
+        StockTests.Products("Meals", "P3", "Soup", "7", "P4", "Tea", "2")
+        Dim Lines = "SELECT COUNT(*) FROM Stock_G WHERE Number IN (SELECT Number FROM Stock_F WHERE CodeInv = 9)"
+        Ui.When(Of FrmSAE2)(Sub(F)
+                                F.CodeInv.SelectedIndex = 2
+                                F.P05.PerformClick() : F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        For Each Sale In {"P3 7", "P4 2"}
+            Dim S = Sale.Split(" "c)
+            Ui.When(Of FrmSNE2)(Sub(F)
+                                    Try
+                                        Type(F.DG1, F.Text1, 2, 0, S(0))
+                                        F.SCode.Text = "101"
+                                        F.PCash.Text = S(1)
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+        Next
+        Ui.Click(Ui.Start().MenuI2)
+        Dim Before = CStr(FilesTests.Scalar(Lines))
+        FilesTests.Scalar("CREATE TRIGGER Stock_G_Kept BEFORE UPDATE ON Stock_G FOR EACH ROW SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Stock_G is locked'")
+        Try
+            Ui.When(Of FrmSAE2)(Sub(F)
+                                    F.CodeInv.SelectedIndex = 2
+                                    F.P07.PerformClick()
+                                    F.P10.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmCollE)(Sub(F) F.CmdOk.PerformClick())
+            Ui.Click(Ui.Start().MenuI2)
+        Finally
+            FilesTests.Scalar("DROP TRIGGER Stock_G_Kept")
+        End Try
+        Assert.Contains("Stock_G is locked", Ui.Messages)
+        Assert.Equal(Before, CStr(FilesTests.Scalar(Lines)))
     End Sub
 
     ''' <summary>
