@@ -473,4 +473,53 @@ Public Class Pos2Tests
         Assert.Single(Ui.Messages)
     End Sub
 
+    ''' <summary>
+    ''' I3 in either language where the regional order puts the month first: a card reopened from the
+    ''' list and saved again keeps its lines' dates, a day after the 12th too, and tells of no error.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I3_Saved_Again_With_Month_First_Dates_Keeps_Line_Dates(ByVal Lang As Byte)
+        PosTests.Login()
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Dim Last = "(SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 6)"
+        Dim List = Sub(F As Form, DG As DataGridView, P As ToolStripButton)
+                       If DG.RowCount > 0 Then DG.CurrentCell = DG.Rows(DG.RowCount - 1).Cells(1)
+                       P.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Card = Sub(F As Form, DG1 As DataGridView, Text1 As TextBox, Save As Button)
+                       Try
+                           If DG1(2, 0).Value = "" Then PosTests.Type(DG1, Text1, 2, 0, "P1")
+                           Save.PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        xLang = Lang
+        Ui.Checks(True, 12)
+        Try
+            ' Saved new, its line dated 13 May and 14 June, then reopened and saved again.
+            For Each Edit In {False, True}
+                If Edit Then
+                    FilesTests.Scalar("UPDATE Stock_G SET Date1 = '2026-05-13', Date2 = '2026-06-14' WHERE Number = " & Last)
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                End If
+                If Lang = 0 Then
+                    Ui.When(Of FrmSAA3)(Sub(F) List(F, F.DG, If(Edit, F.P04, F.P05)))
+                    Ui.When(Of FrmSNA3)(Sub(F) Card(F, F.DG1, F.Text1, F.CmdSave))
+                Else
+                    Ui.When(Of FrmSAE3)(Sub(F) List(F, F.DG, If(Edit, F.P04, F.P05)))
+                    Ui.When(Of FrmSNE3)(Sub(F) Card(F, F.DG1, F.Text1, F.CmdSave))
+                End If
+                Ui.Click(Ui.Start().MenuI3)
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Ui.Checks(False, 12)
+            xLang = 1
+        End Try
+        Assert.Empty(Ui.Messages)
+        Assert.Equal("2026-05-13 2026-06-14", Sql("SELECT CONCAT_WS(' ', DATE(Date1), DATE(Date2)) FROM Stock_G WHERE Number = " & Last))
+    End Sub
+
 End Class

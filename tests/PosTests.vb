@@ -221,6 +221,56 @@ Public Class PosTests
     End Sub
 
     ''' <summary>
+    ''' I5 where the regional order puts the month first: a quote reopened from the list and made an
+    ''' invoice (saved first) keeps its line's dates, a day after the 12th too, on both.
+    ''' </summary>
+    <Fact>
+    Public Sub I5_Reopened_Quote_Keeps_Line_Dates_With_Month_First_Dates()
+        Login()
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Ui.When(Of FrmSAE5)(Sub(F)
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE5)(Sub(F)
+                                Try
+                                    F.TSale.SelectedIndex = 0
+                                    Type(F.DG, F.Text1, 2, 0, "P1")
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuI5)
+        Dim Dates = "SELECT CONCAT_WS(' ', DATE(Date1), DATE(Date2)) FROM Stock_G WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = "
+        FilesTests.Scalar("UPDATE Stock_G SET Date1 = '2026-05-13', Date2 = '2026-06-14' WHERE Number = (SELECT MAX(Number) FROM Stock_F WHERE CodeInv = 4)")
+        Ui.Messages.Clear()
+        Ui.When(Of FrmSAE5)(Sub(F)
+                                F.DG.CurrentCell = F.DG.Rows(F.DG.RowCount - 1).Cells(1)
+                                F.P04.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmSNE5)(Sub(F)
+                                Try
+                                    F.CmdInv.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.When(Of FrmSNE1)(Sub(F) F.Close())
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Ui.Click(Ui.Start().MenuI5)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+        ' Only the question whether to make the invoice.
+        Assert.Single(Ui.Messages)
+        Assert.Equal("2026-05-13 2026-06-14", CStr(FilesTests.Scalar(Dates & "4)")))
+        Assert.Equal("2026-05-13 2026-06-14", CStr(FilesTests.Scalar(Dates & "0)")))
+    End Sub
+
+    ''' <summary>
     ''' I2 collecting (FrmCollA) of three table sales, P1 and P2, P3, and P2: the merged voucher's header
     ''' keeps the sum of all its entries, and the price row of the moved P3 line stays on the merged invoice.
     ''' </summary>
