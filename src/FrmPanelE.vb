@@ -217,12 +217,6 @@ Public Class FrmPanelE
         End If
     End Sub
     ''' <summary>
-    ''' The date a grid cell holds, written dd/MM/yyyy whatever the machine's date order.
-    ''' </summary>
-    Private Function Cell_Date(ByVal V As Object) As Date
-        Return DateTime.ParseExact(CStr(V), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
-    End Function
-    ''' <summary>
     ''' Deletes every Panel row, then inserts each grid row that has a description. Rows with an
     ''' empty description are dropped, and row order follows the grid.
     ''' </summary>

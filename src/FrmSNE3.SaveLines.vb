@@ -72,8 +72,8 @@ Partial Public Class FrmSNE3
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, I).Value) & "'", "Stock_A", DS)
                         End If
 
-                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(DateTime.ParseExact(.Item(13, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
-                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(DateTime.ParseExact(.Item(14, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(Cell_Date(.Item(13, I).Value), S_Date)
+                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(Cell_Date(.Item(14, I).Value), S_Date)
                         If .Item(1, I).Value <> "*" Then .Item(3, I).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
 
                         If DS.Tables("Stock_A").Rows(0).Item("Gather").ToString = True And NoInv.Text <> "Produce Sample" Then
@@ -162,8 +162,8 @@ Partial Public Class FrmSNE3
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, I).Value) & "'", "Stock_A", DS)
                         End If
 
-                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(DateTime.ParseExact(.Item(13, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
-                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(DateTime.ParseExact(.Item(14, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(Cell_Date(.Item(13, I).Value), S_Date)
+                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(Cell_Date(.Item(14, I).Value), S_Date)
 
                         If Val(Total2.Text) <> 0 Then
                             vShare = Math.Round(Val(.Item(11, I).Value) * Val(SolOther.Text) / Val(Total2.Text), Users_Digits)
@@ -231,8 +231,8 @@ Partial Public Class FrmSNE3
                             Call Read_To_DataSet("SELECT * FROM [Stock_A] Where [Code] = '" & SqlStr(.Item(2, I).Value) & "'", "Stock_A", DS)
                         End If
 
-                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(DateTime.ParseExact(.Item(13, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
-                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(DateTime.ParseExact(.Item(14, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                        vDate1 = Format(SDate.Value, S_Date) : If .Item(13, I).Value <> "" Then vDate1 = Format(Cell_Date(.Item(13, I).Value), S_Date)
+                        vDate2 = Format(SDate.Value, S_Date) : If .Item(14, I).Value <> "" Then vDate2 = Format(Cell_Date(.Item(14, I).Value), S_Date)
 
                         If .Item(1, I).Value <> "*" Then .Item(3, I).Value = DS.Tables("Stock_A").Rows(0).Item("NameA").ToString
 

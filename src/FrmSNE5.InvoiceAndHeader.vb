@@ -54,12 +54,12 @@ Partial Public Class FrmSNE5
             If DG.Item(16, I).Value = "" Then
                 tCode = Format(SDate.Value, S_Date)
             Else
-                tCode = Format(DateTime.ParseExact(DG.Item(16, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                tCode = Format(Cell_Date(DG.Item(16, I).Value), S_Date)
             End If
             If DG.Item(17, I).Value = "" Then
                 tName = Format(SDate.Value, S_Date)
             Else
-                tName = Format(DateTime.ParseExact(DG.Item(17, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                tName = Format(Cell_Date(DG.Item(17, I).Value), S_Date)
             End If
             Call Data_Insert("Stock_G", "[Number], [Num], [Stock], SGroup , [NumCode], [Code], [Name], [Serial], [BarCode], [Note], [Mensure], [Color], [Date1], [Date2], [Type], [TypeE], [Discount], [VAT], [Qty], [UPrice], [Total], [TVAT], [SolRet], [Gather]",
             T_NumRec & ", " & NumL & ", " & "'" & SqlText(DG.Item(0, I).Value) & "', " & "'" & SqlText(DG.Item(1, I).Value) & "', " & DS.Tables("Stock_A").Rows(0)("Number").ToString & ", " & "'" & SqlText(DG.Item(2, I).Value) & "', " & "'" & SqlText(DG.Item(3, I).Value) & "', " & "'" & SqlText(DG.Item(5, I).Value) & "', " & "'" & SqlText(DG.Item(4, I).Value) & "', " & "'" & SqlText(DG.Item(15, I).Value) & "', " & "'" & SqlText(DG.Item(6, I).Value) & "', " & "'" & SqlText(DG.Item(7, I).Value) & "', " & "'" & tCode & "', " & "'" & tName & "', " & "'" & SqlText(DG.Item(9, I).Value) & "', " & "'', " & Val(DG.Item(10, I).Value) & ", " & Val(DG.Item(11, I).Value) & ", " & Val(DG.Item(8, I).Value) & ", " & Val(DG.Item(12, I).Value) & ", " & Val(DG.Item(13, I).Value) & ", " & Val(DG.Item(14, I).Value) & ", " & "0, " & "" & Change_To_String(DS.Tables("Stock_A").Rows(0)("Gather").ToString) & "")

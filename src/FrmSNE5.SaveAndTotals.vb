@@ -56,12 +56,12 @@ Partial Public Class FrmSNE5
                     If .Item(16, I).Value = "" Then
                         N_Date1 = Format(SDate.Value, S_Date)
                     Else
-                        N_Date1 = Format(DateTime.ParseExact(.Item(16, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                        N_Date1 = Format(Cell_Date(.Item(16, I).Value), S_Date)
                     End If
                     If .Item(17, I).Value = "" Then
                         N_Date2 = Format(SDate.Value, S_Date)
                     Else
-                        N_Date2 = Format(DateTime.ParseExact(.Item(17, I).Value, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture), S_Date)
+                        N_Date2 = Format(Cell_Date(.Item(17, I).Value), S_Date)
                     End If
                     ' Unless column 1 holds "*", the name cell is replaced by the stored item name
                     ' before the line is saved.

@@ -264,6 +264,14 @@ Partial Module Module1
     Public Function Field_Bool(ByVal Value As String) As Boolean
         Return Value <> "" AndAlso CBool(Value)
     End Function
+
+    ''' <summary>
+    ''' The date a grid cell holds as text written dd/MM/yyyy (in the current culture), read the
+    ''' same way whatever the machine's date order.
+    ''' </summary>
+    Public Function Cell_Date(ByVal V As Object) As Date
+        Return DateTime.ParseExact(CStr(V), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+    End Function
 #End Region
 
 #Region "Report"
