@@ -973,7 +973,7 @@ Partial Public Class FrmANA4
                                 DataSet.Tables("Employee").Rows(J).Item("IDNumber").ToString & "', '" & _
                                 DataSet.Tables("Employee").Rows(J).Item("ResidentFileNo").ToString & "', '" & _
                                 Format(CDate(DataSet.Tables("Employee").Rows(J).Item("JoiningDate").ToString), S_Date) & "', " & _
-                                If(DataSet.Tables("Employee").Rows(J).Item("LeavingDate").ToString = "", "NULL", "'" & Format(CDate(DataSet.Tables("Employee").Rows(J).Item("LeavingDate").ToString), S_Date) & "'") & ", '" & _
+                                Date_Or_Null(DataSet.Tables("Employee").Rows(J).Item("LeavingDate").ToString) & ", '" & _
                                 Format(CDate(DataSet.Tables("Employee").Rows(J).Item("PassportIssueDate").ToString), S_Date) & "', '" & _
                                 Format(CDate(DataSet.Tables("Employee").Rows(J).Item("PassportExpiryDate").ToString), S_Date) & "', '" & _
                                 Format(CDate(DataSet.Tables("Employee").Rows(J).Item("ResidentIssueDate").ToString), S_Date) & "', '" & _

@@ -751,7 +751,7 @@ Partial Public Class FrmANE4
                     DS.Tables("Employee").Rows(Lc10)("IDNumber").ToString & "', '" & _
                     DS.Tables("Employee").Rows(Lc10)("ResidentFileNo").ToString & "', '" & _
                     Format(CDate(DS.Tables("Employee").Rows(Lc10)("JoiningDate").ToString), S_Date) & "', " & _
-                    If(DS.Tables("Employee").Rows(Lc10)("LeavingDate").ToString = "", "NULL", "'" & Format(CDate(DS.Tables("Employee").Rows(Lc10)("LeavingDate").ToString), S_Date) & "'") & ", '" & _
+                    Date_Or_Null(DS.Tables("Employee").Rows(Lc10)("LeavingDate").ToString) & ", '" & _
                     Format(CDate(DS.Tables("Employee").Rows(Lc10)("PassportIssueDate").ToString), S_Date) & "', '" & _
                     Format(CDate(DS.Tables("Employee").Rows(Lc10)("PassportExpiryDate").ToString), S_Date) & "', '" & _
                     Format(CDate(DS.Tables("Employee").Rows(Lc10)("ResidentIssueDate").ToString), S_Date) & "', '" & _

@@ -640,8 +640,4 @@ Partial Public Class FrmImpA2
 
     End Sub
 
-    Private Function Date_Or_Null(ByVal V As String) As String
-        If V.Trim = "" Then Return "NULL"
-        Return "'" & Format(CDate(V), S_Date) & "'"
-    End Function
 End Class

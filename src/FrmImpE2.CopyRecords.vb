@@ -721,10 +721,6 @@ Partial Public Class FrmImpE2
         If Err.Number <> 0 And Import_Err = "" Then Import_Err = Err.Description
     End Sub
 
-    Private Function Date_Or_Null(ByVal V As String) As String
-        If V.Trim = "" Then Return "NULL"
-        Return "'" & Format(CDate(V), S_Date) & "'"
-    End Function
 
 
 End Class

@@ -272,6 +272,15 @@ Partial Module Module1
     Public Function Cell_Date(ByVal V As Object) As Date
         Return DateTime.ParseExact(CStr(V), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
     End Function
+
+    ''' <summary>
+    ''' A date field's text as an SQL value: NULL when empty (a date never set), else the date
+    ''' quoted in S_Date.
+    ''' </summary>
+    Public Function Date_Or_Null(ByVal V As String) As String
+        If V.Trim = "" Then Return "NULL"
+        Return "'" & Format(CDate(V), S_Date) & "'"
+    End Function
 #End Region
 
 #Region "Report"
