@@ -142,9 +142,9 @@ Partial Public Class FrmMain
             Dim TSAlert As String
             For Num = 0 To DS.Tables("Panel").Rows.Count - 1
                 NDay = CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear
-                ' Only the day of the year is compared, and the year of the reminder date plays no
-                ' part. Example: date on day 40, today day 30, DDay = 10.
-                DDay = NDay - Now.Date.DayOfYear
+                ' DDay counts the days from today to the reminder date, across years too. Example:
+                ' date 10 days ahead, DDay = 10; date 10 days past, DDay = -10.
+                DDay = CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).Date.Subtract(Now.Date).Days
                 TAlert = CInt(Val(DS.Tables("Panel").Rows(Num).Item("Alert").ToString))
                 TSAlert = DS.Tables("Panel").Rows(Num).Item("SAlert").ToString
                 ' The keyword is matched in either Arabic or English, so reminders saved in either
@@ -155,33 +155,33 @@ Partial Public Class FrmMain
                     If TAlert >= DDay Then
                         If Label1.Text = "" Then
                             If xLang = 0 Then
-                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " يوم"
+                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(DDay) & " يوم"
                             Else
-                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " Days"
+                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(DDay) & " Days"
                             End If
                         Else
                             If xLang = 0 Then
-                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " يوم"
+                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(DDay) & " يوم"
                             Else
-                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " Days"
+                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(DDay) & " Days"
                             End If
                         End If
                     End If
                 ElseIf TSAlert = "بعد" Or TSAlert = "After" Then
-                    ' Abs makes an "After" reminder depend on the distance only. DDay = -10 and
-                    ' DDay = 10 both show when Alert is 10 or less.
-                    If TAlert <= Abs(DDay) Then
+                    ' An "After" reminder shows once Alert days or more have passed since the date.
+                    ' With DDay = -10, Alert = 10 shows and Alert = 15 does not; DDay = 10 never shows.
+                    If TAlert <= -DDay Then
                         If Label1.Text = "" Then
                             If xLang = 0 Then
-                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " يوم"
+                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(DDay) & " يوم"
                             Else
-                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " Days"
+                                Label1.Text = "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(DDay) & " Days"
                             End If
                         Else
                             If xLang = 0 Then
-                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " يوم"
+                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " متبقي " & CStr(DDay) & " يوم"
                             Else
-                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear - Now.Date.DayOfYear) & " Days"
+                                Label1.Text = Label1.Text & Space(10) & " ^_^ " & Space(10) & "'' " & DS.Tables("Panel").Rows(Num).Item("SDesc").ToString & " '' - " & DS.Tables("Panel").Rows(Num).Item("Type").ToString & " : " & CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString) & " Remaining " & CStr(DDay) & " Days"
                             End If
                         End If
                     End If

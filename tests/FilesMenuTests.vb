@@ -386,10 +386,19 @@ Public Class FilesMenuTests
         Dim Main = Ui.Start()
         Exec("DELETE FROM Panel")
         Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', CURDATE() + INTERVAL 2 DAY)")
+        ' A date of next year is not due yet, nor is an After reminder whose date is still weeks
+        ' ahead; one whose date passed more than its days ago is.
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Licence', 'Renewal', 5, 'Before', CURDATE() + INTERVAL 1 YEAR)")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Lease', 'Payment', 3, 'After', CURDATE() + INTERVAL 20 DAY)")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Audit', 'Visit', 3, 'After', CURDATE() - INTERVAL 10 DAY)")
         GetType(FrmMain).GetField("Def_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, False)
         GetType(FrmMain).GetField("Panel_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, True)
         GetType(FrmMain).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, EventArgs.Empty})
         Assert.Contains("Rent", Main.Label1.Text)
+        Assert.Contains("Remaining 2 Days", Main.Label1.Text)
+        Assert.Contains("Audit", Main.Label1.Text)
+        Assert.DoesNotContain("Licence", Main.Label1.Text)
+        Assert.DoesNotContain("Lease", Main.Label1.Text)
         Dim Rows As Integer = -1
         Ui.When(Of FrmPanelE)(Sub(F)
                                   Rows = F.DG.RowCount
