@@ -495,7 +495,7 @@ Partial Public Class FrmImpA2
                              "[PayE] = '" & tDS.Tables(S).Rows(Y)("PayE").ToString.Replace("'", "''") & "', " & _
                              "[Payment] = " & tDS.Tables(S).Rows(Y)("Payment").ToString & ", " & _
                              "[CPay] = " & tDS.Tables(S).Rows(Y)("CPay").ToString & ", " & _
-                             "[FPay] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("FPay").ToString), S_Date) & "', " & _
+                             "[FPay] = " & Date_Or_Null(tDS.Tables(S).Rows(Y)("FPay").ToString) & ", " & _
                              "[UserName] = '" & tDS.Tables(S).Rows(Y)("UserName").ToString.Replace("'", "''") & "', " & _
                              "[LastDate] = '" & Format(CDate(tDS.Tables(S).Rows(Y)("LastDate").ToString), S_Date) & "'", " Where [Number] = " & NumRec)
             Case "Stock_G"

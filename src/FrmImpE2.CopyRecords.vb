@@ -547,7 +547,7 @@ Partial Public Class FrmImpE2
                              & ", [PayE] = '" & tDS.Tables("Stock_F").Rows(Y).Item("PayE").ToString.Replace("'", "''") & "'" _
                              & ", [Payment] = " & tDS.Tables("Stock_F").Rows(Y).Item("Payment").ToString & "" _
                              & ", [CPay] = " & tDS.Tables("Stock_F").Rows(Y).Item("CPay").ToString & "" _
-                             & ", [FPay] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("FPay").ToString), S_Date) & "'" _
+                             & ", [FPay] = " & Date_Or_Null(tDS.Tables("Stock_F").Rows(Y).Item("FPay").ToString) & "" _
                             & ", [UserName] = '" & tDS.Tables("Stock_F").Rows(Y).Item("UserName").ToString.Replace("'", "''") & "'" _
                              & ", [LastDate] = '" & Format(CDate(tDS.Tables("Stock_F").Rows(Y).Item("LastDate").ToString), S_Date) & "'" _
                              , " Where [Number] = " & NumRec)

@@ -286,13 +286,13 @@ Public Class FilesMenuTests
         FilesTests.Open_Company("admin", "secret")
     End Sub
 
-    ''' <summary>F7 point-of-sale import of a sale in an SQLite copy, in English and in Arabic: each sale line leaves its price-history row.</summary>
+    ''' <summary>F7 point-of-sale import of a sale with no deferred payment date in an SQLite copy, in English and in Arabic: the sale comes back whole, and each sale line leaves its price-history row.</summary>
     <Fact>
     Public Sub Point_Of_Sale_Import_Keeps_The_Price_Of_Each_Line()
         FilesTests.Open_Company("admin", "secret")
         Dim Main = Ui.Start()
         Exec("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Money, LastDate) VALUES ('H61', 'Tea', 'Tea', 'Drinks', 'Piece', 'SYP', NOW())")
-        Exec("INSERT INTO Stock_F (Number, Code, NoInv, Date, CodeInv, Total, Money, SolM, SSend, SSendE, FPay, UserName, LastDate) VALUES (9061, '', 'نقاط البيع', CURDATE(), 8, 10, 'SYP', 1, '', '', NOW(), 'admin', NOW())")
+        Exec("INSERT INTO Stock_F (Number, Code, NoInv, Date, CodeInv, Total, Money, SolM, SSend, SSendE, FPay, UserName, LastDate) VALUES (9061, '', 'نقاط البيع', CURDATE(), 8, 10, 'SYP', 1, '', '', NULL, 'admin', NOW())")
         Exec("INSERT INTO Stock_G (Number, Num, Stock, Code, Name, Type, TypeE, Qty, UPrice, Total, Date1, Date2) VALUES (9061, 1, 'Warehouse', 'H61', 'Tea', 'Piece', '', 2, 5, 10, NOW(), NOW())")
         Dim Db = IO.Path.Combine(Dir, "pos.db")
         FileAnswer(Main.SaveFileDialog1, Db)
@@ -311,6 +311,7 @@ Public Class FilesMenuTests
                      End Sub
         For Each Lang As Byte In {1, 0}
             Exec("DELETE FROM Stock_D WHERE CodeB = 'H61'")
+            Exec("DELETE FROM Stock_F WHERE Total = 10 AND FPay IS NULL")
             xLang = Lang
             Try
                 If Lang = 1 Then Ui.When(Of FrmImpE2)(Sub(F) Import(F)) Else Ui.When(Of FrmImpA2)(Sub(F) Import(F))
@@ -318,9 +319,9 @@ Public Class FilesMenuTests
             Finally
                 xLang = 1
             End Try
-            Found.Add(FilesTests.Scalar("SELECT GROUP_CONCAT(CONCAT(UPrice, ' ', Type)) FROM Stock_D WHERE CodeB = 'H61'") & "")
+            Found.Add(FilesTests.Scalar("SELECT GROUP_CONCAT(CONCAT(UPrice, ' ', Type)) FROM Stock_D WHERE CodeB = 'H61'") & " " & FilesTests.Scalar("SELECT COUNT(*) FROM Stock_F WHERE Total = 10 AND FPay IS NULL"))
         Next
-        Assert.Equal({"5 Piece", "5 Piece"}, Found)
+        Assert.Equal({"5 Piece 1", "5 Piece 1"}, Found)
         FilesTests.Open_Company("admin", "secret")
     End Sub
 
