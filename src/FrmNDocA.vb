@@ -196,6 +196,8 @@ Public Class FrmNDocA
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
 
+                Else
+                    GeneralConnection(DataName)
                 End If
                 '-----------------------------------------------------------------------------------------------------
             ElseIf DatabaseType = DatabaseTypes.Access Then
@@ -329,6 +331,8 @@ Public Class FrmNDocA
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
 
+                Else
+                    GeneralConnection(DataName)
                 End If
                 '-----------------------------------------------------------------------------------------------------
             End If

@@ -137,6 +137,8 @@ Public Class FrmNDocE
                     GeneralConnection(DataName, False)
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
+                Else
+                    GeneralConnection(DataName, False)
                 End If
             ElseIf DatabaseType = DatabaseTypes.Access Then
                 ' The current file is closed so CompactDatabase can read it; compacting writes a
@@ -236,6 +238,8 @@ Public Class FrmNDocE
                     GeneralConnection(DataName, False)
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
+                Else
+                    GeneralConnection(DataName, False)
                 End If
             End If
         Else

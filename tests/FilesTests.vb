@@ -61,4 +61,27 @@ Public Class FilesTests
         Assert.True(Ui.Start().MenuA1.Enabled)
     End Sub
 
+    ''' <summary>A new year's database name the server refuses (a trailing space) leaves the program on this year's database.</summary>
+    <Fact>
+    Public Sub New_Year_Database_Refused_Stays_On_This_Years_Database()
+        Open_Company("admin", "secret")
+        Ui.When(Of FrmAAE4)(Sub(F)
+                                F.NameKh.Text = "Balance Sheet"
+                                F.CmdOk.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE4)(Sub(F)
+                                F.P03.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmNDocE)(Sub(F)
+                                 F.SFile.Text = Company & "_next "
+                                 F.OK_Button.PerformClick()
+                                 F.Cancel_Button.PerformClick()
+                             End Sub)
+        Ui.Click(Ui.Start().MenuA4)
+        Assert.Equal(ConnectionState.Open, MySQLConnection.State)
+        Assert.Equal(Company, MySQLConnection.Database)
+    End Sub
+
 End Class
