@@ -11,11 +11,11 @@ Partial Public Class FrmQNA2
     Inherits System.Windows.Forms.Form
 
     Private Sub SS_Save(Is_Ref As Boolean)
-      On Error Resume Next
+      On Error GoTo Save_Err
       Me.Cursor = Cursors.WaitCursor
       k = 1
       Dim SD As String
-      Dim Reset, Save_Failed As Boolean
+      Dim Reset, Save_Failed, Line_Failed As Boolean
       Dim STrans As String = ""
       Dim SMoneys As String = ""
       SD = ""
@@ -60,13 +60,12 @@ Partial Public Class FrmQNA2
             Read_To_DataSet("SELECT * FROM [ACC_Y] Where [Money] = '" & SqlText(SMoneys) & "'", "ACC_Y", DS)
             STrans = DS.Tables("ACC_Y").Rows(0)("RMoney").ToString : Numb = 0
             If Trim(DG.Item(8, DG_Row).Value) = "" Then DG.Item(11, DG_Row).Value = 0
-            Err.Clear()
+            Line_Failed = False
             If DG.Item(14, DG_Row).Value = "" Then
                SD = Format(SDate.Value, S_Date)
             Else : SD = Format(CDate(DG.Item(14, DG_Row).Value), S_Date)
             End If
-            Dim Date_Failed As Boolean = (Err.Number <> 0)
-            If Date_Failed Then Save_Failed = True
+            Dim Date_Failed As Boolean = Line_Failed
             If DG.Item(12, DG_Row).Value <> "" Then '>>>>>>>>>>>>>>> Balance_Begin <<<<<<<<<<<<<<<<<
                Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & SqlText(DG.Item(12, DG_Row).Value) & "'", "ACC_B", DS)
                If DS.Tables("ACC_B").Rows.Count = 0 Then
@@ -119,7 +118,7 @@ Partial Public Class FrmQNA2
             End If
             DS.Clear()
             If Reset And Not Date_Failed Then
-               Err.Clear()
+               Line_Failed = False
                Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], " &
                            "[Code], [Name], [Daen], [Maden], [Note], [Abeer], " &
                            "[SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], " &
@@ -131,8 +130,7 @@ Partial Public Class FrmQNA2
                            Val(DG.Item(10, DG_Row).Value) & ", '" & SqlText(DG.Item(8, DG_Row).Value) & "', " &
                            Val(DG.Item(11, DG_Row).Value) & ", " & Numb & ", " & j & ", '" &
                            SqlText(DG.Item(12, DG_Row).Value) & "', '" & SqlText(DG.Item(13, DG_Row).Value) & "', '" & SD & "'")
-               If Err.Number <> 0 Then Save_Failed = True
-               If Send And Err.Number = 0 Then
+               If Send And Not Line_Failed Then
                   If j <> 0 Then '>>>>>>>>>>>>>>> Balance_Begin <<<<<<<<<<<<<<<<<
                      If Val(DG.Item(1, DG_Row).Value) <> 0 Then
                         Make_HR_A(Val(DG.Item(1, DG_Row).Value), SolMTotal, SMoneys, True, DG.Item(12, DG_Row).Value, NumRec, SDate.Value)
@@ -156,7 +154,6 @@ Partial Public Class FrmQNA2
 
                   End If
                End If
-               If Err.Number <> 0 Then Save_Failed = True
                k = k + 1
             End If
          End If
@@ -167,6 +164,10 @@ Partial Public Class FrmQNA2
       End If
       If Is_Ref Then Ref()
       Me.Cursor = Cursors.Default : Me.Text = "سند نقدي يومي / " & Users_UserName
+      Exit Sub
+Save_Err:
+      Save_Failed = True : Line_Failed = True
+      Resume Next
    End Sub
    Private Sub S_Save(Is_Ref As Boolean)
       On Error GoTo S_Save_Err

@@ -3,15 +3,16 @@ Partial Public Class FrmQNE2
 
 #Region "Save"
     Private Sub SS_Save(ByVal Is_Ref As Boolean)
-        ' With On Error Resume Next a failing statement is skipped and the save goes on. If ACC_Y
-        ' has no row for the currency, Money keeps the value set from the header or the grid.
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on, but Save_Err marks the save (and the
+        ' line being written) as failed. If ACC_Y has no row for the currency, Money keeps the
+        ' value set from the header or the grid, and the save is told as failed.
+        On Error GoTo Save_Err
         Me.Cursor = Cursors.WaitCursor
         ' k numbers only the lines actually inserted, so skipped grid rows leave no gaps.
         k = 1
         Dim ACount As Integer
         Dim DT, SSended As String
-        Dim Is_Finded, Save_Failed As Boolean
+        Dim Is_Finded, Save_Failed, Line_Failed As Boolean
         Dim Money As String = ""
         Dim MoneyName As String = ""
         DT = ""
@@ -79,14 +80,13 @@ Partial Public Class FrmQNE2
                     ' A line with no document in column 8 always gets 0 in column 11.
                     If Trim(.Item(8, ACount).Value) = "" Then .Item(11, ACount).Value = 0
                     ' A blank line date in column 14 falls back to the voucher date.
-                    Err.Clear()
+                    Line_Failed = False
                     If .Item(14, ACount).Value = "" Then
                         DT = Format(SDate.Value, S_Date)
                     Else
                         DT = Format(CDate(.Item(14, ACount).Value), S_Date)
                     End If
-                    Dim Date_Failed As Boolean = (Err.Number <> 0)
-                    If Date_Failed Then Save_Failed = True
+                    Dim Date_Failed As Boolean = Line_Failed
                     ' A sub-account code in column 12 that is not in ACC_B is created under the
                     ' first parent row whose Code equals a prefix of it. Parents are tried in
                     ' descending Code order, so for "1205" with parents "12" and "1", "12" is
@@ -166,15 +166,14 @@ Partial Public Class FrmQNE2
                     If Is_Finded And Not Date_Failed Then
                         ' Column 0 is stored as Daen and column 1 as Maden. Type is always 0
                         ' because Where_Store is never changed.
-                        Err.Clear()
+                        Line_Failed = False
                         Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
                                      NumRec & ", " & k & ", '" & SqlText(MoneyName) & "', '" & SqlText(Money) & "', " & Tax & ", " & i & ", '" & SqlText(.Item(2, ACount).Value) & "', '" & SqlText(.Item(3, ACount).Value) & "', " & _
                                      Val(.Item(0, ACount).Value) & ", " & Val(.Item(1, ACount).Value) & ", '" & SqlText(.Item(4, ACount).Value) & "', " & _
                                      Change_To_String(False) & ", '" & SqlText(.Item(7, ACount).Value) & "', " & Val(.Item(10, ACount).Value) & ", '" & _
                                      SqlText(.Item(8, ACount).Value) & "', " & Val(.Item(11, ACount).Value) & ", " & Where_Store & ", " & j & ", '" & _
                                      SqlText(.Item(12, ACount).Value) & "', '" & SqlText(.Item(13, ACount).Value) & "', '" & DT & "'")
-                        If Err.Number <> 0 Then Save_Failed = True
-                        If Send And Err.Number = 0 Then
+                        If Send And Not Line_Failed Then
 
                             ' A nonzero column 1 takes precedence; otherwise the column 0 amount
                             ' is posted with the opposite flag.
@@ -202,7 +201,6 @@ Partial Public Class FrmQNE2
                                 Ins_To_Pay(Val(.Item(0, ACount).Value), Where_Store, CInt(Val(.Item(11, ACount).Value)), True, Tax, NumRec, DT, .Item(2, ACount).Value, .Item(3, ACount).Value, i)
                             End If
                         End If
-                        If Err.Number <> 0 Then Save_Failed = True
                         k = k + 1
                     End If
                 End If
@@ -216,6 +214,10 @@ Partial Public Class FrmQNE2
         If Is_Ref Then Ref()
         Me.Cursor = Cursors.Default
         Me.Text = "Cash Voucher / " & Users_UserName
+        Exit Sub
+Save_Err:
+        Save_Failed = True : Line_Failed = True
+        Resume Next
     End Sub
 
     ''' <summary>

@@ -90,6 +90,48 @@ Public Class Accounts2Tests
         Assert.Equal(Listed(0), Listed(1))
     End Sub
 
+    ''' <summary>Q2 in both languages: a cash voucher whose line accounts cannot be read (their table out of reach, as a lost connection leaves it) keeps no line, and is told as not saved.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub Q2_Cash_Voucher_Whose_Accounts_Cannot_Be_Read_Is_Told(ByVal Lang As Byte)
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Messages.Clear()
+        Dim Card = Sub(F As Form, CodeD As TextBox, DG As DataGridView, Text1 As TextBox, Save As Button)
+                       Try
+                           CodeD.Text = "101"
+                           AccountsTests.Type_Cell(F, DG, Text1, 2, 0, "601")
+                           AccountsTests.Type_Cell(F, DG, Text1, 1, 0, "15")
+                           FilesTests.Scalar("RENAME TABLE ACC_A TO ACC_A_Away")
+                           Try
+                               Save.PerformClick()
+                           Finally
+                               FilesTests.Scalar("RENAME TABLE ACC_A_Away TO ACC_A")
+                           End Try
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmQAA2)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmQNA2)(Sub(F) Card(F, F.CodeD, F.DG, F.Text1, F.CmdSave))
+            Else
+                Ui.When(Of FrmQAE2)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmQNE2)(Sub(F) Card(F, F.CodeD, F.DG, F.Text1, F.CmdSave))
+            End If
+            Ui.Click(Ui.Start().MenuQ2)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Contains(If(Lang = 0, "لم يتم حفظ السند بالكامل ، قم بالحفظ من جديد", "The voucher was not saved completely, save again !"), Ui.Messages)
+    End Sub
+
     <Fact>
     Public Sub Q3_Receipt_Needs_Account_Posts_And_Edit_Reposts()
         FilesTests.Open_Company("admin", "secret")
