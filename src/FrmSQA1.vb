@@ -366,7 +366,10 @@ Public Class FrmSQA1
         Call SumNumbers()
     End Sub
     Private Sub SaveRec(ByVal Row As Integer)
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on, but Save_Err keeps the first error to
+        ' show at the end, and a voucher whose header or line was not written is not posted.
+        On Error GoTo Save_Err
+        Dim sErr As String = "", Failed As Boolean
         Send = Users_Check(12)
         Dim SCode As String = ""
         Dim SName As String = ""
@@ -425,6 +428,7 @@ Public Class FrmSQA1
                 Else
                     Motamed = "غير مرحل"
                 End If
+                Failed = False
                 If SNoInv = "إيصال قبض" Then
                     Call Data_UpDate("ACC_D", "[NoInv] = 'إيصال قبض', [NoInvE] = 'Receipt Voucher', [NumB] = " & NumB & ", [Code] = 2, " &
                                      "[Date] = '" & m_Date & "', " &
@@ -472,7 +476,7 @@ Public Class FrmSQA1
                     Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
                                         NumRec & ", 1, '" & SqlText(.Item(6, Row).Value) & "', '" & SqlText(.Item(12, Row).Value) & "', " & Val(.Item(7, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", '" & SqlText(.Item(1, Row).Value) & "', '" & SqlText(.Item(2, Row).Value) & "', 0, " & Val(.Item(5, Row).Value) & ", '" & SqlText(.Item(9, Row).Value) & "', " & Change_To_String(False) & ", '" & Motamed & "', 0, '" & SqlText(.Item(3, Row).Value) & "', " & Val(.Item(15, Row).Value) & ", 0, " & Val(.Item(21, Row).Value) & ", '" & SqlText(.Item(19, Row).Value) & "', '" & SqlText(.Item(20, Row).Value) & "', '" & m_Date & "'")
                 End If
-                If Send Then
+                If Send And Not Failed Then
                     If Val(.Item(21, Row).Value) <> 0 Then
                         If SNoInv = "إيصال قبض" Then
                             Call Make_HR_A(Val(.Item(5, Row).Value), Val(.Item(7, Row).Value), .Item(6, Row).Value, False, .Item(19, Row).Value, NumRec, TDate.Value)
@@ -495,9 +499,18 @@ Public Class FrmSQA1
         End With
         Call Close_Net()
         Cursor = Cursors.Default
+        If sErr <> "" Then MsgBox(sErr, MsgBoxStyle.Critical, STitle)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Failed = True
+        Resume Next
     End Sub
     Private Sub S_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on, but Save_Err keeps the first error to
+        ' show at the end, and a voucher whose header or line was not written is not posted.
+        On Error GoTo Save_Err
+        Dim sErr As String = "", Failed As Boolean
         Send = Users_Check(12)
         Dim SCode As String = ""
         Dim SName As String = ""
@@ -558,6 +571,7 @@ Public Class FrmSQA1
                     Else
                         Motamed = "غير مرحل"
                     End If
+                    Failed = False
                     If SNoInv = "إيصال قبض" Then
                         Call Data_UpDate("ACC_D", "[NoInv] = 'إيصال قبض', [NoInvE] = 'Receipt Voucher', [NumB] = " & NumB & ", [Code] = 2, " &
                                             "[Date] = '" & m_Date & "', " &
@@ -605,7 +619,7 @@ Public Class FrmSQA1
                         Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", _
                                             NumRec & ", 1, '" & SqlText(.Item(6, i1).Value) & "', '" & SqlText(.Item(12, i1).Value) & "', " & Val(.Item(7, i1).Value) & ", " & Val(.Item(14, i1).Value) & ", '" & SqlText(.Item(1, i1).Value) & "', '" & SqlText(.Item(2, i1).Value) & "', 0, " & Val(.Item(5, i1).Value) & ", '" & SqlText(.Item(9, i1).Value) & "', " & Change_To_String(False) & ", '" & Motamed & "', 0, '" & SqlText(.Item(3, i1).Value) & "', " & Val(.Item(15, i1).Value) & ", 0, " & Val(.Item(21, i1).Value) & ", '" & SqlText(.Item(19, i1).Value) & "', '" & SqlText(.Item(20, i1).Value) & "', '" & m_Date & "'")
                     End If
-                    If Send Then
+                    If Send And Not Failed Then
                         If Val(.Item(21, i1).Value) <> 0 Then
                             If SNoInv = "إيصال قبض" Then
                                 Call Make_HR_A(Val(.Item(5, i1).Value), Val(.Item(7, i1).Value), .Item(6, i1).Value, False, .Item(19, i1).Value, NumRec, TDate.Value)
@@ -629,6 +643,12 @@ Public Class FrmSQA1
         End With
         Call Close_Net()
         Cursor = Cursors.Default
+        If sErr <> "" Then Ok = False : MsgBox(sErr, MsgBoxStyle.Critical, STitle)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Failed = True
+        Resume Next
     End Sub
     Private Sub Majed()
         On Error Resume Next

@@ -310,7 +310,10 @@ Public Class FrmSQE1
     End Sub
     'Module Save_Record
     Private Sub SaveRec(ByVal Row As Integer)
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on, but Save_Err keeps the first error to
+        ' show at the end, and a voucher whose header or line was not written is not posted.
+        On Error GoTo Save_Err
+        Dim sErr As String = "", Failed As Boolean
         Send = Users_Check(12)
         Dim ACNumCode As Integer, SDate As String, SCode As String = "", SName As String = "", SSend As String
         Me.Cursor = Cursors.WaitCursor
@@ -357,6 +360,7 @@ Public Class FrmSQE1
                 Else
                     SSend = "غير مرحل"
                 End If
+                Failed = False
                 If SNoInv = "إيصال قبض" Then
                     Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Receipt Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Maden] = " & Val(.Item(5, Row).Value) & ", " & "[Daen] = 0, " & "[Betwen] = " & Val(.Item(5, Row).Value) & ", " & "[Money] = '" & .Item(6, Row).Value & "', " & "[RMoney] = '" & .Item(12, Row).Value & "', " & "[SolM] = " & Val(.Item(7, Row).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & Replace(.Item(11, Row).Value, "'", "''") & "', " & "[SP] = " & Change_To_String(.Item(18, Row).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
                     SSend = "Invoices"
@@ -366,7 +370,7 @@ Public Class FrmSQE1
                     SSend = "Invoices"
                     Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & .Item(6, Row).Value & "', '" & .Item(12, Row).Value & "', " & Val(.Item(7, Row).Value) & ", " & Val(.Item(14, Row).Value) & ", '" & .Item(1, Row).Value & "', '" & .Item(2, Row).Value & "', 0, " & Val(.Item(5, Row).Value) & ", '" & Replace(.Item(9, Row).Value, "'", "''") & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & .Item(3, Row).Value & "', " & Val(.Item(15, Row).Value) & ", 0, " & Val(.Item(21, Row).Value) & ", '" & .Item(19, Row).Value & "', '" & .Item(20, Row).Value & "', '" & SDate & "'")
                 End If
-                If Send Then
+                If Send And Not Failed Then
                     If Val(.Item(21, Row).Value) <> 0 Then
                         If SNoInv = "إيصال قبض" Then
                             Call Make_HR_A(Val(.Item(5, Row).Value), Val(.Item(7, Row).Value), .Item(6, Row).Value, False, .Item(19, Row).Value, NumRec, TDate.Value)
@@ -389,9 +393,18 @@ Public Class FrmSQE1
         End With
         Call Close_Net()
         Me.Cursor = Cursors.Default
+        If sErr <> "" Then MsgBox(sErr, MsgBoxStyle.Critical, STitle)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Failed = True
+        Resume Next
     End Sub
     Private Sub S_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on, but Save_Err keeps the first error to
+        ' show at the end, and a voucher whose header or line was not written is not posted.
+        On Error GoTo Save_Err
+        Dim sErr As String = "", Failed As Boolean
         Send = Users_Check(12)
         Dim ACNumCode As Integer, SDate As String, SCode As String = "", SName As String = "", SSend As String
         Dim j As Integer
@@ -444,6 +457,7 @@ Public Class FrmSQE1
                     Else
                         SSend = "غير مرحل"
                     End If
+                    Failed = False
                     If SNoInv = "إيصال قبض" Then
                         Call Data_UpDate("ACC_D", "[NoInv] = '" & SNoInv & "', [NoInvE] = 'Receipt Voucher', " & "[NumB] = " & NumB & ", " & "[Code] = 2, " & "[Date] = '" & SDate & "', " & "[NumRec] = '" & NumB & "', " & "[Maden] = " & Val(DG.Item(5, j).Value) & ", " & "[Daen] = 0, " & "[Betwen] = " & Val(DG.Item(5, j).Value) & ", " & "[Money] = '" & DG.Item(6, j).Value & "', " & "[RMoney] = '" & DG.Item(12, j).Value & "', " & "[SolM] = " & Val(DG.Item(7, j).Value) & ", " & "[CodeD] = '" & SCode & "', " & "[NameD] = '" & SName & "', " & "[NumCodeD] = " & ACNumCode & ", " & "[Note] = '" & Replace(DG.Item(11, j).Value, "'", "''") & "', " & "[SP] = " & Change_To_String(DG.Item(18, j).Value) & ", " & "[Send] = " & Change_To_String(Send) & ", " & "[SSend] = '" & SSend & "', " & "[SSendE] = '" & To_English(SSend) & "', " & "[UserName] = '" & Users_UserName & "', " & "[LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & NumRec)
                         SSend = "Invoices"
@@ -453,7 +467,7 @@ Public Class FrmSQE1
                         SSend = "Invoices"
                         Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Daen], [Maden], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumRec & ", 1, '" & DG.Item(6, j).Value & "', '" & DG.Item(12, j).Value & "', " & Val(DG.Item(7, j).Value) & ", " & Val(DG.Item(14, j).Value) & ", '" & DG.Item(1, j).Value & "', '" & DG.Item(2, j).Value & "', 0, " & Val(DG.Item(5, j).Value) & ", '" & Replace(DG.Item(9, j).Value, "'", "''") & "', " & Change_To_String(False) & ", '" & SSend & "', 0, '" & DG.Item(3, j).Value & "', " & Val(DG.Item(15, j).Value) & ", 0, " & Val(DG.Item(21, j).Value) & ", '" & DG.Item(19, j).Value & "', '" & DG.Item(20, j).Value & "', '" & SDate & "'")
                     End If
-                    If Send Then
+                    If Send And Not Failed Then
                         If Val(DG.Item(21, j).Value) <> 0 Then
                             If SNoInv = "إيصال قبض" Then
                                 Call Make_HR_A(Val(DG.Item(5, j).Value), Val(DG.Item(7, j).Value), DG.Item(6, j).Value, False, DG.Item(19, j).Value, NumRec, TDate.Value)
@@ -477,6 +491,12 @@ Public Class FrmSQE1
         End With
         Call Close_Net()
         Me.Cursor = Cursors.Default
+        If sErr <> "" Then Ok = False : MsgBox(sErr, MsgBoxStyle.Critical, STitle)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Failed = True
+        Resume Next
     End Sub
     'Module Active_Major 
     Private Sub Majed()

@@ -752,6 +752,72 @@ Public Class InvoicesTests
         End Try
     End Sub
 
+    ''' <summary>I15 in both languages: a payment whose voucher line cannot be written (its table out of reach, as a lost connection leaves it) is told, and moves nothing between the customer and the cash box.</summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I15_Payment_Whose_Voucher_Line_Fails_Is_Told_And_Posts_Nothing(ByVal Lang As Byte)
+        Login()
+        Customer("10403")
+        Ui.Checks(True, 12)
+        Try
+            Ui.When(Of FrmSAE1)(Sub(F)
+                                    F.P05.PerformClick()
+                                    F.Close()
+                                End Sub)
+            Ui.When(Of FrmSNE1)(Sub(F)
+                                    Try
+                                        Type(F, 2, 0, "501")
+                                        Type(F, 8, 0, "2")
+                                        F.NumInv.Text = "S16" & Lang
+                                        F.SCode.Text = "10403"
+                                        F.TPay.Text = "Credit"
+                                        F.CmdSave.PerformClick()
+                                    Finally
+                                        F.Close()
+                                    End Try
+                                End Sub)
+            Ui.Click(Ui.Start().MenuI11)
+            Dim Before = Balances("10403", "101")
+            Ui.Messages.Clear()
+            ' The customer, Enter, the invoice picked, then Close and save with the lines' table away.
+            Dim Pay = Sub(F As Form, CmdExit As Button)
+                          Try
+                              Type(F, 1, 0, "10403", "DG")
+                              Raise(F, "DG_KeyDown", F.Controls.Find("DG", True)(0), New KeyEventArgs(Keys.Enter))
+                              FilesTests.Scalar("RENAME TABLE ACC_E TO ACC_E_Away")
+                              Try
+                                  CmdExit.PerformClick()
+                              Finally
+                                  FilesTests.Scalar("RENAME TABLE ACC_E_Away TO ACC_E")
+                              End Try
+                          Finally
+                              If Not F.IsDisposed Then F.Close()
+                          End Try
+                      End Sub
+            xLang = Lang
+            If Lang = 0 Then
+                Ui.When(Of FrmSPA1)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmSQA1)(Sub(F) Pay(F, F.CmdExit))
+                Ui.When(Of FrmSLA1)(Sub(F) F.P03.PerformClick())
+            Else
+                Ui.When(Of FrmSPE1)(Sub(F)
+                                        F.P05.PerformClick()
+                                        F.Close()
+                                    End Sub)
+                Ui.When(Of FrmSQE1)(Sub(F) Pay(F, F.CmdExit))
+                Ui.When(Of FrmSLE1)(Sub(F) F.P03.PerformClick())
+            End If
+            Ui.Click(Ui.Start().MenuI15)
+            Assert.Contains(Ui.Messages, Function(M) M.Contains("ACC_E"))
+            Assert.Equal(Before, Balances("10403", "101"))
+        Finally
+            xLang = 1
+            Ui.Checks(False, 12)
+        End Try
+    End Sub
+
     ''' <summary>I12: a product priced in a currency at 500 to the invoice's is offered at its converted price, not at 0.</summary>
     <Fact>
     Public Sub I12_Price_List_Converts_At_A_Small_Ratio()
