@@ -2,11 +2,13 @@ Partial Public Class FrmSNA5
     Inherits Form
 
     ''' <summary>
-    ''' S_Save(True) runs first and the invoice is built only if it leaves Ok true. With On Error
-    ''' Resume Next, a failing step moves on to the next line instead of stopping.
+    ''' S_Save(True) runs first and the invoice is built only if it leaves Ok true. A failing step
+    ''' moves on to the next line instead of stopping; the first error is kept and shown in place
+    ''' of the invoice.
     ''' </summary>
     Private Sub CmdInv_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdInv.Click
-        On Error Resume Next
+        On Error GoTo Inv_Err
+        Dim sErr As String = ""
         If MsgBox("هل أنت متأكد من إنشاء الفاتورة ؟", vbQuestion + vbYesNo, STitle) = vbYes Then
             Cursor = Cursors.WaitCursor
             S_Save(True)
@@ -69,12 +71,17 @@ Partial Public Class FrmSNA5
                 Call Data_UpDate("Stock_F", "[NumB] = " & FoFo & ", [Date] = '" & Format(SDate.Value, S_Date) & "', [NumInv] = '" & FoFo & "', [NumOrder] = '" & Replace(NumInv.Text, "'", "''") & "', [NumRec] = " & tNumInv & ", [CodeInv] = " & NInv & ", [NoInv] = '" & tNoInv & "', [NoInvE] = '" & To_English(tNoInv) & "', [Total] = " & Val(Total.Text) & ", [SolNet] = " & Val(SolNet.Text) & ", [SolH] = " & Val(SolH.Text) & ", [MVAT] = " & MVAT & ", [Discount] = " & Val(Discount.Text) & ", [Money] = '" & SqlText(SMoney.Text) & "', [RMoney] = '" & SqlText(RMoney.Text) & "', [SolM] = " & Val(SolM.Text) & ", [NumCode] = " & NumCode & ", [Code] = '" & Replace(SCode.Text, "'", "''") & "', [Name] = '" & Replace(SName.Text, "'", "''") & "', [NCustomer] = " & NCustomer & ", [CCode] = '" & Replace(CCode.Text, "'", "''") & "', [Customer] = '" & Replace(Customer.Text, "'", "''") & "', [TSale] = '" & SqlText(TSale.Text) & "', [TSaleE] = '" & SqlText(To_English(TSale.Text)) & "', [TPay] = '" & SqlText(TPay.Text) & "', [TPayE] = '" & SqlText(To_English(TPay.Text)) & "', [PayTime] = " & Val(PayTime.Text) & ", [Note] = '" & Replace(Note.Text, "'", "''") & "', [SalesMan] = '" & Replace(SalesMan.Text, "'", "''") & "', [Audit] = " & Change_To_String(Audit.Checked) & ", [SP] = " & Change_To_String(SP.Checked) & ", [UserName] = '" & Users_UserName & "', [LastDate] = '" & Format(Now.Date, S_Date) & "'", " Where [Number] = " & T_NumRec & "")
                 Call Close_Net()
                 Cursor = Cursors.Default
+                If sErr <> "" Then MsgBox(sErr, MsgBoxStyle.Critical, STitle) : Exit Sub
                 F5 = New FrmSNA1
                 If Users_Check(10) = True Then F5.Show(Me) Else F5.ShowDialog(Me)
             End If
             ' The cursor is reset here as well, for the path where the save left Ok false.
             Cursor = Cursors.Default
         End If
+        Exit Sub
+Inv_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub CmdExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CmdExit.Click
         If CmdSave.Enabled And Users_Check(3) Then

@@ -5,10 +5,11 @@ Partial Public Class FrmSNE5
     Inherits System.Windows.Forms.Form
 
     Private Sub CmdInv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdInv.Click
-        ' Under On Error Resume Next a failed step does not stop the invoice. For example, an item
-        ' code with no Stock_A match fails on Rows(0), so that line's insert is skipped while NumL
-        ' still advances.
-        On Error Resume Next
+        ' A failed step does not stop the invoice. For example, an item code with no Stock_A match
+        ' fails on Rows(0), so that line's insert is skipped while NumL still advances. The first
+        ' error is kept and shown in place of the invoice.
+        On Error GoTo Inv_Err
+        Dim sErr As String = ""
         If MsgBox("Are you sure for creating Invoice ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, STitle) = MsgBoxResult.No Then Exit Sub
         Cursor = Cursors.WaitCursor
 
@@ -75,10 +76,15 @@ Partial Public Class FrmSNE5
 
         Call Close_Net()
         Cursor = Cursors.Default
+        If sErr <> "" Then MsgBox(sErr, MsgBoxStyle.Critical, STitle) : Exit Sub
         F5 = New FrmSNE1()
         ' Users_Check(10) decides whether the invoice form opens modeless or modal.
         If Users_Check(10) = True Then F5.Show(Me) Else F5.ShowDialog(Me)
         Cursor = Cursors.Default
+        Exit Sub
+Inv_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     ''' <summary>
     ''' Doubles single quotes so the value can sit inside a quoted SQL literal. Nothing becomes an

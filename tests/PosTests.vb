@@ -221,6 +221,53 @@ Public Class PosTests
     End Sub
 
     ''' <summary>
+    ''' I5 in either language: a quote made an invoice whose lines the database refuses (here a trigger)
+    ''' tells of the error and does not show the invoice as made.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I5_Invoice_Whose_Lines_Are_Refused_Is_Reported(ByVal Lang As Byte)
+        Login()
+        Dim Shown As Boolean = True
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Card = Sub(F As Form, DG As DataGridView, Text1 As TextBox)
+                       Dim Old = Users_Check(10)
+                       Try
+                           CType(F.Controls.Find("TSale", True)(0), ComboBox).SelectedIndex = 0
+                           Type(DG, Text1, 2, 0, "P1")
+                           F.Controls.Find("SCode", True)(0).Text = "101"
+                           CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                           FilesTests.Scalar("CREATE TRIGGER Stock_G_Kept BEFORE INSERT ON Stock_G FOR EACH ROW IF (SELECT CodeInv FROM Stock_F WHERE Number = NEW.Number) = 0 THEN SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Stock_G is locked'; END IF")
+                           ' The invoice opens beside the card, to be seen here.
+                           Users_Check(10) = True
+                           CType(F.Controls.Find("CmdInv", True)(0), Button).PerformClick()
+                           Shown = Application.OpenForms.Cast(Of Form)().Any(Function(O) TypeOf O Is FrmSNE1 OrElse TypeOf O Is FrmSNA1)
+                       Finally
+                           Users_Check(10) = Old
+                           FilesTests.Scalar("DROP TRIGGER IF EXISTS Stock_G_Kept")
+                           F.Close()
+                       End Try
+                   End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA5)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNA5)(Sub(F) Card(F, F.DG, F.Text1))
+            Else
+                Ui.When(Of FrmSAE5)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSNE5)(Sub(F) Card(F, F.DG, F.Text1))
+            End If
+            Ui.Click(Ui.Start().MenuI5)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Contains("Stock_G is locked", Ui.Messages)
+        Assert.False(Shown)
+    End Sub
+
+    ''' <summary>
     ''' I5 where the regional order puts the month first: a quote reopened from the list and made an
     ''' invoice (saved first) keeps its line's dates, a day after the 12th too, on both.
     ''' </summary>
