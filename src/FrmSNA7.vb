@@ -172,7 +172,10 @@ Public Class FrmSNA7
 
     Private Sub Add_Rec(ByVal Amount As Double, ByVal Code1 As String, ByVal Name1 As String, _
                         ByVal NumCode1 As Integer, ByVal TF As Boolean)
-        On Error Resume Next
+        ' A failing statement is skipped and the line goes on with the next one. The first error is
+        ' raised again at the end, for SS_Save to keep.
+        On Error GoTo Rec_Err
+        Dim sErr As String = ""
         ' TF swaps the order of the Maden and Daen column names instead of the values, so Amount
         ' lands in Maden (debit) when True and in Daen (credit) when False. NumP, set by the
         ' caller, becomes the line number Num.
@@ -207,10 +210,19 @@ Public Class FrmSNA7
                 End If
             End If
         End If
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Rec_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
     Private Sub SS_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error is
+        ' raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Me.Cursor = Cursors.WaitCursor
         Dim Audit As Boolean
         Dim Foun, SSend As String
@@ -327,6 +339,12 @@ Public Class FrmSNA7
 
         Me.Cursor = Cursors.Default
         Me.Text = "فاتورة / " & Users_UserName
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
 
     ''' <summary>
@@ -381,7 +399,14 @@ Public Class FrmSNA7
                     Send = True
                 End If
                 If Ok Then
+                    Err.Clear()
                     Call SS_Save()
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                        Ok = False
+                        Call Close_Net()
+                        Exit Sub
+                    End If
                     Majed()
                     Is_Save(13) = True
                     NumInv.Focus()

@@ -113,7 +113,10 @@ Public Class FrmSNE7
         End If
     End Sub
     Private Sub Add_Rec(ByVal Amount As Double, ByVal Code1 As String, ByVal Name1 As String, ByVal NumCode1 As Integer, ByVal TF As Boolean)
-        On Error Resume Next
+        ' A failing statement is skipped and the line goes on with the next one. The first error is
+        ' raised again at the end, for SS_Save to keep.
+        On Error GoTo Rec_Err
+        Dim sErr As String = ""
         If TF Then
             ' Only the Maden and Daen names swap places in the column list; the value list is
             ' identical, so Amount lands in Maden when TF is True and in Daen otherwise.
@@ -133,9 +136,18 @@ Public Class FrmSNE7
                 If Make_HR(Amount, Val(SolM.Text), SMoney.Text, False, Code1, NumQ, SDate.Value) < 0 Then MsgBox("The account " & Code1 & " - " & Name1 & " exceeded credit limit", MsgBoxStyle.Exclamation, STitle)
             End If
         End If
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Rec_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub SS_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error is
+        ' raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Me.Cursor = Cursors.WaitCursor
         Dim Audit As Boolean : Dim xSend, ACC_D_NoInv As String : ACC_D_NoInv = "" : xSend = ""
         ' Runs while NumRec, NumQ and ACC_D_NumB still hold the stored record numbers, which are
@@ -197,6 +209,12 @@ Public Class FrmSNE7
 
         Me.Cursor = Cursors.Default
         Me.Text = "Invoice / " & Users_UserName
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     ''' <summary>
     ''' Ok reports the outcome to CmdNew and CmdExit, which clear or close only when it is True.
@@ -228,7 +246,11 @@ Public Class FrmSNE7
             Else
                 Send = True
             End If
-            If Ok Then SS_Save() : Majed() : Is_Save(13) = True : NumInv.Focus()
+            If Ok Then
+                Err.Clear() : SS_Save()
+                If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Close_Net() : Exit Sub
+                Majed() : Is_Save(13) = True : NumInv.Focus()
+            End If
         Else
             MsgBox("Invoice number entry already exists, will be changed automatically, save again !", MsgBoxStyle.Exclamation, STitle)
             ' Ok False keeps CmdNew and CmdExit from discarding the card.

@@ -107,6 +107,66 @@ Public Class Pos3Tests
         Assert.Equal("60 101:60-0", Sql("SELECT CONCAT(D.Daen + 0, ' ', E.Code, ':', E.Maden + 0, '-', E.Daen + 0) FROM ACC_D D JOIN ACC_E E ON E.Number = D.Number WHERE D.NoInvE = 'Payment Voucher'"))
     End Sub
 
+    ''' <summary>
+    ''' I71 in either language: a purchase edited from the list whose journal lines the database
+    ''' refuses (here a trigger) tells of the error instead of passing as saved.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I71_Edit_Whose_Journal_Is_Refused_Is_Reported(ByVal Lang As Byte)
+        PosTests.Login()
+        Dim Add = Sub(F As Form, DG As DataGridView, Text1 As TextBox)
+                      Try
+                          PosTests.Type(DG, Text1, 1, 0, "101")
+                          PosTests.Type(DG, Text1, 3, 0, "J" & Lang)
+                          PosTests.Type(DG, Text1, 6, 0, "50")
+                          CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                      Finally
+                          F.Close()
+                      End Try
+                  End Sub
+        Dim List = Sub(F As Form, P05 As ToolStripItem)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Pick = Sub(F As Form, DG As DataGridView, P04 As ToolStripItem)
+                       DG.CurrentCell = DG.Rows.Cast(Of DataGridViewRow)().First(Function(R) R.Cells.Cast(Of DataGridViewCell)().Any(Function(C) Convert.ToString(C.Value) = "J" & Lang)).Cells(1)
+                       P04.PerformClick()
+                       F.Close()
+                   End Sub
+        Dim Edit = Sub(F As Form)
+                       FilesTests.Scalar("CREATE TRIGGER ACC_E_Kept BEFORE INSERT ON ACC_E FOR EACH ROW SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'ACC_E is locked'")
+                       Try
+                           F.Controls.Find("Total", True)(0).Text = "45"
+                           CType(F.Controls.Find("CmdSave", True)(0), Button).PerformClick()
+                       Finally
+                           FilesTests.Scalar("DROP TRIGGER ACC_E_Kept")
+                           F.Close()
+                       End Try
+                   End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA7)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSMA7)(Sub(F) Add(F, F.DG, F.Text1))
+                Ui.Click(Ui.Start().MenuI71)
+                Ui.When(Of FrmSAA7)(Sub(F) Pick(F, F.DG, F.P04))
+                Ui.When(Of FrmSNA7)(Edit)
+            Else
+                Ui.When(Of FrmSAE7)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSME7)(Sub(F) Add(F, F.DG, F.Text1))
+                Ui.Click(Ui.Start().MenuI71)
+                Ui.When(Of FrmSAE7)(Sub(F) Pick(F, F.DG, F.P04))
+                Ui.When(Of FrmSNE7)(Edit)
+            End If
+            Ui.Click(Ui.Start().MenuI71)
+        Finally
+            xLang = 1
+        End Try
+        ' The save ran on past the refused lines.
+        Assert.Equal("45", Sql("SELECT Total + 0 FROM Stock_L WHERE NumInv = 'J" & Lang & "'"))
+        Assert.Contains("ACC_E is locked", Ui.Messages)
+    End Sub
+
     ''' <summary>I4 in Arabic printed for a company whose title holds an apostrophe: the report shows it.</summary>
     <Fact>
     Public Sub Arabic_Transfer_Printed_Under_A_Title_With_An_Apostrophe()
