@@ -437,7 +437,10 @@ Public Class FrmSME7
         Call SumNumbers()
     End Sub
     Private Sub Add_Rec(ByVal Amount As Double, ByVal SCode As String, ByVal SName As String, ByVal NumCode As Integer, ByVal TF As Boolean)
-        On Error Resume Next
+        ' A failing statement is skipped and the next one runs; the first error is raised again at the
+        ' end, for SS_Save to keep it.
+        On Error GoTo Rec_Err
+        Dim sErr As String = ""
         If TF Then
             Call Data_Insert("ACC_E", "[Number], [Num], [Money], [RMoney], [SolM], [NumCode], [Code], [Name], [Maden], [Daen], [Note], [Abeer], [SNumInv], [NumInv], [SNumDoc], [NumDoc], [Type], [NCustomer], [CCode], [Customer], [Date]", NumQ & ", " & NumP & ", @P0, @P1, " & CardG_SolM & ", " & NumCode & ", @P2, @P3, " & Amount & ", 0, '" & gStr & "', " & Change_To_String(False) & ", '', 0, '', 0, 0, 0, '', '', '" & Format(CardG_Date1, S_Date) & "'", CardG_Money, CardG_RMoney, SCode, SName)
             If Send Then
@@ -449,9 +452,18 @@ Public Class FrmSME7
                 If Make_HR(Amount, CardG_SolM, CardG_Money, False, SCode, NumQ, CardG_Date1) < 0 Then MsgBox("The account " & SCode & " - " & SName & " exceeded credit limit", MsgBoxStyle.Exclamation, STitle)
             End If
         End If
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Rec_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub SS_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error
+        ' is shown at the end and Ok turns False, so S_Save does not mark the invoices saved.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Dim SAudit As Boolean
         Dim SSend As String = ""
         Dim SSendE As String = ""
@@ -565,6 +577,12 @@ Public Class FrmSME7
         End With
         Call Close_Net()
         Me.Cursor = Cursors.Default
+        On Error GoTo 0
+        If sErr <> "" Then MsgBox(sErr, MsgBoxStyle.Critical, STitle) : Ok = False
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub S_Save()
         Ok = True
@@ -588,7 +606,7 @@ Public Class FrmSME7
         If Ok Then
             Call SS_Save()
             Call Majed()
-            Is_Save(13) = True
+            If Ok Then Is_Save(13) = True
             DG.Focus()
         End If
     End Sub

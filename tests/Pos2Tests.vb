@@ -176,6 +176,47 @@ Public Class Pos2Tests
         Assert.Equal("402:20-0 20101:0-20", Sql("SELECT GROUP_CONCAT(CONCAT(Code, ':', Maden + 0, '-', Daen + 0) ORDER BY Num SEPARATOR ' ') FROM ACC_E WHERE Number = (SELECT NumRec FROM Stock_L WHERE NumInv = '" & Inv & "')"))
     End Sub
 
+    ''' <summary>
+    ''' I71 in either language, saved again after another workstation deleted the invoice from the
+    ''' list: the save tells of its failure instead of passing for done.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub I71_Saved_Again_After_A_Delete_Elsewhere_Tells_Of_It(ByVal Lang As Byte)
+        PosTests.Login()
+        Dim Inv = "D" & Lang
+        Dim Card = Sub(F As Form, DG As DataGridView, Text1 As TextBox, Save As Button)
+                       Try
+                           PosTests.Type(DG, Text1, 1, 0, "101")
+                           PosTests.Type(DG, Text1, 3, 0, Inv)
+                           PosTests.Type(DG, Text1, 6, 0, "20")
+                           Save.PerformClick()
+                           FilesTests.Scalar("DELETE FROM Stock_L WHERE NumInv = '" & Inv & "'")
+                           Ui.Messages.Clear()
+                           Save.PerformClick()
+                       Finally
+                           F.Close()
+                       End Try
+                   End Sub
+        Dim List = Sub(F As Form, P05 As ToolStripButton)
+                       P05.PerformClick()
+                       F.Close()
+                   End Sub
+        xLang = Lang
+        Try
+            If Lang = 0 Then
+                Ui.When(Of FrmSAA7)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSMA7)(Sub(F) Card(F, F.DG, F.Text1, F.CmdSave))
+            Else
+                Ui.When(Of FrmSAE7)(Sub(F) List(F, F.P05))
+                Ui.When(Of FrmSME7)(Sub(F) Card(F, F.DG, F.Text1, F.CmdSave))
+            End If
+            Ui.Click(Ui.Start().MenuI71)
+        Finally
+            xLang = 1
+        End Try
+        Assert.Single(Ui.Messages)
+    End Sub
+
     <Fact>
     Public Sub I73_Arabic_Expenses_Save_Then_Edit()
         PosTests.Login()
