@@ -504,7 +504,10 @@ Public Class FrmEAA3
         End If
     End Sub
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        ' A failing statement is skipped and the import goes on with the next one; a row whose date
+        ' or times fail is not stored, and the first error is shown in place of the success message.
+        On Error GoTo Import_Fail
+        Dim Import_Err As String = "", Last_Err As Integer
 
         Dim tRsTime1 As Date
         Dim tRsTime2 As Date
@@ -531,9 +534,9 @@ Public Class FrmEAA3
                         i = Val(Users_Text08)
                         CardG_Code = FrmEx.DG(i - 1, Z).Value.ToString
                         i = Val(Users_Text10)
-                        Err.Clear()
+                        Last_Err = 0
                         CardG_Date1 = CDate(FrmEx.DG(i - 1, Z).Value.ToString).Date
-                        Dim tRowOk As Boolean = (Err.Number = 0)
+                        Dim tRowOk As Boolean = (Last_Err = 0)
 
                         If Val(Users_Text14) <> Val(Users_Text12) Then
                             i = Val(Users_Text12)
@@ -546,7 +549,7 @@ Public Class FrmEAA3
                             CardG_Mensure = ""
                             Dim TMins As DateTime
                             TMins = CDate(FrmEx.DG(i - 1, Z).Value.ToString)
-                            tRowOk = (Err.Number = 0)
+                            tRowOk = (Last_Err = 0)
                             CardG_Color = Format(TMins.Hour, "00") & ":" & Format(TMins.Minute, "00")
                         End If
 
@@ -606,15 +609,17 @@ Public Class FrmEAA3
                                 CardG_Note = Format(Math.Round(CardG_Maden \ 60 + ((CardG_Maden / 60) - Math.Truncate(CardG_Maden / 60)) * 0.6, 2), "0.00")
                                 CardG_RMoney = Format(Math.Round(CardG_Daen \ 60 + ((CardG_Daen / 60) - Math.Truncate(CardG_Daen / 60)) * 0.6, 2), "0.00")
 
-                                T_NumRec = Add_Rec_Empty(7, "Emp_A")
-                                Data_UpDate("Emp_A", "[Hour1] = '" & Sql_Str(CardG_Color) & "', [Hour2] = '" & Sql_Str(CardG_Mensure) & _
-                                            "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & _
-                                            "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & _
-                                            "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & _
-                                            "', [Date] = '" & Format(CardG_Date1, S_Date) & "', [Shift] = '" & _
-                                            Sql_Str(tShift) & "', [NCustomer] = " & tNumInv & _
-                                            ", [CCode] = '" & Sql_Str(CardG_Code) & "', [Customer] = '" & Sql_Str(CardG_Name) & _
-                                            "'", " Where [Number] = " & T_NumRec)
+                                If Last_Err = 0 Then
+                                    T_NumRec = Add_Rec_Empty(7, "Emp_A")
+                                    Data_UpDate("Emp_A", "[Hour1] = '" & Sql_Str(CardG_Color) & "', [Hour2] = '" & Sql_Str(CardG_Mensure) & _
+                                                "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & _
+                                                "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & _
+                                                "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & _
+                                                "', [Date] = '" & Format(CardG_Date1, S_Date) & "', [Shift] = '" & _
+                                                Sql_Str(tShift) & "', [NCustomer] = " & tNumInv & _
+                                                ", [CCode] = '" & Sql_Str(CardG_Code) & "', [Customer] = '" & Sql_Str(CardG_Name) & _
+                                                "'", " Where [Number] = " & T_NumRec)
+                                End If
                             Else
                                 tSColor1 = CardG_Color
                                 If DatabaseType = DatabaseTypes.SQLServer Then
@@ -704,8 +709,12 @@ Public Class FrmEAA3
                     Next
                     Me.Cursor = Cursors.Default
 
-                    MessageBox.Show(LMessage(32), STitle, _
-                             MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Import_Err <> "" Then
+                        MsgBox(Import_Err, MsgBoxStyle.Critical, STitle)
+                    Else
+                        MessageBox.Show(LMessage(32), STitle, _
+                                 MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    End If
 
                     Get_Dates(FDate.Value, TDate.Value, "Emp_A")
                     Flex_Ref()
@@ -718,6 +727,11 @@ Public Class FrmEAA3
                 Flex_Ref()
             End If
         End If
+        Exit Sub
+Import_Fail:
+        If Import_Err = "" Then Import_Err = Err.Description
+        Last_Err = Err.Number
+        Resume Next
 
     End Sub
 

@@ -237,7 +237,10 @@ Public Class FrmEAE3
         End If
     End Sub
     Private Sub P11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles P11.Click
-        On Error Resume Next
+        ' A failing statement is skipped and the import goes on with the next one; a row whose date
+        ' or times fail is not stored, and the first error is shown in place of the success message.
+        On Error GoTo Import_Fail
+        Dim Import_Err As String = "", Last_Err As Integer
         Dim tt1, tt2 As Date
         Dim MyShift, MyNote As String, My_R1, My_R2, CardG_Fix As Double, tTime As Integer = 0 : MyShift = "" : MyNote = "" : My_R1 = 1 : My_R2 = 1 : CardG_Fix = 1
         If Users_Text07 = "Excel File" Then
@@ -249,15 +252,15 @@ Public Class FrmEAE3
                     For Row = 0 To FrmN.DG.RowCount - 1
                         CardG_Code = "" : CardG_Color = "" : CardG_Mensure = ""
                         i = Val(Users_Text08) : CardG_Code = FrmN.DG.Item(i - 1, Row).Value.ToString
-                        Err.Clear() : i = Val(Users_Text10) : CardG_Date1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString).Date
-                        Dim tRowOk As Boolean = (Err.Number = 0)
+                        Last_Err = 0 : i = Val(Users_Text10) : CardG_Date1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString).Date
+                        Dim tRowOk As Boolean = (Last_Err = 0)
                         If Val(Users_Text14) <> Val(Users_Text12) Then
                             i = Val(Users_Text12) : CardG_Color = FrmN.DG.Item(i - 1, Row).Value.ToString
                             i = Val(Users_Text14) : CardG_Mensure = FrmN.DG.Item(i - 1, Row).Value.ToString
                         Else
                             i = Val(Users_Text12) : CardG_Mensure = ""
                             tt2 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString)
-                            tt1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString) : tRowOk = (Err.Number = 0)
+                            tt1 = CDate(FrmN.DG.Item(i - 1, Row).Value.ToString) : tRowOk = (Last_Err = 0)
                             CardG_Color = Format(tt2.Hour, "00") + ":" + Format(tt1.Minute, "00")
                         End If
                         Read_To_DataSet("SELECT * FROM [ACC_B] Where [Code] = '" & Sql_Text(CardG_Code) & "' And [Allow] = 1", "ACC_B", DS)
@@ -301,8 +304,10 @@ Public Class FrmEAE3
                                 CardG_Money = Format(Math.Round(CardG_SolM \ 60 + ((CardG_SolM / 60) - Math.Truncate(CardG_SolM / 60)) * 0.6, 2), "0.00")
                                 CardG_Note = Format(Math.Round(CardG_Maden \ 60 + ((CardG_Maden / 60) - Math.Truncate(CardG_Maden / 60)) * 0.6, 2), "0.00")
                                 CardG_RMoney = Format(Math.Round(CardG_Daen \ 60 + ((CardG_Daen / 60) - Math.Truncate(CardG_Daen / 60)) * 0.6, 2), "0.00")
-                                T_NumRec = Add_Rec_Empty(7, "Emp_A")
-                                Data_UpDate("Emp_A", "[Hour1] = '" & Sql_Text(CardG_Color) & "', [Hour2] = '" & Sql_Text(CardG_Mensure) & "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & "', [Date] = '" & Format(CDate(CardG_Date1), S_Date) & "', [Shift] = '" & Sql_Text(MyShift) & "', [NCustomer] = " & tNumInv & ", [CCode] = '" & Sql_Text(CardG_Code) & "', [Customer] = '" & Sql_Text(CardG_Name) & "'", " Where [Number] = " & T_NumRec)
+                                If Last_Err = 0 Then
+                                    T_NumRec = Add_Rec_Empty(7, "Emp_A")
+                                    Data_UpDate("Emp_A", "[Hour1] = '" & Sql_Text(CardG_Color) & "', [Hour2] = '" & Sql_Text(CardG_Mensure) & "', [Times] = " & CardG_SolM & ", [Hours] = '" & CardG_Money & "', [Times1] = " & CardG_Maden & ", [Hours1] = '" & CardG_Note & "', [Times2] = " & CardG_Daen & ", [Hours2] = '" & CardG_RMoney & "', [Date] = '" & Format(CDate(CardG_Date1), S_Date) & "', [Shift] = '" & Sql_Text(MyShift) & "', [NCustomer] = " & tNumInv & ", [CCode] = '" & Sql_Text(CardG_Code) & "', [Customer] = '" & Sql_Text(CardG_Name) & "'", " Where [Number] = " & T_NumRec)
+                                End If
                             Else
                                 MyNote = CardG_Color
                                 If DatabaseType = DatabaseTypes.SQLServer Then
@@ -349,7 +354,8 @@ Public Class FrmEAE3
                         End If
                         DS.Clear() : Application.DoEvents()
                     Next
-                    Me.Cursor = Cursors.Default : MessageBox.Show(LMessage(32), STitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                    Me.Cursor = Cursors.Default
+                    If Import_Err <> "" Then MsgBox(Import_Err, MsgBoxStyle.Critical, STitle) Else MessageBox.Show(LMessage(32), STitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     Get_Dates(FDate.Value, TDate.Value, "Emp_A") : Flex_Ref()
                 End If
             End If
@@ -357,6 +363,11 @@ Public Class FrmEAE3
             Dim FrmN As New FrmEIE3
             If FrmN.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then Get_Dates(FDate.Value, TDate.Value, "Emp_A") : Flex_Ref()
         End If
+        Exit Sub
+Import_Fail:
+        If Import_Err = "" Then Import_Err = Err.Description
+        Last_Err = Err.Number
+        Resume Next
     End Sub
     Private Sub CCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CCode.KeyDown, Customer.KeyDown, FDate.KeyDown, TDate.KeyDown
         If e.KeyCode = Keys.Enter Then Flex_Ref()

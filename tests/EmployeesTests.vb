@@ -321,6 +321,55 @@ Public Class EmployeesTests
     End Sub
 
     ''' <summary>
+    ''' E3 import of a workbook (in and out in columns 3 and 4) whose second row has an in time that
+    ''' is no time: that row is not stored (with the first row's in time), and the error shows in
+    ''' place of the success message, in both languages.
+    ''' </summary>
+    <Theory, InlineData(1), InlineData(0)>
+    Public Sub E3_Excel_Import_Reports_A_Bad_Time(ByVal Lang As Byte)
+        Staff()
+        Dim D = Date.Today.AddDays(-Date.Today.Day - 17 - 7 * (1 - Lang))
+        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "bad-hours.xlsx")
+        Dim W = New Microsoft.Office.Interop.Excel.Application().Workbooks.Add()
+        Dim Cells = {"Code", "Date", "In", "Out", "1", Format(D, "dd/MM/yyyy"), "08:00", "17:00", "2", Format(D, "dd/MM/yyyy"), "nine", "12:00"}
+        For I = 0 To Cells.Length - 1
+            W.Worksheets(1).Cells(I \ 4 + 1, I Mod 4 + 1).Value = Cells(I)
+        Next
+        W.SaveAs(Book)
+        Dim Old = {Users_Text08, Users_Text10, Users_Text12, Users_Text14}
+        Users_Text08 = "1" : Users_Text10 = "2" : Users_Text12 = "3" : Users_Text14 = "4"
+        Dim Before = Ui.Messages.Count
+        Dim Pick As Action(Of Form) = Sub(X)
+                                          ConstantsTests.Save_As(Ui.Start().OpenFileDialog1, Book)
+                                          CType(X.Controls.Find("CmdBrowse", True)(0), Button).PerformClick()
+                                          CType(X.Controls.Find("CmdOk", True)(0), Button).PerformClick()
+                                      End Sub
+        MdlConnection.xLang = Lang
+        Try
+            If Lang = 1 Then
+                Ui.When(Of FrmEAE3)(Sub(L)
+                                        L.P11.PerformClick() : L.Close()
+                                    End Sub)
+                Ui.When(Of FrmExcelE)(Pick)
+            Else
+                Ui.When(Of FrmEAA3)(Sub(L)
+                                        L.P11.PerformClick() : L.Close()
+                                    End Sub)
+                Ui.When(Of FrmExcelA)(Pick)
+            End If
+            Ui.Click(Ui.Start().MenuE3)
+        Finally
+            MdlConnection.xLang = 1
+            Users_Text08 = Old(0) : Users_Text10 = Old(1) : Users_Text12 = Old(2) : Users_Text14 = Old(3)
+        End Try
+        Dim Day = " AND Date = '" & Format(D, "yyyy-MM-dd") & "'"
+        Assert.Equal(540.0, N("SELECT Times FROM Emp_A WHERE CCode = '1'" & Day))
+        Assert.Equal(0.0, N("SELECT COUNT(*) FROM Emp_A WHERE CCode = '2'" & Day))
+        Assert.Contains("nine", Ui.Messages.Last())
+        Assert.Equal(2, Ui.Messages.Count - Before)
+    End Sub
+
+    ''' <summary>
     ''' The Arabic screens: E1 saves a third employee (after refusing an empty card), E3 imports a
     ''' clock file of two punches through FrmEIA3 (settings other than "Excel File": fixed-width text,
     ''' code, date and time at the set positions), E4 saves a sheet for another month (unposted).
