@@ -662,7 +662,10 @@ Public Class FrmENA4
     End Sub
     Private Sub SS_Save()
 
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error
+        ' is raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
 
         Me.Cursor = Cursors.WaitCursor
         Dim Zi, vl As Double
@@ -757,6 +760,12 @@ Public Class FrmENA4
         Me.Cursor = Cursors.Default
         Me.Text = "جدول ترحيل الأجور / " & Users_UserName
 
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub S_Save()
 
@@ -801,7 +810,14 @@ Public Class FrmENA4
             End If
 
             If Ok = True Then
+                Err.Clear()
                 SS_Save()
+                If Err.Number <> 0 Then
+                    Ok = False
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, STitle)
+                    Close_Net()
+                    Exit Sub
+                End If
                 Majed()
 
                 Is_Save(26) = True

@@ -541,7 +541,10 @@ Public Class FrmENE4
     End Sub
 
     Private Sub SS_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error
+        ' is raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Me.Cursor = Cursors.WaitCursor
         Dim Sava As String
         Dim Q1D As Double
@@ -669,6 +672,12 @@ Public Class FrmENE4
         ' Reloading from Emp_C makes the grid show only what was saved. Skipped rows disappear
         ' here.
         Ref() : Me.Cursor = Cursors.Default : Me.Text = "Credit Wages to Employees / " & Users_UserName
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub S_Save()
         On Error Resume Next
@@ -704,7 +713,9 @@ Public Class FrmENE4
                 Send = True
             End If
             If Ok = True Then
-                SS_Save() : Majed() : Is_Save(26) = True : DG.Focus()
+                Err.Clear() : SS_Save()
+                If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Close_Net() : Exit Sub
+                Majed() : Is_Save(26) = True : DG.Focus()
             End If
         End If
         Close_Net()
