@@ -18,8 +18,11 @@ Public Class FrmENE4
     Dim i, j, NumCode1, NumCode2, NumQ, ACC_D_NumB As Integer
 
     Private Function SqlText(ByVal Value As Object) As String
-        ' Quotes are doubled for SQL string literals, and a Nothing value gives an empty string.
-        Return Convert.ToString(Value).Replace("'", "''")
+        ' Quotes are doubled for SQL string literals, and on MySQL backslashes too (as FrmENA4 does),
+        ' and a Nothing value gives an empty string.
+        Dim s As String = Convert.ToString(Value).Replace("'", "''")
+        If DatabaseType = DatabaseTypes.MySql Then s = s.Replace("\", "\\")
+        Return s
     End Function
 
     Private Sub Auto_Size()

@@ -220,6 +220,24 @@ Public Class EmployeesTests
         End Try
     End Sub
 
+    ''' <summary>E4 in English: a line whose note ends in a backslash is saved with its note as typed, as the Arabic sheet saves it.</summary>
+    <Fact>
+    Public Sub E4_A_Note_With_A_Backslash_Is_Saved()
+        Staff()
+        Dim M = If(Date.Today.Month <= 2, Date.Today.Month + 10, Date.Today.Month - 2)
+        Ui.When(Of FrmEAE4)(Sub(L)
+                                L.SMonth.Text = CStr(M)
+                                L.P05.PerformClick() : L.Close()
+                            End Sub)
+        Ui.When(Of FrmENE4)(Sub(C)
+                                AccountsTests.Type_Cell(C, C.DG, C.Text1, 0, 0, "2")
+                                AccountsTests.Type_Cell(C, C.DG, C.Text1, 9, 0, "paid\")
+                                C.CmdSave.PerformClick() : C.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuE4)
+        Assert.Equal("paid\", FilesTests.Scalar("SELECT Note FROM Emp_C WHERE Number = (SELECT Number FROM Emp_B WHERE SMonth = " & M & ")"))
+    End Sub
+
     ''' <summary>
     ''' E2: Ali's account, picked from the search list (F4), shows the posted wages credit and their
     ''' payment, with totals and a balance of 0.
