@@ -18,8 +18,11 @@ Public Class FrmENE4
     Dim i, j, NumCode1, NumCode2, NumQ, ACC_D_NumB As Integer
 
     Private Function SqlText(ByVal Value As Object) As String
-        ' Quotes are doubled for SQL string literals, and a Nothing value gives an empty string.
-        Return Convert.ToString(Value).Replace("'", "''")
+        ' Quotes are doubled for SQL string literals, and on MySQL backslashes too (as FrmENA4 does),
+        ' and a Nothing value gives an empty string.
+        Dim s As String = Convert.ToString(Value).Replace("'", "''")
+        If DatabaseType = DatabaseTypes.MySql Then s = s.Replace("\", "\\")
+        Return s
     End Function
 
     Private Sub Auto_Size()
@@ -541,7 +544,10 @@ Public Class FrmENE4
     End Sub
 
     Private Sub SS_Save()
-        On Error Resume Next
+        ' A failing statement is skipped and the save goes on with the next one. The first error
+        ' is raised again at the end, for S_Save to show it and keep Ok False.
+        On Error GoTo Save_Err
+        Dim sErr As String = ""
         Me.Cursor = Cursors.WaitCursor
         Dim Sava As String
         Dim Q1D As Double
@@ -669,6 +675,12 @@ Public Class FrmENE4
         ' Reloading from Emp_C makes the grid show only what was saved. Skipped rows disappear
         ' here.
         Ref() : Me.Cursor = Cursors.Default : Me.Text = "Credit Wages to Employees / " & Users_UserName
+        On Error GoTo 0
+        If sErr <> "" Then Err.Raise(vbObjectError + 1, , sErr)
+        Exit Sub
+Save_Err:
+        If sErr = "" Then sErr = Err.Description
+        Resume Next
     End Sub
     Private Sub S_Save()
         On Error Resume Next
@@ -704,7 +716,9 @@ Public Class FrmENE4
                 Send = True
             End If
             If Ok = True Then
-                SS_Save() : Majed() : Is_Save(26) = True : DG.Focus()
+                Err.Clear() : SS_Save()
+                If Err.Number <> 0 Then Ok = False : MsgBox(Err.Description, MsgBoxStyle.Critical, STitle) : Close_Net() : Exit Sub
+                Majed() : Is_Save(26) = True : DG.Focus()
             End If
         End If
         Close_Net()

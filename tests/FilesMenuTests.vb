@@ -286,13 +286,13 @@ Public Class FilesMenuTests
         FilesTests.Open_Company("admin", "secret")
     End Sub
 
-    ''' <summary>F7 point-of-sale import of a sale in an SQLite copy, in English and in Arabic: each sale line leaves its price-history row.</summary>
+    ''' <summary>F7 point-of-sale import of a sale with no deferred payment date in an SQLite copy, in English and in Arabic: the sale comes back whole, and each sale line leaves its price-history row.</summary>
     <Fact>
     Public Sub Point_Of_Sale_Import_Keeps_The_Price_Of_Each_Line()
         FilesTests.Open_Company("admin", "secret")
         Dim Main = Ui.Start()
         Exec("INSERT INTO Stock_A (Code, NameA, NameE, SGroup, Type1, Money, LastDate) VALUES ('H61', 'Tea', 'Tea', 'Drinks', 'Piece', 'SYP', NOW())")
-        Exec("INSERT INTO Stock_F (Number, Code, NoInv, Date, CodeInv, Total, Money, SolM, SSend, SSendE, FPay, UserName, LastDate) VALUES (9061, '', 'نقاط البيع', CURDATE(), 8, 10, 'SYP', 1, '', '', NOW(), 'admin', NOW())")
+        Exec("INSERT INTO Stock_F (Number, Code, NoInv, Date, CodeInv, Total, Money, SolM, SSend, SSendE, FPay, UserName, LastDate) VALUES (9061, '', 'نقاط البيع', CURDATE(), 8, 10, 'SYP', 1, '', '', NULL, 'admin', NOW())")
         Exec("INSERT INTO Stock_G (Number, Num, Stock, Code, Name, Type, TypeE, Qty, UPrice, Total, Date1, Date2) VALUES (9061, 1, 'Warehouse', 'H61', 'Tea', 'Piece', '', 2, 5, 10, NOW(), NOW())")
         Dim Db = IO.Path.Combine(Dir, "pos.db")
         FileAnswer(Main.SaveFileDialog1, Db)
@@ -311,6 +311,7 @@ Public Class FilesMenuTests
                      End Sub
         For Each Lang As Byte In {1, 0}
             Exec("DELETE FROM Stock_D WHERE CodeB = 'H61'")
+            Exec("DELETE FROM Stock_F WHERE Total = 10 AND FPay IS NULL")
             xLang = Lang
             Try
                 If Lang = 1 Then Ui.When(Of FrmImpE2)(Sub(F) Import(F)) Else Ui.When(Of FrmImpA2)(Sub(F) Import(F))
@@ -318,9 +319,9 @@ Public Class FilesMenuTests
             Finally
                 xLang = 1
             End Try
-            Found.Add(FilesTests.Scalar("SELECT GROUP_CONCAT(CONCAT(UPrice, ' ', Type)) FROM Stock_D WHERE CodeB = 'H61'") & "")
+            Found.Add(FilesTests.Scalar("SELECT GROUP_CONCAT(CONCAT(UPrice, ' ', Type)) FROM Stock_D WHERE CodeB = 'H61'") & " " & FilesTests.Scalar("SELECT COUNT(*) FROM Stock_F WHERE Total = 10 AND FPay IS NULL"))
         Next
-        Assert.Equal({"5 Piece", "5 Piece"}, Found)
+        Assert.Equal({"5 Piece 1", "5 Piece 1"}, Found)
         FilesTests.Open_Company("admin", "secret")
     End Sub
 
@@ -386,10 +387,19 @@ Public Class FilesMenuTests
         Dim Main = Ui.Start()
         Exec("DELETE FROM Panel")
         Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Rent', 'Payment', 5, 'Before', CURDATE() + INTERVAL 2 DAY)")
+        ' A date of next year is not due yet, nor is an After reminder whose date is still weeks
+        ' ahead; one whose date passed more than its days ago is.
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Licence', 'Renewal', 5, 'Before', CURDATE() + INTERVAL 1 YEAR)")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Lease', 'Payment', 3, 'After', CURDATE() + INTERVAL 20 DAY)")
+        Exec("INSERT INTO Panel (SDesc, Type, Alert, SAlert, Date) VALUES ('Audit', 'Visit', 3, 'After', CURDATE() - INTERVAL 10 DAY)")
         GetType(FrmMain).GetField("Def_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, False)
         GetType(FrmMain).GetField("Panel_Open", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, True)
         GetType(FrmMain).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, EventArgs.Empty})
         Assert.Contains("Rent", Main.Label1.Text)
+        Assert.Contains("Remaining 2 Days", Main.Label1.Text)
+        Assert.Contains("Audit", Main.Label1.Text)
+        Assert.DoesNotContain("Licence", Main.Label1.Text)
+        Assert.DoesNotContain("Lease", Main.Label1.Text)
         Dim Rows As Integer = -1
         Ui.When(Of FrmPanelE)(Sub(F)
                                   Rows = F.DG.RowCount
