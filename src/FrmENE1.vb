@@ -304,7 +304,7 @@ Public Class FrmENE1
                                  & ", [SNoNameE] = 'Part'" _
                                  & ", [Rased] = " & Val(Rased.Text) _
                                  & ", [SRasedE] = '" & SqlText(SRasedE.Text) _
-                                 & "', [SRased] = '" & SqlText(To_Arabic(SRasedE.Text)) _
+                                 & "', [SRased] = '" & SqlText(If(SRasedE.Text = "Credit", "دائن", To_Arabic(SRasedE.Text))) _
                                  & "', [FRased] = " & Val(FRased.Text) _
                                  & ", [Money] = '" & SqlText(SMoney.Text) _
                                  & "', [RMoney] = '" & SqlText(RMoney.Text) _

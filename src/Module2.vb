@@ -993,6 +993,8 @@ Module Module2
 
             Case "Debit"
                 Return "مدين"
+            ' Never reached: "Credit" is the on-account payment above. The customer and employee
+            ' cards (FrmANE5, FrmENE1) write دائن for a credit balance themselves.
             Case "Credit"
                 Return "دائن"
 

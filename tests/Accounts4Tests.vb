@@ -177,6 +177,42 @@ Public Class Accounts4Tests
         Assert.Equal(Receipt & "|" & Receipt, String.Join("|", Shown))
     End Sub
 
+    ''' <summary>A customer saved from the English card with an opening credit counts in the list's credits balance.</summary>
+    <Fact>
+    Public Sub A5_Customer_With_An_Opening_Credit_Counts_In_The_Credits_Balance()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Credits As New List(Of Double)
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Credits.Add(Val(F.Daen.Text.Split(":"c)(1)))
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE5)(Sub(F)
+                                Try
+                                    F.Option1.Checked = True
+                                    F.SCode.Text = "G2"
+                                    F.SName.Text = "Creditors"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdNew.PerformClick()
+                                    F.Option2.Checked = True
+                                    F.CodeR.Text = "G2"
+                                    F.SCode.Text = "G201"
+                                    F.SName.Text = "Salma"
+                                    F.FRased.Text = "-50"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Credits.Add(Val(F.Daen.Text.Split(":"c)(1)))
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Assert.Equal(50.0, Credits(1) - Credits(0))
+    End Sub
+
     ''' <summary>Answering No to the rotation's question leaves the program on this year's database.</summary>
     <Fact>
     Public Sub A4_Rotation_Answered_No_Stays_On_This_Years_Database()
