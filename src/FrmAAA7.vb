@@ -14,6 +14,8 @@ Public Class FrmAAA7
     Dim CN, LastInv As Integer
     Dim IsView, IsLast, IsInvoice As Boolean
     Dim IsBuilding As Boolean
+    ''' <summary>The first error MoveAC met while building the statement, or "".</summary>
+    Dim Move_Err As String = ""
     ''' <summary>
     ''' Writes rows into the temp table through TDataRc. Sam 0 writes the carried-in balance row.
     ''' Sam 1 writes one movement from DT2 row X. Sam 2 writes that invoice's lines without amounts.
@@ -388,7 +390,10 @@ Public Class FrmAAA7
         End With
     End Sub
     Private Sub MoveAC()
-        On Error Resume Next
+        ' A failing statement is skipped as before, but the first error is kept in Move_Err and
+        ' shown at the end, and CmdOk_Click then opens no report.
+        On Error GoTo MoveAC_Err
+        Move_Err = ""
         Me.Cursor = Cursors.WaitCursor
         ' IsView starts false so the carried-in row and rows before any invoice group are not
         ' flagged.
@@ -721,6 +726,11 @@ Public Class FrmAAA7
         End If
         dbTemp.Close()
         Me.Cursor = Cursors.Default
+        If Move_Err <> "" Then MsgBox(Move_Err, MsgBoxStyle.Critical, STitle)
+        Exit Sub
+MoveAC_Err:
+        If Move_Err = "" Then Move_Err = Err.Description
+        Resume Next
     End Sub
     Private Sub Add_List1()
         On Error Resume Next
@@ -824,6 +834,7 @@ Public Class FrmAAA7
         If Val(SolM.Text) = 0 Then SolM.Text = 1
         MoveAC() : Me.Text = "حركة زبون محدد ..."
         IsBuilding = False
+        If Move_Err <> "" Then Exit Sub
         tCode = SCode.Text : tName = SName.Text : tCodeR = SMoney.Text : T_NumRec = NumCode
         F_Date = FDate.Value : T_Date = TDate.Value
         Checks(1) = Check01.Checked : Checks(2) = Check02.Checked

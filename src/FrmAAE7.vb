@@ -18,6 +18,8 @@ Public Class FrmAAE7
     ''' </summary>
     Dim NumCode, CN, LastInv As Integer, IsView, IsLast, IsInvoice As Boolean
     Dim InMoveAC As Boolean
+    ''' <summary>The first error MoveAC met while building the statement, or "".</summary>
+    Dim Move_Err As String = ""
 
     ''' <summary>
     ''' Writes statement rows into TDataRc. Sam 0 writes the opening balance, Sam 1 the ledger entry
@@ -405,7 +407,10 @@ Public Class FrmAAE7
     ''' second table. S3 collects the WHERE clauses shared by all queries.
     ''' </summary>
     Private Sub MoveAC()
-        On Error Resume Next
+        ' A failing statement is skipped as before, but the first error is kept in Move_Err and
+        ' shown at the end, and CmdOk_Click then opens no report.
+        On Error GoTo MoveAC_Err
+        Move_Err = ""
         Me.Cursor = Cursors.WaitCursor
         IsView = False
         S3 = ""
@@ -762,6 +767,11 @@ Public Class FrmAAE7
         End If
         dbTemp.Close()
         Me.Cursor = Cursors.Default
+        If Move_Err <> "" Then MsgBox(Move_Err, MsgBoxStyle.Critical, STitle)
+        Exit Sub
+MoveAC_Err:
+        If Move_Err = "" Then Move_Err = Err.Description
+        Resume Next
     End Sub
 
     ''' <summary>
@@ -935,6 +945,7 @@ Public Class FrmAAE7
         MoveAC()
         InMoveAC = False
         Me.Text = "Customer Statement ..."
+        If Move_Err <> "" Then Exit Sub
         ' tCode is also the code this form starts with on its next load.
         tCode = SCode.Text
         tName = SName.Text

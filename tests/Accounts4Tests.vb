@@ -213,6 +213,49 @@ Public Class Accounts4Tests
         Assert.Equal(50.0, Credits(1) - Credits(0))
     End Sub
 
+    ''' <summary>
+    ''' The statement from the customers list (P11), in English then in Arabic, built as usual and
+    ''' then with the entries out of reach, as a lost connection leaves them: it opens the first
+    ''' time, and the second time shows the error and no report.
+    ''' </summary>
+    <Fact>
+    Public Sub A7_Statement_That_Cannot_Read_The_Entries_Shows_The_Error_And_No_Report()
+        FilesTests.Open_Company("admin", "secret")
+        Ui.Add(Of FrmAAE5, FrmANE5)(Ui.Start().MenuA5, "ACC_B", "Nadia")
+        Ui.Checks(True, 10)
+        Ui.Messages.Clear()
+        Dim Opened As New List(Of Boolean)
+        Try
+            For Each Lang In {1, 0}
+                xLang = Lang
+                For Each Away In {False, True}
+                    ' With Users_Check(10) the list, the statement and the report open modeless.
+                    Ui.Click(Ui.Start().MenuA5)
+                    Dim List = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE5", "FrmAAA5"))
+                    CType(List.GetType().GetProperty("P11", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(List), ToolStripButton).PerformClick()
+                    Dim Dialog = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE7", "FrmAAA7"))
+                    If Away Then FilesTests.Scalar("RENAME TABLE ACC_D_E TO ACC_D_E_Away")
+                    Try
+                        CType(Dialog.Controls.Find("CmdOk", True)(0), Button).PerformClick()
+                    Finally
+                        If Away Then FilesTests.Scalar("RENAME TABLE ACC_D_E_Away TO ACC_D_E")
+                    End Try
+                    Dim Reports = Application.OpenForms.Cast(Of Form)().Where(Function(F) F.GetType().Name = If(Lang = 1, "FrmANE7", "FrmANA7")).ToList()
+                    Opened.Add(Reports.Count > 0)
+                    For Each F In Reports.Concat({Dialog, List})
+                        F.Close()
+                    Next
+                Next
+            Next
+        Finally
+            xLang = 1
+            Ui.Checks(False, 10)
+        End Try
+        Assert.Equal({True, False, True, False}, Opened)
+        Assert.Equal(2, Ui.Messages.Count)
+        Assert.All(Ui.Messages, Sub(M) Assert.Contains("ACC_D_E", M))
+    End Sub
+
     ''' <summary>Answering No to the rotation's question leaves the program on this year's database.</summary>
     <Fact>
     Public Sub A4_Rotation_Answered_No_Stays_On_This_Years_Database()
