@@ -605,9 +605,12 @@ Public Class FrmAAA7
         Next
         DT2.Clear() : TDataRc.Close()
         ' Each archived database is read in full with no date filter, and its balance starts at 0.
-        ' All archives go into the single table TTi1, created on the first pass only.
+        ' All archives go into the single table TTi1, created here before any archive opens,
+        ' because the report shows and drops it even when none does.
         If Check19.Checked = True Then
             Dim I, F As Integer : F = 0 : Dim OldDB As String = Users_DataBase
+            TTi1 = Get_TableName()
+            Create_Tables(TTi1, 2)
             Do While OldDB <> ""
                 ' CN restarts for each archive, so Numbers repeat until the renumbering below.
                 CN = 0
@@ -615,10 +618,6 @@ Public Class FrmAAA7
                 OldGeneralConnection(OldDB, False)
                 ' When PassGo is false, the loop ends by emptying OldDB.
                 If PassGo Then
-                    If F = 0 Then
-                        TTi1 = Get_TableName()
-                        Create_Tables(TTi1, 2)
-                    End If
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")
                     If DatabaseType = DatabaseTypes.SQLServer Then
                         OldGSQLCmd = New SqlClient.SqlCommand("Select * From ACC_D_E " & "WHERE [CCode] = @CCode" & S3 & " Order By [E_Date], [NumB], [Number], [Num]", OldGSQLConnection)

@@ -630,10 +630,13 @@ Public Class FrmAAE7
         TDataRc.Close()
         '-------------------------------------------------------------------------------
         If Check19.Checked Then
-            ' Each prior-year database is read with no date limit into TTi1, which is created on
-            ' the first database that opens. Rased, CN and LastInv restart at zero for each
-            ' database, so balances there run per database.
+            ' Each prior-year database is read with no date limit into TTi1, which is created here,
+            ' before any database opens, because the report shows and drops it even when none
+            ' does. Rased, CN and LastInv restart at zero for each database, so balances there run
+            ' per database.
             Dim DataBase As String = Users_DataBase, I As Integer = 0
+            TTi1 = Get_TableName()
+            Create_Tables(TTi1, 2)
             While DataBase <> ""
                 CN = 0
                 Rased = 0
@@ -642,10 +645,6 @@ Public Class FrmAAE7
                 ' empty name or through the PassGo False branch below, which empties DataBase.
                 OldGeneralConnection(DataBase, False)
                 If PassGo Then
-                    If I = 0 Then
-                        TTi1 = Get_TableName()
-                        Create_Tables(TTi1, 2)
-                    End If
                     ' TDataRc is reopened on TTi1 for each database, so rows from all databases
                     ' collect in one table.
                     Open_Rec(dbTemp, TDataRc, "Select * From [" & TTi1 & "]")

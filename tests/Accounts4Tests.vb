@@ -280,4 +280,49 @@ Public Class Accounts4Tests
         Assert.Equal(FilesTests.Company, MySQLConnection.Database)
     End Sub
 
+    ''' <summary>
+    ''' The statement from the customers list with Previous Years ticked, in English then in Arabic,
+    ''' on a company that names no earlier year's database: the report opens and closes. A close
+    ''' that fails is caught here, so that it fails the case instead of waiting on its message.
+    ''' </summary>
+    <Fact>
+    Public Sub A7_Statement_With_Previous_Years_And_No_Earlier_Database_Closes()
+        FilesTests.Open_Company("admin", "secret")
+        ' A main customer and one under it, whose statement is asked for.
+        For Each Code In {"G3", "G301"}
+            Dim Card As Action(Of FrmANE5) = Sub(F)
+                                                 If Code = "G3" Then F.Option1.Checked = True Else F.Option2.Checked = True
+                                                 F.CodeR.Text = If(Code = "G3", "", "G3")
+                                                 F.SCode.Text = Code
+                                             End Sub
+            Ui.Add(Of FrmAAE5, FrmANE5)(Ui.Start().MenuA5, "ACC_B", "Walk-in " & Code, Card)
+        Next
+        Ui.Checks(True, 10)
+        Dim Closed As New List(Of String)
+        Dim Failed As Threading.ThreadExceptionEventHandler = Sub(S, E) Closed.Add(E.Exception.Message)
+        AddHandler Application.ThreadException, Failed
+        Try
+            For Each Lang In {1, 0}
+                xLang = Lang
+                Ui.Click(Ui.Start().MenuA5)
+                Dim List = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE5", "FrmAAA5"))
+                CType(List.GetType().GetProperty("P11", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(List), ToolStripButton).PerformClick()
+                Dim Dialog = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE7", "FrmAAA7"))
+                Dialog.Controls.Find("SCode", True)(0).Text = "G301"
+                CType(Dialog.Controls.Find("Check19", True)(0), CheckBox).Checked = True
+                CType(Dialog.Controls.Find("CmdOk", True)(0), Button).PerformClick()
+                Dim Report = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmANE7", "FrmANA7"))
+                For Each F In {Report, Dialog, List}
+                    F.Close()
+                    If Not F.IsDisposed Then Closed.Add(F.Name) : F.Dispose()
+                Next
+            Next
+        Finally
+            RemoveHandler Application.ThreadException, Failed
+            xLang = 1
+            Ui.Checks(False, 10)
+        End Try
+        Assert.Empty(Closed)
+    End Sub
+
 End Class
