@@ -1514,8 +1514,8 @@ Partial Public Class FrmANA4
                     "', [PayE] = '" & DataSet.Tables("Stock_F").Rows(J).Item("PayE").ToString & _
                     "', [Payment] = " & DataSet.Tables("Stock_F").Rows(J).Item("Payment").ToString & _
                     ", [CPay] = " & DataSet.Tables("Stock_F").Rows(J).Item("CPay").ToString & _
-                    ", [FPay] = '" & Format(CDate(DataSet.Tables("Stock_F").Rows(J).Item("FPay").ToString), S_Date) & _
-                    "', [UserName] = '" & DataSet.Tables("Stock_F").Rows(J).Item("UserName").ToString & _
+                    ", [FPay] = " & Date_Or_Null(DataSet.Tables("Stock_F").Rows(J).Item("FPay").ToString) & _
+                    ", [UserName] = '" & DataSet.Tables("Stock_F").Rows(J).Item("UserName").ToString & _
                     "', [LastDate] = '" & Format(CDate(DataSet.Tables("Stock_F").Rows(J).Item("LastDate").ToString), S_Date) & "'", _
                                  " Where [Number] = " & CStr(tNumInv))
 

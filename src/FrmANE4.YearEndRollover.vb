@@ -1069,8 +1069,8 @@ Partial Public Class FrmANE4
                              "', [PayE] = '" & DS.Tables("Stock_F").Rows(Jump2)("PayE").ToString & _
                              "', [Payment] = " & DS.Tables("Stock_F").Rows(Jump2)("Payment").ToString & _
                              ", [CPay] = " & DS.Tables("Stock_F").Rows(Jump2)("CPay").ToString & _
-                             ", [FPay] = '" & Format(CDate(DS.Tables("Stock_F").Rows(Jump2)("FPay").ToString), S_Date) & _
-                             "', [UserName] = '" & DS.Tables("Stock_F").Rows(Jump2)("UserName").ToString & _
+                             ", [FPay] = " & Date_Or_Null(DS.Tables("Stock_F").Rows(Jump2)("FPay").ToString) & _
+                             ", [UserName] = '" & DS.Tables("Stock_F").Rows(Jump2)("UserName").ToString & _
                              "', [LastDate] = '" & Format(CDate(DS.Tables("Stock_F").Rows(Jump2)("LastDate").ToString), S_Date) & _
                              "'", " Where [Number] = " & tNumInv)
             If DatabaseType = DatabaseTypes.SQLServer Then

@@ -44,6 +44,8 @@ Public Class Accounts4Tests
         ' An employee with no leaving date goes over too.
         Call Scalar(FilesTests.Company, "INSERT INTO Employee (Mos, Code, NameE, JoiningDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
                     "VALUES (0, 'E903', 'Emp 903', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
+        ' So does a deposit invoice with no FPay, as Database Import writes one whose source has none.
+        Call Scalar(FilesTests.Company, "INSERT INTO Stock_F (NoInv, NoInvE, NumInv, Date, LastDate) VALUES ('إدخال أمانات', 'Secretariats In', 'D903', NOW(), NOW())")
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
@@ -80,6 +82,7 @@ Public Class Accounts4Tests
             Assert.Equal("6:2", Scalar(NextYear, "SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'O''Neil Supplies'"))
             Assert.Equal("Joe's Store", Scalar(NextYear, "SELECT GROUP_CONCAT(Name) FROM Stock_V"))
             Assert.Equal("Emp 903", Scalar(NextYear, "SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E903' AND LeavingDate IS NULL"))
+            Assert.Equal("Secretariats In", Scalar(NextYear, "SELECT GROUP_CONCAT(NoInvE) FROM Stock_F WHERE NumInv = 'D903' AND FPay IS NULL"))
             ' Open Database lists it.
             Dim Listed As Boolean
             Ui.When(Of FrmOpenE)(Sub(F) Listed = F.DG.Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(2).Value) = NextYear))
@@ -87,6 +90,7 @@ Public Class Accounts4Tests
             Assert.True(Listed)
         Finally
             Call Scalar(FilesTests.Company, "DELETE FROM Employee WHERE Code = 'E903'")
+            Call Scalar(FilesTests.Company, "DELETE FROM Stock_F WHERE NumInv = 'D903'")
             Using C As New MySqlConnection(Server)
                 C.Open()
                 Call New MySqlCommand("DROP DATABASE IF EXISTS " & NextYear, C).ExecuteNonQuery()
