@@ -217,6 +217,18 @@ Public Class Accounts4Tests
         Assert.Equal(50.0, Credits(1) - Credits(0))
     End Sub
 
+    ''' <summary>A main customer G3 and G301 under it, whose statement the A7 cases ask for.</summary>
+    Private Shared Sub Walk_In_Customers()
+        For Each Code In {"G3", "G301"}
+            Dim Card As Action(Of FrmANE5) = Sub(F)
+                                                 If Code = "G3" Then F.Option1.Checked = True Else F.Option2.Checked = True
+                                                 F.CodeR.Text = If(Code = "G3", "", "G3")
+                                                 F.SCode.Text = Code
+                                             End Sub
+            Ui.Add(Of FrmAAE5, FrmANE5)(Ui.Start().MenuA5, "ACC_B", "Walk-in " & Code, Card)
+        Next
+    End Sub
+
     ''' <summary>
     ''' The statement from the customers list (P11), in English then in Arabic, built as usual and
     ''' then with the entries out of reach, as a lost connection leaves them: it opens the first
@@ -225,7 +237,7 @@ Public Class Accounts4Tests
     <Fact>
     Public Sub A7_Statement_That_Cannot_Read_The_Entries_Shows_The_Error_And_No_Report()
         FilesTests.Open_Company("admin", "secret")
-        Ui.Add(Of FrmAAE5, FrmANE5)(Ui.Start().MenuA5, "ACC_B", "Nadia")
+        Walk_In_Customers()
         Ui.Checks(True, 10)
         Ui.Messages.Clear()
         Dim Opened As New List(Of Boolean)
@@ -238,6 +250,7 @@ Public Class Accounts4Tests
                     Dim List = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE5", "FrmAAA5"))
                     CType(List.GetType().GetProperty("P11", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(List), ToolStripButton).PerformClick()
                     Dim Dialog = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE7", "FrmAAA7"))
+                    Dialog.Controls.Find("SCode", True)(0).Text = "G301"
                     If Away Then FilesTests.Scalar("RENAME TABLE ACC_D_E TO ACC_D_E_Away")
                     Try
                         CType(Dialog.Controls.Find("CmdOk", True)(0), Button).PerformClick()
@@ -292,15 +305,7 @@ Public Class Accounts4Tests
     <Fact>
     Public Sub A7_Statement_With_Previous_Years_And_No_Earlier_Database_Closes()
         FilesTests.Open_Company("admin", "secret")
-        ' A main customer and one under it, whose statement is asked for.
-        For Each Code In {"G3", "G301"}
-            Dim Card As Action(Of FrmANE5) = Sub(F)
-                                                 If Code = "G3" Then F.Option1.Checked = True Else F.Option2.Checked = True
-                                                 F.CodeR.Text = If(Code = "G3", "", "G3")
-                                                 F.SCode.Text = Code
-                                             End Sub
-            Ui.Add(Of FrmAAE5, FrmANE5)(Ui.Start().MenuA5, "ACC_B", "Walk-in " & Code, Card)
-        Next
+        Walk_In_Customers()
         Ui.Checks(True, 10)
         Dim Closed As New List(Of String)
         Dim Failed As Threading.ThreadExceptionEventHandler = Sub(S, E) Closed.Add(E.Exception.Message)
