@@ -44,6 +44,8 @@ Public Class Accounts4Tests
         ' An employee with no leaving date goes over too.
         Call Scalar(FilesTests.Company, "INSERT INTO Employee (Mos, Code, NameE, JoiningDate, PassportIssueDate, PassportExpiryDate, ResidentIssueDate, ResidentExpiryDate, IDIssueDate, IDExpiryDate, LastDate) " &
                     "VALUES (0, 'E903', 'Emp 903', NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW(), NOW())")
+        ' So does a deposit invoice with no FPay, as Database Import writes one whose source has none.
+        Call Scalar(FilesTests.Company, "INSERT INTO Stock_F (NoInv, NoInvE, NumInv, Date, LastDate) VALUES ('إدخال أمانات', 'Secretariats In', 'D903', NOW(), NOW())")
         Dim Cash = Accounts2Tests.Net("101")
         Dim NextYear = FilesTests.Company & "_next"
         Ui.Messages.Clear()
@@ -80,6 +82,7 @@ Public Class Accounts4Tests
             Assert.Equal("6:2", Scalar(NextYear, "SELECT CONCAT(CodeR, ':', Mos) FROM ACC_A WHERE Name = 'O''Neil Supplies'"))
             Assert.Equal("Joe's Store", Scalar(NextYear, "SELECT GROUP_CONCAT(Name) FROM Stock_V"))
             Assert.Equal("Emp 903", Scalar(NextYear, "SELECT GROUP_CONCAT(NameE) FROM Employee WHERE Code = 'E903' AND LeavingDate IS NULL"))
+            Assert.Equal("Secretariats In", Scalar(NextYear, "SELECT GROUP_CONCAT(NoInvE) FROM Stock_F WHERE NumInv = 'D903' AND FPay IS NULL"))
             ' Open Database lists it.
             Dim Listed As Boolean
             Ui.When(Of FrmOpenE)(Sub(F) Listed = F.DG.Rows.Cast(Of DataGridViewRow)().Any(Function(R) CStr(R.Cells(2).Value) = NextYear))
@@ -87,6 +90,7 @@ Public Class Accounts4Tests
             Assert.True(Listed)
         Finally
             Call Scalar(FilesTests.Company, "DELETE FROM Employee WHERE Code = 'E903'")
+            Call Scalar(FilesTests.Company, "DELETE FROM Stock_F WHERE NumInv = 'D903'")
             Using C As New MySqlConnection(Server)
                 C.Open()
                 Call New MySqlCommand("DROP DATABASE IF EXISTS " & NextYear, C).ExecuteNonQuery()
@@ -177,6 +181,98 @@ Public Class Accounts4Tests
         Assert.Equal(Receipt & "|" & Receipt, String.Join("|", Shown))
     End Sub
 
+    ''' <summary>A customer saved from the English card with an opening credit counts in the list's credits balance.</summary>
+    <Fact>
+    Public Sub A5_Customer_With_An_Opening_Credit_Counts_In_The_Credits_Balance()
+        FilesTests.Open_Company("admin", "secret")
+        Dim Credits As New List(Of Double)
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Credits.Add(Val(F.Daen.Text.Split(":"c)(1)))
+                                F.P05.PerformClick()
+                                F.Close()
+                            End Sub)
+        Ui.When(Of FrmANE5)(Sub(F)
+                                Try
+                                    F.Option1.Checked = True
+                                    F.SCode.Text = "G2"
+                                    F.SName.Text = "Creditors"
+                                    F.CmdSave.PerformClick()
+                                    F.CmdNew.PerformClick()
+                                    F.Option2.Checked = True
+                                    F.CodeR.Text = "G2"
+                                    F.SCode.Text = "G201"
+                                    F.SName.Text = "Salma"
+                                    F.FRased.Text = "-50"
+                                    F.CmdSave.PerformClick()
+                                Finally
+                                    F.Close()
+                                End Try
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Ui.When(Of FrmAAE5)(Sub(F)
+                                Credits.Add(Val(F.Daen.Text.Split(":"c)(1)))
+                                F.Close()
+                            End Sub)
+        Ui.Click(Ui.Start().MenuA5)
+        Assert.Equal(50.0, Credits(1) - Credits(0))
+    End Sub
+
+    ''' <summary>A main customer G3 and G301 under it, whose statement the A7 cases ask for.</summary>
+    Private Shared Sub Walk_In_Customers()
+        For Each Code In {"G3", "G301"}
+            Dim Card As Action(Of FrmANE5) = Sub(F)
+                                                 If Code = "G3" Then F.Option1.Checked = True Else F.Option2.Checked = True
+                                                 F.CodeR.Text = If(Code = "G3", "", "G3")
+                                                 F.SCode.Text = Code
+                                             End Sub
+            Ui.Add(Of FrmAAE5, FrmANE5)(Ui.Start().MenuA5, "ACC_B", "Walk-in " & Code, Card)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The statement from the customers list (P11), in English then in Arabic, built as usual and
+    ''' then with the entries out of reach, as a lost connection leaves them: it opens the first
+    ''' time, and the second time shows the error and no report.
+    ''' </summary>
+    <Fact>
+    Public Sub A7_Statement_That_Cannot_Read_The_Entries_Shows_The_Error_And_No_Report()
+        FilesTests.Open_Company("admin", "secret")
+        Walk_In_Customers()
+        Ui.Checks(True, 10)
+        Ui.Messages.Clear()
+        Dim Opened As New List(Of Boolean)
+        Try
+            For Each Lang In {1, 0}
+                xLang = Lang
+                For Each Away In {False, True}
+                    ' With Users_Check(10) the list, the statement and the report open modeless.
+                    Ui.Click(Ui.Start().MenuA5)
+                    Dim List = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE5", "FrmAAA5"))
+                    CType(List.GetType().GetProperty("P11", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(List), ToolStripButton).PerformClick()
+                    Dim Dialog = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE7", "FrmAAA7"))
+                    Dialog.Controls.Find("SCode", True)(0).Text = "G301"
+                    If Away Then FilesTests.Scalar("RENAME TABLE ACC_D_E TO ACC_D_E_Away")
+                    Try
+                        CType(Dialog.Controls.Find("CmdOk", True)(0), Button).PerformClick()
+                    Finally
+                        If Away Then FilesTests.Scalar("RENAME TABLE ACC_D_E_Away TO ACC_D_E")
+                    End Try
+                    Dim Reports = Application.OpenForms.Cast(Of Form)().Where(Function(F) F.GetType().Name = If(Lang = 1, "FrmANE7", "FrmANA7")).ToList()
+                    Opened.Add(Reports.Count > 0)
+                    For Each F In Reports.Concat({Dialog, List})
+                        F.Close()
+                    Next
+                Next
+            Next
+        Finally
+            xLang = 1
+            Ui.Checks(False, 10)
+        End Try
+        Assert.Equal({True, False, True, False}, Opened)
+        Assert.Equal(2, Ui.Messages.Count)
+        Assert.All(Ui.Messages, Sub(M) Assert.Contains("ACC_D_E", M))
+    End Sub
+
     ''' <summary>Answering No to the rotation's question leaves the program on this year's database.</summary>
     <Fact>
     Public Sub A4_Rotation_Answered_No_Stays_On_This_Years_Database()
@@ -199,6 +295,43 @@ Public Class Accounts4Tests
         Ui.Click(Ui.Start().MenuA4)
         Assert.Equal(ConnectionState.Open, MySQLConnection.State)
         Assert.Equal(FilesTests.Company, MySQLConnection.Database)
+    End Sub
+
+    ''' <summary>
+    ''' The statement from the customers list with Previous Years ticked, in English then in Arabic,
+    ''' on a company that names no earlier year's database: the report opens and closes. A close
+    ''' that fails is caught here, so that it fails the case instead of waiting on its message.
+    ''' </summary>
+    <Fact>
+    Public Sub A7_Statement_With_Previous_Years_And_No_Earlier_Database_Closes()
+        FilesTests.Open_Company("admin", "secret")
+        Walk_In_Customers()
+        Ui.Checks(True, 10)
+        Dim Closed As New List(Of String)
+        Dim Failed As Threading.ThreadExceptionEventHandler = Sub(S, E) Closed.Add(E.Exception.Message)
+        AddHandler Application.ThreadException, Failed
+        Try
+            For Each Lang In {1, 0}
+                xLang = Lang
+                Ui.Click(Ui.Start().MenuA5)
+                Dim List = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE5", "FrmAAA5"))
+                CType(List.GetType().GetProperty("P11", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(List), ToolStripButton).PerformClick()
+                Dim Dialog = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmAAE7", "FrmAAA7"))
+                Dialog.Controls.Find("SCode", True)(0).Text = "G301"
+                CType(Dialog.Controls.Find("Check19", True)(0), CheckBox).Checked = True
+                CType(Dialog.Controls.Find("CmdOk", True)(0), Button).PerformClick()
+                Dim Report = Application.OpenForms.Cast(Of Form)().Single(Function(F) F.GetType().Name = If(Lang = 1, "FrmANE7", "FrmANA7"))
+                For Each F In {Report, Dialog, List}
+                    F.Close()
+                    If Not F.IsDisposed Then Closed.Add(F.Name) : F.Dispose()
+                Next
+            Next
+        Finally
+            RemoveHandler Application.ThreadException, Failed
+            xLang = 1
+            Ui.Checks(False, 10)
+        End Try
+        Assert.Empty(Closed)
     End Sub
 
 End Class
