@@ -136,12 +136,10 @@ Partial Public Class FrmMain
                 Panel_Open = False
             End If
             Dim Num As Integer
-            Dim NDay As Integer
             Dim DDay As Integer
             Dim TAlert As Integer
             Dim TSAlert As String
             For Num = 0 To DS.Tables("Panel").Rows.Count - 1
-                NDay = CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).DayOfYear
                 ' DDay counts the days from today to the reminder date, across years too. Example:
                 ' date 10 days ahead, DDay = 10; date 10 days past, DDay = -10.
                 DDay = CDate(DS.Tables("Panel").Rows(Num).Item("Date").ToString).Date.Subtract(Now.Date).Days
